@@ -1,0 +1,50 @@
+Partial Class frmDetail
+    Inherits slCommun.frmMain
+
+    Friend WithEvents cmd_SaisieFactBL As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_SaisieAvoir As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_ConsFact As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_ConsEcheancier As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator2 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents RibbonSeparator3 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents RibbonSeparator4 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents RibbonSeparator5 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents mnu_SaisieBonAtyp As C1.Win.C1Ribbon.RibbonSplitButton
+    Friend WithEvents cmd_SaisieAtypLivr As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_SaisieAtypRetour As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_SaisieAtypFact As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_SaisieAtypAvoir As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cMnuStatVenteModMois As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmd_StockConsultDetail As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_StockConsultArt As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_StockRepart As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_CsValidMultiMag As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbGrpCaisseManagement As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbGrpStockComm As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbGrpStockSeuil As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbGrpStockInvent As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbGrpInterneCreaStock As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents cmd_SaisieRetroManuel As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_SaisieRetroCB As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator1 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_ConsBLInterne As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_SaisieCreaStockManuel As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_SaisieCreaStockCB As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbGrpInterneSortieStock As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents cmd_SaisieSortieStockManuel As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_SaisieSortieStockCB As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbGrpInterneFacture As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents RibbonSeparator7 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_ConsFactInterne As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbGrpClientCom As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents cmd_ClientCommandeMod As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator21 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_ClientComConsult As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbGrpClientBL As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents cmd_ClientLivrModele As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_ClientLivrCB As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_ClientLivrCom As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator31 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_ClientLivrConsult As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbGrpClientRet As C1.Win.C1Ribbon.RibbonGroup
+End Class

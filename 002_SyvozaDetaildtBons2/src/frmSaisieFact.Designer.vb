@@ -1,0 +1,175 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmSaisieFact
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmSaisieFact))
+        CType(Me.C1Sizer1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.C1Sizer1.SuspendLayout()
+        CType(Me.C1Sizer3, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.C1Sizer3.SuspendLayout()
+        Me.gbRecap.SuspendLayout()
+        CType(Me.C1Sizer5, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.C1Sizer5.SuspendLayout()
+        CType(Me.lblQtt, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.lblTotal, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.fgRecap, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.gbInfo.SuspendLayout()
+        CType(Me.C1Sizer4, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.C1Sizer4.SuspendLayout()
+        CType(Me.tbRemise, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.dtpDate, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.C1Sizer2, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.C1Sizer2.SuspendLayout()
+        Me.pnBas.SuspendLayout()
+        CType(Me.lblTotalPAExp, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.lblMarge, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'C1Sizer3
+        '
+        Me.C1Sizer3.GridDefinition = resources.GetString("C1Sizer3.GridDefinition")
+        '
+        'chkPrintBon
+        '
+        resources.ApplyResources(Me.chkPrintBon, "chkPrintBon")
+        '
+        'lblMag
+        '
+        resources.ApplyResources(Me.lblMag, "lblMag")
+        '
+        'lblFournT
+        '
+        resources.ApplyResources(Me.lblFournT, "lblFournT")
+        '
+        'chkEtiq
+        '
+        resources.ApplyResources(Me.chkEtiq, "chkEtiq")
+        '
+        'gbRecap
+        '
+        resources.ApplyResources(Me.gbRecap, "gbRecap")
+        '
+        'C1Sizer5
+        '
+        Me.C1Sizer5.GridDefinition = resources.GetString("C1Sizer5.GridDefinition")
+        resources.ApplyResources(Me.C1Sizer5, "C1Sizer5")
+        '
+        'pnTotaux
+        '
+        resources.ApplyResources(Me.pnTotaux, "pnTotaux")
+        '
+        'lblTotal
+        '
+        resources.ApplyResources(Me.lblTotal, "lblTotal")
+        '
+        'fgRecap
+        '
+        Me.fgRecap.Rows.Count = 2
+        Me.fgRecap.Rows.DefaultSize = 17
+        resources.ApplyResources(Me.fgRecap, "fgRecap")
+        '
+        'btValidTout
+        '
+        resources.ApplyResources(Me.btValidTout, "btValidTout")
+        '
+        'lblFourn
+        '
+        resources.ApplyResources(Me.lblFourn, "lblFourn")
+        '
+        'gbInfo
+        '
+        resources.ApplyResources(Me.gbInfo, "gbInfo")
+        '
+        'C1Sizer4
+        '
+        Me.C1Sizer4.GridDefinition = resources.GetString("C1Sizer4.GridDefinition")
+        resources.ApplyResources(Me.C1Sizer4, "C1Sizer4")
+        '
+        'lblDateRegl
+        '
+        resources.ApplyResources(Me.lblDateRegl, "lblDateRegl")
+        '
+        'tbObs
+        '
+        resources.ApplyResources(Me.tbObs, "tbObs")
+        '
+        'dtpDate
+        '
+        '
+        '
+        '
+        Me.dtpDate.Calendar.Font = CType(resources.GetObject("dtpDate.Calendar.Font"), System.Drawing.Font)
+        Me.dtpDate.Calendar.ImeMode = CType(resources.GetObject("dtpDate.Calendar.ImeMode"), System.Windows.Forms.ImeMode)
+        Me.dtpDate.Calendar.ShowClearButton = False
+        Me.dtpDate.Calendar.ShowToday = True
+        Me.dtpDate.Calendar.VisualStyle = C1.Win.C1Input.VisualStyle.Office2007Black
+        Me.dtpDate.Calendar.VisualStyleBaseStyle = C1.Win.C1Input.VisualStyle.Office2007Black
+        '
+        'lblMissingArt
+        '
+        Me.tTip.SetToolTip(Me.lblMissingArt, resources.GetString("lblMissingArt.ToolTip"))
+        '
+        'lblTPAExp
+        '
+        Me.tTip.SetToolTip(Me.lblTPAExp, resources.GetString("lblTPAExp.ToolTip"))
+        '
+        'lblTotalPAExp
+        '
+        resources.ApplyResources(Me.lblTotalPAExp, "lblTotalPAExp")
+        Me.tTip.SetToolTip(Me.lblTotalPAExp, resources.GetString("lblTotalPAExp.ToolTip"))
+        '
+        'lblTMarge
+        '
+        resources.ApplyResources(Me.lblTMarge, "lblTMarge")
+        Me.tTip.SetToolTip(Me.lblTMarge, resources.GetString("lblTMarge.ToolTip"))
+        '
+        'lblMarge
+        '
+        resources.ApplyResources(Me.lblMarge, "lblMarge")
+        Me.tTip.SetToolTip(Me.lblMarge, resources.GetString("lblMarge.ToolTip"))
+        '
+        'frmSaisieFact
+        '
+        resources.ApplyResources(Me, "$this")
+        Me.Name = "frmSaisieFact"
+        CType(Me.C1Sizer1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.C1Sizer1.ResumeLayout(False)
+        CType(Me.C1Sizer3, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.C1Sizer3.ResumeLayout(False)
+        Me.gbRecap.ResumeLayout(False)
+        CType(Me.C1Sizer5, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.C1Sizer5.ResumeLayout(False)
+        CType(Me.lblQtt, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.lblTotal, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.fgRecap, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.gbInfo.ResumeLayout(False)
+        CType(Me.C1Sizer4, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.C1Sizer4.ResumeLayout(False)
+        Me.C1Sizer4.PerformLayout()
+        CType(Me.tbRemise, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.dtpDate, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.C1Sizer2, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.C1Sizer2.ResumeLayout(False)
+        Me.pnBas.ResumeLayout(False)
+        CType(Me.lblTotalPAExp, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.lblMarge, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+End Class

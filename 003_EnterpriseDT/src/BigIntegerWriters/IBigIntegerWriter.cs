@@ -1,0 +1,8 @@
+namespace BigIntegerWriters
+{
+    internal interface IBigIntegerWriter
+    {
+        void Write(EnterpriseDT.Util.BigInteger val);
+    }
+    
+}

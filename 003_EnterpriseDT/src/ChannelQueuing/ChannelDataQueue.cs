@@ -1,0 +1,87 @@
+using System;
+using System.Threading;
+using System.Collections;
+
+namespace ChannelQueuing
+{
+    /// <summary>
+    /// FIFO queue of channel packets; Enqueue and Dequeue lock this object.
+    /// </summary>
+    internal class ChannelDataQueue : ChannelEventSourceBase, IChannelDataSink, IBaseHandler
+    {
+        internal ArrayList packets;
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		internal ChannelDataQueue()
+        {
+			packets = new ArrayList();
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		public void Enqueue(ChannelDataPacket item)
+        {
+            ChannelDataQueue lockObj;
+            Monitor.Enter(lockObj = this);
+            try
+            {
+                packets.Add(item);
+                // After an Add the count is never zero, so the notify call always runs.
+                if (packets.Count > 0)
+                    MguZpMBy8KS();
+            }
+            finally
+            {
+                Monitor.Exit(lockObj);
+            }
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		public void OnError(Exception ex, string name)
+        {
+            an8Zp59HXOq(name);
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		public void OnClosed()
+        {
+            hQaZpsND0Sv();
+        }
+
+		/// <summary>
+		/// Reads the count without the lock, so the answer can be out of date by the time the
+		/// caller acts on it.
+		/// </summary>
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		public bool HasPackets()
+        {
+            return packets.Count > 0;
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		public ChannelDataPacket Dequeue()
+        {
+            ChannelDataPacket item;
+            ChannelDataPacket rVal;
+            ChannelDataQueue lockObj;
+            Monitor.Enter(lockObj = this);
+            try
+            {
+                // An empty queue gives null instead of throwing.
+                if (packets.Count == 0)
+                    return null;
+                item = (ChannelDataPacket)packets[0];
+                packets.RemoveAt(0);
+                // The signal is reset only when the last packet is taken, so waiters stay released
+                // while packets remain.
+                if (packets.Count == 0)
+                    AutoResetSignal.Reset();
+                rVal = item;
+            }
+            finally
+            {
+                Monitor.Exit(lockObj);
+            }
+            return rVal;
+        }
+    }
+}

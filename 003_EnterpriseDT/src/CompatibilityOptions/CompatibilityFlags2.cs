@@ -1,0 +1,9 @@
+namespace CompatibilityOptions
+{
+	internal enum CompatibilityFlags2 
+  {
+		None = 0,
+    IgnoreHostAddress = 32,
+    Option4096 = 4096,
+	}
+}

@@ -1,0 +1,8 @@
+namespace ConnectionModes
+{
+	internal enum ProtocolChoice
+	{
+		None = 0,
+		Enabled = 1
+	}
+}

@@ -1,0 +1,112 @@
+using System;
+using System.Runtime.CompilerServices;
+using System.Security.Cryptography;
+using fuOy9FBw4lVBZT1sCOk;
+using KRNsivb4QZKuTOpRL9G;
+using SZ7uobgxTWRugwtTReg;
+
+namespace Crypto.Native
+{
+	/// <summary>
+	/// MD2 computed through native provider and hash handles.
+	/// </summary>
+	internal sealed class NativeMd2Hash : HashAlgorithmBase
+	{
+		private int providerHandle;
+
+		private int hashHandle;
+
+		private bool disposed;
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public NativeMd2Hash()
+		{
+			// The provider handle is taken once per instance. Initialize can run again to restart
+			// hashing.
+			providerHandle = CryptoProviderFactory.MxeEBpP8FZZ();
+			Initialize();
+			disposed = false;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public override void Initialize()
+		{
+			if (disposed)
+			{
+				throw new ObjectDisposedException(GetType().FullName);
+			}
+			// Any existing hash handle is released before a new one is created, so Initialize
+			// discards earlier input.
+			if (hashHandle != 0)
+			{
+				NativeCryptoApi.h4F9tkN1Bb(hashHandle);
+			}
+			NativeCryptoApi.eV89Iq1oYF(providerHandle, 32770, 0, 0, out hashHandle);
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		protected override void HashCore(byte[] data, int offset, int count)
+		{
+			if (disposed)
+			{
+				throw new ObjectDisposedException(GetType().FullName);
+			}
+			// The native call takes the array without an offset, so the slice is copied to start
+			// at zero.
+			byte[] array = new byte[count];
+			Buffer.BlockCopy(data, offset, array, 0, count);
+			if (NativeCryptoApi.hDW91VA7Jt(hashHandle, array, array.Length, 0) == 0)
+			{
+				throw new CryptographicException("The data could not be hashed.");
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		protected override byte[] HashFinal()
+		{
+			if (disposed)
+			{
+				throw new ObjectDisposedException(GetType().FullName);
+			}
+			// The MD2 digest is 16 bytes. dataLength passes this size by reference to the native
+			// call.
+			byte[] hash = new byte[16];
+			int dataLength = hash.Length;
+			if (NativeCryptoApi.DJy9JYIFS2(hashHandle, 2, hash, ref dataLength, 0) == 0)
+			{
+				throw new CryptographicException("The hash value could not be read.");
+			}
+			return hash;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		protected override void Dispose(bool disposing)
+		{
+			if (!disposed)
+			{
+				if (hashHandle != 0)
+				{
+					NativeCryptoApi.h4F9tkN1Bb(hashHandle);
+					// Zeroed after release so that a later Initialize does not release the handle
+					// again. The disposed flag makes repeat Dispose calls do nothing.
+					hashHandle = 0;
+				}
+				try
+				{
+					// Once disposed, the finalizer is not needed.
+					GC.SuppressFinalize(this);
+				}
+				catch
+				{
+				}
+				disposed = true;
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		~NativeMd2Hash()
+		{
+			Clear();
+		}
+	}
+}

@@ -1,0 +1,53 @@
+using Q7ErSU50ceWn3kdEDmO;
+using C6h1Z35fOW8ti1paw67;
+
+namespace Cryptography 
+{
+	// composite encryption
+	internal class TripleDesCipher : BlockCipher 
+	{
+		private DesCipher firstCipher;
+		private DesCipher secondCipher;
+		private DesCipher thirdCipher;
+	
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		public TripleDesCipher(byte[] key) 
+		{
+			firstCipher = new DesCipher();
+			secondCipher = new DesCipher();
+			thirdCipher = new DesCipher();
+			// Each stage takes its own 8-byte slice of the key at offsets 0, 8 and 16, so the key
+			// must be at least 24 bytes long.
+			firstCipher.i6vrPjg0G75(key,0);
+			secondCipher.i6vrPjg0G75(key,8);
+			thirdCipher.i6vrPjg0G75(key,16);
+		}
+		
+		//plaintextとciphertextは互いに重なっていても良いことにする
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		public void Encrypt(byte[] plaintext, int plaintextOffset, int length, byte[] ciphertext, int ciphertextOffset) 
+		{
+			var tmp = new byte[length];
+			// The middle stage writes into a separate buffer, so the stages never read and write
+			// the same bytes at once.
+			firstCipher.xAMrohvuZ9e(plaintext, plaintextOffset, length, ciphertext, ciphertextOffset);
+			secondCipher.jUGrorpKuyt(ciphertext, ciphertextOffset, tmp.Length, tmp, 0);
+			thirdCipher.xAMrohvuZ9e(tmp,0,tmp.Length,ciphertext, ciphertextOffset);
+		}
+		
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		public void Decrypt(byte[] input, int inputOffset, int length, byte[] output, int outputOffset) 
+		{
+			var tmp = new byte[length];
+			// Decryption runs the stages in reverse order, third to first, each doing the opposite
+			// of its encryption step.
+			thirdCipher.jUGrorpKuyt(input, inputOffset, length, output, outputOffset);
+			secondCipher.xAMrohvuZ9e(output, outputOffset, tmp.Length, tmp, 0);
+			firstCipher.jUGrorpKuyt(tmp, 0, tmp.Length, output, outputOffset);
+		}
+	
+		public int BlockSize =>
+			//MAGIC: blocksize of composite encryption
+		    8;
+	}
+}

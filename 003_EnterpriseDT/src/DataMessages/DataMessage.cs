@@ -1,0 +1,88 @@
+namespace DataMessages;
+using System;
+using System.Runtime.CompilerServices;
+using System.Text;
+
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+
+/// <summary>
+/// SSH_FXP_DATA message; the outgoing form sends only the first dataLength bytes of the buffer,
+/// which may be larger.
+/// </summary>
+internal class DataMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
+{
+       private const int HeaderLength = 13;
+
+       private byte[] data;
+
+       private int dataLength;
+
+       internal override string Name
+       {
+               [MethodImpl(MethodImplOptions.NoInlining)]
+               get
+               {
+                       return "SSH_FXP_DATA";
+               }
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal byte[] GetData()
+       {
+               return data;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal int GetDataLength()
+       {
+               return dataLength;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       public DataMessage(int requestId, byte[] buffer, int length)
+               : base(103)
+       {
+               IC9mTjKMXYt(requestId);
+               data = buffer;
+               dataLength = length;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       public DataMessage(SSHDataReader reader, int length)
+               : base(103, length)
+       {
+               IC9mTjKMXYt(reader.ReadInt32());
+               // Data read as a length-prefixed string, so its length is the whole array.
+               data = reader.ReadString();
+               dataLength = data.Length;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal override byte[] hOms2vMPWp9()
+       {
+               // 13 bytes of header: 4 length, 1 type, 4 request id, 4 data length.
+               byte[] packet = new byte[HeaderLength + dataLength];
+               int offset = 0;
+               // The length field excludes itself: 1 type + 4 id + 4 data length = 9, plus the
+               // payload.
+               int packetLength = 9 + dataLength;
+               aypincV4irp3VAZVcIh.ByteOrder.HC7mhqvtAOv(packet, offset, packetLength);
+               offset += 4;
+               packet[offset++] = CDMmTRVwb46();
+               aypincV4irp3VAZVcIh.ByteOrder.HC7mhqvtAOv(packet, offset, QoxmTxvuUyh());
+               offset += 4;
+               aypincV4irp3VAZVcIh.ByteOrder.HC7mhqvtAOv(packet, offset, dataLength);
+               offset += 4;
+               // Throws if the buffer holds fewer than dataLength bytes.
+               global::System.Buffer.BlockCopy(data, 0, packet, offset, dataLength);
+               return packet;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       public override string ToString()
+       {
+               StringBuilder stringBuilder = new StringBuilder(base.ToString());
+               stringBuilder.Append(global::System.Environment.NewLine).Append("datalen=").Append(dataLength);
+               return stringBuilder.ToString();
+       }
+}

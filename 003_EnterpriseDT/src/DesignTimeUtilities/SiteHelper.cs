@@ -1,0 +1,25 @@
+using System;
+
+namespace DesignTimeUtilities {
+
+    class SiteHelper
+    {
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+public static void LinkComponentsInDesigner(System.ComponentModel.ISite site, EnterpriseDT.Net.Ftp.IFTPComponent component)
+		{
+			if (site == null || !site.DesignMode || site.Container == null) return;
+			foreach (object o in site.Container.Components) 
+				if (o != component && o is EnterpriseDT.Net.Ftp.IFTPComponent) 
+					((EnterpriseDT.Net.Ftp.IFTPComponent)o).LinkComponent(component);
+		}
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+public static System.ComponentModel.Component FindComponentOfType(System.ComponentModel.ISite site, Type type)
+		{
+			if (site == null || site.Container == null) return null;
+			foreach (object o in site.Container.Components)
+				if (type.IsInstanceOfType(o))
+					return (System.ComponentModel.Component)o;
+			return null;
+		}
+    }
+}

@@ -1,0 +1,55 @@
+namespace ExtendedMessages;
+using System;
+using System.Runtime.CompilerServices;
+using System.Text;
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+/// <summary>
+/// SSH_FXP_EXTENDED request carrying only a request name.
+/// </summary>
+internal class ExtendedRequestMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
+{
+       /// <summary>
+       /// Suffix appended to names of the vendor's own extended requests.
+       /// </summary>
+       internal static string EnterpriseDomain;
+
+       private string extendedRequest;
+
+       internal override string Name
+       {
+               [MethodImpl(MethodImplOptions.NoInlining)]
+               get
+               {
+                       return "SSH_FXP_EXTENDED";
+               }
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal string GetExtendedRequest()
+       {
+               return extendedRequest;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       public ExtendedRequestMessage(int requestId, string request)
+               : base(200)
+       {
+               // This type supplies no serialisation of its own, so the name is not written here.
+               IC9mTjKMXYt(requestId);
+               extendedRequest = request;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       public override string ToString()
+       {
+               StringBuilder stringBuilder = new StringBuilder(base.ToString());
+               stringBuilder.Append(global::System.Environment.NewLine).Append("extendedRequest=").Append(extendedRequest);
+               return stringBuilder.ToString();
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       static ExtendedRequestMessage()
+       {
+               EnterpriseDomain = "@enterprisedt.com";
+       }
+}

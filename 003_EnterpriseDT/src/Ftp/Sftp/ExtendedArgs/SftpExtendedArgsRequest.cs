@@ -1,0 +1,58 @@
+using System;
+using System.Runtime.CompilerServices;
+using System.Text;
+using ssyjlejsGFJ6mHFXOEY;
+
+namespace Ftp.Sftp.ExtendedArgs
+{
+	/// <summary>
+	/// A SFTP extended request with arguments
+	/// </summary>
+	internal class SftpExtendedArgsRequest : uJ8MMMx7h8K39THhThe.SftpExtendedRequest
+	{
+		private string				arguments;
+		internal static string		DefaultUserName = "admin";
+
+		/// <summary>
+		/// Human-readable string
+		/// </summary>
+		/// <returns></returns>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public override string ToString() 
+		{
+			StringBuilder builder = new StringBuilder(base.ToString());
+			builder.Append(Environment.NewLine).Append("args=").Append(arguments);
+			return builder.ToString();
+		}
+
+		/// <summary>
+		/// Return the arguments
+		/// </summary>
+		/// <returns></returns>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		internal string GetArguments() {
+			return arguments;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		internal override byte[] GetPayload() 
+		{
+			SshPacketBuilder aos = new SshPacketBuilder();	// output stream
+			// Both strings are always UTF-8, whatever encoding the connection uses elsewhere.
+			byte[] name				= Encoding.UTF8.GetBytes(GetExtendedRequest());
+			byte[] args				= Encoding.UTF8.GetBytes(arguments);
+
+			// Each string adds a 4-byte length prefix. For example, a 10-byte name and 3-byte args
+			// give 9 + 10 + 4 + 3 = 26.
+			aos.WxDfaZ7YCm(9 + name.Length + 4 + args.Length);	// length of integer + type + id + string lengths
+			aos.XOiXPtsGVi(AltN3mXbaY());// message type
+			aos.WxDfaZ7YCm(gB7NmUFDXn());				// request ID
+			// The name goes before the arguments, matching the order of the length sum.
+			aos.hjKfnTOFkh(name);	// extended message
+			aos.hjKfnTOFkh(args);	// arguments
+
+			// return the data
+			return aos.PlgXhRUUIM();
+		}
+	}
+}

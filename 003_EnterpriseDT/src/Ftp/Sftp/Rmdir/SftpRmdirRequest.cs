@@ -1,0 +1,88 @@
+using System;
+using System.Runtime.CompilerServices;
+using System.Text;
+using ssyjlejsGFJ6mHFXOEY;
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+using EnterpriseDT.Net.Ftp.Ssh;
+
+namespace Ftp.Sftp.Rmdir
+{
+	/// <summary>
+	/// A SFTP RMDIR request
+	/// </summary>
+	internal class SftpRmdirRequest : SFTPMessage
+	{
+		internal override string Name
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			get { return "SSH_FXP_RMDIR"; }
+		}
+
+		// directory path
+		string						remotePath;
+		Encoding					encoding;
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public SftpRmdirRequest(int id, string path, Encoding encoding) : base(SSH_FXP_RMDIR) 
+		{
+			// The request id is stored before the path.
+			uRwNWeY3NG(id);
+			remotePath	= path;
+			this.encoding = encoding;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		internal SftpRmdirRequest(SSHDataReader reader, int length, Encoding encoding) : base(SSH_FXP_RMDIR, length) 
+		{
+			// Fields are read in the order GetPayload writes them: id, then path.
+			uRwNWeY3NG(reader.ReadInt32());
+			this.encoding = encoding;
+			// Must use the same encoding as the sender, or the path will decode differently.
+			remotePath	= encoding.GetString(reader.ReadString());
+		}
+
+		/// <summary>
+		/// Serialize message into byte array for transmission
+		/// </summary>
+		/// <returns></returns>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		internal override byte[] GetPayload() 
+		{
+			SshPacketBuilder aos = new SshPacketBuilder();	// output stream
+			// The path is encoded with the encoding given at construction, so its length is a byte
+			// count.
+			byte[] path				= encoding.GetBytes(remotePath);
+
+			// 9 is 1 type byte, a 4-byte id and a 4-byte string length. For example, a 10-byte
+			// path gives 19.
+			aos.WxDfaZ7YCm(9 + path.Length);			// length of integer + msg length
+			aos.XOiXPtsGVi(AltN3mXbaY());// message type
+			aos.WxDfaZ7YCm(gB7NmUFDXn());				// request ID
+			aos.hjKfnTOFkh(path);	// path
+
+			// return the data
+			return aos.PlgXhRUUIM();
+		}
+
+		/// <summary>
+		/// Human-readable string
+		/// </summary>
+		/// <returns></returns>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public override string ToString() 
+		{
+			StringBuilder builder = new StringBuilder(base.ToString());
+			builder.Append(Environment.NewLine).Append("path=").Append(remotePath);
+			return builder.ToString();
+		}
+
+		/// <summary>
+		/// Returns path
+		/// </summary>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		internal string GetPath() {
+			return remotePath;
+		}
+	}
+
+}

@@ -1,0 +1,394 @@
+using System;
+using System.IO;
+using System.Text;
+using System.Drawing;
+using System.Resources;
+using System.Windows.Forms;
+using System.ComponentModel;
+using EnterpriseDT.Net.Ftp;
+
+using EnterpriseDT.Net.Ftp.Pro;
+using EnterpriseDT.Net.Ftp.Pro.Design;
+using EnterpriseDT.Util;
+
+namespace FtpClientUi
+{
+    /// <summary>
+    /// Remote FTP file list that browses, downloads, uploads by drag-drop, renames and deletes
+    /// through the bound connection.
+    /// </summary>
+    internal class FtpRemoteFileList : FileListViewBase
+    {
+        private System.ComponentModel.IContainer components = null;
+
+        private FTPFile parentDirEntry;
+        private EnterpriseDT.Net.Ftp.FTPLogInEventHandler loggedInHandler;
+        private FTPDirectoryEventHandler directoryChangedHandler;
+        private FTPConnectionEventHandler closedHandler;
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		public FtpRemoteFileList()
+        {
+			// Synthetic ".." entry shown when the server listing has none and the directory is not
+			// the root.
+			parentDirEntry = new FTPFile("..", 0, true, DateTime.Now);
+            this.InitializeComponent();
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		protected override void Dispose(bool disposing)
+        {
+            if (disposing)
+            {
+                if (components != null)
+                {
+                    components.Dispose();
+                }
+                // Handlers are removed so the connection does not keep this control alive after
+                // disposal.
+                if (loggedInHandler != null)
+                {
+                    BVyfkXCgfe.LoggedIn -= loggedInHandler;
+                }
+                if (directoryChangedHandler != null)
+                {
+                    BVyfkXCgfe.ServerDirectoryChanged -= directoryChangedHandler;
+                }
+                if (closedHandler != null)
+                {
+                    BVyfkXCgfe.Closed -= closedHandler;
+                }
+            }
+            base.Dispose(disposing);
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		private void InitializeComponent()
+        {
+            System.Resources.ResourceManager resources = new System.Resources.ResourceManager(typeof(FtpRemoteFileList));
+            this.SuspendLayout();
+            // 
+            // fileIconList
+            // 
+            FileIconResources.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("fileIconList.ImageStream")));
+            // 
+            // fileListView
+            // 
+            v9dfI0GBIG.AllowDrop = true;
+            this.v9dfI0GBIG.Name = "fileListView";
+            this.v9dfI0GBIG.DragDrop += new System.Windows.Forms.DragEventHandler(this.fileListView_DragDrop);
+            this.v9dfI0GBIG.DragEnter += new System.Windows.Forms.DragEventHandler(this.fileListView_DragEnter);
+            // 
+            // FTPRemoteFileList
+            // 
+            this.Name = "FTPRemoteFileList";
+            this.ResumeLayout(false);
+        }
+
+        [Category("FTP")]
+        [EditorAttribute(typeof(ProFTPConnectionPropertyEditor), typeof(System.Drawing.Design.UITypeEditor))]
+        public override EnterpriseDT.Net.Ftp.Pro.ProFTPConnection Connection
+        {
+            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+			get
+            {
+                return base.Connection;
+            }
+			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+			set
+            {
+                if (BVyfkXCgfe != value)
+                {
+                    // Handlers are attached only at run time with a non-null connection; in design
+                    // mode or when cleared, only the base value is set.
+                    if (value != null && !this.DesignMode)
+                    {
+                        // Remove event handlers if a connection is currently bound
+                        if (loggedInHandler != null)
+                        {
+                            BVyfkXCgfe.LoggedIn -= loggedInHandler;
+                        }
+                        if (directoryChangedHandler != null)
+                        {
+                            BVyfkXCgfe.ServerDirectoryChanged -= directoryChangedHandler;
+                        }
+                        if (closedHandler != null)
+                        {
+                            BVyfkXCgfe.Closed -= closedHandler;
+                        }
+                        
+                        // set the new connection
+                        base.Connection = value;
+
+                        // set and add new event handlers
+                        loggedInHandler = new FTPLogInEventHandler(OnLoggedIn);
+                        directoryChangedHandler = new FTPDirectoryEventHandler(OnServerDirectoryChanged);
+                        closedHandler = new FTPConnectionEventHandler(OnConnectionClosed);
+
+                        BVyfkXCgfe.LoggedIn += loggedInHandler;
+                        BVyfkXCgfe.ServerDirectoryChanged += directoryChangedHandler;
+                        BVyfkXCgfe.Closed += closedHandler;
+                    }
+                    else
+                    {
+                        base.Connection = value;
+                    }
+                }
+            }
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		protected override void OnSelectItem(ListViewItem item)
+        {
+            // With no connection, selecting an item does nothing.
+            if (!BVyfkXCgfe.IsConnected)
+            {
+                return;
+            }
+            try
+            {
+                this.Cursor = Cursors.WaitCursor;
+
+                // Every list item carries its FTPFile in Tag, as set in CreateListViewItem.
+                FTPFile file = (FTPFile) item.Tag;
+                if (file.Dir)
+                {
+                    BVyfkXCgfe.BeginChangeWorkingDirectory(file.Name, null, null);
+                }
+                else
+                {
+                    // The file is saved under its bare name in the local working directory.
+                    BVyfkXCgfe.BeginDownloadFile(Path.GetFileName(file.Name), file.Name, null, null);
+                }
+            }
+            finally
+            {
+                this.Cursor = Cursors.Default;
+            }
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		protected override bool OnNameChange(ListViewItem item, string newName)
+        {                                                              
+            if (BVyfkXCgfe.IsConnected)
+            {
+                FTPFile file = (FTPFile)item.Tag;
+                BVyfkXCgfe.BeginRenameFile(file.Name, newName, null, null);
+            }
+            // The rename is only started here, so true is returned whether or not it later
+            // succeeds and even when disconnected.
+            return true;
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		protected override IDataObject GetDragData(ListViewItem[] items)
+        {
+            // create semicolon separated list of selected item's names
+            StringBuilder sb = new StringBuilder();
+            // Reads the list's current selection rather than the items argument.
+            foreach(ListViewItem item in v9dfI0GBIG.SelectedItems)
+            {
+                if (sb.Length > 0)
+                {
+                    sb.Append(";");
+                }
+                FTPFile file = (FTPFile)item.Tag;
+                // Directories are skipped, but the separator is still added, so the text can have
+                // empty entries between semicolons.
+                if (!file.Dir)
+                {
+                    sb.Append(file.Name);
+                }
+            }
+            return new DataObject(DataFormats.Text, sb.ToString());
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		protected override void OnDeleteItem(ListViewItem item)
+        {
+            FTPFile file = (FTPFile)item.Tag;
+            // The list item travels as async state so the callback can remove that row.
+            BVyfkXCgfe.BeginDeleteFile(file.Name, new AsyncCallback(OnDeleteCompleted), item);
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		protected void OnDeleteCompleted(IAsyncResult ar)
+        {
+            if (BVyfkXCgfe.EndDeleteFile(ar))
+            {
+                // The row is removed only when the server reports success.
+                v9dfI0GBIG.Items.Remove((ListViewItem)ar.AsyncState);
+            }
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		private void OnLoggedIn(object sender, FTPLogInEventArgs e)
+        {
+            RefreshFileList();
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		private void OnServerDirectoryChanged(object sender, FTPDirectoryEventArgs e)
+        {
+            RefreshFileList();
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		private void OnConnectionClosed(object sender, FTPConnectionEventArgs e)
+        {
+            RefreshFileList();
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		private void OnFileRenamed(object sender, FTPFileRenameEventArgs e)
+        {
+            RefreshFileList();
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		private void fileListView_DragDrop(object sender, DragEventArgs e)
+        {
+            // Only dropped files from the shell are handled; anything else is ignored.
+            if (e.Data.GetDataPresent(DataFormats.FileDrop))
+            {
+                string[] paths = (string[]) e.Data.GetData(DataFormats.FileDrop);
+                foreach (string path in paths)
+                {
+                    // Directories and missing paths are skipped, since File.Exists is false for
+                    // them.
+                    if (path != null && File.Exists(path))
+                    {
+                        BVyfkXCgfe.BeginUploadFile(path, Path.GetFileName(path), null, null);
+                    }
+                }
+                if (paths.Length > 0)
+                {
+                    // update the file list display with a quick dir refresh
+                    BVyfkXCgfe.BeginChangeWorkingDirectory(".", null, null);
+                }
+            }
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		private void fileListView_DragEnter(object sender, DragEventArgs e)
+        {
+            if (e.Data.GetDataPresent(DataFormats.FileDrop))
+            {
+                e.Effect = DragDropEffects.Copy;
+            }
+            else
+            {
+                e.Effect = DragDropEffects.None;
+            }
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		public override void RefreshFileList()
+        {
+            if (BVyfkXCgfe.IsConnected)
+            {
+                // The control stays disabled until OnFileInfosReceived re-enables it in its
+                // finally block.
+                this.Cursor = Cursors.WaitCursor;
+                this.Enabled = false;
+
+                try
+                {
+                    // If starting the listing throws, the exception is swallowed and the control
+                    // stays disabled with the wait cursor.
+                    BVyfkXCgfe.BeginGetFileInfos(new AsyncCallback(OnFileInfosReceived), this);       
+                }
+                catch (Exception)
+                {
+                }
+            }
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		private void OnFileInfosReceived(IAsyncResult ar)
+        {
+            try
+            {
+                // The old rows are cleared before the listing is read, so a failed listing leaves
+                // the list empty.
+                v9dfI0GBIG.Items.Clear();
+
+                bool hasLinkToParent = false;
+
+                FTPFile[] files = BVyfkXCgfe.EndGetFileInfos(ar);
+                foreach(FTPFile file in files)
+                {
+                    if (file.Name == "..")
+                    {
+                        hasLinkToParent = true; // no "cd .." required
+                    }
+                    ListViewItem item =  CreateListViewItem(file);
+                    v9dfI0GBIG.Items.Add(item);           
+                }
+                // The working directory is asked for only when no ".." came back, to decide
+                // whether to add one.
+                if (gSwfF7xAtK && !hasLinkToParent)
+                {
+                    BVyfkXCgfe.BeginGetWorkingDirectory(new AsyncCallback(OnWorkingDirectoryReceived), null);
+                }
+
+                // The sort happens before the ".." row can arrive, and the insert at index 0 comes
+                // after it.
+                v9dfI0GBIG.ListViewItemSorter = new ListItemSorter();
+                v9dfI0GBIG.Sort();
+            }
+            catch (Exception)
+            {
+            }
+            finally
+            {
+                this.Cursor = Cursors.Default;
+                this.Enabled = true;
+            }
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		protected void OnWorkingDirectoryReceived(IAsyncResult ar)
+        {
+            string wd = BVyfkXCgfe.EndGetWorkingDirectory(ar);
+            // An empty string or "/" counts as the root, and no parent entry is shown there.
+            bool isAtRoot = (wd == "" || wd == "/");
+            if (!isAtRoot)
+            {
+                ListViewItem item = CreateListViewItem(parentDirEntry);
+                v9dfI0GBIG.Items.Insert(0, item);                    
+            }
+        }
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		protected override ListViewItem CreateListViewItem(FTPFile file)
+        {
+            ListViewItem item =  new ListViewItem();
+
+            if (CoNf6qOlUt)
+            {
+                // Image index 0 is the folder icon and 1 the file icon, in the order of the image
+                // list.
+                item.ImageIndex = file.Dir ? 0 : 1;
+            }
+            if (AyXfD6P79I)
+            {
+                item.Text = file.Name;
+            }
+            // Sub-items are added only for the columns that are switched on, so column positions
+            // move when one is off.
+            if (PrPfU5BbJ5)
+            {
+                // Directories show an empty size.
+                item.SubItems.Add(file.Dir? "": ByteSizeFormatter.Format(file.Size));
+            }
+            if (RAqfRAbWa6)
+            {
+                item.SubItems.Add(file.LastModified.ToString("g"));
+            }
+            item.Tag = file;
+
+            return item;
+        }
+    }
+}

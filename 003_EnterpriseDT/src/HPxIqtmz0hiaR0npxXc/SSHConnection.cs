@@ -1,0 +1,285 @@
+using System;
+
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+using EnterpriseDT.Util.Debug;
+
+
+namespace HPxIqtmz0hiaR0npxXc
+{
+	/// <summary>
+	/// Summary description for SSHConnection.
+	/// </summary>
+	internal abstract class SSHConnection
+	{
+		static Logger logger = Logger.GetLogger("SSHConnection");
+
+		internal LsnQkZ9WE4XBKKeSNyC.SshTransport Transport;
+		internal uBnN6J6decLkqQpoBWp.ConnectionListener Listener;
+		protected byte[] SessionId;
+		internal EcvirR7vr0f1xegYGek.zsvi2c7Cjv1afuLq7sj Crypto;
+		internal PjAvJx5obwvvcrhJKtu.X3fEZB54F5mZgqHERZM Packetizer;
+		protected FAdPvYWpf1UFe9xapTE.ConnectionParams Parameters;
+		protected bool IsClosing;
+		protected bool AutoDisconnect;
+		protected string AuthenticatedUser;
+		protected AuthenticationResult AuthenticationState;
+		protected System.Collections.ArrayList Channels;
+		protected int NextChannelId;
+
+		internal abstract r2U5VYWr5Wdt0WuYtQR.wuLcRGWgAVd1PMG0EuL GetTransportFactory();
+
+		internal abstract bNm8S66xED0jcape2ok.cZjBk66JSsbJKBZHuNM GetReaderFactory();
+
+		internal abstract AuthenticationResult Connect(LsnQkZ9WE4XBKKeSNyC.SshTransport target);
+
+		internal abstract void Disconnect(string msg);
+
+		internal abstract RvwYMsoQnBU3Lk0pUJW.yPOsHJoS68A8O9gQ06j OpenChannel(cNOqNq6WCZUbUlHMhd0.ChannelRequest request);
+
+		internal abstract JoD3NmNysiQdd5AwKl3.tDE8PtNNNivT6HQ3ek5 OpenShell(cNOqNq6WCZUbUlHMhd0.ChannelRequest request);
+
+		internal abstract xk1wV409HCFdZPyRKXG.Kl7lhu06COtoauyOJyV OpenCommand(cNOqNq6WCZUbUlHMhd0.ChannelRequest request, string command);
+
+		internal abstract Tfp4Sj5uOCQLICRdhS8.kIvgye5P84l0610KTe2 OpenSubsystem(cNOqNq6WCZUbUlHMhd0.ChannelRequest request, string subsystem);
+
+		internal abstract RvwYMsoQnBU3Lk0pUJW.yPOsHJoS68A8O9gQ06j RequestPortForward(cNOqNq6WCZUbUlHMhd0.ChannelRequest request,
+			string remoteHost, int remotePort, string originatorHost, int originatorPort);
+
+		internal abstract void RequestTunnel(string host, int port);
+
+		internal abstract void RequestLocalForward(string host, int port);
+
+		internal abstract void Close();
+
+		internal abstract void SendMessage(string message);
+
+		protected object SyncRoot = new object();
+
+		protected SSHConnection(FAdPvYWpf1UFe9xapTE.ConnectionParams Parameters, uBnN6J6decLkqQpoBWp.ConnectionListener Listener)
+		{
+			// The parameters are cloned so later changes by the caller do not affect this
+			// connection; Timeout below reads and writes the clone only.
+			this.Parameters = (FAdPvYWpf1UFe9xapTE.ConnectionParams)Parameters.Clone();
+			this.Listener = Listener;
+			Channels = new System.Collections.ArrayList(16);
+			AutoDisconnect = true;
+		}
+		
+		/// <summary>
+		/// A connection that has begun closing reports dead even if the transport is still up.
+		/// </summary>
+		internal bool IsAlive() {
+			if(this.IsClosing)
+				return false;
+			return Transport.DvGYhfw9uGL();
+		}
+
+		internal string GetAuthenticatedUser() {
+			return this.AuthenticatedUser;
+		}
+
+		internal void SetAuthenticatedUser(string authenticatedUser) {
+			this.AuthenticatedUser = authenticatedUser;
+		}
+
+		internal int Timeout
+		{
+			get
+			{
+				return Parameters.Timeout;
+			}
+			set
+			{
+				Parameters.Timeout = value;
+			}
+		}
+
+		internal FAdPvYWpf1UFe9xapTE.ConnectionParams GetConnectionParams() {
+			return this.Parameters;
+		}
+
+		internal AuthenticationResult GetAuthResult() {
+			return this.AuthenticationState;
+		}
+
+		internal uBnN6J6decLkqQpoBWp.ConnectionListener GetListener() {
+			return this.Listener;
+		}
+
+		internal bool GetIsClosing() {
+			return this.IsClosing;
+		}
+
+		internal bool GetAutoDisconnect() {
+			return this.AutoDisconnect;
+		}
+
+		internal void SetAutoDisconnect(bool a) {
+			this.AutoDisconnect = a;
+		}
+
+		/// <summary>
+		/// Linear search by local id; returns null when no entry matches, so SetChannelHandler
+		/// throws on an unknown id.
+		/// </summary>
+		protected ChannelEntry GetChannelInformation(int localNum) {
+			for(int i= 0; i<Channels.Count; i++) {
+				ChannelEntry ci = ((ChannelEntry)Channels[i]);
+				if(ci.Id == localNum) return ci;
+			}
+			return null;
+		}
+
+		protected ChannelEntry RegisterNewChannel(COBt50aBXvvD1HfPQTx.ChannelHandler client, cNOqNq6WCZUbUlHMhd0.ChannelRequest request) {
+			// Ids come from a counter that only grows, so a freed slot is reused but its old id is
+			// not.
+			lock(this) {
+				ChannelEntry ci = new ChannelEntry();
+				ci.Handler = client;
+				ci.Request = request;
+				ci.Id = NextChannelId++;
+				// A null slot is filled before the list grows, keeping the list from expanding
+				// while null slots remain.
+				for(int i=0; i<Channels.Count; i++) {
+					if(Channels[i] == null) {
+						Channels[i] = ci;
+						return ci;
+					}
+				}
+				Channels.Add(ci);
+				return ci;
+			}
+		}
+	    
+		internal void SetChannelHandler(int localNum, COBt50aBXvvD1HfPQTx.ChannelHandler client) {
+			GetChannelInformation(localNum).Handler = client;
+		}
+	    
+		/// <summary>
+		/// Removing the last channel disconnects the whole connection when AutoDisconnect is set,
+		/// which the constructor makes the default.
+		/// </summary>
+		internal void RemoveChannel(int localNum) {
+			lock(this) {
+				// Only the first entry with a matching id is removed; an unknown id leaves the
+				// list unchanged but still runs the disconnect check.
+				foreach(ChannelEntry ci in Channels) {
+					if(ci.Id == localNum) {
+						Channels.Remove(ci);
+						break;
+					}
+				}
+	    
+				if(GetActiveChannelCount() == 0 && AutoDisconnect)
+					Disconnect("");
+			}
+		}
+
+		/// <summary>
+		/// Counts non-null slots rather than the list length, since slots left null are still held
+		/// in the list.
+		/// </summary>
+		internal virtual int GetActiveChannelCount()
+		{
+			int total = 0;
+			for(int i=0; i<Channels.Count; i++) {
+				if(Channels[i] != null) total++;
+			}
+
+			return total;
+		}
+
+		/// <summary>
+		/// Establish an outbound SSH connection on an existing Socket
+		/// </summary>
+		/// <param name="Parameters">Parameters for the connection</param>
+		/// <param name="Listener">listener for the connection</param>
+		/// <param name="underlying_socket">Socket to use for the connection</param>
+		/// <param name="logTag">Tag to identify the logged connection</param>
+		/// <returns>The established connection</returns>
+		internal static SSHConnection Connect(FAdPvYWpf1UFe9xapTE.ConnectionParams Parameters,
+			uBnN6J6decLkqQpoBWp.ConnectionListener Listener, System.Net.Sockets.Socket underlying_socket,
+			ILogTag logTag)
+		{
+			// A password is demanded only for password authentication; other authentication types
+			// may leave it null.
+			if(Parameters.UserName == null)
+				throw new System.InvalidOperationException("UserName property is not set");
+
+			if(Parameters.Password == null &&
+				Parameters.t0hWioPrm2() == EnterpriseDT.Net.Ssh.AuthenticationType.Password)
+				throw new System.InvalidOperationException("Password property is not set");
+
+			logger.Debug("Beginning protocol negotiation");
+			JAriSpoW0ZJrrAM4EUB.De9W3Lo72yQByfPdflm conn = new JAriSpoW0ZJrrAM4EUB.De9W3Lo72yQByfPdflm(Parameters, Listener,
+				d1xqN99Dd8goUWS0Tqv.R92bZT9bPkYaUK5nAdR.aLJ9jqRJkl());
+
+			// The transport is built with the connection's cloned timeout, not the caller's
+			// parameters object.
+			LqcbF39IOviBrv300uE.a1TK5799DYXVAr5Mpoc tp = new LqcbF39IOviBrv300uE.a1TK5799DYXVAr5Mpoc(underlying_socket, conn.GetReaderFactory(),
+				conn.Timeout, logTag);
+			tp.kcZ9hcAfvA();
+		
+			return Establish(conn, Parameters, Listener, tp); 
+		}
+
+		/// <summary>
+		/// Order matters: the client identification goes out first, then the server's line is
+		/// awaited, and only then does the SSH exchange in Connect begin.
+		/// </summary>
+		private static SSHConnection Establish(JAriSpoW0ZJrrAM4EUB.De9W3Lo72yQByfPdflm conn, FAdPvYWpf1UFe9xapTE.ConnectionParams Parameters,
+			uBnN6J6decLkqQpoBWp.ConnectionListener Listener, LsnQkZ9WE4XBKKeSNyC.SshTransport transport) 
+		{
+			SendIdentificationString(transport, Parameters);
+
+			// receive server's identification string
+			if(!conn.SSH2PacketBuilder.lxpU0PnR38().jSB6eGv76s(Parameters.Timeout)) {
+				string errorMsg = "Protocol negotiation timeout";
+				logger.Error(errorMsg);
+				throw new SSHException(errorMsg);
+			}
+
+			// A nonzero status fails the handshake; a stored exception is rethrown in preference
+			// to a message-only SSHException.
+			if(conn.SSH2PacketBuilder.lxpU0PnR38().jIr6jXe6aq() != 0) {
+				if(conn.SSH2PacketBuilder.lxpU0PnR38().gJO6QH8C4a() != null)
+					throw conn.SSH2PacketBuilder.lxpU0PnR38().gJO6QH8C4a();
+				throw new SSHException(conn.SSH2PacketBuilder.lxpU0PnR38().hGc65C2H6f()); 
+			}
+
+			string ServerVersion = conn.SSH2PacketBuilder.lxpU0PnR38().weO93L98Fy(); 
+			conn.cEQom4Xse3(ServerVersion);
+			logger.Debug("Server version=" + ServerVersion);
+
+			// The transport is closed before throwing so a failed login does not leave the socket
+			// open.
+			if(conn.Connect(transport) == AuthenticationResult.Failure) {
+				transport.Close();
+				throw new SSHAuthenticationException("Authentication failure");
+			}
+
+			conn.SetAuthenticatedUser(conn.SSH2PacketBuilder.lxpU0PnR38().x209voMu9f());
+			return conn;
+		}
+
+		/// <summary>
+		/// send client version string
+		/// </summary>
+		private static void SendIdentificationString(LsnQkZ9WE4XBKKeSNyC.SshTransport input, FAdPvYWpf1UFe9xapTE.ConnectionParams Parameters) {
+			String LocalVersion = d1xqN99Dd8goUWS0Tqv.R92bZT9bPkYaUK5nAdR.aLJ9jqRJkl();
+			logger.Debug("Sending client version=" + LocalVersion); 
+			// The identification line ends with CR LF and is sent as ASCII, as the SSH version
+			// exchange requires.
+			LocalVersion = LocalVersion + "\r\n";
+			byte[] ident_data = System.Text.Encoding.ASCII.GetBytes(LocalVersion);
+			input.Write(ident_data, 0, ident_data.Length);		
+		}
+
+		protected class ChannelEntry
+		{
+			internal int Id;
+			internal cNOqNq6WCZUbUlHMhd0.ChannelRequest Request;
+			internal COBt50aBXvvD1HfPQTx.ChannelHandler Handler;
+		}
+	}
+}

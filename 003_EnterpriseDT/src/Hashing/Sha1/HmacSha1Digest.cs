@@ -1,0 +1,31 @@
+using iY4U9xoThobppqwbses;
+using System.Runtime.CompilerServices;
+using System.Security.Cryptography;
+
+namespace Hashing.Sha1
+{
+    /// <summary>
+    /// Keyed SHA-1 digest; the key goes straight to HMACSHA1, which accepts any key length.
+    /// </summary>
+    internal class HmacSha1Digest : HmacBase
+    {
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public HmacSha1Digest(byte[] key)
+        {
+            this.cENu6sN0Uy = new HMACSHA1(key);
+        }
+
+        /// <summary>
+        /// Must agree with DigestBytes and DigestLength: SHA-1 output is 20 bytes.
+        /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public override int HashSize()
+        {
+            return 20;
+        }
+
+        internal const int DigestBytes = 20;
+
+        internal const int DigestLength = 20;
+    }
+}

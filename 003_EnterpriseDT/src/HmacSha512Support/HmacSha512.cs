@@ -1,0 +1,33 @@
+using System.Security.Cryptography;
+using VygyiHpJ6GcKG81Q3VT;
+using System.Runtime.CompilerServices;
+
+namespace HmacSha512Support
+{
+	internal class HmacSha512 : KeyedHashBase
+	{
+		internal const int DigestLength = 64;
+
+		internal const int MacLength = 64;
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public HmacSha512(byte[] digestKey)
+		{
+			// HMACSHA512 accepts a key of any length.
+			this.TJkI6oX3Dt = new HMACSHA512(digestKey);
+		}
+
+		/// <summary>
+		/// Size of digest in bytes (always 64).
+		/// </summary>
+		public override int Size
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			get
+			{
+				// Equals DigestLength and MacLength; the 64-byte MAC is sent untruncated.
+				return 64;
+			}
+		}
+	}
+}

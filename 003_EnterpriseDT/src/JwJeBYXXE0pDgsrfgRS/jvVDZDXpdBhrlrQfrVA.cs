@@ -1,0 +1,60 @@
+using System.Net.Sockets;
+
+namespace JwJeBYXXE0pDgsrfgRS
+{
+	/// <summary>
+	/// Base class for receivers. All the methods in this class are invoked in the 
+	/// data-receiving thread
+	/// </summary>
+	internal abstract class jvVDZDXpdBhrlrQfrVA
+	{
+		private static EnterpriseDT.Util.Debug.Logger	log;
+		
+		private  g.t62F6wUpNh7LY70lFtH buffer;
+		private  int nextMessageLength;
+
+		internal abstract dskxMs58o74vfJOHSP.ce DfhNqrrmrjM(byte[] data);
+
+		internal abstract void ProcessMessage(dskxMs58o74vfJOHSP.ce message);
+
+		public			void mCcNSWNObWE(byte[] data, int offset, int length)
+		{
+			buffer.eZUtiMlrnnX( data, offset, length );
+			byte[] lengthBytes = new byte[4];
+			while ( buffer.QWotiUZ06RQ() > 4 )
+			{
+				if ( nextMessageLength == -1 )
+				{
+					buffer.GmhtihHJrg4( lengthBytes );
+					nextMessageLength = new EnterpriseDT.Net.Ssh.Tallelio.SSHCV2.SSH2DataReader( lengthBytes ).ReadInt32();
+					log.Log( EnterpriseDT.Util.Debug.Level.ALL, "NextMessageLength=" + nextMessageLength );
+					if ( nextMessageLength < 0 )
+					{
+						int invalidLength = nextMessageLength;
+						nextMessageLength = -1;
+						throw new System.IO.InvalidDataException( "Invalid message length: " + invalidLength );
+					}
+				}
+				if ( buffer.QWotiUZ06RQ() < (long)nextMessageLength )
+				{
+					break;
+				}
+				byte[] messageBytes = new byte[nextMessageLength];
+				buffer.GmhtihHJrg4( messageBytes );
+				dskxMs58o74vfJOHSP.ce message = DfhNqrrmrjM( messageBytes );
+				ProcessMessage( message );
+				nextMessageLength = -1;
+			}
+		}
+		protected			jvVDZDXpdBhrlrQfrVA()
+		{
+			this.buffer = new g.t62F6wUpNh7LY70lFtH();
+			this.nextMessageLength = -1;
+		}
+
+		static		jvVDZDXpdBhrlrQfrVA()
+		{
+			log = EnterpriseDT.Util.Debug.Logger.GetLogger( "AbstractSFTPChannelReceiver" );
+		}
+	}
+}

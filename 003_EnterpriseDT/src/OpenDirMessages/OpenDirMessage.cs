@@ -1,0 +1,76 @@
+namespace OpenDirMessages;
+using System;
+using System.Runtime.CompilerServices;
+using System.Text;
+
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+using MWmPCrKMe4L1C0D7WMG;
+
+/// <summary>
+/// SSH_FXP_OPENDIR request; the path is converted to bytes with the supplied encoding both when
+/// read and when written.
+/// </summary>
+internal class OpenDirMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
+{
+       private string path;
+
+       private global::System.Text.Encoding encoding;
+
+       internal override string Name
+       {
+               [MethodImpl(MethodImplOptions.NoInlining)]
+               get
+               {
+                       return "SSH_FXP_OPENDIR";
+               }
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal string GetPath()
+       {
+               return path;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       public OpenDirMessage(int requestId, string dirPath, global::System.Text.Encoding pathEncoding)
+               : base(11)
+       {
+               IC9mTjKMXYt(requestId);
+               path = dirPath;
+               encoding = pathEncoding;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal OpenDirMessage(SSHDataReader reader, int length, global::System.Text.Encoding pathEncoding)
+               : base(11, length)
+       {
+               IC9mTjKMXYt(reader.ReadInt32());
+               encoding = pathEncoding;
+               // The same encoding must be used by the peer, or non-ASCII names arrive altered.
+               path = pathEncoding.GetString(reader.ReadString());
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal override byte[] hOms2vMPWp9()
+       {
+               PacketBuilder builder = new PacketBuilder();
+               byte[] pathBytes = encoding.GetBytes(path);
+               // 9 covers type, request id and the path's 4-byte length prefix; example: a 5-byte
+               // path gives 14.
+               builder.wqKmxoNY5GO(9 + pathBytes.Length);
+               builder.raZmxPSFUDl(CDMmTRVwb46());
+               builder.wqKmxoNY5GO(QoxmTxvuUyh());
+               // Writes the path with its 4-byte length prefix, matching the 4 counted in the 9
+               // above.
+               builder.WriteAsString(pathBytes);
+               return builder.v7Xmxarwh4u();
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       public override string ToString()
+       {
+               StringBuilder stringBuilder = new StringBuilder(base.ToString());
+               stringBuilder.Append(global::System.Environment.NewLine).Append("path=").Append(path);
+               return stringBuilder.ToString();
+       }
+}

@@ -1,0 +1,70 @@
+using System;
+using System.Text;
+
+using EnterpriseDT.Net.Ftp.Ssh;
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+
+namespace RealPathMessages
+{
+
+	/// <summary>
+	/// Type 16 is SSH_FXP_REALPATH. The second constructor parses the request id and path from a
+	/// received body.
+	/// </summary>
+	internal class RealPathMessage : SFTPMessage
+	{
+		private string originalPath;
+		private Encoding encoding;
+
+		public RealPathMessage(int requestId, string path, Encoding encoding) : base(16)
+		{
+			CuXXr2q5Fs0(requestId);
+			originalPath = path;
+			this.encoding = encoding;
+		}
+
+		internal RealPathMessage(SSHDataReader reader, int length, Encoding encoding) : base(16, length)
+		{
+			CuXXr2q5Fs0(reader.ReadInt32());
+			this.encoding = encoding;
+			originalPath = encoding.GetString(reader.ReadString());
+		}
+
+		internal override string Name
+		{
+			get
+			{
+				return "SSH_FXP_REALPATH";
+			}
+		}
+
+		[System.Runtime.CompilerServices.SpecialName]
+		internal string GetOriginalPath()
+		{
+			return originalPath;
+		}
+
+		internal override byte[] ToBytes()
+		{
+			FdeFLpXs95hrYWg8kieZ.KeyBlobBuilder buffer;
+			buffer = new FdeFLpXs95hrYWg8kieZ.KeyBlobBuilder();
+			byte[] array;
+			array = encoding.GetBytes(originalPath);
+			// This counts encoded bytes, not characters. The 9 is the type byte, the 4-byte
+			// request id and the 4-byte path prefix, so ASCII "abc" gives 12.
+			buffer.zWPXs82oNav(9 + array.Length);
+			buffer.FqoXss7PmAd(ydSXrUvTuWl());
+			buffer.zWPXs82oNav(Wp9XruYvvXO());
+			buffer.lNNXV77Kwi0(array);
+			return buffer.pcfXsFeF1dr();
+		}
+
+		public override string ToString()
+		{
+			StringBuilder sb;
+			sb = new StringBuilder(base.ToString());
+			sb.Append(Environment.NewLine).Append("originalPath=").Append(originalPath);
+			return sb.ToString();
+		}
+	}
+}

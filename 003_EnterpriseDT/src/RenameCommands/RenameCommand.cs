@@ -1,0 +1,28 @@
+using EnterpriseDT.Net.Ftp;
+using EnterpriseDT.Net.Ftp.Script;
+
+namespace RenameCommands
+{
+	internal class RenameCommand : ScriptCommand
+	{
+		public override CommandResult Execute(ScriptEngine engine, ExFTPConnection connection, string command, string args)
+		{
+			string[] array = FilenameSplitter(args);
+			// Exactly two names are required; one name or more than two return an error result
+			// without contacting the server.
+			if (array.Length != 2)
+			{
+				string text = "Two filenames must be supplied";
+				return new CommandResult(true, text, text);
+			}
+			// The first name is the existing file and the second is its new name.
+			connection.RenameFile(array[0], array[1]);
+			return new CommandResult("Successfully renamed " + array[0] + " to " + array[1], array[0] + " renamed to " + array[1]);
+		}
+
+		public override string HelpMessage()
+		{
+			return "rename remotefile1 remotefile2 (ren) - Rename a remote file from remotefile1 to remotefile2.  Note that both parameters should be filenames, not full paths.";
+		}
+	}
+}

@@ -1,0 +1,87 @@
+namespace RenameMessages;
+using System;
+using System.Runtime.CompilerServices;
+using System.Text;
+
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+using MWmPCrKMe4L1C0D7WMG;
+
+/// <summary>
+/// SSH_FXP_RENAME request with old and new paths, encoded with the supplied encoding.
+/// </summary>
+internal class RenameMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
+{
+       private string oldPath;
+
+       private string newPath;
+
+       private global::System.Text.Encoding encoding;
+
+       internal override string Name
+       {
+               [MethodImpl(MethodImplOptions.NoInlining)]
+               get
+               {
+                       return "SSH_FXP_RENAME";
+               }
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal string GetOldPath()
+       {
+               return oldPath;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal string GetNewPath()
+       {
+               return newPath;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       public RenameMessage(int requestId, string fromPath, string toPath, global::System.Text.Encoding pathEncoding)
+               : base(18)
+       {
+               IC9mTjKMXYt(requestId);
+               oldPath = fromPath;
+               newPath = toPath;
+               encoding = pathEncoding;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal RenameMessage(SSHDataReader reader, int length, global::System.Text.Encoding pathEncoding)
+               : base(18, length)
+       {
+               IC9mTjKMXYt(reader.ReadInt32());
+               encoding = pathEncoding;
+               // Old path is read before new path; the wire order must match serialisation.
+               oldPath = pathEncoding.GetString(reader.ReadString());
+               newPath = pathEncoding.GetString(reader.ReadString());
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal override byte[] hOms2vMPWp9()
+       {
+               PacketBuilder builder = new PacketBuilder();
+               byte[] oldPathBytes = encoding.GetBytes(oldPath);
+               byte[] newPathBytes = encoding.GetBytes(newPath);
+               // 9 covers type, request id and the first path's length prefix; the extra 4 is the
+               // second path's prefix. Example: 3- and 4-byte paths give 20.
+               builder.wqKmxoNY5GO(9 + oldPathBytes.Length + 4 + newPathBytes.Length);
+               builder.raZmxPSFUDl(CDMmTRVwb46());
+               builder.wqKmxoNY5GO(QoxmTxvuUyh());
+               // The order here must mirror the reading constructor: old path first, then new.
+               builder.WriteAsString(oldPathBytes);
+               builder.WriteAsString(newPathBytes);
+               return builder.v7Xmxarwh4u();
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       public override string ToString()
+       {
+               StringBuilder stringBuilder = new StringBuilder(base.ToString());
+               stringBuilder.Append(global::System.Environment.NewLine).Append("oldpath=").Append(oldPath).Append(global::System.Environment.NewLine);
+               stringBuilder.Append("newpath=").Append(newPath);
+               return stringBuilder.ToString();
+       }
+}

@@ -1,0 +1,81 @@
+using System;
+using System.Text;
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+using VLfNKctKKKaWQeyOjC7;
+using qmopYF23MK5J8DFsHFY;
+using EnterpriseDT.Net.Ftp.Ssh;
+
+namespace Sftp.Messages 
+{
+	// a fstat message is used by the client for requests to the server to set the properties of an open file
+	internal class FSetStatMessage : SFTPMessage
+	{
+		private byte[] handle;
+		private SftpFileAttributes attributes;
+
+		//SSH_FXP_FSETSTAT
+		internal override string Name => "SSH_FXP_FSETSTAT";
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		internal byte[] GetHandle() 
+		{
+			return handle;
+		}
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		internal SftpFileAttributes GetAttributes() 
+		{
+			return attributes;
+		}
+		
+		// create a message with its ID
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+        public FSetStatMessage(int requestId, byte[] handle, SftpFileAttributes attributes) : base(10) 
+		{
+		    rQZr5HoU39U(requestId);
+			this.handle = handle;
+			this.attributes = attributes;
+		}
+		
+		// message created as a result of parsing
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		internal FSetStatMessage(SSHDataReader reader, int length) : base(10, length) 
+		{			
+			// The reads must follow the wire order: request ID first, then the handle string, then
+			// the attributes that take the rest of the message.
+			rQZr5HoU39U(reader.ReadInt32());
+			handle = reader.ReadString();
+			attributes = new SftpFileAttributes(reader);
+		}
+		
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		internal override byte[] Tlrlit7TdNv() 
+		{
+			PacketWriter writer = new PacketWriter();
+			var attr = attributes.LH6r7hCOeRk();
+			// The length prefix counts everything after itself: 9 bytes of fixed fields, then the
+			// handle and the attributes. For example, a 4-byte handle and 20 bytes of attributes
+			// give 33.
+			writer.Xv3r4sEawAs(9 + handle.Length + attr.Length);
+			// Fields are written in a fixed wire order: type, request ID, handle, attributes.
+			// Changing the order or the sizes means the 9 in the length prefix must change too.
+			writer.c2Cr41SxLSX(
+                o3Rr5pbua4a());
+			writer.Xv3r4sEawAs(unKr5KgxQs1());
+			writer.WriteAsString(handle);
+			writer.rEbr4Wn9F5d(attr);
+			return writer.lmQr4GmnPJG();
+		}
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+		public override string ToString() 
+		{
+			StringBuilder a = new StringBuilder(base.ToString());
+            // The handle is shown through the byte formatter rather than appended raw, because it
+            // is binary data.
+            a.Append(Environment.NewLine).Append("handle=").Append(HoOlLmwO6hgkVFEg0JZ.ByteFormatter.Dd6run6N5cO(handle));
+			a.Append(Environment.NewLine).Append("attributes=").Append(attributes.ToString());
+			return a.ToString();
+		}
+    }
+}

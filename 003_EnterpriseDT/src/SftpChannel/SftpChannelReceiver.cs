@@ -1,0 +1,186 @@
+namespace SftpChannel;
+
+using GhhGdiKMrhBeYFytJ3;
+using hxnZn3snWNCDhElsJl8;
+using ETZpDkggcq5pUONjmeK;
+using MQKrAYCDZQWGpdd2jxr;
+using TnrRE3sVAppYLs9f7va;
+using System;
+using EnterpriseDT.Net.Ftp.Ssh;
+using EnterpriseDT.Util.Debug;
+using EpdVrJC2gQoRljBZbUK;
+using System.Runtime.CompilerServices;
+using rOnEb5sHbovlyUxBqyA;
+
+/// <summary>
+/// A wrapper for incoming SFTP messages to the client.
+/// </summary>
+internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7bagw3X
+{
+    /// <summary>
+    /// The logger. </summary>
+    private static Logger log = Logger.GetLogger("SFTPChannelReceiver");
+
+    /// <summary>
+    /// True if EOF has been received.
+    /// </summary>
+    private bool eofReceived;
+
+    /// <summary>
+    /// SFTP object </summary>
+    private SftpSession session;
+
+    /// <summary>
+    /// The handler for received channel data
+    /// </summary>
+    private ChannelDataHandler dataHandler;
+
+    /// <summary>
+    /// Receives processed messages, errors and exit status.
+    /// </summary>
+    private ChannelCallbacks callbacks;
+    /// <summary>
+    /// dataHandler is built with this receiver, so data is routed back through ParseMessage and
+    /// ProcessMessage.
+    /// </summary>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    internal SftpChannelReceiver(ChannelCallbacks lio)
+    {
+        this.dataHandler = new ChannelDataHandler(this);
+        this.callbacks = lio;
+    }
+
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    [SpecialName]
+    public string ProtocolName()
+    {
+        return "SFTP";
+    }
+
+    /// <summary>
+    /// If all EOF's have been received this will return true. Otherwise false.
+    /// </summary>
+    /// <returns> True if all EOFs are received, false otherwise </returns>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    [SpecialName]
+    internal bool EofReceived()
+    {
+        // Locks to match MarkEof, which may run on the receiving thread.
+        lock (this)
+        {
+            // A closed channel is reported as an exception rather than as "no EOF yet".
+            if (MR9nhpjND()) throw new SFTPException("Channel closed unexpectedly");
+            return eofReceived;
+        }
+    }
+
+    /// <summary>
+    /// Sets the SFTP object
+    /// </summary>
+    /// <value>The SFTP object.</value>
+    internal SftpSession Session
+    {
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        set
+        {
+            session = value;
+        }
+    }
+
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public SFTPMessage ParseMessage(byte[] buf)
+    {
+        // Parsing needs the session, so Session must be set before any data arrives.
+        return yq6fCYbpHj4ksl7OO3.SftpMessageFactory.rhfGAG02DQ(buf, session.iKuxsQJJT3());
+    }
+
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public SFTPMessage ParseMessage(byte[] buf, int off, int len)
+    {
+        return yq6fCYbpHj4ksl7OO3.SftpMessageFactory.WxfGU62pYH(buf, off, len, session.iKuxsQJJT3());
+    }
+
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public void ProcessMessage(SFTPMessage msg)
+    {
+        callbacks.K9xAv7hQyew(msg);
+    }
+
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public override void OnError(System.Exception e, string reason)
+    {
+        // The base class handles the error first. The callbacks are told next, and the session is
+        // cleaned up last.
+        base.OnError(e, reason);
+        callbacks.L1AAv04GUyV(e);
+        // cleanup resources
+        session.InDLZwY7dy();
+    }
+
+    /// <summary>
+    /// Called to signal the end of this channel.   All other IO has been received
+    /// </summary>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public void OnChannelClosed()
+    {
+        log.Debug("Channel closed");
+        // Session cleanup happens before the session is notified with an empty string.
+        session.InDLZwY7dy();
+        session.obKxPh1ODG().OBCUxMLnixQ("");
+    }
+
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public override void OnExitStatus(int p, string dr)
+    {
+        base.OnExitStatus(p, dr);
+        callbacks.wt1AvyJMhKB(new ExitStatusEventArgs(p, dr));
+    }
+
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public void OnChannelEof()
+    {
+        // On EOF the whole session is closed, not just this channel.
+        session.Close();
+        log.Debug("Channel EOF");
+    }
+
+    /// <summary>
+    /// Passes received channel data to the data handler
+    /// </summary>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public void OnData(byte[] data, int off, int length)
+    {
+        dataHandler.TrQ7SBDwv9(data, off, length);
+    }
+
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public void OnExtendedData(int pt, byte[] dt)
+    {
+        log.Debug("Extended data received");
+    }
+
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public void MarkEof()
+    {
+        lock (this)
+        {
+            // Set under the lock that EofReceived also takes.
+            eofReceived = true;
+        }
+    }
+
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public void OnChannelError(System.Exception cause, string error)
+    {
+        log.Error("Received channel error: " + error);
+    }
+    /// <summary>
+    /// Unhandled message types are ignored without logging.
+    /// </summary>
+    [MethodImpl(MethodImplOptions.NoInlining)]
+    public void OnUnhandledMessage(byte type, byte[] recepient_chanel, int windowSize, int packetSize)
+    {
+
+    }
+
+}

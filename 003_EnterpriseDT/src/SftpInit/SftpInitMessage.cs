@@ -1,0 +1,65 @@
+using System;
+using System.Text;
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+using EnterpriseDT.Net.Ftp.Ssh;
+using BFY4aMXS044iRUGRnH7;
+namespace SftpInit
+{
+	/// <summary>
+	/// Session-opening message; unlike the other requests it carries a version where they carry a
+	/// request id.
+	/// </summary>
+	internal class SftpInitMessage : SFTPMessage
+	{
+		private int protocolVersion;
+
+		internal override string Name
+		{
+			get
+			{
+				return ("SSH_FXP_INIT");
+			}
+		}
+
+		internal int Version
+		{
+			get
+			{
+				return (protocolVersion);
+			}
+		}
+
+		internal override byte[] Encode()
+		{
+			PacketWriter writer = new PacketWriter();
+			// Length 5 covers the single type byte plus the 4-byte version, because there is no
+			// request id.
+			writer.aRlaS05ZEx2(5);
+			writer.wy6aSEVgbA0(1);
+			writer.aRlaS05ZEx2(protocolVersion);
+			return (writer.PD6aSn9iyEh());
+		}
+
+		public SftpInitMessage(int version)
+			: base(1)
+		{
+			protocolVersion = version;
+		}
+
+		/// <summary>
+		/// Reads only the version, so the reader must already be past the length and type bytes.
+		/// </summary>
+		internal SftpInitMessage(SSHDataReader reader, int msglen)
+			: base(1, msglen)
+		{
+			protocolVersion = reader.ReadInt32();
+		}
+
+		public override string ToString()
+		{
+			StringBuilder sb = new StringBuilder(base.ToString());
+			sb.Append(Environment.NewLine).Append("version=").Append(protocolVersion);
+			return (sb.ToString());
+		}
+	}
+}

@@ -1,0 +1,191 @@
+using System;
+using System.Collections;
+using System.Threading;
+
+using EnterpriseDT.Net.Ftp.Ssh;
+using EnterpriseDT.Util.Debug;
+
+namespace SftpMessageStore
+{
+
+	/// <summary>
+	/// Holds replies keyed by request id until a caller takes them. A stored exception, a
+	/// disconnect or closing wakes waiters and makes the next take throw.
+	/// </summary>
+	internal class MessageStore
+	{
+		private static Logger log = Logger.GetLogger("SFTPMessageStore");
+
+		internal MessageStore(int timeout)
+		{
+			this.timeout = timeout;
+		}
+
+		/// <summary>
+		/// Defaults to OPEN, the zero value, so a new store accepts takes until Close is called.
+		/// </summary>
+		private MessageStoreState state;
+
+		private AutoResetEvent messageEvent = new AutoResetEvent(false);
+		private Hashtable messages = new Hashtable();
+		private Exception storedException;
+		private int timeout = 120000;
+		private OPnxO5XrNqQlD6xoEct7.DisconnectReason disconnectReason;
+
+		internal MessageStoreState State
+		{
+			get
+			{
+				return state;
+			}
+		}
+
+		internal int Timeout
+		{
+			get
+			{
+				return timeout;
+			}
+			set
+			{
+				timeout = value;
+				log.Debug("Set timeout=" + timeout);
+			}
+		}
+
+		internal enum MessageStoreState
+		{
+			OPEN = 0,
+			
+			CLOSED = 1
+		}
+
+		internal void AddMessage2(SFTPMessage message)
+		{
+			lock (this)
+			{
+				// Hashtable.Add throws ArgumentException if a message with the same key is still
+				// stored.
+				messages.Add(message.Wp9XruYvvXO(), message);
+				log.Debug("AddMessage(" + message.Wp9XruYvvXO() + ") - added to store");
+				messageEvent.Set();
+			}
+		}
+
+		internal void SetException(Exception ex)
+		{
+			lock (this)
+			{
+				storedException = ex;
+				messageEvent.Set();
+			}
+		}
+
+		internal void SetDisconnected(OPnxO5XrNqQlD6xoEct7.DisconnectReason reason)
+		{
+			lock (this)
+			{
+				disconnectReason = reason;
+				messageEvent.Set();
+			}
+		}
+
+		internal SFTPMessage TryTakeMessage(int requestId)
+		{
+			lock (this)
+			{
+				ThrowIfFaulted();
+				SFTPMessage sFTPMessage = (SFTPMessage)messages[requestId];
+				if (sFTPMessage != null)
+				{
+					messages.Remove(requestId);
+					return sFTPMessage;
+				}
+			}
+			return null;
+		}
+
+		/// <summary>
+		/// The caller must hold the lock. A stored exception wins over a disconnect, which wins
+		/// over the closed state. The first two are cleared once thrown.
+		/// </summary>
+		internal void ThrowIfFaulted()
+		{
+			if (storedException != null)
+			{
+				Exception ex;
+				ex = storedException;
+				storedException = null;
+				log.Debug("GetMessage - throwing stored exception");
+				throw ex;
+			}
+			else
+			{
+				if (disconnectReason != null)
+				{
+					log.Debug("Disconnected unexpectedly (" + disconnectReason.ToString() + ")");
+					SFTPException sFTPException;
+					sFTPException = new SFTPException(disconnectReason.ToString());
+					disconnectReason = null;
+					throw sFTPException;
+				}
+				else
+				{
+					if (State != MessageStoreState.OPEN)
+					{
+						string text;
+						text = "Message store not open for retrieving messages";
+						log.Debug(text);
+						throw new SFTPClosedException(text);
+					}
+				}
+			}
+		}
+
+		internal SFTPMessage GetMessage(int requestId)
+		{
+			DateTime start = DateTime.Now;
+			try
+			{
+				do
+				{
+					lock (this)
+					{
+						ThrowIfFaulted();
+						SFTPMessage sFTPMessage = (SFTPMessage)messages[requestId];
+						if (sFTPMessage != null)
+						{
+							messages.Remove(requestId);
+							return sFTPMessage;
+						}
+					}
+					// The 10 ms poll rechecks the deadline. It also picks up messages whose signal
+					// the AutoResetEvent gave to another waiter.
+					messageEvent.WaitOne(10, false);
+				} while ((DateTime.Now - start).TotalMilliseconds <= timeout || !(timeout > 0));
+				string text;
+				text = "GetMessage timed out (request id=" + requestId + ")";
+				log.Error(text);
+				throw new SFTPException(text);
+			}
+			catch (SFTPClosedException)
+			{
+				throw;
+			}
+			catch (Exception obj)
+			{
+				log.Error(obj);
+				throw;
+			}
+		}
+
+		internal void Close()
+		{
+			lock (this)
+			{
+				state = MessageStoreState.CLOSED;
+				messages.Clear();
+			}
+		}
+	}
+}

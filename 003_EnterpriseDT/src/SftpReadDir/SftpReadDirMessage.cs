@@ -1,0 +1,62 @@
+using System;
+using System.Text;
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+using EnterpriseDT.Net.Ftp.Ssh;
+using BFY4aMXS044iRUGRnH7;
+namespace SftpReadDir
+{
+	internal class SftpReadDirMessage : SFTPMessage
+	{
+		private byte[] handle;
+
+		internal override string Name
+		{
+			get
+			{
+				return ("SSH_FXP_READDIR");
+			}
+		}
+
+		internal byte[] Handle()
+		{
+			return (handle);
+		}
+
+		/// <summary>
+		/// The handle is kept by reference, so changing the array after construction changes what
+		/// is sent.
+		/// </summary>
+		public SftpReadDirMessage(int requestId, byte[] directoryHandle)
+			: base(12)
+		{
+			XkXaBSrU8bC(requestId);
+			handle = directoryHandle;
+		}
+
+		public SftpReadDirMessage(SSHDataReader reader, int msglen)
+			: base(12, msglen)
+		{
+			XkXaBSrU8bC(reader.ReadInt32());
+			handle = reader.ReadString();
+		}
+
+		internal override byte[] Encode()
+		{
+			PacketWriter writer = new PacketWriter();
+			// The handle is written as is, with no re-encoding; 9 plus its byte length. Example: a
+			// 4-byte handle gives 13.
+			writer.aRlaS05ZEx2(9 + handle.Length);
+			writer.wy6aSEVgbA0(w7baBvJRrQq());
+			writer.aRlaS05ZEx2(UmxaBbgAV9i());
+			writer.WriteAsString(handle);
+			return (writer.PD6aSn9iyEh());
+		}
+
+		public override string ToString()
+		{
+			StringBuilder sb = new StringBuilder(base.ToString());
+			sb.Append(Environment.NewLine).Append("handle=").Append(lf4NdrTJTgVYqmQVwQv.HexFormatter.iutaTGCLkLu(handle));
+			return (sb.ToString());
+		}
+	}
+}

@@ -1,0 +1,71 @@
+using System;
+using System.Text;
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+using EnterpriseDT.Net.Ftp.Ssh;
+using BFY4aMXS044iRUGRnH7;
+namespace SftpRealPath
+{
+	internal class SftpRealPathMessage : SFTPMessage
+	{
+		private string originalPath;
+
+		private Encoding pathEncoding;
+
+		/// <summary>
+		/// The path is encoded with the given encoding rather than fixed UTF-8, so both ends must
+		/// agree on it.
+		/// </summary>
+		public SftpRealPathMessage(int requestId, string path, Encoding encoding)
+			: base(16)
+		{
+			XkXaBSrU8bC(requestId);
+			originalPath = path;
+			pathEncoding = encoding;
+		}
+
+		/// <summary>
+		/// The same encoding is kept so that re-encoding a parsed message gives back the bytes it
+		/// was read from.
+		/// </summary>
+		internal SftpRealPathMessage(SSHDataReader reader, int msglen, Encoding encoding)
+			: base(16, msglen)
+		{
+			XkXaBSrU8bC(reader.ReadInt32());
+			pathEncoding = encoding;
+			originalPath = encoding.GetString(reader.ReadString());
+		}
+
+		internal override string Name
+		{
+			get
+			{
+				return ("SSH_FXP_REALPATH");
+			}
+		}
+
+		internal string OriginalPath()
+		{
+			return (originalPath);
+		}
+
+		internal override byte[] Encode()
+		{
+			PacketWriter writer = new PacketWriter();
+			byte[] path = pathEncoding.GetBytes(originalPath);
+			// Uses the encoded byte count, not the character count; these differ for multibyte
+			// characters.
+			writer.aRlaS05ZEx2(9 + path.Length);
+			writer.wy6aSEVgbA0(w7baBvJRrQq());
+			writer.aRlaS05ZEx2(UmxaBbgAV9i());
+			writer.WriteAsString(path);
+			return (writer.PD6aSn9iyEh());
+		}
+
+		public override string ToString()
+		{
+			StringBuilder sb = new StringBuilder(base.ToString());
+			sb.Append(Environment.NewLine).Append("originalPath=").Append(originalPath);
+			return (sb.ToString());
+		}
+	}
+}

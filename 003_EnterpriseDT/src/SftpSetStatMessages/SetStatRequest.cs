@@ -1,0 +1,77 @@
+using System;
+
+using EnterpriseDT.Net.Ftp.Ssh;
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+using tF1qdHAmLnH8v3XgeVy;
+using XArgswtet2noi2X1NJV;
+
+namespace SftpSetStatMessages
+{
+
+	class SetStatRequest : SFTPMessage
+	{
+		public SetStatRequest(int reqid, byte[] handle, FileAttributes attrs) : base(SSH_FXP_FSETSTAT)
+		{
+			InitializationGuard.IU9LmnfiOo1DT();
+			svHILH0k49i(reqid);
+			fileHandle = handle;
+			fileAttributes = attrs;
+		}
+				
+		/// <summary>
+		/// Fields are read in the order Serialize writes them, so the two must change together.
+		/// </summary>
+		internal SetStatRequest(SSHDataReader r, int l) : base(SSH_FXP_FSETSTAT, l)
+		{
+			InitializationGuard.IU9LmnfiOo1DT();		
+			svHILH0k49i(r.ReadInt32());
+			fileHandle = r.ReadString();	
+			fileAttributes = new FileAttributes(r);						
+		}
+
+		internal override byte[] Serialize()
+		{
+			oMRT8GLEMYlaE6wDUgu.PacketWriter writer = new oMRT8GLEMYlaE6wDUgu.PacketWriter();			
+			byte[] array = fileAttributes.YVBISsweIyJ();
+			// The 9 covers the type byte, a four-byte field and the handle's length prefix. The
+			// attribute bytes follow with no prefix. A 4-byte handle and 12 attribute bytes give 9
+			// + 4 + 12 = 25.
+			writer.X4jIHn66PSn(9 + fileHandle.Length + array.Length);
+			writer.Al2IHg14gQq(hLfILGmMtnB());
+			writer.X4jIHn66PSn(AOBILUr3Fb8());			
+			writer.WriteAsString(fileHandle);		
+			writer.y6IIH2b6EEP(array);	
+			return writer.r7MIHZkTaAt();			
+		}
+
+		internal override string Name
+		{
+			get 
+			{
+				return "SSH_FXP_FSETSTAT";
+			}
+		}
+
+		public override string ToString() 
+		{
+			System.Text.StringBuilder s = new System.Text.StringBuilder(base.ToString());
+			// The handle is raw bytes, so it is formatted rather than appended as text.
+			s.Append(Environment.NewLine).Append("handle=").Append(C8glErtAWUkTlshx1ib.BytesFormatter.aZUIFMepScp(fileHandle));
+			s.Append(Environment.NewLine).Append("attributes=").Append(fileAttributes.ToString());
+			return(s.ToString());
+		}
+		
+		internal byte[] GetHandle()
+		{
+			return fileHandle;
+		}
+
+		internal FileAttributes GetAttributes()
+		{
+			return fileAttributes;
+		}
+
+		byte[] fileHandle;
+		FileAttributes fileAttributes;
+	}
+}

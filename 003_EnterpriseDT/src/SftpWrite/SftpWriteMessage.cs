@@ -1,0 +1,88 @@
+using System;
+using System.Text;
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+using EnterpriseDT.Net.Ftp.Ssh;
+using BFY4aMXS044iRUGRnH7;
+namespace SftpWrite
+{
+	internal class SftpWriteMessage : SFTPMessage
+	{
+		private byte[] handle;
+
+		private long fileOffset;
+
+		private byte[] data;
+
+		internal override string Name
+		{
+			get
+			{
+				return ("SSH_FXP_WRITE");
+			}
+		}
+
+		internal byte[] Handle()
+		{
+			return (handle);
+		}
+
+		internal long Offset()
+		{
+			return (fileOffset);
+		}
+
+		internal byte[] Data()
+		{
+			return (data);
+		}
+
+		/// <summary>
+		/// Copies count bytes starting at offset in buffer, so the caller may reuse buffer
+		/// afterwards; BlockCopy throws if the range runs past the buffer.
+		/// </summary>
+		public SftpWriteMessage(int requestId, byte[] fileHandle, long position, byte[] buffer, int offset, int count)
+			: base(6)
+		{
+			XkXaBSrU8bC(requestId);
+			handle = fileHandle;
+			fileOffset = position;
+			data = new byte[count];
+			System.Buffer.BlockCopy(buffer, offset, data, 0, count);
+		}
+
+		internal SftpWriteMessage(SSHDataReader reader, int msglen)
+			: base(6, msglen)
+		{
+			XkXaBSrU8bC(reader.ReadInt32());
+			handle = reader.ReadString();
+			fileOffset = reader.ReadInt64();
+			data = reader.ReadString();
+		}
+
+		internal override byte[] Encode()
+		{
+			// Capacity is the data length plus 100 bytes of room for the header and handle, so the
+			// buffer can be sized once.
+			using (PacketWriter writer = new PacketWriter(data.Length + 100))
+			{
+				// Example: handle 4, data 1000 gives 9+4+8+4+1000 = 1025. The 8 is the 64-bit file
+				// offset.
+				writer.aRlaS05ZEx2(9 + handle.Length + 8 + 4 + data.Length);
+				writer.wy6aSEVgbA0(w7baBvJRrQq());
+				writer.aRlaS05ZEx2(UmxaBbgAV9i());
+				writer.WriteAsString(handle);
+				writer.iv8aSqmZFRd(fileOffset);
+				writer.WriteAsString(data);
+				return (writer.PD6aSn9iyEh());
+			}
+		}
+
+		public override string ToString()
+		{
+			StringBuilder sb = new StringBuilder(base.ToString());
+			sb.Append(Environment.NewLine).Append("handle=").Append(lf4NdrTJTgVYqmQVwQv.HexFormatter.iutaTGCLkLu(handle));
+			sb.Append(",offset=").Append(fileOffset).Append(",datalen=").Append(data.Length);
+			return (sb.ToString());
+		}
+	}
+}

@@ -1,0 +1,111 @@
+namespace SignalCounting
+{
+    using System;
+    using System.Threading;
+
+    /// <summary>
+    /// Thread-safe counter that waiters can block on until it drops to zero.
+    /// </summary>
+    internal class SignalCounter
+    {
+        private object _lock = new object();
+        private long _readerCount;
+
+        internal SignalCounter() : this(0)
+        {
+        }
+
+        internal SignalCounter(int initialReaderCount)
+        {
+            this._readerCount = (long) initialReaderCount;
+        }
+
+        /// <summary>
+        /// Reads without taking the lock, so a read-modify-write through the operators can lose an
+        /// update when two threads change the count together.
+        /// </summary>
+        public long GetCount()
+        {
+            return this._readerCount;
+        }
+
+        private void SetCount(long value)
+        {
+            // Negative counts are refused, so decrementing from 0 throws and the count stays at 0.
+            if (value < 0L)
+            {
+                throw new ArgumentOutOfRangeException("count must be non-negative");
+            }
+            // Writing the same value is skipped, so a no-op change never pulses waiters.
+            if (value != this._readerCount)
+            {
+                bool lockTaken = false;
+                object obj2 = null;
+                try
+                {
+                    Monitor.Enter(obj2 = this._lock, ref lockTaken);
+                    this._readerCount = value;
+                    if (this._readerCount == 0L)
+                    {
+                        // Pulse wakes only one thread in WaitUntilZero; any other waiters keep
+                        // waiting until their timeout.
+                        Monitor.Pulse(this._lock);
+                    }
+                }
+                finally
+                {
+                    if (lockTaken)
+                    {
+                        Monitor.Exit(obj2);
+                    }
+                }
+            }
+        }
+
+        public bool WaitUntilZero(int timeout)
+        {
+            lock (this._lock)
+            {
+                if (this._readerCount == 0L)
+                {
+                    return true;
+                }
+                // Returns false if the timeout passes with no pulse; a timeout of -1 waits without
+                // limit.
+                return Monitor.Wait(this._lock, timeout);
+            }
+        }
+
+        /// <summary>
+        /// Changes the instance in place and returns it, so a-- and --a both affect the same shared
+        /// counter.
+        /// </summary>
+        public static SignalCounter operator --(SignalCounter a)
+        {
+            a.SetCount(a.GetCount() - 1L);
+            return a;
+        }
+
+        /// <summary>
+        /// Also changes the operand in place: after c = a + 2, a and c are the same object, with a
+        /// count 2 higher.
+        /// </summary>
+        public static SignalCounter operator +(SignalCounter a, int b)
+        {
+            a.SetCount(a.GetCount() + ((long) b));
+            return a;
+        }
+
+        public static SignalCounter operator ++(SignalCounter a)
+        {
+            a.SetCount(a.GetCount() + 1L);
+            return a;
+        }
+
+        public static SignalCounter operator -(SignalCounter a, int b)
+        {
+            a.SetCount(a.GetCount() - ((long) b));
+            return a;
+        }
+    }
+}

@@ -1,0 +1,34 @@
+using EnterpriseDT.Net.Ftp.Ssh;
+
+namespace SoftwareIdentityMessages
+{
+	internal class SoftwareIdentityMessage : iKqUdwX5Rn7sQ8WyA15U.IWireMessage
+	{
+		private SoftwareIdentity identity;
+
+		[System.Runtime.CompilerServices.SpecialName]
+		internal SoftwareIdentity GetIdentity()
+		{
+			return identity;
+		}
+
+		[System.Runtime.CompilerServices.SpecialName]
+		internal void SetIdentity(SoftwareIdentity value)
+		{
+			identity = value;
+		}
+
+		public SoftwareIdentityMessage(int requestId, SoftwareIdentity identity) : base(201)
+		{
+			CuXXr2q5Fs0(requestId);
+			SetIdentity(identity);
+		}
+
+		internal override byte[] ToBytes()
+		{
+			// Encoding is left to the identity object, so a null identity makes this throw
+			// NullReferenceException.
+			return GetIdentity().CbwXnoPsuwF(null, ydSXrUvTuWl(), Wp9XruYvvXO());
+		}
+	}
+}

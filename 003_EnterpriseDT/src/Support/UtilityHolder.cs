@@ -1,0 +1,6 @@
+namespace Support
+{
+    internal class UtilityHolder
+    {
+    }
+}

@@ -1,0 +1,89 @@
+namespace SymlinkMessages;
+using System;
+using System.Runtime.CompilerServices;
+using System.Text;
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+using MWmPCrKMe4L1C0D7WMG;
+/// <summary>
+/// SSH_FXP_SYMLINK request; the constructor takes the target before the link, but the wire carries
+/// the link first.
+/// </summary>
+internal class SymlinkMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
+{
+       private string linkPath;
+
+       private string targetPath;
+
+       private global::System.Text.Encoding encoding;
+
+       internal override string Name
+       {
+               [MethodImpl(MethodImplOptions.NoInlining)]
+               get
+               {
+                       return "SSH_FXP_SYMLINK";
+               }
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal string GetLinkPath()
+       {
+               return linkPath;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal string GetTargetPath()
+       {
+               return targetPath;
+       }
+
+       /// <summary>
+       /// Parameter order differs from the wire order, so callers must pass target first.
+       /// </summary>
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       public SymlinkMessage(int requestId, string target, string link, global::System.Text.Encoding pathEncoding)
+               : base(20)
+       {
+               IC9mTjKMXYt(requestId);
+               linkPath = link;
+               targetPath = target;
+               encoding = pathEncoding;
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal SymlinkMessage(SSHDataReader reader, int length, global::System.Text.Encoding pathEncoding)
+               : base(20, length)
+       {
+               IC9mTjKMXYt(reader.ReadInt32());
+               encoding = pathEncoding;
+               // Reads link then target, the reverse of the constructor's parameter order.
+               linkPath = pathEncoding.GetString(reader.ReadString());
+               targetPath = pathEncoding.GetString(reader.ReadString());
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       internal override byte[] hOms2vMPWp9()
+       {
+               PacketBuilder builder = new PacketBuilder();
+               byte[] linkPathBytes = encoding.GetBytes(linkPath);
+               byte[] targetPathBytes = encoding.GetBytes(targetPath);
+               // 9 covers type, request id and the first string's prefix, plus 4 for the second
+               // prefix. Example: 6- and 2-byte paths give 21.
+               builder.wqKmxoNY5GO(9 + linkPathBytes.Length + 4 + targetPathBytes.Length);
+               builder.raZmxPSFUDl(CDMmTRVwb46());
+               builder.wqKmxoNY5GO(QoxmTxvuUyh());
+               // Link path is written first to match the reading constructor.
+               builder.WriteAsString(linkPathBytes);
+               builder.WriteAsString(targetPathBytes);
+               return builder.v7Xmxarwh4u();
+       }
+
+       [MethodImpl(MethodImplOptions.NoInlining)]
+       public override string ToString()
+       {
+               StringBuilder stringBuilder = new StringBuilder(base.ToString());
+               stringBuilder.Append(global::System.Environment.NewLine).Append("linkpath=").Append(linkPath).Append(global::System.Environment.NewLine);
+               stringBuilder.Append("targetpath=").Append(targetPath);
+               return stringBuilder.ToString();
+       }
+}

@@ -1,0 +1,86 @@
+using System;
+using System.Text;
+
+using EnterpriseDT.Net.Ftp.Ssh;
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+
+namespace SymlinkMessages
+{
+
+	/// <summary>
+	/// Type 20 is SSH_FXP_SYMLINK.
+	/// </summary>
+	internal class SymlinkMessage : SFTPMessage
+	{
+		private string linkPath;
+		private string targetPath;
+		private Encoding encoding;
+
+		internal override string Name
+		{
+			get
+			{
+				return "SSH_FXP_SYMLINK";
+			}
+		}
+
+		[System.Runtime.CompilerServices.SpecialName]
+		internal string GetLinkPath()
+		{
+			return linkPath;
+		}
+
+		[System.Runtime.CompilerServices.SpecialName]
+		internal string GetTargetPath()
+		{
+			return targetPath;
+		}
+
+		/// <summary>
+		/// Takes the target before the link, but the wire order, both read and written, is link
+		/// then target.
+		/// </summary>
+		public SymlinkMessage(int requestId, string targetPath, string linkPath, Encoding encoding) : base(20)
+		{
+			CuXXr2q5Fs0(requestId);
+			this.linkPath = linkPath;
+			this.targetPath = targetPath;
+			this.encoding = encoding;
+		}
+
+		internal SymlinkMessage(SSHDataReader reader, int length, Encoding encoding) : base(20, length)
+		{
+			CuXXr2q5Fs0(reader.ReadInt32());
+			this.encoding = encoding;
+			linkPath = encoding.GetString(reader.ReadString());
+			targetPath = encoding.GetString(reader.ReadString());
+		}
+
+		internal override byte[] ToBytes()
+		{
+			FdeFLpXs95hrYWg8kieZ.KeyBlobBuilder buffer;
+			buffer = new FdeFLpXs95hrYWg8kieZ.KeyBlobBuilder();
+			byte[] array;
+			array = encoding.GetBytes(linkPath);
+			byte[] array2;
+			array2 = encoding.GetBytes(targetPath);
+			// The 9 covers the type byte, the request id and the link's prefix, and the 4 is the
+			// target's prefix. Link "a" and target "bc" give 16.
+			buffer.zWPXs82oNav(9 + array.Length + 4 + array2.Length);
+			buffer.FqoXss7PmAd(ydSXrUvTuWl());
+			buffer.zWPXs82oNav(Wp9XruYvvXO());
+			buffer.lNNXV77Kwi0(array);
+			buffer.lNNXV77Kwi0(array2);
+			return buffer.pcfXsFeF1dr();
+		}
+
+		public override string ToString()
+		{
+			StringBuilder sb;
+			sb = new StringBuilder(base.ToString());
+			sb.Append(Environment.NewLine).Append("linkpath=").Append(linkPath);
+			sb.Append(Environment.NewLine).Append("targetpath=").Append(targetPath);
+			return sb.ToString();
+		}
+	}
+}

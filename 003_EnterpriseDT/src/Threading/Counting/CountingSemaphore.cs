@@ -1,0 +1,142 @@
+using System;
+using System.Runtime.CompilerServices;
+using System.Threading;
+
+namespace Threading.Counting
+{
+	/// <summary>
+	/// Permit counter guarded by a Monitor on syncLock. Count and WaiterCount read their fields
+	/// without the lock.
+	/// </summary>
+	internal class CountingSemaphore
+	{
+		private object syncLock;
+
+		private long count;
+
+		private int waiters;
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		internal CountingSemaphore(int initialCount)
+		{
+			syncLock = new object();
+			count = initialCount;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		[SpecialName]
+		internal long Count()
+		{
+			return count;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		[SpecialName]
+		internal void SetCount(long value)
+		{
+			if (value < 0)
+			{
+				throw new ArgumentOutOfRangeException("count must be non-negative");
+			}
+			if (value == count)
+			{
+				return;
+			}
+			object x;
+			Monitor.Enter(x = syncLock);
+			try
+			{
+				if (count < value)
+				{
+					// Sends one pulse per added permit, so raising the count from 1 to 3 can wake
+					// two waiters.
+					while (count < value)
+					{
+						Monitor.Pulse(syncLock);
+						count++;
+					}
+				}
+				else
+				{
+					count = value;
+				}
+			}
+			finally
+			{
+				Monitor.Exit(x);
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		[SpecialName]
+		internal int WaiterCount()
+		{
+			return waiters;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		internal bool TryAcquire(int timeout)
+		{
+			object x;
+			Monitor.Enter(x = syncLock);
+			try
+			{
+				bool flag = false;
+				if (count > 0)
+				{
+					flag = true;
+				}
+				else
+				{
+					try
+					{
+						waiters++;
+						// A timeout of zero or less waits without limit; it does not return at
+						// once.
+						if (timeout <= 0)
+						{
+							Monitor.Wait(syncLock);
+							flag = true;
+						}
+						else if (Monitor.Wait(syncLock, timeout))
+						{
+							flag = true;
+						}
+					}
+					finally
+					{
+						// Waiters are counted only while blocked, and the finally keeps the count
+						// right if Wait throws.
+						waiters--;
+					}
+				}
+				if (flag)
+				{
+					count--;
+				}
+				return flag;
+			}
+			finally
+			{
+				Monitor.Exit(x);
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		internal void Release()
+		{
+			object x;
+			Monitor.Enter(x = syncLock);
+			try
+			{
+				count++;
+				// A single pulse wakes at most one waiter for each permit released.
+				Monitor.Pulse(syncLock);
+			}
+			finally
+			{
+				Monitor.Exit(x);
+			}
+		}
+	}
+}

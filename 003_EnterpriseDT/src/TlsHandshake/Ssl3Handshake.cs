@@ -1,0 +1,112 @@
+using System;
+using EnterpriseDT.Mentalis.Security.Ssl;
+using EnterpriseDT.Mentalis.Security.Ssl.Shared;
+using EnterpriseDT.Mentalis.Security.Cryptography;
+using System.Runtime.CompilerServices;
+
+namespace TlsHandshake
+{
+    internal class Ssl3Handshake : 
+        jnwCFdSOFgEjEK59vK.HandshakeBase
+    {
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public Ssl3Handshake(idNnOoo1F93hx77yUAC.HandshakeContext context, J5NmQHAZclO7FJZ1xsr.SessionParameters parameters)
+            : base(context, parameters)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public Ssl3Handshake(CVhMNaN4VKCKLUuUeG.ProtocolConfig config)
+            : base(config)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public override SecureProtocol GetProtocol()
+        {
+            return SecureProtocol.Ssl3;
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        protected override byte[] GenerateMasterSecret(byte[] premasterSecret, byte[] clientRandom, byte[] serverRandom)
+        {
+            return hvoXE6WTSqJ9DHT2pPE.Ssl3KeyDerivation.oBcKAmqYJpR(premasterSecret, clientRandom, serverRandom);
+        }
+
+        /// <summary>
+        /// Builds the client Finished body: a 16-byte MD5 result followed by a 20-byte SHA-1
+        /// result, 36 bytes in all.
+        /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        protected override byte[] GetFinishedMessage()
+        {
+            l7eo1olJZWLOEO4nIM3.FinishedMessage message = new l7eo1olJZWLOEO4nIM3.FinishedMessage(
+                HandshakeType.Finished, new byte[36] );
+            XGT3M4AgXwblIB2YOLS.DigestComputer md5 = new XGT3M4AgXwblIB2YOLS.DigestComputer(
+                HashType.MD5, zMD24Oj5mu, q6W2f1Vb2x ); 
+            XGT3M4AgXwblIB2YOLS.DigestComputer sha1 = new XGT3M4AgXwblIB2YOLS.DigestComputer( 
+                HashType.SHA1, XPt2VpdgWh, q6W2f1Vb2x ); 
+            
+            // The sender label is hashed last, after the handshake messages already fed into each
+            // digest; the client side uses 'CLNT', the server side 'SRVR'.
+            md5.TransformFinalBlock(
+                new byte[4]{67, 76, 78, 84}, 0, 4 ); // 'CLNT'
+            sha1.TransformFinalBlock(
+                new byte[4]{67, 76, 78, 84}, 0, 4 ); // 'CLNT'
+            // MD5 fills bytes 0 to 15 and SHA-1 fills bytes 16 to 35; the offsets must match the
+            // order the peer checks.
+            Buffer.BlockCopy( md5.Hash, 0, message.L6mKv22QAPv, 0, 16 );
+            Buffer.BlockCopy( sha1.Hash, 0, message.L6mKv22QAPv, 16, 20 );
+            md5.Clear();
+            sha1.Clear();
+            return message.oB5Kvd5pC4X();
+        }
+        
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        protected override void VerifyFinishedMessage(byte[] peerMessage)
+        {
+            // A Finished body must be exactly 36 bytes; any other length is rejected before
+            // hashing.
+            if ( peerMessage.Length != 36 )
+            {
+                throw new SslException( AlertDescription.IllegalParameter,
+                    "The ServerHelloDone message is invalid."); 
+            }
+            
+            byte[] hash = new byte[36];
+            XGT3M4AgXwblIB2YOLS.DigestComputer md5 = new XGT3M4AgXwblIB2YOLS.DigestComputer(
+                HashType.MD5, zMV2R6NWiv, q6W2f1Vb2x ); 
+            XGT3M4AgXwblIB2YOLS.DigestComputer sha1 = new XGT3M4AgXwblIB2YOLS.DigestComputer( 
+                HashType.SHA1, fgl2gIRqgO, q6W2f1Vb2x ); 
+
+            md5.TransformFinalBlock(
+                new byte[4]{83, 82, 86, 82}, 0, 4 ); // 'SRVR'
+            sha1.TransformFinalBlock(
+                new byte[4]{83, 82, 86, 82}, 0, 4 ); // 'SRVR'
+            Buffer.BlockCopy( md5.Hash, 0, hash, 0, 16 );
+            Buffer.BlockCopy( sha1.Hash, 0, hash, 16, 20 );
+            // Every byte is compared and the first mismatch aborts the handshake with a failure
+            // alert.
+            for ( int i = 0; i < hash.Length; i++ )
+            {
+                if ( hash[i] != peerMessage[i] )
+                {
+                    throw new SslException(AlertDescription.HandshakeFailiure,
+                        "The computed hash verification does not correspond " +
+                        "with the one of the client."); 
+                }
+            }
+            // Digest state is cleared only when verification passes, since a mismatch throws
+            // before reaching here.
+            md5.Clear();
+            sha1.Clear();
+        }
+       
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public override USl0POl4nWxcYG6LMUm.ProtocolVersion GetVersion()
+        {
+            // Major 3, minor 0 identifies SSL 3.0 on the wire.
+            return new USl0POl4nWxcYG6LMUm.ProtocolVersion(3, 0);
+        }
+    }
+}

@@ -1,0 +1,56 @@
+using System;
+using System.Runtime.CompilerServices;
+using System.Text;
+using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
+using EnterpriseDT.Net.Ftp.Ssh;
+
+namespace uJ8MMMx7h8K39THhThe
+{
+	/// <summary>
+	/// A SFTP extended request
+	/// </summary>
+	internal class SftpExtendedRequest : SFTPMessage
+	{
+		internal override string Name
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			get { return "SSH_FXP_EXTENDED"; }
+		}
+
+		internal static string		DefaultDomain = "@enterprisedt.com";
+		private string				extendedRequest;
+
+		/// <summary>
+		/// Only the id and request name are kept here. The subclass encodes the name as UTF-8 when
+		/// building the payload.
+		/// </summary>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public SftpExtendedRequest(int id, string req) : base(SSH_FXP_EXTENDED) 
+		{
+			uRwNWeY3NG(id);
+			extendedRequest = req;
+		}
+
+		/// <summary>
+		/// Human-readable string
+		/// </summary>
+		/// <returns></returns>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public override string ToString() 
+		{
+			StringBuilder builder = new StringBuilder(base.ToString());
+			// Each level of ToString appends its own field on a new line after the base text.
+			builder.Append(Environment.NewLine).Append("extendedRequest=").Append(
+				extendedRequest);
+			return builder.ToString();
+		}
+
+		/// <summary>
+		/// Returns the name of the extended request
+		/// </summary>		
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		internal string GetExtendedRequest() {
+			return extendedRequest;
+		}
+	}
+}

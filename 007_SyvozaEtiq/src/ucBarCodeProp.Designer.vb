@@ -1,0 +1,114 @@
+Partial Class ucBarCodeProp
+    Inherits Syvoza.Etiq.ucCtrlProp
+
+    'UserControl remplace la méthode Dispose pour nettoyer la liste des composants.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Requise par le Concepteur Windows Form
+    Private components As System.ComponentModel.IContainer
+
+    'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
+    'Elle peut être modifiée à l'aide du Concepteur Windows Form.  
+    'Ne la modifiez pas à l'aide de l'éditeur de code.
+    Friend WithEvents chkDisplayCode As System.Windows.Forms.CheckBox
+    Friend WithEvents cbSymbology As System.Windows.Forms.ComboBox
+    Friend WithEvents cbBarHeight As System.Windows.Forms.ComboBox
+    Friend WithEvents cbBarWidth As System.Windows.Forms.ComboBox
+    Friend WithEvents lblBarSymb As System.Windows.Forms.Label
+    Friend WithEvents lblBarHeight As System.Windows.Forms.Label
+    Friend WithEvents lblBarWidth As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Protected Friend WithEvents cbOrientation As System.Windows.Forms.ComboBox
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ucBarCodeProp))
+        Me.chkDisplayCode = New System.Windows.Forms.CheckBox()
+        Me.lblBarSymb = New System.Windows.Forms.Label()
+        Me.cbSymbology = New System.Windows.Forms.ComboBox()
+        Me.lblBarHeight = New System.Windows.Forms.Label()
+        Me.lblBarWidth = New System.Windows.Forms.Label()
+        Me.cbBarHeight = New System.Windows.Forms.ComboBox()
+        Me.cbBarWidth = New System.Windows.Forms.ComboBox()
+        Me.cbOrientation = New System.Windows.Forms.ComboBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.SuspendLayout()
+        '
+        'chkDisplayCode
+        '
+        resources.ApplyResources(Me.chkDisplayCode, "chkDisplayCode")
+        Me.chkDisplayCode.Name = "chkDisplayCode"
+        '
+        'lblBarSymb
+        '
+        resources.ApplyResources(Me.lblBarSymb, "lblBarSymb")
+        Me.lblBarSymb.Name = "lblBarSymb"
+        '
+        'cbSymbology
+        '
+        Me.cbSymbology.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        resources.ApplyResources(Me.cbSymbology, "cbSymbology")
+        Me.cbSymbology.Name = "cbSymbology"
+        '
+        'lblBarHeight
+        '
+        resources.ApplyResources(Me.lblBarHeight, "lblBarHeight")
+        Me.lblBarHeight.Name = "lblBarHeight"
+        '
+        'lblBarWidth
+        '
+        resources.ApplyResources(Me.lblBarWidth, "lblBarWidth")
+        Me.lblBarWidth.Name = "lblBarWidth"
+        '
+        'cbBarHeight
+        '
+        Me.cbBarHeight.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        resources.ApplyResources(Me.cbBarHeight, "cbBarHeight")
+        Me.cbBarHeight.Name = "cbBarHeight"
+        '
+        'cbBarWidth
+        '
+        Me.cbBarWidth.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        resources.ApplyResources(Me.cbBarWidth, "cbBarWidth")
+        Me.cbBarWidth.Name = "cbBarWidth"
+        '
+        'cbOrientation
+        '
+        Me.cbOrientation.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        resources.ApplyResources(Me.cbOrientation, "cbOrientation")
+        Me.cbOrientation.Name = "cbOrientation"
+        '
+        'Label1
+        '
+        resources.ApplyResources(Me.Label1, "Label1")
+        Me.Label1.Name = "Label1"
+        '
+        'ucBarCodeProp
+        '
+        Me.Controls.Add(Me.cbOrientation)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.cbBarWidth)
+        Me.Controls.Add(Me.cbBarHeight)
+        Me.Controls.Add(Me.lblBarWidth)
+        Me.Controls.Add(Me.lblBarHeight)
+        Me.Controls.Add(Me.cbSymbology)
+        Me.Controls.Add(Me.lblBarSymb)
+        Me.Controls.Add(Me.chkDisplayCode)
+        Me.Name = "ucBarCodeProp"
+        Me.Controls.SetChildIndex(Me.chkDisplayCode, 0)
+        Me.Controls.SetChildIndex(Me.lblBarSymb, 0)
+        Me.Controls.SetChildIndex(Me.cbSymbology, 0)
+        Me.Controls.SetChildIndex(Me.lblBarHeight, 0)
+        Me.Controls.SetChildIndex(Me.lblBarWidth, 0)
+        Me.Controls.SetChildIndex(Me.cbBarHeight, 0)
+        Me.Controls.SetChildIndex(Me.cbBarWidth, 0)
+        Me.Controls.SetChildIndex(Me.Label1, 0)
+        Me.Controls.SetChildIndex(Me.cbOrientation, 0)
+        Me.ResumeLayout(False)
+
+    End Sub
+
+End Class

@@ -1,0 +1,14 @@
+' ----------------------------------------------------
+Public Enum SyvozaMessageBoxButtons
+    ''' <summary>
+    ''' These values differ from the Windows Forms MessageBoxButtons values, so the two cannot be
+    ''' cast to each other.
+    ''' </summary>
+    OK = 0
+    OKCancel = 1
+    YesNo = 2
+    NoYes = 3
+    YesNoCancel = 4
+    NoYesCancel = 5
+    AbortRetryIgnore = 6
+End Enum

@@ -1,0 +1,50 @@
+Partial Class frmCaisse2
+    Inherits Syvoza.slCommun.frmMain
+
+    Friend WithEvents RibbonSeparator8 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents mnuStockSortieMod As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents mnuStockSortieRef As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents mnuOptPrefs As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents mnuOptMail As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents mnuOptNewMail As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator11 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents mnuOptLevel As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents mnuOptSync As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbGrpAide As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents mnuHelpContents As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents mnuHelpAbout As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator14 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents mnuHelpWebSyvoza As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents mnuHelpMailSupport As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator15 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents mnuHelpTrace As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonStyleMenu As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents ribbonToggleGroup2 As C1.Win.C1Ribbon.RibbonToggleGroup
+    Friend WithEvents Office2007BlueStyleButton As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents Office2007SilverStyleButton As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents Office2007BlackStyleButton As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents rbTabGestion As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents rbGrpEtiq As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents mnuEtiqSelectModel As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator9 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents mnuEtiqList As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents mnuEtiqPrint As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbGrpFidel As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents mnuRechFidel As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents mnuCreateFidel As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbGrpMessage As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbGrpVendeurs As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents mnuOptPointeuse As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator10 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents mnuOptExt As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonGroup1 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents mnuConsultOp As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents fgPointeuse As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents mnuOptVendeurs As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbTabInterne As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents rbGrpInterneCommande As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents cmd_SaisieCommandeRetroManuel As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_SaisieCommandeRetroCB As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator12 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_ConsBCInterne As C1.Win.C1Ribbon.RibbonButton
+End Class

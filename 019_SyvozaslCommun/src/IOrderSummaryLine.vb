@@ -1,0 +1,7 @@
+''' <summary>
+'''Common interface for all sales/purchase documents
+''' SalesOrderDetail, InvoiceDetail, DeliveryNoteDetail, ...
+''' </summary>
+Public Interface IOrderSummaryLine
+
+End Interface

@@ -1,0 +1,188 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmEtiqArtSelection
+    Inherits Syvoza.slBase.frmBaseDlg
+
+    'Form remplace la méthode Dispose pour nettoyer la liste des composants.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Requise par le Concepteur Windows Form
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents btOK As System.Windows.Forms.Button
+    Friend WithEvents btCancel As System.Windows.Forms.Button
+    Friend WithEvents rbArt As System.Windows.Forms.RadioButton
+    Friend WithEvents rbRange As System.Windows.Forms.RadioButton
+    Friend WithEvents tbArt As C1.Win.C1Input.C1TextBox
+    Friend WithEvents tbArtFrom As C1.Win.C1Input.C1TextBox
+    Friend WithEvents tbArtTo As C1.Win.C1Input.C1TextBox
+    Friend WithEvents UcFileSelector1 As Syvoza.slTools.ucFileSelector
+    Friend WithEvents gbCode As System.Windows.Forms.GroupBox
+    Friend WithEvents rbCode As System.Windows.Forms.RadioButton
+    Friend WithEvents rbPCL As System.Windows.Forms.RadioButton
+    Friend WithEvents tbQuantite As C1.Win.C1Input.C1TextBox
+    'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
+    'Elle peut être modifiée à l'aide du Concepteur Windows Form.  
+    'Ne la modifiez pas à l'aide de l'éditeur de code.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmEtiqArtSelection))
+        Me.rbArt = New System.Windows.Forms.RadioButton
+        Me.rbRange = New System.Windows.Forms.RadioButton
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.btOK = New System.Windows.Forms.Button
+        Me.btCancel = New System.Windows.Forms.Button
+        Me.tbArtTo = New C1.Win.C1Input.C1TextBox
+        Me.tbArtFrom = New C1.Win.C1Input.C1TextBox
+        Me.tbArt = New C1.Win.C1Input.C1TextBox
+        Me.tbQuantite = New C1.Win.C1Input.C1TextBox
+        Me.UcFileSelector1 = New Syvoza.slTools.ucFileSelector
+        Me.gbCode = New System.Windows.Forms.GroupBox
+        Me.rbCode = New System.Windows.Forms.RadioButton
+        Me.rbPCL = New System.Windows.Forms.RadioButton
+        CType(Me.tbArtTo, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.tbArtFrom, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.tbArt, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.tbQuantite, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.gbCode.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'rbArt
+        '
+        Me.rbArt.Checked = True
+        resources.ApplyResources(Me.rbArt, "rbArt")
+        Me.rbArt.Name = "rbArt"
+        Me.rbArt.TabStop = True
+        '
+        'rbRange
+        '
+        resources.ApplyResources(Me.rbRange, "rbRange")
+        Me.rbRange.Name = "rbRange"
+        '
+        'Label1
+        '
+        Me.Label1.FlatStyle = System.Windows.Forms.FlatStyle.System
+        resources.ApplyResources(Me.Label1, "Label1")
+        Me.Label1.Name = "Label1"
+        '
+        'Label2
+        '
+        Me.Label2.FlatStyle = System.Windows.Forms.FlatStyle.System
+        resources.ApplyResources(Me.Label2, "Label2")
+        Me.Label2.Name = "Label2"
+        '
+        'Label3
+        '
+        Me.Label3.FlatStyle = System.Windows.Forms.FlatStyle.System
+        resources.ApplyResources(Me.Label3, "Label3")
+        Me.Label3.Name = "Label3"
+        '
+        'btOK
+        '
+        Me.btOK.DialogResult = System.Windows.Forms.DialogResult.OK
+        resources.ApplyResources(Me.btOK, "btOK")
+        Me.btOK.Name = "btOK"
+        '
+        'btCancel
+        '
+        Me.btCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        resources.ApplyResources(Me.btCancel, "btCancel")
+        Me.btCancel.Name = "btCancel"
+        '
+        'tbArtTo
+        '
+        resources.ApplyResources(Me.tbArtTo, "tbArtTo")
+        Me.tbArtTo.DataType = GetType(Long)
+        Me.tbArtTo.Name = "tbArtTo"
+        '
+        'tbArtFrom
+        '
+        resources.ApplyResources(Me.tbArtFrom, "tbArtFrom")
+        Me.tbArtFrom.DataType = GetType(Long)
+        Me.tbArtFrom.Name = "tbArtFrom"
+        '
+        'tbArt
+        '
+        resources.ApplyResources(Me.tbArt, "tbArt")
+        Me.tbArt.Name = "tbArt"
+        '
+        'tbQuantite
+        '
+        resources.ApplyResources(Me.tbQuantite, "tbQuantite")
+        Me.tbQuantite.DataType = GetType(Integer)
+        Me.tbQuantite.Name = "tbQuantite"
+        '
+        'UcFileSelector1
+        '
+        Me.UcFileSelector1.CustomFilter = Nothing
+        Me.UcFileSelector1.FileName = ""
+        Me.UcFileSelector1.FileSelectionType = Syvoza.slTools.ucFileSelector.TypeRecherche.AnyExcept
+        Me.UcFileSelector1.Filter = Syvoza.slTools.ucFileSelector.FilterType.Data
+        Me.UcFileSelector1.InitialDir = Syvoza.slTools.ucFileSelector.RepertoirInitial.CurrentFile
+        Me.UcFileSelector1.IsOptional = False
+        resources.ApplyResources(Me.UcFileSelector1, "UcFileSelector1")
+        Me.UcFileSelector1.LongDesc = "Fichier d'étiquettes"
+        Me.UcFileSelector1.Name = "UcFileSelector1"
+        Me.UcFileSelector1.ShortDesc = ""
+        '
+        'gbCode
+        '
+        Me.gbCode.Controls.Add(Me.tbArtTo)
+        Me.gbCode.Controls.Add(Me.rbArt)
+        Me.gbCode.Controls.Add(Me.tbQuantite)
+        Me.gbCode.Controls.Add(Me.tbArtFrom)
+        Me.gbCode.Controls.Add(Me.Label2)
+        Me.gbCode.Controls.Add(Me.tbArt)
+        Me.gbCode.Controls.Add(Me.Label3)
+        Me.gbCode.Controls.Add(Me.Label1)
+        Me.gbCode.Controls.Add(Me.rbRange)
+        resources.ApplyResources(Me.gbCode, "gbCode")
+        Me.gbCode.Name = "gbCode"
+        Me.gbCode.TabStop = False
+        '
+        'rbCode
+        '
+        resources.ApplyResources(Me.rbCode, "rbCode")
+        Me.rbCode.Checked = True
+        Me.rbCode.Name = "rbCode"
+        Me.rbCode.TabStop = True
+        Me.rbCode.UseVisualStyleBackColor = True
+        '
+        'rbPCL
+        '
+        resources.ApplyResources(Me.rbPCL, "rbPCL")
+        Me.rbPCL.Name = "rbPCL"
+        Me.rbPCL.UseVisualStyleBackColor = True
+        '
+        'frmEtiqArtSelection
+        '
+        resources.ApplyResources(Me, "$this")
+        Me.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.CancelButton = Me.btCancel
+        Me.Controls.Add(Me.rbPCL)
+        Me.Controls.Add(Me.rbCode)
+        Me.Controls.Add(Me.gbCode)
+        Me.Controls.Add(Me.UcFileSelector1)
+        Me.Controls.Add(Me.btCancel)
+        Me.Controls.Add(Me.btOK)
+        Me.Name = "frmEtiqArtSelection"
+        CType(Me.tbArtTo, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.tbArtFrom, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.tbArt, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.tbQuantite, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.gbCode.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+End Class

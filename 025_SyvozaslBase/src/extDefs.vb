@@ -1,0 +1,544 @@
+Option Strict On
+Option Explicit On
+
+
+''' <summary>
+''' None is 5, after L4, not 0. frmBaseDlg treats a RequiredLevel of None as "no level required", so
+''' a default of 0 would demand L0 instead.
+''' </summary>
+Public Enum AccessLevel As Integer
+	L0 = 0
+	L1
+	L2
+	L3
+	L4
+	None
+End Enum
+
+''' <summary>
+''' Client is 3, continuing from Mag.
+''' </summary>
+Public Enum DestType
+	None = 0
+	Fourn = 1
+	Mag = 2
+	Client
+End Enum
+
+Public Enum EtatCommande
+    Standard = 0
+    Acceptation
+	Refus
+End Enum
+
+Public Enum EtatFactureClient As Byte
+	NonRegle = 0
+	Portefeuille
+	Regle
+End Enum
+
+Public Enum EtiqPrintOpt
+    Produit = 0
+    FidelNouveau
+    FidelRech
+	ArtSpe
+	Colis
+	PlancheColis
+End Enum
+
+Public Enum FilterTableType
+	None
+	Magasin
+	Critere
+	DateFilter
+	Client
+	CliMag
+End Enum
+
+<Flags()> _
+Public Enum FournMagOpt
+    Aucun = 0
+    BloquerCommandeInterne = 1 << 0
+End Enum
+
+''' <summary>
+''' LaunchHelp passes CStr(index), which gives the numeric value, so each member's position is its
+''' help topic id. For example, Consultation_des_bons_de_commande sends "1". Inserting or reordering
+''' members shifts every later topic, so add new ones only at the end. Aucun (0) makes DisplayHelp
+''' open the table of contents instead.
+''' </summary>
+Public Enum HelpPage
+    Aucun
+    Consultation_des_bons_de_commande
+    Detail_d_un_bon_de_commande
+    Consultation_Caisse
+    Consultation_des_bons_de_livraison
+    Consultation_des_factures
+    Détail_d_un_bon_de_livraison
+    Détail_d_une_facture
+    Introduction_Types_de_bons
+    Saisie_de_bons_atypiques
+    Saisie_de_bons_fournisseurs_par_modele
+    Saisie_de_bons_de_livraison
+    Saisie_de_bons_de_livraison_de_commande
+    Saisie_de_bons_de_livraison_par_code_barre
+    Saisie_de_factures
+    Saisie_de_factures_à_partir_de_bons_de_livraison
+    Consultation_des_bons_de_livraison_internes
+    Consultation_des_factures_internes
+    Détail_des_bons_de_livraison_internes
+    Détail_des_factures_internes
+    Saisie_d_un_bon_de_création_de_stock
+    Saisie_d_un_bon_de_livraison_interne
+    Saisie_d_un_bon_de_rétrocession
+    Liste_des_acomptes
+    Liste_des_avoirs
+    Sorties_de_caisse
+    Messagerie
+    Sélection_de_période
+    Configuration_Detail
+    Consultation_de_bons
+    Tableau_de_bord_des_caisses
+    Validation_Caisses
+    Validation_mono_magasin
+    Echéancier
+    Gestion_des_catégories
+    Gestion_des_fournisseurs
+    Gestion_des_gammes_de_couleur
+    Gestion_des_grilles
+    Gestion_des_modèles
+    Liste_des_opérations
+    Création_d_étiquettes
+    Comparaison_avec_les_objectifs
+    Comparatif_Achat_Vente
+    Consultation_des_achats_et_des_ventes
+    Evolution_des_ventes
+    Historique_des_achats_et_des_ventes
+    Hit_parade_des_achats_et_des_ventes
+    Répartition_des_achats_et_des_ventes
+    Synthèse_des_vendeurs
+    Synthèse_des_ventes
+    Consultation_des_stocks
+    Consultation_des_stocks_en_commande
+    Consultation_détaillée_des_stocks
+    Répartition_des_stocks
+    Configuration_Caisse_Format_du_ticket
+    Configuration_Caisse_General
+    Configuration_Caisse_Options_d_impression
+    Configuration_Caisse_Options_avancées
+    Gestion_des_vendeurs
+    Gestion_des_vendeurs_Ajout_Modification
+    Gestion_des_vendeurs_Transfert
+    Gestion_des_ventes_différées
+    Saisie_d_un_acompte
+    Saisie_de_vente
+    Sortie_de_caisse_dépense_
+    Configuration_Autorisations_caisses
+    Configuration_Autorisations_Detail
+    Configuration_Caisses
+    Configuration_General
+    Configuration_Licence
+    Configuration_Ventes
+    Gestion_de_la_base_de_données
+    Gestion_des_accès
+    Gestion_des_postes
+    Gestion_du_serveur
+    Menus
+    Mise_à_jour_de_l_application
+    Transfert_d_images
+    Entrée_d_un_code_EAN
+    Fenêtre_de_présentation_des_graphiques
+    Messagerie_Lecture_Message
+    Messagerie_Preparation_Message
+    Sélection_de_magasins
+    Gestion_de_la_base_de_données_Configuration_de_la_base
+    Démarrage_de_l_application
+    Démarrage_de_l_application_Selection_poste
+    Configuration_Detail_Avanc_es
+    Configuration_Detail_General
+    Configuration_Detail_Synchronisation
+    Consultation_des_stocks_en_commande_StockCommande_Detail
+    Répartition_des_stocks_en_commande
+    Répartition_des_stocks_en_commande_par_magasin
+    Configuration_Caisse_Format_de_facture
+    Configuration_Caisse_Options_afficheur
+    Configuration_Caisse_Options_étendues
+    Saisie_de_vente_Consultation_du_stock_pendant_une_vente
+    Saisie_de_vente_Saisie_du_mode_de_règlement
+    Saisie_de_vente_Saisie_du_mode_de_remboursement
+    Saisie_de_vente_Sortie_de_vente
+    Echeancier_Cheques_Diff
+    Configuration_Caisse_étendue
+End Enum
+
+Public Enum InterfaceLanguage As Integer
+	None = 0
+	English
+	Tactile
+    NoDescription
+    Italian
+    Undefined
+End Enum
+
+
+Public Enum LogoPos
+    None = -1
+    Left = 0
+    Center = 1
+    Right = 2
+End Enum
+
+Public Enum ModeBon
+    Fournisseur = 0
+    Interne
+    Client
+End Enum
+
+Public Enum ModeModifArticlePA
+	Libre = 0
+	ParCoul
+End Enum
+
+Public Enum ModeRevente
+    PA = -2
+    PV = -1
+    None = 0
+    PR = 1
+End Enum
+
+''' <summary>
+''' Starts at 1, so an unassigned ModeVisualisation (0) matches no member.
+''' </summary>
+Public Enum ModeVisualisation As Integer
+	Consultation = 1
+	Modification
+	Saisie
+End Enum
+
+
+<Flags()> _
+Public Enum OptionArtSpecial
+    None = 0
+    Impression = 1 << 0
+    GestionCompte = 1 << 1
+    FermetureAuto = 1 << 2
+End Enum
+
+''' <summary>
+''' Each member is a single bit; the next free one is &amp;H4000.
+''' </summary>
+<Flags()> _
+Public Enum PosteAccess
+	None = &H0
+	PeriodeSolde = &H1
+	AllowQteNeg = &H2
+    AllowArtDivers = &H4
+    HasPointeuse = &H8
+    AllowVisuPA = &H10
+    AllowChangePV = &H20
+    AllowComQteNeg = &H40
+    BlockCaisseDetail = &H80
+    HideFourn = &H100
+    DisableGC = &H200
+    AllowTB = &H400
+    ClotureAveugle = &H800
+    BloqueOuvertureTiroirCaisseSurCB = &H1000
+    BloquePaiementCheque = &H2000
+End Enum
+
+Public Enum SensArrondi
+	Proche = 0
+	Inferieur
+	Superieur
+End Enum
+
+''' <summary>
+''' Annul_Acompte_Cadeau is &amp;H2 Or &amp;H4 Or &amp;H20 = &amp;H26, and adding Retour gives
+''' &amp;H2E. Testing a ticket against either with And &lt;&gt; 0 is true when any one of those bits
+''' is set.
+''' </summary>
+<Flags()> _
+Public Enum TicketOptions
+    None = &H0
+    Detaxe = &H1
+    Annule = &H2
+    Acompte = &H4
+    Retour = &H8
+    WebTemp = &H10
+    CarteCadeau = &H20
+
+    Annul_Acompte_Cadeau = Annule Or Acompte Or CarteCadeau
+    Annul_Acompte_Cadeau_Retour = Annul_Acompte_Cadeau Or Retour
+End Enum
+
+
+Public Enum TypeArrondi
+	None = 0
+	Dixieme
+	Demi
+	Euro
+	Unite
+	EuroZeroCinq
+End Enum
+
+Public Enum TypeArticleSpecial As Integer
+	None = 0
+	ChequeCadeau
+	Service
+End Enum
+
+''' <summary>
+''' General is 0, so it adds nothing to Gen_Commande, and Utils.IsBonCommande(General) is False
+''' because 0 And any mask is 0. The highest bit used is 1 &lt;&lt; 16.
+''' </summary>
+<Flags()> _
+Public Enum TypeBon
+	General = 0
+	Commande = 1
+	Livraison = 1 << 1
+	Facture = 1 << 2
+	Avoir = 1 << 3
+	Retour = 1 << 4
+	Retro = 1 << 5
+	CreationStock = 1 << 6
+    LivraisonDeCommande = 1 << 7
+	SortieStock = 1 << 8
+	LivraisonClient = 1 << 9
+	RetourClient = 1 << 10
+    CommandeClient = 1 << 11
+    FactureClient = 1 << 12
+    AvoirClient = 1 << 13
+    CommandeRetro = 1 << 14
+    LivraisonDeCommandeRetro = 1 << 15
+    LivraisonDeCommandeClient = 1 << 16
+
+    ''' <summary>
+    ''' Gen_Commande = 1 + 2048 + 16384 = 18433, and Gen_LivraisonDeCommande = 128 + 32768 + 65536 =
+    ''' 98432. CommandeClient is in both Gen_Commande and Gen_BonClient, and
+    ''' LivraisonDeCommandeClient is in both Gen_LivraisonDeCommande and Gen_BonClient. So one bon
+    ''' can answer True to two Utils tests.
+    ''' </summary>
+    Gen_Commande = General Or Commande Or CommandeClient Or CommandeRetro
+    Gen_LivraisonDeCommande = LivraisonDeCommande Or LivraisonDeCommandeRetro Or LivraisonDeCommandeClient
+    Gen_BonClient = LivraisonClient Or RetourClient Or CommandeClient Or FactureClient Or AvoirClient Or LivraisonDeCommandeClient
+    Gen_Retro2Mag = Retro Or LivraisonDeCommandeRetro
+End Enum
+
+
+''' <summary>
+''' SortieStock = 4 is what continuation from Retrocession (3) would give anyway; the later members
+''' run from CreationStock 5 to Temporaire 10.
+''' </summary>
+Public Enum TypeBonLivraison
+	None = 0
+	Livraison
+	Retour
+	Retrocession
+    SortieStock = 4
+    CreationStock
+	CreationStockParRef
+    LivraisonClient
+	RetourClient
+	Libre
+	Temporaire
+End Enum
+
+Public Enum TypeFact
+    None = 0
+    Facture
+    Avoir
+    FactureInterne
+    AvoirInterne
+    FactureClient
+    AvoirClient
+End Enum
+
+Public Enum TypeFormatEtiq
+	Editeur = 0
+	Fichier
+End Enum
+
+''' <summary>
+''' Stored as Byte. DERNIER is 6, and any member inserted before it changes that value.
+''' </summary>
+Public Enum TypeMail As Byte
+	Divers = 0
+	Client
+	Magasin
+	Interne
+	Fidelite
+	Liste
+	DERNIER
+End Enum
+
+''' <summary>
+''' RCUR is 0, so an unset value reads as RCUR.
+''' </summary>
+Public Enum TypeMandatPrelevement As Byte
+	RCUR = 0
+	FRST
+End Enum
+
+''' <summary>
+''' Values 3 and 6 are unassigned: CreationStock is 2, LivraisonClient 4, CommandeClient 5,
+''' CommandeInterne 7, Facture 8, Commande 9 and NumClient 10.
+''' </summary>
+Public Enum TypeNumerotationBon
+	Retour = 0
+	Retrocession
+	CreationStock
+    LivraisonClient = 4
+    CommandeClient
+    CommandeInterne = 7
+    Facture
+	Commande
+	NumClient
+End Enum
+
+Public Enum TypeOperation
+	Undef = -1
+	BC
+	BL
+	Fact
+	Divers
+	Inventaire
+	SynchroCaisse
+	Purge
+	Impression
+	ClotureFiscale
+	Automatisation
+End Enum
+
+''' <summary>
+''' None (0) and Aucun (10) are distinct members. Utils.GetTypeReglStr maps Aucun to a text but
+''' throws for None.
+''' </summary>
+Public Enum TypeRegl
+	OldDetail1 = -1
+	None = 0
+	Especes
+	Cheque
+	CarteCredit
+	Acompte
+    Devise
+	Compose
+	Differe
+	Avoir
+	PlusieursCheques
+	Aucun
+    CarteCadeau
+    Devis
+End Enum
+
+''' <summary>
+''' PrixReventeExpediteur2 to PrixReventeExpediteur4 take 5 to 7 by continuation.
+''' </summary>
+Public Enum TypeRetro
+    NonDefini = -1
+    PrixExpediteur = 0 '0
+    AvecMarge '1
+    SansChangerPAMDestinataire '2
+    PrixReventeDestinataire '3
+    PrixReventeExpediteur1 '4
+    PrixReventeExpediteur2
+    PrixReventeExpediteur3
+    PrixReventeExpediteur4
+    PrixReventeExpediteur5 '8
+End Enum
+
+Public Enum TypeTVA As Byte
+	National
+	Export
+	CE
+    FRExo
+End Enum
+
+''' <summary>
+''' One bit per right, up to 1 &lt;&lt; 18; the next free bit is 1 &lt;&lt; 19. Aucun (0) as
+''' frmBaseDlg.RequiredAccess means no right is checked.
+''' </summary>
+<Flags()> _
+Public Enum UserAccess
+    Aucun = 0
+    VisuMarges = 1 << 0
+    CreaArt = 1 << 1
+    BonSortieStock = 1 << 2
+    GestionCaisse = 1 << 3
+    GestionStats = 1 << 4
+    Administration = 1 << 5
+    Etiquettes = 1 << 6
+    BonCreationStock = 1 << 7
+    VisuBonsOld = 1 << 8
+    SortieStockInterne = 1 << 9
+    VisuCaissesNonCloturees = 1 << 10
+    AnnulationVente = 1 << 11
+    ImpressionCaisse = 1 << 12
+    ChangementOptions = 1 << 13
+    CreationModele = 1 << 14
+    VentesDiff = 1 << 15
+    ModificationAjoutVente = 1 << 16
+    VisuPAMMag = 1 << 17
+    ModifBL = 1 << 18
+End Enum
+
+Public Module extDefs
+
+    ''' <summary>
+    ''' Only the last constructor sets buttonToolTip, and none sets buttonSmallImage, so both stay
+    ''' Nothing unless assigned afterwards.
+    ''' </summary>
+    Public Class cMenuDest
+        Public tabName As String
+        Public tabImage As System.Drawing.Image
+
+        Public groupName As String
+
+        Public buttonTitle As String
+        Public buttonHandlerName As String
+        Public buttonBigImage As Drawing.Image
+        Public buttonSmallImage As Drawing.Image
+        Public buttonToolTip As String
+
+
+        ''' <summary>
+        ''' buttonTitle becomes an empty string, not Nothing, while buttonHandlerName stays Nothing.
+        ''' </summary>
+        Public Sub New(ByVal tabName As String, ByVal groupName As String)
+            Me.tabName = tabName
+            Me.groupName = groupName
+            buttonTitle = ""
+            buttonHandlerName = Nothing
+            buttonBigImage = Nothing
+        End Sub
+
+        Public Sub New(ByVal tabName As String, ByVal groupName As String, ByVal buttonTitle As String, ByVal buttonHandler As String)
+            Me.tabName = tabName
+            Me.groupName = groupName
+            Me.buttonTitle = buttonTitle
+            Me.buttonHandlerName = buttonHandler
+            Me.buttonBigImage = Nothing
+        End Sub
+
+        Public Sub New(ByVal tabName As String, ByVal groupName As String, ByVal buttonTitle As String, ByVal buttonHandler As String, ByVal buttonBigImage As Drawing.Image)
+            Me.tabName = tabName
+            Me.groupName = groupName
+            Me.buttonTitle = buttonTitle
+            Me.buttonHandlerName = buttonHandler
+            Me.buttonBigImage = buttonBigImage
+        End Sub
+
+        Public Sub New(ByVal tabName As String, ByVal groupName As String, ByVal buttonTitle As String, ByVal buttonHandler As String, ByVal buttonBigImage As Drawing.Image, ByVal buttonTooltip As String)
+            Me.tabName = tabName
+            Me.groupName = groupName
+            Me.buttonTitle = buttonTitle
+            Me.buttonHandlerName = buttonHandler
+            Me.buttonBigImage = buttonBigImage
+            Me.buttonToolTip = buttonTooltip
+        End Sub
+    End Class
+
+    Public Class cExtModuleAssociatedFile
+        Public sourceFile As String
+        Public destFile As String
+    End Class
+End Module

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Module SqlDefinitions
+Public Module SqlDefinitions
 
     ''' <summary>
     ''' Implicit values 0 to 2; reordering members changes stored numbers.

@@ -14,4 +14,9 @@ Public Enum ItemTypes
     tmoneyCent = 5
     tdict = 6
     tdec = 7
+    ' Other names used by callers for the same types.
+    Text = tstring
+    nonNullCharString = tstring
+    Numeric = tint
+    positiveDecInt = tint
 End Enum

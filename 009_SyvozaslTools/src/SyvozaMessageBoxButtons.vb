@@ -11,4 +11,10 @@ Public Enum SyvozaMessageBoxButtons
     YesNoCancel = 4
     NoYesCancel = 5
     AbortRetryIgnore = 6
+    ' Other names used by callers for the same buttons.
+    OKOnly = OK
+    smMB_ok = OK
+    Yes_No = YesNo
+    ' Yes, No and Cancel under a message in several paragraphs.
+    YesNoCancelDetails = YesNoCancel
 End Enum

@@ -68,6 +68,13 @@ Public NotInheritable Class cTools
     Public Enum SearchMode
         StartsWith
         Contains
+        ' Other names used by callers for the same modes.
+        Begin = StartsWith
+        Beginning = StartsWith
+        VeryStartingBy = StartsWith
+        Anywhere = Contains
+        Everywhere = Contains
+        SM_CONTAINS = Contains
     End Enum
 
     Public Shared Function PrepareDataviewLikeSearch(ByVal fieldName As String, ByVal mode As SearchMode, ByVal searchString As String) As String
@@ -630,7 +637,7 @@ Public NotInheritable Class cTools
             msg = info.GetString("msg")
         End Sub
 
-        <Security.Permissions.SecurityPermission(Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)> _
+        <Global.System.Security.Permissions.SecurityPermission(Global.System.Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)> _
         Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
             info.AddValue("msg", msg)
             MyBase.GetObjectData(info, context)

@@ -14,6 +14,17 @@ Public Class frmExtendedMessage
     Information
     Title
     Trace
+    ' Other names used by callers for the same levels.
+    [Error] = Fatal
+    Err = Fatal
+    ErrorLevel = Fatal
+    mlError = Fatal
+    msgError = Fatal
+    Alert = Attention
+    warn = Attention
+    mlWarn = Attention
+    mlNotice = Information
+    good = Information
   End Enum
 
   Private normalFont As Font
@@ -54,7 +65,8 @@ Public Class frmExtendedMessage
 
     'Conserver toutes les fonctions d'initialisation requises dans ce sous-programme InitializeComponent. 
 
-    normalFont = rtbMessage.SelectionFont
+    ' A copy: Dispose frees this font, and Mono hands out the control's shared default font here.
+    normalFont = CType(rtbMessage.SelectionFont.Clone(), Font)
     ' The default font and color are captured before any text is added, so each styled message can
     ' restore them afterwards.
     normalColor = rtbMessage.SelectionColor

@@ -9,6 +9,11 @@ Public Class ucFileSelector
       Ouvrir
       Sauver
       Repertoire
+      ' Other names used by callers for the same operations.
+      Fichier = Ouvrir
+      FileOpen = Ouvrir
+      AnyExcept = Ouvrir
+      Répertoire = Repertoire
    End Enum
    ''' <summary>
    ''' Filtre de recherche à utiliser
@@ -19,6 +24,14 @@ Public Class ucFileSelector
       TXT
       XML
       CSV_TXT
+      ' Every file.
+      All
+      ' Other names used by callers for the same filters.
+      Personalise = Custom
+      FichierImage = Custom
+      FichierText = TXT
+      Data = CSV_TXT
+      ModelesRapport = XML
    End Enum
    ''' <summary>
    ''' Repertoire initial de recherche ou de sauvegarde
@@ -29,6 +42,12 @@ Public Class ucFileSelector
       CaisseDir
       ImportProduitDir
       MyDocs
+      ' Other names used by callers for the same folders.
+      ApplicationPath = AppDir
+      None = AppDir
+      CurrentFile = AppDir
+      VirtualStore = AppDir
+      Utilisateur = MyDocs
    End Enum
    Private _initialDir As RepertoirInitial
    Private _fileSelectionType As TypeRecherche
@@ -269,6 +288,8 @@ Public Property ShortDesc() As String
             Return My.Resources.FichierDImportTxtCsvTxtCsv & "|" & My.Resources.TousLesFichiers
          Case FilterType.XML
             Return My.Resources.FichierXMLXmlXml & "|" & My.Resources.TousLesFichiers
+         Case FilterType.All
+            Return My.Resources.TousLesFichiers
          Case Else
             ' Reached only when Filter holds a value outside the enum.
             Throw New Exception(My.Resources.FiltreInconnu)

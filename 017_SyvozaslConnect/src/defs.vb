@@ -4,7 +4,7 @@ Imports System.Reflection
 Imports Syvoza.slTools
 Imports Syvoza.slBase
 
-Module defs
+Public Module defs
 
     Public gTxMgr As New TransactionMgr
     Public gDBConfigMgr As New cDBOptMgr

@@ -71,12 +71,15 @@ Public Class CGridPrinter
         Mag
         Right
         Italic
+        eBigBold = Title
     End Enum
 
     Public Enum PrintGridPosition
         Centered
         FullWidth
         AlignLeft
+        ' The grid follows the previous element in the flow, centred like the default.
+        SameRowAsPreviousElement = Centered
     End Enum
 
 #End Region
@@ -749,7 +752,7 @@ Public Class CGridPrinter
         table.Cells(row, col).RenderObject.SplitVertBehavior = SplitBehaviorEnum.Never
     End Sub
 
-    Public Sub AddTableText(table As RenderTable, row As Integer, col As Integer, text As String, printstyle As PrintStyleEnum, extendToEnd As Boolean)
+    Public Sub AddTableText(table As RenderTable, row As Integer, col As Integer, text As String, printstyle As PrintStyleEnum, Optional extendToEnd As Boolean = False)
 
         With table
             .Cells(row, col).Text = text

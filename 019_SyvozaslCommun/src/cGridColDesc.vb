@@ -29,6 +29,13 @@ Public Class cGridColDesc
         tTime = 14
         tError = 15
         tQuantite = 16
+        ' Names used by the base grid forms for the same types.
+        SelectColumn = tSelector
+        ImageMapCheck = tCheck
+        ImageMapError = tError
+        wTextBox = tString
+        wLabel = tString
+        wNumeric = tDecimal
     End Enum
 
     Private _colType As gridColType = gridColType.UNDEF
@@ -45,6 +52,10 @@ Public Class cGridColDesc
     ''' The column type sets the data type, format and alignment. colOption is the bit mask read
     ''' by SetColOption, and 0 keeps the defaults.
     ''' </summary>
+    Public Sub New(ByVal caption As String)
+        Me.new(caption, gridColType.UNDEF, 0)
+    End Sub
+
     Public Sub New(ByVal caption As String, ByVal colType As gridColType)
         Me.new(caption, colType, 0)
     End Sub

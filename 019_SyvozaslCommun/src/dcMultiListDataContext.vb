@@ -11,7 +11,7 @@ Imports System.Linq.Expressions
 ''' table.
 ''' </summary>
 <System.Data.Linq.Mapping.DatabaseAttribute(Name:="Detail")>  _
-Public Class dcMultiListDataContext
+Partial Public Class dcMultiListDataContext
 	Inherits System.Data.Linq.DataContext
 	
 	''' <summary>

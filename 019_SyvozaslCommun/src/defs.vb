@@ -162,6 +162,7 @@ Public Module defs
     <Flags()>
     Public Enum TicketLineMode
         NORMAL = &H0
+        LEFT = &H0 ' Left alignment is the default one.
         UNDERLINE = &H1
         EMPHASIZED = &H2
         FONTB = &H4
@@ -182,6 +183,11 @@ Public Module defs
         ModePortrait
         ModeLandscape
         ModeAuto
+        ' Other names used by the callers.
+        Portrait = ModePortrait
+        landscape = ModeLandscape
+        Paysage = ModeLandscape
+        bsxRptLandscape = ModeLandscape
     End Enum
 
 

@@ -127,7 +127,7 @@ Public Class frmMain
             result = gTxMgr.CheckSQLConnection
             If result = ConnectionStatus.succeeded Then
                 MyPoste = New cPoste(posteId)
-                MyPoste.Initialize()
+                MyPoste.Initialize(True)
                 Exit Do
             Else
                 If gDBConfigMgr.AlternateServer.Length <> 0 AndAlso connectMethod Then

@@ -101,7 +101,7 @@ Public Class cAccessRightsMgr
 
 #Region "Gestion de level"
 
-    Public Function ChangeLevel() As AccessLevel
+    Public Overloads Function ChangeLevel() As AccessLevel
         Dim errMessage As String = ""
 
         Using entryForm As New frmEnterName

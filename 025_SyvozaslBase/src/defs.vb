@@ -7,6 +7,13 @@ Partial Public Module defs
     Public gDialogOptMgr As New cDialogOptMgr
 
     ''' <summary>
+    ''' Encrypted logins of the maker's GestionClient database (cSyvozaConnector). Their values are
+    ''' not in this source: they stay placeholders, like the password beside them.
+    ''' </summary>
+    Friend Const userAzure As String = "ENCRYPTED_USER_AZURE_PLACEHOLDER"
+    Friend Const uid As String = "ENCRYPTED_UID_PLACEHOLDER"
+
+    ''' <summary>
     ''' These start empty rather than Nothing so callers can compare or concatenate without a
     ''' null check.
     ''' </summary>

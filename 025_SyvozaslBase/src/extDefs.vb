@@ -13,6 +13,10 @@ Public Enum AccessLevel As Integer
 	L3
 	L4
 	None
+    ' Names of the levels used by slCommun.
+    Administrateur = L1
+    Magasin = L2
+    Logistique = L4
 End Enum
 
 ''' <summary>
@@ -23,6 +27,7 @@ Public Enum DestType
 	Fourn = 1
 	Mag = 2
 	Client
+    Prospect
 End Enum
 
 Public Enum EtatCommande
@@ -53,6 +58,16 @@ Public Enum FilterTableType
 	DateFilter
 	Client
 	CliMag
+    ' Names used by slCommun and slBaseGrid for the same tables.
+    MagFilter = Magasin
+    FilterTableMag = Magasin
+    eMagasin = Magasin
+    ClientFilter = Client
+    eClient = Client
+    CliMagFilter = CliMag
+    clientMagasin = CliMag
+    eCliMag = CliMag
+    [Date] = DateFilter
 End Enum
 
 <Flags()> _
@@ -169,6 +184,12 @@ Public Enum HelpPage
     Saisie_de_vente_Sortie_de_vente
     Echeancier_Cheques_Diff
     Configuration_Caisse_étendue
+    ' Topics of the database dialog (frmDBMgr): in Admin, and when another program connects.
+    Admin = Gestion_de_la_base_de_données_Configuration_de_la_base
+    cx = Démarrage_de_l_application
+    CollectionsParamètres = Entrée_d_un_code_EAN
+    HlpMessageNew = Messagerie_Preparation_Message
+    Impression_Graphe = Fenêtre_de_présentation_des_graphiques
 End Enum
 
 Public Enum InterfaceLanguage As Integer
@@ -204,6 +225,12 @@ Public Enum ModeRevente
     PV = -1
     None = 0
     PR = 1
+    ' Names used by the resale price formulas of slCommun.
+    marge = PA
+    SurPourcentagePA = PA
+    pvAPA = PV
+    PrixDeRevente = PR
+    BaseSurAutrePR = PR
 End Enum
 
 ''' <summary>
@@ -225,7 +252,7 @@ Public Enum OptionArtSpecial
 End Enum
 
 ''' <summary>
-''' Each member is a single bit; the next free one is &amp;H4000.
+''' Each member is a single bit; the next free one is &amp;H10000.
 ''' </summary>
 <Flags()> _
 Public Enum PosteAccess
@@ -244,12 +271,35 @@ Public Enum PosteAccess
     ClotureAveugle = &H800
     BloqueOuvertureTiroirCaisseSurCB = &H1000
     BloquePaiementCheque = &H2000
+    ' Names used by slCommun for the same rights.
+    CP = PeriodeSolde
+    COk0 = AllowQteNeg
+    BPCpt = AllowArtDivers
+    ModeAffichagePointeuse = HasPointeuse
+    PA = AllowVisuPA
+    CalculPA = AllowVisuPA
+    PV = AllowChangePV
+    BInterneNegatif = AllowComQteNeg
+    BlocageTiroirCaisse = BlockCaisseDetail
+    MasquerListeDeFournisseurs = HideFourn
+    NoFourn = HideFourn
+    BlocageGestionCommerciale = DisableGC
+    GestionCaisseAccess = AllowTB
+    GestionFlashSansCalculDesCumuls = ClotureAveugle
+    BlocageTiroirCaisseSurRèglementParCarte = BloqueOuvertureTiroirCaisseSurCB
+    BlocageRèglementChèque = BloquePaiementCheque
+    NoPrix = &H4000 ' no resale prices on this poste
+    PADetaill = &H8000 ' purchase prices entered at article creation
 End Enum
 
 Public Enum SensArrondi
 	Proche = 0
 	Inferieur
 	Superieur
+    Auto = Proche
+    Bas = Inferieur
+    Haut = Superieur
+    Valeur = Proche
 End Enum
 
 ''' <summary>
@@ -279,6 +329,20 @@ Public Enum TypeArrondi
 	Euro
 	Unite
 	EuroZeroCinq
+    ' Names used by slCommun for the same roundings.
+    NoArrondi = None
+    AucunArrondi = None
+    Aucun = None
+    [Decimal] = Dixieme
+    ArrondiAu10emDEuro = Dixieme
+    Mezzo = Demi
+    ArrondiAu12Euro = Demi
+    Unité = Euro
+    ArrondiAuxEuros = Euro
+    Pack = Unite
+    ArrondiAunite = Unite
+    Bizz = EuroZeroCinq
+    ArrondiA05Euros = EuroZeroCinq
 End Enum
 
 Public Enum TypeArticleSpecial As Integer
@@ -289,7 +353,7 @@ End Enum
 
 ''' <summary>
 ''' General is 0, so it adds nothing to Gen_Commande, and Utils.IsBonCommande(General) is False
-''' because 0 And any mask is 0. The highest bit used is 1 &lt;&lt; 16.
+''' because 0 And any mask is 0. The highest bit used is 1 &lt;&lt; 18.
 ''' </summary>
 <Flags()> _
 Public Enum TypeBon
@@ -322,6 +386,29 @@ Public Enum TypeBon
     Gen_LivraisonDeCommande = LivraisonDeCommande Or LivraisonDeCommandeRetro Or LivraisonDeCommandeClient
     Gen_BonClient = LivraisonClient Or RetourClient Or CommandeClient Or FactureClient Or AvoirClient Or LivraisonDeCommandeClient
     Gen_Retro2Mag = Retro Or LivraisonDeCommandeRetro
+    ' Names used by slCommun (Utils, CV) for the same documents.
+    CmdCentral = Commande
+    CmdCentralInterne = CommandeRetro
+    CmdMagasin = CommandeClient
+    RecpMarchandise = LivraisonDeCommande
+    BonLivraison = LivraisonClient
+    TransfSortie = Retro
+    BonConsign = Retour
+    BonCasse = SortieStock
+    BonInvendus = SortieStock
+    Inventaire = 1 << 17
+    InventaireTournant = 1 << 18
+    AVOIR_CLIENT = AvoirClient
+    BON_DE_COMMANDE = Commande
+    BON_DE_COMMANDE_CLIENT = CommandeClient
+    BON_DE_CREATION_DE_STOCK = CreationStock
+    FACTURE_CLIENT = FactureClient
+    BON_DE_LIVRAISON = Livraison
+    BON_DE_LIVRAISON_CLIENT = LivraisonClient
+    BON_DE_RETOUR = Retour
+    BON_DE_RETOUR_CLIENT = RetourClient
+    BON_DE_RETROCESSION = Retro
+    BON_DE_SORTIE_DE_STOCK = SortieStock
 End Enum
 
 
@@ -341,6 +428,15 @@ Public Enum TypeBonLivraison
 	RetourClient
 	Libre
 	Temporaire
+    BON_DE_CREATION_DE_STOCK_CLIENT = 11
+    ' Names used by slCommun (CV) for the same documents.
+    BON_DE_CREATION_DE_STOCK = CreationStock
+    BON_DE_LIVRAISON = Livraison
+    BON_DE_LIVRAISON_CLIENT = LivraisonClient
+    BON_DE_RETOUR = Retour
+    BON_DE_RETOUR_CLIENT = RetourClient
+    BON_DE_RETROCESSION = Retrocession
+    BON_DE_SORTIE_DE_STOCK = SortieStock
 End Enum
 
 Public Enum TypeFact
@@ -351,6 +447,10 @@ Public Enum TypeFact
     AvoirInterne
     FactureClient
     AvoirClient
+    AVOIR_CLIENT = AvoirClient
+    AVOIR_INTERNE = AvoirInterne
+    FACTURE_CLIENT = FactureClient
+    FACTURE_INTERNE = FactureInterne
 End Enum
 
 Public Enum TypeFormatEtiq
@@ -369,6 +469,7 @@ Public Enum TypeMail As Byte
 	Fidelite
 	Liste
 	DERNIER
+    société_SMS = DERNIER + 1
 End Enum
 
 ''' <summary>
@@ -444,6 +545,12 @@ Public Enum TypeRetro
     PrixReventeExpediteur3
     PrixReventeExpediteur4
     PrixReventeExpediteur5 '8
+    ' Names used by slCommun (ucModeRetrocession).
+    PaDeLExpediteur = PrixExpediteur
+    MargeDuClient = AvecMarge
+    PaDuDestinataire = SansChangerPAMDestinataire
+    PrixReventeClient = PrixReventeDestinataire
+    PrixDeRevente1 = PrixReventeExpediteur1
 End Enum
 
 Public Enum TypeTVA As Byte
@@ -479,6 +586,9 @@ Public Enum UserAccess
     ModificationAjoutVente = 1 << 16
     VisuPAMMag = 1 << 17
     ModifBL = 1 << 18
+    ' Names used by slCommun.
+    CalculAchats = VisuMarges
+    Valeurs_1 = VisuPAMMag
 End Enum
 
 Public Module extDefs

@@ -2516,5 +2516,68 @@ Namespace My.Resources
                 Return ResourceManager.GetString("VousDevezSélectionnerUnPrixDeReventeDeRéférence", resourceCulture)
             End Get
         End Property
+        '''<summary>
+        '''  Looks up a localized string similar to Espèces.
+        '''</summary>
+        Friend ReadOnly Property TxtReglEspeces() As String
+            Get
+                Return ResourceManager.GetString("TxtReglEspeces", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to Chèque.
+        '''</summary>
+        Friend ReadOnly Property TxtReglCheque() As String
+            Get
+                Return ResourceManager.GetString("TxtReglCheque", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to Carte bancaire.
+        '''</summary>
+        Friend ReadOnly Property TxtReglCC() As String
+            Get
+                Return ResourceManager.GetString("TxtReglCC", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to Acompte.
+        '''</summary>
+        Friend ReadOnly Property TxtReglAcompte() As String
+            Get
+                Return ResourceManager.GetString("TxtReglAcompte", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to Carte cadeau.
+        '''</summary>
+        Friend ReadOnly Property TxtReglCarteCadeau() As String
+            Get
+                Return ResourceManager.GetString("TxtReglCarteCadeau", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to Avoir.
+        '''</summary>
+        Friend ReadOnly Property TxtReglAvoir() As String
+            Get
+                Return ResourceManager.GetString("TxtReglAvoir", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to Aucun.
+        '''</summary>
+        Friend ReadOnly Property TxtReglAucun() As String
+            Get
+                Return ResourceManager.GetString("TxtReglAucun", resourceCulture)
+            End Get
+        End Property
+
     End Module
 End Namespace

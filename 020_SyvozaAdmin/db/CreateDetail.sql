@@ -1,0 +1,1799 @@
+-- CreateDetail.sql: creates the objects of a new Syvoza database (tables, views, procedures)
+-- and the rows a new database needs. Admin's "create database" command runs it from
+-- StartupPath\db\ once the empty database exists. T-SQL; GO separates the batches.
+
+-- ===========================================================================================
+-- Tables
+-- ===========================================================================================
+
+CREATE TABLE dbo.[Article] (
+    id BigInt IDENTITY(1,1) NOT NULL,
+    idMod Int NOT NULL DEFAULT 0,
+    idCoul Int NOT NULL DEFAULT 0,
+    idTail Int NOT NULL DEFAULT 0,
+    idLong Int NULL,
+    dernierPA Decimal(19,2) NOT NULL DEFAULT 0,
+    codeB_EAN VarChar(15) NULL,
+    visible Bit NULL,
+    designation VarChar(255) NULL,
+    CONSTRAINT PK_Article PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[AvAc] (
+    id Int IDENTITY(1,1) NOT NULL,
+    idMag Int NOT NULL DEFAULT 0,
+    montant Decimal(19,2) NOT NULL DEFAULT 0,
+    client VarChar(25) NULL,
+    dateAvAc DateTime NOT NULL DEFAULT GETDATE(),
+    idTicket Int NOT NULL DEFAULT 0,
+    idArt BigInt NULL,
+    idTicketUtil Int NULL,
+    obs VarChar(255) NULL,
+    isCadeau Bit NULL,
+    isBonMairie Bit NULL,
+    CONSTRAINT PK_AvAc PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[BonAchat] (
+    Id Int IDENTITY(1,1) NOT NULL,
+    codeBon VarChar(15) NULL,
+    idFidelite Int NULL,
+    label VarChar(250) NOT NULL DEFAULT '',
+    montant Decimal(19,2) NOT NULL DEFAULT 0,
+    pourcent Decimal(19,2) NOT NULL DEFAULT 0,
+    dateCreation SmallDateTime NOT NULL DEFAULT GETDATE(),
+    dateExpiration SmallDateTime NULL,
+    montantMin Decimal(19,2) NOT NULL DEFAULT 0,
+    isUtilise Bit NOT NULL DEFAULT 0,
+    idTicket Int NULL,
+    dateDebut SmallDateTime NULL,
+    idMagCreation Int NULL,
+    CONSTRAINT PK_BonAchat PRIMARY KEY (Id)
+)
+GO
+CREATE TABLE dbo.[BonAchatAutomatique] (
+    Id Int IDENTITY(1,1) NOT NULL,
+    idArt BigInt NOT NULL DEFAULT 0,
+    idMag Int NOT NULL DEFAULT 0,
+    offreDebut SmallDateTime NOT NULL DEFAULT GETDATE(),
+    offreFin SmallDateTime NOT NULL DEFAULT GETDATE(),
+    pourcentage Decimal(18,0) NOT NULL DEFAULT 0,
+    validiteDebut SmallDateTime NOT NULL DEFAULT GETDATE(),
+    validiteFin SmallDateTime NOT NULL DEFAULT GETDATE(),
+    label VarChar(50) NOT NULL DEFAULT '',
+    CONSTRAINT PK_BonAchatAutomatique PRIMARY KEY (Id)
+)
+GO
+CREATE TABLE dbo.[BonMairie] (
+    Id Int IDENTITY(1,1) NOT NULL,
+    IdClientMairie Int NOT NULL DEFAULT 0,
+    numero VarChar(50) NOT NULL DEFAULT '',
+    montantInitial Decimal(19,2) NOT NULL DEFAULT 0,
+    montantRestant Decimal(19,2) NOT NULL DEFAULT 0,
+    montantFacture Decimal(19,2) NOT NULL DEFAULT 0,
+    nomClient VarChar(50) NOT NULL DEFAULT '',
+    telClient VarChar(50) NOT NULL DEFAULT '',
+    dateSaisie SmallDateTime NOT NULL DEFAULT GETDATE(),
+    avoirs VarChar(250) NOT NULL DEFAULT '',
+    idMag Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_BonMairie PRIMARY KEY (Id)
+)
+GO
+CREATE TABLE dbo.[Bornes] (
+    id Int NOT NULL,
+    valeurMin Int NULL,
+    valeurMax Int NULL,
+    CONSTRAINT PK_Bornes PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[BornesHoraires] (
+    id Int NOT NULL,
+    valeurMin Int NOT NULL DEFAULT 0,
+    valeurMax Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_BornesHoraires PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[BornesRemises] (
+    id Int NOT NULL,
+    valeurMin Int NULL,
+    valeurMax Int NULL,
+    CONSTRAINT PK_BornesRemises PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Caisse] (
+    id Int IDENTITY(1,1) NOT NULL,
+    idMag Int NOT NULL DEFAULT 0,
+    [date] DateTime NOT NULL DEFAULT GETDATE(),
+    closed Bit NOT NULL DEFAULT 0,
+    closedTime DateTime NULL,
+    commentaire VarChar(250) NULL,
+    fondCaisse Decimal(19,2) NOT NULL DEFAULT 0,
+    empreinte NVarChar(256) NOT NULL DEFAULT '',
+    CONSTRAINT PK_Caisse PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[CaisseCloture] (
+    idCaisse Int NOT NULL,
+    nbrCheque Int NULL,
+    totalCheque Decimal(19,2) NULL,
+    listeCB VarChar(200) NULL,
+    totalCB Decimal(19,2) NULL,
+    espBillets Decimal(19,2) NULL,
+    espPieces Decimal(19,2) NULL,
+    listeDevises VarChar(200) NULL,
+    totalDevises Decimal(19,2) NULL,
+    isValidated Bit NOT NULL DEFAULT 0,
+    CONSTRAINT PK_CaisseCloture PRIMARY KEY (idCaisse)
+)
+GO
+CREATE TABLE dbo.[CarteFidel] (
+    id Int IDENTITY(1,1) NOT NULL,
+    idMag Int NOT NULL DEFAULT 0,
+    intitule SmallInt NOT NULL DEFAULT 0,
+    [nom] VarChar(20) NOT NULL DEFAULT '',
+    prenom VarChar(20) NULL,
+    tel VarChar(15) NULL,
+    mobile VarChar(15) NULL,
+    adr VarChar(100) NOT NULL DEFAULT '',
+    adr2 VarChar(100) NULL,
+    cp VarChar(10) NULL,
+    ville VarChar(32) NULL,
+    pays VarChar(20) NULL,
+    moisNaiss SmallInt NULL,
+    anneeNaiss SmallInt NULL,
+    dateCreation SmallDateTime NOT NULL DEFAULT GETDATE(),
+    email VarChar(250) NULL,
+    observations VarChar(500) NULL,
+    nbrPassages Int NOT NULL DEFAULT 0,
+    nbrArticles Decimal(9,2) NOT NULL DEFAULT 0,
+    totMontant Decimal(19,2) NOT NULL DEFAULT 0,
+    printOpt Int NOT NULL DEFAULT 0,
+    numInterne VarChar(50) NULL,
+    txFixe Decimal(19,2) NULL,
+    dateModif SmallDateTime NULL,
+    mailValidationStatus VarChar(10) NULL,
+    mobileValidationStatus VarChar(10) NULL,
+    isWrongMobile Bit NOT NULL DEFAULT 0,
+    isOptOut Bit NOT NULL DEFAULT 0,
+    isMailOptOut Bit NOT NULL DEFAULT 0,
+    telNorm VarChar(15) NULL,
+    mobileNorm VarChar(15) NULL,
+    dateModifOptOutMail SmallDateTime NULL,
+    dateModifOptOutSMS SmallDateTime NULL,
+    provenance VarChar(100) NULL,
+    enceinte Bit NOT NULL DEFAULT 0,
+    dateAccouchement Date NULL,
+    CONSTRAINT PK_CarteFidel PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[CarteFidelDetail] (
+    id BigInt IDENTITY(1,1) NOT NULL,
+    idCarteFidel Int NOT NULL DEFAULT 0,
+    dateAchat SmallDateTime NOT NULL DEFAULT GETDATE(),
+    idArt BigInt NULL,
+    description VarChar(100) NULL,
+    quantite Decimal(9,2) NOT NULL DEFAULT 0,
+    idMag Int NULL,
+    pVente SmallMoney NULL,
+    pVendu SmallMoney NULL,
+    utilise Bit NOT NULL DEFAULT 0,
+    depasse Bit NOT NULL DEFAULT 0,
+    idVendeur Int NULL,
+    isRemiseBon Bit NOT NULL DEFAULT 0,
+    complement VarChar(MAX) NULL,
+    skipCritere Bit NOT NULL DEFAULT 0,
+    CONSTRAINT PK_CarteFidelDetail PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[CarteFidelEnfant] (
+    Id Int IDENTITY(1,1) NOT NULL,
+    idFidel Int NOT NULL DEFAULT 0,
+    genre Int NOT NULL DEFAULT 0,
+    prenom NVarChar(50) NOT NULL DEFAULT '',
+    dateNaissance NVarChar(10) NOT NULL DEFAULT '',
+    lienParente Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_CarteFidelEnfant PRIMARY KEY (Id)
+)
+GO
+CREATE TABLE dbo.[Cat_Gam] (
+    idCat Int NOT NULL,
+    idGam Int NOT NULL,
+    CONSTRAINT PK_Cat_Gam PRIMARY KEY (idCat, idGam)
+)
+GO
+CREATE TABLE dbo.[Cat_Gri] (
+    idCat Int NOT NULL,
+    idGri Int NOT NULL,
+    CONSTRAINT PK_Cat_Gri PRIMARY KEY (idCat, idGri)
+)
+GO
+CREATE TABLE dbo.[CategMonoArt] (
+    id Int NOT NULL DEFAULT 0,
+    [nom] VarChar(50) NOT NULL DEFAULT ''
+)
+GO
+CREATE TABLE dbo.[Categorie] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(50) NOT NULL DEFAULT '',
+    IdTva Int NOT NULL DEFAULT 0,
+    compteNat VarChar(13) NULL,
+    compteExport VarChar(13) NULL,
+    compteCE VarChar(13) NULL,
+    compteFRExo VarChar(13) NULL,
+    CONSTRAINT PK_Categorie PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Client] (
+    idFournMag Int NOT NULL,
+    idPays Int NULL,
+    idAgent Int NULL,
+    devise VarChar(25) NULL,
+    modeRegl VarChar(25) NULL,
+    encours Decimal(19,2) NULL,
+    livrAdresse VarChar(50) NULL,
+    livrAdresse2 VarChar(50) NULL,
+    livrCodePostal VarChar(10) NULL,
+    livrVille VarChar(32) NULL,
+    livrPays VarChar(20) NULL,
+    numClient VarChar(15) NULL,
+    priorite TinyInt NULL,
+    idZone Int NULL,
+    dateMandat SmallDateTime NULL,
+    typeMandat Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_Client PRIMARY KEY (idFournMag)
+)
+GO
+CREATE TABLE dbo.[CodePostal] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [code] VarChar(10) NOT NULL DEFAULT '',
+    ville VarChar(100) NOT NULL DEFAULT '',
+    CONSTRAINT PK_CodePostal PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Colis] (
+    id BigInt NOT NULL,
+    codeB_EAN VarChar(15) NULL,
+    [nom] VarChar(30) NULL,
+    pv Decimal(19,2) NOT NULL DEFAULT 0,
+    qtt Int NOT NULL DEFAULT 0,
+    grille VarChar(500) NULL,
+    colisage VarChar(500) NULL,
+    CONSTRAINT PK_Colis PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Commande] (
+    id Int IDENTITY(1,1) NOT NULL,
+    idMag Int NOT NULL DEFAULT 0,
+    idFourn Int NOT NULL DEFAULT 0,
+    numero VarChar(10) NULL,
+    dateCom DateTime NOT NULL DEFAULT GETDATE(),
+    dateLiv DateTime NULL,
+    dateRegl DateTime NULL,
+    obs VarChar(300) NULL,
+    remise Decimal(5,2) NULL,
+    etat TinyInt NULL,
+    client VarChar(15) NULL,
+    comRetro Decimal(5,2) NULL,
+    tempo Bit NOT NULL DEFAULT 0,
+    prioritaire Bit NULL,
+    CONSTRAINT PK_Commande PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[couleur] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(25) NOT NULL DEFAULT '',
+    CONSTRAINT PK_couleur PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Critere] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(30) NOT NULL DEFAULT '',
+    CONSTRAINT PK_Critere PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Devis] (
+    id Int IDENTITY(1,1) NOT NULL,
+    idMag Int NOT NULL DEFAULT 0,
+    dateVente DateTime NOT NULL DEFAULT GETDATE(),
+    idVendeur Int NOT NULL DEFAULT 0,
+    idFidelite Int NULL,
+    infosDevis VarChar(MAX) NULL,
+    nomClient VarChar(50) NOT NULL DEFAULT '',
+    CONSTRAINT PK_Devis PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[DevisDetail] (
+    id Int IDENTITY(1,1) NOT NULL,
+    idDevis Int NOT NULL DEFAULT 0,
+    idArt BigInt NOT NULL DEFAULT 0,
+    qte Decimal(9,2) NOT NULL DEFAULT 0,
+    pv Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_DevisDetail PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Etiq] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(25) NOT NULL DEFAULT '',
+    idFormat Int NOT NULL DEFAULT 0,
+    typeCode TinyInt NOT NULL DEFAULT 0,
+    [code] Char(10) NULL,
+    utilisation TinyInt NOT NULL DEFAULT 0,
+    CONSTRAINT PK_Etiq PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[EtiqCtrl] (
+    id Int IDENTITY(1,1) NOT NULL,
+    idEtiq Int NOT NULL DEFAULT 0,
+    [type] TinyInt NOT NULL DEFAULT 0,
+    [_left] Int NOT NULL DEFAULT 0,
+    [_top] Int NOT NULL DEFAULT 0,
+    [_width] Int NOT NULL DEFAULT 0,
+    [_height] Int NOT NULL DEFAULT 0,
+    [options] VarChar(MAX) NULL,
+    CONSTRAINT PK_EtiqCtrl PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[EtiqFormat] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(32) NOT NULL DEFAULT '',
+    isDefault Bit NOT NULL DEFAULT 0,
+    [width] Decimal(19,2) NOT NULL DEFAULT 0,
+    [height] Decimal(19,2) NOT NULL DEFAULT 0,
+    spaceWidth Decimal(19,2) NOT NULL DEFAULT 0,
+    spaceHeight Decimal(19,2) NOT NULL DEFAULT 0,
+    topSpace Decimal(19,2) NOT NULL DEFAULT 0,
+    leftSpace Decimal(19,2) NOT NULL DEFAULT 0,
+    nbRow Int NOT NULL DEFAULT 0,
+    nbCol Int NOT NULL DEFAULT 0,
+    usePrinter Bit NULL,
+    PrinterName VarChar(100) NULL,
+    printSeparatePages Bit NULL,
+    CONSTRAINT PK_EtiqFormat PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[FilterCli] (
+    id Int NOT NULL,
+    uId Int NOT NULL,
+    CONSTRAINT PK_FilterCli PRIMARY KEY (id, uId)
+)
+GO
+CREATE TABLE dbo.[FilterCliMag] (
+    id Int NOT NULL,
+    uId Int NOT NULL,
+    CONSTRAINT PK_FilterCliMag PRIMARY KEY (id, uId)
+)
+GO
+CREATE TABLE dbo.[FilterCrit] (
+    id Int NOT NULL,
+    uId Int NOT NULL,
+    CONSTRAINT PK_FilterCrit PRIMARY KEY (id, uId)
+)
+GO
+CREATE TABLE dbo.[FilterMag] (
+    id Int NOT NULL,
+    uId Int NOT NULL,
+    CONSTRAINT PK_FilterMag PRIMARY KEY (id, uId)
+)
+GO
+CREATE TABLE dbo.[gam_coul] (
+    idGam Int NOT NULL,
+    idCoul Int NOT NULL,
+    CONSTRAINT PK_gam_coul PRIMARY KEY (idGam, idCoul)
+)
+GO
+CREATE TABLE dbo.[Gamme] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(50) NOT NULL DEFAULT '',
+    CONSTRAINT PK_Gamme PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Gri_Tail] (
+    idGri Int NOT NULL,
+    idTail Int NOT NULL,
+    rang Int NULL,
+    CONSTRAINT PK_Gri_Tail PRIMARY KEY (idGri, idTail)
+)
+GO
+CREATE TABLE dbo.[ImageStorage] (
+    Id Int NOT NULL,
+    [Nom] VarChar(256) NULL,
+    [Image] VarBinary(MAX) NULL,
+    CONSTRAINT PK_ImageStorage PRIMARY KEY (Id)
+)
+GO
+CREATE TABLE dbo.[InventLogDetail] (
+    idLog Int NOT NULL,
+    idArt BigInt NOT NULL,
+    ecart decimal (9,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_InventLogDetail PRIMARY KEY (idLog, idArt)
+)
+GO
+CREATE TABLE dbo.[LivraisonRetour] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [type] TinyInt NOT NULL DEFAULT 0,
+    idMag Int NOT NULL DEFAULT 0,
+    idFourn Int NULL,
+    numero VarChar(10) NULL,
+    dateLivr DateTime NOT NULL DEFAULT GETDATE(),
+    remise Decimal(5,2) NULL,
+    pointe TinyInt NULL,
+    comRetro Decimal(5,2) NULL,
+    idFact Int NULL,
+    idCom Int NULL,
+    obs VarChar(300) NULL,
+    totAtypique Decimal(19,2) NULL,
+    tempo Bit NOT NULL DEFAULT 0,
+    etatChange TinyInt NULL,
+    CONSTRAINT PK_LivraisonRetour PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[magSel] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(25) NOT NULL DEFAULT '',
+    CONSTRAINT PK_magSel PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[magSel_Mag] (
+    idMag Int NOT NULL,
+    idSel Int NOT NULL,
+    CONSTRAINT PK_magSel_Mag PRIMARY KEY (idMag, idSel)
+)
+GO
+CREATE TABLE dbo.[magView] (
+    idPoste Int NOT NULL,
+    idMag Int NOT NULL,
+    CONSTRAINT PK_magView PRIMARY KEY (idPoste, idMag)
+)
+GO
+CREATE TABLE dbo.[MentionFacture] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(25) NOT NULL DEFAULT '',
+    mention VarChar(500) NOT NULL DEFAULT '',
+    CONSTRAINT PK_MentionFacture PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Message] (
+    id Int IDENTITY(1,1) NOT NULL,
+    dateMsg SmallDateTime NOT NULL DEFAULT GETDATE(),
+    idPosteDest Int NOT NULL DEFAULT 0,
+    idPosteSend Int NOT NULL DEFAULT 0,
+    idPrevMessage Int NULL,
+    title VarChar(50) NOT NULL DEFAULT '',
+    [message] VarChar(1024) NULL,
+    lu Bit NOT NULL DEFAULT 0,
+    [type] Int NULL,
+    mustPrint Bit NOT NULL DEFAULT 0,
+    CONSTRAINT PK_Message PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Model] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(50) NOT NULL DEFAULT '',
+    idSCat Int NOT NULL DEFAULT 0,
+    idFourn Int NOT NULL DEFAULT 0,
+    imageFile VarChar(256) NULL,
+    idGri1 Int NOT NULL DEFAULT 0,
+    idGri2 Int NULL,
+    observations VarChar(255) NULL,
+    visible Bit NOT NULL DEFAULT 0,
+    compteNat VarChar(13) NULL,
+    compteExport VarChar(13) NULL,
+    compteCE VarChar(13) NULL,
+    compteFRExo VarChar(13) NULL,
+    poids Decimal(19,2) NOT NULL DEFAULT 0,
+    volume Decimal(19,2) NOT NULL DEFAULT 0,
+    PA Decimal(19,2) NOT NULL DEFAULT 0,
+    PV Decimal(19,2) NOT NULL DEFAULT 0,
+    unite SmallInt NULL,
+    qttMat Decimal(19,2) NOT NULL DEFAULT 0,
+    reference VarChar(255) NULL,
+    conditionnement Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_Model PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[NumBons] (
+    [type] TinyInt NOT NULL,
+    idSrc Int NOT NULL,
+    idDest Int NOT NULL,
+    numero Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_NumBons PRIMARY KEY ([type], idSrc, idDest)
+)
+GO
+CREATE TABLE dbo.[Options] (
+    id Int NOT NULL,
+    optionStr VarChar(512) NOT NULL DEFAULT '',
+    CONSTRAINT PK_Options PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Pointeuse] (
+    id Int IDENTITY(1,1) NOT NULL,
+    idVendeur Int NOT NULL DEFAULT 0,
+    evtType Int NOT NULL DEFAULT 0,
+    evtDate DateTime NOT NULL DEFAULT GETDATE(),
+    evt VarChar(255) NULL,
+    evtMag Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_Pointeuse PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Poste] (
+    id Int IDENTITY(1,1) NOT NULL,
+    description VarChar(36) NOT NULL DEFAULT '',
+    assigned Bit NOT NULL DEFAULT 0,
+    distant Bit NOT NULL DEFAULT 0,
+    [options] Int NOT NULL DEFAULT 0,
+    idMag Int NULL,
+    [version] VarChar(10) NULL,
+    reqVersion VarChar(10) NULL,
+    modeMAJ Int NULL,
+    lastExecution SmallDateTime NULL,
+    isClosed Bit NOT NULL DEFAULT 0,
+    CONSTRAINT PK_Poste PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[SMSBatch] (
+    id Int IDENTITY(1,1) NOT NULL,
+    idModele Int NOT NULL DEFAULT 0,
+    [nom] VarChar(50) NOT NULL DEFAULT '',
+    dateCreation SmallDateTime NOT NULL DEFAULT GETDATE(),
+    dateEnvoi SmallDateTime NOT NULL DEFAULT GETDATE(),
+    nombreSMS Int NOT NULL DEFAULT 0,
+    idBatch VarChar(50) NOT NULL DEFAULT '',
+    nombreClients Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_SMSBatch PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[SMSBatchFidel] (
+    IdBatch Int NOT NULL,
+    IdFidel Int NOT NULL,
+    CONSTRAINT PK_SMSBatchFidel PRIMARY KEY (IdBatch, IdFidel)
+)
+GO
+CREATE TABLE dbo.[SMSModele] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(50) NOT NULL DEFAULT '',
+    contenu NVarChar(MAX) NOT NULL DEFAULT '',
+    inactif Bit NOT NULL DEFAULT 0,
+    CONSTRAINT PK_SMSModele PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[SousCategorie] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(50) NOT NULL DEFAULT '',
+    idCat Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_SousCategorie PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Taille] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(10) NOT NULL DEFAULT '',
+    CONSTRAINT PK_Taille PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Ticket] (
+    id Int IDENTITY(1,1) NOT NULL,
+    idCaisse Int NOT NULL DEFAULT 0,
+    idVendeur Int NOT NULL DEFAULT 0,
+    montant Decimal(19,2) NOT NULL DEFAULT 0,
+    nomClient VarChar(30) NULL,
+    optionTicket Int NULL,
+    heure DateTime NOT NULL DEFAULT GETDATE(),
+    idFidel Int NULL,
+    obs VarChar(255) NULL,
+    detaxeInfo VarChar(255) NULL,
+    idPreviousTicket Int NULL,
+    dateChange SmallDateTime NULL,
+    empreinte NVarChar(256) NULL,
+    CONSTRAINT PK_Ticket PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Transporteur] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(50) NOT NULL DEFAULT '',
+    CONSTRAINT PK_Transporteur PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[TransportTarifs] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [nom] VarChar(50) NOT NULL DEFAULT '',
+    idTransporteur Int NOT NULL DEFAULT 0,
+    zones VarChar(MAX) NOT NULL DEFAULT '',
+    bornes VarChar(50) NOT NULL DEFAULT '',
+    prix VarChar(MAX) NOT NULL DEFAULT '',
+    CONSTRAINT PK_TransportTarifs PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[TVA] (
+    id Int NOT NULL,
+    tva Decimal(5,2) NULL,
+    CONSTRAINT PK_TVA PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Vendeur] (
+    salaireJ Decimal(19,2) NULL,
+    [password] VarChar(50) NULL,
+    idMag Int NOT NULL DEFAULT 0,
+    actif Bit NOT NULL DEFAULT 0,
+    tel2 VarChar(20) NULL,
+    tel1 VarChar(20) NULL,
+    ville VarChar(20) NULL,
+    cp VarChar(10) NULL,
+    adresse2 VarChar(50) NULL,
+    adresse VarChar(50) NULL,
+    prenom VarChar(20) NULL,
+    [nom] VarChar(20) NOT NULL DEFAULT '',
+    id Int IDENTITY(1,1) NOT NULL,
+    CONSTRAINT PK_Vendeur PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[VenteDiff] (
+    id Int IDENTITY(1,1) NOT NULL,
+    idMag Int NOT NULL DEFAULT 0,
+    dateVente DateTime NOT NULL DEFAULT GETDATE(),
+    nomVendeur VarChar(50) NOT NULL DEFAULT '',
+    nomClient VarChar(50) NOT NULL DEFAULT '',
+    idVendeur Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_VenteDiff PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[VenteDiffDetail] (
+    id Int IDENTITY(1,1) NOT NULL,
+    idVteDiff Int NOT NULL DEFAULT 0,
+    idArt BigInt NOT NULL DEFAULT 0,
+    qte Decimal(9,2)  NOT NULL DEFAULT 0,
+    pv Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_VenteDiffDetail PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.[Version] (
+    [nom] VarChar(40) NOT NULL,
+    [version] VarChar(MAX) NOT NULL DEFAULT '',
+    CONSTRAINT PK_Version PRIMARY KEY ([nom])
+)
+GO
+
+-- Suppliers, stores and customers share one table: type 1 = supplier, 2 = store, 3 = customer.
+CREATE TABLE dbo.FournMag (
+    id Int IDENTITY(1,1) NOT NULL,
+    [type] TinyInt NOT NULL DEFAULT 0,
+    raison_sociale VarChar(32) NOT NULL DEFAULT '',
+    societe VarChar(50) NULL,
+    initiales VarChar(5) NULL,
+    adresse VarChar(50) NULL,
+    adresse2 VarChar(50) NULL,
+    code_postal VarChar(10) NULL,
+    ville VarChar(32) NULL,
+    pays VarChar(20) NULL,
+    telephone1 VarChar(20) NULL,
+    telephone2 VarChar(20) NULL,
+    telecopie VarChar(20) NULL,
+    email VarChar(100) NULL,
+    emailFacturation VarChar(100) NULL,
+    emailsCommerciaux VarChar(255) NULL,
+    responsable VarChar(50) NULL,
+    observations VarChar(255) NULL,
+    numero_client VarChar(20) NULL,
+    groupe VarChar(50) NULL,
+    siret VarChar(20) NULL,
+    codeTVA VarChar(20) NULL,
+    codeAPE VarChar(10) NULL,
+    capital VarChar(20) NULL,
+    nomCourt VarChar(10) NULL,
+    banque VarChar(50) NULL,
+    guichet VarChar(10) NULL,
+    compte VarChar(20) NULL,
+    cle VarChar(5) NULL,
+    rib VarChar(50) NULL,
+    IBAN VarChar(40) NULL,
+    BIC VarChar(20) NULL,
+    compteAuxiliaire VarChar(20) NULL,
+    compteVente VarChar(20) NULL,
+    compteVenteExport VarChar(20) NULL,
+    libelleCompta VarChar(50) NULL,
+    type_arrondi TinyInt NOT NULL DEFAULT 0,
+    formule_arrondi TinyInt NOT NULL DEFAULT 0,
+    unite_arrondi Decimal(19,2) NOT NULL DEFAULT 0,
+    marge Decimal(19,2) NOT NULL DEFAULT 0,
+    remise Decimal(19,2) NOT NULL DEFAULT 0,
+    taxe_parafiscale Decimal(19,2) NOT NULL DEFAULT 0,
+    codeRevente Int NOT NULL DEFAULT 0,
+    pEscompte Decimal(19,2) NOT NULL DEFAULT 0,
+    typeTVA Int NOT NULL DEFAULT 0,
+    transportMontant Decimal(19,2) NOT NULL DEFAULT 0,
+    transportPTotal Decimal(19,2) NOT NULL DEFAULT 0,
+    transportMontantPiece Decimal(19,2) NOT NULL DEFAULT 0,
+    transportTVA Decimal(19,2) NOT NULL DEFAULT 0,
+    tauxChange Decimal(19,6) NOT NULL DEFAULT 0,
+    idMentionFacture Int NOT NULL DEFAULT 0,
+    magOptions Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_FournMag PRIMARY KEY (id)
+)
+GO
+CREATE UNIQUE INDEX IX_FournMag ON dbo.FournMag (raison_sociale)
+GO
+
+-- One row per SQL login, so each user keeps its own filters.
+CREATE TABLE dbo.Utilisateur (
+    id Int IDENTITY(1,1) NOT NULL,
+    nom VarChar(128) NOT NULL,
+    CONSTRAINT PK_Utilisateur PRIMARY KEY (id)
+)
+GO
+
+-- Access levels: a password and a rights bit mask per level.
+CREATE TABLE dbo.Access (
+    [level] Int NOT NULL,
+    [password] VarChar(8) NULL,
+    rights Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_Access PRIMARY KEY ([level])
+)
+GO
+
+CREATE TABLE dbo.[Log] (
+    id Int IDENTITY(1,1) NOT NULL,
+    [date] DateTime NOT NULL DEFAULT GETDATE(),
+    idMag Int NOT NULL DEFAULT 0,
+    lieu Bit NOT NULL DEFAULT 0,
+    operation VarChar(255) NULL,
+    montant Decimal(19,2) NOT NULL DEFAULT 0,
+    qtt Decimal(19,2) NOT NULL DEFAULT 0,
+    idInterne Int NOT NULL DEFAULT 0,
+    typeOp Int NOT NULL DEFAULT 0,
+    nomLieu VarChar(50) NULL,
+    modifStock Bit NOT NULL DEFAULT 0,
+    modifStat Bit NOT NULL DEFAULT 0,
+    CONSTRAINT PK_Log PRIMARY KEY (id)
+)
+GO
+
+-- Files (images) a workstation must download from the shop server.
+CREATE TABLE dbo.FileTransfer (
+    id BigInt IDENTITY(1,1) NOT NULL,
+    idPosteDest Int NOT NULL,
+    [fileName] VarChar(255) NOT NULL DEFAULT '',
+    [type] Int NOT NULL DEFAULT 0,
+    dateAdd DateTime NOT NULL DEFAULT GETDATE(),
+    CONSTRAINT PK_FileTransfer PRIMARY KEY (id)
+)
+GO
+
+-- Backups waiting to be sent to a workstation.
+CREATE TABLE dbo.BackupTransfer (
+    id Int IDENTITY(1,1) NOT NULL,
+    idPosteDest Int NOT NULL,
+    [fileName] VarChar(50) NOT NULL DEFAULT '',
+    dateAdd DateTime NOT NULL DEFAULT GETDATE(),
+    CONSTRAINT PK_BackupTransfer PRIMARY KEY (id)
+)
+GO
+
+CREATE TABLE dbo.FilterMagSave (
+    id Int NOT NULL,
+    uId Int NOT NULL,
+    CONSTRAINT PK_FilterMagSave PRIMARY KEY (id, uId)
+)
+GO
+
+CREATE TABLE dbo.FilterDate (
+    uId Int NOT NULL,
+    fromD DateTime NULL,
+    toD DateTime NULL,
+    CONSTRAINT PK_FilterDate PRIMARY KEY (uId)
+)
+GO
+
+CREATE TABLE dbo.FilterTime (
+    uId Int NOT NULL,
+    fromD DateTime NULL,
+    toD DateTime NULL,
+    CONSTRAINT PK_FilterTime PRIMARY KEY (uId)
+)
+GO
+
+CREATE TABLE dbo.MagOrder (
+    idMag Int NOT NULL,
+    rang Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_MagOrder PRIMARY KEY (idMag)
+)
+GO
+
+CREATE TABLE dbo.StockMag (
+    idArt BigInt NOT NULL,
+    idMag Int NOT NULL,
+    quantite Decimal(19,2) NOT NULL DEFAULT 0,
+    prixAchatMoy Decimal(19,2) NOT NULL DEFAULT 0,
+    prixVente Decimal(19,2) NOT NULL DEFAULT 0,
+    alarm1 Decimal(19,2) NOT NULL DEFAULT 0,
+    alarm2 Decimal(19,2) NOT NULL DEFAULT 0,
+    alarm3 Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_StockMag PRIMARY KEY (idArt, idMag)
+)
+GO
+
+-- Resale prices (PR 1 to 5) per article and the five formulas that compute them.
+CREATE TABLE dbo.PrixRevente (
+    idArt BigInt NOT NULL,
+    pr1 Decimal(19,2) NULL,
+    pr2 Decimal(19,2) NULL,
+    pr3 Decimal(19,2) NULL,
+    pr4 Decimal(19,2) NULL,
+    pr5 Decimal(19,2) NULL,
+    CONSTRAINT PK_PrixRevente PRIMARY KEY (idArt)
+)
+GO
+
+CREATE TABLE dbo.FormulePR (
+    id Int NOT NULL,
+    utilise Bit NOT NULL DEFAULT 0,
+    formule VarChar(50) NULL,
+    CONSTRAINT PK_FormulePR PRIMARY KEY (id)
+)
+GO
+
+CREATE TABLE dbo.Mod_Crit (
+    idMod Int NOT NULL,
+    idCrit Int NOT NULL,
+    CONSTRAINT PK_Mod_Crit PRIMARY KEY (idMod, idCrit)
+)
+GO
+
+CREATE TABLE dbo.Grille (
+    id Int IDENTITY(1,1) NOT NULL,
+    nom VarChar(50) NOT NULL DEFAULT '',
+    CONSTRAINT PK_Grille PRIMARY KEY (id)
+)
+GO
+
+CREATE TABLE dbo.Pays (
+    id Int IDENTITY(1,1) NOT NULL,
+    nom VarChar(50) NOT NULL DEFAULT '',
+    CONSTRAINT PK_Pays PRIMARY KEY (id)
+)
+GO
+
+CREATE TABLE dbo.Agent (
+    id Int IDENTITY(1,1) NOT NULL,
+    nom VarChar(50) NOT NULL DEFAULT '',
+    CONSTRAINT PK_Agent PRIMARY KEY (id)
+)
+GO
+
+-- Discount messages; the options screen gives the ids.
+CREATE TABLE dbo.TypeRemise (
+    id Int NOT NULL,
+    nom VarChar(30) NOT NULL DEFAULT '',
+    visible Bit NOT NULL DEFAULT 1,
+    CONSTRAINT PK_TypeRemise PRIMARY KEY (id)
+)
+GO
+
+CREATE TABLE dbo.Devises (
+    id Int IDENTITY(1,1) NOT NULL,
+    nom VarChar(25) NOT NULL DEFAULT '',
+    taux Decimal(19,6) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_Devises PRIMARY KEY (id)
+)
+GO
+
+-- Address book of the mail screen; type is slBase.TypeMail.
+CREATE TABLE dbo.Mail (
+    id Int IDENTITY(1,1) NOT NULL,
+    description VarChar(50) NOT NULL DEFAULT '',
+    adresse VarChar(100) NOT NULL DEFAULT '',
+    [type] Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_Mail PRIMARY KEY (id)
+)
+GO
+
+-- Accounting account numbers per store.
+CREATE TABLE dbo.OptCompta (
+    idMag Int NOT NULL,
+    nomCompte VarChar(20) NOT NULL,
+    numCompte VarChar(20) NULL,
+    CONSTRAINT PK_OptCompta PRIMARY KEY (idMag, nomCompte)
+)
+GO
+
+-- Till tickets: lines and payments (idTypeRegl: the payment type).
+CREATE TABLE dbo.TicketLigne (
+    id BigInt IDENTITY(1,1) NOT NULL,
+    idTicket Int NOT NULL,
+    idArticle BigInt NOT NULL DEFAULT 0,
+    quantite Decimal(19,2) NOT NULL DEFAULT 0,
+    pVente Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_TicketLigne PRIMARY KEY (id)
+)
+GO
+
+CREATE TABLE dbo.TicketReglement (
+    id Int IDENTITY(1,1) NOT NULL,
+    idTicket Int NOT NULL,
+    idTypeRegl Int NOT NULL DEFAULT 0,
+    montant Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_TicketReglement PRIMARY KEY (id)
+)
+GO
+
+-- Sales statistics read by the back office's home panel.
+CREATE TABLE dbo.StatVente (
+    id BigInt IDENTITY(1,1) NOT NULL,
+    idMag Int NOT NULL,
+    idMod Int NOT NULL,
+    idArt BigInt NULL,
+    [date] SmallDateTime NOT NULL,
+    quantite Decimal(19,2) NOT NULL DEFAULT 0,
+    prixVente Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_StatVente PRIMARY KEY (id)
+)
+GO
+
+CREATE TABLE dbo.StatVendeur (
+    idMag Int NOT NULL,
+    idVendeur Int NOT NULL,
+    [date] SmallDateTime NOT NULL,
+    nbrArticle Int NOT NULL DEFAULT 0,
+    totVente Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_StatVendeur PRIMARY KEY (idMag, idVendeur, [date])
+)
+GO
+
+CREATE TABLE dbo.StatMag (
+    idMag Int NOT NULL,
+    [date] SmallDateTime NOT NULL,
+    totVente Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_StatMag PRIMARY KEY (idMag, [date])
+)
+GO
+
+CREATE TABLE dbo.Objectif (
+    idMag Int NOT NULL,
+    [date] SmallDateTime NOT NULL,
+    montant Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_Objectif PRIMARY KEY (idMag, [date])
+)
+GO
+
+-- ===========================================================================================
+-- Views
+-- ===========================================================================================
+
+CREATE VIEW dbo.FournMagSimple
+AS
+SELECT id, [type], raison_sociale, initiales, ville, pays, remise, magOptions FROM dbo.FournMag
+GO
+
+-- ===========================================================================================
+-- Start-up and shared procedures
+-- ===========================================================================================
+
+-- The id of the connected login in Utilisateur, created on first use.
+CREATE PROCEDURE dbo.GetUserId
+    @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @nom VarChar(128)
+    SET @nom = SUSER_SNAME()
+    SET @id = NULL
+    SELECT @id = id FROM dbo.Utilisateur WHERE nom = @nom
+    IF @id IS NULL
+    BEGIN
+        INSERT INTO dbo.Utilisateur (nom) VALUES (@nom)
+        SET @id = SCOPE_IDENTITY()
+    END
+END
+GO
+
+CREATE PROCEDURE dbo.GetDBVersion
+    @version Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @version = 0
+    SELECT @version = CAST([version] AS Int) FROM dbo.[Version] WHERE nom = 'Database'
+END
+GO
+
+CREATE PROCEDURE dbo.GetAccess
+    @level Int,
+    @password VarChar(8) OUTPUT,
+    @rights Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @password = NULL
+    SET @rights = 0
+    SELECT @password = [password], @rights = rights FROM dbo.Access WHERE [level] = @level
+END
+GO
+
+CREATE PROCEDURE dbo.StoreAccess
+    @level Int,
+    @password VarChar(8),
+    @rights Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF EXISTS (SELECT 1 FROM dbo.Access WHERE [level] = @level)
+        UPDATE dbo.Access SET [password] = @password, rights = @rights WHERE [level] = @level
+    ELSE
+        INSERT INTO dbo.Access ([level], [password], rights) VALUES (@level, @password, @rights)
+END
+GO
+
+CREATE PROCEDURE dbo.LogOperation
+    @idMag Int,
+    @lieu Bit,
+    @operation VarChar(255),
+    @montant Float,
+    @qtt Decimal(19,2),
+    @idInterne Int,
+    @typeOp Int,
+    @nomLieu VarChar(50),
+    @modifStock Bit,
+    @modifStat Bit
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.[Log] ([date], idMag, lieu, operation, montant, qtt, idInterne, typeOp, nomLieu, modifStock, modifStat)
+    VALUES (GETDATE(), @idMag, @lieu, @operation, @montant, @qtt, @idInterne, @typeOp, @nomLieu, @modifStock, @modifStat)
+END
+GO
+
+-- Non-zero once the database holds suppliers and categories.
+CREATE PROCEDURE dbo.CountFournCat
+    @count Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @count = 0
+    IF EXISTS (SELECT 1 FROM dbo.Categorie)
+        SELECT @count = COUNT(*) FROM dbo.FournMag WHERE [type] = 1
+END
+GO
+
+CREATE PROCEDURE dbo.CountClient
+    @count Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT @count = COUNT(*) FROM dbo.FournMag WHERE [type] = 3
+END
+GO
+
+CREATE PROCEDURE dbo.CountArtMod
+    @idMod Int,
+    @cntArt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT @cntArt = COUNT(*) FROM dbo.Article WHERE idMod = @idMod
+END
+GO
+
+-- ------------------------------------------------------------------ messages and transfers
+
+CREATE PROCEDURE dbo.CountNewMessage
+    @idPosteDest Int,
+    @cnt Int OUTPUT,
+    @mustPrint Int OUTPUT,
+    @fromWeb Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT @cnt = COUNT(*) FROM dbo.[Message] WHERE idPosteDest = @idPosteDest AND lu = 0
+    SET @mustPrint = 0
+    SET @fromWeb = 0
+    IF EXISTS (SELECT 1 FROM dbo.[Message] WHERE idPosteDest = @idPosteDest AND lu = 0 AND mustPrint = 1)
+        SET @mustPrint = 1
+    -- A message sent without a workstation (idPosteSend 0) comes from the web.
+    IF EXISTS (SELECT 1 FROM dbo.[Message] WHERE idPosteDest = @idPosteDest AND lu = 0 AND idPosteSend = 0)
+        SET @fromWeb = 1
+END
+GO
+
+CREATE PROCEDURE dbo.AddMessage
+    @idPosteDest Int,
+    @idPosteSend Int,
+    @idPrevMessage Int,
+    @title VarChar(50),
+    @message VarChar(1024),
+    @msgDate DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.[Message] (dateMsg, idPosteDest, idPosteSend, idPrevMessage, title, [message], lu, mustPrint)
+    VALUES (@msgDate, @idPosteDest, @idPosteSend, @idPrevMessage, @title, @message, 0, 0)
+END
+GO
+
+CREATE PROCEDURE dbo.ShouldTransferBackup
+    @idPosteDest Int,
+    @filename VarChar(50) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @filename = ''
+    SELECT TOP 1 @filename = [fileName] FROM dbo.BackupTransfer WHERE idPosteDest = @idPosteDest ORDER BY id DESC
+END
+GO
+
+CREATE PROCEDURE dbo.CountFileTransfer
+    @idPosteDest Int,
+    @cnt Int OUTPUT,
+    @type Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT @cnt = COUNT(*) FROM dbo.FileTransfer WHERE idPosteDest = @idPosteDest AND [type] = @type
+END
+GO
+
+CREATE PROCEDURE dbo.GetTransferFileList
+    @idPosteDest Int,
+    @type Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT id, [fileName] FROM dbo.FileTransfer WHERE idPosteDest = @idPosteDest AND [type] = @type ORDER BY id
+END
+GO
+
+CREATE PROCEDURE dbo.AddFileTransfer
+    @idPosteDest Int,
+    @fileName VarChar(255),
+    @type Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF NOT EXISTS (SELECT 1 FROM dbo.FileTransfer WHERE idPosteDest = @idPosteDest AND [fileName] = @fileName AND [type] = @type)
+        INSERT INTO dbo.FileTransfer (idPosteDest, [fileName], [type], dateAdd) VALUES (@idPosteDest, @fileName, @type, GETDATE())
+END
+GO
+
+CREATE PROCEDURE dbo.DeleteFileTransfer
+    @idPosteDest Int,
+    @type Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.FileTransfer WHERE idPosteDest = @idPosteDest AND [type] = @type
+END
+GO
+
+CREATE PROCEDURE dbo.DeleteTransfer
+    @id BigInt
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.FileTransfer WHERE id = @id
+END
+GO
+
+-- ------------------------------------------------------------------ workstation versions
+
+CREATE PROCEDURE dbo.GetPosteVersionInfo
+    @idPoste Int,
+    @currentVersion VarChar(10) OUTPUT,
+    @reqVersion VarChar(10) OUTPUT,
+    @opt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @currentVersion = NULL
+    SET @reqVersion = NULL
+    SET @opt = 0
+    SELECT @currentVersion = [version], @reqVersion = reqVersion, @opt = ISNULL(modeMAJ, 0)
+    FROM dbo.Poste WHERE id = @idPoste
+END
+GO
+
+CREATE PROCEDURE dbo.SetPosteVersion
+    @idPoste Int,
+    @version VarChar(10)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.Poste SET [version] = @version WHERE id = @idPoste
+END
+GO
+
+-- idPoste 0 notifies every workstation.
+CREATE PROCEDURE dbo.SetPosteReqVersion
+    @idPoste Int,
+    @version VarChar(10)
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF @idPoste = 0
+        UPDATE dbo.Poste SET reqVersion = @version
+    ELSE
+        UPDATE dbo.Poste SET reqVersion = @version WHERE id = @idPoste
+END
+GO
+
+-- ------------------------------------------------------------------ selection filters
+-- Each user (Utilisateur.id, the uId of the filters) keeps the ids of the elements selected.
+
+-- Stores: count of all stores, count and (when single) id and name of those the workstation
+-- may see (magView; idPosteSrc -1 = no workstation, all stores). The user's store filter is
+-- reset to all the visible stores.
+CREATE PROCEDURE dbo.InitializeMag2
+    @idPosteSrc Int,
+    @count Int OUTPUT,
+    @selCount Int OUTPUT,
+    @idMag Int OUTPUT,
+    @nomMag VarChar(50) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @uId Int
+    EXEC dbo.GetUserId @uId OUTPUT
+    SELECT @count = COUNT(*) FROM dbo.FournMag WHERE [type] = 2
+    DELETE FROM dbo.FilterMag WHERE uId = @uId
+    IF @idPosteSrc = -1
+        INSERT INTO dbo.FilterMag (id, uId) SELECT id, @uId FROM dbo.FournMag WHERE [type] = 2
+    ELSE
+        INSERT INTO dbo.FilterMag (id, uId)
+        SELECT id, @uId FROM dbo.FournMag
+        WHERE [type] = 2 AND id IN (SELECT idMag FROM dbo.magView WHERE idPoste = @idPosteSrc)
+    SELECT @selCount = COUNT(*) FROM dbo.FilterMag WHERE uId = @uId
+    SET @idMag = 0
+    SET @nomMag = ''
+    IF @selCount = 1
+        SELECT @idMag = m.id, @nomMag = m.raison_sociale
+        FROM dbo.FilterMag f INNER JOIN dbo.FournMag m ON m.id = f.id
+        WHERE f.uId = @uId
+END
+GO
+
+CREATE PROCEDURE dbo.InitializeMag
+    @idPosteSrc Int,
+    @count Int OUTPUT,
+    @selCount Int OUTPUT,
+    @idMag Int OUTPUT,
+    @nomMag VarChar(50) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    EXEC dbo.InitializeMag2 @idPosteSrc, @count OUTPUT, @selCount OUTPUT, @idMag OUTPUT, @nomMag OUTPUT
+END
+GO
+
+CREATE PROCEDURE dbo.SetMagFilter
+    @uId Int,
+    @idMag Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.FilterMag WHERE uId = @uId
+    INSERT INTO dbo.FilterMag (id, uId) VALUES (@idMag, @uId)
+END
+GO
+
+CREATE PROCEDURE dbo.SaveFilterMag
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @uId Int
+    EXEC dbo.GetUserId @uId OUTPUT
+    DELETE FROM dbo.FilterMagSave WHERE uId = @uId
+    INSERT INTO dbo.FilterMagSave (id, uId) SELECT id, uId FROM dbo.FilterMag WHERE uId = @uId
+END
+GO
+
+CREATE PROCEDURE dbo.RestoreFilterMag
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @uId Int
+    EXEC dbo.GetUserId @uId OUTPUT
+    DELETE FROM dbo.FilterMag WHERE uId = @uId
+    INSERT INTO dbo.FilterMag (id, uId)
+    SELECT s.id, s.uId FROM dbo.FilterMagSave s WHERE s.uId = @uId AND s.id IN (SELECT id FROM dbo.FournMag)
+    DELETE FROM dbo.FilterMagSave WHERE uId = @uId
+END
+GO
+
+CREATE PROCEDURE dbo.InitializeClient
+    @count Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @uId Int
+    EXEC dbo.GetUserId @uId OUTPUT
+    DELETE FROM dbo.FilterCli WHERE uId = @uId
+    INSERT INTO dbo.FilterCli (id, uId) SELECT id, @uId FROM dbo.FournMag WHERE [type] = 3
+    SELECT @count = COUNT(*) FROM dbo.FilterCli WHERE uId = @uId
+END
+GO
+
+CREATE PROCEDURE dbo.SetClientFilter
+    @uId Int,
+    @idClient Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.FilterCli WHERE uId = @uId
+    INSERT INTO dbo.FilterCli (id, uId) VALUES (@idClient, @uId)
+END
+GO
+
+-- Recipients: stores and customers.
+CREATE PROCEDURE dbo.InitializeCliMag
+    @count Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @uId Int
+    EXEC dbo.GetUserId @uId OUTPUT
+    DELETE FROM dbo.FilterCliMag WHERE uId = @uId
+    INSERT INTO dbo.FilterCliMag (id, uId) SELECT id, @uId FROM dbo.FournMag WHERE [type] IN (2, 3)
+    SELECT @count = COUNT(*) FROM dbo.FilterCliMag WHERE uId = @uId
+END
+GO
+
+CREATE PROCEDURE dbo.SetCliMagFilter
+    @uId Int,
+    @idCliMag Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.FilterCliMag WHERE uId = @uId
+    INSERT INTO dbo.FilterCliMag (id, uId) VALUES (@idCliMag, @uId)
+END
+GO
+
+CREATE PROCEDURE dbo.EmptyMagFilter
+    @uId Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.FilterMag WHERE uId = @uId
+END
+GO
+
+CREATE PROCEDURE dbo.EmptyClientFilter
+    @uId Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.FilterCli WHERE uId = @uId
+END
+GO
+
+CREATE PROCEDURE dbo.EmptyCliMagFilter
+    @uId Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.FilterCliMag WHERE uId = @uId
+END
+GO
+
+CREATE PROCEDURE dbo.EmptyCritFilter
+    @uId Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.FilterCrit WHERE uId = @uId
+END
+GO
+
+CREATE PROCEDURE dbo.EmptyDateFilter
+    @uId Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.FilterDate WHERE uId = @uId
+END
+GO
+
+-- filterType: 1 stores (those of magView when idPoste is given), 2 criteria, 4 customers,
+-- 5 stores and customers (FilterTableType).
+CREATE PROCEDURE dbo.FillFullFilter
+    @filterType Int,
+    @uId Int,
+    @idPoste Int = NULL
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF @filterType = 1
+    BEGIN
+        DELETE FROM dbo.FilterMag WHERE uId = @uId
+        IF @idPoste IS NULL
+            INSERT INTO dbo.FilterMag (id, uId) SELECT id, @uId FROM dbo.FournMag WHERE [type] = 2
+        ELSE
+            INSERT INTO dbo.FilterMag (id, uId)
+            SELECT id, @uId FROM dbo.FournMag
+            WHERE [type] = 2 AND id IN (SELECT idMag FROM dbo.magView WHERE idPoste = @idPoste)
+    END
+    IF @filterType = 2
+    BEGIN
+        DELETE FROM dbo.FilterCrit WHERE uId = @uId
+        INSERT INTO dbo.FilterCrit (id, uId) SELECT id, @uId FROM dbo.Critere
+    END
+    IF @filterType = 4
+    BEGIN
+        DELETE FROM dbo.FilterCli WHERE uId = @uId
+        INSERT INTO dbo.FilterCli (id, uId) SELECT id, @uId FROM dbo.FournMag WHERE [type] = 3
+    END
+    IF @filterType = 5
+    BEGIN
+        DELETE FROM dbo.FilterCliMag WHERE uId = @uId
+        IF @idPoste IS NULL
+            INSERT INTO dbo.FilterCliMag (id, uId) SELECT id, @uId FROM dbo.FournMag WHERE [type] IN (2, 3)
+        ELSE
+            INSERT INTO dbo.FilterCliMag (id, uId)
+            SELECT id, @uId FROM dbo.FournMag
+            WHERE [type] = 3 OR ([type] = 2 AND id IN (SELECT idMag FROM dbo.magView WHERE idPoste = @idPoste))
+    END
+END
+GO
+
+CREATE PROCEDURE dbo.SetDateFilter
+    @uid Int,
+    @fromD DateTime,
+    @toD DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.FilterDate WHERE uId = @uid
+    INSERT INTO dbo.FilterDate (uId, fromD, toD) VALUES (@uid, @fromD, @toD)
+END
+GO
+
+CREATE PROCEDURE dbo.SetTimeFilter
+    @uid Int,
+    @fromD DateTime,
+    @toD DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.FilterTime WHERE uId = @uid
+    INSERT INTO dbo.FilterTime (uId, fromD, toD) VALUES (@uid, @fromD, @toD)
+END
+GO
+
+-- ------------------------------------------------------------------ numbering
+
+-- Document numbers run per type and source; NumBons keeps the last number given.
+CREATE PROCEDURE dbo.GetNumBon
+    @type TinyInt,
+    @idSrc Int,
+    @idDest Int,
+    @num Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @num = NULL
+    SELECT @num = numero FROM dbo.NumBons WHERE [type] = @type AND idSrc = @idSrc AND idDest = 0
+    IF @num IS NULL
+    BEGIN
+        SET @num = 1
+        INSERT INTO dbo.NumBons ([type], idSrc, idDest, numero) VALUES (@type, @idSrc, 0, @num)
+    END
+    ELSE
+    BEGIN
+        SET @num = @num + 1
+        UPDATE dbo.NumBons SET numero = @num WHERE [type] = @type AND idSrc = @idSrc AND idDest = 0
+    END
+END
+GO
+
+CREATE PROCEDURE dbo.SetNumBon
+    @type TinyInt,
+    @idSrc Int,
+    @idDest Int,
+    @numero Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF EXISTS (SELECT 1 FROM dbo.NumBons WHERE [type] = @type AND idSrc = @idSrc AND idDest = @idDest)
+        UPDATE dbo.NumBons SET numero = @numero WHERE [type] = @type AND idSrc = @idSrc AND idDest = @idDest
+    ELSE
+        INSERT INTO dbo.NumBons ([type], idSrc, idDest, numero) VALUES (@type, @idSrc, @idDest, @numero)
+END
+GO
+
+-- ------------------------------------------------------------------ models, clients, articles
+
+CREATE PROCEDURE dbo.GetModInfo
+    @idMod Int,
+    @model VarChar(50) OUTPUT,
+    @fourn VarChar(32) OUTPUT,
+    @cat VarChar(50) OUTPUT,
+    @scat VarChar(50) OUTPUT,
+    @obs VarChar(255) OUTPUT,
+    @imageFile VarChar(256) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @model = NULL
+    SET @fourn = NULL
+    SET @cat = NULL
+    SET @scat = NULL
+    SET @obs = NULL
+    SET @imageFile = NULL
+    SELECT @model = m.nom, @fourn = f.raison_sociale, @cat = c.nom, @scat = s.nom,
+           @obs = m.observations, @imageFile = m.imageFile
+    FROM dbo.Model m
+    LEFT OUTER JOIN dbo.FournMag f ON f.id = m.idFourn
+    LEFT OUTER JOIN dbo.SousCategorie s ON s.id = m.idSCat
+    LEFT OUTER JOIN dbo.Categorie c ON c.id = s.idCat
+    WHERE m.id = @idMod
+END
+GO
+
+-- The model's criteria names, sorted and separated by ", ".
+CREATE PROCEDURE dbo.GetModCrit
+    @idMod Int,
+    @crit VarChar(255) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @nom VarChar(30)
+    DECLARE @last VarChar(30)
+    SET @crit = ''
+    SET @last = ''
+    SET @nom = NULL
+    SELECT @nom = MIN(c.nom) FROM dbo.Mod_Crit mc INNER JOIN dbo.Critere c ON c.id = mc.idCrit
+    WHERE mc.idMod = @idMod
+    WHILE @nom IS NOT NULL
+    BEGIN
+        IF @crit = ''
+            SET @crit = @nom
+        ELSE
+            SET @crit = LEFT(@crit + ', ' + @nom, 255)
+        SET @last = @nom
+        SET @nom = NULL
+        SELECT @nom = MIN(c.nom) FROM dbo.Mod_Crit mc INNER JOIN dbo.Critere c ON c.id = mc.idCrit
+        WHERE mc.idMod = @idMod AND c.nom > @last
+    END
+END
+GO
+
+-- Delivery address of a customer: the delivery fields of Client, else the address of FournMag.
+CREATE PROCEDURE dbo.GetClientInfo
+    @idClient Int,
+    @adr VarChar(50) OUTPUT,
+    @adr2 VarChar(50) OUTPUT,
+    @codeP VarChar(10) OUTPUT,
+    @vil VarChar(32) OUTPUT,
+    @pay VarChar(20) OUTPUT,
+    @numCli VarChar(15) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @adr = NULL
+    SET @adr2 = NULL
+    SET @codeP = NULL
+    SET @vil = NULL
+    SET @pay = NULL
+    SET @numCli = NULL
+    SELECT @adr = c.livrAdresse, @adr2 = c.livrAdresse2, @codeP = c.livrCodePostal,
+           @vil = c.livrVille, @pay = c.livrPays, @numCli = c.numClient
+    FROM dbo.Client c WHERE c.idFournMag = @idClient
+    IF ISNULL(@adr, '') = '' AND ISNULL(@vil, '') = ''
+        SELECT @adr = adresse, @adr2 = adresse2, @codeP = code_postal, @vil = ville, @pay = pays
+        FROM dbo.FournMag WHERE id = @idClient
+END
+GO
+
+CREATE PROCEDURE dbo.GetFormulePR
+    @id Int,
+    @utilise Bit OUTPUT,
+    @formule VarChar(50) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @utilise = 0
+    SET @formule = NULL
+    SELECT @utilise = utilise, @formule = formule FROM dbo.FormulePR WHERE id = @id
+END
+GO
+
+CREATE PROCEDURE dbo.SetFormulePR
+    @id Int,
+    @utilise Bit,
+    @formule VarChar(50)
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF EXISTS (SELECT 1 FROM dbo.FormulePR WHERE id = @id)
+        UPDATE dbo.FormulePR SET utilise = @utilise, formule = @formule WHERE id = @id
+    ELSE
+        INSERT INTO dbo.FormulePR (id, utilise, formule) VALUES (@id, @utilise, @formule)
+END
+GO
+
+-- Resale price numPR (1 to 5) of an article, or of the first article of a model and colour.
+CREATE PROCEDURE dbo.GetPR
+    @idArt BigInt = NULL,
+    @idMod Int = NULL,
+    @idCoul Int = NULL,
+    @numPR Int,
+    @price Decimal(19,2) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF @idArt IS NULL
+        SELECT @idArt = MIN(id) FROM dbo.Article WHERE idMod = @idMod AND idCoul = @idCoul
+    SET @price = NULL
+    SELECT @price = CASE @numPR WHEN 1 THEN pr1 WHEN 2 THEN pr2 WHEN 3 THEN pr3 WHEN 4 THEN pr4 ELSE pr5 END
+    FROM dbo.PrixRevente WHERE idArt = @idArt
+    SET @price = ISNULL(@price, 0)
+END
+GO
+
+CREATE PROCEDURE dbo.GetPRArt
+    @idArt BigInt,
+    @pr1 Decimal(19,2) OUTPUT,
+    @pr2 Decimal(19,2) OUTPUT,
+    @pr3 Decimal(19,2) OUTPUT,
+    @pr4 Decimal(19,2) OUTPUT,
+    @pr5 Decimal(19,2) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @pr1 = 0
+    SET @pr2 = 0
+    SET @pr3 = 0
+    SET @pr4 = 0
+    SET @pr5 = 0
+    SELECT @pr1 = ISNULL(pr1, 0), @pr2 = ISNULL(pr2, 0), @pr3 = ISNULL(pr3, 0),
+           @pr4 = ISNULL(pr4, 0), @pr5 = ISNULL(pr5, 0)
+    FROM dbo.PrixRevente WHERE idArt = @idArt
+END
+GO
+
+-- Returns 1 when the code is already used by an article or a parcel.
+CREATE PROCEDURE dbo.EANExists
+    @code VarChar(15)
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF EXISTS (SELECT 1 FROM dbo.Article WHERE codeB_EAN = @code)
+        RETURN 1
+    IF EXISTS (SELECT 1 FROM dbo.Colis WHERE codeB_EAN = @code)
+        RETURN 1
+    RETURN 0
+END
+GO
+
+CREATE PROCEDURE dbo.CheckDuplicateEAN
+    @codeEAN VarChar(15),
+    @idArt BigInt OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @idArt = 0
+    SELECT @idArt = MIN(id) FROM dbo.Article WHERE codeB_EAN = @codeEAN
+    SET @idArt = ISNULL(@idArt, 0)
+END
+GO
+
+-- Description of an article, found by id (idArt > 0) or else by code; idArt -1 when none.
+CREATE PROCEDURE dbo.GetArtGeneralInfo
+    @idArt BigInt OUTPUT,
+    @codeEAN VarChar(15) OUTPUT,
+    @nomFourn VarChar(32) OUTPUT,
+    @nomMod VarChar(50) OUTPUT,
+    @nomSCat VarChar(50) OUTPUT,
+    @nomCat VarChar(50) OUTPUT,
+    @couleur VarChar(25) OUTPUT,
+    @taille VarChar(10) OUTPUT,
+    @longueur VarChar(10) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @id BigInt
+    SET @id = NULL
+    IF @idArt > 0
+        SELECT @id = id FROM dbo.Article WHERE id = @idArt
+    ELSE
+        SELECT @id = MIN(id) FROM dbo.Article WHERE codeB_EAN = @codeEAN
+    IF @id IS NULL
+    BEGIN
+        SET @idArt = -1
+        RETURN
+    END
+    SELECT @idArt = a.id, @codeEAN = a.codeB_EAN, @nomFourn = f.raison_sociale, @nomMod = m.nom,
+           @nomSCat = s.nom, @nomCat = c.nom, @couleur = co.nom, @taille = t.nom, @longueur = l.nom
+    FROM dbo.Article a
+    LEFT OUTER JOIN dbo.Model m ON m.id = a.idMod
+    LEFT OUTER JOIN dbo.FournMag f ON f.id = m.idFourn
+    LEFT OUTER JOIN dbo.SousCategorie s ON s.id = m.idSCat
+    LEFT OUTER JOIN dbo.Categorie c ON c.id = s.idCat
+    LEFT OUTER JOIN dbo.couleur co ON co.id = a.idCoul
+    LEFT OUTER JOIN dbo.Taille t ON t.id = a.idTail
+    LEFT OUTER JOIN dbo.Taille l ON l.id = a.idLong
+    WHERE a.id = @id
+END
+GO
+
+-- ------------------------------------------------------------------ tills and stores
+
+-- The till session of a store for a day, created when missing. montantInit -1 = not counted.
+CREATE PROCEDURE dbo.AddCaisse
+    @idMag Int,
+    @date DateTime,
+    @montantInit Decimal(19,2),
+    @cloture Bit,
+    @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @id = NULL
+    SELECT @id = MIN(id) FROM dbo.Caisse WHERE idMag = @idMag AND [date] = @date
+    IF @id IS NULL
+    BEGIN
+        INSERT INTO dbo.Caisse (idMag, [date], closed, fondCaisse, empreinte)
+        VALUES (@idMag, @date, @cloture, CASE WHEN @montantInit < 0 THEN 0 ELSE @montantInit END, '')
+        SET @id = SCOPE_IDENTITY()
+    END
+END
+GO
+
+-- Stock rows of every article for a new store, thresholds and prices copied from the
+-- reference store (0 = none).
+CREATE PROCEDURE dbo.CreateMagStocks
+    @idMag Int,
+    @idMagRef Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF @idMagRef = 0
+        INSERT INTO dbo.StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente, alarm1, alarm2, alarm3)
+        SELECT a.id, @idMag, 0, 0, 0, 0, 0, 0 FROM dbo.Article a
+        WHERE NOT EXISTS (SELECT 1 FROM dbo.StockMag s WHERE s.idArt = a.id AND s.idMag = @idMag)
+    ELSE
+        INSERT INTO dbo.StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente, alarm1, alarm2, alarm3)
+        SELECT a.id, @idMag, 0, ISNULL(r.prixAchatMoy, 0), ISNULL(r.prixVente, 0),
+               ISNULL(r.alarm1, 0), ISNULL(r.alarm2, 0), ISNULL(r.alarm3, 0)
+        FROM dbo.Article a LEFT OUTER JOIN dbo.StockMag r ON r.idArt = a.id AND r.idMag = @idMagRef
+        WHERE NOT EXISTS (SELECT 1 FROM dbo.StockMag s WHERE s.idArt = a.id AND s.idMag = @idMag)
+END
+GO
+
+-- Which stores each workstation sees: rows of removed postes or stores go; a till always sees
+-- its own store; a workstation with no row sees every store.
+CREATE PROCEDURE dbo.InitMagView
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.magView WHERE idPoste NOT IN (SELECT id FROM dbo.Poste)
+    DELETE FROM dbo.magView WHERE idMag NOT IN (SELECT id FROM dbo.FournMag WHERE [type] = 2)
+    INSERT INTO dbo.magView (idPoste, idMag)
+    SELECT p.id, p.idMag FROM dbo.Poste p
+    WHERE p.idMag IS NOT NULL AND p.idMag IN (SELECT id FROM dbo.FournMag WHERE [type] = 2)
+      AND NOT EXISTS (SELECT 1 FROM dbo.magView v WHERE v.idPoste = p.id AND v.idMag = p.idMag)
+    INSERT INTO dbo.magView (idPoste, idMag)
+    SELECT p.id, m.id FROM dbo.Poste p CROSS JOIN dbo.FournMag m
+    WHERE m.[type] = 2 AND p.idMag IS NULL
+      AND NOT EXISTS (SELECT 1 FROM dbo.magView v WHERE v.idPoste = p.id)
+END
+GO
+
+-- ===========================================================================================
+-- Rows a new database needs
+-- ===========================================================================================
+
+INSERT INTO dbo.[Version] (nom, [version]) VALUES ('Database', '533')
+GO
+-- Options row 1: the program's default option string.
+INSERT INTO dbo.Options (id, optionStr) VALUES (1, N'1¤¤False¤False¤False¤VISA|AMEX¤0|¤2¤False¤False¤1¤55555¤invent*|1|6|8|6|1|;¤False¤True¤0¤False¤1¤False|0,2||False|0,2|¤False¤¤True¤False¤False¤-1¤False¤False¤Soldes¤False¤-1¤False¤False¤False¤False¤False¤0¤False¤False¤False¤False¤False¤VTE¤¤False¤VTE¤False¤False¤False¤False¤False¤0¤False¤False¤False¤¤¤-1¤¤False¤False¤False¤¤Ticket de caisse¤Veuillez trouver ci-joint votre ticket¤-1¤0¤False¤0¤0¤¤False¤')
+GO
+-- Access levels 0 to 4: no password yet, every right.
+INSERT INTO dbo.Access ([level], [password], rights) VALUES (0, NULL, 524287)
+INSERT INTO dbo.Access ([level], [password], rights) VALUES (1, NULL, 524287)
+INSERT INTO dbo.Access ([level], [password], rights) VALUES (2, NULL, 524287)
+INSERT INTO dbo.Access ([level], [password], rights) VALUES (3, NULL, 524287)
+INSERT INTO dbo.Access ([level], [password], rights) VALUES (4, NULL, 524287)
+GO
+-- Five VAT rates in decreasing order, the base rate first (the options screen checks both).
+INSERT INTO dbo.TVA (id, tva) VALUES (1, 20.00)
+INSERT INTO dbo.TVA (id, tva) VALUES (2, 10.00)
+INSERT INTO dbo.TVA (id, tva) VALUES (3, 5.50)
+INSERT INTO dbo.TVA (id, tva) VALUES (4, 2.10)
+INSERT INTO dbo.TVA (id, tva) VALUES (5, 1.00)
+GO

@@ -95,10 +95,10 @@ Public Class frmEnterNumber
         End If
         If _format = FormatTypeEnum.Percent Then value /= 100D
 
-        If (_min IsNot Nothing AndAlso value < CDec(_min)) OrElse (_max IsNot Nothing AndAlso value > CDec(_max)) Then
-            If _format = FormatTypeEnum.Percent AndAlso CDec(If(_min, 0)) = 0D AndAlso CDec(If(_max, 1)) = 1D Then
+        If (_min IsNot Nothing AndAlso CDbl(value) < CDbl(_min)) OrElse (_max IsNot Nothing AndAlso CDbl(value) > CDbl(_max)) Then
+            If _format = FormatTypeEnum.Percent AndAlso CDbl(If(_min, 0)) = 0 AndAlso CDbl(If(_max, 1)) = 1 Then
                 lblError.Text = My.Resources.TxtErreurDeSaisieLaValeurDoitEtreCompriseEntre0Et1
-            ElseIf _max Is Nothing AndAlso CDec(_min) <= 1D Then
+            ElseIf _max Is Nothing AndAlso CDbl(_min) <= 1 Then
                 lblError.Text = My.Resources.TxtErreurDeSaisieLaValeurDoitEtreSuperieureA0
             Else
                 lblError.Text = String.Format("{0} : {1} .. {2}", My.Resources.TxtErreurDeSaisie, If(_min, ""), If(_max, ""))

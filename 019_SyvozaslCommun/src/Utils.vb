@@ -877,7 +877,7 @@ Public NotInheritable Class Utils
             number = Convert.ToInt32(spc.DecParamValue("cnt"))
         End Using
         If displayMessage Then
-            SyvozaMessage.Show(number & My.Resources.ÉtiquettesOntÉtéAjoutéesÀLaListeDesÉtiquettesÀImprimer, My.Resources.GestionDesÉtiquettes, , , MessageBoxIcon.Information)
+            SyvozaMessage.Show(number & My.Resources.ÉtiquettesOntÉtéAjoutéesÀLaListeDesÉtiquettesÀImprimer, My.Resources.GestionDesÉtiquettes, , MessageBoxIcon.Information)
         End If
 
         Return number

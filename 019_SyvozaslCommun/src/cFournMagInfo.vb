@@ -59,7 +59,7 @@ Public Class cFournMagInfo
             l = adressTable.Rows.Count - 1
         Else
             c = adressTable.Cols.Count - 1
-            If gGlobalOptions.LogoPosition <> PaperCorner.None Then
+            If gGlobalOptions.LogoPosition <> LogoPos.None Then
                 l = 0
             Else
                 l = 6

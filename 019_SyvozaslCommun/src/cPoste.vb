@@ -58,8 +58,8 @@ Public Class cPoste
       End Using
       ' on lit le dernier poste utilisé. Utile uniquement si c'est le lancement sur le premier poste ouvert et si la gestion des caisses est activée
       ' si premier poste lancé après un crash, les infos sont déjà chargées
-      If (CType(ConfigurationManager.Read("PosteInfo"), gPosteInfo).m_options And PosteOptions.PassageSolde) = 0 AndAlso _
-        (posteInfo.m_options And PosteOptions.PassageSolde) <> 0 Then
+      If (CType(ConfigurationManager.Read("PosteInfo"), gPosteInfo).m_options And PosteAccess.PeriodeSolde) = 0 AndAlso _
+        (posteInfo.m_options And PosteAccess.PeriodeSolde) <> 0 Then
         PassageSolde = True
       End If
       gPosteMailSender = MailSender

@@ -66,8 +66,8 @@ Public Class cTVA
 
     Public Function GetTotal() As Double
         Dim res As Double = 0
-        For Each val In tableTVA.Values
-            res += val
+        For Each v In tableTVA.Values
+            res += v
         Next
         Return CV.CMoney(res)
     End Function

@@ -3,6 +3,11 @@ Imports Syvoza.slAzureInterface
 
 Public Module defs
     Public gGlobalOptions As cGlobalOptions
+    ' Names of the workstation, of the company and sender address of its mails, set when the
+    ' workstation is loaded (cPoste.Initialize) or by Admin.
+    Public gPosteName As String = ""
+    Public gCompanyName As String = ""
+    Public gPosteMailSender As String = ""
 
 #Region "V2.2.2 Chaines Prédéfinies intitulés"
     Public listIntitules() As ListItem = New ListItem() _

@@ -114,7 +114,7 @@ Public Class frmBaseMultiElemList
     End Sub
 
     Private Sub InitPreselection()
-        Using dtx As New dcMultiListDataContext(defs.gDBConfigMgr.cxString)
+        Using dtx As New dcMultiListDataContext(slConnect.defs.gDBConfigMgr.cxString)
             _magSelList = (From p In dtx.magSels Order By p.nom Select New slTools.ListItem(p.nom, p.id)).ToList
             ' A blank entry with ID -1 at index 0 means "no preselection"; PreselectItem relies on
             ' it being at index 0.
@@ -135,7 +135,7 @@ Public Class frmBaseMultiElemList
                 Return 
             End If
 
-            Using dtx As New dcMultiListDataContext(defs.gDBConfigMgr.cxString)
+            Using dtx As New dcMultiListDataContext(slConnect.defs.gDBConfigMgr.cxString)
                 Dim iDs = (From m In dtx.magSel_Mags Where m.idSel = CInt(cbPreselect.SelectedValue) Select m.idMag).ToList
 
                 lstItems.CheckListItems(iDs)
@@ -153,7 +153,7 @@ Public Class frmBaseMultiElemList
 
         ' Keeps the rebind from unchecking the entries just saved.
         _skipSelectionEvent = True
-        Using dtx As New dcMultiListDataContext(defs.gDBConfigMgr.cxString)
+        Using dtx As New dcMultiListDataContext(slConnect.defs.gDBConfigMgr.cxString)
             Dim newMagSel = New EMultiList.magSel With {
                 .nom = Name
             }
@@ -176,7 +176,7 @@ Public Class frmBaseMultiElemList
             Return 
         End If
         _skipSelectionEvent = True
-        Using dtx As New dcMultiListDataContext(defs.gDBConfigMgr.cxString)
+        Using dtx As New dcMultiListDataContext(slConnect.defs.gDBConfigMgr.cxString)
             ' First throws if the selected preselection no longer exists.
             dtx.magSels.DeleteOnSubmit((From x In dtx.magSels Where x.id = CInt(cbPreselect.SelectedValue)).First)
             dtx.SubmitChanges()

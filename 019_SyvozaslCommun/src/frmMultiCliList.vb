@@ -17,7 +17,7 @@ Public Class frmMultiCliList
     End Function
 
     Protected Overrides Sub FillElemList()
-        Using dtx As New dcMultiListDataContext(defs.gDBConfigMgr.cxString)
+        Using dtx As New dcMultiListDataContext(slConnect.defs.gDBConfigMgr.cxString)
             elemList = (From m In dtx.FournMags Where m.type = 3 Order By m.raison_sociale _
                         Select New slTools.ListItem(m.raison_sociale, m.id)).ToList
             If ExcludedId <> 0 Then
@@ -28,11 +28,11 @@ Public Class frmMultiCliList
     End Sub
 
     Protected Overrides Sub SaveFilter()
-        Using dtx As New dcMultiListDataContext(defs.gDBConfigMgr.cxString)
+        Using dtx As New dcMultiListDataContext(slConnect.defs.gDBConfigMgr.cxString)
             ' One row per checked client for the current user; ValidateSelection empties the
             ' filter before this runs.
             Dim filter = From f In checkedElemList Select New EMultiList.FilterCli With {.id = f.ID, _
-                                                                                         .uId = defs.gDBConfigMgr.userId}
+                                                                                         .uId = slConnect.defs.gDBConfigMgr.userId}
             dtx.FilterClis.InsertAllOnSubmit(filter)
             dtx.SubmitChanges()
         End Using

@@ -27,14 +27,14 @@ Partial Public Class frmMultiMagList
             Dim list As IQueryable(Of ListItem)
 
             If MyPoste Is Nothing Then
-                list = From m As FournMag In db.FournMags _
+                list = From m As EMultiList.FournMag In db.FournMags _
                     Where m.type = Constantes.kCliMagSociete _
                     Order By m.raison_sociale _
                     Select New ListItem(m.raison_sociale, m.id)
             Else
                 ' When a workstation is known, the join on magViews keeps only the shops linked to
                 ' its PosteId. Without one, every FournMag of type kCliMagSociete is listed.
-                list = From m As FournMag In db.FournMags, mv As magView In db.magViews _
+                list = From m As EMultiList.FournMag In db.FournMags, mv As magView In db.magViews _
                     Where m.type = Constantes.kCliMagSociete AndAlso mv.idMag = m.id AndAlso mv.idPoste = MyPoste.PosteId() _
                     Order By m.raison_sociale _
                     Select New ListItem(m.raison_sociale, m.id)

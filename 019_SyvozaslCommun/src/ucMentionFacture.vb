@@ -4,7 +4,7 @@ Imports Syvoza.slConnect
 Public Class ucMentionFacture
     Private db As dcCommunDataContext
     Public Sub InitData()
-        db = New dcCommunDataContext(defs.gDBConfigMgr.cxString)
+        db = New dcCommunDataContext(slConnect.defs.gDBConfigMgr.cxString)
         ' An empty table gets one placeholder row with id 0. Id 0 is the "none" value that the
         ' setter falls back to and that edit and delete refuse to touch. IDENTITY_INSERT is needed
         ' to write an explicit id into an identity column.

@@ -961,6 +961,57 @@ AS
 SELECT id, [type], raison_sociale, initiales, ville, pays, remise, magOptions FROM dbo.FournMag
 GO
 
+-- The criteria ids of a model as ";1;3;" (";" when none), searched with LIKE '%;id;%'.
+CREATE FUNCTION dbo.GetModCritIds (@idMod Int)
+RETURNS VarChar(255)
+AS
+BEGIN
+    DECLARE @s VarChar(255)
+    DECLARE @id Int
+    SET @s = ';'
+    SELECT @id = MIN(idCrit) FROM dbo.Mod_Crit WHERE idMod = @idMod
+    WHILE @id IS NOT NULL
+    BEGIN
+        SET @s = @s + CAST(@id AS VarChar(10)) + ';'
+        SELECT @id = MIN(idCrit) FROM dbo.Mod_Crit WHERE idMod = @idMod AND idCrit > @id
+    END
+    RETURN @s
+END
+GO
+
+-- Models for the product filter, with their category and criteria.
+CREATE VIEW dbo.ModelCritSimple
+AS
+SELECT Model.id, Model.nom, Model.idSCat, Model.idFourn, Model.visible, SousCategorie.idCat,
+       dbo.GetModCritIds(Model.id) AS Crit, Model.observations AS obs
+FROM dbo.Model INNER JOIN dbo.SousCategorie ON SousCategorie.id = Model.idSCat
+GO
+
+-- Sizes (grid 1) and lengths (grid 2) of a model in grid order, and the colours of the ranges
+-- of its category.
+CREATE VIEW dbo.CTModTail
+AS
+SELECT Model.id AS idMod, Gri_Tail.idTail, Taille.nom AS nomTail, Gri_Tail.rang
+FROM dbo.Model INNER JOIN dbo.Gri_Tail ON Gri_Tail.idGri = Model.idGri1
+INNER JOIN dbo.Taille ON Taille.id = Gri_Tail.idTail
+GO
+
+CREATE VIEW dbo.CTModLong
+AS
+SELECT Model.id AS idMod, Gri_Tail.idTail AS idLong, Taille.nom AS nomLong, Gri_Tail.rang
+FROM dbo.Model INNER JOIN dbo.Gri_Tail ON Gri_Tail.idGri = Model.idGri2
+INNER JOIN dbo.Taille ON Taille.id = Gri_Tail.idTail
+GO
+
+CREATE VIEW dbo.CTModCoul
+AS
+SELECT DISTINCT Model.id AS idMod, couleur.id AS idCoul, couleur.nom AS nomCoul
+FROM dbo.Model INNER JOIN dbo.SousCategorie ON SousCategorie.id = Model.idSCat
+INNER JOIN dbo.Cat_Gam ON Cat_Gam.idCat = SousCategorie.idCat
+INNER JOIN dbo.gam_coul ON gam_coul.idGam = Cat_Gam.idGam
+INNER JOIN dbo.couleur ON couleur.id = gam_coul.idCoul
+GO
+
 -- ===========================================================================================
 -- Start-up and shared procedures
 -- ===========================================================================================
@@ -1711,6 +1762,83 @@ BEGIN
 END
 GO
 
+-- The first colour of the category's first range and the first size of its first grid.
+CREATE PROCEDURE dbo.GetCategCoulTail
+    @idCat Int,
+    @idCoul Int OUTPUT,
+    @iDTail Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @idGam Int
+    DECLARE @idGri Int
+    DECLARE @rang Int
+    SET @idCoul = NULL
+    SET @iDTail = NULL
+    SELECT @idGam = MIN(idGam) FROM dbo.Cat_Gam WHERE idCat = @idCat
+    SELECT @idCoul = MIN(idCoul) FROM dbo.gam_coul WHERE idGam = @idGam
+    SELECT @idGri = MIN(idGri) FROM dbo.Cat_Gri WHERE idCat = @idCat
+    SELECT @rang = MIN(ISNULL(rang, 0)) FROM dbo.Gri_Tail WHERE idGri = @idGri
+    SELECT @iDTail = MIN(idTail) FROM dbo.Gri_Tail WHERE idGri = @idGri AND ISNULL(rang, 0) = @rang
+END
+GO
+
+-- Creates an article (idArt 0) or updates it, with a stock row in every store priced pv.
+CREATE PROCEDURE dbo.AddArticle
+    @idArt BigInt,
+    @idMod Int,
+    @idCoul Int,
+    @idTail Int,
+    @idLong Int,
+    @dernierPA Decimal(19,2),
+    @pv Decimal(19,2),
+    @pvs Decimal(19,2),
+    @codeB VarChar(15),
+    @pam Decimal(19,2),
+    @id BigInt OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF @idArt > 0 AND EXISTS (SELECT 1 FROM dbo.Article WHERE id = @idArt)
+    BEGIN
+        UPDATE dbo.Article SET idMod = @idMod, idCoul = ISNULL(@idCoul, 0), idTail = ISNULL(@idTail, 0),
+               idLong = @idLong, dernierPA = ISNULL(@dernierPA, 0), codeB_EAN = @codeB
+        WHERE id = @idArt
+        SET @id = @idArt
+    END
+    ELSE
+    BEGIN
+        INSERT INTO dbo.Article (idMod, idCoul, idTail, idLong, dernierPA, codeB_EAN, visible)
+        VALUES (@idMod, ISNULL(@idCoul, 0), ISNULL(@idTail, 0), @idLong, ISNULL(@dernierPA, 0), @codeB, 1)
+        SET @id = SCOPE_IDENTITY()
+    END
+    INSERT INTO dbo.StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente, alarm1, alarm2, alarm3)
+    SELECT @id, m.id, 0, ISNULL(@pam, 0), ISNULL(@pv, 0), 0, 0, 0 FROM dbo.FournMag m
+    WHERE m.[type] = 2 AND NOT EXISTS (SELECT 1 FROM dbo.StockMag s WHERE s.idArt = @id AND s.idMag = m.id)
+END
+GO
+
+CREATE PROCEDURE dbo.UpdateEAN
+    @id BigInt,
+    @code VarChar(15)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.Article SET codeB_EAN = @code WHERE id = @id
+END
+GO
+
+-- Rights (Poste.options) of the tills of a store.
+CREATE PROCEDURE dbo.SetCaisseOpt
+    @idMag Int,
+    @options Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.Poste SET options = @options WHERE idMag = @idMag
+END
+GO
+
 -- ------------------------------------------------------------------ tills and stores
 
 -- The till session of a store for a day, created when missing. montantInit -1 = not counted.
@@ -1771,6 +1899,188 @@ BEGIN
     SELECT p.id, m.id FROM dbo.Poste p CROSS JOIN dbo.FournMag m
     WHERE m.[type] = 2 AND p.idMag IS NULL
       AND NOT EXISTS (SELECT 1 FROM dbo.magView v WHERE v.idPoste = p.id)
+END
+GO
+
+
+CREATE PROCEDURE dbo.ChangeMagOrder
+    @idMag Int,
+    @rang Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF EXISTS (SELECT 1 FROM dbo.MagOrder WHERE idMag = @idMag)
+        UPDATE dbo.MagOrder SET rang = @rang WHERE idMag = @idMag
+    ELSE
+        INSERT INTO dbo.MagOrder (idMag, rang) VALUES (@idMag, @rang)
+END
+GO
+
+CREATE PROCEDURE dbo.DeleteObjectif
+    @idMag Int,
+    @dateDebut DateTime,
+    @DateFin DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.Objectif WHERE idMag = @idMag AND [date] >= @dateDebut AND [date] <= @DateFin
+END
+GO
+
+-- Clears stock threshold 1, 2 or 3 of every article.
+CREATE PROCEDURE dbo.CleanSeuil
+    @level Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF @level = 1
+        UPDATE dbo.StockMag SET alarm1 = 0
+    IF @level = 2
+        UPDATE dbo.StockMag SET alarm2 = 0
+    IF @level = 3
+        UPDATE dbo.StockMag SET alarm3 = 0
+END
+GO
+
+-- Moves everything of salesperson @from to salesperson @to, then deletes @from.
+CREATE PROCEDURE dbo.MergeVendeurs
+    @from Int,
+    @to Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.Ticket SET idVendeur = @to WHERE idVendeur = @from
+    UPDATE dbo.CarteFidelDetail SET idVendeur = @to WHERE idVendeur = @from
+    UPDATE dbo.Pointeuse SET idVendeur = @to WHERE idVendeur = @from
+    UPDATE dbo.Devis SET idVendeur = @to WHERE idVendeur = @from
+    UPDATE dbo.VenteDiff SET idVendeur = @to WHERE idVendeur = @from
+    UPDATE t SET nbrArticle = t.nbrArticle + f.nbrArticle, totVente = t.totVente + f.totVente
+    FROM dbo.StatVendeur t INNER JOIN dbo.StatVendeur f
+      ON f.idMag = t.idMag AND f.[date] = t.[date] AND f.idVendeur = @from
+    WHERE t.idVendeur = @to
+    DELETE FROM dbo.StatVendeur
+    WHERE idVendeur = @from AND EXISTS (SELECT 1 FROM dbo.StatVendeur t
+        WHERE t.idVendeur = @to AND t.idMag = dbo.StatVendeur.idMag AND t.[date] = dbo.StatVendeur.[date])
+    UPDATE dbo.StatVendeur SET idVendeur = @to WHERE idVendeur = @from
+    DELETE FROM dbo.Vendeur WHERE id = @from
+END
+GO
+
+-- ------------------------------------------------------------------ first rows of a database
+-- Admin's "Initialiser la base" (for a database not filled by an import): the id 0 rows
+-- ("DIVERS") that the screens keep out of their lists, and the miscellaneous article.
+
+CREATE PROCEDURE dbo.Import_InitializeMiscTables
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF NOT EXISTS (SELECT 1 FROM dbo.couleur WHERE id = 0)
+    BEGIN
+        SET IDENTITY_INSERT dbo.couleur ON
+        INSERT INTO dbo.couleur (id, nom) VALUES (0, 'DIVERS')
+        SET IDENTITY_INSERT dbo.couleur OFF
+    END
+    IF NOT EXISTS (SELECT 1 FROM dbo.Taille WHERE id = 0)
+    BEGIN
+        SET IDENTITY_INSERT dbo.Taille ON
+        INSERT INTO dbo.Taille (id, nom) VALUES (0, 'TU')
+        SET IDENTITY_INSERT dbo.Taille OFF
+    END
+    IF NOT EXISTS (SELECT 1 FROM dbo.Gamme WHERE id = 0)
+    BEGIN
+        SET IDENTITY_INSERT dbo.Gamme ON
+        INSERT INTO dbo.Gamme (id, nom) VALUES (0, 'DIVERS')
+        SET IDENTITY_INSERT dbo.Gamme OFF
+    END
+    IF NOT EXISTS (SELECT 1 FROM dbo.Grille WHERE id = 0)
+    BEGIN
+        SET IDENTITY_INSERT dbo.Grille ON
+        INSERT INTO dbo.Grille (id, nom) VALUES (0, 'DIVERS')
+        SET IDENTITY_INSERT dbo.Grille OFF
+    END
+    IF NOT EXISTS (SELECT 1 FROM dbo.gam_coul WHERE idGam = 0 AND idCoul = 0)
+        INSERT INTO dbo.gam_coul (idGam, idCoul) VALUES (0, 0)
+    IF NOT EXISTS (SELECT 1 FROM dbo.Gri_Tail WHERE idGri = 0 AND idTail = 0)
+        INSERT INTO dbo.Gri_Tail (idGri, idTail, rang) VALUES (0, 0, 1)
+    IF NOT EXISTS (SELECT 1 FROM dbo.Critere WHERE id = 0)
+    BEGIN
+        SET IDENTITY_INSERT dbo.Critere ON
+        INSERT INTO dbo.Critere (id, nom) VALUES (0, 'DIVERS')
+        SET IDENTITY_INSERT dbo.Critere OFF
+    END
+    IF NOT EXISTS (SELECT 1 FROM dbo.MentionFacture WHERE id = 0)
+    BEGIN
+        SET IDENTITY_INSERT dbo.MentionFacture ON
+        INSERT INTO dbo.MentionFacture (id, nom, mention) VALUES (0, '<Aucune>', '')
+        SET IDENTITY_INSERT dbo.MentionFacture OFF
+    END
+END
+GO
+
+CREATE PROCEDURE dbo.Import_InitCategTables
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF NOT EXISTS (SELECT 1 FROM dbo.Categorie WHERE id = 0)
+    BEGIN
+        SET IDENTITY_INSERT dbo.Categorie ON
+        INSERT INTO dbo.Categorie (id, nom, IdTva) VALUES (0, 'DIVERS', 1)
+        SET IDENTITY_INSERT dbo.Categorie OFF
+    END
+    IF NOT EXISTS (SELECT 1 FROM dbo.SousCategorie WHERE id = 0)
+    BEGIN
+        SET IDENTITY_INSERT dbo.SousCategorie ON
+        INSERT INTO dbo.SousCategorie (id, nom, idCat) VALUES (0, 'DIVERS', 0)
+        SET IDENTITY_INSERT dbo.SousCategorie OFF
+    END
+    IF NOT EXISTS (SELECT 1 FROM dbo.Cat_Gam WHERE idCat = 0 AND idGam = 0)
+        INSERT INTO dbo.Cat_Gam (idCat, idGam) VALUES (0, 0)
+    IF NOT EXISTS (SELECT 1 FROM dbo.Cat_Gri WHERE idCat = 0 AND idGri = 0)
+        INSERT INTO dbo.Cat_Gri (idCat, idGri) VALUES (0, 0)
+END
+GO
+
+CREATE PROCEDURE dbo.Import_InitFournTables
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF NOT EXISTS (SELECT 1 FROM dbo.FournMag WHERE id = 0)
+    BEGIN
+        SET IDENTITY_INSERT dbo.FournMag ON
+        INSERT INTO dbo.FournMag (id, [type], raison_sociale) VALUES (0, 1, 'DIVERS')
+        SET IDENTITY_INSERT dbo.FournMag OFF
+    END
+END
+GO
+
+CREATE PROCEDURE dbo.Import_InitModelTables
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF NOT EXISTS (SELECT 1 FROM dbo.Model WHERE id = 0)
+    BEGIN
+        SET IDENTITY_INSERT dbo.Model ON
+        INSERT INTO dbo.Model (id, nom, idSCat, idFourn, idGri1, visible) VALUES (0, 'DIVERS', 0, 0, 0, 1)
+        SET IDENTITY_INSERT dbo.Model OFF
+    END
+END
+GO
+
+-- The miscellaneous article (id 0, model 0) with a stock row in every store.
+CREATE PROCEDURE dbo.Import_InsertArticleDivers
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF NOT EXISTS (SELECT 1 FROM dbo.Article WHERE id = 0)
+    BEGIN
+        SET IDENTITY_INSERT dbo.Article ON
+        INSERT INTO dbo.Article (id, idMod, idCoul, idTail, dernierPA, codeB_EAN, visible, designation)
+        VALUES (0, 0, 0, 0, 0, NULL, 1, 'DIVERS')
+        SET IDENTITY_INSERT dbo.Article OFF
+    END
+    INSERT INTO dbo.StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente, alarm1, alarm2, alarm3)
+    SELECT 0, m.id, 0, 0, 0, 0, 0, 0 FROM dbo.FournMag m
+    WHERE m.[type] = 2 AND NOT EXISTS (SELECT 1 FROM dbo.StockMag s WHERE s.idArt = 0 AND s.idMag = m.id)
 END
 GO
 

@@ -93,6 +93,17 @@ Public Class DataClass
             Case "DSCT"
                 Return DS(name, TV("couleur", "SELECT id, nom FROM couleur", "couleur", "id", "id"),
                           TV("Taille", "SELECT id, nom FROM Taille", "Taille", "id", "id"))
+            ' --- Filtre produits (fournisseur, catégorie, critère, modèle) et couleurs/tailles d'un modèle
+            Case "DSModFilter"
+                Return DS(name, TV("FournMagSimple", FournMagSimpleCols, Nothing, "id"),
+                          TV("Categorie", "SELECT id, nom, IdTva FROM Categorie", Nothing, "id"),
+                          TV("SousCategorie", "SELECT id, nom, idCat FROM SousCategorie", Nothing, "id"),
+                          TV("Critere", "SELECT id, nom FROM Critere", Nothing, "id"),
+                          TV("ModelCritSimple", "SELECT * FROM ModelCritSimple", Nothing, "id"))
+            Case "DSModCTL"
+                Return DS(name, TV("CTModTail", "SELECT * FROM CTModTail", Nothing, "idMod,idTail"),
+                          TV("CTModLong", "SELECT * FROM CTModLong", Nothing, "idMod,idLong"),
+                          TV("CTModCoul", "SELECT * FROM CTModCoul", Nothing, "idMod,idCoul"))
         End Select
         Return Nothing
     End Function

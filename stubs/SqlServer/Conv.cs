@@ -87,12 +87,17 @@ public static class Conv
     {
         null => null, string s => s, long l => l.ToString(Inv), int i => i.ToString(Inv),
         double d => FormatDouble(d), float f => FormatDouble(f), decimal m => m.ToString(Inv), bool b => b ? "1" : "0",
-        DateTime dt => dt.ToString(DateFormat, Inv), Guid g => g.ToString().ToUpperInvariant(),
+        DateTime dt => DateText(dt), Guid g => g.ToString().ToUpperInvariant(),
         byte[] b => System.Text.Encoding.Unicode.GetString(b), _ => Convert.ToString(v, Inv)
     };
     static string FormatDouble(double d) => d == Math.Floor(d) && Math.Abs(d) < 1e15 ? d.ToString("0", Inv) : d.ToString("G15", Inv);
 
-    public static string DateText(DateTime dt) => dt.ToString(DateFormat, Inv);
+    /// <summary>A date as stored: SQL Server's datetime precision (1/300 s), so values read back and sent again compare equal.</summary>
+    public static string DateText(DateTime dt)
+    {
+        long t300 = (long)Math.Round(dt.TimeOfDay.TotalMilliseconds * 0.3);
+        return dt.Date.AddMilliseconds(Math.Round(t300 / 0.3)).ToString(DateFormat, Inv);
+    }
 
     /// <summary>A .NET value as SQLite stores it.</summary>
     public static object ToSqlite(object v) => v switch
@@ -146,6 +151,7 @@ public sealed class SqlType
         name = name.Replace(" identity", "").Trim();
         if (name.StartsWith("dbo.")) name = name[4..];
         var t = Make(name);
+        if (decl == "integer") t.Length = -2;   // an INTEGER PRIMARY KEY (identity) column: its declared type is kept in __identity
         if (args != null)
         {
             var parts = args.Split(',');
@@ -258,7 +264,7 @@ public static class Databases
     {
         var c = new SqliteConnection(new SqliteConnectionStringBuilder { DataSource = FileOf(name), Pooling = false, DefaultTimeout = 30 }.ToString());
         c.Open();
-        Exec(c, "PRAGMA busy_timeout=30000; PRAGMA journal_mode=WAL; PRAGMA synchronous=NORMAL;");
+        Exec(c, "PRAGMA busy_timeout=10000; PRAGMA journal_mode=WAL; PRAGMA synchronous=NORMAL;");
         return c;
     }
 
@@ -269,9 +275,10 @@ public static class Databases
             if (Exists(name)) throw new SqlError(1801, $"Database '{name}' already exists. Choose a different database name.");
             using var c = Open(name);
             Exec(c, "CREATE TABLE IF NOT EXISTS __modules (name TEXT COLLATE NOCASE PRIMARY KEY, type TEXT, definition TEXT, create_date TEXT)");
-            Exec(c, "CREATE TABLE IF NOT EXISTS __identity (tbl TEXT COLLATE NOCASE PRIMARY KEY, col TEXT COLLATE NOCASE, seed INTEGER, incr INTEGER)");
+            Exec(c, "CREATE TABLE IF NOT EXISTS __identity (tbl TEXT COLLATE NOCASE PRIMARY KEY, col TEXT COLLATE NOCASE, seed INTEGER, incr INTEGER, type TEXT)");
             Exec(c, "CREATE TABLE IF NOT EXISTS __info (key TEXT PRIMARY KEY, value TEXT)");
             Exec(c, $"INSERT OR REPLACE INTO __info VALUES ('create_date', '{Conv.DateText(DateTime.Now)}')");
+            Exec(c, $"INSERT OR REPLACE INTO __info VALUES ('name', '{name.Replace("'", "''")}')");
         }
     }
 

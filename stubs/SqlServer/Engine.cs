@@ -95,7 +95,7 @@ public sealed partial class Session : IDisposable
     static int nextSpid = 51;
     static readonly ConcurrentDictionary<string, TSqlFragment> parsed = new();
     public readonly int Spid = Interlocked.Increment(ref nextSpid);
-    public string User = "sa", AppName = "", Database = "master";
+    public string User = "sa", AppName = "", Database = "master", LoginDatabase = "master";
     public SqliteConnection Conn;
     public int RowCount, LastError, TranCount, FetchStatus = -1;
     public object Identity;
@@ -118,7 +118,8 @@ public sealed partial class Session : IDisposable
     public void ResetConnection()
     {
         if (TranCount > 0) { try { Raw("ROLLBACK"); } catch { } TranCount = 0; }
-        cursors.Clear(); NoCount = false;
+        cursors.Clear(); NoCount = false; FmtOnly = false; BrowseInfo = false;
+        if (Conn != null && !Database.Equals(LoginDatabase, StringComparison.OrdinalIgnoreCase) && Databases.Exists(LoginDatabase)) Use(LoginDatabase);
         if (Conn != null)
         {
             try
@@ -144,8 +145,10 @@ public sealed partial class Session : IDisposable
     void EnsureCatalog()
     {
         Raw("CREATE TABLE IF NOT EXISTS __modules (name TEXT COLLATE NOCASE PRIMARY KEY, type TEXT, definition TEXT, create_date TEXT)");
-        Raw("CREATE TABLE IF NOT EXISTS __identity (tbl TEXT COLLATE NOCASE PRIMARY KEY, col TEXT COLLATE NOCASE, seed INTEGER, incr INTEGER)");
+        Raw("CREATE TABLE IF NOT EXISTS __identity (tbl TEXT COLLATE NOCASE PRIMARY KEY, col TEXT COLLATE NOCASE, seed INTEGER, incr INTEGER, type TEXT)");
+        try { Raw("ALTER TABLE __identity ADD COLUMN type TEXT"); } catch (SqliteException) { }
         Raw("CREATE TABLE IF NOT EXISTS __users (name TEXT COLLATE NOCASE PRIMARY KEY)");
+        Raw("CREATE TABLE IF NOT EXISTS __viewcols (view TEXT COLLATE NOCASE, col TEXT COLLATE NOCASE, type TEXT, PRIMARY KEY (view, col))");
     }
 
     public string Attach(string db)
@@ -214,7 +217,7 @@ public sealed partial class Session : IDisposable
         {
             using var cmd = Conn.CreateCommand(); cmd.CommandText = "SELECT name, type FROM pragma_table_info(@t)";
             cmd.Parameters.AddWithValue("@t", table);
-            using (var r = cmd.ExecuteReader()) while (r.Read()) c[r.GetString(0)] = SqlType.Parse(r.IsDBNull(1) ? "" : r.GetString(1)) ?? SqlType.Make("nvarchar");
+            using (var r = cmd.ExecuteReader()) while (r.Read()) c[r.GetString(0)] = SqlType.Parse(r.IsDBNull(1) ? "" : r.GetString(1));
             if (c.Count == 0 && table.StartsWith("#"))
             {
                 cmd.CommandText = "SELECT name, type FROM pragma_table_info(@t, 'temp')";
@@ -222,6 +225,28 @@ public sealed partial class Session : IDisposable
             }
         }
         catch (SqliteException) { }
+        if (c.Values.Any(t => t == null))
+        {
+            try
+            {
+                using var cmd = Conn.CreateCommand(); cmd.CommandText = "SELECT col, type FROM __viewcols WHERE view = @t";
+                cmd.Parameters.AddWithValue("@t", table);
+                using var r = cmd.ExecuteReader();
+                while (r.Read()) if (!r.IsDBNull(1) && c.TryGetValue(r.GetString(0), out var old) && old == null) c[r.GetString(0)] = SqlType.Parse(r.GetString(1));
+            }
+            catch (SqliteException) { }
+        }
+        if (c.Values.Any(t => t != null && t.Name == "int" && t.Length == -2))
+        {
+            try
+            {
+                using var cmd = Conn.CreateCommand(); cmd.CommandText = "SELECT col, type FROM __identity WHERE tbl = @t";
+                cmd.Parameters.AddWithValue("@t", table);
+                using var r = cmd.ExecuteReader();
+                while (r.Read()) if (!r.IsDBNull(1) && c.ContainsKey(r.GetString(0))) c[r.GetString(0)] = SqlType.Parse(r.GetString(1));
+            }
+            catch (SqliteException) { }
+        }
         if (c.Count > 0) colCache[table] = c;
         return c;
     }
@@ -662,7 +687,7 @@ public sealed partial class Session : IDisposable
     public static SqlError MapError(SqliteException e)
     {
         string m = e.Message;
-        if (m.Contains("UNIQUE constraint failed")) return new SqlError(m.Contains("PRIMARY") ? 2627 : 2601, "Violation of PRIMARY KEY/UNIQUE constraint: cannot insert duplicate key (" + m + ").", 14);
+        if (m.Contains("UNIQUE constraint failed")) return new SqlError(2627, "Violation of PRIMARY KEY constraint. Cannot insert duplicate key (" + m + ").", 14);
         if (m.Contains("NOT NULL constraint failed")) return new SqlError(515, "Cannot insert the value NULL into column; column does not allow nulls (" + m + ").", 16);
         if (m.Contains("FOREIGN KEY constraint failed")) return new SqlError(547, "The statement conflicted with a FOREIGN KEY constraint.", 16);
         if (m.Contains("no such table")) return new SqlError(208, "Invalid object name (" + m + ").", 16);

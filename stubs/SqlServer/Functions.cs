@@ -122,8 +122,42 @@ public static class Functions
     static object N(object v) => v is DBNull ? null : v;
     static object R(object v) => v ?? DBNull.Value;
 
+    static readonly System.Collections.Concurrent.ConcurrentDictionary<(string, char), Regex> likeCache = new();
+
+    /// <summary>T-SQL LIKE: case-insensitive (accents too, as the NOCASE collation here), with [] classes.</summary>
+    static object Like(object pattern, object value, char escape)
+    {
+        if (pattern == null || value == null) return null;
+        string p = Conv.ToStr(pattern);
+        var rx = likeCache.GetOrAdd((p, escape), k =>
+        {
+            var sb = new StringBuilder("^");
+            for (int i = 0; i < k.Item1.Length; i++)
+            {
+                char ch = k.Item1[i];
+                if (ch == k.Item2 && i + 1 < k.Item1.Length) { sb.Append(Regex.Escape(k.Item1[++i].ToString())); continue; }
+                if (ch == '%') sb.Append("[\\s\\S]*"); else if (ch == '_') sb.Append("[\\s\\S]");
+                else if (ch == '[')
+                {
+                    int j = k.Item1.IndexOf(']', i + 1);
+                    if (j < 0) { sb.Append("\\["); continue; }
+                    string cls = k.Item1.Substring(i + 1, j - i - 1);
+                    sb.Append('[').Append(cls.StartsWith("^") ? "^" + cls.Substring(1).Replace("\\", "\\\\") : cls.Replace("\\", "\\\\")).Append(']');
+                    i = j;
+                }
+                else sb.Append(Regex.Escape(ch.ToString()));
+            }
+            sb.Append("$");
+            return new Regex(sb.ToString(), RegexOptions.IgnoreCase | RegexOptions.CultureInvariant | RegexOptions.Singleline);
+        });
+        return rx.IsMatch(Conv.ToStr(value)) ? 1L : 0L;
+    }
+
     public static void Register(SqliteConnection c, Session s)
     {
+        c.CreateCollation("NOCASE", (x, y) => string.CompareOrdinal(x.ToLowerInvariant(), y.ToLowerInvariant()));
+        c.CreateFunction<object, object, object>("like", (p, v) => R(Like(N(p), N(v), '\0')), true);
+        c.CreateFunction<object, object, object, object>("like", (p, v, e) => R(Like(N(p), N(v), (Conv.ToStr(N(e)) ?? "\0").FirstOrDefault())), true);
         void F(string name, Func<object[], object> f) => c.CreateFunction<object>(name, args => R(f(args.Select(N).ToArray())), false);
         F("getdate", _ => Conv.DateText(DateTime.Now));
         F("getutcdate", _ => Conv.DateText(DateTime.UtcNow));
@@ -262,7 +296,7 @@ public static class Functions
         F("tsql_objectproperty", a => 1L);
         F("tsql_columnproperty", a => 0L);
         F("tsql_indexproperty", a => 0L);
-        F("tsql_col_length", a => { var cols = s.TableColumns(StripName(Conv.ToStr(a[0]))); return cols.TryGetValue(Conv.ToStr(a[1]) ?? "", out var t) ? (object)(long)(t.Length > 0 ? t.Length : 8) : null; });
+        F("tsql_col_length", a => { var cols = s.TableColumns(StripName(Conv.ToStr(a[0]))); return cols.TryGetValue(Conv.ToStr(a[1]) ?? "", out var t) ? (object)(long)(t != null && t.Length > 0 ? t.Length : 8) : null; });
         F("tsql_ident_current", a => a[0] == null ? null : s.IdentCurrent(StripName(Conv.ToStr(a[0]))));
         F("tsql_user_id", a => 1L); F("tsql_suser_id", a => 1L); F("tsql_suser_sid", a => new byte[] { 1 }); F("tsql_schema_id", a => 1L);
         F("tsql_schema_name", a => "dbo"); F("tsql_type_name", a => null);

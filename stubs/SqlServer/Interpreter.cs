@@ -231,6 +231,18 @@ public sealed partial class Session
                     if (tr.Params.Count > 0) throw new SqlError(50000, "Views cannot use variables.");
                     Raw("DROP VIEW IF EXISTS " + Translator.Q(name));
                     Raw("CREATE VIEW " + Translator.Q(name) + cols + " AS " + body);
+                    Raw("DELETE FROM __viewcols WHERE view = " + Translator.Lit(name));
+                    colCache.Remove(name);
+                    var hints = Hints(vb.SelectStatement.QueryExpression, new Translator(this, f));
+                    if (hints != null)
+                        for (int i = 0; i < hints.Count; i++)
+                        {
+                            if (hints[i].type == null) continue;
+                            string cn = i < vb.Columns.Count ? vb.Columns[i].Value : hints[i].name;
+                            using var cmd = Conn.CreateCommand(); cmd.CommandText = "INSERT OR REPLACE INTO __viewcols VALUES (@v, @c, @t)";
+                            cmd.Parameters.AddWithValue("@v", name); cmd.Parameters.AddWithValue("@c", cn ?? ""); cmd.Parameters.AddWithValue("@t", hints[i].type.ToString());
+                            cmd.ExecuteNonQuery();
+                        }
                     Ok(); return Flow.Normal;
                 }
             case DropViewStatement dv:
@@ -299,7 +311,7 @@ public sealed partial class Session
                 }
             case CloseCursorStatement cc: { var c = CursorOf(cc.Cursor, f); c.Rows = null; return Flow.Normal; }
             case DeallocateCursorStatement dcs: cursors.Remove(dcs.Cursor.Name.Value); return Flow.Normal;
-            case GoToStatement: case LabelStatement: case WaitForStatement:
+            case GoToStatement: case LabelStatement: case WaitForStatement: case BackupTransactionLogStatement:
             case GrantStatement: case DenyStatement: case RevokeStatement: case DbccStatement: case CheckpointStatement:
             case ExecuteAsStatement: case RevertStatement: case CreateSchemaStatement: case CreateRoleStatement: case AlterRoleStatement:
             case AlterDatabaseStatement: case AlterLoginStatement: case AlterUserStatement: case CreateStatisticsStatement: case UpdateStatisticsStatement:
@@ -485,7 +497,7 @@ public sealed partial class Session
             if (temp) tempIdentity[name] = identity.Value.col;
             else
             {
-                using var cmd = Conn.CreateCommand(); cmd.CommandText = "INSERT OR REPLACE INTO __identity VALUES (@t, @c, @s, @i)";
+                using var cmd = Conn.CreateCommand(); cmd.CommandText = "INSERT OR REPLACE INTO __identity (tbl, col, seed, incr, type) VALUES (@t, @c, @s, @i, @y)"; cmd.Parameters.AddWithValue("@y", identity.Value.type);
                 cmd.Parameters.AddWithValue("@t", name); cmd.Parameters.AddWithValue("@c", identity.Value.col); cmd.Parameters.AddWithValue("@s", identity.Value.seed); cmd.Parameters.AddWithValue("@i", identity.Value.incr);
                 cmd.ExecuteNonQuery();
             }
@@ -579,6 +591,28 @@ public sealed partial class Session
 
     void Restore(RestoreStatement rs, Frame f, TdsWriter w)
     {
+        if (rs.Kind == RestoreStatementKind.HeaderOnly || rs.Kind == RestoreStatementKind.FileListOnly)
+        {
+            string bak = DiskOf(rs.Devices, f).Replace('\\', '/');
+            if (!File.Exists(bak)) throw new SqlError(3201, $"Cannot open backup device '{bak}'. Operating system error 2(The system cannot find the file specified.).");
+            string dbName = Path.GetFileNameWithoutExtension(bak);
+            try
+            {
+                using var c = new SqliteConnection(new SqliteConnectionStringBuilder { DataSource = bak, Mode = SqliteOpenMode.ReadOnly, Pooling = false }.ToString());
+                c.Open(); using var cmd = c.CreateCommand(); cmd.CommandText = "SELECT value FROM __info WHERE key = 'name'";
+                if (cmd.ExecuteScalar() is string n) dbName = n;
+            }
+            catch (SqliteException) { }
+            var fi = new FileInfo(bak);
+            if (rs.Kind == RestoreStatementKind.HeaderOnly)
+                SendRows(new List<(string, SqlType)> { ("BackupName", SqlType.Make("nvarchar")), ("BackupDescription", SqlType.Make("nvarchar")), ("BackupType", SqlType.Make("smallint")), ("DatabaseName", SqlType.Make("nvarchar")),
+                    ("ServerName", SqlType.Make("nvarchar")), ("BackupStartDate", SqlType.Make("datetime")), ("BackupFinishDate", SqlType.Make("datetime")), ("BackupSize", SqlType.Make("bigint")), ("Position", SqlType.Make("smallint")) },
+                    new List<object[]> { new object[] { dbName + "-Full Database Backup", null, 1L, dbName, Program.ServerName, Conv.DateText(fi.LastWriteTime), Conv.DateText(fi.LastWriteTime), fi.Length, 1L } }, f, w);
+            else
+                SendRows(new List<(string, SqlType)> { ("LogicalName", SqlType.Make("nvarchar")), ("PhysicalName", SqlType.Make("nvarchar")), ("Type", SqlType.Make("char")), ("FileGroupName", SqlType.Make("nvarchar")), ("Size", SqlType.Make("bigint")), ("MaxSize", SqlType.Make("bigint")), ("FileId", SqlType.Make("bigint")) },
+                    new List<object[]> { new object[] { dbName, Databases.FileOf(dbName), "D", "PRIMARY", fi.Length, 35184372080640L, 1L }, new object[] { dbName + "_log", Databases.FileOf(dbName) + "-wal", "L", null, 0L, 2199023255552L, 2L } }, f, w);
+            return;
+        }
         if (rs.Kind != RestoreStatementKind.Database) { Ok(); return; }
         string db = rs.DatabaseName.Value ?? Conv.ToStr(f.Get(((VariableReference)rs.DatabaseName.ValueExpression).Name));
         string file = DiskOf(rs.Devices, f).Replace('\\', '/');

@@ -500,6 +500,7 @@ public sealed class TdsConnection
             return;
         }
         session.Use(database);
+        session.LoginDatabase = session.Database;
         w.EnvChange(1, session.Database, "master");
         w.Message(false, 5701, 2, 0, $"Changed database context to '{session.Database}'.", "", 1);
         w.EnvChangeBytes(7, TdsWriter.Collation, null);

@@ -49,6 +49,8 @@ public sealed class Translator
             case IIfCall iif: return "(CASE WHEN " + Render(iif.Predicate) + " THEN " + Render(iif.ThenExpression) + " ELSE " + Render(iif.ElseExpression) + " END)";
             case BinaryExpression be: return Binary(be);
             case BooleanComparisonExpression bc: return Comparison(bc);
+            case BooleanTernaryExpression bt when Infer(bt.FirstExpression)?.Kind == TypeKind.Date:
+                return "(" + Render(bt.FirstExpression) + (bt.TernaryExpressionType == BooleanTernaryExpressionType.NotBetween ? " NOT" : "") + " BETWEEN tsql_dt(" + Render(bt.SecondExpression) + ") AND tsql_dt(" + Render(bt.ThirdExpression) + "))";
             case BinaryLiteral bl: return "X'" + bl.Value.Substring(2) + (bl.Value.Length % 2 == 1 ? "0" : "") + "'";
             case StringLiteral sl: return Lit(sl.Value);
             case MoneyLiteral ml: return ml.Value.TrimStart('$');
@@ -645,7 +647,7 @@ public sealed class Translator
     }
 
     // ------------------------------------------------------------------ DDL
-    public List<string> CreateTable(TableDefinition def, string tableName, bool temp, out (string col, long seed, long incr)? identity)
+    public List<string> CreateTable(TableDefinition def, string tableName, bool temp, out (string col, long seed, long incr, string type)? identity)
     {
         identity = null;
         var pkTable = def.TableConstraints.OfType<UniqueConstraintDefinition>().FirstOrDefault(u => u.IsPrimaryKey);
@@ -664,7 +666,7 @@ public sealed class Translator
             {
                 long seed = col.IdentityOptions.IdentitySeed != null ? long.Parse(col.IdentityOptions.IdentitySeed is UnaryExpression ue ? "-" + ((Literal)ue.Expression).Value : ((Literal)col.IdentityOptions.IdentitySeed).Value) : 1;
                 long incr = col.IdentityOptions.IdentityIncrement != null ? long.Parse(((Literal)col.IdentityOptions.IdentityIncrement).Value) : 1;
-                identity = (name, seed, incr);
+                identity = (name, seed, incr, t.ToString());
                 if (isPk && t.Kind == TypeKind.Int && incr == 1)
                 {
                     sb.Append("INTEGER PRIMARY KEY AUTOINCREMENT"); pkInline = true;
@@ -698,7 +700,7 @@ public sealed class Translator
         var list = new List<string> { (temp ? "CREATE TEMP TABLE " : "CREATE TABLE ") + Q(tableName) + " (" + string.Join(", ", parts) + ")" };
         if (identity != null && !pkInline)
         {
-            var (ic, seed, incr) = identity.Value;
+            var (ic, seed, incr, _) = identity.Value;
             list.Add($"CREATE TRIGGER {Q("__ident_" + tableName)} AFTER INSERT ON {Q(tableName)} WHEN NEW.{Q(ic)} IS NULL BEGIN UPDATE {Q(tableName)} SET {Q(ic)} = (SELECT IFNULL(MAX({Q(ic)}), {seed - incr}) + {incr} FROM {Q(tableName)}) WHERE rowid = NEW.rowid; END");
         }
         else if (identity != null && identity.Value.seed != 1)

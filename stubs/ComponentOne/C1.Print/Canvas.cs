@@ -61,13 +61,30 @@ namespace C1.C1Preview
         {
             lock (ScaledFonts)
             {
-                if (!ScaledFonts.TryGetValue(f, out var px)) ScaledFonts[f] = px = new Font(f.FontFamily, f.SizeInPoints, f.Style, GraphicsUnit.Pixel);
+                if (!ScaledFonts.TryGetValue(f, out var px)) ScaledFonts[f] = px = new Font(Family(f), f.SizeInPoints, f.Style, GraphicsUnit.Pixel);
                 return px;
             }
         }
 
-        public static double LineHeight(Font f) => f.SizeInPoints * f.FontFamily.GetLineSpacing(f.Style) / (double)f.FontFamily.GetEmHeight(f.Style);
-        public static double Ascent(Font f) => f.SizeInPoints * f.FontFamily.GetCellAscent(f.Style) / (double)f.FontFamily.GetEmHeight(f.Style);
+        private static FontFamily _helvetica;
+        private static bool _helveticaLooked;
+
+        // A font that is not installed (Tahoma, Arial...) is drawn with the Helvetica-metric font when there is one,
+        // so that the pages look like the PDF, which uses Helvetica.
+        private static FontFamily Family(Font f)
+        {
+            if (f.OriginalFontName == null || string.Equals(f.FontFamily.Name, f.OriginalFontName, StringComparison.OrdinalIgnoreCase)) return f.FontFamily;
+            if (!_helveticaLooked)
+            {
+                _helveticaLooked = true;
+                foreach (var name in new[] { "Liberation Sans", "Nimbus Sans", "Nimbus Sans L", "Arimo" })
+                    if (new System.Drawing.Text.InstalledFontCollection().Families.Any(x => x.Name == name)) { _helvetica = new FontFamily(name); break; }
+            }
+            return _helvetica != null && _helvetica.IsStyleAvailable(f.Style) ? _helvetica : f.FontFamily;
+        }
+
+        public static double LineHeight(Font f) { var ff = Scaled(f).FontFamily; return f.SizeInPoints * ff.GetLineSpacing(f.Style) / (double)ff.GetEmHeight(f.Style); }
+        public static double Ascent(Font f) { var ff = Scaled(f).FontFamily; return f.SizeInPoints * ff.GetCellAscent(f.Style) / (double)ff.GetEmHeight(f.Style); }
 
         /// <summary>Lines of the text: its own line breaks, then word wrapping to maxWidth (0: no wrapping).</summary>
         public static List<string> Wrap(string text, Font f, double maxWidth, bool wrap)
@@ -97,8 +114,8 @@ namespace C1.C1Preview
         {
             if (string.IsNullOrEmpty(s)) return;
             double w = Width(s, f);
-            if (align == AlignHorzEnum.Center) x += (width - w) / 2;
-            else if (align == AlignHorzEnum.Right) x += width - w;
+            if (w <= width && align == AlignHorzEnum.Center) x += (width - w) / 2;
+            else if (w <= width && align == AlignHorzEnum.Right) x += width - w;
             c.Text(s, f, color, x, top, w);
         }
     }

@@ -83,12 +83,13 @@ namespace C1.C1Preview
 
             var cur = new List<Band>();
             double y = 0;
+            bool continued = false;   // page started because the previous one was full: no leading spacing
             foreach (var b in bands)
             {
-                if (b.Spacer && cur.Count == 0) continue;
                 bool overflow = y + b.H > avail && cur.Any(x => !x.Spacer);
                 if ((b.ForceBreak && cur.Any(x => !x.Spacer)) || overflow)
                 {
+                    continued = !b.ForceBreak;
                     int k = cur.Count;
                     if (overflow && !b.ForceBreak && !(cur[cur.Count - 1].AfterOk && b.BeforeOk))
                     {
@@ -96,14 +97,14 @@ namespace C1.C1Preview
                         for (int j = cur.Count - 1; j > 0; j--)
                             if (cur[j - 1].AfterOk && cur[j].BeforeOk && !cur[j].ForceBreak) { k = j; break; }
                     }
-                    var moved = cur.Skip(k).SkipWhile(x => x.Spacer).ToList();
+                    var moved = cur.Skip(k).SkipWhile(x => x.Spacer && continued).ToList();
                     NewPage(cur.Take(k).ToList());
                     cur = moved;
                     var head = (cur.FirstOrDefault() ?? b).Repeat;
                     if (head != null) cur.InsertRange(0, head);
                     y = Sum(cur);
-                    if (b.Spacer && cur.Count == 0) continue;
                 }
+                if (b.Spacer && continued && cur.Count == 0) continue;
                 cur.Add(b);
                 y += b.H;
             }
@@ -138,7 +139,7 @@ namespace C1.C1Preview
         private static Band Spacer(double h, List<Frame> frames) => new Band { H = h, Spacer = true, Frames = frames };
 
         /// <summary>The bands of an object placed at x (from the content's left) in a space of width avail.</summary>
-        internal List<Band> Build(RenderObject ro, double x, double avail, List<Frame> outer, FlowAlignEnum? parentFlow)
+        internal List<Band> Build(RenderObject ro, double x, double avail, List<Frame> outer, FlowAlignEnum? parentFlow, double parentH = -1)
         {
             var result = new List<Band>();
             if (ro == null) return result;
@@ -152,7 +153,7 @@ namespace C1.C1Preview
             double w = room;
             bool autoW = ro.Width.IsAuto || (ro.Width.IsEmpty && ro is RenderImage);
             if (!ro.Width.IsEmpty && !ro.Width.IsAuto) w = Pt(ro.Width, avail);
-            double fixedH = ro.Height.IsEmpty || ro.Height.IsAuto ? -1 : Pt(ro.Height, avail);
+            double fixedH = ro.Height.IsEmpty || ro.Height.IsAuto ? -1 : Pt(ro.Height, parentH >= 0 ? parentH : avail);
 
             TableGeometry table = null;
             if (ro is RenderTable rt) { table = MeasureTable(rt, autoW ? (double?)null : w - padL - padR, room - padL - padR); if (autoW) w = table.Width + padL + padR; }
@@ -197,7 +198,8 @@ namespace C1.C1Preview
                 bool absolute = fixedH >= 0 || ro.Children.Any(ch => !ch.X.IsEmpty || !ch.Y.IsEmpty);
                 if (absolute)
                 {
-                    var placed = ro.Children.Select(ch => new { Y = Pt(ch.Y, inner), Bands = Build(ch, ox + padL + Pt(ch.X, inner), inner - Pt(ch.X, inner), null, st.OwnFlowAlignChildren) }).ToList();
+                    double innerH = fixedH >= 0 ? Math.Max(0, fixedH - padT - padB) : -1;
+                    var placed = ro.Children.Select(ch => new { Y = Pt(ch.Y, inner), Bands = Build(ch, ox + padL + Pt(ch.X, inner), inner - Pt(ch.X, inner), null, st.OwnFlowAlignChildren, innerH) }).ToList();
                     double h = fixedH >= 0 ? Math.Max(0, fixedH - padT - padB) : placed.Select(p => p.Y + Sum(p.Bands)).DefaultIfEmpty(0).Max();
                     content.Add(new Band { H = h, Frames = frames, Draw = (c, x0, y, ctx) => { foreach (var p in placed) DrawStack(c, p.Bands, x0, y + p.Y, ctx); } });
                 }
@@ -216,11 +218,10 @@ namespace C1.C1Preview
             if (content.Count == 0) content.Add(new Band { H = 0, Frames = frames });
             if (ro.SplitVertBehavior == SplitBehaviorEnum.Never || fixedH >= 0)
                 for (int i = 1; i < content.Count; i++) content[i].BeforeOk = false;
-            if (ro.BreakBefore == BreakEnum.Page) content[0].ForceBreak = true;
-
             if (spT > 0) result.Add(Spacer(spT, outer));
             result.AddRange(content);
             if (spB > 0) result.Add(new Band { H = spB, Spacer = true, Frames = outer, BeforeOk = content.Last().AfterOk });
+            if (ro.BreakBefore == BreakEnum.Page) result[0].ForceBreak = true;
             return result;
         }
 
@@ -262,12 +263,13 @@ namespace C1.C1Preview
             return w;
         }
 
-        private double CellContentHeight(RenderTable t, TableCell cell, double innerW, double x)
+        // text may run into the right padding before it wraps
+        private double CellContentHeight(RenderTable t, TableCell cell, double innerW, double padRight)
         {
-            if (cell.RenderObject != null) return Sum(Build(cell.RenderObject, x, innerW, null, null));
+            if (cell.RenderObject != null) return Sum(Build(cell.RenderObject, 0, innerW, null, null));
             if (string.IsNullOrEmpty(cell.Text)) return 0;
             var font = cell.Style.Font;
-            return Text.Wrap(cell.Text, font, innerW, cell.Style.WordWrap).Count * Text.LineHeight(font);
+            return Text.Wrap(cell.Text, font, innerW + padRight, cell.Style.WordWrap).Count * Text.LineHeight(font);
         }
 
         private TableGeometry MeasureTable(RenderTable t, double? width, double avail)
@@ -334,7 +336,8 @@ namespace C1.C1Preview
                 double have = 0;
                 for (int r = cell.Row; r <= last; r++) have += g.RowH[r];
                 double need = CellHeight(t, g, cell);
-                if (need > have && t.Rows.List[last].Height.IsEmpty) g.RowH[last] += need - have;
+                var lh = t.Rows.List[last].Height;
+                if (need > have && (lh.IsEmpty || lh.IsAuto)) g.RowH[last] += need - have;
             }
             return g;
         }
@@ -345,7 +348,7 @@ namespace C1.C1Preview
             double sw = SpanWidth(g, c, cell.SpanCols);
             double pl = CellSide(t, cell, r, c, o => o.Left, sw), pr = CellSide(t, cell, r, c, o => o.Right, sw);
             double pt = CellSide(t, cell, r, c, o => o.Top, sw), pb = CellSide(t, cell, r, c, o => o.Bottom, sw);
-            return CellContentHeight(t, cell, Math.Max(0, sw - pl - pr), 0) + pt + pb;
+            return CellContentHeight(t, cell, Math.Max(0, sw - pl - pr), pr) + pt + pb;
         }
 
         private List<Band> TableBands(RenderTable t, TableGeometry g, double tx, List<Frame> frames)
@@ -414,14 +417,15 @@ namespace C1.C1Preview
         // A single row whose only content is an area or a table (a grid, a sub-table) spanning its cell.
         private TableCell Explodable(RenderTable t, int a, int b)
         {
-            if (a != b || !t.Rows.List[a].Height.IsEmpty) return null;
+            var h = t.Rows.List[a].Height;
+            if (a != b || !(h.IsEmpty || h.IsAuto)) return null;
             TableCell found = null;
             for (int c = 0; c < t.Cols.Count; c++)
             {
                 var cell = t.Cells.Find(a, c);
                 if (cell == null || cell.IsEmpty) continue;
                 if (found != null || cell.SpanRows > 1 || !(cell.RenderObject is RenderArea || cell.RenderObject is RenderTable)) return null;
-                if (cell.RenderObject.SplitVertBehavior == SplitBehaviorEnum.Never || !cell.RenderObject.Height.IsEmpty) return null;
+                if (cell.RenderObject.SplitVertBehavior == SplitBehaviorEnum.Never || !(cell.RenderObject.Height.IsEmpty || cell.RenderObject.Height.IsAuto)) return null;
                 found = cell;
             }
             return found;
@@ -466,13 +470,13 @@ namespace C1.C1Preview
                     if (cell.RenderObject != null)
                     {
                         // cx is already on the page: the object is built from the page's left edge
-                        var bands = Build(cell.RenderObject, cx + pl, iw, null, t.Style.OwnFlowAlignChildren);
+                        var bands = Build(cell.RenderObject, cx + pl, iw, null, t.Style.OwnFlowAlignChildren, ih);
                         DrawStack(cv, bands, 0, cy + pt + VOffset(valign, ih, Sum(bands)), ctx);
                     }
                     else if (!string.IsNullOrEmpty(cell.Text))
                     {
                         var font = cell.Style.Font;
-                        var lines = Text.Wrap(cell.Text, font, iw, cell.Style.WordWrap);
+                        var lines = Text.Wrap(cell.Text, font, iw + pr, cell.Style.WordWrap);
                         double lh = Text.LineHeight(font);
                         double ty = cy + pt + VOffset(valign, ih, lines.Count * lh);
                         cv.PushClip(cx, cy, cw, ch);

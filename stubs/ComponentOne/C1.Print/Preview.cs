@@ -258,7 +258,7 @@ namespace C1.Win.C1Preview
     /// <summary>Preview of a C1PrintDocument with its tool bar.</summary>
     public class C1PrintPreviewControl : UserControl, ISupportInitialize
     {
-        private readonly ToolStrip _strip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden };
+        private readonly ToolStrip _strip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, LayoutStyle = ToolStripLayoutStyle.Flow };
         private C1PreviewActionFlags _actions = (C1PreviewActionFlags)(-1);
         private object _document;
 
@@ -336,7 +336,14 @@ namespace C1.Win.C1Preview
         }
 
         public void BeginInit() { }
-        public void EndInit() { }
+
+        /// <summary>The buttons show their text: sizes given for icon buttons are dropped.</summary>
+        public void EndInit()
+        {
+            foreach (ToolStripItem item in _strip.Items) item.AutoSize = true;
+            ToolBars.Zoom.DropZoomFactor.Size = new Size(70, 22);
+            _strip.PerformLayout();
+        }
 
         private void SetZoom(float zoom)
         {

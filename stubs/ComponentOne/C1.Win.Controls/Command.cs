@@ -143,11 +143,14 @@ namespace C1.Win.C1Command
         public C1CommandLink(C1Command command) { Command = command; }
 
         public C1Command Command { get => _command; set { _command = value; Changed(); } }
-        public string Text { get; set; }
-        public string ToolTipText { get; set; }
-        public bool Delimiter { get; set; }
-        public bool DefaultItem { get; set; }
-        public int SortOrder { get; set; }
+        string _text, _toolTip;
+        bool _delimiter, _default;
+        int _sortOrder;
+        public string Text { get => _text; set { _text = value; Changed(); } }
+        public string ToolTipText { get => _toolTip; set { _toolTip = value; Changed(); } }
+        public bool Delimiter { get => _delimiter; set { _delimiter = value; Changed(); } }
+        public bool DefaultItem { get => _default; set { _default = value; Changed(); } }
+        public int SortOrder { get => _sortOrder; set { _sortOrder = value; Changed(); } }
         public ButtonLookFlags ButtonLook { get; set; }
         public bool NewColumn { get; set; }
 

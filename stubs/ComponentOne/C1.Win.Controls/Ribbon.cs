@@ -54,7 +54,7 @@ namespace C1.Win.C1Ribbon
         public Image SmallImage { get => _small; set { _small = value; Refresh(); } }
         public Image LargeImage { get => _large; set { _large = value; Refresh(); } }
         public virtual bool Enabled { get => _enabled; set { _enabled = value; Refresh(); } }
-        public virtual bool Visible { get => _visible; set { _visible = value; Refresh(); } }
+        public virtual bool Visible { get => _visible; set { if (_visible == value) return; _visible = value; Refresh(); StructureChanged(); } }
 
         internal IRibbonHost Host
         {
@@ -94,7 +94,7 @@ namespace C1.Win.C1Ribbon
             v.Text = _text;
             v.ToolTipText = string.IsNullOrEmpty(_toolTip) ? null : _toolTip;
             v.Image = large && _large != null ? _large : (_small ?? (v is ToolStripMenuItem ? null : _large));
-            v.ImageScaling = ToolStripItemImageScaling.None;
+            v.ImageScaling = large ? ToolStripItemImageScaling.None : ToolStripItemImageScaling.SizeToFit;
             if (large && _large != null)
             {
                 v.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText;
@@ -434,7 +434,7 @@ namespace C1.Win.C1Ribbon
         public VisualStyle VisualStyle
         {
             get => _style;
-            set { if (_style == value) return; _style = value; ApplyStyle(); VisualStyleChanged?.Invoke(this, EventArgs.Empty); }
+            set { if (_style == value) return; _style = value; ApplyStyle(); ItemsChanged(); VisualStyleChanged?.Invoke(this, EventArgs.Empty); }
         }
 
         void ApplyStyle()
@@ -524,16 +524,24 @@ namespace C1.Win.C1Ribbon
 
         FlowLayoutPanel BuildBody(RibbonTab tab)
         {
-            var body = new FlowLayoutPanel { Dock = DockStyle.Fill, WrapContents = false, AutoScroll = true, Visible = false, Enabled = tab.Enabled, Padding = new Padding(2) };
+            var body = new FlowLayoutPanel { Dock = DockStyle.Fill, WrapContents = false, AutoScroll = true, Visible = false, Enabled = tab.Enabled, Padding = new Padding(2), BackColor = BackColor };
             foreach (var g in tab.Groups)
             {
-                var strip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.None, AutoSize = true, RenderMode = ToolStripRenderMode.System, BackColor = Color.Transparent, CanOverflow = false, Location = new Point(3, 16) };
+                var strip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.None, AutoSize = false, RenderMode = ToolStripRenderMode.System, BackColor = BackColor, ForeColor = RibbonColors.Fore(_style), CanOverflow = false, Location = new Point(3, 16), ImageScalingSize = new Size(32, 32) };
+                int w = 0, h = 0;
                 foreach (var i in g.Items)
-                    foreach (var v in i.CreateViews(false, true)) strip.Items.Add(v);
-                var box = new GroupBox { Text = g.Text, Enabled = g.Enabled, Visible = g.Visible, Margin = new Padding(1, 0, 1, 0) };
+                    foreach (var v in i.CreateViews(false, true))
+                    {
+                        strip.Items.Add(v);
+                        if (!i.Visible) continue;
+                        var ps = v.GetPreferredSize(Size.Empty);
+                        w += ps.Width + v.Margin.Horizontal;
+                        h = Math.Max(h, ps.Height + v.Margin.Vertical);
+                    }
+                strip.Size = new Size(w + 6, Math.Max(h, 24) + 4);
+                var box = new GroupBox { Text = g.Text, Enabled = g.Enabled, Visible = g.Visible, Margin = new Padding(1, 0, 1, 0), ForeColor = RibbonColors.Fore(_style) };
                 box.Controls.Add(strip);
-                var sz = strip.PreferredSize;
-                box.Size = new Size(Math.Max(sz.Width + 6, TextRenderer.MeasureText(g.Text ?? "", box.Font).Width + 12), sz.Height + 22);
+                box.Size = new Size(Math.Max(strip.Width + 6, TextRenderer.MeasureText(g.Text ?? "", box.Font).Width + 16), strip.Height + 22);
                 g.Box = box;
                 body.Controls.Add(box);
             }

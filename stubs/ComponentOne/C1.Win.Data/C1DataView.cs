@@ -115,8 +115,13 @@ namespace C1.Data
             DataTable t = dataSet.GetTable(name);
             if (Table != t)
             {
-                base.RowFilter = "";
-                base.Sort = "";
+                if (Table != null)
+                {
+                    // the old table's filter and sort may name fields the new one lacks
+                    applying = true;
+                    try { base.RowFilter = ""; } finally { applying = false; }
+                    base.Sort = "";
+                }
                 Table = t;
             }
             ApplyPending();

@@ -84,6 +84,7 @@ namespace C1.Win.C1FlexGrid
 
         public bool AllowEditing { get; set; } = true;
         private bool allowAddNew;
+        private Row templateRow;
         /// <summary>Unbound grids then keep an empty row at the end; typing in it makes it a row and adds another.</summary>
         public bool AllowAddNew { get => allowAddNew; set { allowAddNew = value; RowsChanged(); } }
         public bool AllowDelete { get; set; }
@@ -235,18 +236,23 @@ namespace C1.Win.C1FlexGrid
         internal void Changed()
         {
             if (!redraw || initializing || !IsHandleCreated || InvokeRequired) return;
-            UpdateScrollBars();
-            Invalidate();
+            Invalidate();   // scroll bars are laid out when painting
         }
 
         internal void RowsChanged()
         {
             if (rows != null && boundList == null)
             {
-                var templ = rows.list.FindIndex(x => x.isNewRow);
-                if (allowAddNew && templ < 0 && rows.list.Count >= rows.Fixed) rows.list.Add(new Row(this) { isNewRow = true });
-                else if (!allowAddNew && templ >= 0) rows.list.RemoveAt(templ);
-                else if (templ >= 0 && templ != rows.list.Count - 1) { var t = rows.list[templ]; rows.list.RemoveAt(templ); rows.list.Add(t); }
+                if (allowAddNew)
+                {
+                    if (templateRow == null || rows.list.Count == 0 || rows.list[rows.list.Count - 1] != templateRow)
+                    {
+                        if (templateRow != null) rows.list.Remove(templateRow);
+                        templateRow = new Row(this) { isNewRow = true };
+                        rows.list.Add(templateRow);
+                    }
+                }
+                else if (templateRow != null) { rows.list.Remove(templateRow); templateRow = null; }
             }
             if (row >= rows.Count) row = rows.Count - 1;
             if (rowSel >= rows.Count) rowSel = rows.Count - 1;
@@ -519,8 +525,10 @@ namespace C1.Win.C1FlexGrid
         {
             if (boundList == null)
             {
+                bool wasBound = rows.list.Any(r => r.dataItem != null);
                 foreach (var c in cols.list) c.boundProp = null;
                 foreach (var r in rows.list) r.dataItem = null;
+                if (wasBound) rows.Count = rows.Fixed;
                 Changed();
                 return;
             }
@@ -733,24 +741,36 @@ namespace C1.Win.C1FlexGrid
             if (bottom <= top) return;
             bool desc = (order & SortFlags.Descending) != 0;
             bool ignoreCase = (order & SortFlags.IgnoreCase) != 0;
-            var part = rows.list.GetRange(top, bottom - top + 1);
             var colsToSort = Enumerable.Range(range.LeftCol, range.RightCol - range.LeftCol + 1).Select(c => cols[c]).ToList();
-            var keyed = part.Select((r, i) => (r, i)).ToList();
+            // node rows (totals, outline) stay in place: the rows between them are sorted
+            int segStart = top;
+            for (int r = top; r <= bottom + 1; r++)
+            {
+                if (r <= bottom && !rows[r].isNode) continue;
+                SortSegment(segStart, r - 1, colsToSort, order, desc, ignoreCase);
+                segStart = r + 1;
+            }
+            sortCol = range.LeftCol; sortOrder = desc ? SortFlags.Descending : SortFlags.Ascending;
+            RowsChanged();
+        }
+
+        private void SortSegment(int top, int bottom, List<Column> colsToSort, SortFlags order, bool desc, bool ignoreCase)
+        {
+            if (bottom <= top) return;
+            bool displayed = (order & SortFlags.AsDisplayed) != 0;
+            var keyed = rows.list.GetRange(top, bottom - top + 1)
+                .Select((r, i) => (r, i, keys: colsToSort.Select(c => displayed ? (object)GetDataDisplay(top + i, cols.IndexOf(c)) : (r.data.TryGetValue(c, out var v) ? v : null)).ToArray()))
+                .ToList();
             keyed.Sort((a, b) =>
             {
-                foreach (var c in colsToSort)
+                for (int k = 0; k < colsToSort.Count; k++)
                 {
-                    int ci = cols.IndexOf(c);
-                    object va = (order & SortFlags.AsDisplayed) != 0 ? GetDataDisplay(rows.IndexOf(a.r), ci) : (a.r.data.TryGetValue(c, out var x) ? x : null);
-                    object vb = (order & SortFlags.AsDisplayed) != 0 ? GetDataDisplay(rows.IndexOf(b.r), ci) : (b.r.data.TryGetValue(c, out var y) ? y : null);
-                    int k = CompareValues(va, vb, ignoreCase);
-                    if (k != 0) return desc ? -k : k;
+                    int cmp = CompareValues(a.keys[k], b.keys[k], ignoreCase);
+                    if (cmp != 0) return desc ? -cmp : cmp;
                 }
                 return a.i.CompareTo(b.i);
             });
             for (int i = 0; i < keyed.Count; i++) rows.list[top + i] = keyed[i].r;
-            sortCol = range.LeftCol; sortOrder = desc ? SortFlags.Descending : SortFlags.Ascending;
-            RowsChanged();
         }
 
         private void SortBound(SortFlags order, int c1, int c2)
@@ -1151,6 +1171,12 @@ namespace C1.Win.C1FlexGrid
                             }
                             g.SetClip(clip);
                             DrawCell(g, r, c, rect);
+                            if (r == row && c == col && FocusRect != FocusRectEnum.None && ContainsFocus && editor == null)
+                            {
+                                var fr = Rectangle.FromLTRB(rect.Left, rect.Top, rect.Right - 1, rect.Bottom - 1);
+                                if (FocusRect == FocusRectEnum.Light) ControlPaint.DrawFocusRectangle(g, fr);
+                                else using (var pen = new Pen(Color.Black, FocusRect == FocusRectEnum.Heavy ? 2 : 1)) g.DrawRectangle(pen, fr.X + 1, fr.Y + 1, fr.Width - 2, fr.Height - 2);
+                            }
                             g.ResetClip();
                         }
                     }
@@ -1456,6 +1482,7 @@ namespace C1.Win.C1FlexGrid
                 {
                     if (text.Length == 0) { cancel = true; goto close; }
                     rows[r].isNewRow = false;
+                    templateRow = null;
                     RowsChanged();
                     RaiseAfterAddRow(r);
                 }
@@ -1503,7 +1530,7 @@ namespace C1.Win.C1FlexGrid
                 case Keys.Up: case Keys.Down: case Keys.Left: case Keys.Right:
                 case Keys.PageUp: case Keys.PageDown: case Keys.Home: case Keys.End:
                     return true;
-                case Keys.Enter: return KeyActionEnter != KeyActionEnum.None || true;
+                case Keys.Enter: return true;   // the program handles Enter in KeyDown even with KeyActionEnter None
                 case Keys.Tab: return KeyActionTab != KeyActionEnum.None;
             }
             return base.IsInputKey(keyData);
@@ -1578,7 +1605,18 @@ namespace C1.Win.C1FlexGrid
                 case Keys.Tab: if (KeyActionTab != KeyActionEnum.None) { MoveAcross(e.Shift ? -1 : 1); e.Handled = true; } break;
                 case Keys.F2: StartEditing(row, col); e.Handled = true; break;
                 case Keys.Delete:
-                    if (AllowDelete && boundList == null && row >= rows.Fixed)
+                    if (AllowDelete && boundList is IBindingList bl && bl.AllowRemove && row >= rows.Fixed)
+                    {
+                        int top = Math.Min(row, rowSel), bottom = Math.Max(row, rowSel);
+                        var items = Enumerable.Range(top, bottom - top + 1).Select(r => rows[r].dataItem).Where(i => i != null).ToList();
+                        foreach (var item in items)
+                        {
+                            if (item is DataRowView drv) drv.Delete(); else bl.Remove(item);
+                            AfterDeleteRow?.Invoke(this, new RowColEventArgs(top, -1));
+                        }
+                        e.Handled = true;
+                    }
+                    else if (AllowDelete && boundList == null && row >= rows.Fixed)
                     {
                         int top = Math.Min(row, rowSel), bottom = Math.Max(row, rowSel);
                         for (int r = bottom; r >= top; r--)

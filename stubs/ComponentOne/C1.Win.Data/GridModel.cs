@@ -306,6 +306,7 @@ namespace C1.Win.C1FlexGrid
                 {
                     int semi = body.IndexOf(';', j);
                     value = (semi < 0 ? body.Substring(j) : body.Substring(j, semi - j)).Trim();
+                    if (value.Length >= 2 && value[0] == '\'' && value[value.Length - 1] == '\'') value = value.Substring(1, value.Length - 2);
                     j = semi < 0 ? body.Length : semi + 1;
                 }
                 yield return new KeyValuePair<string, string>(key, value);

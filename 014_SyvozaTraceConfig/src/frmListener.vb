@@ -8,8 +8,9 @@ Public Class frmListener
     Private Delegate Sub UpdateUIHandler(ByVal message As String, ByVal procId As Integer)
     Private Sub UpdateUIProc(ByVal message As String, ByVal procId As Integer)
         ' InStr gives the 1-based position of the name in the list, or zero when absent, so any
-        ' name that is a substring of the list passes. "<exited>" never does.
-        If Not filterProcess OrElse InStr("Detail,Caisse,Admin,Import,Etiq", Me.GetProcessName(procId)) Then
+        ' name that is a substring of the list passes, whatever its case (detail.exe runs as
+        ' "detail"). "<exited>" never does.
+        If Not filterProcess OrElse InStr(1, "Detail,Caisse,Admin,Import,Etiq", Me.GetProcessName(procId), CompareMethod.Text) Then
             ' Static keeps a lone space across calls and prefixes it to the next message, so " "
             ' then "OK" appends " OK".
             Static buf As String = ""
@@ -31,7 +32,15 @@ Public Class frmListener
 
         ' The sending process may exit before this lookup, and GetProcessById then throws.
         Try
-            Return Process.GetProcessById(pid).ProcessName
+            Dim name As String = Process.GetProcessById(pid).ProcessName
+            ' Under Mono another program shows as the runtime ("mono-sgen"): its name is that of
+            ' the .exe on its command line.
+            If name.StartsWith("mono") AndAlso IO.File.Exists("/proc/" & pid & "/cmdline") Then
+                For Each arg As String In IO.File.ReadAllText("/proc/" & pid & "/cmdline").Split(ChrW(0))
+                    If arg.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then Return IO.Path.GetFileNameWithoutExtension(arg)
+                Next
+            End If
+            Return name
         Catch
             Return "<exited>"
         End Try

@@ -109,8 +109,27 @@ public sealed partial class Session : IDisposable
     readonly HashSet<string> attached = new(StringComparer.OrdinalIgnoreCase);
     int tableVarSeq;
 
+    static readonly ConcurrentDictionary<Session, byte> sessions = new();
+    volatile bool stale;
+    public Session() { sessions[this] = 0; }
+
+    /// <summary>After a RESTORE or DROP of a database, the other sessions on it reopen its file at their next request.</summary>
+    public static void Invalidate(string db, Session except)
+    {
+        foreach (var x in sessions.Keys) if (x != except && x.Database.Equals(db, StringComparison.OrdinalIgnoreCase)) x.stale = true;
+    }
+
+    void Refresh()
+    {
+        if (Conn == null) { Use("master"); return; }
+        if (!stale) return;
+        stale = false; TranCount = 0;
+        Use(Databases.Exists(Database) ? Database : "master");
+    }
+
     public void Dispose()
     {
+        sessions.TryRemove(this, out _);
         try { if (TranCount > 0) Raw("ROLLBACK"); } catch { }
         Conn?.Dispose(); Conn = null;
     }
@@ -406,7 +425,7 @@ public sealed partial class Session : IDisposable
     // ------------------------------------------------------------------ entry points
     public void ExecuteBatch(string sql, TdsWriter w)
     {
-        if (Conn == null) Use("master");
+        Refresh();
         var f = new Frame(this, 0);
         var script = Parse(sql, out var errors);
         if (errors.Count > 0)
@@ -429,7 +448,7 @@ public sealed partial class Session : IDisposable
 
     public void ExecuteRpc(string name, List<RpcParam> ps, TdsWriter w)
     {
-        if (Conn == null) Use("master");
+        Refresh();
         string lname = name.ToLowerInvariant();
         int status = 0; bool error = false;
         var args = ps.Select(p => new Arg { Name = p.Name, Value = p.Value, Type = SqlType.Make(p.Type.SqlName), Output = p.Output }).ToList();
@@ -445,6 +464,8 @@ public sealed partial class Session : IDisposable
             var p = ps[i];
             if (!p.Output) continue;
             var t = p.Type;
+            var decl = args[i].Declared;
+            if (decl != null && decl.Kind != TypeKind.Unknown && decl.Kind != TypeKind.String && decl.Kind != TypeKind.Binary) t = decl.ToTds();
             if (!t.Plp && (t.Code == 0xA7 || t.Code == 0xE7 || t.Code == 0xA5 || t.Code == 0xAF || t.Code == 0xEF || t.Code == 0xAD)) t.Size = 8000;
             w.U8(0xAC); w.U16(i); w.BVarchar(p.Name); w.U8(0x01); w.I32(0); w.U16(0x0009);
             w.TypeInfo(t);
@@ -455,7 +476,7 @@ public sealed partial class Session : IDisposable
         w.Done(0xFE, error ? 0x02 : 0, 0xE0, 0);
     }
 
-    public sealed class Arg { public string Name; public object Value; public SqlType Type; public bool Output; }
+    public sealed class Arg { public string Name; public object Value; public SqlType Type; public bool Output; public SqlType Declared; }
 
     /// <summary>Runs a stored procedure (the program's own or a system one); output values go back into args.</summary>
     int CallProcedure(string name, List<Arg> args, Frame caller, TdsWriter w)
@@ -503,7 +524,7 @@ public sealed partial class Session : IDisposable
             ExecList(pb.StatementList?.Statements ?? new List<TSqlStatement>(), f, w);
         }
         finally { NoCount = savedNoCount; DropFrameObjects(f); }
-        foreach (var (a, v) in bound) a.Value = ToWire(f.Vars[v].Value, f.Vars[v].Type);
+        foreach (var (a, v) in bound) { a.Value = ToWire(f.Vars[v].Value, f.Vars[v].Type); a.Declared = f.Vars[v].Type; }
         return f.ReturnValue == null ? 0 : (int)Conv.ToLong(f.ReturnValue);
     }
 
@@ -554,7 +575,7 @@ public sealed partial class Session : IDisposable
                     bool savedNoCount = NoCount;
                     try { foreach (var b in script.Batches) ExecList(b.Statements, f, w); }
                     finally { NoCount = savedNoCount; DropFrameObjects(f); }
-                    foreach (var (a, v) in bound) a.Value = ToWire(f.Vars[v].Value, f.Vars[v].Type);
+                    foreach (var (a, v) in bound) { a.Value = ToWire(f.Vars[v].Value, f.Vars[v].Type); a.Declared = f.Vars[v].Type; }
                     return 0;
                 }
             case "sp_addlogin": AddLogin(Conv.ToStr(A(0))); return 0;
@@ -654,7 +675,7 @@ public sealed partial class Session : IDisposable
     {
         if (TranCount == 0)
         {
-            Raw("BEGIN");
+            Raw("BEGIN IMMEDIATE");
             tranId = Interlocked.Increment(ref globalTran);
             w?.EnvChangeBytes(8, Descriptor(), null);
         }
@@ -823,8 +844,7 @@ public sealed partial class Session : IDisposable
         while (q is QueryParenthesisExpression p) q = p.QueryExpression;
         if (q is BinaryQueryExpression b) return Hints(b.FirstQueryExpression, tr);
         if (q is not QuerySpecification spec || spec.SelectElements.Any(e => e is SelectSetVariable)) return null;
-        return HintsOf(spec, tr);
+        return tr.SelectHints(spec);
     }
 
-    List<(string, SqlType)> HintsOf(QuerySpecification spec, Translator tr) => tr.SelectHints(spec);
 }

@@ -80,7 +80,7 @@ public static class Functions
             case "isnumeric": case "isdate": case "concat": case "eomonth": case "datefromparts": case "format": case "checksum": case "binary_checksum":
             case "quotename": case "serverproperty": case "col_length": case "datalength": case "patindex": case "databasepropertyex": case "concat_ws":
             case "user_id": case "suser_id": case "suser_sid": case "schema_id": case "schema_name": case "type_name": case "newsequentialid":
-            case "objectproperty": case "columnproperty": case "indexproperty": case "left": case "right": case "choose": case "iif_":
+            case "objectproperty": case "columnproperty": case "indexproperty": case "left": case "right": case "choose":
                 return "tsql_" + name + "(" + All() + ")";
         }
         return name + "(" + All() + ")" + over;
@@ -375,7 +375,9 @@ public static class Functions
                         if (t.Name == "decimal" || t.Name == "money" || t.Name == "smallmoney") d = Math.Round(d, Math.Min(t.Scale, 28), MidpointRounding.AwayFromZero);
                         return d == decimal.Truncate(d) && Math.Abs(d) < long.MaxValue ? (object)(double)d : (double)d;
                     }
-                case TypeKind.Float: return Conv.ToDouble(v);
+                case TypeKind.Float:
+                    if (v is string fs && !double.TryParse(fs.Trim(), NumberStyles.Float, Inv, out _) && Conv.TryParseDate(fs, out var fd)) return (fd - new DateTime(1900, 1, 1)).TotalDays;
+                    return Conv.ToDouble(v);
                 case TypeKind.Date:
                     {
                         DateTime d;
@@ -497,6 +499,8 @@ public static class SystemViews
                     var users = s.Users();
                     return string.Join(" UNION ALL ", users.Select((u, i) => $"SELECT {V(u)} AS name, {i + 1} AS principal_id, {i + 1} AS uid, 'S' AS type, 'SQL_USER' AS type_desc, 0 AS sid, 1 AS hasdbaccess, 0 AS issqlrole, 1 AS issqluser"));
                 }
+            case "allocation_units": case "partitions": case "dm_db_partition_stats":
+                return "SELECT p.page_count AS used_pages, p.page_count AS total_pages, p.page_count AS data_pages, p.page_count AS used_page_count, p.page_count AS reserved_page_count, 1 AS type, 'IN_ROW_DATA' AS type_desc, 0 AS rows, 0 AS row_count, 0 AS object_id FROM pragma_page_count() p";
             case "database_role_members": return "SELECT 0 AS role_principal_id, 0 AS member_principal_id LIMIT 0";
             case "is.tables": return $"SELECT {V(s.Database)} AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name AS TABLE_NAME, CASE type WHEN 'table' THEN 'BASE TABLE' ELSE 'VIEW' END AS TABLE_TYPE FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite_%' AND name NOT LIKE '\\_\\_%' ESCAPE '\\'";
             case "is.columns": return $"SELECT {V(s.Database)} AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, o.name AS TABLE_NAME, p.name AS COLUMN_NAME, p.cid + 1 AS ORDINAL_POSITION, p.dflt_value AS COLUMN_DEFAULT, CASE p.\"notnull\" WHEN 1 THEN 'NO' ELSE 'YES' END AS IS_NULLABLE, tsql_typename(p.type) AS DATA_TYPE, NULL AS CHARACTER_MAXIMUM_LENGTH, NULL AS NUMERIC_PRECISION, NULL AS NUMERIC_SCALE FROM ({userObjects}) o, pragma_table_info(o.name) p";

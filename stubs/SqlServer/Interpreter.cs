@@ -268,6 +268,7 @@ public sealed partial class Session
                     if (db.Value.Equals(Database, StringComparison.OrdinalIgnoreCase)) throw new SqlError(3702, $"Cannot drop database \"{db.Value}\" because it is currently in use.");
                     if (!Databases.Exists(db.Value)) { if (dd.IsIfExists) continue; throw new SqlError(3701, $"Cannot drop the database '{db.Value}', because it does not exist or you do not have permission."); }
                     Databases.Drop(db.Value);
+                    Invalidate(db.Value, this);
                 }
                 Ok(); return Flow.Normal;
             case UseStatement us:
@@ -575,6 +576,7 @@ public sealed partial class Session
         var start = DateTime.Now;
         try { var dir = Path.GetDirectoryName(file); if (!string.IsNullOrEmpty(dir)) Directory.CreateDirectory(dir); } catch { }
         if (File.Exists(file)) File.Delete(file);
+        Progress(bd.Options, w, "BACKUP");
         using (var c = Databases.Open(db)) using (var cmd = c.CreateCommand()) { cmd.CommandText = "VACUUM INTO @f"; cmd.Parameters.AddWithValue("@f", file); cmd.ExecuteNonQuery(); }
         using (var c = Databases.Open("msdb"))
         using (var cmd = c.CreateCommand())
@@ -587,6 +589,20 @@ public sealed partial class Session
         }
         if (capture == null) w?.Message(false, 3014, 1, 0, $"BACKUP DATABASE successfully processed.", "", 1);
         Ok();
+    }
+
+    /// <summary>With STATS = n: the "n percent processed." messages (3211) SQL Server sends during BACKUP/RESTORE.</summary>
+    void Progress(System.Collections.IEnumerable options, TdsWriter w, string what)
+    {
+        if (options == null || w == null || capture != null) return;
+        foreach (var o in options)
+        {
+            var kind = o.GetType().GetProperty("OptionKind")?.GetValue(o)?.ToString();
+            if (kind != "Stats") continue;
+            int step = 10;
+            if (o.GetType().GetProperty("Value")?.GetValue(o) is ScalarExpression v) { try { step = Math.Max(1, (int)Conv.ToLong(Eval(v, new Frame(this, 0)))); } catch { } }
+            for (int p = step; p <= 100; p += step) w.Message(false, 3211, 1, 0, $"{p} percent processed.", "", 1);
+        }
     }
 
     void Restore(RestoreStatement rs, Frame f, TdsWriter w)
@@ -618,8 +634,10 @@ public sealed partial class Session
         string file = DiskOf(rs.Devices, f).Replace('\\', '/');
         if (!File.Exists(file)) throw new SqlError(3201, $"Cannot open backup device '{file}'. Operating system error 2(The system cannot find the file specified.).");
         if (db.Equals(Database, StringComparison.OrdinalIgnoreCase)) throw new SqlError(3101, "Exclusive access could not be obtained because the database is in use.");
+        Progress(rs.Options, w, "RESTORE");
         Databases.Drop(db);
         File.Copy(file, Path.Combine(Databases.Dir, db + ".db"), true);
+        Invalidate(db, this);
         using (var c = Databases.Open("msdb")) using (var cmd = c.CreateCommand())
         {
             cmd.CommandText = "INSERT INTO restorehistory (restore_date, destination_database_name) VALUES (@d, @n)";

@@ -543,12 +543,14 @@ public sealed class TdsConnection
     {
         var r = new TdsReader(d); r.SkipAllHeaders();
         int req = r.U16();
+        // the client writes the transaction name length as a byte count
+        string Name() { if (r.Eof) return ""; int n = r.U8(); return Encoding.Unicode.GetString(r.Take(Math.Min(n, d.Length - r.Pos))); }
         switch (req)
         {
             case 5: session.TmBegin(w); break;
-            case 7: { string name = r.Eof ? "" : r.BVarchar(); int flags = r.Eof ? 0 : r.U8(); session.TmCommit(w); if ((flags & 1) != 0) session.TmBegin(w); break; }
-            case 8: { string name = r.Eof ? "" : r.BVarchar(); int flags = r.Eof ? 0 : r.U8(); session.TmRollback(w, name); if ((flags & 1) != 0) session.TmBegin(w); break; }
-            case 9: { string name = r.BVarchar(); session.TmSave(name); break; }
+            case 7: { string name = Name(); int flags = r.Eof ? 0 : r.U8(); session.TmCommit(w); if ((flags & 1) != 0) session.TmBegin(w); break; }
+            case 8: { string name = Name(); int flags = r.Eof ? 0 : r.U8(); session.TmRollback(w, name); if ((flags & 1) != 0) session.TmBegin(w); break; }
+            case 9: { string name = Name(); session.TmSave(name); break; }
             default: break;
         }
         w.Done(0xFD, 0, 0, 0);

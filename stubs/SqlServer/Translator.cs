@@ -30,6 +30,16 @@ public sealed class Translator
             case VariableTableReference vt: return "\"" + frame.TableVariable(vt.Variable.Name) + "\"" + Alias(vt.Alias);
             case SchemaObjectFunctionTableReference ft: return FunctionTable(ft);
             case ColumnReferenceExpression c: return Column(c);
+            case QualifiedJoin qj:
+                {
+                    string kind = qj.QualifiedJoinType switch { QualifiedJoinType.LeftOuter => " LEFT JOIN ", QualifiedJoinType.RightOuter => " RIGHT JOIN ", QualifiedJoinType.FullOuter => " FULL JOIN ", _ => " INNER JOIN " };
+                    string right = qj.SecondTableReference is JoinTableReference ? "(" + Render(qj.SecondTableReference) + ")" : Render(qj.SecondTableReference);
+                    return Render(qj.FirstTableReference) + kind + right + " ON " + Render(qj.SearchCondition);
+                }
+            case UnqualifiedJoin uj:
+                if (uj.UnqualifiedJoinType != UnqualifiedJoinType.CrossJoin) throw new SqlError(102, "CROSS/OUTER APPLY is not supported by the SQL Server stand-in.");
+                return Render(uj.FirstTableReference) + " CROSS JOIN " + (uj.SecondTableReference is JoinTableReference ? "(" + Render(uj.SecondTableReference) + ")" : Render(uj.SecondTableReference));
+            case JoinParenthesisTableReference jpt: return "(" + Render(jpt.Join) + ")";
             case SelectScalarExpression sse: return Render(sse.Expression) + (sse.ColumnName != null ? " AS " + Q(sse.ColumnName.Value) : "");
             case SelectSetVariable ssv: return ssv.AssignmentKind == AssignmentKind.Equals ? Render(ssv.Expression) : AssignExpr(ssv.Variable, ssv.AssignmentKind, ssv.Expression);
             case QuerySpecification qs: return Query(qs);
@@ -49,6 +59,15 @@ public sealed class Translator
             case IIfCall iif: return "(CASE WHEN " + Render(iif.Predicate) + " THEN " + Render(iif.ThenExpression) + " ELSE " + Render(iif.ElseExpression) + " END)";
             case BinaryExpression be: return Binary(be);
             case BooleanComparisonExpression bc: return Comparison(bc);
+            case ExistsPredicate ep: return "EXISTS (" + Render(ep.Subquery.QueryExpression) + ")";
+            case ScalarSubquery sq: return "(" + Render(sq.QueryExpression) + ")";
+            case InPredicate ip:
+                return "(" + Render(ip.Expression) + (ip.NotDefined ? " NOT IN (" : " IN (") +
+                    (ip.Subquery != null ? Render(ip.Subquery.QueryExpression) : string.Join(", ", ip.Values.Select(v => Infer(ip.Expression)?.Kind == TypeKind.Date ? "tsql_dt(" + Render(v) + ")" : Render(v)))) + "))";
+            case BooleanIsNullExpression isn: return "(" + Render(isn.Expression) + (isn.IsNot ? " IS NOT NULL)" : " IS NULL)");
+            case BooleanNotExpression bn: return "(NOT " + Render(bn.Expression) + ")";
+            case BooleanParenthesisExpression bp: return "(" + Render(bp.Expression) + ")";
+            case BooleanBinaryExpression bb: return "(" + Render(bb.FirstExpression) + (bb.BinaryExpressionType == BooleanBinaryExpressionType.And ? " AND " : " OR ") + Render(bb.SecondExpression) + ")";
             case BooleanTernaryExpression bt when Infer(bt.FirstExpression)?.Kind == TypeKind.Date:
                 return "(" + Render(bt.FirstExpression) + (bt.TernaryExpressionType == BooleanTernaryExpressionType.NotBetween ? " NOT" : "") + " BETWEEN tsql_dt(" + Render(bt.SecondExpression) + ") AND tsql_dt(" + Render(bt.ThirdExpression) + "))";
             case BinaryLiteral bl: return "X'" + bl.Value.Substring(2) + (bl.Value.Length % 2 == 1 ? "0" : "") + "'";
@@ -94,6 +113,7 @@ public sealed class Translator
             {
                 sb.Append(Render(kids[k])); i = kids[k].LastTokenIndex + 1; k++; continue;
             }
+            if (tokens[i].TokenType == TSqlTokenType.Exists && k < kids.Count && kids[k] is ExistsPredicate) { i++; continue; }
             sb.Append(Token(tokens[i])); i++;
         }
         return sb.ToString();

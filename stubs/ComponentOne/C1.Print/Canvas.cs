@@ -50,8 +50,16 @@ namespace C1.C1Preview
         {
             if (string.IsNullOrEmpty(s)) return 0;
             s = s.Replace('\u0001', '9').Replace('\u0002', '9');
-            lock (Lock) return Measure.MeasureString(s, Scaled(f), PointF.Empty, Format).Width;
+            lock (Lock)
+            {
+                var key = (f, s);
+                if (Widths.TryGetValue(key, out var w)) return w;
+                if (Widths.Count > 100000) Widths.Clear();
+                return Widths[key] = Measure.MeasureString(s, Scaled(f), PointF.Empty, Format).Width;
+            }
         }
+
+        private static readonly Dictionary<(Font, string), double> Widths = new Dictionary<(Font, string), double>();
 
         private static readonly Dictionary<Font, Font> ScaledFonts = new Dictionary<Font, Font>();
 

@@ -102,6 +102,18 @@ namespace C1.C1Preview
                     cur = moved;
                     var head = (cur.FirstOrDefault() ?? b).Repeat;
                     if (head != null) cur.InsertRange(0, head);
+                    // bands kept together that do not fit on a whole page are cut where the page is full
+                    while (Sum(cur) > avail && cur.Count > 1)
+                    {
+                        double acc = 0;
+                        int m = 0;
+                        while (m < cur.Count && acc + cur[m].H <= avail) acc += cur[m++].H;
+                        m = Math.Max(1, m);
+                        var rest = cur.Skip(m).SkipWhile(x => x.Spacer).ToList();
+                        NewPage(cur.Take(m).ToList());
+                        if (rest.Count > 0 && rest[0].Repeat != null) rest.InsertRange(0, rest[0].Repeat);
+                        cur = rest;
+                    }
                     y = Sum(cur);
                 }
                 if (b.Spacer && continued && cur.Count == 0) continue;

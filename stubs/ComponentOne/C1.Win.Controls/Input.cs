@@ -371,7 +371,7 @@ namespace C1.Win.C1Input
         public void EndInit() { ShowValue(); }
     }
 
-    /// <summary>A numeric text box: a C1TextBox whose DataType is a number (Decimal unless told).</summary>
+    /// <summary>A numeric text box: a C1TextBox whose DataType is a number (Decimal unless told), 0 at first.</summary>
     public class C1NumericEdit : C1TextBox
     {
         public C1NumericEdit()
@@ -379,6 +379,7 @@ namespace C1.Win.C1Input
             DataType = typeof(decimal);
             FormatType = FormatTypeEnum.DefaultFormat;
             TextAlign = HorizontalAlignment.Right;
+            Value = 0m;
         }
     }
 
@@ -425,7 +426,7 @@ namespace C1.Win.C1Input
             get => base.Value;
             set
             {
-                if (value == null || value is DBNull) return;
+                if (value == null || value is DBNull || (value is string s && s.Trim().Length == 0)) return;
                 DateTime d = Convert.ToDateTime(value);
                 if (d < MinDate) d = MinDate;
                 if (d > MaxDate) d = MaxDate;

@@ -146,6 +146,50 @@ namespace C1.Win.C1List
 
         public int ListCount => Items.Count;
 
+        object _dataSource;
+        IBindingList _bound;
+
+        /// <summary>A list (DataView, DataTable...) whose rows are shown, one column per field.</summary>
+        public object DataSource
+        {
+            get => _dataSource;
+            set
+            {
+                if (_bound != null) _bound.ListChanged -= OnListChanged;
+                _dataSource = value;
+                _bound = ListBindingHelper.GetList(value) as IBindingList;
+                if (_bound != null) _bound.ListChanged += OnListChanged;
+                FillFromSource();
+            }
+        }
+
+        void OnListChanged(object sender, ListChangedEventArgs e)
+        {
+            if (IsHandleCreated) BeginInvoke((Action)FillFromSource); else FillFromSource();
+        }
+
+        void FillFromSource()
+        {
+            Items.Clear();
+            if (_dataSource == null) return;
+            var props = ListBindingHelper.GetListItemProperties(_dataSource);
+            EnsureColumns(props.Count);
+            for (int i = 0; i < props.Count; i++)
+            {
+                Columns[i].DataField = props[i].Name;
+                Columns[i].Caption = props[i].DisplayName;
+                if (i > 0 || _caption.Length == 0) base.Columns[i].Text = props[i].DisplayName;
+            }
+            if (!(ListBindingHelper.GetList(_dataSource) is IEnumerable list)) return;
+            foreach (var row in list)
+            {
+                var item = new ListViewItem(props.Count > 0 ? Convert.ToString(props[0].GetValue(row)) : "");
+                for (int i = 1; i < Columns.Count; i++) item.SubItems.Add(i < props.Count ? Convert.ToString(props[i].GetValue(row)) : "");
+                Items.Add(item);
+                ApplyRowStyle(item.Index);
+            }
+        }
+
         public int SelectedIndex
         {
             get => SelectedIndices.Count > 0 ? SelectedIndices[0] : -1;

@@ -630,18 +630,29 @@ namespace C1.Win.C1Ribbon
 
         public VisualStyle VisualStyleHolder { get; set; } = VisualStyle.Office2007Blue;
 
+        /// <summary>Colour of the form's client area.</summary>
+        public Color BackgroundColor { get => BackColor; set => BackColor = value; }
+
         public VisualStyle VisualStyle
         {
             get => _style;
             set
             {
                 _style = value;
-                foreach (Control c in Controls)
-                {
-                    if (c is C1Ribbon r) r.VisualStyle = value;
-                    else if (c is C1StatusBar s) s.VisualStyle = value;
-                }
+                foreach (Control c in Controls) ApplyStyle(c);
             }
+        }
+
+        void ApplyStyle(Control c)
+        {
+            if (c is C1Ribbon r) r.VisualStyle = _style;
+            else if (c is C1StatusBar s) s.VisualStyle = _style;
+        }
+
+        protected override void OnControlAdded(ControlEventArgs e)
+        {
+            base.OnControlAdded(e);
+            ApplyStyle(e.Control);
         }
     }
 }

@@ -276,7 +276,6 @@ namespace C1.Data
             {
                 cmd.CommandText = sql;
                 cmd.CommandTimeout = 300;
-                if (Environment.GetEnvironmentVariable("C1DATA_TRACE") != null) Console.Error.WriteLine("C1DataSet " + DataSetDef + ": " + sql);
                 using (IDataReader rd = cmd.ExecuteReader())
                 {
                     int n = rd.FieldCount;

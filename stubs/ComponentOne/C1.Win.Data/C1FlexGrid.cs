@@ -42,6 +42,7 @@ namespace C1.Win.C1FlexGrid
         private SortFlags sortOrder = SortFlags.Ascending;
         private Control editor;
         private int editRow = -1, editCol = -1;
+        private string editStartText;
         private int resizeCol = -1, resizeStartX, resizeStartW;
         private ScrollBars scrollBars = ScrollBars.Both;
         private BorderStyleEnum borderStyle = BorderStyleEnum.FixedSingle;
@@ -62,16 +63,16 @@ namespace C1.Win.C1FlexGrid
             hbar.ValueChanged += (s, e) => { scrollX = hbar.Value; Invalidate(); };
             rows.Count = 50;
             cols.Count = 10;
+            row = rowSel = 1; col = colSel = 1;
         }
 
         #region events
-        public event RowColEventHandler AfterEdit, BeforeEdit, StartEdit, LeaveEdit, SetupEditor, AfterAddRow, AfterDeleteRow;
-        public event RowColEventHandler MouseEnterCell, MouseLeaveCell, CellChanged;
+        public event RowColEventHandler AfterEdit, StartEdit, LeaveEdit, AfterAddRow;
+        public event RowColEventHandler MouseEnterCell, MouseLeaveCell;
         public event ValidateEditEventHandler ValidateEdit;
         public event KeyPressEditEventHandler KeyPressEdit;
-        public event KeyEventHandler KeyDownEdit;
-        public event RangeEventHandler BeforeRowColChange, AfterRowColChange, BeforeSelChange, AfterSelChange, BeforeScroll, AfterScroll;
-        public event EventHandler RowColChange, SelChange, EnterCell, LeaveCell, AfterDataRefresh;
+        public event RangeEventHandler BeforeRowColChange, BeforeSelChange, AfterSelChange;
+        public event EventHandler RowColChange, SelChange, EnterCell, LeaveCell;
         public event SortColEventHandler BeforeSort, AfterSort;
         #endregion
 
@@ -103,8 +104,6 @@ namespace C1.Win.C1FlexGrid
         public bool ExtendLastCol { get; set; }
         public bool AutoClipboard { get; set; }
         public bool AutoResize { get; set; } = true;
-        public bool AutoGenerateColumns { get; set; } = true;
-        public string DataMember { get; set; } = "";
         public BorderStyleEnum BorderStyle { get => borderStyle; set { borderStyle = value; Invalidate(); } }
         public ScrollBars ScrollBars { get => scrollBars; set { scrollBars = value; Changed(); } }
 
@@ -254,15 +253,15 @@ namespace C1.Win.C1FlexGrid
                 }
                 else if (templateRow != null) { rows.list.Remove(templateRow); templateRow = null; }
             }
-            if (row >= rows.Count) row = rows.Count - 1;
-            if (rowSel >= rows.Count) rowSel = rows.Count - 1;
+            if (row >= rows.Count) row = rows.Count > rows.Fixed ? rows.Count - 1 : -1;
+            if (rowSel >= rows.Count || row < 0) rowSel = row;
             Changed();
         }
 
         internal void ColsChanged()
         {
-            if (col >= cols.Count) col = cols.Count - 1;
-            if (colSel >= cols.Count) colSel = cols.Count - 1;
+            if (col >= cols.Count) col = cols.Count > cols.Fixed ? cols.Count - 1 : -1;
+            if (colSel >= cols.Count || col < 0) colSel = col;
             Changed();
         }
 
@@ -355,7 +354,6 @@ namespace C1.Win.C1FlexGrid
             object v = GetData(r, c);
             if (v == null) return "";
             Column cl = cols[c];
-            if (cl.DataMap != null && cl.DataMap.Contains(v)) v = cl.DataMap[v];
             if (r >= rows.Fixed)
             {
                 string fmt = CellFormat(r, c);
@@ -375,10 +373,7 @@ namespace C1.Win.C1FlexGrid
             return cols[c].Format;
         }
 
-        public void Clear() { Clear(ClearFlags.Content); }
         public void Clear(ClearFlags flags) { if (rows.Count > 0 && cols.Count > 0) GetCellRange(0, 0, rows.Count - 1, cols.Count - 1).Clear(flags); }
-        public void Clear(ClearFlags flags, int r, int c) { GetCellRange(r, c).Clear(flags); }
-        public void Clear(ClearFlags flags, CellRange rg) { rg.Clear(flags); }
 
         public CellRange GetCellRange(int r, int c) => new CellRange(this, r, c, r, c);
         public CellRange GetCellRange(int r1, int c1, int r2, int c2) => new CellRange(this, r1, c1, r2, c2);
@@ -393,7 +388,6 @@ namespace C1.Win.C1FlexGrid
             Changed();
         }
 
-        public void SetCellStyle(int r, int c, string styleName) => SetCellStyle(r, c, styles[styleName]);
 
         public Image GetCellImage(int r, int c) => rows[r].images != null && rows[r].images.TryGetValue(cols[c], out var i) ? i : null;
 
@@ -458,13 +452,6 @@ namespace C1.Win.C1FlexGrid
             return -1;
         }
 
-        public int FindRow(object value, int rowStart, int col, bool wrap)
-        {
-            for (int r = Math.Max(0, rowStart); r < rows.Count; r++) if (Equals(GetData(r, col), value)) return r;
-            if (wrap) for (int r = 0; r < Math.Min(rowStart, rows.Count); r++) if (Equals(GetData(r, col), value)) return r;
-            return -1;
-        }
-
         /// <summary>The style a cell is drawn with (fixed, node, column, row and cell styles laid over Normal).</summary>
         public CellStyle GetCellStyleDisplay(int r, int c)
         {
@@ -472,9 +459,9 @@ namespace C1.Win.C1FlexGrid
             Column cl = cols[c];
             CellStyle s;
             if (r < rows.Fixed || c < cols.Fixed) s = styles.Fixed;
-            else if (rw.isNewRow) s = styles.NewRow;
-            else if (rw.isNode) s = rw.level < 0 ? styles.GrandTotal : (styles["Subtotal" + Math.Min(rw.level, 5)] ?? styles.Normal);
-            else if (c < cols.Fixed + cols.Frozen && !styles.Frozen.IsEmpty) s = styles.Frozen;
+            else if (rw.isNewRow) s = styles["NewRow"];
+            else if (rw.isNode) s = rw.level < 0 ? styles["GrandTotal"] : (styles["Subtotal" + Math.Min(rw.level, 5)] ?? styles.Normal);
+            else if (c < cols.Fixed + cols.Frozen && !styles["Frozen"].IsEmpty) s = styles["Frozen"];
             else s = styles.Normal;
             if (r >= rows.Fixed && cl.style != null) s = cl.style.Over(s);
             if (rw.style != null) s = rw.style.Over(s);
@@ -532,7 +519,7 @@ namespace C1.Win.C1FlexGrid
                 Changed();
                 return;
             }
-            if (columns && AutoGenerateColumns)
+            if (columns)
             {
                 var props = BoundProperties();
                 var keep = cols.list.Take(cols.Fixed).ToList();
@@ -567,7 +554,6 @@ namespace C1.Win.C1FlexGrid
             if (col < cols.Fixed || col >= cols.Count) col = colSel = cols.Count > cols.Fixed ? cols.Fixed : -1;
             if (rowSel >= rows.Count) rowSel = row;
             if (AutoResize && IsHandleCreated && !InvokeRequired && columns) AutoSizeCols();
-            AfterDataRefresh?.Invoke(this, EventArgs.Empty);
             Changed();
         }
 
@@ -612,8 +598,6 @@ namespace C1.Win.C1FlexGrid
         }
 
         public void Subtotal(AggregateEnum function) { Subtotal(function, 0, -1, -1, -1, null); }
-        public void Subtotal(AggregateEnum function, int groupOn, int totalOn) { Subtotal(function, 0, groupOn, groupOn, totalOn, null); }
-        public void Subtotal(AggregateEnum function, int level, int groupOn, int totalOn) { Subtotal(function, level, groupOn, groupOn, totalOn, null); }
         public void Subtotal(AggregateEnum function, int level, int groupOn, int totalOn, string caption) { Subtotal(function, level, groupOn, groupOn, totalOn, caption); }
 
         /// <summary>
@@ -621,7 +605,7 @@ namespace C1.Win.C1FlexGrid
         /// groupFrom..groupTo are equal, holding the aggregate of column totalOn; groupFrom below 0 makes one group of all rows.
         /// A node row of the same level already at that place is reused. Clear removes every node row.
         /// </summary>
-        public void Subtotal(AggregateEnum function, int level, int groupFrom, int groupTo, int totalOn, string caption)
+        private void Subtotal(AggregateEnum function, int level, int groupFrom, int groupTo, int totalOn, string caption)
         {
             if (function == AggregateEnum.Clear)
             {
@@ -813,10 +797,6 @@ namespace C1.Win.C1FlexGrid
 
         #region sizing
         public void AutoSizeCols() { AutoSizeCols(0, 0, rows.Count - 1, cols.Count - 1, 0, AutoSizeFlags.None); }
-        public void AutoSizeCols(int extraSpace) { AutoSizeCols(0, 0, rows.Count - 1, cols.Count - 1, extraSpace, AutoSizeFlags.None); }
-        public void AutoSizeCol(int c) { AutoSizeCols(0, c, rows.Count - 1, c, 0, AutoSizeFlags.None); }
-        public void AutoSizeCol(int c, int extraSpace) { AutoSizeCols(0, c, rows.Count - 1, c, extraSpace, AutoSizeFlags.None); }
-        public void AutoSizeCols(int col1, int col2, int extraSpace) { AutoSizeCols(0, col1, rows.Count - 1, col2, extraSpace, AutoSizeFlags.None); }
 
         /// <summary>Widens or narrows the columns to the text of their cells in the given rows.</summary>
         public void AutoSizeCols(int row1, int col1, int row2, int col2, int extraSpace, AutoSizeFlags flags)
@@ -839,7 +819,6 @@ namespace C1.Win.C1FlexGrid
                     }
                     w += 6 + extraSpace;
                     if (cols.MinSize > 0) w = Math.Max(w, cols.MinSize);
-                    if (cols.MaxSize > 0) w = Math.Min(w, cols.MaxSize);
                     cols[c].width = Math.Max(w, 8);
                 }
             }
@@ -862,7 +841,6 @@ namespace C1.Win.C1FlexGrid
         }
 
         public void AutoSizeRows() { AutoSizeRows(0, 0, rows.Count - 1, cols.Count - 1, 0, AutoSizeFlags.None); }
-        public void AutoSizeRow(int r) { AutoSizeRows(r, 0, r, cols.Count - 1, 0, AutoSizeFlags.None); }
 
         /// <summary>Makes the rows as high as the lines of their cells.</summary>
         public void AutoSizeRows(int row1, int col1, int row2, int col2, int extraSpace, AutoSizeFlags flags)
@@ -900,10 +878,7 @@ namespace C1.Win.C1FlexGrid
 
         #region selection
         public void Select(int r, int c) { Select(r, c, r, c, true); }
-        public void Select(int r, int c, bool show) { Select(r, c, r, c, show); }
         public void Select(int r1, int c1, int r2, int c2) { Select(r1, c1, r2, c2, true); }
-        public void Select(CellRange rg) { Select(rg.r1, rg.c1, rg.r2, rg.c2, true); }
-        public void Select(CellRange rg, bool show) { Select(rg.r1, rg.c1, rg.r2, rg.c2, show); }
 
         /// <summary>Moves the cursor and selection, raising the change events.</summary>
         public void Select(int r1, int c1, int r2, int c2, bool show)
@@ -914,7 +889,7 @@ namespace C1.Win.C1FlexGrid
             var oldRange = Selection;
             var newRange = new CellRange(this, r1, c1, r2, c2);
             bool cursorMoves = r1 != row || c1 != col;
-            if (editor != null) FinishEditing(false);
+            if (editor != null && !FinishEditing(false)) return;
             if (cursorMoves)
             {
                 var e = new RangeEventArgs(oldRange, newRange);
@@ -929,7 +904,6 @@ namespace C1.Win.C1FlexGrid
             if (cursorMoves)
             {
                 RowColChange?.Invoke(this, EventArgs.Empty);
-                AfterRowColChange?.Invoke(this, new RangeEventArgs(oldRange, Selection));
                 EnterCell?.Invoke(this, EventArgs.Empty);
             }
             SelChange?.Invoke(this, EventArgs.Empty);
@@ -939,7 +913,7 @@ namespace C1.Win.C1FlexGrid
         }
 
         /// <summary>Scrolls so that the cell is in view.</summary>
-        public void ShowCell(int r, int c)
+        private void ShowCell(int r, int c)
         {
             if (!IsHandleCreated || InvokeRequired) return;
             UpdateScrollBars();
@@ -1103,8 +1077,6 @@ namespace C1.Win.C1FlexGrid
             return list;
         }
 
-        public Rectangle GetCellRect(int r, int c) => GetCellRect(r, c, false);
-
         public Rectangle GetCellRect(int r, int c, bool show)
         {
             if (show) ShowCell(r, c);
@@ -1203,7 +1175,7 @@ namespace C1.Win.C1FlexGrid
         /// The block a cell is drawn in: a range of MergedRanges, or, with AllowMerging set on the grid and on the
         /// row (column), the neighbours in that row (column) showing the same text; FixedOnly merges fixed cells only.
         /// </summary>
-        public CellRange GetMergedRange(int r, int c)
+        private CellRange GetMergedRange(int r, int c)
         {
             var single = GetCellRange(r, c);
             if (AllowMerging == AllowMergingEnum.None) return single;
@@ -1392,46 +1364,32 @@ namespace C1.Win.C1FlexGrid
         /// <summary>Opens the editor on a cell (a check box cell is toggled instead); false when refused.</summary>
         public bool StartEditing(int r, int c) => StartEditing(r, c, '\0');
 
-        public bool StartEditing() => StartEditing(row, col);
-
         private bool StartEditing(int r, int c, char first)
         {
             if (editor != null) FinishEditing(false);
             if (!CanEdit(r, c)) return false;
             if (r != row || c != col) Select(r, c);
             if (r != row || c != col) return false;
-            var be = new RowColEventArgs(r, c);
-            BeforeEdit?.Invoke(this, be);
-            if (be.Cancel) return false;
             if (IsBoolCell(r, c) || GetCellCheck(r, c) != CheckEnum.None) { ToggleCheck(r, c); return true; }
             var se = new RowColEventArgs(r, c);
             StartEdit?.Invoke(this, se);
             if (se.Cancel) return false;
             ShowCell(r, c);
-            var rect = GetCellRect(r, c);
+            var rect = GetCellRect(r, c, false);
             var st = GetCellStyleDisplay(r, c);
-            string combo = rows[r].cellStyles != null && rows[r].cellStyles.TryGetValue(cols[c], out var cs) && cs != null && cs.ComboList.Length > 0 ? cs.ComboList : cols[c].ComboList;
-            if (combo.Length > 0)
+            object v = GetData(r, c);
+            editor = new TextBox
             {
-                var cb = new ComboBox { DropDownStyle = combo.StartsWith("|") ? ComboBoxStyle.DropDown : ComboBoxStyle.DropDownList, Font = st.Font };
-                cb.Items.AddRange(combo.Trim('|').Split('|'));
-                cb.Text = GetDataDisplay(r, c);
-                editor = cb;
-            }
-            else
-            {
-                var tb = new TextBox { BorderStyle = System.Windows.Forms.BorderStyle.None, Font = st.Font, BackColor = st.BackColor, ForeColor = st.ForeColor, Multiline = false };
-                object v = GetData(r, c);
-                tb.Text = first != '\0' ? first.ToString() : v is IFormattable f && !(v is DateTime) ? System.Convert.ToString(v, CultureInfo.CurrentCulture) : GetDataDisplay(r, c);
-                editor = tb;
-            }
+                BorderStyle = System.Windows.Forms.BorderStyle.None, Font = st.Font, BackColor = st.BackColor, ForeColor = st.ForeColor,
+                Text = first != '\0' ? first.ToString() : v is IFormattable && !(v is DateTime) ? System.Convert.ToString(v, CultureInfo.CurrentCulture) : GetDataDisplay(r, c)
+            };
             editRow = r; editCol = c;
+            editStartText = first != '\0' ? null : editor.Text;
             editor.Bounds = Rectangle.FromLTRB(rect.Left + 1, rect.Top + 1, rect.Right - 1, rect.Bottom - 1);
             editor.KeyDown += Editor_KeyDown;
             editor.KeyPress += Editor_KeyPress;
             editor.Leave += (s, e) => { if (editor == s) FinishEditing(false); };
             Controls.Add(editor);
-            SetupEditor?.Invoke(this, new RowColEventArgs(r, c));
             editor.Focus();
             if (editor is TextBox t) { if (first != '\0') t.SelectionStart = t.Text.Length; else t.SelectAll(); }
             return true;
@@ -1447,8 +1405,6 @@ namespace C1.Win.C1FlexGrid
 
         private void Editor_KeyDown(object sender, KeyEventArgs e)
         {
-            KeyDownEdit?.Invoke(this, e);
-            if (e.Handled) return;
             switch (e.KeyCode)
             {
                 case Keys.Escape: FinishEditing(true); Focus(); e.Handled = true; break;
@@ -1460,7 +1416,6 @@ namespace C1.Win.C1FlexGrid
                     e.Handled = true; break;
                 case Keys.Up:
                 case Keys.Down:
-                    if (editor is ComboBox) break;
                     if (FinishEditing(false)) { Focus(); MoveRow(e.KeyCode == Keys.Up ? -1 : 1); }
                     e.Handled = true; break;
             }
@@ -1486,7 +1441,8 @@ namespace C1.Win.C1FlexGrid
                     RowsChanged();
                     RaiseAfterAddRow(r);
                 }
-                if (!SetData(r, c, text.Length == 0 ? null : text, true) && r < rows.Count)
+                if (text == editStartText && !(r < rows.Count && rows[r].isNewRow)) { }   // unchanged: the value keeps its type
+                else if (!SetData(r, c, text.Length == 0 ? null : text, true) && r < rows.Count)
                 {
                     System.Media.SystemSounds.Beep.Play();
                     ed.Focus();
@@ -1612,7 +1568,6 @@ namespace C1.Win.C1FlexGrid
                         foreach (var item in items)
                         {
                             if (item is DataRowView drv) drv.Delete(); else bl.Remove(item);
-                            AfterDeleteRow?.Invoke(this, new RowColEventArgs(top, -1));
                         }
                         e.Handled = true;
                     }
@@ -1620,7 +1575,7 @@ namespace C1.Win.C1FlexGrid
                     {
                         int top = Math.Min(row, rowSel), bottom = Math.Max(row, rowSel);
                         for (int r = bottom; r >= top; r--)
-                            if (r < rows.Count && !rows[r].isNewRow) { rows.Remove(r); AfterDeleteRow?.Invoke(this, new RowColEventArgs(r, -1)); }
+                            if (r < rows.Count && !rows[r].isNewRow) rows.Remove(r);
                         row = rowSel = Math.Min(top, rows.Count - 1);
                         Changed();
                         e.Handled = true;
@@ -1688,7 +1643,7 @@ namespace C1.Win.C1FlexGrid
             }
             if (c == tree.Column && rows[r].isNode && (tree.Style & TreeStyleFlags.Symbols) != 0)
             {
-                var rect = GetCellRect(r, c);
+                var rect = GetCellRect(r, c, false);
                 int indent = Math.Max(0, rows[r].level) * tree.Indent + 2;
                 if (e.X >= rect.Left + indent - 2 && e.X <= rect.Left + indent + 12) { rows[r].Node.Collapsed = !rows[r].collapsed; return; }
             }
@@ -1697,7 +1652,7 @@ namespace C1.Win.C1FlexGrid
             if (extend) Select(row, col, r, c, false); else Select(r, c, r, c, false);
             if (row == r && col == c && (IsBoolCell(r, c) || GetCellCheck(r, c) != CheckEnum.None) && CanEdit(r, c))
             {
-                var rect = GetCellRect(r, c);
+                var rect = GetCellRect(r, c, false);
                 bool onBox = IsBoolCell(r, c) || e.X < rect.Left + 20;
                 if (onBox) StartEditing(r, c);
             }
@@ -1748,7 +1703,7 @@ namespace C1.Win.C1FlexGrid
             var (r, c) = HitTest(p);
             mouseRow = r; mouseCol = c;
             base.OnDoubleClick(e);
-            if (ColBorderAt(p) is int b && b >= 0 && r < rows.Fixed) { AutoSizeCol(b); return; }
+            if (ColBorderAt(p) is int b && b >= 0 && r < rows.Fixed) { AutoSizeCols(0, b, rows.Count - 1, b, 0, AutoSizeFlags.None); return; }
             if (editor == null && r >= rows.Fixed && c >= cols.Fixed && r == row && c == col && !IsBoolCell(r, c) && GetCellCheck(r, c) == CheckEnum.None && CanEdit(r, c))
                 StartEditing(r, c);
         }

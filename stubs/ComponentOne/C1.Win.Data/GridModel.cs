@@ -89,7 +89,7 @@ namespace C1.Win.C1FlexGrid
         private Font font;
         private TextAlignEnum? textAlign;
         private ImageAlignEnum? imageAlign;
-        private string format, editMask, comboList;
+        private string format, editMask;
         private bool? wordWrap;
         private Type dataType;
 
@@ -103,7 +103,6 @@ namespace C1.Win.C1FlexGrid
         public ImageAlignEnum ImageAlign { get => imageAlign ?? parent?.ImageAlign ?? ImageAlignEnum.LeftCenter; set { imageAlign = value; grid?.Changed(); } }
         public string Format { get => format ?? parent?.Format ?? ""; set { format = value; grid?.Changed(); } }
         public string EditMask { get => editMask ?? parent?.EditMask ?? ""; set => editMask = value; }
-        public string ComboList { get => comboList ?? parent?.ComboList ?? ""; set => comboList = value; }
         public bool WordWrap { get => wordWrap ?? parent?.WordWrap ?? false; set { wordWrap = value; grid?.Changed(); } }
         public Type DataType { get => dataType ?? parent?.DataType; set => dataType = value; }
 
@@ -112,13 +111,13 @@ namespace C1.Win.C1FlexGrid
         {
             var s = new CellStyle(grid, Name, under);
             s.backColor = backColor; s.foreColor = foreColor; s.font = font; s.textAlign = textAlign; s.imageAlign = imageAlign;
-            s.format = format; s.editMask = editMask; s.comboList = comboList; s.wordWrap = wordWrap; s.dataType = dataType;
+            s.format = format; s.editMask = editMask; s.wordWrap = wordWrap; s.dataType = dataType;
             return s;
         }
 
-        internal bool IsEmpty => backColor == null && foreColor == null && font == null && textAlign == null && imageAlign == null && format == null && wordWrap == null && dataType == null && editMask == null && comboList == null;
+        internal bool IsEmpty => backColor == null && foreColor == null && font == null && textAlign == null && imageAlign == null && format == null && wordWrap == null && dataType == null && editMask == null;
 
-        internal void Clear() { backColor = foreColor = null; font = null; textAlign = null; imageAlign = null; format = editMask = comboList = null; wordWrap = null; dataType = null; }
+        internal void Clear() { backColor = foreColor = null; font = null; textAlign = null; imageAlign = null; format = editMask = null; wordWrap = null; dataType = null; }
 
         /// <summary>"Key:Value;..." of the settings made on this style.</summary>
         public string BuildString()
@@ -208,23 +207,15 @@ namespace C1.Win.C1FlexGrid
         public CellStyle this[string name] => list.FirstOrDefault(s => string.Equals(s.Name, name, StringComparison.OrdinalIgnoreCase));
         public CellStyle this[int index] => list[index];
         public int Count => list.Count;
-        public bool Contains(string name) => this[name] != null;
-        public void Remove(string name) { var s = this[name]; if (s != null && list.IndexOf(s) > 17) list.Remove(s); }
 
         /// <summary>Drops the styles the program added and resets the built-in ones.</summary>
         public void Clear() { Reset(); grid.Changed(); }
 
         public CellStyle Normal => this["Normal"];
-        public CellStyle Alternate => this["Alternate"];
         public CellStyle Fixed => this["Fixed"];
         public CellStyle Highlight => this["Highlight"];
         public CellStyle Focus => this["Focus"];
-        public CellStyle Editor => this["Editor"];
-        public CellStyle Search => this["Search"];
-        public CellStyle Frozen => this["Frozen"];
-        public CellStyle NewRow => this["NewRow"];
         public CellStyle EmptyArea => this["EmptyArea"];
-        public CellStyle GrandTotal => this["GrandTotal"];
 
         /// <summary>"Name{Key:Value;...}" entries, separated by tabs (or new lines when not compact).</summary>
         public string BuildString(bool includeEmpty)
@@ -337,7 +328,6 @@ namespace C1.Win.C1FlexGrid
         public ImageAlignEnum ImageAlign { get => StyleNew.ImageAlign; set => StyleNew.ImageAlign = value; }
         public string Format { get => style?.Format ?? ""; set => StyleNew.Format = value; }
         public string EditMask { get => style?.EditMask ?? ""; set => StyleNew.EditMask = value; }
-        public string ComboList { get => style?.ComboList ?? ""; set => StyleNew.ComboList = value; }
         public Type DataType { get => style?.DataType; set => StyleNew.DataType = value; }
         public abstract int Index { get; }
     }
@@ -367,9 +357,7 @@ namespace C1.Win.C1FlexGrid
         /// <summary>Position of the row from the top of the grid, scrolling aside.</summary>
         public int Top => grid.Rows.list.Take(Index).Where(r => r.IsVisible).Sum(r => r.HeightDisplay);
         public int Bottom => Top + (IsVisible ? HeightDisplay : 0);
-        public int DataIndex => grid.DataIndexOf(this);
         public CellStyle StyleDisplay => grid.GetCellStyleDisplay(Index, grid.Cols.Fixed < grid.Cols.Count ? grid.Cols.Fixed : 0);
-        public object Caption { get => grid.Cols.Count > 0 ? grid.GetData(Index, 0) : null; set { if (grid.Cols.Count > 0) grid.SetData(Index, 0, value); } }
 
         public bool IsNode
         {
@@ -378,7 +366,6 @@ namespace C1.Win.C1FlexGrid
         }
 
         public Node Node => isNode ? (node ?? (node = new Node(this))) : null;
-        public void Clear(ClearFlags flags) { grid.GetCellRange(Index, 0, Index, grid.Cols.Count - 1).Clear(flags); }
     }
 
     public class Column : RowCol
@@ -415,16 +402,10 @@ namespace C1.Win.C1FlexGrid
         public bool Visible { get => visible; set { visible = value; grid?.Changed(); } }
         public bool IsVisible => visible;
         public bool AllowSorting { get; set; } = true;
-        /// <summary>Position of the column from the left of the grid, scrolling aside.</summary>
-        public int Left => grid.Cols.list.Take(Index).Where(c => c.Visible).Sum(c => c.WidthDisplay);
-        public int Right => Left + (Visible ? WidthDisplay : 0);
         public bool ImageAndText { get; set; } = true;
         /// <summary>Values shown as images.</summary>
         public IDictionary ImageMap { get; set; }
-        /// <summary>Values shown as other values.</summary>
-        public IDictionary DataMap { get; set; }
         public CellStyle StyleDisplay => grid.GetCellStyleDisplay(grid.Rows.Fixed < grid.Rows.Count ? grid.Rows.Fixed : 0, Index);
-        public CellStyle StyleFixed { get; set; }
 
         /// <summary>Moves the column to another position.</summary>
         public void Move(int newIndex) { grid.Cols.Move(Index, newIndex); }
@@ -458,8 +439,6 @@ namespace C1.Win.C1FlexGrid
         public int Fixed { get => fixedCount; set { fixedCount = Math.Max(0, value); if (list.Count < fixedCount) Count = fixedCount; grid.RowsChanged(); } }
         public int Frozen { get => frozen; set { frozen = Math.Max(0, value); grid.Changed(); } }
         public int DefaultSize { get => defaultSize; set { defaultSize = value; grid.Changed(); } }
-        public int MinSize { get; set; }
-        public int MaxSize { get; set; }
         public Row this[int index] => list[index];
         public int IndexOf(Row row) => list.IndexOf(row);
 
@@ -510,10 +489,6 @@ namespace C1.Win.C1FlexGrid
             grid.RowsChanged();
         }
 
-        public void Move(int from, int to)
-        {
-            var r = list[from]; list.RemoveAt(from); list.Insert(to, r); grid.RowsChanged();
-        }
 
         public IEnumerator<Row> GetEnumerator() => list.ToList().GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
@@ -544,14 +519,12 @@ namespace C1.Win.C1FlexGrid
         public int Frozen { get => frozen; set { frozen = Math.Max(0, value); grid.Changed(); } }
         public int DefaultSize { get => defaultSize; set { defaultSize = value; grid.Changed(); } }
         public int MinSize { get; set; }
-        public int MaxSize { get; set; }
 
         public Column this[int index] => list[index];
         public Column this[string name] => list.FirstOrDefault(c => string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase))
                                             ?? throw new ArgumentException("Column not found: " + name);
         public int IndexOf(Column col) => list.IndexOf(col);
         public int IndexOf(string name) => list.FindIndex(c => string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase));
-        public bool Contains(string name) => IndexOf(name) >= 0;
 
         public Column Add()
         {
@@ -579,13 +552,7 @@ namespace C1.Win.C1FlexGrid
 
         public void Remove(Column col) { int i = list.IndexOf(col); if (i >= 0) Remove(i); }
 
-        public void RemoveRange(int index, int count)
-        {
-            list.RemoveRange(index, Math.Min(count, list.Count - index));
-            grid.ColsChanged();
-        }
-
-        public void Move(int from, int to)
+        internal void Move(int from, int to)
         {
             var c = list[from]; list.RemoveAt(from); list.Insert(Math.Min(to, list.Count), c); grid.ColsChanged();
         }
@@ -611,16 +578,9 @@ namespace C1.Win.C1FlexGrid
         public int LeftCol => Math.Min(c1, c2);
         public int RightCol => Math.Max(c1, c2);
         public bool IsSingleCell => r1 == r2 && c1 == c2;
-        public bool IsValid => grid != null && r1 >= 0 && c1 >= 0 && r2 < grid.Rows.Count && c2 < grid.Cols.Count;
-        public int Row { get => r1; set => r1 = value; }
-        public int Col { get => c1; set => c1 = value; }
-        public int RowSel { get => r2; set => r2 = value; }
-        public int ColSel { get => c2; set => c2 = value; }
 
         public void Normalize() { int t = TopRow, b = BottomRow, l = LeftCol, r = RightCol; r1 = t; r2 = b; c1 = l; c2 = r; }
         public bool Contains(int row, int col) => row >= TopRow && row <= BottomRow && col >= LeftCol && col <= RightCol;
-        public bool ContainsRow(int row) => row >= TopRow && row <= BottomRow;
-        public bool ContainsCol(int col) => col >= LeftCol && col <= RightCol;
 
         /// <summary>Value of the first cell; setting it sets every cell.</summary>
         public object Data
@@ -629,7 +589,6 @@ namespace C1.Win.C1FlexGrid
             set { for (int r = TopRow; r <= BottomRow; r++) for (int c = LeftCol; c <= RightCol; c++) grid.SetData(r, c, value); }
         }
 
-        public string DataDisplay => grid.GetDataDisplay(TopRow, LeftCol);
         public object UserData { get => grid.Rows[TopRow].UserData; set => grid.Rows[TopRow].UserData = value; }
 
         /// <summary>Style of the first cell; setting it sets every cell.</summary>
@@ -651,8 +610,6 @@ namespace C1.Win.C1FlexGrid
         }
 
         public CellStyle StyleDisplay => grid.GetCellStyleDisplay(TopRow, LeftCol);
-        public Image Image { get => grid.GetCellImage(TopRow, LeftCol); set { for (int r = TopRow; r <= BottomRow; r++) for (int c = LeftCol; c <= RightCol; c++) grid.SetCellImage(r, c, value); } }
-        public CheckEnum Checkbox { get => grid.GetCellCheck(TopRow, LeftCol); set { for (int r = TopRow; r <= BottomRow; r++) for (int c = LeftCol; c <= RightCol; c++) grid.SetCellCheck(r, c, value); } }
 
         public void Clear(ClearFlags flags)
         {
@@ -674,9 +631,7 @@ namespace C1.Win.C1FlexGrid
         public int Count => list.Count;
         public CellRange this[int index] => list[index];
         public int Add(CellRange range) { range.Normalize(); list.Add(range); grid.Changed(); return list.Count - 1; }
-        public int Add(int r1, int c1, int r2, int c2) => Add(grid.GetCellRange(r1, c1, r2, c2));
         public void RemoveAt(int index) { list.RemoveAt(index); grid.Changed(); }
-        public void Clear() { list.Clear(); grid.Changed(); }
         internal CellRange? Find(int r, int c) { foreach (var m in list) if (m.Contains(r, c)) return m; return null; }
         public IEnumerator<CellRange> GetEnumerator() => list.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
@@ -690,14 +645,12 @@ namespace C1.Win.C1FlexGrid
         private C1FlexGrid Grid => Row.grid;
         public int Level { get => Row.level; set { Row.level = value; Grid.Changed(); } }
         public object Data { get => Grid.GetData(Row.Index, Math.Max(0, Grid.Tree.Column)); set => Grid.SetData(Row.Index, Math.Max(0, Grid.Tree.Column), value); }
-        public object Key { get; set; }
 
         public bool Collapsed
         {
             get => Row.collapsed;
             set { Row.collapsed = value; Grid.UpdateTreeVisibility(); }
         }
-        public bool Expanded { get => !Collapsed; set => Collapsed = !value; }
 
         /// <summary>Rows from the node row to its last child.</summary>
         public CellRange GetCellRange()
@@ -706,46 +659,18 @@ namespace C1.Win.C1FlexGrid
             return Grid.GetCellRange(Math.Min(first, Row.Index), 0, Math.Max(last, Row.Index), Math.Max(0, Grid.Cols.Count - 1));
         }
 
+        /// <summary>The next node of the same level under the same parent (null when none).</summary>
         public Node GetNode(NodeTypeEnum type)
         {
+            if (type != NodeTypeEnum.NextSibling) throw new NotSupportedException("GetNode(" + type + ")");
             var rows = Grid.Rows.list;
-            int i = Row.Index, lvl = Level;
-            switch (type)
+            for (int r = Row.Index + 1; r < rows.Count; r++)
             {
-                case NodeTypeEnum.NextSibling:
-                    for (int r = i + 1; r < rows.Count; r++) { if (!rows[r].isNode) continue; if (rows[r].level < lvl) return null; if (rows[r].level == lvl) return rows[r].Node; }
-                    return null;
-                case NodeTypeEnum.PreviousSibling:
-                    for (int r = i - 1; r >= Grid.Rows.Fixed; r--) { if (!rows[r].isNode) continue; if (rows[r].level < lvl) return null; if (rows[r].level == lvl) return rows[r].Node; }
-                    return null;
-                case NodeTypeEnum.Parent:
-                    for (int r = i - 1; r >= Grid.Rows.Fixed; r--) if (rows[r].isNode && rows[r].level < lvl) return rows[r].Node;
-                    return null;
-                case NodeTypeEnum.FirstChild:
-                    return i + 1 < rows.Count && rows[i + 1].isNode && rows[i + 1].level > lvl ? rows[i + 1].Node : null;
-                case NodeTypeEnum.LastChild:
-                    {
-                        Node last = null;
-                        for (int r = i + 1; r < rows.Count; r++) { if (!rows[r].isNode) continue; if (rows[r].level <= lvl) break; if (rows[r].level == lvl + 1) last = rows[r].Node; }
-                        return last;
-                    }
-                case NodeTypeEnum.FirstSibling:
-                    { Node n = this, p; while ((p = n.GetNode(NodeTypeEnum.PreviousSibling)) != null) n = p; return n; }
-                case NodeTypeEnum.LastSibling:
-                    { Node n = this, p; while ((p = n.GetNode(NodeTypeEnum.NextSibling)) != null) n = p; return n; }
-                default:
-                    { Node n = this, p; while ((p = n.GetNode(NodeTypeEnum.Parent)) != null) n = p; return n; }
+                if (!rows[r].isNode) continue;
+                if (rows[r].level < Level) return null;
+                if (rows[r].level == Level) return rows[r].Node;
             }
-        }
-
-        public Node[] Nodes
-        {
-            get
-            {
-                var list = new List<Node>();
-                for (var n = GetNode(NodeTypeEnum.FirstChild); n != null; n = n.GetNode(NodeTypeEnum.NextSibling)) list.Add(n);
-                return list.ToArray();
-            }
+            return null;
         }
     }
 
@@ -758,7 +683,7 @@ namespace C1.Win.C1FlexGrid
         internal GridTree(C1FlexGrid grid) { this.grid = grid; }
         public int Column { get => column; set { column = value; grid.Changed(); } }
         public TreeStyleFlags Style { get => style; set { style = value; grid.Changed(); } }
-        public int Indent { get; set; } = 12;
+        internal int Indent => 12;
         public System.Drawing.Drawing2D.DashStyle LineStyle { get; set; } = System.Drawing.Drawing2D.DashStyle.Dot;
         public Color LineColor { get; set; } = Color.DarkGray;
         public Image NodeImageExpanded { get; set; }

@@ -1,0 +1,76 @@
+Imports Syvoza.slBase
+Imports Syvoza.slCommun
+Imports Syvoza.slConnect
+Imports C1.Win.C1FlexGrid
+
+''' <summary>Internal messages between workstations, and grids printed to PDF.</summary>
+Public Class MessageAndPrintTests
+
+    Public Sub New()
+        TestDb.EnsureConnected()
+    End Sub
+
+    Private Shared Function NewPoste(name As String) As Integer
+        Return CInt(TestDb.Sql(String.Format("INSERT INTO Poste (description) VALUES ('{0}'); SELECT CAST(SCOPE_IDENTITY() AS int)", name)))
+    End Function
+
+    <Fact>
+    Public Sub MessageSentToAPosteIsCountedAsNewThere()
+        Dim sender As Integer = NewPoste("Détail")
+        Dim dest As Integer = NewPoste("Caisse 1")
+        Syvoza.slBase.defs.MyPoste = New cPoste(sender)
+        Using frm As New frmMessageCreate, noPrint As New MessageBoxAnswer(DialogResult.No)
+            AddHandler frm.Shown, Sub()
+                                      Console.WriteLine(FormControls.Names(frm))
+                                      FormControls.Find(Of TextBox)(frm, "tbMessage").Text = "Inventaire samedi"
+                                      FormControls.Find(Of Button)(frm, "btSend").PerformClick()
+                                  End Sub
+            Assert.Equal(DialogResult.OK, frm.ShowDialog(dest, 0, "Caisse 1", "Inventaire"))
+        End Using
+
+        Syvoza.slBase.defs.MyPoste = New cPoste(dest)
+        Dim toPrint As Boolean = True
+        Assert.Equal(1, cTransferMgr.CheckMessage(toPrint))
+        Assert.False(toPrint)
+        Syvoza.slBase.defs.MyPoste = New cPoste(sender)
+        Assert.Equal(0, cTransferMgr.CheckMessage())
+    End Sub
+
+    <Fact>
+    Public Sub MessageWithoutTextIsRefusedAndNotSent()
+        Dim dest As Integer = NewPoste("Caisse 2")
+        Syvoza.slBase.defs.MyPoste = New cPoste(NewPoste("Détail 2"))
+        Using frm As New frmMessageCreate, ok As New MessageBoxAnswer(DialogResult.OK)
+            AddHandler frm.Shown, Sub()
+                                      FormControls.Find(Of Button)(frm, "btSend").PerformClick()
+                                      frm.Close()
+                                  End Sub
+            Assert.NotEqual(DialogResult.OK, frm.ShowDialog(dest, 0, "Caisse 2", "Sans texte"))
+            Assert.Single(ok.Texts)
+        End Using
+        Syvoza.slBase.defs.MyPoste = New cPoste(dest)
+        Assert.Equal(0, cTransferMgr.CheckMessage())
+    End Sub
+
+    <Fact>
+    Public Sub GridIsPrintedToAPdfFile()
+        Dim fg As New C1FlexGrid
+        fg.Cols.Count = 2
+        fg.Rows.Count = 4
+        fg(0, 0) = "Modèle" : fg(0, 1) = "Quantité"
+        fg(1, 0) = "Pull" : fg(1, 1) = 3
+        fg(2, 0) = "Jupe" : fg(2, 1) = 5
+        fg(3, 0) = "Veste" : fg(3, 1) = 1
+        Dim file As String = Path.Combine(Path.GetTempPath(), "commun-grid-" & Guid.NewGuid.ToString("N") & ".pdf")
+        Using cp As New CGridPrinter(EPrintMode.ModePortrait)
+            cp.AddText("Stock du magasin", CGridPrinter.PrintStyleEnum.Title)
+            cp.AddGrid(fg)
+            Assert.Equal(file, cp.BuildPdf(file))
+        End Using
+        Dim pdf As String = Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(file))
+        Assert.StartsWith("%PDF", pdf)
+        Assert.Contains("/Page", pdf)
+        IO.File.Delete(file)
+    End Sub
+
+End Class

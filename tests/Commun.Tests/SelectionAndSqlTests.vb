@@ -1,0 +1,66 @@
+Imports Syvoza.slBase
+Imports Syvoza.slCommun
+
+''' <summary>The store selector and the stored procedure helpers over the database.</summary>
+Public Class SelectionAndSqlTests
+
+    Public Sub New()
+        TestDb.EnsureConnected()
+        Syvoza.slBase.defs.MyPoste = Nothing
+    End Sub
+
+    <Fact>
+    Public Sub StoreSelectionIsSavedAndRestoredAfterAnotherSelection()
+        Dim paris As Integer = TestDb.AddFournMag("Paris " & Guid.NewGuid.ToString("N").Substring(0, 6), 2)
+        Dim lyon As Integer = TestDb.AddFournMag("Lyon " & Guid.NewGuid.ToString("N").Substring(0, 6), 2)
+        Using sel As New cMagSel
+            Assert.True(sel.ElemCount >= 2)
+            Assert.True(sel.AllElemSelected)
+
+            sel.MonoSelection = lyon
+            Dim lyonName As String = sel.Title
+            Assert.StartsWith("Lyon", lyonName)
+            sel.SaveMagSelection()
+            Assert.Equal(-1, sel.SelectedElemId)
+
+            ' Another choice, then back to the saved one.
+            sel.MonoSelection = paris
+            Assert.StartsWith("Paris", sel.Title)
+            sel.RestoreMagSelection()
+
+            Assert.Equal(lyon, sel.SelectedElemId)
+            Assert.Equal(lyonName, sel.Title)
+            Assert.Equal(1, sel.SelectedElemCount)
+            Assert.False(sel.AllElemSelected)
+            Assert.False(sel.IsMagListSaved)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RestoreWithoutSaveKeepsTheSelection()
+        Dim nice As Integer = TestDb.AddFournMag("Nice " & Guid.NewGuid.ToString("N").Substring(0, 6), 2)
+        Using sel As New cMagSel
+            sel.MonoSelection = nice
+            sel.RestoreMagSelection()
+            Assert.Equal(nice, sel.SelectedElemId)
+            Assert.StartsWith("Nice", sel.Title)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ProcedureOutputValueIsReturned()
+        Dim idMod As Integer = CInt(TestDb.Sql("INSERT INTO Model (nom) VALUES ('Pull'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        For Each crit As String In {"Laine", "Coton"}
+            TestDb.Sql(String.Format("INSERT INTO Critere (nom) VALUES ('{0}'); INSERT INTO Mod_Crit (idMod, idCrit) VALUES ({1}, SCOPE_IDENTITY())", crit, idMod))
+        Next
+        Assert.Equal("Coton, Laine", Syvoza.slCommun.Utils.GetModCrit(idMod))
+        Assert.Equal("", Syvoza.slCommun.Utils.GetModCrit(idMod + 1000))
+    End Sub
+
+    <Fact>
+    Public Sub CommandErrorIsReturnedAsText()
+        Assert.Null(SqlUtils.ExecuteCommand("UPDATE Critere SET nom = nom WHERE id = -1"))
+        Assert.NotNull(SqlUtils.ExecuteCommand("UPDATE TableQuiNExistePas SET x = 1"))
+    End Sub
+
+End Class

@@ -1,0 +1,109 @@
+Imports System.Data.SqlClient
+Imports System.Net
+Imports System.Net.Sockets
+Imports Syvoza.slConnect
+
+' The tests share the program's globals (gDBConfigMgr, gTxMgr, MyPoste, the selectors), so they
+' run one after the other.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the SQL Server stand-in (stubs/SqlServer) once for the test run, creates a fresh Detail
+''' database from Admin's scripts (020_SyvozaAdmin/db) and logs the program in, as frmMain.Connect
+''' does.
+''' </summary>
+Public Module TestDb
+
+    Private server As Process
+    Private root As String
+    Private stubDll As String
+    Private started As Boolean
+    Private setupError As Exception
+
+    Public Sub EnsureConnected()
+        If started Then Return
+        If setupError IsNot Nothing Then Throw New InvalidOperationException("Database set-up failed", setupError)
+        Try
+            StartAndConnect()
+            started = True
+        Catch ex As Exception
+            setupError = ex
+            Throw
+        End Try
+    End Sub
+
+    Private Sub StartAndConnect()
+        root = AppDomain.CurrentDomain.BaseDirectory
+        While Not File.Exists(Path.Combine(root, "Syvoza.sln"))
+            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
+        End While
+        stubDll = Path.Combine(root, "stubs", "SqlServer", "bin", "Debug", "net10.0", "SqlServer.dll")
+        If Not File.Exists(stubDll) Then
+            RunDotnet("build """ & Path.Combine(root, "stubs", "SqlServer", "SqlServer.csproj") & """")
+        End If
+
+        Dim l As New TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        Dim port As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+        Dim dataDir As String = Path.Combine(Path.GetTempPath(), "commun-tests-" & port)
+        If Directory.Exists(dataDir) Then Directory.Delete(dataDir, True)
+        Directory.CreateDirectory(dataDir)
+        server = Process.Start(New ProcessStartInfo("dotnet", String.Format("""{0}"" --port {1} --data ""{2}""", stubDll, port, dataDir)) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not server.HasExited Then server.Kill()
+        Dim serverName As String = "127.0.0.1," & port
+        For i As Integer = 1 To 100
+            Try
+                Using c As New TcpClient("127.0.0.1", port)
+                End Using
+                Exit For
+            Catch ex As SocketException
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
+
+        Dim createDb As String = Path.Combine(dataDir, "create.sql")
+        File.WriteAllText(createDb, "CREATE DATABASE Detail")
+        RunScript(serverName, "master", createDb)
+        RunScript(serverName, "Detail", Path.Combine(root, "020_SyvozaAdmin", "db", "CreateDetail.sql"))
+        RunScript(serverName, "Detail", Path.Combine(root, "020_SyvozaAdmin", "db", "AddLocalObjects.sql"))
+
+        defs.gDBConfigMgr.saveOptionsToFile = False
+        defs.gDBConfigMgr.server = serverName
+        defs.gDBConfigMgr.database = "Detail"
+        defs.gDBConfigMgr.AlternateServer = ""
+        Assert.True(defs.gTxMgr.Login("sa", "test"))
+    End Sub
+
+    Private Sub RunScript(serverName As String, database As String, file As String)
+        RunDotnet(String.Format("""{0}"" run-script --server {1} --database {2} ""{3}""", stubDll, serverName, database, file))
+    End Sub
+
+    Private Sub RunDotnet(args As String)
+        Using p As Process = Process.Start(New ProcessStartInfo("dotnet", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Dim output As String = p.StandardOutput.ReadToEnd() & p.StandardError.ReadToEnd()
+            p.WaitForExit()
+            If p.ExitCode <> 0 Then Throw New InvalidOperationException("dotnet " & args & vbNewLine & output)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Runs a statement on its own connection and returns the first value it selects.
+    ''' </summary>
+    Public Function Sql(statement As String) As Object
+        Using cx As New SqlConnection(defs.gDBConfigMgr.cxString)
+            cx.Open()
+            Using cmd As New SqlCommand(statement, cx)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Adds a FournMag row (type 1 supplier, 2 shop, 3 client) and returns its id.
+    ''' </summary>
+    Public Function AddFournMag(name As String, type As Integer) As Integer
+        Return CInt(Sql(String.Format("INSERT INTO FournMag (type, raison_sociale) VALUES ({0}, '{1}'); SELECT CAST(SCOPE_IDENTITY() AS int)", type, name)))
+    End Function
+
+End Module

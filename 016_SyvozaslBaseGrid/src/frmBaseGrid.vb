@@ -1125,8 +1125,9 @@ Public Class frmBaseGrid
     Protected Overrides Sub OnCreateControl()
         MyBase.OnCreateControl()
         ' Posted rather than run now, so the image window is opened only after the messages queued
-        ' during creation have been processed.
-        NativeMethods.PostMessage(Me.Handle, WM_CREATEFLOATINGFORMS, IntPtr.Zero, IntPtr.Zero)
+        ' during creation have been processed. BeginInvoke posts through the message queue on
+        ' every platform (Mono has no user32 PostMessage).
+        BeginInvoke(New MethodInvoker(AddressOf OnCreateFloatingForms))
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)

@@ -944,6 +944,13 @@ CREATE TABLE dbo.StatMag (
 )
 GO
 
+-- Mapped by 019 dcMultiListDataContext (frItems).
+CREATE TABLE dbo.frItem (
+    id Int NOT NULL,
+    CONSTRAINT PK_frItem PRIMARY KEY (id)
+)
+GO
+
 CREATE TABLE dbo.Objectif (
     idMag Int NOT NULL,
     [date] SmallDateTime NOT NULL,

@@ -104,6 +104,9 @@ Public Class DataClass
                 Return DS(name, TV("CTModTail", "SELECT * FROM CTModTail", Nothing, "idMod,idTail"),
                           TV("CTModLong", "SELECT * FROM CTModLong", Nothing, "idMod,idLong"),
                           TV("CTModCoul", "SELECT * FROM CTModCoul", Nothing, "idMod,idCoul"))
+            ' --- Étiquettes
+            Case "DSEtiqFormat"
+                Return DS(name, TV("EtiqFormat", "SELECT * FROM EtiqFormat", "EtiqFormat", "id", "id"))
         End Select
         Return Nothing
     End Function

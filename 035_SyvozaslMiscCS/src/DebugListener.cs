@@ -41,16 +41,11 @@ namespace Syvoza.slMiscCS
     /// </summary>
     public class DebugListener
     {
-        /// <summary>Port used when none is given: the same default as DebugTraceListener.</summary>
+        /// <summary>Port of the loopback address the listener receives on, and DebugTraceListener's default.</summary>
         public const int DefaultPort = 4545;
 
-        readonly int _port;
         UdpClient _socket;
         Thread _thread;
-
-        public DebugListener() : this(DefaultPort) { }
-
-        public DebugListener(int port) { _port = port; }
 
         public event DebugMessageAvailableEventHandler DebugMessageAvailable;
 
@@ -59,7 +54,7 @@ namespace Syvoza.slMiscCS
         public void Start()
         {
             if (_socket != null) return;
-            var socket = new UdpClient(new IPEndPoint(IPAddress.Loopback, _port));
+            var socket = new UdpClient(new IPEndPoint(IPAddress.Loopback, DefaultPort));
             _socket = socket;
             _thread = new Thread(() => Receive(socket)) { IsBackground = true, Name = "DebugListener" };
             _thread.Start();

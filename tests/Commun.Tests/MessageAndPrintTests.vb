@@ -21,11 +21,12 @@ Public Class MessageAndPrintTests
         Syvoza.slBase.defs.MyPoste = New cPoste(sender)
         Using frm As New frmMessageCreate, noPrint As New MessageBoxAnswer(DialogResult.No)
             AddHandler frm.Shown, Sub()
-                                      Console.WriteLine(FormControls.Names(frm))
                                       FormControls.Find(Of TextBox)(frm, "tbMessage").Text = "Inventaire samedi"
                                       FormControls.Find(Of Button)(frm, "btSend").PerformClick()
                                   End Sub
-            Assert.Equal(DialogResult.OK, frm.ShowDialog(dest, 0, "Caisse 1", "Inventaire"))
+            frm.ShowDialog(dest, 0, "Caisse 1", "Inventaire")
+            Assert.Equal(DialogResult.OK, frm.DialogResult)
+            Assert.Empty(noPrint.Texts.Where(Function(t) Not t.Contains("imprimer")))
         End Using
 
         Syvoza.slBase.defs.MyPoste = New cPoste(dest)
@@ -45,7 +46,8 @@ Public Class MessageAndPrintTests
                                       FormControls.Find(Of Button)(frm, "btSend").PerformClick()
                                       frm.Close()
                                   End Sub
-            Assert.NotEqual(DialogResult.OK, frm.ShowDialog(dest, 0, "Caisse 2", "Sans texte"))
+            frm.ShowDialog(dest, 0, "Caisse 2", "Sans texte")
+            Assert.NotEqual(DialogResult.OK, frm.DialogResult)
             Assert.Single(ok.Texts)
         End Using
         Syvoza.slBase.defs.MyPoste = New cPoste(dest)

@@ -15,6 +15,11 @@ Public Class SearchFormTests
         Public NoResultShown As Boolean
         Public NoResultText As String
 
+        Protected Overrides Sub InitializeDialog()
+            MyBase.InitializeDialog()
+            ColList = New List(Of cGridColDesc) From {New cGridColDesc("Modèle", cGridColDesc.gridColType.tString)}
+        End Sub
+
         Protected Overrides Function FillGrid() As Integer
             FillThread = Threading.Thread.CurrentThread.ManagedThreadId
             For i As Integer = 1 To Rows
@@ -36,8 +41,9 @@ Public Class SearchFormTests
 
     Public Sub New()
         TestDb.EnsureConnected()
-        Syvoza.slBase.defs.MyPoste = Nothing
-        If Syvoza.slCommun.defs.gMagSelector Is Nothing Then Syvoza.slCommun.defs.gMagSelector = New cMagSel
+        ' A search screen reads the workstation's options, so the program has one loaded.
+        Syvoza.slBase.defs.MyPoste = New cPoste(CInt(TestDb.Sql("INSERT INTO Poste (description) VALUES ('Détail'); SELECT CAST(SCOPE_IDENTITY() AS int)")))
+        Syvoza.slCommun.defs.gMagSelector = New cMagSel
     End Sub
 
     Private Shared Function RunSearch(rows As Integer) As frmTestRech

@@ -120,6 +120,26 @@ Public Class TraceConfigTests
     End Sub
 
     <Fact>
+    Public Sub F5RebuildsTheModuleListFromTheProjectListOfTheSetupFolder()
+        ' As installed: the program's folder is the current one, ProjectList.txt is in ..\Setup.
+        Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
+        Dim setupCopy As String = Path.GetFullPath(Path.Combine("..", "Setup", "ModuleList.xml"))
+        Try
+            Dim f As New frmTraceCfg
+            f.Show()
+            f.GenerateModuleList()
+            Assert.True(f.IsDisposed)
+
+            Dim moduleList As Hashtable = CType(Syvoza.slConfigMgr.ConfigurationManager.Read("ModuleList"), Hashtable)
+            Assert.True(moduleList.ContainsKey("Syvoza.Caisse.frmCaisse2"))
+            Assert.Equal(0, CInt(moduleList("Syvoza.Caisse.frmCaisse2")))
+            Assert.True(File.Exists(setupCopy))
+        Finally
+            File.Delete(setupCopy)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LiveViewShowsWhatAProgramTracesWhenItsConfigNamesTheSender()
         Dim config As String = Path.Combine(dir, "caisse.exe.config")
         TracedProgram.WriteConfig(config, "1", 3, liveTrace:=True)

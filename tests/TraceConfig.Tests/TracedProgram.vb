@@ -31,33 +31,34 @@ Public Class TracedProgram
 
     ''' <summary>Runs the program's trace under configFile and traces each message at its level.</summary>
     Public Shared Sub Trace(ByVal configFile As String, ByVal ParamArray messages As Tuple(Of String, TraceLevel)())
-        Dim setup As New AppDomainSetup With {
-            .ApplicationBase = AppDomain.CurrentDomain.BaseDirectory,
-            .ConfigurationFile = configFile}
-        Dim domain As AppDomain = AppDomain.CreateDomain("program", Nothing, setup)
+        Dim domain As AppDomain = Nothing
         Try
-            Dim program As TracedProgram = CType(domain.CreateInstanceAndUnwrap(GetType(TracedProgram).Assembly.FullName, GetType(TracedProgram).FullName), TracedProgram)
+            Dim program As TracedProgram = Start(configFile, domain)
             For Each m In messages
                 program.TraceMsg(m.Item1, m.Item2)
             Next
             program.CloseTrace()
         Finally
-            AppDomain.Unload(domain)
+            If domain IsNot Nothing Then AppDomain.Unload(domain)
         End Try
     End Sub
 
     ''' <summary>The level a program running under configFile gives a class, module levels read from traceFile.</summary>
     Public Shared Function LevelOf(ByVal configFile As String, ByVal traceFile As String, ByVal className As String) As TraceLevel
+        Dim domain As AppDomain = Nothing
+        Try
+            Return Start(configFile, domain).ClassLevel(traceFile, className)
+        Finally
+            If domain IsNot Nothing Then AppDomain.Unload(domain)
+        End Try
+    End Function
+
+    Private Shared Function Start(ByVal configFile As String, ByRef domain As AppDomain) As TracedProgram
         Dim setup As New AppDomainSetup With {
             .ApplicationBase = AppDomain.CurrentDomain.BaseDirectory,
             .ConfigurationFile = configFile}
-        Dim domain As AppDomain = AppDomain.CreateDomain("program", Nothing, setup)
-        Try
-            Dim program As TracedProgram = CType(domain.CreateInstanceAndUnwrap(GetType(TracedProgram).Assembly.FullName, GetType(TracedProgram).FullName), TracedProgram)
-            Return program.ClassLevel(traceFile, className)
-        Finally
-            AppDomain.Unload(domain)
-        End Try
+        domain = AppDomain.CreateDomain("program", Nothing, setup)
+        Return CType(domain.CreateInstanceAndUnwrap(GetType(TracedProgram).Assembly.FullName, GetType(TracedProgram).FullName), TracedProgram)
     End Function
 
     Public Function ClassLevel(ByVal traceFile As String, ByVal className As String) As TraceLevel

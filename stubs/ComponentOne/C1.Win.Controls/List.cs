@@ -1,7 +1,8 @@
 // Stand-in for the ComponentOne list controls (C1.Win.C1List), written from the program's calls.
-// C1List is a ListView in details mode holding rows added as "a;b;c" text (AddItem mode), with per-row
-// styles asked through FetchRowStyle; C1Combo is a ComboBox bound to a DataSource with DisplayMember and
-// ValueMember, completing typed text and keeping to its list.
+// C1List is a ListView in details mode, its columns from the designer's PropBag, holding rows added as
+// "a;b;c" text (AddItem mode) or read from a DataSource, with per-row styles asked through FetchRowStyle;
+// C1Combo is a ComboBox bound to a DataSource with DisplayMember and ValueMember, completing typed text
+// and keeping to its list.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -63,7 +64,12 @@ namespace C1.Win.C1List
         public string CellText(int row) => List?.GetItemText(row, Index);
     }
 
-    public class C1DataColumnCollection : Collection<C1DataColumn> { }
+    /// <summary>The columns of a list; in a C1List, naming a column that isn't there yet adds it.</summary>
+    public class C1DataColumnCollection : Collection<C1DataColumn>
+    {
+        internal Action<int> Ensure;
+        public new C1DataColumn this[int index] { get { Ensure?.Invoke(index + 1); return base[index]; } }
+    }
 
     /// <summary>How a column is shown.</summary>
     public class C1DisplayColumn
@@ -75,9 +81,15 @@ namespace C1.Win.C1List
         public bool Visible { get => _visible; set { _visible = value; if (Header != null) Header.Width = value ? _width : 0; } }
     }
 
+    public class C1DisplayColumnCollection : Collection<C1DisplayColumn>
+    {
+        internal Action<int> Ensure;
+        public new C1DisplayColumn this[int index] { get { Ensure?.Invoke(index + 1); return base[index]; } }
+    }
+
     public class Split
     {
-        public Collection<C1DisplayColumn> DisplayColumns { get; } = new Collection<C1DisplayColumn>();
+        public C1DisplayColumnCollection DisplayColumns { get; } = new C1DisplayColumnCollection();
     }
 
     public class PreviewInfo
@@ -104,6 +116,8 @@ namespace C1.Win.C1List
             HideSelection = false;
             HeaderStyle = ColumnHeaderStyle.Nonclickable;
             Splits.Add(new Split());
+            Columns.Ensure = EnsureColumns;
+            Splits[0].DisplayColumns.Ensure = EnsureColumns;
         }
 
         public event FetchRowStyleEventHandler FetchRowStyle;
@@ -135,13 +149,41 @@ namespace C1.Win.C1List
         public VisualStyle VisualStyle { get; set; }
         public PreviewInfo PreviewInfo { get; } = new PreviewInfo();
         public PrintInfo PrintInfo { get; } = new PrintInfo();
-        /// <summary>Serialized layout from the designer; the stand-in keeps it unread.</summary>
-        public string PropBag { get; set; }
+        string _propBag;
+        /// <summary>Column layout from the designer: &lt;Blob&gt;&lt;DataCols&gt;&lt;C1DataColumn Caption DataField/&gt;...&lt;/DataCols&gt;
+        /// &lt;Splits&gt;&lt;Split&gt;&lt;DisplayColumns&gt;&lt;C1DisplayColumn Width Visible/&gt;...; anything else in it is ignored.</summary>
+        public string PropBag
+        {
+            get => _propBag;
+            set
+            {
+                _propBag = value;
+                if (string.IsNullOrEmpty(value)) return;
+                System.Xml.XmlDocument doc = new System.Xml.XmlDocument();
+                try { doc.LoadXml(value); } catch (System.Xml.XmlException) { return; }
+                var cols = doc.SelectNodes("//DataCols/C1DataColumn");
+                EnsureColumns(cols.Count);
+                for (int i = 0; i < cols.Count; i++)
+                {
+                    var e = (System.Xml.XmlElement)cols[i];
+                    Columns[i].Caption = e.GetAttribute("Caption");
+                    Columns[i].DataField = e.GetAttribute("DataField");
+                    base.Columns[i].Text = i == 0 && _caption.Length > 0 ? _caption : Columns[i].Caption;
+                }
+                var disp = doc.SelectNodes("//Splits/Split/DisplayColumns/C1DisplayColumn");
+                for (int i = 0; i < disp.Count && i < Columns.Count; i++)
+                {
+                    var e = (System.Xml.XmlElement)disp[i];
+                    if (int.TryParse(e.GetAttribute("Width"), out int w)) Splits[0].DisplayColumns[i].Width = w;
+                    if (bool.TryParse(e.GetAttribute("Visible"), out bool v)) Splits[0].DisplayColumns[i].Visible = v;
+                }
+            }
+        }
 
         public string Caption
         {
             get => _caption;
-            set { _caption = value ?? ""; if (base.Columns.Count > 0) base.Columns[0].Text = _caption; }
+            set { _caption = value ?? ""; if (base.Columns.Count > 0) base.Columns[0].Text = _caption.Length > 0 ? _caption : Columns[0].Caption; }
         }
 
         public int ListCount => Items.Count;

@@ -555,10 +555,12 @@ namespace C1.Win.C1Ribbon
                 if (t.Body != null) t.Body.Visible = t == _selected;
                 t.RefreshViews();
             }
+            // One height for every tab, with room for the scroll bar that a narrow window shows.
             int bodyHeight = 0;
-            if (_selected?.Body != null)
-                foreach (Control c in _selected.Body.Controls) bodyHeight = Math.Max(bodyHeight, c.Height + 8);
-            Height = _header.PreferredSize.Height + Math.Max(bodyHeight, 60);
+            foreach (var t in Tabs)
+                if (t.Body != null)
+                    foreach (Control c in t.Body.Controls) bodyHeight = Math.Max(bodyHeight, c.Height + 6);
+            Height = _header.PreferredSize.Height + Math.Max(bodyHeight, 60) + SystemInformation.HorizontalScrollBarHeight;
         }
     }
 
@@ -632,6 +634,15 @@ namespace C1.Win.C1Ribbon
 
         /// <summary>Colour of the form's client area.</summary>
         public Color BackgroundColor { get => BackColor; set => BackColor = value; }
+
+        /// <summary>Mono sizes a bordered form without control box as captionless, then gives it a
+        /// caption: its client area loses the caption's height. Once the handle exists the size holds.</summary>
+        protected override void OnLoad(EventArgs e)
+        {
+            if (!ControlBox && FormBorderStyle != FormBorderStyle.None && Type.GetType("Mono.Runtime") != null)
+                ClientSize = new Size(ClientSize.Width, ClientSize.Height + SystemInformation.CaptionHeight);
+            base.OnLoad(e);
+        }
 
         public VisualStyle VisualStyle
         {

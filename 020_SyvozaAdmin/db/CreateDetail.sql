@@ -1846,6 +1846,39 @@ BEGIN
 END
 GO
 
+-- Stock of an article in a store, or in every store when idMag is 0.
+CREATE PROCEDURE dbo.GetStockArt
+    @idArt BigInt,
+    @idMag Int,
+    @qtt Decimal(19,2) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF @idMag = 0
+        SELECT @qtt = SUM(quantite) FROM dbo.StockMag WHERE idArt = @idArt
+    ELSE
+        SELECT @qtt = SUM(quantite) FROM dbo.StockMag WHERE idArt = @idArt AND idMag = @idMag
+    SET @qtt = ISNULL(@qtt, 0)
+END
+GO
+
+-- Deletes a loyalty card with its purchases, children, SMS links and unused vouchers; its
+-- tickets stay, without the card.
+CREATE PROCEDURE dbo.DeleteFidel
+    @id Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.Ticket SET idFidel = NULL WHERE idFidel = @id
+    DELETE FROM dbo.CarteFidelDetail WHERE idCarteFidel = @id
+    DELETE FROM dbo.CarteFidelEnfant WHERE idFidel = @id
+    DELETE FROM dbo.SMSBatchFidel WHERE IdFidel = @id
+    DELETE FROM dbo.BonAchat WHERE idFidelite = @id AND isUtilise = 0
+    DELETE FROM dbo.CarteFidel WHERE id = @id
+    RETURN 0
+END
+GO
+
 -- ------------------------------------------------------------------ tills and stores
 
 -- The till session of a store for a day, created when missing. montantInit -1 = not counted.

@@ -17,6 +17,7 @@ Public Module TestDb
     Private server As Process
     Private root As String
     Private stubDll As String
+    Private dataDir As String
     Private started As Boolean
     Private setupError As Exception
 
@@ -46,11 +47,13 @@ Public Module TestDb
         l.Start()
         Dim port As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
         l.Stop()
-        Dim dataDir As String = Path.Combine(Path.GetTempPath(), "commun-tests-" & port)
+        dataDir = Path.Combine(Path.GetTempPath(), "commun-tests-" & port)
         If Directory.Exists(dataDir) Then Directory.Delete(dataDir, True)
         Directory.CreateDirectory(dataDir)
         server = Process.Start(New ProcessStartInfo("dotnet", String.Format("""{0}"" --port {1} --data ""{2}""", stubDll, port, dataDir)) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not server.HasExited Then server.Kill()
+        ' The test runner unloads the tests' domain before the process ends.
+        AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf StopServer
+        AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf StopServer
         Dim serverName As String = "127.0.0.1," & port
         For i As Integer = 1 To 100
             Try
@@ -73,6 +76,15 @@ Public Module TestDb
         defs.gDBConfigMgr.database = "Detail"
         defs.gDBConfigMgr.AlternateServer = ""
         Assert.True(defs.gTxMgr.Login("sa", "test"))
+    End Sub
+
+    Private Sub StopServer(sender As Object, e As EventArgs)
+        If Not server.HasExited Then server.Kill()
+        server.WaitForExit(2000)
+        Try
+            Directory.Delete(dataDir, True)
+        Catch ex As IOException
+        End Try
     End Sub
 
     Private Sub RunScript(serverName As String, database As String, file As String)

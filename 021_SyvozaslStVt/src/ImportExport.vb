@@ -48,8 +48,8 @@ Public Class gridElemBonConsult
         hasQtt = True
         ' Only order and delivery-from-order documents read the remaining quantity. For other
         ' types qttRest stays 0, as does qttStockFourn below.
-        If typeDeBon.IsBonCommande OrElse typeDeBon.IsBonLivraisonDeCommande Then qttRest = CDec(row("quantiteRest"))
-        If typeDeBon.IsBonRetro2Mag Then qttStockFourn = CDec(row("qteStockFourn"))
+        If slBase.Utils.IsBonCommande(typeDeBon) OrElse slBase.Utils.IsBonLivraisonDeCommande(typeDeBon) Then qttRest = CDec(row("quantiteRest"))
+        If slBase.Utils.IsBonRetro2Mag(typeDeBon) Then qttStockFourn = CDec(row("qteStockFourn"))
     End Sub
 End Class
 

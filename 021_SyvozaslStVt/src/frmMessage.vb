@@ -132,7 +132,7 @@ Public Class frmMessage
 
                 gridRow = fgResult.Rows.Add()
 
-                Utils.GetMessageSenderInfo(f.idPosteSend, msgMsg, msgTypeEmetteur)
+                slCommun.Utils.GetMessageSenderInfo(f.idPosteSend, msgMsg, msgTypeEmetteur)
 
                 gridRow(colDef.id) = f.id
                 gridRow(colDef.dateMsg) = f.dateMsg

@@ -307,7 +307,7 @@ Public Class ucBaseProdFilter
             ' call left it.
             _ret = slCommun.Utils.GetIdArtFromCode(_code, _ean)
             If _ret = -1 Then
-                _ret = slCommun.Utils.GetIdArtFromCodeEAN(_ean)
+                _ret = Utils.GetIdArtFromCodeEAN(_ean)
                 If _ret = -1 Then
                     _ret = -3
                 End If

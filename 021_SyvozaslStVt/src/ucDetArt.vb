@@ -19,7 +19,7 @@ Public Class ucDetArt
     Private Sub ucDetArt_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Utils is not called at design time.
         If Not Me.DesignMode Then
-            If Not Utils.CanShowFourn() Then
+            If Not slCommun.Utils.CanShowFourn() Then
                 Me.lblFourn.Visible = False
                 Me.lblFournText.Visible = False
             End If
@@ -28,18 +28,18 @@ Public Class ucDetArt
     Public Overridable Function SetModelData(ByVal idMod As Integer) As String
         Me.idMod = idMod
         ' The shared gModInfo is set to this model before its Model properties are read.
-        defs.gModInfo.Model = idMod
-        Me.lblFourn.Text = defs.gModInfo.ModelFourn
-        Me.lblMod.Text = defs.gModInfo.ModelName
-        Me.lblCateg.Text = defs.gModInfo.ModelCat
-        Me.lblSCat.Text = defs.gModInfo.ModelSCat
-        Me.lblObs.Text = defs.gModInfo.ModelObs
+        slCommun.defs.gModInfo.Model = idMod
+        Me.lblFourn.Text = slCommun.defs.gModInfo.ModelFourn
+        Me.lblMod.Text = slCommun.defs.gModInfo.ModelName
+        Me.lblCateg.Text = slCommun.defs.gModInfo.ModelCat
+        Me.lblSCat.Text = slCommun.defs.gModInfo.ModelSCat
+        Me.lblObs.Text = slCommun.defs.gModInfo.ModelObs
         Me.tt.SetToolTip(Me.lblFourn, Me.lblFourn.Text)
         Me.tt.SetToolTip(Me.lblMod, Me.lblMod.Text)
         Me.tt.SetToolTip(Me.lblCateg, Me.lblCateg.Text)
         Me.tt.SetToolTip(Me.lblSCat, Me.lblSCat.Text)
         Me.tt.SetToolTip(Me.lblObs, Me.lblObs.Text)
-        lblCrit.Text = Utils.GetModCrit(idMod)
+        lblCrit.Text = slCommun.Utils.GetModCrit(idMod)
         tt.SetToolTip(lblCrit, lblCrit.Text)
         Return lblMod.Text
     End Function

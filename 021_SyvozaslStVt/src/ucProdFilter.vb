@@ -128,7 +128,7 @@ Public Class ucProdFilter
 
     InitControls(baseCtrl)
 
-    If Not Utils.CanShowFourn() Then
+    If Not slCommun.Utils.CanShowFourn() Then
       lblFourn.Visible = False
       cbFourn.Visible = False
     End If
@@ -269,7 +269,7 @@ Public Class ucProdFilter
       DSModFilter.Fill()
       tr.TraceTime("Fin lecture. Sauvegarde disque")
 
-      Utils.WriteCryptedXML(DSModFilter, prodFilterFileName)
+      slCommun.Utils.WriteCryptedXML(DSModFilter, prodFilterFileName)
       tr.TraceTime("Fin Sauvegarde disque")
     Catch ex As Exception
       ' A failure on this dataset is rethrown with the last SQL request to help trace it.
@@ -286,7 +286,7 @@ Public Class ucProdFilter
   End Sub
   Private Function InitXML() As Boolean
     If IO.File.Exists(prodFilterFileName) Then
-      Utils.ReadCryptedXML(DSModFilter, prodFilterFileName)
+      slCommun.Utils.ReadCryptedXML(DSModFilter, prodFilterFileName)
       ' BeforeFill does not run when reading the file, so visibility has to be filtered on the
       ' view.
       If onlyVisibleMod Then

@@ -176,7 +176,7 @@ Public Class ucProdFilterQuick
         btSelSCat.Enabled = False
 
         ' Only the supplier controls are hidden. idFourn and ForceIdFourn keep working.
-        If Not Utils.CanShowFourn() Then
+        If Not slCommun.Utils.CanShowFourn() Then
             lblFourn.Visible = False
             btSelFourn.Visible = False
             btDelFourn.Visible = False

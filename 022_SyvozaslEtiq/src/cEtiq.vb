@@ -524,7 +524,7 @@ Public Class cEtiqFileFormatPrint
             Using dv As New C1DataView
                 dv.DataSet = ds
                 dv.TableViewName = "EtiqPrintList"
-                If slBase.defs.MyPoste.PrintEtiqSort = cBaseEtiqListDB.TriEtiquetteEnum.Interactif Then
+                If slBase.defs.MyPoste.PrintEtiqSort = PrintEtiqSort.undefined Then
                     'L'utilisateur doit sélectionner le type de tri par défaut
                     Using frm As New frmOptEtiqSort
                         ' The sort dialog runs before the sort is read on the next line.

@@ -24,8 +24,8 @@ Public Class cEtiqPrint
                 End If
                 ' Product labels use the designed label only in Editeur mode. Otherwise id
                 ' stays 0 and the file format is printed.
-                If defs.MyPoste.TypeFormatEtiqProduct = TypeFormatEtiq.Editeur Then
-                    id = defs.MyPoste.DefaultProductEtiq
+                If slBase.defs.MyPoste.TypeFormatEtiqProduct = TypeFormatEtiq.Editeur Then
+                    id = slBase.defs.MyPoste.DefaultProductEtiq
                 End If
             Case EtiqPrintOpt.Fidel, EtiqPrintOpt.FidelUnitaire
                 If Not Utils.HasDefaultEtiq(typeEtiqEnum.fidel) Then
@@ -33,7 +33,7 @@ Public Class cEtiqPrint
                                        My.Resources.TitleImpressionEtiquettes, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
-                id = defs.MyPoste.DefaultFidelEtiq
+                id = slBase.defs.MyPoste.DefaultFidelEtiq
 
             Case EtiqPrintOpt.ArtSpe
                 ' No station default is needed. If no _ARTSPE label exists, the template data
@@ -68,7 +68,7 @@ Public Class cEtiqPrint
                         Exit Sub
                     End If
                 Else
-                    id = defs.MyPoste.DefaultColisEtiq
+                    id = slBase.defs.MyPoste.DefaultColisEtiq
                 End If
         End Select
 
@@ -82,7 +82,7 @@ Public Class cEtiqPrint
 
     Private Shared Sub PrintEtiqFile(showMagSelection As Boolean)
         Dim printer As New cEtiqFileFormatPrint()
-        If printer.Initialize(defs.MyPoste.DefaultProductEtiqFileFormat) Then
+        If printer.Initialize(slBase.defs.MyPoste.DefaultProductEtiqFileFormat) Then
             printer.StartPrint(showMagSelection)
         End If
     End Sub
@@ -100,9 +100,9 @@ Public Class cEtiqPrint
                 SyvozaMessage.Show(My.Resources.ErrorLeFormatDEtiquetteParDefautEstIntrouvableVeuillezEn, My.Resources.TitleImpressionEtiquettes, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
                 Select Case type
                     Case EtiqPrintOpt.Product
-                        defs.MyPoste.DefaultProductEtiq = 0
+                        slBase.defs.MyPoste.DefaultProductEtiq = 0
                     Case EtiqPrintOpt.Fidel, EtiqPrintOpt.FidelUnitaire
-                        defs.MyPoste.DefaultFidelEtiq = 0
+                        slBase.defs.MyPoste.DefaultFidelEtiq = 0
                 End Select
                 Exit Sub
             End Try

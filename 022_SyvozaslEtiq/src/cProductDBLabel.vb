@@ -56,12 +56,12 @@ Public Class cProductDBLabel
             Case ProductLabelTypeEnum.paCode
                 txt = Utils.EncodeValue(row(15), codeType, code)
             Case ProductLabelTypeEnum.pvMinCode
-                txt = Utils.EncodeValue(CDbl(row(15)) * defs.gGlobalOptions.TauxMarqueMin, codeType, code)
+                txt = Utils.EncodeValue(CDbl(row(15)) * slCommun.defs.gGlobalOptions.TauxMarqueMin, codeType, code)
             Case ProductLabelTypeEnum.txMarqueCode2
                 txt = Utils.EncodeValue(CDbl(row(16)) / CDbl(row(15)), codeTypeEnum.txMarque, "")
             Case 20 To 24
                 ' Ids 20 to 24 select tiers 1 to 5: id 20 gives tier 1 and id 24 gives tier 5.
-                txt = String.Format("{0:C}", defs.gPrixReventeMgr.ComputePR(row(4), CDbl(row(15)), CDbl(row(16)), dbId - 20 + 1))
+                txt = String.Format("{0:C}", slCommun.defs.gPrixReventeMgr.ComputePR(row(4), CDbl(row(15)), CDbl(row(16)), dbId - 20 + 1))
             Case ProductLabelTypeEnum.pvUnit
                 Dim qte As Double = row(29)
                 ' A zero quantity shows "-" instead of dividing by zero.
@@ -74,7 +74,7 @@ Public Class cProductDBLabel
                 If IsDBNull(row(28)) Then
                     txt = "-"
                 Else
-                    txt = System.Enum.GetName(GetType(defs.UniteModel), CInt(row(28)))
+                    txt = System.Enum.GetName(GetType(slCommun.defs.UniteModel), CInt(row(28)))
                 End If
             Case ProductLabelTypeEnum.pourcentRemise
                 If CDbl(row(16)) = 0 Then

@@ -28,11 +28,11 @@ Public Class frmDefaultEtiq
             UcPrinterPort1.Enabled = False
 
         Else
-            UcPrinterPort1.PortName = defs.MyPoste.ProductEtiqFileFormatPort
+            UcPrinterPort1.PortName = slBase.defs.MyPoste.ProductEtiqFileFormatPort
             If InitFileList() Then
                 ' If the stored type is neither value, no button is checked and the list stays
                 ' empty.
-                Select Case defs.MyPoste.TypeFormatEtiqProduct
+                Select Case slBase.defs.MyPoste.TypeFormatEtiqProduct
                     Case TypeFormatEtiq.Editor
                         rbFormatEditor.Checked = True
                     Case TypeFormatEtiq.File
@@ -82,7 +82,7 @@ Public Class frmDefaultEtiq
             If etiqMgr.etiqListArray.Count = 0 Then
 
                 ' Only the central workstation is offered the editor.
-                If defs.MyPoste.IsCentral Then
+                If slBase.defs.MyPoste.IsCentral Then
                     Select Case Syvoza.slTools.SyvozaMessage.Show(My.Resources.TxtAucuneEtiquetteNAEteDefinieVoulezVousLancerLEditeur, _
                         My.Resources.TitleEtiquettes, SyvozaMessageBoxButtons.YesNo, MessageBoxIcon.Question)
                         Case DialogResult.Yes
@@ -106,11 +106,11 @@ Public Class frmDefaultEtiq
             End If
             Select Case typeEtiq
                 Case typeEtiqEnum.product
-                    formId = defs.MyPoste.DefaultProductEtiq
+                    formId = slBase.defs.MyPoste.DefaultProductEtiq
                 Case typeEtiqEnum.fidel
-                    formId = defs.MyPoste.DefaultFidelEtiq
+                    formId = slBase.defs.MyPoste.DefaultFidelEtiq
                 Case typeEtiqEnum.colis
-                    formId = defs.MyPoste.DefaultColisEtiq
+                    formId = slBase.defs.MyPoste.DefaultColisEtiq
             End Select
         End If
 
@@ -134,35 +134,35 @@ Public Class frmDefaultEtiq
         If keepFileIndex <> -1 Then
             lstFormat.SelectedIndex = keepFileIndex
         Else
-            If Not defs.MyPoste.DefaultProductEtiqFileFormat.Length = 0 Then
-                lstFormat.SelectedValue = defs.MyPoste.DefaultProductEtiqFileFormat
+            If Not slBase.defs.MyPoste.DefaultProductEtiqFileFormat.Length = 0 Then
+                lstFormat.SelectedValue = slBase.defs.MyPoste.DefaultProductEtiqFileFormat
                 ' The stored path is not in the list. The first file is selected and the stored
                 ' default is cleared. The list is not empty, because the file option is enabled
                 ' only when files were found.
                 If lstFormat.SelectedIndex = -1 Then
                     lstFormat.SelectedIndex = 0
-                    defs.MyPoste.DefaultProductEtiqFileFormat = ""
+                    slBase.defs.MyPoste.DefaultProductEtiqFileFormat = ""
                 End If
             End If
         End If
     End Sub
     Private Sub ValidateForm()
         If rbFormatEditor.Checked Then
-            defs.MyPoste.TypeFormatEtiqProduct = TypeFormatEtiq.Editor
+            slBase.defs.MyPoste.TypeFormatEtiqProduct = TypeFormatEtiq.Editor
             Select Case typeEtiq
                 Case typeEtiqEnum.product
-                    defs.MyPoste.DefaultProductEtiq = lstFormat.SelectedValue
+                    slBase.defs.MyPoste.DefaultProductEtiq = lstFormat.SelectedValue
                 Case typeEtiqEnum.fidel
-                    defs.MyPoste.DefaultFidelEtiq = lstFormat.SelectedValue
+                    slBase.defs.MyPoste.DefaultFidelEtiq = lstFormat.SelectedValue
                 Case typeEtiqEnum.colis
-                    defs.MyPoste.DefaultColisEtiq = lstFormat.SelectedValue
+                    slBase.defs.MyPoste.DefaultColisEtiq = lstFormat.SelectedValue
             End Select
             DialogResult = Windows.Forms.DialogResult.OK
         Else
             If UcPrinterPort1.CheckPort Then
-                defs.MyPoste.ProductEtiqFileFormatPort = UcPrinterPort1.PortName
-                defs.MyPoste.TypeFormatEtiqProduct = TypeFormatEtiq.File
-                defs.MyPoste.DefaultProductEtiqFileFormat = lstFormat.SelectedValue
+                slBase.defs.MyPoste.ProductEtiqFileFormatPort = UcPrinterPort1.PortName
+                slBase.defs.MyPoste.TypeFormatEtiqProduct = TypeFormatEtiq.File
+                slBase.defs.MyPoste.DefaultProductEtiqFileFormat = lstFormat.SelectedValue
                 DialogResult = Windows.Forms.DialogResult.OK
             Else
                 ' Setting None keeps the dialog open even though the OK button returns OK by

@@ -22,11 +22,11 @@ Public Class frmDelEtiqConfirm
 
     Protected Overrides Sub SaveDialogOptions()
         MyBase.SaveDialogOptions()
-        defs.gDialogOptMgr.SetOption(Me, chkOnlyMyPoste)
+        slBase.defs.gDialogOptMgr.SetOption(Me, chkOnlyMyPoste)
     End Sub
     Protected Overrides Sub LoadDialogOptions()
         MyBase.LoadDialogOptions()
         ' With no stored choice the box starts unchecked.
-        defs.gDialogOptMgr.GetOption(Me, chkOnlyMyPoste, False)
+        slBase.defs.gDialogOptMgr.GetOption(Me, chkOnlyMyPoste, False)
     End Sub
 End Class

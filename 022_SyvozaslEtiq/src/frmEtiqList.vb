@@ -202,7 +202,7 @@ Public Class frmEtiqList
                         For idArt = FourMdlSel.FirstArt To FourMdlSel.LastArt Step 1
                             cl.Add(idArt, FourMdlSel.Quantite)
                         Next
-                        AddEtiqToPrint(Idmag, cl)
+                        Utils.AddEtiqToPrint(Idmag, cl)
                     Else
                         Dim ItemList As New Dictionary(Of String, Integer)
                         'lecture du fichier source
@@ -259,7 +259,7 @@ Public Class frmEtiqList
                                 msg.ShowDialog()
                                 Exit Sub
                             End If
-                            AddEtiqToPrint(Idmag, cl)
+                            Utils.AddEtiqToPrint(Idmag, cl)
                         End Using
                     End If
                     ' Searching again reloads the list so the new labels appear.

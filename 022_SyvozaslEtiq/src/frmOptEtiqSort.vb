@@ -13,13 +13,13 @@ Public Class frmOptEtiqSort
         MyBase.SetIcon(My.Resources.EtiqOpt_16)
         ' At a till the grouping box is hidden and left unloaded; OK stores it only for a central
         ' workstation.
-        If defs.MyPoste.IsCaisse Then
+        If slBase.defs.MyPoste.IsCaisse Then
             chkGroupByMag.Visible = False
         Else
-            chkGroupByMag.Checked = defs.MyPoste.PrintEtiqGroupByMag
+            chkGroupByMag.Checked = slBase.defs.MyPoste.PrintEtiqGroupByMag
         End If
         ' A stored value outside these cases checks no button, and OK then keeps the stored order.
-        Select Case CType(defs.MyPoste.PrintEtiqSort, PrintEtiqSort)
+        Select Case CType(slBase.defs.MyPoste.PrintEtiqSort, PrintEtiqSort)
             ' Undefined shows as code order, so confirming saves idArt in its place.
             Case PrintEtiqSort.undefined, PrintEtiqSort.idArt
                 rbCode.Checked = True
@@ -35,13 +35,13 @@ Public Class frmOptEtiqSort
     End Sub
 
     Private Sub btOK_Click(sender As Object, e As EventArgs) Handles btOK.Click
-        If defs.MyPoste.IsCentral Then defs.MyPoste.PrintEtiqGroupByMag = chkGroupByMag.Checked
+        If slBase.defs.MyPoste.IsCentral Then slBase.defs.MyPoste.PrintEtiqGroupByMag = chkGroupByMag.Checked
 
         ' The buttons share GroupBox1, so at most one is checked; Exit Sub only skips the rest.
-        If rbId.Checked = True Then defs.MyPoste.PrintEtiqSort = PrintEtiqSort.id : Exit Sub
-        If rbCode.Checked = True Then defs.MyPoste.PrintEtiqSort = PrintEtiqSort.idArt : Exit Sub
-        If rbMod.Checked = True Then defs.MyPoste.PrintEtiqSort = PrintEtiqSort.model : Exit Sub
-        If rbCat.Checked = True Then defs.MyPoste.PrintEtiqSort = PrintEtiqSort.cat : Exit Sub
-        If rbFourn.Checked = True Then defs.MyPoste.PrintEtiqSort = PrintEtiqSort.fourn : Exit Sub
+        If rbId.Checked = True Then slBase.defs.MyPoste.PrintEtiqSort = PrintEtiqSort.id : Exit Sub
+        If rbCode.Checked = True Then slBase.defs.MyPoste.PrintEtiqSort = PrintEtiqSort.idArt : Exit Sub
+        If rbMod.Checked = True Then slBase.defs.MyPoste.PrintEtiqSort = PrintEtiqSort.model : Exit Sub
+        If rbCat.Checked = True Then slBase.defs.MyPoste.PrintEtiqSort = PrintEtiqSort.cat : Exit Sub
+        If rbFourn.Checked = True Then slBase.defs.MyPoste.PrintEtiqSort = PrintEtiqSort.fourn : Exit Sub
     End Sub
 End Class

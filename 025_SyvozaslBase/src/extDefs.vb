@@ -28,6 +28,7 @@ Public Enum DestType
 	Mag = 2
 	Client
     Prospect
+    Fournisseur = Fourn
 End Enum
 
 Public Enum EtatCommande
@@ -49,6 +50,11 @@ Public Enum EtiqPrintOpt
 	ArtSpe
 	Colis
 	PlancheColis
+	' Names used by 022 slEtiq for the same options.
+	Product = Produit
+	Fidel = FidelNouveau
+	FidelUnitaire = FidelRech
+	ColisUnitaire = PlancheColis
 End Enum
 
 Public Enum FilterTableType
@@ -218,6 +224,7 @@ End Enum
 Public Enum ModeModifArticlePA
 	Libre = 0
 	ParCoul
+    grouped = ParCoul
 End Enum
 
 Public Enum ModeRevente
@@ -240,6 +247,11 @@ Public Enum ModeVisualisation As Integer
 	Consultation = 1
 	Modification
 	Saisie
+    ' Names used by the stock grids of slStVt.
+    lectureSeule = Consultation
+    creationBon = Saisie
+    saisieRetroactive = 4
+    DetailLigneBon = 5
 End Enum
 
 
@@ -456,6 +468,11 @@ End Enum
 Public Enum TypeFormatEtiq
 	Editeur = 0
 	Fichier
+	' Names used by 022 slEtiq for the same formats.
+	Editor = Editeur
+	File = Fichier
+	prgDefinedEtiq = Editeur
+	csvFileTemplate = Fichier
 End Enum
 
 ''' <summary>

@@ -1,5 +1,4 @@
 Imports System.Data.SqlClient
-Imports System.Net
 Imports System.Net.Sockets
 Imports Syvoza.slConnect
 
@@ -8,9 +7,8 @@ Imports Syvoza.slConnect
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Starts the SQL Server stand-in (stubs/SqlServer) once for the test run, creates a fresh Detail
-''' database from Admin's scripts (020_SyvozaAdmin/db) and logs the program in, as frmMain.Connect
-''' does.
+''' Uses the SQL Server stand-in (stubs/SqlServer) CI starts, or starts it, creates a fresh database
+''' from Admin's scripts (020_SyvozaAdmin/db) and logs the program in, as frmMain.Connect does.
 ''' </summary>
 Public Module TestDb
 
@@ -43,43 +41,56 @@ Public Module TestDb
             RunDotnet("build """ & Path.Combine(root, "stubs", "SqlServer", "SqlServer.csproj") & """")
         End If
 
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        Dim port As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-        dataDir = Path.Combine(Path.GetTempPath(), "commun-tests-" & port)
-        If Directory.Exists(dataDir) Then Directory.Delete(dataDir, True)
-        Directory.CreateDirectory(dataDir)
-        server = Process.Start(New ProcessStartInfo("dotnet", String.Format("""{0}"" --port {1} --data ""{2}""", stubDll, port, dataDir)) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
-        ' The test runner unloads the tests' domain before the process ends.
-        AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf StopServer
-        AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf StopServer
+        ' The stand-in CI starts (SYVOZA_SQL_PORT, 14330 when unset), else one of our own on that port.
+        Dim port As Integer
+        If Not Integer.TryParse(Environment.GetEnvironmentVariable("SYVOZA_SQL_PORT"), port) Then port = 14330
         Dim serverName As String = "127.0.0.1," & port
-        For i As Integer = 1 To 100
-            Try
-                Using c As New TcpClient("127.0.0.1", port)
-                End Using
-                Exit For
-            Catch ex As SocketException
-                Threading.Thread.Sleep(100)
-            End Try
-        Next
+        dataDir = Path.Combine(Path.GetTempPath(), "commun-tests-" & port)
+        If Not Answers(port) Then
+            If Directory.Exists(dataDir) Then Directory.Delete(dataDir, True)
+            Directory.CreateDirectory(dataDir)
+            server = Process.Start(New ProcessStartInfo("dotnet", String.Format("""{0}"" --port {1} --data ""{2}""", stubDll, port, dataDir)) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            ' The test runner unloads the tests' domain before the process ends.
+            AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf StopServer
+            AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf StopServer
+            For i As Integer = 1 To 100
+                If Answers(port) Then Exit For
+                Threading.Thread.Sleep(200)
+            Next
+        End If
 
-        Dim createDb As String = Path.Combine(dataDir, "create.sql")
-        File.WriteAllText(createDb, "CREATE DATABASE Detail")
+        ' A database of its own, created from Admin's scripts as Admin's "create database" does.
+        Dim dbName As String = "CommunTests" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim scriptDir As String = Path.Combine(Path.GetTempPath(), dbName)
+        Directory.CreateDirectory(scriptDir)
+        Dim createDb As String = Path.Combine(scriptDir, "create.sql")
+        File.WriteAllText(createDb, "CREATE DATABASE " & dbName)
         RunScript(serverName, "master", createDb)
-        RunScript(serverName, "Detail", Path.Combine(root, "020_SyvozaAdmin", "db", "CreateDetail.sql"))
-        RunScript(serverName, "Detail", Path.Combine(root, "020_SyvozaAdmin", "db", "AddLocalObjects.sql"))
+        Directory.Delete(scriptDir, True)
+        RunScript(serverName, dbName, Path.Combine(root, "020_SyvozaAdmin", "db", "CreateDetail.sql"))
+        RunScript(serverName, dbName, Path.Combine(root, "020_SyvozaAdmin", "db", "AddLocalObjects.sql"))
 
         defs.gDBConfigMgr.saveOptionsToFile = False
         defs.gDBConfigMgr.server = serverName
-        defs.gDBConfigMgr.database = "Detail"
+        defs.gDBConfigMgr.database = dbName
         defs.gDBConfigMgr.AlternateServer = ""
         Assert.True(defs.gTxMgr.Login("sa", "test"))
     End Sub
 
+    Private Function Answers(port As Integer) As Boolean
+        Try
+            Using c As New TcpClient
+                Dim ar = c.BeginConnect("127.0.0.1", port, Nothing, Nothing)
+                Return ar.AsyncWaitHandle.WaitOne(1000) AndAlso c.Connected
+            End Using
+        Catch ex As SocketException
+            Return False
+        End Try
+    End Function
+
     Private Sub StopServer(sender As Object, e As EventArgs)
-        If Not server.HasExited Then server.Kill()
+        If server Is Nothing OrElse server.HasExited Then Return
+        server.Kill()
         server.WaitForExit(2000)
         Try
             Directory.Delete(dataDir, True)

@@ -306,8 +306,8 @@ namespace C1.Win.C1Input
             if (!_settingText) ValueFromText();
         }
 
-        /// <summary>Takes the text typed so far as the Value.</summary>
-        public void UpdateValueWithCurrentText() => ValueFromText();
+        /// <summary>Takes the text typed so far as the Value; false when it does not parse.</summary>
+        public bool UpdateValueWithCurrentText() => ValueFromText();
 
         /// <summary>Checks the text and the accepted ranges; on a fault applies ErrorInfo. True when the value is good.</summary>
         public bool ValidateText()

@@ -13,7 +13,9 @@ using System.Windows.Forms;
 
 namespace C1.Win.C1Sizer
 {
-    public enum AutoSizeEnum { None, Grid, Height }
+    public enum AutoSizeEnum { None, Grid, Height,
+        // Other names the forms use: the grid layout, or none.
+        InnerAreaOnly = Grid, CurrentAlways = Grid, False = None }
 
     /// <summary>A row or column of the grid.</summary>
     public class Band

@@ -8,6 +8,7 @@ using System.Security.Cryptography;
 using System.Security.Cryptography.X509Certificates;
 using EnterpriseDT.Util.Debug;
 using EnterpriseDT.Mentalis.Security.Certificates;
+using StoreLocation = EnterpriseDT.Mentalis.Security.Certificates.StoreLocation;
 using EnterpriseDT.Net.Ftp.Design;
 using EnterpriseDT.Net.Ftp.Ssl;
 

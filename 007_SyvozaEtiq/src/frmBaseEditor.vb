@@ -144,7 +144,7 @@ Public Class frmBaseEditor
     Protected Overrides Sub SetVisualStyle()
         MyBase.SetVisualStyle()
         ' Any other style keeps the designer colours, which match the Silver case.
-        Select Case defs.gVisualStyle
+        Select Case slBase.defs.gVisualStyle
             Case C1.Win.C1Ribbon.VisualStyle.Office2007Black
                 UcEtiq1.BackColor = Color.DarkGray
                 lblPropertyTitle.BackColor = Color.Black

@@ -63,7 +63,7 @@ Public Class frmEtiqEditor
         frmPass.Connecting(False)
 
         ' Récup des droits
-        Utils.LoadAccessRights()
+        slCommun.Utils.LoadAccessRights()
         ' Loops until ChangeLevel accepts the password. A Nothing result means the user cancelled,
         ' and the application exits.
         While True

@@ -36,4 +36,12 @@ Public Enum TypeInventaire
     partiel = 5 'uniquement pour la scanette
 End Enum
 
+''' <summary>
+''' What a resale price formula is computed from (cPrixReventeMgr Dependency, a ModeRevente value):
+''' Unite is a price entered per article, computed from nothing.
+''' </summary>
+Friend Enum TypePrixRevente
+    Unite = Syvoza.slBase.ModeRevente.None
+End Enum
+
 #End Region

@@ -1,3 +1,4 @@
+Imports Syvoza.slCommun
 Imports System.Data.Linq
 Imports System.Data.Linq.Mapping
 Imports System.Reflection

@@ -218,7 +218,7 @@ Partial Public Class frmArticleRecherche
         Me.cbVisualisation.DisplayMember = "Value"
         Me.cbVisualisation.ValueMember = "ID"
 
-        If Utils.CanUsePR Then
+        If slCommun.Utils.CanUsePR Then
             Me.cbVisualisation.DataSource = listVisuPrixPR
         Else
             Me.cbVisualisation.DataSource = listVisuPrix
@@ -226,7 +226,7 @@ Partial Public Class frmArticleRecherche
 
         Me.cbGroupement.DisplayMember = "Value"
         Me.cbGroupement.ValueMember = "ID"
-        If Utils.CanShowFourn Then
+        If slCommun.Utils.CanShowFourn Then
             Me.cbGroupement.DataSource = listGroup
         Else
             Me.cbGroupement.DataSource = listGroupHideFourn
@@ -282,7 +282,7 @@ Partial Public Class frmArticleRecherche
     End Sub
 
     Private Function CanChangeRevente() As Boolean
-        Return Utils.CanViewPA AndAlso Utils.CanUsePR
+        Return slCommun.Utils.CanViewPA AndAlso slCommun.Utils.CanUsePR
     End Function
 
     Protected Overrides Sub CloseForm()
@@ -298,7 +298,7 @@ Partial Public Class frmArticleRecherche
     ''' </summary>
     Protected Overrides Sub PrepareGrid()
         ' set edit privilege for PV and margin
-        If Utils.CanUsePR Then
+        If slCommun.Utils.CanUsePR Then
             ' Resale price n sits at column 25 + 2n, so price 1 is column 27 and price 5 is
             ' column 35. A price the manager computes cannot be typed in.
             Me.ColList(27).AllowEdit = Not slCommun.defs.gPrixReventeMgr.IsComputed(1)
@@ -314,7 +314,7 @@ Partial Public Class frmArticleRecherche
         Me.ColList(20).AllowEdit = slBase.defs.MyPoste.IsCentral OrElse slCommun.defs.gAdminOptMgr.HasRight(PosteAccess.CaissePVEditable)
         Me.ColList(23).AllowEdit = slBase.defs.MyPoste.IsCentral OrElse slCommun.defs.gAdminOptMgr.HasRight(PosteAccess.CaissePVEditable)
 
-        Me.ColList(3).Visible = Utils.CanShowFourn()
+        Me.ColList(3).Visible = slCommun.Utils.CanShowFourn()
 
         MyBase.PrepareGrid()
 
@@ -353,7 +353,7 @@ Partial Public Class frmArticleRecherche
         bigTitleRange.Data = My.Resources.TxtDesignation
 
         ' The last purchase price is shown only to users allowed to see purchase prices.
-        Me.fgResult.Cols(18).Visible = Utils.CanViewPA()
+        Me.fgResult.Cols(18).Visible = slCommun.Utils.CanViewPA()
 
         ' Sized last so widths reflect the final visibility and titles.
         Me.fgResult.AutoSizeCols()

@@ -18,7 +18,7 @@ Partial Public Class frmArticleRecherche
             ' columns depend only on canViewPAM.
             Case VisuPrixEnum.All
                 'Enable des prix
-                Me.fgResult.Cols.Item(18).Visible = CurrentCumul = CumulEnum.none And Utils.CanViewPA() 'Prix achat HT
+                Me.fgResult.Cols.Item(18).Visible = CurrentCumul = CumulEnum.none And slCommun.Utils.CanViewPA() 'Prix achat HT
                 Me.fgResult.Cols.Item(19).Visible = Me.canViewPAM 'Prix achat net HT
                 Me.fgResult.Cols.Item(17).Visible = Me.canViewPAM 'Prix achat TTC
                 Me.fgResult.Cols.Item(20).Visible = True 'PV HT
@@ -44,7 +44,7 @@ Partial Public Class frmArticleRecherche
 
             Case VisuPrixEnum.PA
                 'Enable des prix
-                Me.fgResult.Cols.Item(18).Visible = CurrentCumul = CumulEnum.none And Utils.CanViewPA() 'Prix achat HT
+                Me.fgResult.Cols.Item(18).Visible = CurrentCumul = CumulEnum.none And slCommun.Utils.CanViewPA() 'Prix achat HT
                 Me.fgResult.Cols.Item(19).Visible = Me.canViewPAM 'Prix achat net HT
                 Me.fgResult.Cols.Item(17).Visible = Me.canViewPAM 'Prix achat TTC
                 'Disable des prix
@@ -58,7 +58,7 @@ Partial Public Class frmArticleRecherche
 
             Case VisuPrixEnum.PAPV
                 'Enable des prix
-                Me.fgResult.Cols.Item(18).Visible = CurrentCumul = CumulEnum.none And Utils.CanViewPA() 'Prix achat HT
+                Me.fgResult.Cols.Item(18).Visible = CurrentCumul = CumulEnum.none And slCommun.Utils.CanViewPA() 'Prix achat HT
                 Me.fgResult.Cols.Item(19).Visible = Me.canViewPAM 'Prix achat net HT
                 Me.fgResult.Cols.Item(17).Visible = Me.canViewPAM 'Prix achat TTC
                 Me.fgResult.Cols.Item(20).Visible = True 'PV HT
@@ -103,7 +103,7 @@ Partial Public Class frmArticleRecherche
             ' views. It is the only view that shows the PR code and defined-price columns 27 to
             ' 36.
             Case VisuPrixEnum.PR
-                Me.fgResult.Cols.Item(18).Visible = Utils.CanViewPA() 'Prix achat HT
+                Me.fgResult.Cols.Item(18).Visible = slCommun.Utils.CanViewPA() 'Prix achat HT
                 Me.fgResult.Cols.Item(19).Visible = False 'Prix achat net HT
                 Me.fgResult.Cols.Item(17).Visible = False 'Prix achat TTC
                 Me.fgResult.Cols.Item(20).Visible = True 'PV HT
@@ -119,11 +119,11 @@ Partial Public Class frmArticleRecherche
                 Me.fgResult.Cols.Item(31).Visible = True 'CodeB
                 Me.fgResult.Cols.Item(33).Visible = True 'CodeC
                 Me.fgResult.Cols.Item(35).Visible = True 'CodeD
-                Me.fgResult.Cols.Item(28).Visible = Utils.CanViewPA() 'Prix défini A
-                Me.fgResult.Cols.Item(30).Visible = Utils.CanViewPA() 'Prix défini B
-                Me.fgResult.Cols.Item(32).Visible = Utils.CanViewPA() 'Prix défini C
-                Me.fgResult.Cols.Item(34).Visible = Utils.CanViewPA() 'Prix défini D
-                Me.fgResult.Cols.Item(36).Visible = Utils.CanViewPA() 'Prix défini E
+                Me.fgResult.Cols.Item(28).Visible = slCommun.Utils.CanViewPA() 'Prix défini A
+                Me.fgResult.Cols.Item(30).Visible = slCommun.Utils.CanViewPA() 'Prix défini B
+                Me.fgResult.Cols.Item(32).Visible = slCommun.Utils.CanViewPA() 'Prix défini C
+                Me.fgResult.Cols.Item(34).Visible = slCommun.Utils.CanViewPA() 'Prix défini D
+                Me.fgResult.Cols.Item(36).Visible = slCommun.Utils.CanViewPA() 'Prix défini E
 
                 ' PR columns are filled only on reaching PR view, and only once rows exist.
                 ' PRFilled keeps them from being filled again each time PR is chosen.
@@ -334,7 +334,7 @@ Partial Public Class frmArticleRecherche
             ' resetting the combo to All.
             Case FiltreQttEnum.Deleted, _
                 FiltreQttEnum.CanDelete
-                If Not defs.gMagSelector.AllElemSelected Then
+                If Not slCommun.defs.gMagSelector.AllElemSelected Then
                     SyvozaMessage.Show(My.Resources.ErrorCetteOptionNEstDisponibleQueLorsqueTousLesMagasinsSont, My.Resources.TitleMasquageDeReferences)
                     cbFilterQtt.SelectedValue = FiltreQttEnum.All
                 Else

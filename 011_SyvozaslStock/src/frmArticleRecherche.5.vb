@@ -69,7 +69,7 @@ Partial Public Class frmArticleRecherche
                                             And a.visible = True
                                 For Each item In unars
                                     item.visible = False
-                                    item.codeB_EAN = BuildEAN(item.id)
+                                    item.codeB_EAN = slCommun.Utils.BuildEAN(item.id)
                                 Next
                                 ' The count is of grid rows (models), not of articles changed, and
                                 ' includes rows that matched no visible article.
@@ -120,7 +120,7 @@ Partial Public Class frmArticleRecherche
                                             And a.visible = True
                                 For Each item In unars
                                     item.visible = False
-                                    item.codeB_EAN = BuildEAN(item.id)
+                                    item.codeB_EAN = slCommun.Utils.BuildEAN(item.id)
                                 Next
                                 NbchangeBefore += 1
                             End If
@@ -159,7 +159,7 @@ Partial Public Class frmArticleRecherche
                                    Where a.id = CLng(fgResult(row, 1))).First
                             ' The barcode is rebuilt only when hiding with supplier EANs; showing
                             ' keeps the current one.
-                            If masq = 0 And gGlobalOptions.UseEANFourn Then item.codeB_EAN = BuildEAN(item.id)
+                            If masq = 0 And gGlobalOptions.UseEANFourn Then item.codeB_EAN = slCommun.Utils.BuildEAN(item.id)
                             item.visible = (masq <> 0)
                             NbchangeBefore += 1
                         End If

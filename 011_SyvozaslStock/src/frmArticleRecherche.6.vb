@@ -9,8 +9,6 @@ Imports C1.Win.C1Ribbon
 Partial Public Class frmArticleRecherche
     Inherits Syvoza.slBaseGrid.frmBaseRech
 
-    Private Property _cmdShowDesArtCol As RibbonToggleButton
-
 #Region "Export & Impression"
     Private Sub ExportArt()
         Dim exportFilename As String

@@ -312,9 +312,9 @@ Partial Public Class frmArticleRecherche
         ' An empty result list exports nothing.
         If dataRows <= 0 Then Exit Sub
         If HasRowChecked() Then
-            ExportToPHL(fgResult, firstDataRow, lastDataRow, 1, 15)
+            Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, 1, 15)
         Else
-            ExportToPHL(fgResult, firstDataRow, lastDataRow, 1, 15, , -1)
+            Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, 1, 15, , -1)
         End If
 
     End Sub

@@ -544,7 +544,7 @@ Partial Public Class frmArticleRecherche
                 msg = String.Format(My.Resources.TxtFormatRemplacementDesPAMParLes0_typePrix_Pour1_nombre_2_artMod, typePrix, i, what)
                 ' One log entry per selected store, all with the same message.
                 For idx = 1 To gMagSelector.SelectedElemList.Count
-                    LogOperation(CInt(gMagSelector.SelectedElemList.Item(idx - 1).Item("id")), _
+                    slCommun.Utils.LogOperation(CInt(gMagSelector.SelectedElemList.Item(idx - 1).Item("id")), _
                                     msg, 0.0, 0D, _
                                     TypeOperation.MajPAM, 0, False, False)
                 Next

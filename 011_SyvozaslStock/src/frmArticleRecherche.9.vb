@@ -34,6 +34,9 @@ Partial Public Class frmArticleRecherche
         Soldes
         Deleted
         CanDelete
+        ' Other names of the two reference views (hidden, hideable).
+        withQTPV = Deleted
+        withoutQTPV = CanDelete
     End Enum
 
     Private Enum GroupColsEnum
@@ -100,6 +103,8 @@ Partial Public Class frmArticleRecherche
         PR
         PVPVS
         PAPV
+        ' The view with every price, average purchase price included.
+        PAMoyen = All
     End Enum
 
 #End Region

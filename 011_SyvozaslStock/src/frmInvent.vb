@@ -123,10 +123,10 @@ Public Class frmInvent
             Me.lblLong.Visible = slCommun.defs.gGlobalOptions.UseLongueur
             Me.lblLongT.Visible = slCommun.defs.gGlobalOptions.UseLongueur
 
-            Me.lblFournArt.Visible = Utils.CanShowFourn()
-            Me.lblFournArtT.Visible = Utils.CanShowFourn()
+            Me.lblFournArt.Visible = slCommun.Utils.CanShowFourn()
+            Me.lblFournArtT.Visible = slCommun.Utils.CanShowFourn()
 
-            If Not slBase.defs.MyPoste.DispPrintPrev AndAlso Not Utils.HasPrinterInstalled Then
+            If Not slBase.defs.MyPoste.DispPrintPrev AndAlso Not slCommun.Utils.HasPrinterInstalled Then
                 Me.btPrint.Enabled = False
             End If
 
@@ -414,7 +414,7 @@ Public Class frmInvent
         End If
 
         Dim codeEAN As String = Nothing
-        Me.currentIdArt = Utils.GetIdArtFromCode(codeB, codeEAN)
+        Me.currentIdArt = slCommun.Utils.GetIdArtFromCode(codeB, codeEAN)
 
         Me.prArt.ChangeParamValue("idArt", Me.currentIdArt)
         Me.prArt.ChangeParamValue("codeEAN", codeEAN)
@@ -455,7 +455,7 @@ Public Class frmInvent
                 ' Criteria lists are cached per model so a model is looked up once per dialog. The
                 ' list is split on ";" and compared with the name of the chosen criterion.
                 If Not Me.modCritHash.Contains(Me.prArt.IntParamValue("idMod")) Then
-                    Me.modCritHash(Me.prArt.IntParamValue("idMod")) = Utils.GetModCrit(Me.prArt.IntParamValue("idMod"))
+                    Me.modCritHash(Me.prArt.IntParamValue("idMod")) = slCommun.Utils.GetModCrit(Me.prArt.IntParamValue("idMod"))
                 End If
 
                 Dim isInCrit As Boolean = False
@@ -510,7 +510,7 @@ Public Class frmInvent
         r(coldef.pam) = Me.prArt.StrParamValue("pam")
 
         If Not Me.modCritHash.Contains(Me.prArt.IntParamValue("idMod")) Then
-            Me.modCritHash(Me.prArt.IntParamValue("idMod")) = Utils.GetModCrit(Me.prArt.IntParamValue("idMod"))
+            Me.modCritHash(Me.prArt.IntParamValue("idMod")) = slCommun.Utils.GetModCrit(Me.prArt.IntParamValue("idMod"))
         End If
 
         r(coldef.crit) = Me.modCritHash(Me.prArt.IntParamValue("idMod"))
@@ -812,7 +812,7 @@ Public Class frmInvent
                 Next
             End Using
 
-            Utils.LogOperation(idMag, String.Format("Inventaire instantané {0} références", Me.fgSaisie.Rows.Count - 2), paTotal, ecartTotal, TypeOperation.inventory, idLog, True, False)
+            slCommun.Utils.LogOperation(idMag, String.Format("Inventaire instantané {0} références", Me.fgSaisie.Rows.Count - 2), paTotal, ecartTotal, TypeOperation.inventory, idLog, True, False)
 
             ' The log, the forced stock changes and the operation record are committed together.
             ' The mail is only attempted after that.

@@ -195,15 +195,15 @@ Public Class frmInventComp
         fgResult.Cols(colDef.criteres).Visible = cmd_ShowCritCol.Pressed
 
         fgResult.Cols(colDef.ean).Visible = slBase.defs.MyPoste.ShowEAN
-        fgResult.Cols(colDef.pam).Visible = utils.CanViewPA
-        fgResult.Cols(colDef.pa).Visible = utils.CanViewPA
+        fgResult.Cols(colDef.pam).Visible = slCommun.Utils.CanViewPA
+        fgResult.Cols(colDef.pa).Visible = slCommun.Utils.CanViewPA
 
-        fgResult.Cols(colDef.patTheo).Visible = utils.CanViewPA
-        fgResult.Cols(colDef.patInvent).Visible = utils.CanViewPA
-        fgResult.Cols(colDef.patEcart).Visible = utils.CanViewPA
-        fgResult.Cols(colDef.patRatio).Visible = utils.CanViewPA
+        fgResult.Cols(colDef.patTheo).Visible = slCommun.Utils.CanViewPA
+        fgResult.Cols(colDef.patInvent).Visible = slCommun.Utils.CanViewPA
+        fgResult.Cols(colDef.patEcart).Visible = slCommun.Utils.CanViewPA
+        fgResult.Cols(colDef.patRatio).Visible = slCommun.Utils.CanViewPA
 
-        fgResult.Cols(colDef.fourn).Visible = utils.CanShowFourn
+        fgResult.Cols(colDef.fourn).Visible = slCommun.Utils.CanShowFourn
 
         ' Row 0 is the extra fixed row; it is merged to show captions over the designation, stock
         ' and purchase-price blocks.
@@ -343,7 +343,7 @@ Public Class frmInventComp
                 If fgResult.Cols(colDef.criteres).Visible Then
                     Dim idMod As Integer = row("idMod")
                     If hashModCrit.ContainsKey(idMod) = False Then
-                        hashModCrit(idMod) = utils.GetModCrit(row("idMod"))
+                        hashModCrit(idMod) = slCommun.Utils.GetModCrit(row("idMod"))
                     End If
                     .Item(colDef.criteres) = hashModCrit(idMod)
                 End If
@@ -603,7 +603,7 @@ Public Class frmInventComp
                 Next i
             End Using
 
-            utils.LogOperation(elemSel.MonoSelectionId, String.Format(My.Resources.TxtFormatInventaire01References, sFilter, difArticleFiltered), 0, fgResult.Item(totalRow, colDef.qttEcart), TypeOperation.Inventaire, idLog, True, False)
+            slCommun.Utils.LogOperation(elemSel.MonoSelectionId, String.Format(My.Resources.TxtFormatInventaire01References, sFilter, difArticleFiltered), 0, fgResult.Item(totalRow, colDef.qttEcart), TypeOperation.Inventaire, idLog, True, False)
 
             '-- Valider la transaction
             gTxMgr.CommitTransaction()
@@ -728,13 +728,13 @@ Public Class frmInventComp
             fgResult.Tree.Style = TreeStyleFlags.CompleteLeaf
 
         Else
-            fgResult.Cols(colDef.pa).Visible = utils.CanViewPA
+            fgResult.Cols(colDef.pa).Visible = slCommun.Utils.CanViewPA
             fgResult.Cols(colDef.pv).Visible = True
             fgResult.Cols(colDef.qttRatio).Visible = True
-            fgResult.Cols(colDef.patTheo).Visible = utils.CanViewPA
-            fgResult.Cols(colDef.patInvent).Visible = utils.CanViewPA
-            fgResult.Cols(colDef.patEcart).Visible = utils.CanViewPA
-            fgResult.Cols(colDef.patRatio).Visible = utils.CanViewPA
+            fgResult.Cols(colDef.patTheo).Visible = slCommun.Utils.CanViewPA
+            fgResult.Cols(colDef.patInvent).Visible = slCommun.Utils.CanViewPA
+            fgResult.Cols(colDef.patEcart).Visible = slCommun.Utils.CanViewPA
+            fgResult.Cols(colDef.patRatio).Visible = slCommun.Utils.CanViewPA
         End If
 
         ' Lets UpdateStock skip the print offer once the result has been printed.

@@ -135,11 +135,11 @@ Partial Public Class frmModifPrix
         rbList(3) = rbPrixDeRevente3
         rbList(4) = rbPrixDeRevente4
         rbList(5) = rbPrixDeRevente5
-        rbMargePA.Visible = CanViewPA()
+        rbMargePA.Visible = slCommun.Utils.CanViewPA()
         For i As Integer = 1 To 5
             ' A resale price formula can only be picked when resale prices are allowed and that
             ' formula depends on the unit price.
-            If Not CanUsePR() OrElse Syvoza.slCommun.defs.gPrixReventeMgr.FormuleRevente(i).Dependency <> TypePrixRevente.Unite Then
+            If Not slCommun.Utils.CanUsePR() OrElse Syvoza.slCommun.defs.gPrixReventeMgr.FormuleRevente(i).Dependency <> TypePrixRevente.Unite Then
                 rbList(i).Enabled = False
             End If
         Next

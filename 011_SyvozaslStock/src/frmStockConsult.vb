@@ -60,7 +60,7 @@ Public Class frmStockConsult
             My.Computer.FileSystem.FileExists(Application.StartupPath & "\extMissedSales.dll")
 
         ' Printing stays possible when preview is allowed, even without a printer.
-        If ((Not slBase.defs.MyPoste.DispPrintPrev) AndAlso (Not Utils.HasPrinterInstalled)) Then
+        If ((Not slBase.defs.MyPoste.DispPrintPrev) AndAlso (Not slCommun.Utils.HasPrinterInstalled)) Then
             btPrint.Enabled = False
         End If
 
@@ -140,7 +140,7 @@ Public Class frmStockConsult
         'remplir cbDisplay
         cbDisplayType.DisplayMember = "Value"
         cbDisplayType.ValueMember = "ID"
-        If Utils.CanViewPA Then
+        If slCommun.Utils.CanViewPA Then
             cbDisplayType.DataSource = slStVt.defs.displayModesStock
         Else
             cbDisplayType.DataSource = slStVt.defs.displayModesCaisse
@@ -239,7 +239,7 @@ Public Class frmStockConsult
     ''' enabled.
     ''' </summary>
     Private Sub ChangeEAN()
-        Dim newEAN As String = Utils.EnterEAN(CType(currentArtRow("couleur"), String), CType(currentArtRow("taille"), String), _
+        Dim newEAN As String = slCommun.Utils.EnterEAN(CType(currentArtRow("couleur"), String), CType(currentArtRow("taille"), String), _
             CType(currentArtRow("codeb_EAN"), String))
         ' Nothing means the entry was cancelled.
         If newEAN IsNot Nothing Then

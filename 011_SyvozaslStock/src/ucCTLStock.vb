@@ -63,7 +63,7 @@ Public Class ucCTLStock
 
     End Sub
 
-    Public Sub SetData(ByRef dv As C1.Data.C1DataView, ByVal idMod As Integer, ByVal useFilteredMag As Boolean)
+    Public Sub SetData(ByRef dv As C1.Data.C1DataView, ByVal idMod As Integer, Optional ByVal useFilteredMag As Boolean = True)
 
         Dim dvMagTmp As C1.Data.C1DataView
 
@@ -423,6 +423,10 @@ Public Class ucCTLStock
     ''' Only quantity mode shows totals, and switching to any other mode clears them. Pass refresh
     ''' False to set the mode without redrawing.
     ''' </summary>
+    Public Overridable Sub ChangeDisplayMode(ByVal mode As CTLDisplayMode)
+        ChangeDisplayMode(mode, True)
+    End Sub
+
     Public Overridable Sub ChangeDisplayMode(ByVal mode As CTLDisplayMode, ByVal refresh As Boolean)
 
         currentDisplayMode = mode

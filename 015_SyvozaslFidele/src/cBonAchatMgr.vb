@@ -372,7 +372,7 @@ Public Class cBonAchatMgr
 
   Public Shared Sub PrintBonAchatTicket(ByVal idBon As Integer)
     ' Voucher tickets cannot be printed on a fiscal printer.
-    If Utils.UseFiscalPrinter Then
+    If slCommun.Utils.UseFiscalPrinter Then
       SyvozaMessage.Show(My.Resources.ImpressionDeBonDAchatNonSupportéeAvecUneImprimanteFiscale, My.Resources.BonsDAchat)
       Exit Sub
     End If

@@ -137,7 +137,7 @@ Public Class frmFidelInfo
 
         lblRemiseCourante.Text = cFidel.GetRemiseVente(False)
         ' In fixed-discount mode, a rate of 0 means none was set on the client record.
-        If GetCurrentModeFidel() = modeFidelEnum.remiseFixe Then
+        If utils.GetCurrentModeFidel() = modeFidelEnum.remiseFixe Then
             If _currentClient.txFixe = 0 Then
                 lblInfoFormule.Text = My.Resources.TauxDeRemiseFixeNonParamétréDansLaFicheDuClient
             Else
@@ -177,6 +177,72 @@ Public Class frmFidelInfo
 
         Return True
     End Function
+    ''' <summary>
+    ''' Loads the card (CheckFidel) and its purchase history before the form is shown, with the
+    ''' loyalty scheme fidel. Purchases neither used nor already out of date count for the current
+    ''' period (their ids go to lstUtilisables) unless the sale-line rule skips them; those whose
+    ''' period has run out go to lstDepasses. The scheme is then computed on the sale lines artList
+    ''' (an empty list when the card is only consulted). Returns False when the card can't be used.
+    ''' </summary>
+    Public Function PrepareData(ByVal idFidel As Long, ByVal fidel As ucBaseFidel, ByVal artList As SortedList, ByVal lstDepasses As ArrayList, ByVal lstUtilisables As ArrayList) As Boolean
+        cFidel = fidel
+        If Not CheckFidel(idFidel) Then Return False
+
+        Dim vendeurs = db.Vendeurs.ToDictionary(Function(v) v.id, Function(v) v.nom)
+        Dim mags = db.FournMags.ToDictionary(Function(m) m.id, Function(m) m.raison_sociale)
+        Dim lignes = (From d In db.CarteFidelDetails Where d.idCarteFidel = _currentClient.id Order By d.dateAchat, d.id).ToList
+
+        Dim qte As Double = 0
+        Dim tot As Double = 0
+        Dim datePremierAchat As Date = Now
+        fgDetail.Rows.Count = fgDetail.Rows.Fixed
+        For Each d In lignes
+            Dim r As Row = fgDetail.Rows.Add
+            r(colDef.dateAchat) = d.dateAchat
+            r(colDef.idArt) = d.idArt
+            r(colDef.desc) = d.description
+            r(colDef.hasComplement) = Not String.IsNullOrEmpty(d.complement)
+            r(colDef.qte) = d.quantite
+            r(colDef.prixVente) = d.pVente
+            r(colDef.prixVendu) = d.pVendu
+            r(colDef.utilise) = d.utilise
+            r(colDef.depasse) = d.depasse
+            r(colDef.remise) = d.isRemiseBon
+            r(colDef.critereBloque) = d.skipCritere
+            If d.idVendeur.HasValue AndAlso vendeurs.ContainsKey(d.idVendeur.Value) Then r(colDef.vendeur) = vendeurs(d.idVendeur.Value)
+            If d.idMag.HasValue AndAlso mags.ContainsKey(d.idMag.Value) Then r(colDef.magasin) = mags(d.idMag.Value)
+            r(colDef.id) = d.id
+            r(colDef.complement) = d.complement
+
+            If Not d.utilise AndAlso Not d.depasse Then
+                If cFidel.DateDepassee(d.dateAchat) Then
+                    lstDepasses.Add(d.id)
+                Else
+                    ' Same rule as a sale line: discounted lines (option) and blocked criteria don't count.
+                    Dim l As New ligneVente(If(d.idArt, 0), d.description, d.quantite, If(d.pVente, 0D), If(d.pVendu, 0D), 0, "") With {.isRemiseBon = d.isRemiseBon, .skipCritere = d.skipCritere}
+                    If Not l.SkipRemiseFidelCompute Then
+                        lstUtilisables.Add(d.id)
+                        qte += d.quantite
+                        tot += If(d.pVendu, 0D)
+                        If d.dateAchat < datePremierAchat Then datePremierAchat = d.dateAchat
+                    End If
+                End If
+            End If
+        Next
+
+        Dim lignesVente As SortedList = If(artList, New SortedList)
+        If TypeOf cFidel Is ucFidelTauxFixe Then
+            ' The fixed rate is the card's own.
+            cFidel.ComputeFidelite(lignesVente, 0, CDbl(If(_currentClient.txFixe, 0D)), Now)
+        Else
+            cFidel.ComputeFidelite(lignesVente, qte, tot, datePremierAchat)
+        End If
+
+        lblCA.Value = CDec(tot)
+        lblArticles.Value = CDec(qte)
+        If cFidel.DateMaxRemiseFidelite <> Date.MinValue Then lblFidDate.Value = cFidel.DateMaxRemiseFidelite
+        Return True
+    End Function
     Private Sub ChangeInfoClient()
         Try
             ' This local cFidel is a frmClient and hides the field of the same name only inside
@@ -185,7 +251,7 @@ Public Class frmFidelInfo
                 If cFidel.ShowDialog(GetClientId) = DialogResult.OK Then
                     ' The edit dialog works from the client id, not on this entity, so the card is
                     ' reloaded from the database before being shown again.
-                    db.Refresh(RefreshMode.OverwriteCurrentValues, _currentClient)
+                    db.Refresh(System.Data.Linq.RefreshMode.OverwriteCurrentValues, _currentClient)
                     BindControls()
                 End If
             End Using

@@ -22,6 +22,8 @@ Public Class frmRechBonAchatFidel
         Vente
         Fidelite
         Recherche
+        ' Name used by the back office's voucher search command (statistics).
+        Stat = Recherche
     End Enum
     Private _SelectionMode As mode
     Public Property SelectionMode As mode
@@ -37,7 +39,7 @@ Public Class frmRechBonAchatFidel
     ''' An idFidel of 0 lists vouchers of every customer; any other value restricts the search to
     ''' that customer.
     ''' </summary>
-    Public Function ShowDialog(ByVal idFidel As Integer) As DialogResult
+    Public Overloads Function ShowDialog(ByVal idFidel As Integer) As DialogResult
         _idFidel = idFidel
         Return MyBase.ShowDialog()
     End Function

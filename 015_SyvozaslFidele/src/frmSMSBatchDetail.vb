@@ -135,7 +135,7 @@ Public Class frmSMSBatchDetail
 
     Private Function GetFidelPhonesList() As Dictionary(Of String, Integer)
         Dim dicResult As New Dictionary(Of String, Integer)
-        For Each cp In _lstFidel
+        For Each cp As CarteFidel In _lstFidel
             Dim n = CleanPhoneNumber(cp.mobile)
             ' When two cards share a number, the first card loaded keeps it.
             If Not dicResult.ContainsKey(n) Then

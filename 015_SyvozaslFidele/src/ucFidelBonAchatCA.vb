@@ -50,9 +50,9 @@ Public Class ucFidelBonAchatCA
             Dim s As String() = formule.Split("|"c)
             If s.Length < 4 Then Throw New cTools.SyvozaException(My.Resources.ErrorFormuleDeFideliteEnBonAchatSurLeCAIncorrecte)
 
-            Me.tbFidMontant.Value = Double.Parse(s(1), defs.FrenchCulture)
+            Me.tbFidMontant.Value = Double.Parse(s(1), slCommun.defs.FrenchCulture)
             Me.tbFidMois.Value = CInt(s(2))
-            Me.tbMontantBon.Value = Double.Parse(s(3), defs.FrenchCulture)
+            Me.tbMontantBon.Value = Double.Parse(s(3), slCommun.defs.FrenchCulture)
 
             ' A four-field formula carries no validity and is read as 0 days.
             If s.Length >= 5 Then
@@ -67,7 +67,7 @@ Public Class ucFidelBonAchatCA
         Const kTypeFideliteAvoirAchatSurCA As Integer = 4
         ' The field order must match the indices read back in Initialize, e.g. threshold 500, 12
         ' months, voucher 20, 30 days gives "4|500|12|20|30".
-        Dim formule As String = String.Format(defs.FrenchCulture, "{0}|{1}|{2}|{3}|{4}", kTypeFideliteAvoirAchatSurCA, CStr(Me.tbFidMontant.Value), CStr(Me.tbFidMois.Value), CStr(Me.tbMontantBon.Value), CInt(Me.tbFidJoursValidite.Value))
+        Dim formule As String = String.Format(slCommun.defs.FrenchCulture, "{0}|{1}|{2}|{3}|{4}", kTypeFideliteAvoirAchatSurCA, CStr(Me.tbFidMontant.Value), CStr(Me.tbFidMois.Value), CStr(Me.tbMontantBon.Value), CInt(Me.tbFidJoursValidite.Value))
         Return formule
     End Function
 
@@ -209,13 +209,13 @@ Public Class ucFidelBonAchatCA
     End Function
 
     Private Sub btTalonBon_Click(sender As Object, e As EventArgs) Handles btTalonBon.Click
-        Dim s As String = cTools.GetMultilineInput("Talon du bon d'achat", defs.gGlobalOptions.TalonBonAchat)
+        Dim s As String = cTools.GetMultilineInput("Talon du bon d'achat", slCommun.defs.gGlobalOptions.TalonBonAchat)
         ' Nothing means the input was cancelled, so the stored stub text is kept. The stub is a
         ' global option and is not part of the formula.
         If s Is Nothing Then
             Exit Sub
         Else
-            defs.gGlobalOptions.TalonBonAchat = s
+            slCommun.defs.gGlobalOptions.TalonBonAchat = s
         End If
     End Sub
 End Class

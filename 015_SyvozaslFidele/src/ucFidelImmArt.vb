@@ -61,7 +61,7 @@ Public Class ucFidelImmArt
             tbFidMois.Value = 1
             tbFidReduc.Value = 0.1
         Else
-            ' Points become commas so the rate parses under defs.FrenchCulture whichever separator
+            ' Points become commas so the rate parses under slCommun.defs.FrenchCulture whichever separator
             ' was stored. The leading tag is not checked.
             formule = formule.Replace(".", ",")
             Dim parts() As String = formule.Split("|"c)
@@ -71,7 +71,7 @@ Public Class ucFidelImmArt
 
             tbFidNb.Value = parts(1)
             tbFidMois.Value = parts(2)
-            tbFidReduc.Value = Double.Parse(parts(3), defs.FrenchCulture)
+            tbFidReduc.Value = Double.Parse(parts(3), slCommun.defs.FrenchCulture)
 
         End If
 
@@ -79,7 +79,7 @@ Public Class ucFidelImmArt
     Public Overrides Function GetFormule() As String
         ' CStr follows the current culture, so the rate may be written with a point or a comma.
         ' Initialize accepts both.
-        Return String.Format(defs.FrenchCulture, "{0}|{1}|{2}|{3}", 1.0, CStr(tbFidNb.Value), CStr(tbFidMois.Value), CStr(tbFidReduc.Value))
+        Return String.Format(slCommun.defs.FrenchCulture, "{0}|{1}|{2}|{3}", 1.0, CStr(tbFidNb.Value), CStr(tbFidMois.Value), CStr(tbFidReduc.Value))
     End Function
 
     Public Overrides Function GetReadableFormule(Optional ByVal ticket As Boolean = False) As String
@@ -154,7 +154,7 @@ Public Class ucFidelImmArt
                 totUtile += l.pVendu
                 If nbArtCourant >= CDbl(tbFidNb.Value) Then ' on a atteint le nb provoquant une remise
                     ' calcul de la remise sur les articles qui la reçoivent
-                    remiseCourante = Math.Round(totCourant * CDbl(tbFidReduc.Value), defs.gGlobalOptions.ArrondiRemise, MidpointRounding.AwayFromZero)
+                    remiseCourante = Math.Round(totCourant * CDbl(tbFidReduc.Value), slCommun.defs.gGlobalOptions.ArrondiRemise, MidpointRounding.AwayFromZero)
                     ' A discount larger than this sale's lines is not applied. Counting goes on,
                     ' and a later line may trigger it.
                     If remiseCourante <= totUtile Then
@@ -169,7 +169,7 @@ Public Class ucFidelImmArt
                                     ' always add up to remiseCourante despite rounding.
                                     remise = remiseCourante - sumAutre
                                 Else
-                                    remise = Math.Round(l.pVendu * divise, defs.gGlobalOptions.ArrondiRemise, MidpointRounding.AwayFromZero)
+                                    remise = Math.Round(l.pVendu * divise, slCommun.defs.gGlobalOptions.ArrondiRemise, MidpointRounding.AwayFromZero)
                                     sumAutre += remise
                                 End If
                                 l.remise = remise

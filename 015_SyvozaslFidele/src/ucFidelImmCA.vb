@@ -59,7 +59,7 @@ Public Class ucFidelImmCA
             tbFidMois.Value = 1
             tbFidReduc.Value = 0.1
         Else
-            ' Points become commas so the amount and the rate parse under defs.FrenchCulture
+            ' Points become commas so the amount and the rate parse under slCommun.defs.FrenchCulture
             ' whichever separator was stored.
             formule = formule.Replace(".", ",")
             Dim parts() As String = formule.Split("|"c)
@@ -67,16 +67,16 @@ Public Class ucFidelImmCA
                 Throw New cTools.SyvozaException(My.Resources.ErrorFormuleDeFideliteImmediateSurLeCAIncorrecte)
             End If
 
-            tbFidMontant.Value = Double.Parse(parts(1), defs.FrenchCulture)
+            tbFidMontant.Value = Double.Parse(parts(1), slCommun.defs.FrenchCulture)
             tbFidMois.Value = CInt(parts(2))
-            tbFidReduc.Value = Double.Parse(parts(3), defs.FrenchCulture)
+            tbFidReduc.Value = Double.Parse(parts(3), slCommun.defs.FrenchCulture)
         End If
 
     End Sub
     Public Overrides Function GetFormule() As String
         ' CStr follows the current culture, so decimals may be written with a point or a comma.
         ' Initialize accepts both.
-        Return String.Format(defs.FrenchCulture, "{0}|{1}|{2}|{3}", 2, CStr(tbFidMontant.Value), CStr(tbFidMois.Value), CStr(tbFidReduc.Value))
+        Return String.Format(slCommun.defs.FrenchCulture, "{0}|{1}|{2}|{3}", 2, CStr(tbFidMontant.Value), CStr(tbFidMois.Value), CStr(tbFidReduc.Value))
     End Function
 
     Public Overrides Function GetReadableFormule(Optional ByVal ticket As Boolean = False) As String
@@ -142,7 +142,7 @@ Public Class ucFidelImmCA
                 totalCourant += CDbl(l.pVendu)
                 totUtile += CDbl(l.pVendu)
                 If totalCourant >= CDbl(tbFidMontant.Value) Then ' on a atteint le nb provoquant une remise
-                    remiseCourante = Math.Round(totalCourant * CDbl(tbFidReduc.Value), defs.gGlobalOptions.ArrondiRemise, MidpointRounding.AwayFromZero)
+                    remiseCourante = Math.Round(totalCourant * CDbl(tbFidReduc.Value), slCommun.defs.gGlobalOptions.ArrondiRemise, MidpointRounding.AwayFromZero)
                     ' A discount larger than this sale's lines is not applied. The amount keeps
                     ' growing for the next line.
                     If remiseCourante <= totUtile Then
@@ -153,7 +153,7 @@ Public Class ucFidelImmCA
                         For nidx = iFirst To idx - 1
                             ll = CType(artList(nidx), ligneVente)
                             If Not ll.SkipRemiseFidelCompute Then
-                                remise = Math.Round(ll.pVendu * divise, defs.gGlobalOptions.ArrondiRemise, MidpointRounding.AwayFromZero)
+                                remise = Math.Round(ll.pVendu * divise, slCommun.defs.gGlobalOptions.ArrondiRemise, MidpointRounding.AwayFromZero)
                                 ll.remise = remise
                                 ll.pVendu -= remise
                                 sumAutre += remise

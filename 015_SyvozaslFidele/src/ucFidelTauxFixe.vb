@@ -87,7 +87,7 @@ Public Class ucFidelTauxFixe
         Next
         ' The total discount is rounded once to ArrondiRemise decimals, with midpoints away from
         ' zero.
-        Me.montantRemise = Math.Round(totalVente * taux, defs.gGlobalOptions.ArrondiRemise, MidpointRounding.AwayFromZero)
+        Me.montantRemise = Math.Round(totalVente * taux, slCommun.defs.gGlobalOptions.ArrondiRemise, MidpointRounding.AwayFromZero)
 
         'on applique le taux sur tout ça
         Dim i As Integer
@@ -103,7 +103,7 @@ Public Class ucFidelTauxFixe
             If i = artList.Count Then       'Ajustement sur la dernière ligne pour se caler avec le montant avant/après remise
                 montantLigne = Me.montantRemise - sommeRemise
             Else
-                montantLigne = Math.Round(art.pVendu * taux, defs.gGlobalOptions.ArrondiRemise, MidpointRounding.AwayFromZero)
+                montantLigne = Math.Round(art.pVendu * taux, slCommun.defs.gGlobalOptions.ArrondiRemise, MidpointRounding.AwayFromZero)
                 sommeRemise = sommeRemise + montantLigne        'On cumule ici la somme des remises calculées sur chaque ligne
             End If
             art.remise = montantLigne

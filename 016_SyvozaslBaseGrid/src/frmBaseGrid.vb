@@ -1626,7 +1626,7 @@ Public Class frmBaseGrid
     ''' Widths are stored in grid column order, separated by ";". For three columns this gives, for
     ''' example, 80;120;60.
     ''' </summary>
-    Protected Sub SaveDialogOptions(ByVal child As Control)
+    Protected Overloads Sub SaveDialogOptions(ByVal child As Control)
         slBase.defs.gDialogOptMgr.SetOption(child, "KeepColWidth", cmd_keep_col_width.Pressed)
         If cmd_keep_col_width.Pressed Then
             Dim sOpt = New Syvoza.slTools.cStringSeparator(";")
@@ -1637,7 +1637,7 @@ Public Class frmBaseGrid
         End If
     End Sub
 
-    Protected Sub LoadDialogOptions(ByVal child As Control)
+    Protected Overloads Sub LoadDialogOptions(ByVal child As Control)
         Dim w As String
 
         ' Must run after the grid columns exist.

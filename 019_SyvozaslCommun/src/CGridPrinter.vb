@@ -72,6 +72,17 @@ Public Class CGridPrinter
         Right
         Italic
         eBigBold = Title
+        ' Names used by the other parts for the same styles.
+        Big = Title
+        Titre = Title
+        GrTitre1 = Title
+        GrTitre2 = Mag
+        Header = Bold
+        psBold = Bold
+        sPrixTTC = Bold
+        PrintStyleLabelLeft = Bold
+        Grid = Bold
+        PrintStyleNone = None
     End Enum
 
     Public Enum PrintGridPosition
@@ -80,6 +91,8 @@ Public Class CGridPrinter
         AlignLeft
         ' The grid follows the previous element in the flow, centred like the default.
         SameRowAsPreviousElement = Centered
+        Center = Centered
+        pgpNORMAL = Centered
     End Enum
 
 #End Region

@@ -26,6 +26,35 @@ Public Class cFournMagInfo
     Public typeTVA As TypeTVA
     Public eMailFacturation As String
 
+    Public Sub New()
+    End Sub
+
+    ''' <summary>
+    ''' Loads the FournMag row of this id (supplier, shop or client) and its invoice mention. An
+    ''' unknown id leaves the fields empty.
+    ''' </summary>
+    Public Sub New(ByVal id As Integer)
+        Me.id = id
+        Using cmd As New SqlClient.SqlCommand("SELECT f.type, f.raison_sociale, f.societe, f.initiales, f.adresse, f.adresse2, f.code_postal, f.ville, f.pays, " &
+                                              "f.telephone1, f.telecopie, f.email, f.emailFacturation, f.remise, f.siret, f.codeTVA, f.codeAPE, f.capital, f.typeTVA, m.mention " &
+                                              "FROM FournMag f LEFT OUTER JOIN MentionFacture m ON m.id = f.idMentionFacture WHERE f.id = @id", gTxMgr.cx)
+            cmd.Transaction = gTxMgr.CurrentTransaction
+            cmd.Parameters.AddWithValue("@id", id)
+            Using rd As SqlClient.SqlDataReader = cmd.ExecuteReader()
+                If Not rd.Read() Then Return
+                Dim txt = Function(i As Integer) If(rd.IsDBNull(i), "", CStr(rd(i)))
+                type = CType(CInt(rd(0)), DestType)
+                nom = txt(1) : societe = txt(2) : initiales = txt(3)
+                adress = txt(4) : adress2 = txt(5) : codeP = txt(6) : ville = txt(7) : pays = txt(8)
+                tel = txt(9) : fax = txt(10) : eMail = txt(11) : eMailFacturation = txt(12)
+                remise = CDbl(rd(13))
+                siret = txt(14) : codeTVA = txt(15) : codeAPE = txt(16) : capital = txt(17)
+                typeTVA = CType(CInt(rd(18)), TypeTVA)
+                mentionFacture = txt(19)
+            End Using
+        End Using
+    End Sub
+
     ''' <summary>
     ''' Starts on the table's current last row, so the first non-empty value overwrites that row's
     ''' column 2. Empty values leave no blank row.
@@ -46,6 +75,11 @@ Public Class cFournMagInfo
     Public Enum FillAddressTablePosition
         Expediteur
         Destinataire
+        ' Names used by the callers: the sender block is the first one, on the left.
+        Left = Expediteur
+        First = Expediteur
+        TopLeft = Expediteur
+        Last = Destinataire
     End Enum
     Public Sub FillAdressTable(ByVal adressTable As RenderTable, ByVal position As FillAddressTablePosition)
         ' On preformatted paper a client sender block is not printed at all.

@@ -36,6 +36,36 @@ Public Class cGridColDesc
         wTextBox = tString
         wLabel = tString
         wNumeric = tDecimal
+        ' Names used by the other parts for the same types.
+        BooleanYN = tBoolean
+        CheckBox = tSelector
+        LongNum = tLong
+        StringText = tString
+        [String] = tString
+        str = tString
+        flat = tString
+        typeString = tString
+        gridFieldString = tString
+        stringColumn = tString
+        [Decimal] = tDecimal
+        DecimalNum = tDecimal
+        Numeric = tInteger
+        typeNumericText = tInteger
+        gridFieldId = tInteger
+        excluded_column = tInteger
+        Money = tMoney
+        amount = tMoney
+        MoneyDec = tMoneyPrecis
+        typeBoolean = tBoolean
+        bool = tBoolean
+        gridFieldBool = tSelector
+        pct = tPercent
+        dat = tShortDate
+        DateH = tDateTime
+        DateHrMn = tDateTime
+        DateHrMnNullable = tDateTime
+        gridFieldDateTime = tDateTime
+        DateColumn = tDateTime
     End Enum
 
     Private _colType As gridColType = gridColType.UNDEF

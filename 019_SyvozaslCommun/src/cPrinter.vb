@@ -36,6 +36,13 @@ Public Class cPrinter
     End Function
 
     ''' <summary>
+    ''' Empties the document body, e.g. after a page is sent, so that the next page starts empty.
+    ''' </summary>
+    Public Sub ClearContent()
+        printDoc.Body.Children.Clear()
+    End Sub
+
+    ''' <summary>
     ''' Adds nbLines empty lines to the document body.
     ''' </summary>
     Public Sub NewLine(Optional ByVal nbLines As Integer = 1)

@@ -102,6 +102,10 @@ Public Module defs
         Interdire = 0
         Autoriser = 1
         Perdre = 2
+        ' Names used by the loyalty vouchers.
+        Refus = Interdire
+        AutoSolde = Autoriser
+        Demande = Perdre
     End Enum
 #End Region ' 9.2.8
 
@@ -110,6 +114,9 @@ Public Module defs
         Admin = 0
         Detail = 1
         Caisse = 2
+        typeAdminCentral = Admin
+        typeDetail = Detail
+        typeCaisse = Caisse
     End Enum
 #End Region ' 10.2
 
@@ -175,6 +182,13 @@ Public Module defs
         RIGHT = &H10
         DBLWIDTH = &H20
         DBLHEIGHT = &H40
+        ' Combinations named by the loyalty tickets.
+        DoubleSize = DBLWIDTH Or DBLHEIGHT
+        Big2 = DBLWIDTH Or DBLHEIGHT
+        LargeFont = DBLHEIGHT
+        LargeDoubleDigits = DBLWIDTH Or DBLHEIGHT Or EMPHASIZED
+        PrintBold = EMPHASIZED
+        PrintBoldNoLineFeed = EMPHASIZED
     End Enum
 
     Public Class CPrintOpt
@@ -193,6 +207,8 @@ Public Module defs
         landscape = ModeLandscape
         Paysage = ModeLandscape
         bsxRptLandscape = ModeLandscape
+        Document = ModePortrait
+        PM_PREVIEW = ModeAuto
     End Enum
 
 

@@ -2147,3 +2147,113 @@ INSERT INTO dbo.TVA (id, tva) VALUES (3, 5.50)
 INSERT INTO dbo.TVA (id, tva) VALUES (4, 2.10)
 INSERT INTO dbo.TVA (id, tva) VALUES (5, 1.00)
 GO
+
+-- ==== fidele (loyalty cards, SMS, vouchers: 015 slFidele and its callers) ====
+
+-- Loyalty-card search (001 frmFidelRecherche, data set DSFidelRech): one row per card with its
+-- shop, its totals and the date of its last purchase.
+CREATE VIEW dbo.fidelRech
+AS
+SELECT c.id, c.intitule, c.nom, c.prenom, m.raison_sociale AS nomMag, c.adr, c.adr2, c.cp, c.ville, c.pays,
+       c.tel, c.email, c.mobile, c.numInterne, c.isOptOut, c.isMailOptOut, c.isWrongMobile, c.observations,
+       c.idMag, c.moisNaiss, c.anneeNaiss, c.dateCreation, c.dateModif,
+       c.nbrPassages AS nbrPassTot, c.nbrArticles AS nbrArtTot, c.totMontant AS montantTot,
+       (SELECT MAX(d.dateAchat) FROM dbo.CarteFidelDetail d WHERE d.idCarteFidel = c.id) AS dernierAchat
+FROM dbo.CarteFidel c LEFT OUTER JOIN dbo.FournMag m ON m.id = c.idMag
+GO
+
+-- The same with the shop of the last purchase.
+CREATE VIEW dbo.fidelRechLastMag
+AS
+SELECT r.*,
+       (SELECT TOP 1 m.raison_sociale FROM dbo.CarteFidelDetail d INNER JOIN dbo.FournMag m ON m.id = d.idMag
+        WHERE d.idCarteFidel = r.id ORDER BY d.dateAchat DESC, d.id DESC) AS dernierMag
+FROM dbo.fidelRech r
+GO
+
+-- The Utilisateur id of the connected login (as GetUserId, without creating it).
+CREATE FUNCTION dbo.FidelUserId()
+RETURNS Int
+AS
+BEGIN
+    DECLARE @id Int
+    SELECT @id = id FROM dbo.Utilisateur WHERE nom = SUSER_SNAME()
+    RETURN @id
+END
+GO
+
+-- The same with the visits (tickets), items and amount of the period the connected user chose
+-- (FilterDate, written by SetDateFilter); no period stored, no row.
+CREATE VIEW dbo.fidelRechPeriode
+AS
+SELECT r.*,
+       (SELECT COUNT(*) FROM dbo.Ticket t WHERE t.idFidel = r.id AND t.heure >= p.fromD AND t.heure < p.toD) AS nbrPassPer,
+       ISNULL((SELECT SUM(d.quantite) FROM dbo.CarteFidelDetail d WHERE d.idCarteFidel = r.id AND d.dateAchat >= p.fromD AND d.dateAchat < p.toD), 0) AS nbrArtPer,
+       ISNULL((SELECT SUM(d.pVendu) FROM dbo.CarteFidelDetail d WHERE d.idCarteFidel = r.id AND d.dateAchat >= p.fromD AND d.dateAchat < p.toD), 0) AS montantPer
+FROM dbo.fidelRech r
+     CROSS JOIN (SELECT fd.fromD, fd.toD FROM dbo.FilterDate fd WHERE fd.uId = dbo.FidelUserId()) p
+GO
+
+CREATE VIEW dbo.fidelRechPeriodeLastMag
+AS
+SELECT r.*,
+       (SELECT TOP 1 m.raison_sociale FROM dbo.CarteFidelDetail d INNER JOIN dbo.FournMag m ON m.id = d.idMag
+        WHERE d.idCarteFidel = r.id ORDER BY d.dateAchat DESC, d.id DESC) AS dernierMag
+FROM dbo.fidelRechPeriode r
+GO
+
+-- Card label queue: CarteFidel.printOpt holds one bit per queue (EtiqPrintOpt: 1 new cards,
+-- 2 cards picked from a search). Adds the card to the queue opt (015 utils.AddFidelPrint).
+CREATE PROCEDURE dbo.AddFidelPrint
+    @id Int,
+    @opt Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.CarteFidel SET printOpt = printOpt | @opt WHERE id = @id
+END
+GO
+
+-- Number of cards waiting in the queue opt (001 frmFidelRecherche).
+CREATE PROCEDURE dbo.CountFidelPrint
+    @opt Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT @cnt = COUNT(*) FROM dbo.CarteFidel WHERE printOpt & @opt = @opt
+END
+GO
+
+-- A till's own loyalty formula ("use|formula"), kept in its shop's observations, where cPoste
+-- reads it back (013 frmOptionsExt).
+CREATE PROCEDURE dbo.SaveFormuleFidel
+    @idMag Int,
+    @formule VarChar(500)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.FournMag SET observations = @formule WHERE id = @idMag
+END
+GO
+
+-- Adds a purchase line to a card (001 frmFidelRecherche: loyalty bonus, idArt -1).
+CREATE PROCEDURE dbo.AddFidelDetail
+    @idCarteFidel Int,
+    @dateAchat SmallDateTime,
+    @idArt BigInt,
+    @description VarChar(100),
+    @idMag Int,
+    @quantite Decimal(9,2),
+    @pVente SmallMoney,
+    @pVendu SmallMoney,
+    @utilise Bit,
+    @idVendeur Int,
+    @isRemiseBon Bit
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.CarteFidelDetail (idCarteFidel, dateAchat, idArt, description, quantite, idMag, pVente, pVendu, utilise, depasse, idVendeur, isRemiseBon)
+    VALUES (@idCarteFidel, @dateAchat, @idArt, @description, @quantite, @idMag, @pVente, @pVendu, @utilise, 0, @idVendeur, @isRemiseBon)
+END
+GO

@@ -33,7 +33,7 @@ Public Class cMagView
     End Sub
 
     Private Sub CleanMagView()
-        Using DB = New dcAdminDataContext(defs.gDBConfigMgr.cxString)
+        Using DB = New dcAdminDataContext(slConnect.defs.gDBConfigMgr.cxString)
             ' Deletes every row whose idMag is not the id of a FournMags row of type 2; if no such
             ' row exists, all rows go.
             Dim l As IEnumerable(Of magView) = (From s In DB.magViews Where Not (From m In DB.FournMags Where m.type = 2).Select(Function(mag) mag.id).Contains(s.idMag) Select (s))

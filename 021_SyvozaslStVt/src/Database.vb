@@ -148,6 +148,9 @@ Public Enum CTLDataType
     Taille
     Longueur
     Magasin
+    ' Names used by slStock for the same values (Article: no list/detail dimension).
+    Article = None
+    Tail = Taille
 End Enum
 
 ''' <summary>
@@ -165,6 +168,14 @@ Public Enum CTLDisplayMode
     QteRecue
     Seuil
     Ecart
+    ' Names used by slStock for the same modes.
+    Undefined = None
+    Quantity = Qte
+    DisplayPart = Qte
+    purchasePrice = PA
+    averagePurchasePrice = PAMoyen
+    sellPrice = PV
+    SoldePriceAlea = PVSoldes
 End Enum
 
 ''' <summary>

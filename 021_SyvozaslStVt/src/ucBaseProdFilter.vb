@@ -193,6 +193,11 @@ Public Class ucBaseProdFilter
         lblDesignWarning.Visible = False
     End Sub
 
+    ''' <summary>Lists the hidden models too.</summary>
+    Public Sub Init()
+        Init(False)
+    End Sub
+
     Public Overridable Sub Init(ByVal showOnlyVisibleModels As Boolean)
         onlyVisibleMod = showOnlyVisibleModels
     End Sub

@@ -15,6 +15,17 @@ Public Enum typeEtiqEnum As Short
 	fidel = 1
 	artspe = 2
 	colis = 3
+	' Names used by the label editor, the back office and the till for the same types.
+	typeProduit = product
+	cteProduct = product
+	Article = product
+	Articles = product
+	ArticleSaisie = product
+	typeFidelite = fidel
+	FidCard = fidel
+	CarteFidelite = fidel
+	typeColis = colis
+	etiqColis = colis
 End Enum
 
 Public Enum PrintEtiqSort
@@ -33,6 +44,16 @@ Public Enum ctrlTypeEnum
 	dbImage
 	line
 	selector
+	' Names used by the label editor for the same types.
+	cteLabel = [label]
+	cteDBLabel = dbLabel
+	ExtDBLabel = dbLabel
+	cteBarCode = barCode
+	cteImage = dbImage
+	ctrlTypeLabel = [label]
+	ctrlTypeSelector = selector
+	ctrlTypeBarCode = barCode
+	ctrlTypeImage = dbImage
 End Enum
 
 Public Enum barCodeTypeEnum
@@ -49,6 +70,11 @@ Public Enum codeTypeEnum As Byte
        code
        txMarque
 	PRevente
+	' Names used by the label editor: Undefined is the unset value, Normal and Rubisys the plain coding, typePRCoeff the P.V./P.R. coefficient.
+	Undefined = 0
+	Normal = endroit
+	Rubisys = endroit
+	typePRCoeff = PRevente
 End Enum
 
 Public Enum ProductLabelTypeEnum
@@ -141,6 +167,40 @@ Public Enum ProductLabelTypeEnum
        mag
        libelle
        pv
+   End Enum
+
+   ''' <summary>
+   ''' Names the label editor gives the loyalty card fields (same values as FidelLabelTypeEnum).
+   ''' </summary>
+   Public Enum dbLabelEnum
+       FidelNumber = FidelLabelTypeEnum.id
+       FidelMagasin = FidelLabelTypeEnum.mag
+       FidelIntitule = FidelLabelTypeEnum.intitule
+       FidelNom = FidelLabelTypeEnum.nom
+       FidelPrenom = FidelLabelTypeEnum.prenom
+       FidelPrenomNom = FidelLabelTypeEnum.nomComplet
+       FidelAdrLigne1 = FidelLabelTypeEnum.adr
+       FidelAdrLigne2 = FidelLabelTypeEnum.adr2
+       FidelCP = FidelLabelTypeEnum.cp
+       FidelVille = FidelLabelTypeEnum.ville
+       FidelPays = FidelLabelTypeEnum.pays
+       DateCreaFidel = FidelLabelTypeEnum.dateCreation
+       FidelNumInterne = FidelLabelTypeEnum.numInterne
+       FidelTxRemise = FidelLabelTypeEnum.txFixe
+   End Enum
+
+   ''' <summary>
+   ''' Names the label editor gives the parcel fields (same values as ColisLabelTypeEnum).
+   ''' </summary>
+   Public Enum DBLabels
+       codeFourn = ColisLabelTypeEnum.idColis
+       codeLibelle = ColisLabelTypeEnum.nom
+       EAN13fourn = ColisLabelTypeEnum.ean
+       PVTTC = ColisLabelTypeEnum.pv
+       colonneTaille = ColisLabelTypeEnum.grille
+       colisage = ColisLabelTypeEnum.colisage
+       codeArtDunMoisPur = ColisLabelTypeEnum.idArt
+       codeProductRange = ColisLabelTypeEnum.prCode
    End Enum
 
    ''' <summary>

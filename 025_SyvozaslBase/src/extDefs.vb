@@ -17,6 +17,8 @@ Public Enum AccessLevel As Integer
     Administrateur = L1
     Magasin = L2
     Logistique = L4
+    ' Name used by slFidele (SMS campaign history): any logged-in level may read.
+    READ = L4
 End Enum
 
 ''' <summary>
@@ -55,6 +57,8 @@ Public Enum EtiqPrintOpt
 	Fidel = FidelNouveau
 	FidelUnitaire = FidelRech
 	ColisUnitaire = PlancheColis
+	' Name used by slFidele (frmClient): the card joins the new cards' print queue.
+	FidelWebSite = FidelNouveau
 End Enum
 
 Public Enum FilterTableType
@@ -205,6 +209,9 @@ Public Enum InterfaceLanguage As Integer
     NoDescription
     Italian
     Undefined
+	' Names used by the label editor (007 -l option): International when no language is given, French for "fr".
+	International = None
+	French
 End Enum
 
 
@@ -252,6 +259,7 @@ Public Enum ModeVisualisation As Integer
     creationBon = Saisie
     saisieRetroactive = 4
     DetailLigneBon = 5
+    NORMAL = Modification
 End Enum
 
 
@@ -302,6 +310,10 @@ Public Enum PosteAccess
     BlocageRèglementChèque = BloquePaiementCheque
     NoPrix = &H4000 ' no resale prices on this poste
     PADetaill = &H8000 ' purchase prices entered at article creation
+    ' Names used by slStock.
+    CaissePVEditable = AllowChangePV
+    ModifStock = AllowChangePV
+    ArticleDiv = AllowArtDivers
 End Enum
 
 Public Enum SensArrondi
@@ -312,6 +324,7 @@ Public Enum SensArrondi
     Bas = Inferieur
     Haut = Superieur
     Valeur = Proche
+    UP = Superieur
 End Enum
 
 ''' <summary>
@@ -525,6 +538,10 @@ Public Enum TypeOperation
 	Impression
 	ClotureFiscale
 	Automatisation
+    ' Names used by slStock.
+    inventory = Inventaire
+    annul = Divers
+    MajPAM = Divers
 End Enum
 
 ''' <summary>
@@ -606,6 +623,10 @@ Public Enum UserAccess
     ' Names used by slCommun.
     CalculAchats = VisuMarges
     Valeurs_1 = VisuPAMMag
+    ' Name used by the label editor (007): the right to launch it is the labels right.
+    modMiroir = Etiquettes
+    ' Name used by slStock for the stock update after an inventory.
+    SyvozaManager = Administration
 End Enum
 
 Public Module extDefs

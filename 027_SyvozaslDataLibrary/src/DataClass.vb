@@ -6,7 +6,7 @@ Imports C1.Data.SchemaObjects
 ''' query that fills the view, the table that Update writes back (Nothing for a read-only view),
 ''' its key and its identity column. Column names are those the screens bind and read.
 ''' </summary>
-Public Class DataClass
+Partial Public Class DataClass
     Implements IDataLibrary
 
 #Region "Colonnes communes"
@@ -108,6 +108,14 @@ Public Class DataClass
             Case "DSEtiqFormat"
                 Return DS(name, TV("EtiqFormat", "SELECT * FROM EtiqFormat", "EtiqFormat", "id", "id"))
         End Select
+        ' Each area's data sets stand in a partial file of this class (DataClass.<Area>.vb) as a
+        ' function <Area>DataSetDef(name) that returns Nothing for a name it does not define.
+        For Each m In GetType(DataClass).GetMethods(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            If m.Name.EndsWith("DataSetDef") Then
+                Dim def = TryCast(m.Invoke(Me, New Object() {name}), DataSetDef)
+                If def IsNot Nothing Then Return def
+            End If
+        Next
         Return Nothing
     End Function
 

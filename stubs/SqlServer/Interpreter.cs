@@ -570,7 +570,7 @@ public sealed partial class Session
 
     void Backup(BackupDatabaseStatement bd, Frame f, TdsWriter w)
     {
-        string db = bd.DatabaseName.Value ?? Conv.ToStr(f.Get(((VariableReference)bd.DatabaseName.ValueExpression).Name));
+        string db = bd.DatabaseName.ValueExpression is VariableReference dbVar ? Conv.ToStr(f.Get(dbVar.Name)) : bd.DatabaseName.Value;
         string file = DiskOf(bd.Devices, f).Replace('\\', '/');
         if (!Databases.Exists(db)) throw new SqlError(911, $"Database '{db}' does not exist.");
         var start = DateTime.Now;
@@ -630,7 +630,7 @@ public sealed partial class Session
             return;
         }
         if (rs.Kind != RestoreStatementKind.Database) { Ok(); return; }
-        string db = rs.DatabaseName.Value ?? Conv.ToStr(f.Get(((VariableReference)rs.DatabaseName.ValueExpression).Name));
+        string db = rs.DatabaseName.ValueExpression is VariableReference dbVar ? Conv.ToStr(f.Get(dbVar.Name)) : rs.DatabaseName.Value;
         string file = DiskOf(rs.Devices, f).Replace('\\', '/');
         if (!File.Exists(file)) throw new SqlError(3201, $"Cannot open backup device '{file}'. Operating system error 2(The system cannot find the file specified.).");
         if (db.Equals(Database, StringComparison.OrdinalIgnoreCase)) throw new SqlError(3101, "Exclusive access could not be obtained because the database is in use.");

@@ -565,8 +565,9 @@ namespace C1.Win.C1FlexGrid
     #endregion
 
     #region ranges, nodes, tree
-    /// <summary>A block of cells, from (r1, c1) to (r2, c2).</summary>
-    public struct CellRange
+    /// <summary>A block of cells, from (r1, c1) to (r2, c2). A class, so that a range returned by
+    /// GetCellRange can take Data/Style in a VB With block.</summary>
+    public class CellRange
     {
         internal C1FlexGrid grid;
         public int r1, c1, r2, c2;
@@ -632,7 +633,7 @@ namespace C1.Win.C1FlexGrid
         public CellRange this[int index] => list[index];
         public int Add(CellRange range) { range.Normalize(); list.Add(range); grid.Changed(); return list.Count - 1; }
         public void RemoveAt(int index) { list.RemoveAt(index); grid.Changed(); }
-        internal CellRange? Find(int r, int c) { foreach (var m in list) if (m.Contains(r, c)) return m; return null; }
+        internal CellRange Find(int r, int c) { foreach (var m in list) if (m.Contains(r, c)) return m; return null; }
         public IEnumerator<CellRange> GetEnumerator() => list.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }

@@ -2257,3 +2257,328 @@ BEGIN
     VALUES (@idCarteFidel, @dateAchat, @idArt, @description, @quantite, @idMag, @pVente, @pVendu, @utilise, 0, @idVendeur, @isRemiseBon)
 END
 GO
+
+-- ==== labels (022 slEtiq, 007 Etiq) ====
+-- Print queues: product labels and parcel labels waiting to be printed, per store and workstation.
+CREATE TABLE dbo.EtiqPrint (
+    id Int IDENTITY(1,1) NOT NULL,
+    idArt BigInt NOT NULL,
+    idMag Int NOT NULL,
+    quantite Int NOT NULL DEFAULT 1,
+    idPoste Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_EtiqPrint PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.ColisPrint (
+    id Int IDENTITY(1,1) NOT NULL,
+    idColis BigInt NOT NULL,
+    idMag Int NOT NULL,
+    quantite Int NOT NULL DEFAULT 1,
+    idPoste Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_ColisPrint PRIMARY KEY (id)
+)
+GO
+
+-- Product labels to print for the stores the user selected. The column order is the field id
+-- of the label designer (ProductLabelTypeEnum): the labels read the row by position.
+CREATE VIEW dbo.EtiqPrintList
+AS
+SELECT ep.id, ep.idMag, m.raison_sociale AS nomMag, ISNULL(m.initiales, '') AS initiales, ep.idArt,
+       ISNULL(a.codeB_EAN, '') AS EAN, a.idMod, md.nom AS nomMod, md.idFourn, ISNULL(f.raison_sociale, '') AS nomFourn,
+       ISNULL(c.nom, '') AS nomCoul, ISNULL(t.nom, '') AS nomTail, ISNULL(l.nom, '') AS nomLong,
+       ISNULL(sc.nom, '') AS nomSCat, ISNULL(cat.nom, '') AS nomCat,
+       CASE WHEN a.dernierPA <> 0 THEN a.dernierPA ELSE md.PA END AS PA,
+       ISNULL(s.prixVente, md.PV) AS PV, ISNULL(s.prixVente, md.PV) AS PVS,
+       ep.quantite, ISNULL(md.observations, '') AS observation,
+       ISNULL(pr.pr1, 0) AS pr1, ISNULL(pr.pr2, 0) AS pr2, ISNULL(pr.pr3, 0) AS pr3, ISNULL(pr.pr4, 0) AS pr4, ISNULL(pr.pr5, 0) AS pr5,
+       a.idTail, a.idLong, ep.idPoste, md.unite, md.poids, ISNULL(md.imageFile, '') AS imageFile, '' AS emplacement
+FROM dbo.EtiqPrint ep
+INNER JOIN dbo.Article a ON a.id = ep.idArt
+INNER JOIN dbo.Model md ON md.id = a.idMod
+INNER JOIN dbo.FournMag m ON m.id = ep.idMag
+LEFT JOIN dbo.FournMag f ON f.id = md.idFourn
+LEFT JOIN dbo.couleur c ON c.id = a.idCoul
+LEFT JOIN dbo.Taille t ON t.id = a.idTail
+LEFT JOIN dbo.Taille l ON l.id = a.idLong
+LEFT JOIN dbo.SousCategorie sc ON sc.id = md.idSCat
+LEFT JOIN dbo.Categorie cat ON cat.id = sc.idCat
+LEFT JOIN dbo.StockMag s ON s.idArt = ep.idArt AND s.idMag = ep.idMag
+LEFT JOIN dbo.PrixRevente pr ON pr.idArt = ep.idArt
+WHERE ep.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = dbo.FidelUserId())
+GO
+
+-- Parcel labels to print (order of ColisLabelTypeEnum), for the selected stores.
+CREATE VIEW dbo.ColisPrintList
+AS
+SELECT cp.idColis, cp.idMag, m.raison_sociale AS nomMag, ISNULL(c.nom, '') AS nom, ISNULL(c.codeB_EAN, '') AS codeB_EAN,
+       c.pv, cp.quantite, cp.id, ISNULL(c.grille, '') AS grille, ISNULL(c.colisage, '') AS colisage, cp.idPoste,
+       CAST(NULL AS BigInt) AS idArt
+FROM dbo.ColisPrint cp
+INNER JOIN dbo.Colis c ON c.id = cp.idColis
+INNER JOIN dbo.FournMag m ON m.id = cp.idMag
+WHERE cp.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = dbo.FidelUserId())
+GO
+
+-- The whole parcel queue, whatever the store selection (one sheet of parcel labels).
+CREATE VIEW dbo.ColisPrintPlanche
+AS
+SELECT cp.idColis, cp.idMag, m.raison_sociale AS nomMag, ISNULL(c.nom, '') AS nom, ISNULL(c.codeB_EAN, '') AS codeB_EAN,
+       c.pv, cp.quantite, cp.id, ISNULL(c.grille, '') AS grille, ISNULL(c.colisage, '') AS colisage, cp.idPoste,
+       CAST(NULL AS BigInt) AS idArt
+FROM dbo.ColisPrint cp
+INNER JOIN dbo.Colis c ON c.id = cp.idColis
+INNER JOIN dbo.FournMag m ON m.id = cp.idMag
+GO
+
+-- Loyalty cards waiting to be printed (CarteFidel.printOpt holds the print options as bits),
+-- in the order of FidelLabelTypeEnum.
+CREATE VIEW dbo.FidelPrintList
+AS
+SELECT cf.id, cf.idMag, ISNULL(m.raison_sociale, '') AS mag, cf.intitule AS idIntitule, cf.nom, ISNULL(cf.prenom, '') AS prenom,
+       cf.adr, ISNULL(cf.cp, '') AS cp, ISNULL(cf.ville, '') AS ville, ISNULL(cf.pays, '') AS pays,
+       CONVERT(VarChar(10), cf.dateCreation, 103) AS dateCreation, ISNULL(cf.adr2, '') AS adr2,
+       CASE cf.intitule WHEN 1 THEN 'M.' WHEN 2 THEN 'Mme' WHEN 3 THEN 'Mlle' ELSE '' END AS intitule,
+       LTRIM(ISNULL(cf.prenom, '') + ' ' + cf.nom) AS nomComplet, ISNULL(cf.numInterne, '') AS numInterne,
+       ISNULL(cf.txFixe, 0) AS txFixe, cf.printOpt
+FROM dbo.CarteFidel cf
+LEFT JOIN dbo.FournMag m ON m.id = cf.idMag
+WHERE cf.printOpt <> 0
+GO
+
+-- Adds an article to the product label queue; @id returns the queue row.
+CREATE PROCEDURE dbo.AddEtiqArtPrint
+    @idArt BigInt,
+    @idMag Int,
+    @qte Int,
+    @idPoste Int,
+    @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.EtiqPrint (idArt, idMag, quantite, idPoste) VALUES (@idArt, @idMag, @qte, @idPoste)
+    SET @id = SCOPE_IDENTITY()
+    RETURN 0
+END
+GO
+
+CREATE PROCEDURE dbo.AddEtiqColisPrint
+    @idColis BigInt,
+    @idMag Int,
+    @qte Int,
+    @idPoste Int,
+    @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.ColisPrint (idColis, idMag, quantite, idPoste) VALUES (@idColis, @idMag, @qte, @idPoste)
+    SET @id = SCOPE_IDENTITY()
+    RETURN 0
+END
+GO
+
+CREATE PROCEDURE dbo.DeleteEtiqPrint
+    @id Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.EtiqPrint WHERE id = @id
+END
+GO
+
+CREATE PROCEDURE dbo.DeleteColisPrint
+    @id Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.ColisPrint WHERE id = @id
+END
+GO
+
+-- Empties the product label queue of the selected stores; @idPoste 0 = every workstation.
+CREATE PROCEDURE dbo.DeleteEtiqPrintMag
+    @idPoste Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @uId Int
+    EXEC dbo.GetUserId @uId OUTPUT
+    DELETE FROM dbo.EtiqPrint
+    WHERE idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @uId)
+      AND (@idPoste = 0 OR idPoste = @idPoste)
+END
+GO
+
+CREATE PROCEDURE dbo.DeleteColisPrintMag
+    @idPoste Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @uId Int
+    EXEC dbo.GetUserId @uId OUTPUT
+    DELETE FROM dbo.ColisPrint
+    WHERE idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @uId)
+      AND (@idPoste = 0 OR idPoste = @idPoste)
+END
+GO
+
+-- Takes the cards printed with option @opt out of the loyalty card print list.
+CREATE PROCEDURE dbo.DeleteFidelPrint
+    @opt Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.CarteFidel SET printOpt = printOpt - (printOpt & @opt) WHERE (printOpt & @opt) <> 0
+END
+GO
+
+-- Labels of one use (typeEtiqEnum; -1 = all): id, name.
+CREATE PROCEDURE dbo.GetEtiqList
+    @type Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT id, nom FROM dbo.Etiq WHERE @type = -1 OR utilisation = @type ORDER BY nom
+END
+GO
+
+-- Copies a label and its controls under a new name; @idDest is the new label (0 when the
+-- source does not exist).
+CREATE PROCEDURE dbo.CopyEtiq
+    @srcName VarChar(25),
+    @dstName VarChar(25),
+    @idDest Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @idSrc Int
+    SET @idDest = 0
+    SET @idSrc = NULL
+    SELECT @idSrc = id FROM dbo.Etiq WHERE nom = @srcName
+    IF @idSrc IS NULL
+        RETURN
+    INSERT INTO dbo.Etiq (nom, idFormat, typeCode, [code], utilisation)
+    SELECT @dstName, idFormat, typeCode, [code], utilisation FROM dbo.Etiq WHERE id = @idSrc
+    SET @idDest = SCOPE_IDENTITY()
+    INSERT INTO dbo.EtiqCtrl (idEtiq, [type], [_left], [_top], [_width], [_height], [options])
+    SELECT @idDest, [type], [_left], [_top], [_width], [_height], [options] FROM dbo.EtiqCtrl WHERE idEtiq = @idSrc
+END
+GO
+
+-- Number of labels laid out on a page format (a format in use can't be deleted).
+CREATE PROCEDURE dbo.GetEtiqCountWithFormat
+    @idFormat Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT @cnt = COUNT(*) FROM dbo.Etiq WHERE idFormat = @idFormat
+END
+GO
+
+-- Template of the special article labels (__ARTSPE__DEFAULT__), made once; @idE is its id.
+CREATE PROCEDURE dbo.CreateDefaultArtSpeEtiqData
+    @idE Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @idF Int
+    SET @idE = NULL
+    SELECT @idE = id FROM dbo.Etiq WHERE nom = '__ARTSPE__DEFAULT__'
+    IF @idE IS NOT NULL
+        RETURN
+    SELECT @idF = MIN(id) FROM dbo.EtiqFormat WHERE nom = 'Planche 14 (2 x 7)'
+    IF @idF IS NULL
+        SELECT @idF = MIN(id) FROM dbo.EtiqFormat
+    INSERT INTO dbo.Etiq (nom, idFormat, typeCode, [code], utilisation) VALUES ('__ARTSPE__DEFAULT__', ISNULL(@idF, 0), 1, NULL, 2)
+    SET @idE = SCOPE_IDENTITY()
+    INSERT INTO dbo.EtiqCtrl (idEtiq, [type], [_left], [_top], [_width], [_height], [options]) VALUES
+        (@idE, 1, 8, 8, 250, 24, 'Libellé^Microsoft Sans Serif^12^1^False^-16777216^16^3^25'),
+        (@idE, 1, 8, 40, 150, 20, 'Magasin^Microsoft Sans Serif^9^0^False^-16777216^16^2^20'),
+        (@idE, 1, 220, 80, 140, 36, 'P. Vente^Microsoft Sans Serif^18^1^False^-16777216^64^4^10')
+END
+GO
+
+-- Template of the parcel labels (__COLIS__DEFAULT__), made once; @idE is its id.
+CREATE PROCEDURE dbo.CreateDefaultColisEtiqData
+    @idE Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @idF Int
+    SET @idE = NULL
+    SELECT @idE = id FROM dbo.Etiq WHERE nom = '__COLIS__DEFAULT__'
+    IF @idE IS NOT NULL
+        RETURN
+    SELECT @idF = MIN(id) FROM dbo.EtiqFormat WHERE nom = 'Colis (2 x 4)'
+    IF @idF IS NULL
+        SELECT @idF = MIN(id) FROM dbo.EtiqFormat
+    INSERT INTO dbo.Etiq (nom, idFormat, typeCode, [code], utilisation) VALUES ('__COLIS__DEFAULT__', ISNULL(@idF, 0), 1, NULL, 3)
+    SET @idE = SCOPE_IDENTITY()
+    INSERT INTO dbo.EtiqCtrl (idEtiq, [type], [_left], [_top], [_width], [_height], [options]) VALUES
+        (@idE, 1, 8, 8, 250, 24, 'Nom^Microsoft Sans Serif^12^1^False^-16777216^16^3^25'),
+        (@idE, 1, 8, 40, 120, 20, 'Code^Microsoft Sans Serif^9^0^False^-16777216^16^0^13'),
+        (@idE, 1, 8, 64, 340, 20, 'Grille^Microsoft Sans Serif^9^0^False^-16777216^16^8^40'),
+        (@idE, 1, 8, 88, 340, 20, 'Colisage^Microsoft Sans Serif^9^0^False^-16777216^16^9^40'),
+        (@idE, 1, 250, 8, 110, 28, 'P. Vente^Microsoft Sans Serif^14^1^False^-16777216^64^5^10'),
+        (@idE, 2, 8, 120, 200, 110, '7^1.000^0.0300^True^0')
+END
+GO
+
+-- First start of the label editor (no page format yet): the page formats and the templates
+-- that "default labels" copies (__T14__, __T4__, __FIDEL__, __ARTSPE__, __COLIS__DEFAULT__).
+CREATE PROCEDURE dbo.CreateDefaultEtiqData
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @f14 Int, @f4 Int, @fFidel Int, @idE Int
+    IF NOT EXISTS (SELECT 1 FROM dbo.EtiqFormat)
+    BEGIN
+        INSERT INTO dbo.EtiqFormat (nom, isDefault, [width], [height], spaceWidth, spaceHeight, topSpace, leftSpace, nbRow, nbCol, usePrinter, PrinterName, printSeparatePages)
+        VALUES ('Planche 14 (2 x 7)', 1, 99.1, 38.1, 101.6, 38.1, 15.1, 4.7, 7, 2, 0, '', 0)
+        INSERT INTO dbo.EtiqFormat (nom, isDefault, [width], [height], spaceWidth, spaceHeight, topSpace, leftSpace, nbRow, nbCol, usePrinter, PrinterName, printSeparatePages)
+        VALUES ('Planche 4 (2 x 2)', 0, 99.1, 139, 101.6, 139, 9.5, 4.7, 2, 2, 0, '', 0)
+        INSERT INTO dbo.EtiqFormat (nom, isDefault, [width], [height], spaceWidth, spaceHeight, topSpace, leftSpace, nbRow, nbCol, usePrinter, PrinterName, printSeparatePages)
+        VALUES ('Carte fidélité (2 x 5)', 0, 85.6, 54, 90, 54, 13.5, 15, 5, 2, 0, '', 0)
+        INSERT INTO dbo.EtiqFormat (nom, isDefault, [width], [height], spaceWidth, spaceHeight, topSpace, leftSpace, nbRow, nbCol, usePrinter, PrinterName, printSeparatePages)
+        VALUES ('Colis (2 x 4)', 0, 99.1, 67.7, 101.6, 67.7, 13, 4.7, 4, 2, 0, '', 0)
+    END
+    SELECT @f14 = MIN(id) FROM dbo.EtiqFormat WHERE nom = 'Planche 14 (2 x 7)'
+    SELECT @f4 = MIN(id) FROM dbo.EtiqFormat WHERE nom = 'Planche 4 (2 x 2)'
+    SELECT @fFidel = MIN(id) FROM dbo.EtiqFormat WHERE nom = 'Carte fidélité (2 x 5)'
+    IF NOT EXISTS (SELECT 1 FROM dbo.Etiq WHERE nom = '__T14__DEFAULT__')
+    BEGIN
+        INSERT INTO dbo.Etiq (nom, idFormat, typeCode, [code], utilisation) VALUES ('__T14__DEFAULT__', ISNULL(@f14, 0), 1, NULL, 0)
+        SET @idE = SCOPE_IDENTITY()
+        INSERT INTO dbo.EtiqCtrl (idEtiq, [type], [_left], [_top], [_width], [_height], [options]) VALUES
+            (@idE, 1, 6, 4, 230, 20, 'Modèle^Microsoft Sans Serif^10^1^False^-16777216^16^7^15'),
+            (@idE, 1, 6, 26, 140, 18, 'Couleur^Microsoft Sans Serif^8^0^False^-16777216^16^10^10'),
+            (@idE, 1, 150, 26, 80, 18, 'Taille^Microsoft Sans Serif^8^0^False^-16777216^16^11^5'),
+            (@idE, 1, 240, 4, 126, 30, 'P. Vente^Microsoft Sans Serif^14^1^False^-16777216^64^16^10'),
+            (@idE, 1, 240, 40, 126, 18, 'Code^Microsoft Sans Serif^8^0^False^-16777216^64^4^6'),
+            (@idE, 2, 6, 48, 200, 90, '7^1.000^0.0300^True^0')
+    END
+    IF NOT EXISTS (SELECT 1 FROM dbo.Etiq WHERE nom = '__T4__DEFAULT__')
+    BEGIN
+        INSERT INTO dbo.Etiq (nom, idFormat, typeCode, [code], utilisation) VALUES ('__T4__DEFAULT__', ISNULL(@f4, 0), 1, NULL, 0)
+        SET @idE = SCOPE_IDENTITY()
+        INSERT INTO dbo.EtiqCtrl (idEtiq, [type], [_left], [_top], [_width], [_height], [options]) VALUES
+            (@idE, 1, 10, 10, 350, 30, 'Modèle^Microsoft Sans Serif^16^1^False^-16777216^16^7^15'),
+            (@idE, 1, 10, 50, 250, 24, 'Catégorie^Microsoft Sans Serif^10^0^False^-16777216^16^14^15'),
+            (@idE, 1, 10, 80, 250, 24, 'Couleur^Microsoft Sans Serif^10^0^False^-16777216^16^10^10'),
+            (@idE, 1, 180, 200, 180, 50, 'P. Vente^Microsoft Sans Serif^28^1^False^-16777216^64^16^10'),
+            (@idE, 2, 10, 380, 220, 120, '7^1.500^0.0300^True^0')
+    END
+    IF NOT EXISTS (SELECT 1 FROM dbo.Etiq WHERE nom = '__FIDEL__DEFAULT__')
+    BEGIN
+        INSERT INTO dbo.Etiq (nom, idFormat, typeCode, [code], utilisation) VALUES ('__FIDEL__DEFAULT__', ISNULL(@fFidel, 0), 1, NULL, 1)
+        SET @idE = SCOPE_IDENTITY()
+        INSERT INTO dbo.EtiqCtrl (idEtiq, [type], [_left], [_top], [_width], [_height], [options]) VALUES
+            (@idE, 1, 10, 10, 300, 22, 'Magasin^Microsoft Sans Serif^12^1^False^-16777216^16^2^20'),
+            (@idE, 1, 10, 40, 300, 20, 'Nom complet^Microsoft Sans Serif^10^0^False^-16777216^16^13^47'),
+            (@idE, 1, 10, 64, 150, 20, 'Numéro^Microsoft Sans Serif^10^0^False^-16777216^16^0^6'),
+            (@idE, 2, 10, 100, 200, 90, '10^1.000^0.0300^True^0')
+    END
+    EXEC dbo.CreateDefaultArtSpeEtiqData @idE OUTPUT
+    EXEC dbo.CreateDefaultColisEtiqData @idE OUTPUT
+END
+GO

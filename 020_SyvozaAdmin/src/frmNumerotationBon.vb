@@ -99,13 +99,13 @@ Public Class frmNumerotationBon
 
                     Case TypeNumerotationBon.DernierBRLivraison
                         rows = (From l In DcAdmin.LivraisonRetours _
-                                Where l.idMag = idMag And l.type = CInt(TypeLivraisonRetour.Retour) _
+                                Where l.idMag = idMag And l.type = CInt(TypeBonLivraison.Retour) _
                                 ).Select(Function(l) l.numero).ToList
 
                     Case TypeNumerotationBon.DernierBRVente
                         rows = (From f In DcAdmin.FactureAvoirs _
                                 Join l In DcAdmin.LivraisonRetours On f.id Equals l.idFact _
-                                Where l.idMag = idMag And f.type = CInt(TypeFactureAvoir.Avoir) _
+                                Where l.idMag = idMag And f.type = CInt(TypeFact.Avoir) _
                                 Select f.numero).ToList
 
                     ' This exception is also caught below, giving 0.

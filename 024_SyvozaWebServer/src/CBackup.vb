@@ -40,7 +40,7 @@ Public Class CBackup
     Public Event BackupStatus(ByVal backupType As BackupTypeEnum, ByVal status As BackupStatusEnum, ByVal nextBackup As String)
     Public Event BackupTrace(ByVal log As String, ByVal timestamp As Boolean)
 
-    ''' <summary>After a failed backup, the same kind is tried again after this many minutes.</summary>
+    ''' <summary>After a failed backup or transfer, the same kind is tried again after this many minutes.</summary>
     Private Const RetryDelay As Integer = 10
 
     Private ReadOnly uiContext As SynchronizationContext
@@ -48,6 +48,7 @@ Public Class CBackup
     Private m_isBackingUp As Boolean
     Private failedFullAt As Date
     Private failedIncAt As Date
+    Private failedTransferAt As Date
 
     Private WithEvents uploader As WebClient
 
@@ -252,7 +253,7 @@ Public Class CBackup
             Return
         End If
         Dim zipDate As Date = File.GetLastWriteTime(cfg.lastZipFile)
-        If Not force AndAlso cfg.lastTransferredZipDate >= zipDate Then Return
+        If Not force AndAlso (cfg.lastTransferredZipDate >= zipDate OrElse failedTransferAt.AddMinutes(RetryDelay) > Now) Then Return
 
         Dim url As String = String.Format("{0}/sauvegardes/{1}/{2}", SyvozaInfoURL(), Uri.EscapeDataString(cfg.iPhoneCode), Path.GetFileName(cfg.lastZipFile))
         Trace(String.Format("Transfert de la sauvegarde vers Syvoza ({0}) ...", url), True)
@@ -278,6 +279,7 @@ Public Class CBackup
             Trace("Transfert de la sauvegarde annulé.", True)
             RaiseStatus(BackupTypeEnum.Transfer, BackupStatusEnum.TransferFailed, "")
         ElseIf e.Error IsNot Nothing Then
+            failedTransferAt = Now
             Trace("Erreur de transfert de la sauvegarde : " & e.Error.Message, True)
             RaiseStatus(BackupTypeEnum.Transfer, BackupStatusEnum.TransferFailed, "")
         Else

@@ -19,6 +19,14 @@ Public Enum AccessLevel As Integer
     Logistique = L4
     ' Name used by slFidele (SMS campaign history): any logged-in level may read.
     READ = L4
+    ' Names used by Admin: the four passwords (frmAccess), support (L0) and the administrator.
+    Level1 = L1
+    Level2 = L2
+    Level3 = L3
+    Level4 = L4
+    AccessDeveloper = L0
+    AccessSuperUser = L1
+    DBAdmin = L0
 End Enum
 
 ''' <summary>
@@ -31,6 +39,9 @@ Public Enum DestType
 	Client
     Prospect
     Fournisseur = Fourn
+    ' Names used by Admin (frmPostes, frmMag) for a store.
+    Magasin = Mag
+    MagasinNormal = Mag
 End Enum
 
 Public Enum EtatCommande
@@ -200,6 +211,16 @@ Public Enum HelpPage
     CollectionsParamètres = Entrée_d_un_code_EAN
     HlpMessageNew = Messagerie_Preparation_Message
     Impression_Graphe = Fenêtre_de_présentation_des_graphiques
+    ' Topics of Admin's screens.
+    GestiondesAcces = Gestion_des_accès
+    GestionPostes = Gestion_des_postes
+    GeneraliteOptions = Configuration_General
+    CotesClient = Configuration_Ventes
+    CaissesOptions = Configuration_Caisses
+    PageSecuritéCaisses = Configuration_Autorisations_caisses
+    PageSecuritéPostes = Configuration_Autorisations_Detail
+    Licence = Configuration_Licence
+    ADM_TRANSFER_IMAGES = Transfert_d_images
 End Enum
 
 Public Enum InterfaceLanguage As Integer
@@ -212,6 +233,12 @@ Public Enum InterfaceLanguage As Integer
 	' Names used by the label editor (007 -l option): International when no language is given, French for "fr".
 	International = None
 	French
+	' Names used by Admin (-l fr|af|en|de; DefaultOS when none is given).
+	DefaultOS = None
+	fr = French
+	en = English
+	de
+	af
 End Enum
 
 
@@ -232,6 +259,9 @@ Public Enum ModeModifArticlePA
 	Libre = 0
 	ParCoul
     grouped = ParCoul
+    ' Names used by Admin (frmOptions: price by colour).
+    Couleur = ParCoul
+    config = ParCoul
 End Enum
 
 Public Enum ModeRevente
@@ -524,6 +554,10 @@ Public Enum TypeNumerotationBon
     Facture
 	Commande
 	NumClient
+    ' Names used by Admin (frmNumerotationBon): last delivery note, return note and sale return numbers.
+    DernierBLLivraison = LivraisonClient
+    DernierBRLivraison = Retour
+    DernierBRVente = 6
 End Enum
 
 Public Enum TypeOperation
@@ -585,6 +619,8 @@ Public Enum TypeRetro
     PaDuDestinataire = SansChangerPAMDestinataire
     PrixReventeClient = PrixReventeDestinataire
     PrixDeRevente1 = PrixReventeExpediteur1
+    ' Name used by Admin (frmMag).
+    None = NonDefini
 End Enum
 
 Public Enum TypeTVA As Byte
@@ -592,6 +628,8 @@ Public Enum TypeTVA As Byte
 	Export
 	CE
     FRExo
+    ' Name used by Admin (frmMag): a store outside the country.
+    International = Export
 End Enum
 
 ''' <summary>
@@ -627,6 +665,8 @@ Public Enum UserAccess
     modMiroir = Etiquettes
     ' Name used by slStock for the stock update after an inventory.
     SyvozaManager = Administration
+    ' Name used by Admin: the right to launch it.
+    AccessAdmin = Administration
 End Enum
 
 Public Module extDefs

@@ -198,6 +198,13 @@ Public Module ShopServer
             sqlServer.Kill()
             sqlServer.WaitForExit(2000)
         End If
+        ' The compressed backups offered to workstation 7 from the server's Backup folder.
+        Try
+            For Each zip As String In Directory.GetFiles(Path.Combine(Application.StartupPath, "Backup"), DbName & "_*.zip")
+                File.Delete(zip)
+            Next
+        Catch ex As Exception
+        End Try
         Try
             Directory.Delete(WorkDir, True)
         Catch ex As Exception

@@ -797,6 +797,8 @@ namespace C1.Win.C1FlexGrid
 
         #region sizing
         public void AutoSizeCols() { AutoSizeCols(0, 0, rows.Count - 1, cols.Count - 1, 0, AutoSizeFlags.None); }
+        /// <summary>Removes the row at this index (the classic grid's RemoveItem).</summary>
+        public void RemoveItem(int index) { rows.Remove(index); }
 
         /// <summary>Widens or narrows the columns to the text of their cells in the given rows.</summary>
         public void AutoSizeCols(int row1, int col1, int row2, int col2, int extraSpace, AutoSizeFlags flags)

@@ -9,7 +9,6 @@
 // the members that need an open connection refuse with an FTPException.
 using System;
 using System.ComponentModel;
-using System.IO;
 using EnterpriseDT.Util.Debug;
 using EnterpriseDT.Util.License;
 
@@ -194,7 +193,7 @@ namespace EnterpriseDT.Net.Ftp
         }
 
         /// <summary>Throws unless the connection is open.</summary>
-        protected void CheckConnected()
+        private void CheckConnected()
         {
             if (!connected)
             {
@@ -202,35 +201,31 @@ namespace EnterpriseDT.Net.Ftp
             }
         }
 
+        /// <summary>
+        /// The error for the members below, which work on an open connection: "not opened" (the
+        /// only state this build reaches, see the header), else "no protocol client".
+        /// </summary>
+        protected FTPException NoClient()
+        {
+            CheckConnected();
+            return new FTPException("No " + protocol + " client is available on this connection");
+        }
+
         // The members below work on an open connection only.
 
         public virtual string ServerDirectory
         {
-            get { CheckConnected(); return null; }
-            set { CheckConnected(); }
+            get { throw NoClient(); }
+            set { throw NoClient(); }
         }
 
-        public virtual bool ChangeWorkingDirectoryUp()
-        {
-            CheckConnected();
-            return false;
-        }
+        public virtual bool ChangeWorkingDirectoryUp() { throw NoClient(); }
 
-        public virtual string[] GetFiles(string directory, bool full)
-        {
-            CheckConnected();
-            return new string[0];
-        }
+        public virtual string[] GetFiles(string directory, bool full) { throw NoClient(); }
 
-        public virtual void DownloadFile(string localPath, string remoteFile)
-        {
-            CheckConnected();
-        }
+        public virtual void DownloadFile(string localPath, string remoteFile) { throw NoClient(); }
 
-        public virtual void DownloadMultiple(string localDirectory, string wildcard)
-        {
-            CheckConnected();
-        }
+        public virtual void DownloadMultiple(string localDirectory, string wildcard) { throw NoClient(); }
 
         public virtual void UploadFile(string localPath, string remoteFile)
         {
@@ -242,57 +237,22 @@ namespace EnterpriseDT.Net.Ftp
             UploadFile(localPath, remoteFile, append ? WriteMode.Append : WriteMode.Overwrite);
         }
 
-        public virtual void UploadFile(string localPath, string remoteFile, WriteMode writeMode)
-        {
-            CheckConnected();
-            if (!File.Exists(localPath))
-            {
-                throw new FileNotFoundException("Local file not found", localPath);
-            }
-        }
+        public virtual void UploadFile(string localPath, string remoteFile, WriteMode writeMode) { throw NoClient(); }
 
-        public virtual void UploadMultiple(string localDirectory, string wildcard)
-        {
-            CheckConnected();
-        }
+        public virtual void UploadMultiple(string localDirectory, string wildcard) { throw NoClient(); }
 
-        public virtual bool DeleteFile(string remoteFile)
-        {
-            CheckConnected();
-            return false;
-        }
+        public virtual bool DeleteFile(string remoteFile) { throw NoClient(); }
 
-        public virtual void DeleteMultipleFiles(string wildcard)
-        {
-            CheckConnected();
-        }
+        public virtual void DeleteMultipleFiles(string wildcard) { throw NoClient(); }
 
-        public virtual bool RenameFile(string from, string to)
-        {
-            CheckConnected();
-            return false;
-        }
+        public virtual bool RenameFile(string from, string to) { throw NoClient(); }
 
-        public virtual void CreateDirectory(string directory)
-        {
-            CheckConnected();
-        }
+        public virtual void CreateDirectory(string directory) { throw NoClient(); }
 
-        public virtual void DeleteDirectory(string directory)
-        {
-            CheckConnected();
-        }
+        public virtual void DeleteDirectory(string directory) { throw NoClient(); }
 
-        public virtual FTPReply InvokeFTPCommand(string command, params string[] validCodes)
-        {
-            CheckConnected();
-            return null;
-        }
+        public virtual FTPReply InvokeFTPCommand(string command, params string[] validCodes) { throw NoClient(); }
 
-        public virtual FTPReply InvokeSiteCommand(string command, params string[] arguments)
-        {
-            CheckConnected();
-            return null;
-        }
+        public virtual FTPReply InvokeSiteCommand(string command, params string[] arguments) { throw NoClient(); }
     }
 }

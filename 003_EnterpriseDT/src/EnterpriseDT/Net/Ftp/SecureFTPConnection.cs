@@ -134,7 +134,7 @@ namespace EnterpriseDT.Net.Ftp
         /// <summary>Changes the permissions of a remote file (SFTP), e.g. ChangeMode("644", "a.txt").</summary>
         public void ChangeMode(string mode, string remoteFile)
         {
-            CheckConnected();
+            throw NoClient();
         }
     }
 }

@@ -2150,6 +2150,11 @@ GO
 
 -- ==== fidele (loyalty cards, SMS, vouchers: 015 slFidele and its callers) ====
 
+-- One card per name, first name and address (015 frmClient reports IX_CarteFidel as a card
+-- that already exists, and fills an empty address with a unique text).
+CREATE UNIQUE INDEX IX_CarteFidel ON dbo.CarteFidel (nom, prenom, adr)
+GO
+
 -- Loyalty-card search (001 frmFidelRecherche, data set DSFidelRech): one row per card with its
 -- shop, its totals and the date of its last purchase.
 CREATE VIEW dbo.fidelRech

@@ -219,7 +219,7 @@ Public Class frmAdmin2
                     "ImageDirectory", Application.StartupPath() & "\Images")
         End If
 
-        LoadAccessRights()
+        slCommun.Utils.LoadAccessRights()
         ' Set before the password loop, so level changes made through ChangeLevel reach
         ' LevelChangesHandler. It is also called once explicitly after the access check.
         gAccessRights.LevelChangesCallback = AddressOf LevelChangesHandler
@@ -288,7 +288,7 @@ Public Class frmAdmin2
                 cMiscOpt.SetOption(cMiscOpt.MiscOpt.DateToCompare, "01/01")
             End If
 
-            Dim version As Integer = Utils.DBVersion
+            Dim version As Integer = slCommun.Utils.DBVersion
             ' 533 is the database version this build expects. It must match the value written in
             ' CreateDatabaseObjects and the check in UpdateDB. Show() runs before the question so
             ' the prompt has the main window behind it.
@@ -339,7 +339,7 @@ Public Class frmAdmin2
             ' DisplayConnectionStatus(True).
             If Not isInitialized Then
                 Try
-                    If SqlUtils.ExecReturnProc("CountArtMod", "idMod", 0, "cntArt", 0) >= 1 Then
+                    If CInt(SqlUtils.ExecReturnProc("CountArtMod", "idMod", 0, "cntArt", 0)) >= 1 Then
                         isInitialized = True
                     End If
                     DisplayConnectionStatus(True)
@@ -367,7 +367,7 @@ Public Class frmAdmin2
                 ' Store order is offered only when IdDepot is above 0.
                 mnuOrderMag.Visible = gGlobalOptions.IdDepot > 0
 
-                If Not Utils.CanUsePR Then
+                If Not slCommun.Utils.CanUsePR Then
                     mnuNumBonsGC.Visible = False
                 End If
             Else
@@ -529,7 +529,7 @@ Public Class frmAdmin2
             End If
             frmStat.Show(My.Resources.TxtCreationDeLaBase)
 
-            Dim result As SQLRetCodeEnum = serverMgr.CreateDatabase(gDBConfigMgr.database)
+            Dim result As SQLRetCodeEnum = CType(serverMgr.CreateDatabase(gDBConfigMgr.database), SQLRetCodeEnum)
             If result <> SQLRetCodeEnum.SQL_SUCCESS Then
                 SyvozaMessage.Show(My.Resources.ErrorErreurDeCreationDeLaBaseDeDonnees, _
                     serverMgr.LastError, My.Resources.TitleSyvozaAdministration)
@@ -619,7 +619,7 @@ Public Class frmAdmin2
                 RefreshMenu()
 
                 ' Mise à jour d'un champ en base
-                Dim version As Integer = Utils.DBVersion
+                Dim version As Integer = slCommun.Utils.DBVersion
                 ' Rechecked after the update so the status bar shows the result.
                 If version <> 533 Then
                     DisplayStatusText(My.Resources.ErrorAttentionProblemeDeVersionDeLaBase, _

@@ -28,7 +28,7 @@ Public Class frmDBUpdate
 
     'Affiche la boite de dialogue
     Overloads Function ShowDialog() As Windows.Forms.DialogResult
-        Me.lblDBVersion.Text = Utils.DBVersion
+        Me.lblDBVersion.Text = slCommun.Utils.DBVersion
         ' This is the default target. The field is typed as Short.
         Me.tbFinalVersion.Value = 533
         Me.HelpIndex = 71

@@ -171,6 +171,6 @@ Partial Public Class frmMag
 
     Private Sub tbCodePostal_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbCodePostal.Validated
         ' The city is replaced each time the postal code is validated, even if typed by hand.
-        tbVille.Text = Utils.GetCity(tbCodePostal.Text)
+        tbVille.Text = slCommun.Utils.GetCity(tbCodePostal.Text)
     End Sub
 End Class

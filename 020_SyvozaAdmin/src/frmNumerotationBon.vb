@@ -7,7 +7,7 @@ Public Class frmNumerotationBon
     Inherits Syvoza.slBase.frmBaseDlg
 
     Private Sub frmNumerotationBon_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Utils.SetGridVisualStyle(fgNumBons)
+        slCommun.Utils.SetGridVisualStyle(fgNumBons)
         ' These hidden columns carry the shop id and raw type, which SaveData and GetMaxNum read
         ' back.
         fgNumBons.Cols(3).Visible = False

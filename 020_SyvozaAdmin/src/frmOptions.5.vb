@@ -20,7 +20,7 @@ Partial Public Class frmOptions
      ByVal e As System.EventArgs) _
      Handles MyBase.Load
 
-        Utils.SetTabVisualStyle(dtOptions)
+        slCommun.Utils.SetTabVisualStyle(dtOptions)
 
         'Données
         DSOptions.Fill()

@@ -1,4 +1,4 @@
-Imports Syvoza.slTools.defs
+﻿Imports Syvoza.slTools.defs
 Imports Syvoza.slAzureInterface
 Imports System.IO
 Imports Syvoza.slTools
@@ -168,5 +168,59 @@ Partial Public Class frmTransfer
 
     Private Sub BtRefresh_Click(sender As System.Object, e As System.EventArgs) Handles btRefresh.Click
         RefreshImageList()
+    End Sub
+
+    ''' <summary>
+    ''' The stations a command applies to: every one of the list when "all" is ticked, else the
+    ''' selected ones (ids of dbo.Poste).
+    ''' </summary>
+    Private Function TargetPostes(ByVal lst As ListBox, ByVal all As Boolean) As List(Of Integer)
+        Dim ids As New List(Of Integer)
+        Dim items As IEnumerable = If(all, CType(lst.Items, IEnumerable), CType(lst.SelectedItems, IEnumerable))
+        For Each item As Object In items
+            ids.Add(CInt(CType(item, DataRowView).Item("id")))
+        Next
+        If ids.Count = 0 Then
+            slTools.SyvozaMessage.Show("Sélectionnez au moins un poste.", My.Resources.TxtErreur)
+        End If
+        Return ids
+    End Function
+
+    ''' <summary>Queues the ticked images for the stations (dbo.FileTransfer); each fetches them at its next check.</summary>
+    Private Sub QueueImages(ByVal idPostes As List(Of Integer))
+        If idPostes.Count = 0 Then Exit Sub
+        If Me.lstImages.CheckedItems.Count = 0 Then
+            slTools.SyvozaMessage.Show("Cochez au moins une image à transférer.", My.Resources.TxtErreur)
+            Exit Sub
+        End If
+        For Each idPoste As Integer In idPostes
+            For Each item As String In Me.lstImages.CheckedItems
+                slConnect.cTransferMgr.AddFile(idPoste, item)
+            Next
+        Next
+        slTools.SyvozaMessage.Show(String.Format("{0} image(s) en attente de transfert vers {1} poste(s).", Me.lstImages.CheckedItems.Count, idPostes.Count), "Transfert d'images")
+    End Sub
+
+    ''' <summary>Removes every image still waiting for the stations.</summary>
+    Private Sub ClearQueue(ByVal idPostes As List(Of Integer))
+        For Each idPoste As Integer In idPostes
+            slConnect.cTransferMgr.DeleteFileTransfer(idPoste, slConnect.cTransferMgr.transferType.image)
+        Next
+    End Sub
+
+    Private Sub TransferPoste()
+        QueueImages(TargetPostes(Me.lstPostes, Me.chkAllPoste.Checked))
+    End Sub
+
+    Private Sub TransferMag()
+        QueueImages(TargetPostes(Me.lstMags, Me.chkAllMag.Checked))
+    End Sub
+
+    Private Sub DeletePoste()
+        ClearQueue(TargetPostes(Me.lstPostes, Me.chkAllPoste.Checked))
+    End Sub
+
+    Private Sub DeleteMag()
+        ClearQueue(TargetPostes(Me.lstMags, Me.chkAllMag.Checked))
     End Sub
 End Class

@@ -54,7 +54,7 @@ Partial Public Class frmCat
         End If
 
         'Remplissage de la liste des TVA
-        Using cmd As New SqlClient.SqlCommand("select id, tva from tva", defs.gTxMgr.cx)
+        Using cmd As New SqlClient.SqlCommand("select id, tva from tva", slConnect.defs.gTxMgr.cx)
             Dim r As SqlClient.SqlDataReader = cmd.ExecuteReader
             While r.Read
                 _arrayTVA.Add(New ListItem(r.GetDecimal(1).ToString, r.GetInt32(0)))
@@ -94,7 +94,7 @@ Partial Public Class frmCat
         ' step leaves no partial category.
         Try
             Dim idTva As Integer = CInt(cbTVA.SelectedValue)
-            defs.gTxMgr.StartTransaction()
+            slConnect.defs.gTxMgr.StartTransaction()
 
             'Création de la catégorie
             Dim idCat As Integer
@@ -116,7 +116,7 @@ Partial Public Class frmCat
                     If msgTVA <> Nothing Then
                         SyvozaMessage.Show(String.Format("Une erreur s'est produite durant le stockage de la TVA {0}:", _
                                                 idTva), msgTVA, "Gestion des catégories", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
-                        defs.gTxMgr.RollbackTransaction()
+                        slConnect.defs.gTxMgr.RollbackTransaction()
                         Return False
                     End If
                 End If
@@ -124,29 +124,29 @@ Partial Public Class frmCat
 
             'Modification de la liste des sous catégorie
             If Not SaveSCat(idCat) Then
-                defs.gTxMgr.RollbackTransaction()
+                slConnect.defs.gTxMgr.RollbackTransaction()
                 Return False
             End If
 
             'Sauvegarde de la liste des grilles de tailles
             If Not SaveGri(idCat) Then
-                defs.gTxMgr.RollbackTransaction()
+                slConnect.defs.gTxMgr.RollbackTransaction()
                 Return False
             End If
 
             'Sauvegarde de la liste des gammes
             If Not SaveGam(idCat) Then
-                defs.gTxMgr.RollbackTransaction()
+                slConnect.defs.gTxMgr.RollbackTransaction()
                 Return False
             End If
 
-            defs.gTxMgr.CommitTransaction()
+            slConnect.defs.gTxMgr.CommitTransaction()
 
             Return True
         Catch ex As Exception
             SyvozaMessage.Show("Une erreur s'est produite durant le stockage de la catégorie:", _
                       ex.Message, "Gestion des catégories", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
-            defs.gTxMgr.RollbackTransaction()
+            slConnect.defs.gTxMgr.RollbackTransaction()
             Return False
         End Try
     End Function
@@ -226,7 +226,7 @@ Partial Public Class frmCat
     Private Sub AddSCat()
 
         ' The limit counts the names shown in the list, including ones not yet saved.
-        If Utils.IsDemoMode() AndAlso lstScat.Items.Count >= 3 Then
+        If slCommun.Utils.IsDemoMode() AndAlso lstScat.Items.Count >= 3 Then
             SyvozaMessage.Show("Votre application est en mode démo.", "Vous ne pouvez pas créer plus de 3 sous catégories", "DEMO")
             Exit Sub
         End If
@@ -308,7 +308,7 @@ Partial Public Class frmCat
 
     Private Sub LoadGri(ByVal selectDefaultItems As Boolean)
         'Chargement des grilles
-        Using db As New dcCategDataContext(defs.gDBConfigMgr.cxString)
+        Using db As New dcCategDataContext(slConnect.defs.gDBConfigMgr.cxString)
             ' Clearing DataSource first forces the list to rebind when it is reloaded after a grid
             ' is added.
             cLstGri.DataSource = Nothing
@@ -378,7 +378,7 @@ Partial Public Class frmCat
 
     Private Sub LoadGam(ByVal selectDefaultItems As Boolean)
         'Chargement des gammes
-        Using db As New dcCategDataContext(defs.gDBConfigMgr.cxString)
+        Using db As New dcCategDataContext(slConnect.defs.gDBConfigMgr.cxString)
             cLstGam.DataSource = Nothing
             cLstGam.DataSource = (From g In db.Gammes _
                                  Where g.id <> 0 _
@@ -463,12 +463,12 @@ Partial Public Class frmCat
 
     Private Sub cLstGri_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cLstGri.MouseDoubleClick
         If cLstGri.SelectedItem Is Nothing Then Return
-        ShowTailsInGri(CType(cLstGri.SelectedItem, ListItem).ID, CType(cLstGri.SelectedItem, ListItem).Value)
+        frmCatList.ShowTailsInGri(CType(cLstGri.SelectedItem, ListItem).ID, CType(cLstGri.SelectedItem, ListItem).Value)
     End Sub
 
     Private Sub cLstGam_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cLstGam.MouseDoubleClick
         If cLstGam.SelectedItem Is Nothing Then Return
-        ShowCoulsInGam(CType(cLstGam.SelectedItem, ListItem).ID, CType(cLstGam.SelectedItem, ListItem).Value)
+        frmCatList.ShowCoulsInGam(CType(cLstGam.SelectedItem, ListItem).ID, CType(cLstGam.SelectedItem, ListItem).Value)
     End Sub
 
     Private Sub btAddGri_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btAddGri.Click

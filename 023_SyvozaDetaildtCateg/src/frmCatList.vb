@@ -100,6 +100,52 @@ Partial Public Class frmCatList
 
     End Sub
 
+    ''' <summary>
+    ''' Shows the subcategories, grids, ranges and VAT rate of the category selected in lstCat.
+    ''' </summary>
+    Private Sub ChangeCatSelection()
+        ' An empty list gives 0; category 0 is never loaded, so the detail lists are then empty.
+        Dim c As Integer = CInt(If(lstCat.SelectedValue, 0))
+        dvSCat.RowFilter = "idCat=" & c
+        dvGriCat.RowFilter = "id=" & c
+        dvGamCat.RowFilter = "id=" & c
+        _idTVA = 0
+        If lstCat.SelectedIndex >= 0 Then _idTVA = CInt(dvCat(lstCat.SelectedIndex)("IdTva"))
+        Dim t As Integer = dvTVA.Find(_idTVA)
+        If t >= 0 Then lblTVA.Value = dvTVA(t)("tva") Else lblTVA.Value = Nothing
+        btRename.Enabled = lstCat.SelectedIndex >= 0
+        btChange.Enabled = lstCat.SelectedIndex >= 0
+        btDelete.Enabled = lstCat.SelectedIndex >= 0
+    End Sub
+
+    ''' <summary>
+    ''' Renames the selected category, with the checks of CreateCateg; the name is written back
+    ''' through the data set.
+    ''' </summary>
+    Private Sub RenameCateg()
+        Dim i As Integer = lstCat.SelectedIndex
+        If i < 0 Then Return
+        Dim newName As String
+        While True
+            newName = GetInput(My.Resources.TxtNouvelleCategorie, 50, lstCat.Text)
+            If newName Is Nothing OrElse newName = lstCat.Text Then
+                Return
+            ElseIf newName.Contains("'") Then
+                SyvozaMessage.Show("Une catégorie ne peut pas contenir le caractère '", "Gestion des catégories", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
+            ElseIf dvCat.Find(newName) >= 0 AndAlso dvCat.Find(newName) <> i Then
+                SyvozaMessage.Show(My.Resources.ErrorCetteCategorieEstDejaDansLaListe, My.Resources.TitleGestionDesCategories)
+            Else
+                Exit While
+            End If
+        End While
+
+        dvCat(i)("nom") = newName
+        DSCatList.Update()
+        RefreshData()
+        lstCat.Text = newName
+        ChangeCatSelection()
+    End Sub
+
     Private Sub DeleteCateg()
 
         ' Models are linked to a category only through a subcategory, so the count joins on
@@ -137,7 +183,7 @@ Partial Public Class frmCatList
 
     End Sub
 
-    Private Sub ShowCoulsInGam(ByVal idGam As Integer, ByVal gamme As String)
+    Friend Shared Sub ShowCoulsInGam(ByVal idGam As Integer, ByVal gamme As String)
 
         Const QUERY_COLORS_IN_GAMMES As String = "SELECT couleur.id, couleur.nom " & _
                                                  "FROM gam_coul INNER JOIN " & _
@@ -155,7 +201,7 @@ Partial Public Class frmCatList
 
     End Sub
 
-    Private Sub ShowTailsInGri(ByVal idGri As Integer, ByVal grille As String)
+    Friend Shared Sub ShowTailsInGri(ByVal idGri As Integer, ByVal grille As String)
 
         ' Sizes are listed in the order given by Gri_Tail.rang, not alphabetically.
         Const QUERY_TAILS_IN_GRILLES As String = "SELECT Taille.id, Taille.nom " & _

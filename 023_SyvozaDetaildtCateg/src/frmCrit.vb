@@ -6,7 +6,7 @@ Imports Syvoza.slBase
 Public Class frmCrit
 
 #Region " Private variables "
-    Private db As New dcCategDataContext(defs.gDBConfigMgr.cxString)
+    Private db As New dcCategDataContext(slConnect.defs.gDBConfigMgr.cxString)
 #End Region
 
 #Region " Constructor "

@@ -66,6 +66,26 @@ Public Class frmGamList
     End Sub
 
 
+    ''' <summary>
+    ''' Renames the selected range; the name is written back through the data set.
+    ''' </summary>
+    Private Sub RenameGamme()
+        Dim i As Integer = lstGammes.SelectedIndex
+        If i < 0 Then Exit Sub
+        Dim nom As String
+        Do
+            nom = slTools.cTools.GetInput(My.Resources.TxtModificationDeGamme, 50, lstGammes.Text)
+            If nom Is Nothing OrElse nom = lstGammes.Text Then Exit Sub
+            If dvGam.Find(nom) < 0 OrElse dvGam.Find(nom) = i Then Exit Do
+            slTools.SyvozaMessage.Show("Cette gamme est déjà dans la liste", My.Resources.TitleGestionDesGammes)
+        Loop
+        dvGam(i)("nom") = nom
+        DSGamList.Update()
+        RefreshData()
+        lstGammes.Text = nom
+        ChangeGammeSelection()
+    End Sub
+
     Private Sub DeleteGamme()
         Dim idGamme As Integer = CInt(lstGammes.SelectedValue)
         ' Only category links block deletion. Any nonzero count stops the deletion before anything
@@ -138,6 +158,6 @@ Public Class frmGamList
     End Sub
 
     Private Sub frmGamList_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        If _gamListChanged Then defs.gCategMonoArtMgr.RefreshCategMonoArt()
+        If _gamListChanged Then slCommun.defs.gCategMonoArtMgr.RefreshCategMonoArt()
     End Sub
 End Class

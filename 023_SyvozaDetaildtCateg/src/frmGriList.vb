@@ -45,6 +45,26 @@ TRYAGAIN:
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Renames the selected grid; the name is written back through the data set.
+    ''' </summary>
+    Private Sub RenameGrille()
+        Dim i As Integer = lstGrilles.SelectedIndex
+        If i < 0 Then Exit Sub
+        Dim nom As String
+        Do
+            nom = cTools.GetInput(My.Resources.TxtModificationDeGrille, 50, lstGrilles.Text)
+            If nom Is Nothing OrElse nom = lstGrilles.Text Then Exit Sub
+            If dvGri.Find(nom) < 0 OrElse dvGri.Find(nom) = i Then Exit Do
+            SyvozaMessage.Show("Cette grille est déjà dans la liste", My.Resources.TitleGestionDesGrilles)
+        Loop
+        dvGri(i)("nom") = nom
+        DSGriList.Update()
+        RefreshData()
+        lstGrilles.Text = nom
+        ChangeGrilleSelection()
+    End Sub
+
     Private Sub ChangeGrille()
         Dim nbl As Integer = lstGrilles.SelectedIndex
         Using frm As New frmGri
@@ -119,7 +139,7 @@ TRYAGAIN:
 
     Private Sub frmGriList_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If _gridListChanged Then
-            defs.gCategMonoArtMgr.RefreshCategMonoArt()
+            slCommun.defs.gCategMonoArtMgr.RefreshCategMonoArt()
         End If
     End Sub
 

@@ -27,6 +27,8 @@ Public Enum AccessLevel As Integer
     AccessDeveloper = L0
     AccessSuperUser = L1
     DBAdmin = L0
+    ' Name used by dtCateg (criteria screen): a store manager.
+    Responsable = L2
 End Enum
 
 ''' <summary>
@@ -42,6 +44,8 @@ Public Enum DestType
     ' Names used by Admin (frmPostes, frmMag) for a store.
     Magasin = Mag
     MagasinNormal = Mag
+    ' Name used by dtCateg (client file): the destination type that screen edits.
+    TypeDestComp = Client
 End Enum
 
 Public Enum EtatCommande
@@ -398,6 +402,8 @@ Public Enum TypeArrondi
     ArrondiAunite = Unite
     Bizz = EuroZeroCinq
     ArrondiA05Euros = EuroZeroCinq
+    ' Name used by dtCateg (new supplier): rounding to the euro.
+    Classique = Euro
 End Enum
 
 Public Enum TypeArticleSpecial As Integer
@@ -558,6 +564,8 @@ Public Enum TypeNumerotationBon
     DernierBLLivraison = LivraisonClient
     DernierBRLivraison = Retour
     DernierBRVente = 6
+    ' Name used by dtCateg (client file): automatic customer numbers.
+    TypeNumerotationClient = NumClient
 End Enum
 
 Public Enum TypeOperation
@@ -630,6 +638,10 @@ Public Enum TypeTVA As Byte
     FRExo
     ' Name used by Admin (frmMag): a store outside the country.
     International = Export
+    ' Names used by dtCateg (supplier and client files).
+    IntraCommunautaire = CE
+    FranchiseExoneration = FRExo
+    Exo = FRExo
 End Enum
 
 ''' <summary>
@@ -667,6 +679,8 @@ Public Enum UserAccess
     SyvozaManager = Administration
     ' Name used by Admin: the right to launch it.
     AccessAdmin = Administration
+    ' Name used by dtCateg: the right to edit the supplier file.
+    Write = CreaArt
 End Enum
 
 Public Module extDefs

@@ -457,7 +457,7 @@ public sealed partial class Session : IDisposable
             status = CallProcedure(name, args, new Frame(this, 0), w);
         }
         catch (SqlError e) { WriteError(w, e, name); error = true; }
-        catch (SqliteException e) { WriteError(w, MapError(e), name); error = true; }
+        catch (SqliteException e) { WriteError(w, MapError(e, Conn), name); error = true; }
         w.U8(0x79); w.I32(status);
         for (int i = 0; i < ps.Count; i++)
         {
@@ -705,10 +705,10 @@ public sealed partial class Session : IDisposable
     public void TmSave(string name) { if (TranCount > 0) { Raw("SAVEPOINT " + Translator.Q(name)); savepoints.Add(name); } }
 
     // ------------------------------------------------------------------ errors and results
-    public static SqlError MapError(SqliteException e)
+    public static SqlError MapError(SqliteException e, SqliteConnection c = null)
     {
         string m = e.Message;
-        if (m.Contains("UNIQUE constraint failed")) return new SqlError(2627, "Violation of PRIMARY KEY constraint. Cannot insert duplicate key (" + m + ").", 14);
+        if (m.Contains("UNIQUE constraint failed")) return UniqueError(m, c);
         if (m.Contains("NOT NULL constraint failed")) return new SqlError(515, "Cannot insert the value NULL into column; column does not allow nulls (" + m + ").", 16);
         if (m.Contains("FOREIGN KEY constraint failed")) return new SqlError(547, "The statement conflicted with a FOREIGN KEY constraint.", 16);
         if (m.Contains("no such table")) return new SqlError(208, "Invalid object name (" + m + ").", 16);
@@ -717,6 +717,40 @@ public sealed partial class Session : IDisposable
         if (m.Contains("syntax error")) return new SqlError(102, "Incorrect syntax (" + m + ").", 15);
         if (m.Contains("database is locked") || m.Contains("busy")) return new SqlError(1205, "Transaction was deadlocked on lock resources (" + m + ").", 13);
         return new SqlError(50000, m, 16);
+    }
+
+    // SQLite names the columns of a failed unique key; SQL Server names the unique index (2601), which
+    // the program looks for in the message, else the primary key (2627).
+    static SqlError UniqueError(string m, SqliteConnection c)
+    {
+        var cols = m.Substring(m.IndexOf(':') + 1).Split(',').Select(x => x.Trim()).Where(x => x.Contains('.')).ToList();
+        if (c != null && cols.Count > 0)
+        {
+            string table = cols[0].Split('.')[0];
+            var want = cols.Select(x => x.Split('.')[1]).ToList();
+            try
+            {
+                var idx = new List<string>();
+                using (var q = c.CreateCommand())
+                {
+                    q.CommandText = "SELECT name FROM pragma_index_list($t) WHERE \"unique\" = 1 AND origin = 'c'";
+                    q.Parameters.AddWithValue("$t", table);
+                    using var r = q.ExecuteReader(); while (r.Read()) idx.Add(r.GetString(0));
+                }
+                foreach (var name in idx)
+                {
+                    var have = new List<string>();
+                    using var q = c.CreateCommand();
+                    q.CommandText = "SELECT name FROM pragma_index_info($i) ORDER BY seqno";
+                    q.Parameters.AddWithValue("$i", name);
+                    using (var r = q.ExecuteReader()) while (r.Read()) have.Add(r.GetString(0));
+                    if (have.SequenceEqual(want, StringComparer.OrdinalIgnoreCase))
+                        return new SqlError(2601, $"Cannot insert duplicate key row in object 'dbo.{table}' with unique index '{name}'.", 14);
+                }
+            }
+            catch (SqliteException) { }
+        }
+        return new SqlError(2627, "Violation of PRIMARY KEY constraint. Cannot insert duplicate key (" + m + ").", 14);
     }
 
     void WriteError(TdsWriter w, SqlError e, string proc)

@@ -25,7 +25,7 @@ public sealed partial class Session
                 var e = ex switch
                 {
                     SqlError se => se,
-                    SqliteException sq => sq.InnerException is SqlError inner ? inner : MapError(sq),
+                    SqliteException sq => sq.InnerException is SqlError inner ? inner : MapError(sq, Conn),
                     _ => new SqlError(245, "Conversion failed: " + ex.Message, 16)
                 };
                 if (ex is not SqlError) Log.Write("statement failed: " + ex.Message + " :: " + Text(st));

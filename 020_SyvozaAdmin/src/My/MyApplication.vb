@@ -32,7 +32,7 @@ Namespace My
             tr.TraceFunctionEntry(False)
 
             Dim exc As cTools.SyvozaException = New cTools.SyvozaException(My.Resources.ErrorExceptionGeneraleAdmin, e.Exception)
-            exceptionHandler.OnThreadException(New Threading.ThreadExceptionEventArgs(exc))
+            exceptionHandler.OnThreadException(New System.Threading.ThreadExceptionEventArgs(exc))
 
             tr.TraceFunctionExit()
 
@@ -99,7 +99,7 @@ Namespace My
 
             ' The system culture is read-only, so a writable copy with the same name replaces it
             ' before its DateTimeFormat is overwritten below.
-            System.Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Threading.Thread.CurrentThread.CurrentCulture.Name)
+            System.Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(System.Threading.Thread.CurrentThread.CurrentCulture.Name)
 
             'Force the format of date to french
             Dim fObj As System.Globalization.CultureInfo

@@ -41,10 +41,10 @@ Public Module Import
 
   <STAThread()> Public Sub Main(ByVal CmdArgs() As String)
 
-    defs.categClass = New cImportCategorie
-    defs.caisseClass = New cImportCaisse
+    ImpObj.defs.categClass = New cImportCategorie
+    ImpObj.defs.caisseClass = New cImportCaisse
     ' Enum values concatenate as numbers, so the title ends "150 couleurs, 50 lignes de caisse."
-    defs.windowsTitle = "Importation des données - " & Limits.maxCoul & " couleurs, " _
+    ImpObj.defs.windowsTitle = "Importation des données - " & Limits.maxCoul & " couleurs, " _
           & Limits.maxDetail & " lignes de caisse."
 
     Application.EnableVisualStyles()
@@ -63,9 +63,9 @@ Public Module Import
     Dim lFileLen As Long
     Dim st As String
 
-    ' A name without a backslash is taken relative to defs.rootDir.
+    ' A name without a backslash is taken relative to ImpObj.defs.rootDir.
     If aFileName.IndexOf("\"c) = -1 Then
-      st = defs.rootDir & "\" & aFileName
+      st = ImpObj.defs.rootDir & "\" & aFileName
     Else
       st = aFileName
     End If

@@ -79,7 +79,7 @@ Public Class cImportCategorie
         ' snom holds the used length of the 17-character nom field; a value above 17 makes
         ' Substring throw.
         st = categ.nom.Substring(0, categ.snom)
-        If defs.importMgr.checkDataOnDisplay Then
+        If ImpObj.defs.importMgr.checkDataOnDisplay Then
           NormalizeString(st)
         End If
         lvi.SubItems.Add(st)
@@ -94,7 +94,7 @@ Public Class cImportCategorie
           ' Sub-categories sit in 21-character slots: 1050 / 21 = 50 slots, matching
           ' Limits.maxSCat.
           st = GetRecord(stnorm, i, 21, False)
-          If defs.importMgr.checkDataOnDisplay Then
+          If ImpObj.defs.importMgr.checkDataOnDisplay Then
             NormalizeString(st)
           End If
           emeSousCat = emeSousCat & st & ";"
@@ -110,7 +110,7 @@ Public Class cImportCategorie
         For i = 1 To lnbcoul
           st = GetRecord(categ.coul, i, 11, False)
 
-          If defs.importMgr.checkDataOnDisplay Then
+          If ImpObj.defs.importMgr.checkDataOnDisplay Then
             NormalizeString(st)
           End If
 
@@ -126,7 +126,7 @@ Public Class cImportCategorie
         For i = 1 To lnbtail
           st = GetRecord(st1, i, 6, False)
 
-          If defs.importMgr.checkDataOnDisplay Then
+          If ImpObj.defs.importMgr.checkDataOnDisplay Then
             NormalizeString(st)
           End If
 
@@ -140,7 +140,7 @@ Public Class cImportCategorie
 
         currentRecordNumber += 1
 
-        If defs.importMgr.stopNow Then Exit Do
+        If ImpObj.defs.importMgr.stopNow Then Exit Do
 
         ' Yields the rest of the time slice so other threads can run between records.
         System.Threading.Thread.Sleep(0)
@@ -189,7 +189,7 @@ Public Class cImportCategorie
 
         ' In a partial import the record position is the key: a known position updates its row,
         ' an unknown one adds a row.
-        If defs.importMgr.isPartial Then
+        If ImpObj.defs.importMgr.isPartial Then
           pos = dvImportCat.Find(currentRecordNumber)
           If pos < 0 Then
             tr.TraceMsg("Import partiel: Nouvelle catégorie", TraceLevel.Verbose)
@@ -217,7 +217,7 @@ Public Class cImportCategorie
 
         currentRecordNumber += 1
 
-        If defs.importMgr.stopNow Then Exit Do
+        If ImpObj.defs.importMgr.stopNow Then Exit Do
 
         System.Threading.Thread.Sleep(0)
       Loop
@@ -305,7 +305,7 @@ Public Class cImportCategorie
       changedRecords += 1
     End If
 
-    If defs.importMgr.isPartial And row.RowState = C1.Data.DataRowStateEnum.Added Then
+    If ImpObj.defs.importMgr.isPartial And row.RowState = C1.Data.DataRowStateEnum.Added Then
       DoAddWarning(st & " ajouté", warningLevelEnum.warnCHANGE)
     End If
 
@@ -342,7 +342,7 @@ Public Class cImportCategorie
         DoAddWarning(st & ": sous categorie " & scat & " modifiée", warningLevelEnum.warnCHANGE)
       End If
 
-      If defs.importMgr.isPartial And row.RowState = C1.Data.DataRowStateEnum.Added Then
+      If ImpObj.defs.importMgr.isPartial And row.RowState = C1.Data.DataRowStateEnum.Added Then
         DoAddWarning(st & ": sous categorie " & scat & " ajoutée", warningLevelEnum.warnCHANGE)
       End If
     Next
@@ -530,7 +530,7 @@ Public Class cImportCategorie
     Next
 
     ' Unlike range colours, grid sizes are pruned only in a partial import.
-    If defs.importMgr.isPartial Then
+    If ImpObj.defs.importMgr.isPartial Then
       dvGriTail.RowFilter = "idGri=" & lGriId
       If dvGriTail.Count > lnbtail Then
         For j = dvGriTail.Count - 1 To 0 Step -1
@@ -568,12 +568,12 @@ Public Class cImportCategorie
     ' The file is closed before the report so it is released whether or not the user stopped.
     FileClose(currentFileNum)
 
-    If defs.importMgr.stopNow = True Then
+    If ImpObj.defs.importMgr.stopNow = True Then
       DoAddWarning("Interruption de l'utilisateur !", warningLevelEnum.warnWARNING)
     Else
       DoAddWarning(vbCrLf & "Nombre d'enregistrements dans le fichier: " & (currentRecordNumber - 1), warningLevelEnum.warnREPORT)
       DoAddWarning("Nombre d'enregistrements créés: " & addedRecords, warningLevelEnum.warnREPORT)
-      If defs.importMgr.isPartial Then
+      If ImpObj.defs.importMgr.isPartial Then
         DoAddWarning("Nombre d'enregistrements modifiés: " & changedRecords, warningLevelEnum.warnREPORT)
         DoAddWarning("Nombre d'enregistrements effacés: " & deletedRecords, warningLevelEnum.warnREPORT)
       End If

@@ -42,11 +42,11 @@ Public Class frmMain
         tr.TraceFunctionEntry(False)
 
         ' charge les options dans le gestionnaire d'options
-        defs.importOptMgr.LoadOptions()
+        ImpObj.defs.importOptMgr.LoadOptions()
 
         ' on s'assure que les options ont été correctement
         ' chargées
-        If Not defs.importOptMgr.IsValid Then
+        If Not ImpObj.defs.importOptMgr.IsValid Then
             ' On affiche la page d'options pour que
             ' l'utilisateur puisse les entrer.
             If ShowOptions() = DialogResult.Cancel Then
@@ -61,7 +61,7 @@ Public Class frmMain
                 ' l'on charge maintenant les options saisies
                 ' (autrement, les options saisies n'ont pas été
                 ' chargées dans le gestionnaire d'options)
-                defs.importOptMgr.LoadOptions()
+                ImpObj.defs.importOptMgr.LoadOptions()
             End If
         End If
 
@@ -75,7 +75,7 @@ Public Class frmMain
 
         ' A missing categ.dat makes FileLen throw, and nothing in this method catches it. An empty
         ' file gives 0, which is a multiple of coul50, so a 50-colour program is picked.
-        permLen = CInt(FileLen(defs.rootDir & "\categ.dat"))
+        permLen = CInt(FileLen(ImpObj.defs.rootDir & "\categ.dat"))
 
         ' détermination du fichier caisse. 
         ' Les critères de détermination sont la longueur
@@ -92,8 +92,16 @@ Public Class frmMain
 
         ' Only the first match, in the order the system returns the files, is used. Files of other
         ' sizes are skipped.
-        findCaisse = defs.caisseDir & "\sc*.??"
-        handle = LibWrap.FindFirstFile(findCaisse, ffd)
+        findCaisse = ImpObj.defs.caisseDir & "\sc*.??"
+        Try
+            handle = LibWrap.FindFirstFile(findCaisse, ffd)
+        Catch ex As TypeLoadException
+            ' Kernel32's FindFirstFile is missing under Mono on Linux (DllNotFound/EntryPointNotFound):
+            ' the same search through the framework.
+            For Each f As IO.FileInfo In New IO.DirectoryInfo(ImpObj.defs.caisseDir).GetFiles("sc*.??")
+                If f.Length <> 0 AndAlso (f.Length Mod caisse20 = 0 Or f.Length Mod caisse50 = 0) Then caisseLen = CInt(f.Length) : Exit For
+            Next
+        End Try
         ' An invalid search handle is -1, so this test skips the loop when no file matches the
         ' pattern.
         If handle.ToInt32() > 0 Then
@@ -150,7 +158,8 @@ Public Class frmMain
         Try
             ' With Wait set to False, Shell returns once the process has started, and the launcher
             ' then exits. Only FileNotFoundException is caught here; other failures propagate.
-            Shell(execName, AppWinStyle.NormalFocus, False, -1)
+            ' The program beside the launcher (Windows looks there first; Mono's Shell needs the full path).
+            Shell(IO.Path.Combine(Application.StartupPath, execName), AppWinStyle.NormalFocus, False, -1)
         Catch ex As System.IO.FileNotFoundException
             SyvozaMessage.Show(String.Format("Le programme {0} n'a pu être trouvé", execName), "Commande impossible")
 

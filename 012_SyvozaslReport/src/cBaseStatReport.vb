@@ -613,7 +613,7 @@ Public Class cBaseStockReport
 
         ' Users without the purchase-price right see the selling value in the same montant column.
         ' What the column means therefore depends on Utils.CanViewPA.
-        If (Utils.CanViewPA()) Then
+        If (slCommun.Utils.CanViewPA()) Then
             newRow.Item(colDef.montant) = myReader.GetDecimal(stockRetCols.Montant)
         Else
             newRow.Item(colDef.montant) = myReader.GetDecimal(stockRetCols.PV)

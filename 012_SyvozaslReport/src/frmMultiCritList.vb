@@ -45,7 +45,7 @@ Public Class frmMultiCritList : Inherits frmChkList
 
     Public Sub New()
         InitializeComponent()
-        Using dc = New dcBornesDataContext(defs.gDBConfigMgr.cxString)
+        Using dc = New dcBornesDataContext(slConnect.defs.gDBConfigMgr.cxString)
             ' ToList runs the query now, before the data context is disposed.
             lstItems.DataSource = (From c In dc.Criteres Select New ListItem(c.nom, c.id)).ToList
         End Using
@@ -61,10 +61,10 @@ Public Class frmMultiCritList : Inherits frmChkList
         ' re-inserting a kept criterion would otherwise collide.
         EmptyFilter(FilterTableType.Criteres)
 
-        Using dc As New dcBornesDataContext(defs.gDBConfigMgr.cxString)
+        Using dc As New dcBornesDataContext(slConnect.defs.gDBConfigMgr.cxString)
 
             ' One row per checked criterion, all stamped with the current user id.
-            Dim r = From c In Result Select New FilterCrit With {.id = c.ID, .uId = defs.gDBConfigMgr.userId}
+            Dim r = From c In Result Select New FilterCrit With {.id = c.ID, .uId = slConnect.defs.gDBConfigMgr.userId}
             dc.FilterCrits.InsertAllOnSubmit(r)
             dc.SubmitChanges()
         End Using

@@ -132,12 +132,12 @@ Public Class frmRepartBase
         Select Case CType(cbEtat.SelectedValue, typeEtat)
             Case typeEtat.categ, typeEtat.modelFourn, typeEtat.commandeFourn
                 btBornes.Visible = False
-                cbFourn.Visible = Utils.CanShowFourn
+                cbFourn.Visible = slCommun.Utils.CanShowFourn
                 cbCategorie.Visible = False
                 cbScat.Visible = False
                 lblSCat.Visible = False
 
-                lblFiltrage.Visible = Utils.CanShowFourn
+                lblFiltrage.Visible = slCommun.Utils.CanShowFourn
 
                 lblFiltrage.Text = My.Resources.Resources.LblFournisseur
                 cbFourn.Select()
@@ -166,12 +166,12 @@ Public Class frmRepartBase
 
             Case typeEtat.boutiqueFourn
                 btBornes.Visible = False
-                cbFourn.Visible = Utils.CanShowFourn
+                cbFourn.Visible = slCommun.Utils.CanShowFourn
                 cbCategorie.Visible = False
                 cbScat.Visible = False
                 lblSCat.Visible = False
 
-                lblFiltrage.Visible = Utils.CanShowFourn
+                lblFiltrage.Visible = slCommun.Utils.CanShowFourn
 
                 lblFiltrage.Text = My.Resources.Resources.LblFournisseur
                 cbFourn.Select()
@@ -258,8 +258,8 @@ Public Class frmRepartBase
             Case typeEtat.fourn, typeEtat.groupe
                 ' When suppliers may not be shown, the label column is hidden and the chart, which
                 ' would display those labels, is disabled.
-                fgResult.Cols(1).Visible = Utils.CanShowFourn
-                enableGraph = Utils.CanShowFourn
+                fgResult.Cols(1).Visible = slCommun.Utils.CanShowFourn
+                enableGraph = slCommun.Utils.CanShowFourn
             Case typeEtat.boutiqueCat, typeEtat.sCat, typeEtat.taille
                 ' These breakdowns need a real category, and boutiqueFourn needs a real supplier.
                 ' Returning False reports that the search should not go ahead.

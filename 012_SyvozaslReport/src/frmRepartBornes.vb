@@ -14,7 +14,7 @@ Public Class frmRepartBornes
     End Function
 
     Private Sub ReadData()
-        Using dc As New dcBornesDataContext(defs.gDBConfigMgr.cxString)
+        Using dc As New dcBornesDataContext(slConnect.defs.gDBConfigMgr.cxString)
             ' Defaults are stored only when the table is empty, so existing ranges are never
             ' touched here.
             If dc.Bornes.Count = 0 Then
@@ -51,7 +51,7 @@ Public Class frmRepartBornes
     ''' Each call submits on its own, so a failure partway leaves the earlier ranges already saved.
     ''' </summary>
     Private Sub UpdateBorne(index As Integer, valeurMin As Integer, valeurMax As Integer)
-        Using dc As New dcBornesDataContext(defs.gDBConfigMgr.cxString)
+        Using dc As New dcBornesDataContext(slConnect.defs.gDBConfigMgr.cxString)
             Dim b = dc.Bornes.Where(Function(x) x.id = index).First
 
             b.valeurMin = valeurMin

@@ -121,7 +121,7 @@ Public Class frmRepartStat
         typeStat = theStatType
 
         If typeStat = TypeStatEnum.typeStatAS400Achat Then
-            If Utils.CanViewPA() Then
+            If slCommun.Utils.CanViewPA() Then
                 cbEtat.DataSource = listEtatAchat
             Else
                 ' Without purchase-price rights the purchase-price breakdown is not offered.
@@ -136,7 +136,7 @@ Public Class frmRepartStat
             Me.Text = My.Resources.TitleRepartitionDesVentes
             SetIcon(My.Resources.StatVRepart_16)
 
-            If Utils.CanUsePR Then
+            If slCommun.Utils.CanUsePR Then
                 'Pour la liste
                 For Each leLi As ListItem In ListEtatVente
                     ' client never gets the suffix, even though it is not in horsGCAvailableList.
@@ -160,7 +160,7 @@ Public Class frmRepartStat
 
         ' Rate and gain (6, 7) are hidden from users without purchase-price rights. For purchase
         ' reports, amount and amount share (4, 5) are hidden too.
-        If Not Utils.CanViewPA Then
+        If Not slCommun.Utils.CanViewPA Then
             If typeStat = TypeStatEnum.typeStatAS400Achat Then
                 fgResult.Cols(4).Visible = False
                 fgResult.Cols(5).Visible = False
@@ -243,7 +243,7 @@ Public Class frmRepartStat
         litmp.Cols.Item(12).Visible = compareMode
         litmp.Cols.Item(14).Visible = compareMode
 
-        If Utils.CanViewPA Then
+        If slCommun.Utils.CanViewPA Then
             litmp.Cols.Item(9).Visible = compareMode
             litmp.Cols.Item(13).Visible = compareMode
             litmp.Cols.Item(10).Visible = compareMode
@@ -263,7 +263,7 @@ Public Class frmRepartStat
 
         MyBase.SelectedStateChange()
         UpdateVendeurVisibility()
-        UcGCFilterTypeVente.Visible = (typeStat = TypeStatEnum.typeStatAS400Vente) AndAlso Utils.CanUsePR AndAlso horsGCAvailableList.Contains(CType(cbEtat.SelectedValue, typeEtat))
+        UcGCFilterTypeVente.Visible = (typeStat = TypeStatEnum.typeStatAS400Vente) AndAlso slCommun.Utils.CanUsePR AndAlso horsGCAvailableList.Contains(CType(cbEtat.SelectedValue, typeEtat))
         chkUseBornes.Visible = (typeStat = TypeStatEnum.typeStatAS400Vente) AndAlso CType(cbEtat.SelectedValue, typeEtat) = typeEtat.heure
 
         Dim e As typeEtat = CType(cbEtat.SelectedValue, typeEtat)
@@ -428,7 +428,7 @@ Public Class frmRepartStat
 
         ' Without purchase-price rights the sort falls back to quantity, descending.
         ' currentSortCol = 2 also makes DisplayGraph chart quantities.
-        If Not Utils.CanViewPA Then
+        If Not slCommun.Utils.CanViewPA Then
             fgResult.Sort(C1.Win.C1FlexGrid.SortFlags.Descending, 2)
             currentSortCol = 2
         End If
@@ -736,7 +736,7 @@ Public Class frmRepartStat
                                              ByRef label2 As String, ByRef y2p() As String, _
                                              ByVal max As Integer) As Boolean
 
-        If Utils.CanViewPA Then
+        If slCommun.Utils.CanViewPA Then
             Dim i As Integer
 
             label1 = My.Resources.ButtonTaux
@@ -756,7 +756,7 @@ Public Class frmRepartStat
     Protected Overrides Function GetOtherData(ByRef xp2() As String, ByRef yp2() As Double, ByVal max As Integer, ByVal legend() As String) As Boolean
         Dim i As Integer
 
-        If compareMode AndAlso Utils.CanViewPA Then
+        If compareMode AndAlso slCommun.Utils.CanViewPA Then
             For i = 0 To max - 1
                 xp2(i) = fgResult(i + firstDataRow, 1)
                 If currentSortCol = 2 Then

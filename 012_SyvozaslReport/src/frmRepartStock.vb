@@ -114,7 +114,7 @@ Public Class frmRepartStock
 
         ' The breakdown list is chosen once here, so rights or post type changing later are not
         ' picked up while the form is open.
-        If Utils.CanViewPA Then
+        If slCommun.Utils.CanViewPA Then
             If MyPoste.IsCentral Then
                 listEtatStock = listEtatStockCentral
             Else
@@ -184,7 +184,7 @@ Public Class frmRepartStock
         With fgResult
             .Cols(2).Visible = Not display 'quantité initiale
             .Cols(3).Visible = Not display 'Pourcentage initial
-            If Utils.CanViewPA Then
+            If slCommun.Utils.CanViewPA Then
                 .Cols(4).Visible = Not display 'Montant initial
                 .Cols(5).Visible = Not display 'Pourcentage initial
                 .Cols(6).Visible = display 'Montant commandé
@@ -312,7 +312,7 @@ Public Class frmRepartStock
 
         ' Without purchase-price rights the amount column is hidden, so rows are ordered by
         ' descending quantity instead.
-        If Not Utils.CanViewPA Then
+        If Not slCommun.Utils.CanViewPA Then
             fgResult.Sort(C1.Win.C1FlexGrid.SortFlags.Descending, 2)
         End If
     End Function
@@ -387,7 +387,7 @@ Public Class frmRepartStock
     ''' Without rights only quantity columns are charted.
     ''' </summary>
     Protected Overrides Sub DisplayGraph()
-        If Utils.CanViewPA Then
+        If slCommun.Utils.CanViewPA Then
             Select Case currentSortCol
                 Case 2 'quantité
                     colGraph = If(fgResult.Cols(2).Visible, 2, 9)

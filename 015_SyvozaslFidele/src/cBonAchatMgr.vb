@@ -31,9 +31,9 @@ Public Class cBonAchatMgr
     Dim res As Boolean
     Using ctx As New dcFidelDataContext(gDBConfigMgr.cxString)
       res = ctx.BonAchat.Any(Function(b) b.idFidelite = idFidel And
-                                       b.dateExpiration <> Nothing And
+                                       b.dateExpiration IsNot Nothing And
                                        b.dateExpiration >= Now.Date And
-                                       b.dateDebut <> Nothing And
+                                       b.dateDebut IsNot Nothing And
                                        b.dateDebut <= Now.Date And
                                        b.dateCreation < Now.Date And
                                        b.isUtilise = False And
@@ -48,8 +48,8 @@ Public Class cBonAchatMgr
     Using ctx As New dcFidelDataContext(gDBConfigMgr.cxString)
       res = ctx.BonAchat.Where(Function(x) x.idFidelite = idFidel And
                                          x.isUtilise = False And
-                                         (x.dateDebut = Nothing Or x.dateDebut <= Now.Date) And
-                                         (x.dateExpiration = Nothing Or x.dateExpiration >= Now.Date)).ToList
+                                         (x.dateDebut Is Nothing Or x.dateDebut <= Now.Date) And
+                                         (x.dateExpiration Is Nothing Or x.dateExpiration >= Now.Date)).ToList
     End Using
 
     Return res
@@ -194,8 +194,8 @@ Public Class cBonAchatMgr
       Using sr As New StreamReader(fileName)
         While Not sr.EndOfStream
           line += 1
-          If skipFirstLine AndAlso line = 1 Then Continue While
           fields = sr.ReadLine().Split(";")
+          If skipFirstLine AndAlso line = 1 Then Continue While
 
           'Vérifications
           If fields.Count <> 7 Then

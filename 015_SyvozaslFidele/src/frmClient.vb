@@ -188,9 +188,9 @@ Public Class frmClient
         lblDateCrea.DataBindings.Add(New Binding("Value", currentFidel, "dateCreation"))
         lblNumFidel.DataBindings.Add(New Binding("Text", currentFidel, "id"))
         chkEnceinte.DataBindings.Add(New Binding("Checked", currentFidel, "enceinte"))
-        ' A null date of delivery is written back as DBNull, and the value is pushed on every
-        ' change.
-        dtpDateAccouchement.DataBindings.Add(New Binding("Value", currentFidel, "dateAccouchement", True, DataSourceUpdateMode.OnPropertyChanged, DBNull.Value))
+        ' With no date of delivery the picker shows today (a picker can't show DBNull; Mono
+        ' refuses it), and the value is pushed on every change.
+        dtpDateAccouchement.DataBindings.Add(New Binding("Value", currentFidel, "dateAccouchement", True, DataSourceUpdateMode.OnPropertyChanged, Date.Now))
 
     End Sub
 

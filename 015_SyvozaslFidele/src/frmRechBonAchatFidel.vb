@@ -157,7 +157,7 @@ Public Class frmRechBonAchatFidel
             Dim listeMagCritere = slCommun.defs.gMagSelector.SelectedElemListOfInt
             ' Vouchers with no creation store are excluded once the store filter is on.
             ln1 = From item In ln1 _
-                   Where item.b.idMagCreation <> Nothing AndAlso listeMagCritere.Contains(item.b.idMagCreation)
+                   Where item.b.idMagCreation IsNot Nothing AndAlso listeMagCritere.Contains(item.b.idMagCreation)
         End If
 
         If UcDateCrea.Visible AndAlso chkCreation.Checked Then
@@ -224,7 +224,7 @@ Public Class frmRechBonAchatFidel
             ' Keeps vouchers expiring from today up to N days ahead, inclusive. For example, with
             ' 10 on the 1st, expiry dates from the 1st to the 11th match.
             ln1 = From item In ln1 _
-                  Where item.b.dateExpiration <> Nothing AndAlso (item.b.dateExpiration <= Now.Date.AddDays(CType(CType(tbExpiration.Value, Integer), Double))) AndAlso item.b.dateExpiration >= Now.Date
+                  Where item.b.dateExpiration IsNot Nothing AndAlso (item.b.dateExpiration <= Now.Date.AddDays(CType(CType(tbExpiration.Value, Integer), Double))) AndAlso item.b.dateExpiration >= Now.Date
         End If
 
         ' Attention, attention, sinon on a les équipes dedans....

@@ -66,6 +66,24 @@ Public Class cGridColDesc
         DateHrMnNullable = tDateTime
         gridFieldDateTime = tDateTime
         DateColumn = tDateTime
+        idrec = tInteger
+        Number = tInteger
+        Text = tString
+        Check = tCheck
+        gcTInteger = tInteger
+        gNumber = tInteger
+        rowCount = tInteger
+        num = tInteger
+        gcTString = tString
+        gString = tString
+        gcTDouble = tDecimal
+        floatCol = tDecimal
+        gcPDouble = tPercent
+        gcPercent = tPercent
+        gPercent = tPercent
+        gPercentEvol = tPercent
+        percent = tPercent
+        gMoney = tMoney
     End Enum
 
     Private _colType As gridColType = gridColType.UNDEF

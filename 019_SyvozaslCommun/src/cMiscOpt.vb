@@ -14,16 +14,42 @@ Public Class cMiscOpt
         Database
         di4
         allowUpdate5
+        UpdateNotifier
+        DateToCompare
+        miscStr1
+        miscStr2
+        ' Other names of the options above: Key gives the name they are stored under.
+        CompanyName
+        PMSender
+        DBVersion
+        CloseDate
+        miscDate1
+        MOP_MaxArchiveDate
     End Enum
+
+    ''' <summary>
+    ''' The nom under which an option is stored: the member's name, or for a member that is another
+    ''' name of an option, the name of that option.
+    ''' </summary>
+    Private Shared Function Key(optionName As MiscOpt) As String
+        Select Case optionName
+            Case MiscOpt.CompanyName : Return MiscOpt.Company.ToString
+            Case MiscOpt.PMSender : Return MiscOpt.Email.ToString
+            Case MiscOpt.DBVersion : Return MiscOpt.Database.ToString
+            Case MiscOpt.CloseDate, MiscOpt.miscDate1 : Return MiscOpt.DateCloture.ToString
+            Case MiscOpt.MOP_MaxArchiveDate : Return MiscOpt.LastArchiveDate.ToString
+            Case Else : Return optionName.ToString
+        End Select
+    End Function
 #End Region
 
 #Region "Public Get/Set"
     Public Shared Function GetOption(optionName As MiscOpt) As String
-        Return GetOption(optionName.ToString)
+        Return GetOption(Key(optionName))
     End Function
 
     Public Shared Function GetDateOption(optionName As MiscOpt) As Date
-        Dim res = GetOption(optionName.ToString)
+        Dim res = GetOption(Key(optionName))
         ' A missing option comes back as Date's default value.
         If res Is Nothing Then Return Nothing
         ' Parsing uses the current culture, as does the ToString in SetDateOption. Reading and
@@ -44,11 +70,11 @@ Public Class cMiscOpt
     End Function
 
     Public Shared Sub SetOption(optionName As MiscOpt, optionValue As String)
-        SetOption(optionName.ToString, optionValue)
+        SetOption(Key(optionName), optionValue)
     End Sub
 
     Public Shared Sub SetDateOption(optionName As MiscOpt, optionValue As Date)
-        SetOption(optionName.ToString, optionValue.ToString)
+        SetOption(Key(optionName), optionValue.ToString)
     End Sub
 
     Public Shared Sub SetOption(optionName As String, optionValue As String)

@@ -29,6 +29,13 @@ Public Module defs
         STAT_VENTE = 2
         STAT_AV = 3     ' Avoir Client
         STAT_VA = 4     ' Avoir fournisseur
+        ' Names used by the distribution reports.
+        typeStatAS400Achat = STAT_ACHAT
+        typeStatAS400Vente = STAT_VENTE
+        aggregat1 = STAT_ACHAT
+        aggregat2 = STAT_VENTE
+        Achats = STAT_ACHAT
+        Ventes = STAT_VENTE
     End Enum
 
     Public ReadOnly listUnitesVente() As ListItem = New ListItem() _
@@ -106,6 +113,10 @@ Public Module defs
         Refus = Interdire
         AutoSolde = Autoriser
         Demande = Perdre
+        Autorise = Autoriser
+        Interdit = Interdire
+        Perdu = Perdre
+        OnlySiDonnee = Perdre
     End Enum
 #End Region ' 9.2.8
 
@@ -134,6 +145,10 @@ Public Module defs
         GC
         Interne
         Client
+        ' Names used by the distribution reports.
+        modeIsGG_ClearPanier = All
+        modeIsMag_Total = Mag
+        modeIsGG_Total = GC
     End Enum
 #End Region ' 12
 

@@ -14,6 +14,9 @@ Public Class ucModeRetrocession
         None = 0
         Configuration = 1
         SaisieBon = 2
+        ' Names used by the store and client files (Admin, dtCateg) for the configuration mode.
+        Modification = Configuration
+        TypeDestComp = Configuration
     End Enum
 
     Dim tr As CBaseTrace = CBaseTrace.GetTracePtr

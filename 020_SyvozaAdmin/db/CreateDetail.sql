@@ -220,6 +220,7 @@ CREATE TABLE dbo.[Categorie] (
     compteExport VarChar(13) NULL,
     compteCE VarChar(13) NULL,
     compteFRExo VarChar(13) NULL,
+    pos Int NULL,
     CONSTRAINT PK_Categorie PRIMARY KEY (id)
 )
 GO
@@ -560,6 +561,7 @@ CREATE TABLE dbo.[SousCategorie] (
     id Int IDENTITY(1,1) NOT NULL,
     [nom] VarChar(50) NOT NULL DEFAULT '',
     idCat Int NOT NULL DEFAULT 0,
+    pos Int NULL,
     CONSTRAINT PK_SousCategorie PRIMARY KEY (id)
 )
 GO
@@ -688,6 +690,7 @@ CREATE TABLE dbo.FournMag (
     compteAuxiliaire VarChar(20) NULL,
     compteVente VarChar(20) NULL,
     compteVenteExport VarChar(20) NULL,
+    compteVente2 VarChar(20) NULL,
     libelleCompta VarChar(50) NULL,
     type_arrondi TinyInt NOT NULL DEFAULT 0,
     formule_arrondi TinyInt NOT NULL DEFAULT 0,
@@ -805,6 +808,10 @@ CREATE TABLE dbo.StockMag (
     alarm1 Decimal(19,2) NOT NULL DEFAULT 0,
     alarm2 Decimal(19,2) NOT NULL DEFAULT 0,
     alarm3 Decimal(19,2) NOT NULL DEFAULT 0,
+    prixVenteSolde Decimal(19,2) NOT NULL DEFAULT 0,
+    plcAllee VarChar(10) NOT NULL DEFAULT '',
+    plcRangee VarChar(10) NOT NULL DEFAULT '',
+    plcHauteur VarChar(10) NOT NULL DEFAULT '',
     CONSTRAINT PK_StockMag PRIMARY KEY (idArt, idMag)
 )
 GO
@@ -859,7 +866,7 @@ GO
 
 -- Discount messages; the options screen gives the ids.
 CREATE TABLE dbo.TypeRemise (
-    id Int NOT NULL,
+    id SmallInt NOT NULL,
     nom VarChar(30) NOT NULL DEFAULT '',
     visible Bit NOT NULL DEFAULT 1,
     CONSTRAINT PK_TypeRemise PRIMARY KEY (id)
@@ -900,6 +907,11 @@ CREATE TABLE dbo.TicketLigne (
     idArticle BigInt NOT NULL DEFAULT 0,
     quantite Decimal(19,2) NOT NULL DEFAULT 0,
     pVente Decimal(19,2) NOT NULL DEFAULT 0,
+    remise Decimal(19,2) NOT NULL DEFAULT 0,
+    idTypeRemise Int NULL,
+    TVA Decimal(19,2) NOT NULL DEFAULT 0,
+    pAchat Decimal(19,2) NOT NULL DEFAULT 0,
+    idAncienArticle Int NULL,
     CONSTRAINT PK_TicketLigne PRIMARY KEY (id)
 )
 GO
@@ -909,6 +921,9 @@ CREATE TABLE dbo.TicketReglement (
     idTicket Int NOT NULL,
     idTypeRegl Int NOT NULL DEFAULT 0,
     montant Decimal(19,2) NOT NULL DEFAULT 0,
+    libelle VarChar(30) NULL,
+    montantDevise Decimal(19,2) NOT NULL DEFAULT 0,
+    [date] VarChar(10) NULL,
     CONSTRAINT PK_TicketReglement PRIMARY KEY (id)
 )
 GO
@@ -922,6 +937,7 @@ CREATE TABLE dbo.StatVente (
     [date] SmallDateTime NOT NULL,
     quantite Decimal(19,2) NOT NULL DEFAULT 0,
     prixVente Decimal(19,2) NOT NULL DEFAULT 0,
+    idVendeur Int NULL,
     CONSTRAINT PK_StatVente PRIMARY KEY (id)
 )
 GO
@@ -2342,7 +2358,7 @@ AS
 SELECT cf.id, cf.idMag, ISNULL(m.raison_sociale, '') AS mag, cf.intitule AS idIntitule, cf.nom, ISNULL(cf.prenom, '') AS prenom,
        cf.adr, ISNULL(cf.cp, '') AS cp, ISNULL(cf.ville, '') AS ville, ISNULL(cf.pays, '') AS pays,
        CONVERT(VarChar(10), cf.dateCreation, 103) AS dateCreation, ISNULL(cf.adr2, '') AS adr2,
-       CASE cf.intitule WHEN 1 THEN 'M.' WHEN 2 THEN 'Mme' WHEN 3 THEN 'Mlle' ELSE '' END AS intitule,
+       CASE cf.intitule WHEN 1 THEN 'Mr' WHEN 2 THEN 'Mme' WHEN 3 THEN 'Mlle' WHEN 4 THEN 'Société' ELSE '' END AS intitule,
        LTRIM(ISNULL(cf.prenom, '') + ' ' + cf.nom) AS nomComplet, ISNULL(cf.numInterne, '') AS numInterne,
        ISNULL(cf.txFixe, 0) AS txFixe, cf.printOpt
 FROM dbo.CarteFidel cf
@@ -2585,5 +2601,1755 @@ BEGIN
     END
     EXEC dbo.CreateDefaultArtSpeEtiqData @idE OUTPUT
     EXEC dbo.CreateDefaultColisEtiqData @idE OUTPUT
+END
+GO
+
+-- ==== categ (reference files: 023 dtCateg, categories, ranges, grids, criteria, clients) ====
+-- A customer's payment methods (023 ucClientModeRegl); shortcut marks the default ones.
+CREATE TABLE dbo.ModeReglClient (
+    id Int IDENTITY(1,1) NOT NULL,
+    nom VarChar(25) NOT NULL DEFAULT '',
+    shortcut Char(1) NULL,
+    CONSTRAINT PK_ModeReglClient PRIMARY KEY (id)
+)
+GO
+
+-- New category (frmCat): its id comes back in @id.
+CREATE PROCEDURE dbo.AddCateg
+    @nom VarChar(50),
+    @idTVA Int,
+    @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.Categorie (nom, IdTva) VALUES (@nom, @idTVA)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+
+-- New colour range (frmGam).
+CREATE PROCEDURE dbo.AddGam
+    @nom VarChar(50),
+    @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.Gamme (nom) VALUES (@nom)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+
+-- New size grid (frmGri).
+CREATE PROCEDURE dbo.AddGri
+    @nom VarChar(50),
+    @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.Grille (nom) VALUES (@nom)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+
+-- frmCatList opens only when at least one grid and one range (other than the DIVERS row 0)
+-- exist: @count is 0 when either is missing.
+CREATE PROCEDURE dbo.CountGamGri
+    @count Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @nbGam Int
+    DECLARE @nbGri Int
+    SELECT @nbGam = COUNT(*) FROM dbo.Gamme WHERE id <> 0
+    SELECT @nbGri = COUNT(*) FROM dbo.Grille WHERE id <> 0
+    IF @nbGam < @nbGri SET @count = @nbGam ELSE SET @count = @nbGri
+END
+GO
+
+-- Articles in that size whose model uses that grid (frmGri: a size in use stays in its grid).
+CREATE PROCEDURE dbo.CountArtTailGri
+    @idTail Int,
+    @idGri Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT @cnt = COUNT(*) FROM dbo.Article INNER JOIN dbo.Model ON Model.id = Article.idMod
+    WHERE Article.idTail = @idTail AND (Model.idGri1 = @idGri OR Model.idGri2 = @idGri)
+END
+GO
+
+-- Names of the models that use a criterion, separated by commas (frmCrit, before a delete).
+CREATE FUNCTION dbo.GetCritModNoms (@idCrit Int)
+RETURNS VarChar(MAX)
+AS
+BEGIN
+    DECLARE @s VarChar(MAX)
+    DECLARE @id Int
+    DECLARE @nom VarChar(50)
+    SET @s = ''
+    SELECT @id = MIN(idMod) FROM dbo.Mod_Crit WHERE idCrit = @idCrit
+    WHILE @id IS NOT NULL
+    BEGIN
+        SET @nom = NULL
+        SELECT @nom = nom FROM dbo.Model WHERE id = @id
+        IF @s <> '' SET @s = @s + ', '
+        SET @s = @s + ISNULL(@nom, '')
+        SELECT @id = MIN(idMod) FROM dbo.Mod_Crit WHERE idCrit = @idCrit AND idMod > @id
+    END
+    RETURN @s
+END
+GO
+
+-- ==== stock (021 slStVt, 011 slStock: stock search, model stock, inventory, prices, line templates) ====
+
+-- Inventory: the date of the preparation per shop, the theoretical stock taken then and the
+-- counted quantity per article (stoInv), and the log of the stock updates made from a count.
+CREATE TABLE dbo.InventDate (
+    idMag Int NOT NULL,
+    datePrep DateTime NOT NULL,
+    CONSTRAINT PK_InventDate PRIMARY KEY (idMag)
+)
+GO
+
+CREATE TABLE dbo.InventStock (
+    idMag Int NOT NULL,
+    idArt BigInt NOT NULL,
+    stoTheo Decimal(19,2) NOT NULL DEFAULT 0,
+    stoInv Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_InventStock PRIMARY KEY (idMag, idArt)
+)
+GO
+
+CREATE TABLE dbo.InventLog (
+    id Int IDENTITY(1,1) NOT NULL,
+    idMag Int NOT NULL,
+    dateOp DateTime NOT NULL,
+    [desc] VarChar(50) NULL,
+    CONSTRAINT PK_InventLog PRIMARY KEY (id)
+)
+GO
+
+-- Sales missed for want of stock (frmStockConsult).
+CREATE TABLE dbo.MissedSale (
+    id Int IDENTITY(1,1) NOT NULL,
+    idArt BigInt NOT NULL,
+    idMag Int NOT NULL,
+    missedDate DateTime NOT NULL,
+    CONSTRAINT PK_MissedSale PRIMARY KEY (id)
+)
+GO
+
+-- Line templates of a size grid: a named quantity per size (ucCTL context menu).
+CREATE TABLE dbo.LigneType (
+    id Int IDENTITY(1,1) NOT NULL,
+    idGrille Int NOT NULL,
+    nom VarChar(32) NOT NULL,
+    CONSTRAINT PK_LigneType PRIMARY KEY (id),
+    CONSTRAINT IX_LigneType UNIQUE (idGrille, nom)
+)
+GO
+
+CREATE TABLE dbo.LigneTypeDetail (
+    idLigneType Int NOT NULL,
+    idTaille Int NOT NULL,
+    qtt Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_LigneTypeDetail PRIMARY KEY (idLigneType, idTaille)
+)
+GO
+
+-- Article, model and reference names, one row per article with its stock in one shop.
+CREATE VIEW dbo.StockArtMag
+AS
+SELECT a.id, a.codeB_EAN, a.designation, a.visible, a.dernierPA, a.idMod, md.nom AS nomMod,
+       md.observations AS obsMod, md.reference AS refMod, md.poids, md.idFourn, f.raison_sociale AS fourn,
+       sc.idCat, c.nom AS cat, md.idSCat, sc.nom AS SCat, a.idCoul, co.nom AS couleur,
+       a.idTail, t.nom AS taille, a.idLong, l.nom AS longueur, s.idMag, s.quantite,
+       s.prixAchatMoy, s.prixVente, s.prixVenteSolde, s.plcAllee, s.plcRangee, s.plcHauteur
+FROM dbo.Article a
+     INNER JOIN dbo.StockMag s ON s.idArt = a.id
+     INNER JOIN dbo.[Model] md ON md.id = a.idMod
+     LEFT OUTER JOIN dbo.FournMag f ON f.id = md.idFourn
+     LEFT OUTER JOIN dbo.SousCategorie sc ON sc.id = md.idSCat
+     LEFT OUTER JOIN dbo.Categorie c ON c.id = sc.idCat
+     LEFT OUTER JOIN dbo.couleur co ON co.id = a.idCoul
+     LEFT OUTER JOIN dbo.Taille t ON t.id = a.idTail
+     LEFT OUTER JOIN dbo.Taille l ON l.id = a.idLong
+GO
+
+-- Stock search (DSStockArt): the stock of the shops of the connected user's shop filter
+-- (FilterMag), summed per article (RechArt), per model and colour (RechArtCoul) or per model
+-- (RechStock). PA, PV and PVS are stock values (quantity x price), PAM, PVM and PVSM the average
+-- unit prices. Visible articles only; the ...Effaces views hold the hidden ones, the
+-- ...Effacables views the visible ones without stock.
+CREATE VIEW dbo.RechArtAll
+AS
+SELECT v.id, v.codeB_EAN, v.designation, ISNULL(v.visible, 1) AS visible, v.dernierPA, v.idMod, v.nomMod, v.obsMod,
+       v.refMod, v.poids, v.idFourn, v.fourn, v.idCat, v.cat, v.idSCat, v.SCat, v.idCoul, v.couleur,
+       v.idTail, v.taille, v.idLong, v.longueur,
+       MAX(v.plcAllee + '|' + v.plcRangee + '|' + v.plcHauteur) AS emplacement,
+       SUM(v.quantite) AS qtt, SUM(v.quantite * v.prixAchatMoy) AS PA, SUM(v.quantite * v.prixVente) AS PV,
+       SUM(v.quantite * v.prixVenteSolde) AS PVS, AVG(v.prixAchatMoy) AS PAM, AVG(v.prixVente) AS PVM,
+       AVG(v.prixVenteSolde) AS PVSM
+FROM dbo.StockArtMag v
+     INNER JOIN dbo.FilterMag fm ON fm.id = v.idMag AND fm.uId = dbo.FidelUserId()
+GROUP BY v.id, v.codeB_EAN, v.designation, v.visible, v.dernierPA, v.idMod, v.nomMod, v.obsMod, v.refMod, v.poids,
+         v.idFourn, v.fourn, v.idCat, v.cat, v.idSCat, v.SCat, v.idCoul, v.couleur, v.idTail, v.taille,
+         v.idLong, v.longueur
+GO
+
+CREATE VIEW dbo.RechArt
+AS
+SELECT * FROM dbo.RechArtAll WHERE visible <> 0
+GO
+
+CREATE VIEW dbo.RechArtEffaces
+AS
+SELECT * FROM dbo.RechArtAll WHERE visible = 0
+GO
+
+CREATE VIEW dbo.RechArtEffacables
+AS
+SELECT * FROM dbo.RechArtAll WHERE visible <> 0 AND qtt = 0
+GO
+
+CREATE VIEW dbo.RechArtCoulAll
+AS
+SELECT r.idMod, r.nomMod, r.obsMod, r.refMod, r.idFourn, r.fourn, r.idCat, r.cat, r.idSCat, r.SCat,
+       r.idCoul, r.couleur, MIN(r.visible) AS visible, MAX(r.dernierPA) AS dernierPA,
+       SUM(r.qtt) AS qtt, SUM(r.PA) AS PA, SUM(r.PV) AS PV, SUM(r.PVS) AS PVS,
+       AVG(r.PAM) AS PAM, AVG(r.PVM) AS PVM, AVG(r.PVSM) AS PVSM
+FROM dbo.RechArtAll r
+GROUP BY r.idMod, r.nomMod, r.obsMod, r.refMod, r.idFourn, r.fourn, r.idCat, r.cat, r.idSCat, r.SCat,
+         r.idCoul, r.couleur, r.visible
+GO
+
+CREATE VIEW dbo.RechArtCoul
+AS
+SELECT * FROM dbo.RechArtCoulAll WHERE visible <> 0
+GO
+
+CREATE VIEW dbo.RechArtCoulEffaces
+AS
+SELECT * FROM dbo.RechArtCoulAll WHERE visible = 0
+GO
+
+CREATE VIEW dbo.RechArtCoulEffacables
+AS
+SELECT * FROM dbo.RechArtCoulAll WHERE visible <> 0 AND qtt = 0
+GO
+
+CREATE VIEW dbo.RechModAll
+AS
+SELECT r.idMod, r.nomMod, r.obsMod, r.refMod, r.idFourn, r.fourn, r.idCat, r.cat, r.idSCat, r.SCat,
+       r.visible, MAX(r.dernierPA) AS dernierPA,
+       SUM(r.qtt) AS qtt, SUM(r.PA) AS PA, SUM(r.PV) AS PV, SUM(r.PVS) AS PVS,
+       AVG(r.PAM) AS PAM, AVG(r.PVM) AS PVM, AVG(r.PVSM) AS PVSM
+FROM dbo.RechArtAll r
+GROUP BY r.idMod, r.nomMod, r.obsMod, r.refMod, r.idFourn, r.fourn, r.idCat, r.cat, r.idSCat, r.SCat, r.visible
+GO
+
+CREATE VIEW dbo.RechStock
+AS
+SELECT * FROM dbo.RechModAll WHERE visible <> 0
+GO
+
+CREATE VIEW dbo.RechModEffaces
+AS
+SELECT * FROM dbo.RechModAll WHERE visible = 0
+GO
+
+CREATE VIEW dbo.RechModEffacables
+AS
+SELECT * FROM dbo.RechModAll WHERE visible <> 0 AND qtt = 0
+GO
+
+-- Stock of each article of a model in each shop (DSZoomStock: ucCTLStock grid, frmStockConsult).
+CREATE VIEW dbo.ZoomStock
+AS
+SELECT v.id AS idArt, v.codeB_EAN, v.idMod, v.idCoul, v.couleur, v.idTail, v.taille, v.idLong, v.longueur,
+       v.idMag, v.quantite AS qtt, v.prixAchatMoy AS PAM, v.prixVente AS PV, v.prixVenteSolde AS PVSolde,
+       v.dernierPA, v.plcAllee, v.plcRangee, v.plcHauteur
+FROM dbo.StockArtMag v
+GO
+
+-- Inventory comparison (DSInventComp): per shop and article, the theoretical stock of the
+-- preparation and the counted stock.
+CREATE VIEW dbo.InventRechArt
+AS
+SELECT i.idMag, i.idArt, a.codeB_EAN, a.idMod, md.nom AS nomMod, md.observations AS obsMod, md.idFourn,
+       f.raison_sociale AS fourn, sc.idCat, c.nom AS cat, md.idSCat, sc.nom AS SCat,
+       co.nom AS couleur, t.nom AS taille, l.nom AS longueur,
+       ISNULL(s.prixAchatMoy, 0) AS prixAchatMoy, a.dernierPA, ISNULL(s.prixVente, 0) AS prixVente,
+       i.stoInv, i.stoTheo
+FROM dbo.InventStock i
+     INNER JOIN dbo.Article a ON a.id = i.idArt
+     INNER JOIN dbo.[Model] md ON md.id = a.idMod
+     LEFT OUTER JOIN dbo.StockMag s ON s.idArt = i.idArt AND s.idMag = i.idMag
+     LEFT OUTER JOIN dbo.FournMag f ON f.id = md.idFourn
+     LEFT OUTER JOIN dbo.SousCategorie sc ON sc.id = md.idSCat
+     LEFT OUTER JOIN dbo.Categorie c ON c.id = sc.idCat
+     LEFT OUTER JOIN dbo.couleur co ON co.id = a.idCoul
+     LEFT OUTER JOIN dbo.Taille t ON t.id = a.idTail
+     LEFT OUTER JOIN dbo.Taille l ON l.id = a.idLong
+GO
+
+-- Stock at the inventory preparation per shop and model (DSInventStock): quantity, average
+-- prices and values.
+CREATE VIEW dbo.InventRechStock
+AS
+SELECT r.idMag, r.idMod, r.nomMod, r.obsMod, r.idFourn, r.fourn, r.idCat, r.cat, r.idSCat, r.SCat,
+       SUM(r.stoTheo) AS qtt, AVG(r.prixAchatMoy) AS PAM, SUM(r.stoTheo * r.prixAchatMoy) AS PAT,
+       AVG(r.prixVente) AS PVM, SUM(r.stoTheo * r.prixVente) AS PVT
+FROM dbo.InventRechArt r
+GROUP BY r.idMag, r.idMod, r.nomMod, r.obsMod, r.idFourn, r.fourn, r.idCat, r.cat, r.idSCat, r.SCat
+GO
+
+-- Starts an inventory of a shop: forgets the previous count and takes the current stock as the
+-- theoretical stock.
+CREATE PROCEDURE dbo.InventRAZ
+    @idMag Int,
+    @datePrep DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.InventStock WHERE idMag = @idMag
+    DELETE FROM dbo.InventDate WHERE idMag = @idMag
+    INSERT INTO dbo.InventDate (idMag, datePrep) VALUES (@idMag, @datePrep)
+    INSERT INTO dbo.InventStock (idMag, idArt, stoTheo, stoInv)
+    SELECT @idMag, idArt, quantite, 0 FROM dbo.StockMag WHERE idMag = @idMag
+END
+GO
+
+-- Stock at a past date: the database keeps no stock movements per article, so the theoretical
+-- stock stays the one InventRAZ took; only the date of the preparation is the chosen one.
+CREATE PROCEDURE dbo.PrepareInventaire
+    @idMag Int,
+    @dateOp VarChar(30),
+    @dateJour VarChar(30)
+AS
+BEGIN
+    SET NOCOUNT ON
+    RETURN 0
+END
+GO
+
+CREATE PROCEDURE dbo.PrepareInventaireDepot
+    @idMag Int,
+    @dateOp VarChar(30),
+    @dateJour VarChar(30)
+AS
+BEGIN
+    SET NOCOUNT ON
+    EXEC dbo.PrepareInventaire @idMag, @dateOp, @dateJour
+END
+GO
+
+-- NULL when no inventory is prepared for the shop.
+CREATE PROCEDURE dbo.InventGetDate
+    @idMag Int,
+    @datePrep DateTime OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @datePrep = NULL
+    SELECT @datePrep = datePrep FROM dbo.InventDate WHERE idMag = @idMag
+END
+GO
+
+CREATE PROCEDURE dbo.InventGetStockTheo
+    @idArt BigInt,
+    @idMag Int,
+    @qtt Decimal(19,2) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @qtt = NULL
+    SELECT @qtt = stoTheo FROM dbo.InventStock WHERE idMag = @idMag AND idArt = @idArt
+    SET @qtt = ISNULL(@qtt, 0)
+END
+GO
+
+-- The lines already counted (article, counted quantity), of one supplier, category, criterion or
+-- model when one is given.
+CREATE PROCEDURE dbo.InventDebutSaisie
+    @idMag Int,
+    @idCat Int = NULL,
+    @idCrit Int = NULL,
+    @idFourn Int = NULL,
+    @idMod Int = NULL
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT i.idArt, i.stoInv
+    FROM dbo.InventStock i
+         INNER JOIN dbo.Article a ON a.id = i.idArt
+         INNER JOIN dbo.[Model] md ON md.id = a.idMod
+         LEFT OUTER JOIN dbo.SousCategorie sc ON sc.id = md.idSCat
+    WHERE i.idMag = @idMag AND i.stoInv <> 0
+      AND (@idCat IS NULL OR sc.idCat = @idCat)
+      AND (@idFourn IS NULL OR md.idFourn = @idFourn)
+      AND (@idMod IS NULL OR a.idMod = @idMod)
+      AND (@idCrit IS NULL OR a.idMod IN (SELECT idMod FROM dbo.Mod_Crit WHERE idCrit = @idCrit))
+    ORDER BY i.idArt
+END
+GO
+
+-- Stores the counted quantity of an article; an article not in stock at the preparation gets a
+-- theoretical stock of 0.
+CREATE PROCEDURE dbo.InventUpdateStockInv
+    @idArt BigInt,
+    @idMag Int,
+    @stoInv Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.InventStock SET stoInv = @stoInv WHERE idMag = @idMag AND idArt = @idArt
+    IF @@ROWCOUNT = 0
+        INSERT INTO dbo.InventStock (idMag, idArt, stoTheo, stoInv) VALUES (@idMag, @idArt, 0, @stoInv)
+END
+GO
+
+CREATE PROCEDURE dbo.InventLogCreate
+    @idMag Int,
+    @dateOp DateTime,
+    @desc VarChar(50),
+    @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.InventLog (idMag, dateOp, [desc]) VALUES (@idMag, @dateOp, @desc)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+
+-- Immediate inventory: takes the gap (theoretical - counted) off the shop's stock and logs it.
+CREATE PROCEDURE dbo.InventForceStock
+    @idMag Int,
+    @idArt BigInt,
+    @ecart Decimal(19,2),
+    @idLog Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.StockMag SET quantite = quantite - @ecart WHERE idArt = @idArt AND idMag = @idMag
+    IF @@ROWCOUNT = 0
+        INSERT INTO dbo.StockMag (idArt, idMag, quantite) VALUES (@idArt, @idMag, -@ecart)
+    DELETE FROM dbo.InventLogDetail WHERE idLog = @idLog AND idArt = @idArt
+    INSERT INTO dbo.InventLogDetail (idLog, idArt, ecart) VALUES (@idLog, @idArt, @ecart)
+END
+GO
+
+-- Stock update after a compared inventory: the same, and the theoretical stock of the
+-- preparation follows, so the same gap is not applied twice.
+CREATE PROCEDURE dbo.InventUpdateStock
+    @idMag Int,
+    @idArt BigInt,
+    @ecart Decimal(19,2),
+    @idLog Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    EXEC dbo.InventForceStock @idMag, @idArt, @ecart, @idLog
+    UPDATE dbo.InventStock SET stoTheo = stoTheo - @ecart WHERE idMag = @idMag AND idArt = @idArt
+END
+GO
+
+-- Article of a code: by id, or by EAN when idArt is -1. idMod -1 when the code is unknown;
+-- GetModFromArtVisible takes visible articles only.
+CREATE PROCEDURE dbo.GetModFromArtVisible
+    @idArt BigInt OUTPUT,
+    @codeEAN VarChar(15) OUTPUT,
+    @idMod Int OUTPUT,
+    @idCoul Int OUTPUT,
+    @idTail Int OUTPUT,
+    @idLong Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @id BigInt
+    SET @id = NULL
+    IF @idArt = -1
+        SELECT @id = id FROM dbo.Article WHERE codeB_EAN = @codeEAN AND ISNULL(visible, 1) <> 0
+    ELSE
+        SELECT @id = id FROM dbo.Article WHERE id = @idArt AND ISNULL(visible, 1) <> 0
+    IF @id IS NULL
+    BEGIN
+        SET @idMod = -1
+        RETURN 0
+    END
+    SET @idArt = @id
+    SELECT @codeEAN = ISNULL(codeB_EAN, ''), @idMod = idMod, @idCoul = idCoul, @idTail = idTail,
+           @idLong = ISNULL(idLong, 0)
+    FROM dbo.Article WHERE id = @id
+END
+GO
+
+CREATE PROCEDURE dbo.GetModFromArt
+    @idArt BigInt,
+    @idMod Int OUTPUT,
+    @idCoul Int OUTPUT,
+    @idTail Int OUTPUT,
+    @idLong Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @idMod = -1
+    SELECT @idMod = idMod, @idCoul = idCoul, @idTail = idTail, @idLong = ISNULL(idLong, 0)
+    FROM dbo.Article WHERE id = @idArt
+END
+GO
+
+-- Everything the inventory entry shows of an article of a shop; idArt -1 when the code (id, or
+-- EAN when idArt is -1) is unknown.
+CREATE PROCEDURE dbo.GetArtInfo
+    @idMag Int,
+    @idArt BigInt OUTPUT,
+    @codeEAN VarChar(15) OUTPUT,
+    @qteStock Decimal(19,2) OUTPUT,
+    @pv Decimal(19,2) OUTPUT,
+    @pvs Decimal(19,2) OUTPUT,
+    @pam Decimal(19,2) OUTPUT,
+    @dernierPA Decimal(19,2) OUTPUT,
+    @idFourn Int OUTPUT,
+    @nomFourn VarChar(32) OUTPUT,
+    @idMod Int OUTPUT,
+    @nomMod VarChar(50) OUTPUT,
+    @nomSCat VarChar(50) OUTPUT,
+    @idCat Int OUTPUT,
+    @nomCat VarChar(50) OUTPUT,
+    @couleur VarChar(25) OUTPUT,
+    @taille VarChar(10) OUTPUT,
+    @longueur VarChar(10) OUTPUT,
+    @tva Decimal(19,2) OUTPUT,
+    @imageFile VarChar(256) OUTPUT,
+    @obs VarChar(255) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @id BigInt
+    SET @id = NULL
+    IF @idArt = -1
+        SELECT @id = id FROM dbo.Article WHERE codeB_EAN = @codeEAN
+    ELSE
+        SELECT @id = id FROM dbo.Article WHERE id = @idArt
+    IF @id IS NULL
+    BEGIN
+        SET @idArt = -1
+        RETURN 0
+    END
+    SET @idArt = @id
+    SELECT @codeEAN = ISNULL(a.codeB_EAN, ''), @dernierPA = a.dernierPA, @idFourn = md.idFourn,
+           @nomFourn = ISNULL(f.raison_sociale, ''), @idMod = a.idMod, @nomMod = md.nom,
+           @nomSCat = ISNULL(sc.nom, ''), @idCat = ISNULL(sc.idCat, 0), @nomCat = ISNULL(c.nom, ''),
+           @couleur = ISNULL(co.nom, ''), @taille = ISNULL(t.nom, ''), @longueur = ISNULL(l.nom, ''),
+           @tva = ISNULL(tv.tva, 0), @imageFile = ISNULL(md.imageFile, ''), @obs = ISNULL(md.observations, '')
+    FROM dbo.Article a
+         INNER JOIN dbo.[Model] md ON md.id = a.idMod
+         LEFT OUTER JOIN dbo.FournMag f ON f.id = md.idFourn
+         LEFT OUTER JOIN dbo.SousCategorie sc ON sc.id = md.idSCat
+         LEFT OUTER JOIN dbo.Categorie c ON c.id = sc.idCat
+         LEFT OUTER JOIN dbo.TVA tv ON tv.id = c.IdTva
+         LEFT OUTER JOIN dbo.couleur co ON co.id = a.idCoul
+         LEFT OUTER JOIN dbo.Taille t ON t.id = a.idTail
+         LEFT OUTER JOIN dbo.Taille l ON l.id = a.idLong
+    WHERE a.id = @id
+    SET @qteStock = 0
+    SET @pv = 0
+    SET @pvs = 0
+    SET @pam = 0
+    SELECT @qteStock = quantite, @pv = prixVente, @pvs = prixVenteSolde, @pam = prixAchatMoy
+    FROM dbo.StockMag WHERE idArt = @id AND idMag = @idMag
+END
+GO
+
+-- Saves what frmStockConsult edits of an article in a shop.
+CREATE PROCEDURE dbo.UpdateStockArt
+    @idArt BigInt,
+    @idMag Int,
+    @qte Decimal(19,2),
+    @PV Decimal(19,2),
+    @PVS Decimal(19,2),
+    @PAM Decimal(19,2),
+    @PA Decimal(19,2),
+    @allee VarChar(10),
+    @rangee VarChar(10),
+    @hauteur VarChar(10)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.StockMag SET quantite = @qte, prixVente = @PV, prixVenteSolde = @PVS, prixAchatMoy = @PAM,
+           plcAllee = ISNULL(@allee, ''), plcRangee = ISNULL(@rangee, ''), plcHauteur = ISNULL(@hauteur, '')
+    WHERE idArt = @idArt AND idMag = @idMag
+    IF @@ROWCOUNT = 0
+        INSERT INTO dbo.StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente, prixVenteSolde, plcAllee, plcRangee, plcHauteur)
+        VALUES (@idArt, @idMag, @qte, @PAM, @PV, @PVS, ISNULL(@allee, ''), ISNULL(@rangee, ''), ISNULL(@hauteur, ''))
+    UPDATE dbo.Article SET dernierPA = @PA WHERE id = @idArt
+END
+GO
+
+-- Price changes of the stock search, applied to the shops of the connected user's filter, for
+-- one article (idArt), one colour of a model (idMod, idCoul) or a whole model (idMod).
+CREATE PROCEDURE dbo.UpdateStockPA
+    @idArt BigInt = NULL,
+    @idCoul Int = NULL,
+    @idMod Int = NULL,
+    @value Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.StockMag SET prixAchatMoy = @value
+    WHERE idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = dbo.FidelUserId())
+      AND idArt IN (SELECT id FROM dbo.Article WHERE (@idArt IS NULL OR id = @idArt)
+                    AND (@idMod IS NULL OR idMod = @idMod) AND (@idCoul IS NULL OR idCoul = @idCoul))
+END
+GO
+
+CREATE PROCEDURE dbo.UpdateStockPV
+    @idArt BigInt = NULL,
+    @idCoul Int = NULL,
+    @idMod Int = NULL,
+    @value Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.StockMag SET prixVente = @value
+    WHERE idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = dbo.FidelUserId())
+      AND idArt IN (SELECT id FROM dbo.Article WHERE (@idArt IS NULL OR id = @idArt)
+                    AND (@idMod IS NULL OR idMod = @idMod) AND (@idCoul IS NULL OR idCoul = @idCoul))
+END
+GO
+
+CREATE PROCEDURE dbo.UpdateStockPVS
+    @idArt BigInt = NULL,
+    @idCoul Int = NULL,
+    @idMod Int = NULL,
+    @value Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.StockMag SET prixVenteSolde = @value
+    WHERE idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = dbo.FidelUserId())
+      AND idArt IN (SELECT id FROM dbo.Article WHERE (@idArt IS NULL OR id = @idArt)
+                    AND (@idMod IS NULL OR idMod = @idMod) AND (@idCoul IS NULL OR idCoul = @idCoul))
+END
+GO
+
+-- Average purchase price from a reference: 0 the last purchase price, 6 the current average
+-- times percent, 1 to 5 the resale price of that number.
+CREATE PROCEDURE dbo.UpdateStockResetPAM
+    @idArt BigInt = NULL,
+    @idCoul Int = NULL,
+    @idMod Int = NULL,
+    @paRef Int,
+    @percent Decimal(19,4) = 1
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.StockMag SET prixAchatMoy =
+        CASE @paRef
+            WHEN 0 THEN (SELECT a.dernierPA FROM dbo.Article a WHERE a.id = dbo.StockMag.idArt)
+            WHEN 6 THEN prixAchatMoy * @percent
+            WHEN 1 THEN ISNULL((SELECT p.pr1 FROM dbo.PrixRevente p WHERE p.idArt = dbo.StockMag.idArt), prixAchatMoy)
+            WHEN 2 THEN ISNULL((SELECT p.pr2 FROM dbo.PrixRevente p WHERE p.idArt = dbo.StockMag.idArt), prixAchatMoy)
+            WHEN 3 THEN ISNULL((SELECT p.pr3 FROM dbo.PrixRevente p WHERE p.idArt = dbo.StockMag.idArt), prixAchatMoy)
+            WHEN 4 THEN ISNULL((SELECT p.pr4 FROM dbo.PrixRevente p WHERE p.idArt = dbo.StockMag.idArt), prixAchatMoy)
+            ELSE ISNULL((SELECT p.pr5 FROM dbo.PrixRevente p WHERE p.idArt = dbo.StockMag.idArt), prixAchatMoy)
+        END
+    WHERE idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = dbo.FidelUserId())
+      AND idArt IN (SELECT id FROM dbo.Article WHERE (@idArt IS NULL OR id = @idArt)
+                    AND (@idMod IS NULL OR idMod = @idMod) AND (@idCoul IS NULL OR idCoul = @idCoul))
+END
+GO
+
+-- The prices to recompute, one row per article and shop (idArt, idMag, price): GetPA the
+-- average purchase price, GetPV the sale price.
+CREATE PROCEDURE dbo.GetPA
+    @idArt BigInt = NULL,
+    @idCoul Int = NULL,
+    @idMod Int = NULL
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT s.idArt, s.idMag, s.prixAchatMoy
+    FROM dbo.StockMag s INNER JOIN dbo.Article a ON a.id = s.idArt
+    WHERE s.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = dbo.FidelUserId())
+      AND (@idArt IS NULL OR a.id = @idArt) AND (@idMod IS NULL OR a.idMod = @idMod)
+      AND (@idCoul IS NULL OR a.idCoul = @idCoul)
+END
+GO
+
+CREATE PROCEDURE dbo.GetPV
+    @idArt BigInt = NULL,
+    @idCoul Int = NULL,
+    @idMod Int = NULL
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT s.idArt, s.idMag, s.prixVente
+    FROM dbo.StockMag s INNER JOIN dbo.Article a ON a.id = s.idArt
+    WHERE s.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = dbo.FidelUserId())
+      AND (@idArt IS NULL OR a.id = @idArt) AND (@idMod IS NULL OR a.idMod = @idMod)
+      AND (@idCoul IS NULL OR a.idCoul = @idCoul)
+END
+GO
+
+CREATE PROCEDURE dbo.SetPV
+    @idArt BigInt,
+    @idMag Int,
+    @prix Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.StockMag SET prixVente = @prix WHERE idArt = @idArt AND idMag = @idMag
+END
+GO
+
+CREATE PROCEDURE dbo.SetPVS
+    @idArt BigInt,
+    @idMag Int,
+    @prix Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.StockMag SET prixVenteSolde = @prix WHERE idArt = @idArt AND idMag = @idMag
+END
+GO
+
+-- Resale price numPR (1 to 5) of the articles of an article, a colour of a model or a model.
+CREATE PROCEDURE dbo.UpdatePVR
+    @idArt BigInt = NULL,
+    @idCoul Int = NULL,
+    @idMod Int = NULL,
+    @numPR Int,
+    @value Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.PrixRevente (idArt)
+    SELECT a.id FROM dbo.Article a
+    WHERE (@idArt IS NULL OR a.id = @idArt) AND (@idMod IS NULL OR a.idMod = @idMod)
+      AND (@idCoul IS NULL OR a.idCoul = @idCoul)
+      AND a.id NOT IN (SELECT idArt FROM dbo.PrixRevente)
+    UPDATE dbo.PrixRevente SET
+        pr1 = CASE WHEN @numPR = 1 THEN @value ELSE pr1 END,
+        pr2 = CASE WHEN @numPR = 2 THEN @value ELSE pr2 END,
+        pr3 = CASE WHEN @numPR = 3 THEN @value ELSE pr3 END,
+        pr4 = CASE WHEN @numPR = 4 THEN @value ELSE pr4 END,
+        pr5 = CASE WHEN @numPR = 5 THEN @value ELSE pr5 END
+    WHERE idArt IN (SELECT a.id FROM dbo.Article a
+                    WHERE (@idArt IS NULL OR a.id = @idArt) AND (@idMod IS NULL OR a.idMod = @idMod)
+                      AND (@idCoul IS NULL OR a.idCoul = @idCoul))
+END
+GO
+
+-- Queues a label per article in stock (one per unit) in the shops of the connected user's
+-- filter; cnt is the number of labels queued.
+CREATE PROCEDURE dbo.PrintModEtiq
+    @idArt BigInt = NULL,
+    @idCoul Int = NULL,
+    @idMod Int = NULL,
+    @idPoste Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.EtiqPrint (idArt, idMag, quantite, idPoste)
+    SELECT s.idArt, s.idMag, CAST(s.quantite AS Int), @idPoste
+    FROM dbo.StockMag s INNER JOIN dbo.Article a ON a.id = s.idArt
+    WHERE s.quantite > 0 AND s.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = dbo.FidelUserId())
+      AND (@idArt IS NULL OR a.id = @idArt) AND (@idMod IS NULL OR a.idMod = @idMod)
+      AND (@idCoul IS NULL OR a.idCoul = @idCoul)
+    SELECT @cnt = ISNULL(SUM(CAST(s.quantite AS Int)), 0)
+    FROM dbo.StockMag s INNER JOIN dbo.Article a ON a.id = s.idArt
+    WHERE s.quantite > 0 AND s.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = dbo.FidelUserId())
+      AND (@idArt IS NULL OR a.id = @idArt) AND (@idMod IS NULL OR a.idMod = @idMod)
+      AND (@idCoul IS NULL OR a.idCoul = @idCoul)
+END
+GO
+
+CREATE PROCEDURE dbo.AddMissedSale
+    @idArt BigInt,
+    @idMag Int,
+    @missedDate DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.MissedSale (idArt, idMag, missedDate) VALUES (@idArt, @idMag, @missedDate)
+END
+GO
+
+-- Hides (visible 0) or shows (1) every article of a model, or of one colour of it.
+CREATE PROCEDURE dbo.ChangeModelVisibility
+    @idMod Int,
+    @visible Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.Article SET visible = @visible WHERE idMod = @idMod
+    RETURN @@ROWCOUNT
+END
+GO
+
+CREATE PROCEDURE dbo.ChangeCouleurVisibility
+    @idMod Int,
+    @idCoul Int,
+    @visible Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.Article SET visible = @visible WHERE idMod = @idMod AND idCoul = @idCoul
+    RETURN @@ROWCOUNT
+END
+GO
+
+-- Article of an EAN code, -1 when none.
+CREATE PROCEDURE dbo.GetIdFromEAN
+    @CodeEAN VarChar(15),
+    @idArt BigInt OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @idArt = -1
+    SELECT @idArt = id FROM dbo.Article WHERE codeB_EAN = @CodeEAN
+END
+GO
+
+-- Line templates of a size grid (id, name).
+CREATE PROCEDURE dbo.ListeLignesType
+    @idGrille Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT id, nom FROM dbo.LigneType WHERE idGrille = @idGrille ORDER BY nom
+END
+GO
+
+CREATE PROCEDURE dbo.GetLigneTypeDetail
+    @idLigneType Int,
+    @idTaille Int,
+    @qtt Decimal(19,2) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @qtt = 0
+    SELECT @qtt = qtt FROM dbo.LigneTypeDetail WHERE idLigneType = @idLigneType AND idTaille = @idTaille
+END
+GO
+
+-- id 0 when the grid already has a template of that name.
+CREATE PROCEDURE dbo.AddLigneType
+    @idGrille Int,
+    @nom VarChar(32),
+    @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @id = 0
+    IF EXISTS (SELECT 1 FROM dbo.LigneType WHERE idGrille = @idGrille AND nom = @nom)
+        RETURN 0
+    INSERT INTO dbo.LigneType (idGrille, nom) VALUES (@idGrille, @nom)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+
+CREATE PROCEDURE dbo.AddLigneTypeDetail
+    @idLigneType Int,
+    @idTaille Int,
+    @qtt Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.LigneTypeDetail WHERE idLigneType = @idLigneType AND idTaille = @idTaille
+    INSERT INTO dbo.LigneTypeDetail (idLigneType, idTaille, qtt) VALUES (@idLigneType, @idTaille, @qtt)
+END
+GO
+
+CREATE PROCEDURE dbo.DeleteLigneType
+    @id Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.LigneTypeDetail WHERE idLigneType = @id
+    DELETE FROM dbo.LigneType WHERE id = @id
+END
+GO
+
+-- ==== import (031 ImpObj, 004 Import_150_50: categories and tills of the old till program) ====
+
+-- The colour and the size at each position of a category of categ.dat (the old till's articles
+-- name them by position).
+CREATE TABLE dbo.ImportCoul (
+    pos Int NOT NULL,
+    idCat Int NOT NULL,
+    id Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_ImportCoul PRIMARY KEY (pos, idCat)
+)
+GO
+CREATE TABLE dbo.ImportTail (
+    pos Int NOT NULL,
+    idCat Int NOT NULL,
+    id Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_ImportTail PRIMARY KEY (pos, idCat)
+)
+GO
+
+-- A ticket of an imported till; @id returns its id.
+CREATE PROCEDURE dbo.AddTicket
+    @idCaisse Int,
+    @idVendeur Int,
+    @montant Decimal(19,2),
+    @nomClient VarChar(30),
+    @optionTicket Int,
+    @heure DateTime,
+    @idFidel Int,
+    @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.Ticket (idCaisse, idVendeur, montant, nomClient, optionTicket, heure, idFidel)
+    VALUES (@idCaisse, @idVendeur, @montant, @nomClient, @optionTicket, @heure,
+            CASE WHEN @idFidel = 0 THEN NULL ELSE @idFidel END)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+
+-- A line of an imported ticket. An article number the database doesn't hold fails (the importer
+-- then stores the line under article 0, the old number in idAncienArticle).
+CREATE PROCEDURE dbo.AddTicketLigne
+    @idTicket Int,
+    @idArticle BigInt,
+    @pVente Decimal(19,2),
+    @remise Decimal(19,2),
+    @idTypeRemise Int,
+    @TVA Decimal(19,2),
+    @pAchat Decimal(19,2),
+    @idAncienArticle Int,
+    @quantite Decimal(19,2),
+    @id BigInt OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF @idArticle <> 0 AND NOT EXISTS (SELECT 1 FROM dbo.Article WHERE id = @idArticle)
+    BEGIN
+        RAISERROR('Article inexistant', 16, 1)
+        RETURN 1
+    END
+    INSERT INTO dbo.TicketLigne (idTicket, idArticle, quantite, pVente, remise, idTypeRemise, TVA, pAchat, idAncienArticle)
+    VALUES (@idTicket, @idArticle, @quantite, @pVente, @remise, @idTypeRemise, @TVA, @pAchat, @idAncienArticle)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+
+-- A payment of an imported ticket (@date: the cheque's text).
+CREATE PROCEDURE dbo.AddTicketReglement
+    @idTicket Int,
+    @libelle VarChar(30),
+    @idTypeReglement Int,
+    @montant Decimal(19,2),
+    @montantDevise Decimal(19,2),
+    @date VarChar(10),
+    @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.TicketReglement (idTicket, idTypeRegl, montant, libelle, montantDevise, [date])
+    VALUES (@idTicket, @idTypeReglement, @montant, @libelle, @montantDevise, @date)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+
+-- The option bits of a ticket (1 tax-free, 2 cancelled, 4 deposit, 8 negative-price line).
+CREATE PROCEDURE dbo.Import_ChangeTicketOption
+    @idTicket Int,
+    @option Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.Ticket SET optionTicket = @option WHERE id = @idTicket
+END
+GO
+
+-- A till with its tickets, their lines and payments (a partial import replaces them).
+CREATE PROCEDURE dbo.DeleteCaisse
+    @idCaisse Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.TicketLigne WHERE idTicket IN (SELECT id FROM dbo.Ticket WHERE idCaisse = @idCaisse)
+    DELETE FROM dbo.TicketReglement WHERE idTicket IN (SELECT id FROM dbo.Ticket WHERE idCaisse = @idCaisse)
+    DELETE FROM dbo.Ticket WHERE idCaisse = @idCaisse
+    DELETE FROM dbo.Caisse WHERE id = @idCaisse
+END
+GO
+
+-- A discount type met in the imported tills.
+CREATE PROCEDURE dbo.AddTypeRemise
+    @id Int,
+    @label VarChar(30)
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.TypeRemise (id, nom, visible) VALUES (@id, @label, 1)
+END
+GO
+-- ==== report (012 slReport: purchase/sales, stock and order distributions) ====
+
+-- Purchase statistics, the twin of StatVente: one row per article bought, at its unit purchase
+-- price (purchase distribution, typestat 1).
+CREATE TABLE dbo.StatAchat (
+    id BigInt IDENTITY(1,1) NOT NULL,
+    idMag Int NOT NULL,
+    idMod Int NOT NULL,
+    idArt BigInt NULL,
+    [date] SmallDateTime NOT NULL,
+    quantite Decimal(19,2) NOT NULL DEFAULT 0,
+    prixAchat Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_StatAchat PRIMARY KEY (id)
+)
+GO
+
+-- Lines of the orders (Commande): a supplier order when Commande.idFourn is a supplier (FournMag
+-- type 1), a customer order (G.C.) when it is a customer (type 3, Commande.idMag the depot).
+-- qttLivree is what has been received or delivered so far.
+CREATE TABLE dbo.LigneCommande (
+    id BigInt IDENTITY(1,1) NOT NULL,
+    idCom Int NOT NULL,
+    idArt BigInt NOT NULL,
+    quantite Decimal(19,2) NOT NULL DEFAULT 0,
+    qttLivree Decimal(19,2) NOT NULL DEFAULT 0,
+    prixAchat Decimal(19,2) NOT NULL DEFAULT 0,
+    prixVente Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_LigneCommande PRIMARY KEY (id)
+)
+GO
+
+-- Default bands of the band editors (frmRepartBornes, frmRepartBornesHoraires,
+-- frmRepartBornesRemises write the same rows when their table is empty).
+INSERT INTO dbo.Bornes (id, valeurMin, valeurMax) VALUES (1, 0, 10)
+INSERT INTO dbo.Bornes (id, valeurMin, valeurMax) VALUES (2, 10, 20)
+INSERT INTO dbo.Bornes (id, valeurMin, valeurMax) VALUES (3, 20, 30)
+INSERT INTO dbo.Bornes (id, valeurMin, valeurMax) VALUES (4, 30, 40)
+INSERT INTO dbo.Bornes (id, valeurMin, valeurMax) VALUES (5, 40, 50)
+INSERT INTO dbo.Bornes (id, valeurMin, valeurMax) VALUES (6, 50, 10000000)
+INSERT INTO dbo.BornesHoraires (id, valeurMin, valeurMax) VALUES (1, 0, 10)
+INSERT INTO dbo.BornesHoraires (id, valeurMin, valeurMax) VALUES (2, 10, 12)
+INSERT INTO dbo.BornesHoraires (id, valeurMin, valeurMax) VALUES (3, 12, 14)
+INSERT INTO dbo.BornesHoraires (id, valeurMin, valeurMax) VALUES (4, 14, 16)
+INSERT INTO dbo.BornesHoraires (id, valeurMin, valeurMax) VALUES (5, 16, 18)
+INSERT INTO dbo.BornesHoraires (id, valeurMin, valeurMax) VALUES (6, 18, 24)
+INSERT INTO dbo.BornesRemises (id, valeurMin, valeurMax) VALUES (1, 0, 5)
+INSERT INTO dbo.BornesRemises (id, valeurMin, valeurMax) VALUES (2, 5, 10)
+INSERT INTO dbo.BornesRemises (id, valeurMin, valeurMax) VALUES (3, 10, 15)
+INSERT INTO dbo.BornesRemises (id, valeurMin, valeurMax) VALUES (4, 15, 25)
+INSERT INTO dbo.BornesRemises (id, valeurMin, valeurMax) VALUES (5, 25, 40)
+INSERT INTO dbo.BornesRemises (id, valeurMin, valeurMax) VALUES (6, 40, 10000000)
+GO
+
+-- Purchase (typeStat 1) and sales (typeStat 2) statistics as one kind of line: the amount
+-- (purchase total for purchases, sales total incl. VAT for sales), its purchase value (sales at
+-- the article's last purchase price, else the model's), its sales value (purchases at the
+-- model's selling price), the unit price and the model's reference selling price.
+CREATE VIEW dbo.R_StatLigne
+AS
+SELECT 2 AS typeStat, s.idMag, s.idMod, s.idArt, s.[date], COALESCE(s.idVendeur, 0) AS idVendeur,
+       s.quantite, s.prixVente AS pu, s.quantite * s.prixVente AS montant,
+       s.quantite * COALESCE(NULLIF(a.dernierPA, 0), m.PA) AS pa, s.quantite * s.prixVente AS pv, m.PV AS pvRef
+FROM dbo.StatVente s INNER JOIN dbo.Model m ON m.id = s.idMod LEFT JOIN dbo.Article a ON a.id = s.idArt
+UNION ALL
+SELECT 1, s.idMag, s.idMod, s.idArt, s.[date], 0,
+       s.quantite, s.prixAchat, s.quantite * s.prixAchat,
+       s.quantite * s.prixAchat, s.quantite * m.PV, m.PV
+FROM dbo.StatAchat s INNER JOIN dbo.Model m ON m.id = s.idMod
+GO
+
+-- The statistic lines a distribution counts, with the keys it groups on: the period (whole days),
+-- the user's selected stores (FilterMag; customers and other places are not store-filtered),
+-- the user's selected criteria when filtercrit = 1 (FilterCrit), and idVendeur: a salesperson's
+-- id, -1 all sales, -2 only G.C. sales (to a customer or internal), -3 only store sales.
+-- pvht is the sales value without the VAT of the category.
+CREATE FUNCTION dbo.R_StatLignes (@user Int, @filtercrit Int, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int)
+RETURNS TABLE
+AS
+RETURN
+SELECT l.typeStat, l.idMag, l.idMod, l.idArt, l.[date], l.idVendeur, l.quantite, l.pu, l.montant, l.pa, l.pv, l.pvRef,
+       l.pv * 100 / (100 + COALESCE(t.tva, 0)) AS pvht,
+       m.nom AS nomMod, m.idFourn, m.idSCat, COALESCE(sc.idCat, 0) AS idCat,
+       COALESCE(a.idCoul, 0) AS idCoul, COALESCE(a.idTail, 0) AS idTail, COALESCE(mg.[type], 0) AS magType
+FROM dbo.R_StatLigne l
+INNER JOIN dbo.Model m ON m.id = l.idMod
+LEFT JOIN dbo.SousCategorie sc ON sc.id = m.idSCat
+LEFT JOIN dbo.Categorie c ON c.id = sc.idCat
+LEFT JOIN dbo.TVA t ON t.id = c.IdTva
+LEFT JOIN dbo.Article a ON a.id = l.idArt
+LEFT JOIN dbo.FournMag mg ON mg.id = l.idMag
+WHERE l.typeStat = @typestat
+  AND l.[date] >= @datedebut AND l.[date] < DATEADD(day, 1, @datefin)
+  AND (COALESCE(mg.[type], 0) <> 2 OR l.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user))
+  AND (@filtercrit = 0 OR l.idMod IN (SELECT mc.idMod FROM dbo.Mod_Crit mc INNER JOIN dbo.FilterCrit fc ON fc.id = mc.idCrit WHERE fc.uId = @user))
+  AND (@idVendeur = -1 OR l.idVendeur = @idVendeur
+       OR (@idVendeur = -2 AND COALESCE(mg.[type], 0) <> 2) OR (@idVendeur = -3 AND COALESCE(mg.[type], 0) = 2))
+GO
+
+-- Every stat distribution returns one row per group: Label, Montant, Quantite, PrixAchat,
+-- PrixVente, PrixVenteHT (cBaseStatReport reads them by position). idCat, idSCat, idFourn 0 (or
+-- left out) mean no filter.
+CREATE PROCEDURE dbo.R_RepartStatFournCat
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1,
+    @idCat Int = 0, @idSCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(f.raison_sociale, '-DIVERS-') AS VarChar(50)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    LEFT JOIN dbo.FournMag f ON f.id = l.idFourn
+    WHERE (@idCat = 0 OR l.idCat = @idCat) AND (@idSCat = 0 OR l.idSCat = @idSCat)
+    GROUP BY f.raison_sociale
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+-- Suppliers grouped by their group name (FournMag.groupe; the supplier's name when it has none).
+CREATE PROCEDURE dbo.R_RepartStatGroupeCat
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1,
+    @idCat Int = 0, @idSCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(NULLIF(f.groupe, ''), f.raison_sociale, '-DIVERS-') AS VarChar(50)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    LEFT JOIN dbo.FournMag f ON f.id = l.idFourn
+    WHERE (@idCat = 0 OR l.idCat = @idCat) AND (@idSCat = 0 OR l.idSCat = @idSCat)
+    GROUP BY COALESCE(NULLIF(f.groupe, ''), f.raison_sociale, '-DIVERS-')
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStatCatFourn
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1,
+    @idFourn Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(c.nom, '-DIVERS-') AS VarChar(50)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    LEFT JOIN dbo.Categorie c ON c.id = l.idCat
+    WHERE (@idFourn = 0 OR l.idFourn = @idFourn)
+    GROUP BY c.nom
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStatSousCatCat
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1,
+    @idCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(sc.nom, '-DIVERS-') AS VarChar(50)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    LEFT JOIN dbo.SousCategorie sc ON sc.id = l.idSCat
+    WHERE (@idCat = 0 OR l.idCat = @idCat)
+    GROUP BY sc.nom
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStatCoulCat
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1,
+    @idCat Int = 0, @idSCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(co.nom, '-DIVERS-') AS VarChar(50)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    LEFT JOIN dbo.couleur co ON co.id = l.idCoul
+    WHERE (@idCat = 0 OR l.idCat = @idCat) AND (@idSCat = 0 OR l.idSCat = @idSCat)
+    GROUP BY co.nom
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+-- Sizes in the order of their ids (the grid keeps the procedure's order).
+CREATE PROCEDURE dbo.R_RepartStatTailleCat
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1,
+    @idCat Int = 0, @idSCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(t.nom, '-DIVERS-') AS VarChar(50)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    LEFT JOIN dbo.Taille t ON t.id = l.idTail
+    WHERE (@idCat = 0 OR l.idCat = @idCat) AND (@idSCat = 0 OR l.idSCat = @idSCat)
+    GROUP BY l.idTail, t.nom
+    ORDER BY l.idTail
+END
+GO
+
+-- A model with several criteria counts under each of them; with filtercrit = 1 only the selected
+-- criteria are listed.
+CREATE PROCEDURE dbo.R_RepartStatCritere
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(cr.nom AS VarChar(50)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    INNER JOIN dbo.Mod_Crit mc ON mc.idMod = l.idMod
+    INNER JOIN dbo.Critere cr ON cr.id = mc.idCrit
+    WHERE @filtercrit = 0 OR cr.id IN (SELECT id FROM dbo.FilterCrit WHERE uId = @user)
+    GROUP BY cr.nom
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStatModFourn
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1,
+    @idFourn Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(l.nomMod AS VarChar(50)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    WHERE (@idFourn = 0 OR l.idFourn = @idFourn)
+    GROUP BY l.idMod, l.nomMod
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStatModCat
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1,
+    @idCat Int = 0, @idSCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(l.nomMod AS VarChar(50)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    WHERE (@idCat = 0 OR l.idCat = @idCat) AND (@idSCat = 0 OR l.idSCat = @idSCat)
+    GROUP BY l.idMod, l.nomMod
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+-- Stores, for one supplier (idFourn) or one category (idCat, idSCat), or all.
+CREATE PROCEDURE dbo.R_RepartStatBoutiqueFournCat
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1,
+    @idFourn Int = 0, @idCat Int = 0, @idSCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(mg.raison_sociale, '-DIVERS-') AS VarChar(50)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    LEFT JOIN dbo.FournMag mg ON mg.id = l.idMag
+    WHERE (@idFourn = 0 OR l.idFourn = @idFourn) AND (@idCat = 0 OR l.idCat = @idCat) AND (@idSCat = 0 OR l.idSCat = @idSCat)
+    GROUP BY mg.raison_sociale
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStatBoutique
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1
+AS
+BEGIN
+    SET NOCOUNT ON
+    EXEC dbo.R_RepartStatBoutiqueFournCat @user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur, 0, 0, 0
+END
+GO
+
+-- Sales to customers (G.C.): the statistic lines whose place is a customer (FournMag type 3).
+CREATE PROCEDURE dbo.R_RepartStatVClient
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(mg.raison_sociale AS VarChar(50)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    INNER JOIN dbo.FournMag mg ON mg.id = l.idMag
+    WHERE mg.[type] = 3
+    GROUP BY mg.raison_sociale
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStatVendeur
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(v.nom + COALESCE(' ' + v.prenom, ''), '-DIVERS-') AS VarChar(50)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    LEFT JOIN dbo.Vendeur v ON v.id = l.idVendeur
+    GROUP BY l.idVendeur, v.nom, v.prenom
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+-- Hours of the day: Label is the hour as digits (cStatHoraire groups them into the hour bands).
+CREATE PROCEDURE dbo.R_RepartStatHeure
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(DATEPART(hour, l.[date]) AS VarChar(2)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    GROUP BY DATEPART(hour, l.[date])
+    ORDER BY DATEPART(hour, l.[date])
+END
+GO
+
+-- Days of the week, Monday first (1900-01-01 was a Monday).
+CREATE PROCEDURE dbo.R_RepartStatJour
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(CASE DATEDIFF(day, '19000101', l.[date]) % 7 WHEN 0 THEN 'Lundi' WHEN 1 THEN 'Mardi' WHEN 2 THEN 'Mercredi'
+                WHEN 3 THEN 'Jeudi' WHEN 4 THEN 'Vendredi' WHEN 5 THEN 'Samedi' ELSE 'Dimanche' END AS VarChar(10)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    GROUP BY DATEDIFF(day, '19000101', l.[date]) % 7
+    ORDER BY DATEDIFF(day, '19000101', l.[date]) % 7
+END
+GO
+
+-- Months of the period, as MM/yyyy in date order.
+CREATE PROCEDURE dbo.R_RepartStatMois
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(RIGHT('0' + CAST(MONTH(l.[date]) AS VarChar(2)), 2) + '/' + CAST(YEAR(l.[date]) AS VarChar(4)) AS VarChar(7)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    GROUP BY YEAR(l.[date]), MONTH(l.[date])
+    ORDER BY YEAR(l.[date]), MONTH(l.[date])
+END
+GO
+
+-- Unit price bands (Bornes): the purchase price for purchases, the selling price for sales.
+CREATE PROCEDURE dbo.R_RepartStatPrixAV
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(CAST(b.valeurMin AS VarChar(10)) + ' <= P < ' + CAST(b.valeurMax AS VarChar(10)) AS VarChar(30)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    INNER JOIN dbo.Bornes b ON l.pu >= b.valeurMin AND l.pu < b.valeurMax
+    GROUP BY b.id, b.valeurMin, b.valeurMax
+    ORDER BY b.id
+END
+GO
+
+-- Discount bands (BornesRemises): the discount in percent of the model's selling price.
+CREATE PROCEDURE dbo.R_RepartStatRemise
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int, @idVendeur Int = -1
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(CAST(b.valeurMin AS VarChar(10)) + ' <= R < ' + CAST(b.valeurMax AS VarChar(10)) + ' %' AS VarChar(30)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(l.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(l.pv) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(l.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM dbo.R_StatLignes(@user, @filtercrit, @datedebut, @datefin, @typestat, @idVendeur) l
+    INNER JOIN dbo.BornesRemises b
+        ON (CASE WHEN l.pvRef > 0 AND l.pu < l.pvRef THEN (l.pvRef - l.pu) * 100 / l.pvRef ELSE 0 END) >= b.valeurMin
+       AND (CASE WHEN l.pvRef > 0 AND l.pu < l.pvRef THEN (l.pvRef - l.pu) * 100 / l.pvRef ELSE 0 END) < b.valeurMax
+    GROUP BY b.id, b.valeurMin, b.valeurMax
+    ORDER BY b.id
+END
+GO
+
+-- Baskets, from the tickets of the stores' tills (not the statistics): tickets with a positive
+-- amount and no returned line, banded on their amount (Bornes). Quantite is the number of tickets.
+CREATE PROCEDURE dbo.R_RepartPanier
+    @user Int, @filtercrit Int = 0, @datedebut DateTime, @datefin DateTime, @typestat Int = 2, @idVendeur Int = -1
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(CAST(b.valeurMin AS VarChar(10)) + ' <= P < ' + CAST(b.valeurMax AS VarChar(10)) AS VarChar(30)) AS Label,
+           CAST(SUM(p.montant) AS Decimal(19,2)) AS Montant, CAST(COUNT(*) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(p.pa) AS Decimal(19,2)) AS PrixAchat, CAST(SUM(p.montant) AS Decimal(19,2)) AS PrixVente,
+           CAST(SUM(p.pvht) AS Decimal(19,2)) AS PrixVenteHT
+    FROM (SELECT t.id, t.montant,
+                 SUM(tl.quantite * COALESCE(NULLIF(a.dernierPA, 0), m.PA, 0)) AS pa,
+                 SUM(tl.quantite * tl.pVente * 100 / (100 + COALESCE(tv.tva, 0))) AS pvht
+          FROM dbo.Ticket t
+          INNER JOIN dbo.Caisse ca ON ca.id = t.idCaisse
+          INNER JOIN dbo.TicketLigne tl ON tl.idTicket = t.id
+          LEFT JOIN dbo.Article a ON a.id = tl.idArticle
+          LEFT JOIN dbo.Model m ON m.id = a.idMod
+          LEFT JOIN dbo.SousCategorie sc ON sc.id = m.idSCat
+          LEFT JOIN dbo.Categorie c ON c.id = sc.idCat
+          LEFT JOIN dbo.TVA tv ON tv.id = c.IdTva
+          WHERE t.heure >= @datedebut AND t.heure < DATEADD(day, 1, @datefin) AND t.montant > 0
+            AND ca.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+            AND (@idVendeur < 0 OR t.idVendeur = @idVendeur)
+            AND NOT EXISTS (SELECT 1 FROM dbo.TicketLigne r WHERE r.idTicket = t.id AND r.quantite < 0)
+          GROUP BY t.id, t.montant) p
+    INNER JOIN dbo.Bornes b ON p.montant >= b.valeurMin AND p.montant < b.valeurMax
+    GROUP BY b.id, b.valeurMin, b.valeurMax
+    ORDER BY b.id
+END
+GO
+
+-- Salespeople with sales in the user's period (FilterDate) and stores: id, name.
+CREATE PROCEDURE dbo.R_GetVendeursStatVente
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @uId Int
+    EXEC dbo.GetUserId @uId OUTPUT
+    SELECT v.id, CAST(v.nom + COALESCE(' ' + v.prenom, '') AS VarChar(50)) AS nom
+    FROM dbo.Vendeur v
+    WHERE v.id IN (SELECT s.idVendeur FROM dbo.StatVente s INNER JOIN dbo.FilterDate fd ON fd.uId = @uId
+                   WHERE s.[date] >= fd.fromD AND s.[date] < fd.toD
+                     AND s.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @uId))
+    ORDER BY v.nom
+END
+GO
+
+-- Stock lines a stock distribution counts: the user's selected stores, the selected criteria
+-- when filtercrit = 1, quantities not zero. Montant is at the average purchase price, pv at the
+-- store's selling price.
+CREATE FUNCTION dbo.R_StockLignes (@user Int, @filtercrit Int)
+RETURNS TABLE
+AS
+RETURN
+SELECT s.idArt, s.idMag, s.quantite, s.quantite * s.prixAchatMoy AS montant, s.quantite * s.prixVente AS pv,
+       s.prixAchatMoy AS pua, s.prixVente AS puv, a.idMod, m.nom AS nomMod, m.idFourn, m.idSCat,
+       COALESCE(sc.idCat, 0) AS idCat, a.idCoul, a.idTail
+FROM dbo.StockMag s
+INNER JOIN dbo.Article a ON a.id = s.idArt
+INNER JOIN dbo.Model m ON m.id = a.idMod
+LEFT JOIN dbo.SousCategorie sc ON sc.id = m.idSCat
+WHERE s.quantite <> 0
+  AND s.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+  AND (@filtercrit = 0 OR a.idMod IN (SELECT mc.idMod FROM dbo.Mod_Crit mc INNER JOIN dbo.FilterCrit fc ON fc.id = mc.idCrit WHERE fc.uId = @user))
+GO
+
+-- Every stock distribution returns Label, Montant (purchase value), PV (selling value), Quantite
+-- (cBaseStockReport reads them by position).
+CREATE PROCEDURE dbo.R_RepartStockFournCat
+    @user Int, @filtercrit Int = 0, @idCat Int = 0, @idSCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(f.raison_sociale, '-DIVERS-') AS VarChar(50)) AS Label, CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant,
+           CAST(SUM(l.pv) AS Decimal(19,2)) AS PV, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite
+    FROM dbo.R_StockLignes(@user, @filtercrit) l LEFT JOIN dbo.FournMag f ON f.id = l.idFourn
+    WHERE (@idCat = 0 OR l.idCat = @idCat) AND (@idSCat = 0 OR l.idSCat = @idSCat)
+    GROUP BY f.raison_sociale
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStockGroupeCat
+    @user Int, @filtercrit Int = 0, @idCat Int = 0, @idSCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(NULLIF(f.groupe, ''), f.raison_sociale, '-DIVERS-') AS VarChar(50)) AS Label, CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant,
+           CAST(SUM(l.pv) AS Decimal(19,2)) AS PV, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite
+    FROM dbo.R_StockLignes(@user, @filtercrit) l LEFT JOIN dbo.FournMag f ON f.id = l.idFourn
+    WHERE (@idCat = 0 OR l.idCat = @idCat) AND (@idSCat = 0 OR l.idSCat = @idSCat)
+    GROUP BY COALESCE(NULLIF(f.groupe, ''), f.raison_sociale, '-DIVERS-')
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStockCatFourn
+    @user Int, @filtercrit Int = 0, @idFourn Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(c.nom, '-DIVERS-') AS VarChar(50)) AS Label, CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant,
+           CAST(SUM(l.pv) AS Decimal(19,2)) AS PV, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite
+    FROM dbo.R_StockLignes(@user, @filtercrit) l LEFT JOIN dbo.Categorie c ON c.id = l.idCat
+    WHERE (@idFourn = 0 OR l.idFourn = @idFourn)
+    GROUP BY c.nom
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStockSousCatCat
+    @user Int, @filtercrit Int = 0, @idCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(sc.nom, '-DIVERS-') AS VarChar(50)) AS Label, CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant,
+           CAST(SUM(l.pv) AS Decimal(19,2)) AS PV, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite
+    FROM dbo.R_StockLignes(@user, @filtercrit) l LEFT JOIN dbo.SousCategorie sc ON sc.id = l.idSCat
+    WHERE (@idCat = 0 OR l.idCat = @idCat)
+    GROUP BY sc.nom
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStockCoulCat
+    @user Int, @filtercrit Int = 0, @idCat Int = 0, @idSCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(co.nom, '-DIVERS-') AS VarChar(50)) AS Label, CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant,
+           CAST(SUM(l.pv) AS Decimal(19,2)) AS PV, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite
+    FROM dbo.R_StockLignes(@user, @filtercrit) l LEFT JOIN dbo.couleur co ON co.id = l.idCoul
+    WHERE (@idCat = 0 OR l.idCat = @idCat) AND (@idSCat = 0 OR l.idSCat = @idSCat)
+    GROUP BY co.nom
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStockTailleCat
+    @user Int, @filtercrit Int = 0, @idCat Int = 0, @idSCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(t.nom, '-DIVERS-') AS VarChar(50)) AS Label, CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant,
+           CAST(SUM(l.pv) AS Decimal(19,2)) AS PV, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite
+    FROM dbo.R_StockLignes(@user, @filtercrit) l LEFT JOIN dbo.Taille t ON t.id = l.idTail
+    WHERE (@idCat = 0 OR l.idCat = @idCat) AND (@idSCat = 0 OR l.idSCat = @idSCat)
+    GROUP BY l.idTail, t.nom
+    ORDER BY l.idTail
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStockCritere
+    @user Int, @filtercrit Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(cr.nom AS VarChar(50)) AS Label, CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant,
+           CAST(SUM(l.pv) AS Decimal(19,2)) AS PV, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite
+    FROM dbo.R_StockLignes(@user, @filtercrit) l
+    INNER JOIN dbo.Mod_Crit mc ON mc.idMod = l.idMod INNER JOIN dbo.Critere cr ON cr.id = mc.idCrit
+    WHERE @filtercrit = 0 OR cr.id IN (SELECT id FROM dbo.FilterCrit WHERE uId = @user)
+    GROUP BY cr.nom
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStockModFourn
+    @user Int, @filtercrit Int = 0, @idFourn Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(l.nomMod AS VarChar(50)) AS Label, CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant,
+           CAST(SUM(l.pv) AS Decimal(19,2)) AS PV, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite
+    FROM dbo.R_StockLignes(@user, @filtercrit) l
+    WHERE (@idFourn = 0 OR l.idFourn = @idFourn)
+    GROUP BY l.idMod, l.nomMod
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStockModCat
+    @user Int, @filtercrit Int = 0, @idCat Int = 0, @idSCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(l.nomMod AS VarChar(50)) AS Label, CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant,
+           CAST(SUM(l.pv) AS Decimal(19,2)) AS PV, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite
+    FROM dbo.R_StockLignes(@user, @filtercrit) l
+    WHERE (@idCat = 0 OR l.idCat = @idCat) AND (@idSCat = 0 OR l.idSCat = @idSCat)
+    GROUP BY l.idMod, l.nomMod
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+-- Stores, for one supplier (idFourn) or one category (idCat, idSCat), or all.
+CREATE PROCEDURE dbo.R_RepartStockBoutique
+    @user Int, @filtercrit Int = 0, @idFourn Int = 0, @idCat Int = 0, @idSCat Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(mg.raison_sociale AS VarChar(50)) AS Label, CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant,
+           CAST(SUM(l.pv) AS Decimal(19,2)) AS PV, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite
+    FROM dbo.R_StockLignes(@user, @filtercrit) l INNER JOIN dbo.FournMag mg ON mg.id = l.idMag
+    WHERE (@idFourn = 0 OR l.idFourn = @idFourn) AND (@idCat = 0 OR l.idCat = @idCat) AND (@idSCat = 0 OR l.idSCat = @idSCat)
+    GROUP BY mg.raison_sociale
+    ORDER BY SUM(l.montant) DESC
+END
+GO
+
+-- Bands (Bornes) of the average purchase price / of the selling price.
+CREATE PROCEDURE dbo.R_RepartStockPrixAchat
+    @user Int, @filtercrit Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(CAST(b.valeurMin AS VarChar(10)) + ' <= P < ' + CAST(b.valeurMax AS VarChar(10)) AS VarChar(30)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.pv) AS Decimal(19,2)) AS PV, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite
+    FROM dbo.R_StockLignes(@user, @filtercrit) l INNER JOIN dbo.Bornes b ON l.pua >= b.valeurMin AND l.pua < b.valeurMax
+    GROUP BY b.id, b.valeurMin, b.valeurMax
+    ORDER BY b.id
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStockPrixVente
+    @user Int, @filtercrit Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(CAST(b.valeurMin AS VarChar(10)) + ' <= P < ' + CAST(b.valeurMax AS VarChar(10)) AS VarChar(30)) AS Label,
+           CAST(SUM(l.montant) AS Decimal(19,2)) AS Montant, CAST(SUM(l.pv) AS Decimal(19,2)) AS PV, CAST(SUM(l.quantite) AS Decimal(19,2)) AS Quantite
+    FROM dbo.R_StockLignes(@user, @filtercrit) l INNER JOIN dbo.Bornes b ON l.puv >= b.valeurMin AND l.puv < b.valeurMax
+    GROUP BY b.id, b.valeurMin, b.valeurMax
+    ORDER BY b.id
+END
+GO
+
+-- Order lines an order distribution counts: supplier orders (client = 0) of the user's stores, or
+-- customer orders (client = 1) of the selected customers (FilterCli) and of the depot (idDepot,
+-- 0 = all); the order date (datelivcom 0) or delivery date (1) in the period; with aRecevoir = 1
+-- only the lines still to receive / deliver. Amounts at the line's purchase price.
+CREATE FUNCTION dbo.R_CommandeLignes (@user Int, @filtercrit Int, @datedebut DateTime, @datefin DateTime, @datelivcom Int, @aRecevoir Int, @client Int, @idDepot Int)
+RETURNS TABLE
+AS
+RETURN
+SELECT lc.idArt, lc.quantite, lc.quantite - lc.qttLivree AS qttARec, lc.prixAchat, lc.prixVente,
+       a.idMod, a.idCoul, m.idFourn, m.idSCat, COALESCE(sc.idCat, 0) AS idCat
+FROM dbo.LigneCommande lc
+INNER JOIN dbo.Commande co ON co.id = lc.idCom
+INNER JOIN dbo.FournMag f ON f.id = co.idFourn
+INNER JOIN dbo.Article a ON a.id = lc.idArt
+INNER JOIN dbo.Model m ON m.id = a.idMod
+LEFT JOIN dbo.SousCategorie sc ON sc.id = m.idSCat
+WHERE ((@client = 0 AND f.[type] = 1 AND co.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user))
+    OR (@client = 1 AND f.[type] = 3 AND co.idFourn IN (SELECT id FROM dbo.FilterCli WHERE uId = @user)
+        AND (@idDepot = 0 OR co.idMag = @idDepot)))
+  AND ((@datelivcom = 0 AND co.dateCom >= @datedebut AND co.dateCom < DATEADD(day, 1, @datefin))
+    OR (@datelivcom = 1 AND co.dateLiv >= @datedebut AND co.dateLiv < DATEADD(day, 1, @datefin)))
+  AND (@aRecevoir = 0 OR lc.quantite > lc.qttLivree)
+  AND (@filtercrit = 0 OR a.idMod IN (SELECT mc.idMod FROM dbo.Mod_Crit mc INNER JOIN dbo.FilterCrit fc ON fc.id = mc.idCrit WHERE fc.uId = @user))
+GO
+
+-- The order distributions return Label, Quantite, Montant (what is still to receive with
+-- aRecevoir = 1, else what is ordered), QteComm, MntComm, QteARec, MntARec, PrixVente, PrixAchat
+-- (cBaseStockReport reads them by position). Grouping: 1 supplier, 2 category, 3 colour.
+CREATE PROCEDURE dbo.R_RepartCommande
+    @group Int, @client Int, @user Int, @filtercrit Int, @datedebut DateTime, @datefin DateTime, @datelivcom Int, @aRecevoir Int,
+    @idDepot Int, @idFourn Int, @idCat Int, @idSCat Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT CAST(COALESCE(CASE @group WHEN 1 THEN f.raison_sociale WHEN 2 THEN c.nom ELSE co.nom END, '-DIVERS-') AS VarChar(50)) AS Label,
+           CAST(SUM(CASE WHEN @aRecevoir = 1 THEN l.qttARec ELSE l.quantite END) AS Decimal(19,2)) AS Quantite,
+           CAST(SUM(CASE WHEN @aRecevoir = 1 THEN l.qttARec ELSE l.quantite END * l.prixAchat) AS Decimal(19,2)) AS Montant,
+           CAST(SUM(l.quantite) AS Decimal(19,2)) AS QteComm, CAST(SUM(l.quantite * l.prixAchat) AS Decimal(19,2)) AS MntComm,
+           CAST(SUM(l.qttARec) AS Decimal(19,2)) AS QteARec, CAST(SUM(l.qttARec * l.prixAchat) AS Decimal(19,2)) AS MntARec,
+           CAST(SUM(l.quantite * l.prixVente) AS Decimal(19,2)) AS PrixVente, CAST(SUM(l.quantite * l.prixAchat) AS Decimal(19,2)) AS PrixAchat
+    FROM dbo.R_CommandeLignes(@user, @filtercrit, @datedebut, @datefin, @datelivcom, @aRecevoir, @client, @idDepot) l
+    LEFT JOIN dbo.FournMag f ON f.id = l.idFourn
+    LEFT JOIN dbo.Categorie c ON c.id = l.idCat
+    LEFT JOIN dbo.couleur co ON co.id = l.idCoul
+    WHERE (@idFourn = 0 OR l.idFourn = @idFourn) AND (@idCat = 0 OR l.idCat = @idCat) AND (@idSCat = 0 OR l.idSCat = @idSCat)
+    GROUP BY CASE @group WHEN 1 THEN f.raison_sociale WHEN 2 THEN c.nom ELSE co.nom END
+    ORDER BY SUM(CASE WHEN @aRecevoir = 1 THEN l.qttARec ELSE l.quantite END * l.prixAchat) DESC
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStockCommandeFourn
+    @user Int, @filtercrit Int = 0, @idCat Int = 0, @idSCat Int = 0, @datedebut DateTime = '19000101', @datefin DateTime = '99991231',
+    @datelivcom Int = 0, @aRecevoir Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    EXEC dbo.R_RepartCommande 1, 0, @user, @filtercrit, @datedebut, @datefin, @datelivcom, @aRecevoir, 0, 0, @idCat, @idSCat
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStockCommandeCat
+    @user Int, @filtercrit Int = 0, @idFourn Int = 0, @datedebut DateTime = '19000101', @datefin DateTime = '99991231',
+    @datelivcom Int = 0, @aRecevoir Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    EXEC dbo.R_RepartCommande 2, 0, @user, @filtercrit, @datedebut, @datefin, @datelivcom, @aRecevoir, 0, @idFourn, 0, 0
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartStockCommandeCoul
+    @user Int, @filtercrit Int = 0, @idCat Int = 0, @idSCat Int = 0, @datedebut DateTime = '19000101', @datefin DateTime = '99991231',
+    @datelivcom Int = 0, @aRecevoir Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    EXEC dbo.R_RepartCommande 3, 0, @user, @filtercrit, @datedebut, @datefin, @datelivcom, @aRecevoir, 0, 0, @idCat, @idSCat
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartCommandeGCFourn
+    @user Int, @filtercrit Int = 0, @idCat Int = 0, @idSCat Int = 0, @datedebut DateTime = '19000101', @datefin DateTime = '99991231',
+    @datelivcom Int = 0, @aRecevoir Int = 0, @idDepot Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    EXEC dbo.R_RepartCommande 1, 1, @user, @filtercrit, @datedebut, @datefin, @datelivcom, @aRecevoir, @idDepot, 0, @idCat, @idSCat
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartCommandeGCCat
+    @user Int, @filtercrit Int = 0, @idFourn Int = 0, @datedebut DateTime = '19000101', @datefin DateTime = '99991231',
+    @datelivcom Int = 0, @aRecevoir Int = 0, @idDepot Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    EXEC dbo.R_RepartCommande 2, 1, @user, @filtercrit, @datedebut, @datefin, @datelivcom, @aRecevoir, @idDepot, @idFourn, 0, 0
+END
+GO
+
+CREATE PROCEDURE dbo.R_RepartCommandeGCCoul
+    @user Int, @filtercrit Int = 0, @idCat Int = 0, @idSCat Int = 0, @datedebut DateTime = '19000101', @datefin DateTime = '99991231',
+    @datelivcom Int = 0, @aRecevoir Int = 0, @idDepot Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    EXEC dbo.R_RepartCommande 3, 1, @user, @filtercrit, @datedebut, @datefin, @datelivcom, @aRecevoir, @idDepot, 0, @idCat, @idSCat
 END
 GO

@@ -1,4 +1,4 @@
-Option Strict On
+﻿Option Strict On
 Imports System.IO
 Imports Syvoza.slTools
 Imports Syvoza.slCommun
@@ -85,6 +85,11 @@ Public Class frmAdmin2
 
         ' DB Config
         gDBConfigMgr.LoadOptions()
+        ' The server and database of the command line replace the stored ones (not written back).
+        If commandLineServerName IsNot Nothing Then
+            gDBConfigMgr.server = commandLineServerName
+            gDBConfigMgr.database = commandLineDatabaseName
+        End If
 
         If gDBConfigMgr.database Is Nothing Then  ' Première utilisation ?
             tr.TraceMsg("Base non configurée", TraceLevel.Verbose)

@@ -76,7 +76,7 @@ Public Class frmBackupOptions
 
     Private Sub btOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btOK.Click
         SaveSetting("Syvoza", Section, "BackupDirectory", tbDirectory.Text.Trim)
-        If chkSimple.Checked Then serverMgr.ChangeRecoveryModel(gDBConfigMgr.database, True)
+        serverMgr.ChangeRecoveryModel(gDBConfigMgr.database, chkSimple.Checked)
         DialogResult = DialogResult.OK
         Close()
     End Sub

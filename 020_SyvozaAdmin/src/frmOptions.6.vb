@@ -398,7 +398,7 @@ Partial Public Class frmOptions
     Using frm As New frmPVRevente
       If frm.ShowDialog(num, gPrixReventeMgr.FormuleRevente(num).Formule) = DialogResult.OK Then
         gPrixReventeMgr.FormuleRevente(num).SetValues(True, frm.Formule)
-        PRTextTable(num).Text = gPrixReventeMgr.FormuleRevente(num).ReadableFormule
+        PRTextTable(num).Text = gPrixReventeMgr.FormuleRevente(num).ReadableFormule(False)
       End If
     End Using
   End Sub

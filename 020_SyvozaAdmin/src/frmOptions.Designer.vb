@@ -1,4 +1,4 @@
-Partial Public Class frmOptions
+﻿Partial Public Class frmOptions
     Inherits Syvoza.slBase.frmBaseDlg
 
     'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
@@ -1188,6 +1188,7 @@ Partial Public Class frmOptions
         Me.fgCaisseOpt.Rows.Count = 2
         Me.fgCaisseOpt.Rows.DefaultSize = 17
         Me.fgCaisseOpt.Rows.Fixed = 2
+        Me.fgCaisseOpt.Cols.Count = 2
         Me.fgCaisseOpt.StyleInfo = resources.GetString("fgCaisseOpt.StyleInfo")
         '
         'dtpPosteAccess
@@ -1212,6 +1213,7 @@ Partial Public Class frmOptions
         Me.fgPosteOpt.Rows.Count = 2
         Me.fgPosteOpt.Rows.DefaultSize = 17
         Me.fgPosteOpt.Rows.Fixed = 2
+        Me.fgPosteOpt.Cols.Count = 2
         Me.fgPosteOpt.StyleInfo = resources.GetString("fgPosteOpt.StyleInfo")
         '
         'dtpRevente

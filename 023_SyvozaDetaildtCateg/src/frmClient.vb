@@ -76,6 +76,16 @@ Public Class FrmClient
     Private Sub ValidateChanges()
         ' Commits the edit still pending in the focused control, otherwise Update would miss it.
         Me.BindingContext(dvClient).EndCurrentEdit()
+        ' CTClient joins FournMag and Client, and the data set writes back FournMag only: the rows
+        ' added or changed are kept here so that their Client columns are written after it.
+        Dim filter As String = Me.dvClient.RowFilter
+        Me.dvClient.RowFilter = ""
+        Dim changed As New List(Of C1.Data.C1DataRow)
+        For i As Integer = 0 To Me.dvClient.Count - 1
+            Dim row As C1.Data.C1DataRow = Me.dvClient.Item(i)
+            If row.RowState = DataRowStateEnum.Added OrElse row.RowState = DataRowStateEnum.Modified Then changed.Add(row)
+        Next
+        Me.dvClient.RowFilter = filter
         Try
             Me.DSClient.Update()
         Catch c1dCex As C1.Data.OperationFailureException
@@ -85,7 +95,32 @@ Public Class FrmClient
             Me.DialogResult = DialogResult.None
             Return
         End Try
+        ' A new row has its FournMag id only now.
+        For Each row As C1.Data.C1DataRow In changed
+            SaveClientColumns(row)
+        Next
         Me.DialogResult = DialogResult.OK
+    End Sub
+
+    Private Shared ReadOnly ClientColumns() As String = {"idPays", "idAgent", "devise", "modeRegl", "encours", "livrAdresse", "livrAdresse2", "livrCodePostal", "livrVille", "livrPays", "numClient", "priorite", "idZone", "dateMandat", "typeMandat"}
+
+    ''' <summary>
+    ''' Writes the Client columns of one CTClient row into its Client row, made if it is missing.
+    ''' </summary>
+    Private Sub SaveClientColumns(ByVal row As C1.Data.C1DataRow)
+        ' typeMandat is NOT NULL: a client read without a Client row has none yet.
+        Dim sql As String = String.Format("IF EXISTS (SELECT 1 FROM Client WHERE idFournMag = @id) UPDATE Client SET {0} WHERE idFournMag = @id " &
+                                          "ELSE INSERT INTO Client (idFournMag, {1}) VALUES (@id, {2})",
+                                          String.Join(", ", ClientColumns.Select(Function(c) c & " = " & If(c = "typeMandat", "ISNULL(@typeMandat, 0)", "@" & c))),
+                                          String.Join(", ", ClientColumns),
+                                          String.Join(", ", ClientColumns.Select(Function(c) If(c = "typeMandat", "ISNULL(@typeMandat, 0)", "@" & c))))
+        Using cmd As New SqlClient.SqlCommand(sql, slConnect.defs.gTxMgr.cx)
+            cmd.Parameters.AddWithValue("@id", row.Item("id"))
+            For Each c As String In ClientColumns
+                cmd.Parameters.AddWithValue("@" & c, row.Item(c))
+            Next
+            cmd.ExecuteNonQuery()
+        End Using
     End Sub
 
     Private Sub AddClient()

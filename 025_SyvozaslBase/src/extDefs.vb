@@ -93,6 +93,10 @@ Public Enum FilterTableType
     clientMagasin = CliMag
     eCliMag = CliMag
     [Date] = DateFilter
+    ' Names used by slReport: the criteria filter, and the customer selector of the
+    ' customer-order distribution.
+    Criteres = Critere
+    fFourn = Client
 End Enum
 
 <Flags()> _
@@ -225,6 +229,10 @@ Public Enum HelpPage
     PageSecuritéPostes = Configuration_Autorisations_Detail
     Licence = Configuration_Licence
     ADM_TRANSFER_IMAGES = Transfert_d_images
+    ' Topics of slReport's distribution screens.
+    StockRepartition = Répartition_des_stocks
+    CommandeRepartition = Répartition_des_stocks_en_commande
+    pRepartitionCom = Répartition_des_stocks_en_commande
 End Enum
 
 Public Enum InterfaceLanguage As Integer
@@ -605,6 +613,8 @@ Public Enum TypeRegl
 	Aucun
     CarteCadeau
     Devis
+    Espece = Especes
+    Carte = CarteCredit
 End Enum
 
 ''' <summary>
@@ -681,6 +691,8 @@ Public Enum UserAccess
     AccessAdmin = Administration
     ' Name used by dtCateg: the right to edit the supplier file.
     Write = CreaArt
+    ' Name used by slReport: the sales distribution needs the statistics right.
+    paramVentes = GestionStats
 End Enum
 
 Public Module extDefs

@@ -51,7 +51,8 @@ Public Class frmDosExec
     Private Sub RunAll()
         For Each cmd As KeyValuePair(Of String, String) In commands
             ShowStep(cmd.Key)
-            AppendText("> " & cmd.Value & vbCrLf)
+            ' The caption only: the command line may carry a password.
+            AppendText("> " & cmd.Key & vbCrLf)
             Dim exitCode As Integer
             Try
                 exitCode = RunCommand(cmd.Value)

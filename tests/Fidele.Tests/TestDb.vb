@@ -88,9 +88,13 @@ Public Module TestDb
         If shopId = 0 Then
             shopId = AddFournMag("MAGASIN TEST", 2)
             Sql("UPDATE FournMag SET pays = 'France' WHERE id = " & shopId)
-            Syvoza.slBase.defs.MyPoste = New Syvoza.slCommun.cPoste(CInt(Sql("INSERT INTO Poste (description) VALUES ('Détail'); SELECT CAST(SCOPE_IDENTITY() AS int)")))
+            Dim poste As Integer = CInt(Sql("INSERT INTO Poste (description) VALUES ('Détail'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+            Sql(String.Format("INSERT INTO magView (idPoste, idMag) VALUES ({0}, {1})", poste, shopId))
+            Syvoza.slBase.defs.MyPoste = New Syvoza.slCommun.cPoste(poste)
             Syvoza.slCommun.defs.gGlobalOptions = New Syvoza.slCommun.cGlobalOptions()
             Syvoza.slCommun.defs.gMagSelector = New Syvoza.slCommun.cMagSel()
+            ' frmDetail refuses to start when the workstation sees no shop.
+            Assert.Equal(1, Syvoza.slCommun.defs.gMagSelector.ElemCount)
         End If
         Return shopId
     End Function

@@ -38,8 +38,20 @@ Public Class UiScript
         End Get
     End Property
 
+    Private ReadOnly started As Date = Date.Now
+
     Private Sub tm_Tick(sender As Object, e As EventArgs) Handles tm.Tick
+        ' A form shown again (a search dialog reopened in a loop) is a new step.
+        handled.RemoveWhere(Function(f) f.IsDisposed OrElse Not f.Visible)
         If steps.Count = 0 Then Return
+        If Date.Now > started.AddSeconds(60) Then
+            ' A step never came: close what is open rather than hang the test run.
+            If Failure Is Nothing Then Failure = New TimeoutException(steps.Count & " UI step(s) never reached")
+            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                If f.Visible Then f.Close()
+            Next
+            Return
+        End If
         Dim stepNow = steps.Peek()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.IsDisposed OrElse Not f.Visible OrElse handled.Contains(f) OrElse Not stepNow.Item1(f) Then Continue For
@@ -48,7 +60,7 @@ Public Class UiScript
             ' The action runs once the tick is over, so a dialog it opens doesn't nest in the tick.
             f.BeginInvoke(New MethodInvoker(Sub()
                                                 Try
-                                                    stepNow.Item2(f)
+                                                    stepNow.Item2.Invoke(f)
                                                 Catch ex As Exception
                                                     If Failure Is Nothing Then Failure = ex
                                                     f.Close()

@@ -420,6 +420,17 @@ namespace C1.Data
             return list;
         }
 
+        /// <summary>The fields renamed in a SELECT list: alias → base column ("t.nom AS nomSCat").</summary>
+        private static Dictionary<string, string> Aliases(string select)
+        {
+            var map = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+            int from = System.Text.RegularExpressions.Regex.Match(select ?? "", @"\bFROM\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Index;
+            foreach (System.Text.RegularExpressions.Match m in System.Text.RegularExpressions.Regex.Matches((select ?? "").Substring(0, from),
+                         @"(?:^|,|\bSELECT\b)\s*(?:\[?\w+\]?\.)?\[?(\w+)\]?\s+AS\s+\[?(\w+)\]?\s*(?=,|$)", System.Text.RegularExpressions.RegexOptions.IgnoreCase))
+                map[m.Groups[2].Value] = m.Groups[1].Value;
+            return map;
+        }
+
         private static string Quote(string name) => "[" + name.Replace("]", "]]") + "]";
 
         private static void AddParam(IDbCommand cmd, string name, object value)
@@ -434,9 +445,14 @@ namespace C1.Data
         {
             DataTable table = row.Table;
             var baseCols = BaseColumns(cn, tx, tv.UpdateTable);
+            // a field renamed in the SELECT ("nom AS nomSCat") is written to its base column, once
+            var alias = Aliases(tv.SelectCommand);
+            string BaseName(DataColumn c) => alias.TryGetValue(c.ColumnName, out var b) ? b : c.ColumnName;
             var cols = table.Columns.Cast<DataColumn>()
-                .Where(c => baseCols.Contains(c.ColumnName, StringComparer.OrdinalIgnoreCase)
-                            && !string.Equals(c.ColumnName, tv.IdentityColumn, StringComparison.OrdinalIgnoreCase))
+                .Where(c => baseCols.Contains(BaseName(c), StringComparer.OrdinalIgnoreCase)
+                            && !string.Equals(BaseName(c), tv.IdentityColumn, StringComparison.OrdinalIgnoreCase))
+                .GroupBy(c => BaseName(c), StringComparer.OrdinalIgnoreCase)
+                .Select(g => g.OrderBy(c => string.Equals(c.ColumnName, g.Key, StringComparison.OrdinalIgnoreCase) ? 0 : 1).First())
                 .ToList();
             string[] keys = (tv.PrimaryKey != null && tv.PrimaryKey.Length > 0) ? tv.PrimaryKey
                           : !string.IsNullOrEmpty(tv.IdentityColumn) ? new[] { tv.IdentityColumn } : null;
@@ -454,7 +470,7 @@ namespace C1.Data
                     else
                     {
                         sb.Append("INSERT INTO ").Append(tv.UpdateTable).Append(" (")
-                          .Append(string.Join(", ", set.Select(c => Quote(c.ColumnName)))).Append(") VALUES (");
+                          .Append(string.Join(", ", set.Select(c => Quote(BaseName(c))))).Append(") VALUES (");
                         foreach (var c in set)
                         {
                             string pn = "@p" + p++;
@@ -473,8 +489,19 @@ namespace C1.Data
                         {
                             DataColumn ic = table.Columns[tv.IdentityColumn];
                             bool ro = ic.ReadOnly; ic.ReadOnly = false;
+                            object old = row[ic];
                             row[ic] = Convert.ChangeType(id, ic.DataType, CultureInfo.InvariantCulture);
                             ic.ReadOnly = ro;
+                            // rows of child table views that hold the temporary id take the real one
+                            foreach (var rel in Def.Relations.Where(r => string.Equals(r.ParentTableView, tv.Name, StringComparison.OrdinalIgnoreCase)
+                                         && r.ParentColumns.Length == 1 && string.Equals(r.ParentColumns[0], tv.IdentityColumn, StringComparison.OrdinalIgnoreCase)))
+                            {
+                                DataTable child = data.Tables[FindTableView(rel.ChildTableView)?.Name ?? rel.ChildTableView];
+                                if (child == null || !child.Columns.Contains(rel.ChildColumns[0])) continue;
+                                foreach (DataRow cr in child.Rows)
+                                    if (cr.RowState != DataRowState.Deleted && Equals(cr[rel.ChildColumns[0]], Convert.ChangeType(old, child.Columns[rel.ChildColumns[0]].DataType, CultureInfo.InvariantCulture)))
+                                        cr[rel.ChildColumns[0]] = row[ic];
+                            }
                         }
                     }
                     else cmd.ExecuteNonQuery();
@@ -500,7 +527,7 @@ namespace C1.Data
                 for (int i = 0; i < changed.Count; i++)
                 {
                     string pn = "@p" + p++;
-                    sb.Append(i > 0 ? ", " : "").Append(Quote(changed[i].ColumnName)).Append(" = ").Append(pn);
+                    sb.Append(i > 0 ? ", " : "").Append(Quote(BaseName(changed[i]))).Append(" = ").Append(pn);
                     AddParam(cmd, pn, row[changed[i]]);
                 }
                 sb.Append(" WHERE ").Append(where);

@@ -1,4 +1,4 @@
-Imports slTools.clsTools
+﻿Imports slTools.clsTools
 Public Class frmPassword
    Private enteringPassword As Boolean
    Private password As String
@@ -9,16 +9,18 @@ Public Class frmPassword
       InitializeComponent()
 
       ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
-      If My.Application.Info.Title <> "" Then
-         ApplicationTitle.Text = My.Application.Info.Title
+      ' The splash shows the program that runs (this form is shared by Admin, Detail and Etiq).
+      Dim appInfo As New ApplicationServices.AssemblyInfo(If(System.Reflection.Assembly.GetEntryAssembly(), GetType(frmPassword).Assembly))
+      If appInfo.Title <> "" Then
+         ApplicationTitle.Text = appInfo.Title
       Else
-         ApplicationTitle.Text = System.IO.Path.GetFileNameWithoutExtension(My.Application.Info.AssemblyName)
+         ApplicationTitle.Text = System.IO.Path.GetFileNameWithoutExtension(appInfo.AssemblyName)
       End If
 
       ' The resource text is the format: {0}, {1}, {2} take major, minor and build, so 2.5.310
       ' gives 2, 5 and 310.
-      Me.Version.Text = System.String.Format(Me.Version.Text, My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Build)
-      Copyright.Text = My.Application.Info.Copyright
+      Me.Version.Text = System.String.Format(Me.Version.Text, appInfo.Version.Major, appInfo.Version.Minor, appInfo.Version.Build)
+      Copyright.Text = appInfo.Copyright
 
       pnlPassword.Visible = False
       lblError.Visible = False
@@ -55,7 +57,7 @@ Public Class frmPassword
       ' messages so those handlers can run, and Sleep keeps the loop from spinning the CPU.
       While enteringPassword
          System.Threading.Thread.Sleep(10)
-         My.Application.DoEvents()
+         Application.DoEvents()
       End While
       Cursor.Current = Cursors.WaitCursor
 

@@ -1,0 +1,42 @@
+Imports Syvoza.slConnect
+
+''' <summary>Admin's jobs through its own screens and commands, against the SQL Server stand-in.</summary>
+Public Class AdminJobsTests
+
+    <Fact>
+    Public Sub CreateDatabase_FromShippedScripts_IsAtVersion533()
+        Dim name As String = "AdminCreate" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        CreateDatabaseThroughAdmin(name)
+
+        Assert.True(defs.gTxMgr.isConnected)
+        Assert.Equal(533, Syvoza.slCommun.Utils.DBVersion)
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM sys.objects WHERE name = 'Article'")))
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM sys.objects WHERE name = 'OptimizeDatabase'")))
+    End Sub
+
+    <Fact>
+    Public Sub Postes_DemoStoreAndStation_AreSavedWithTheirLogins()
+        EnsureSharedDatabase()
+        Using frm As New Syvoza.Admin.frmPostes
+            RunModal(frm, Function() frm.ShowDialog(), Sub() CallPrivate(frm, "SaveData"))
+        End Using
+
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM FournMag WHERE raison_sociale = 'DEMO_CAISSE' AND type = 2")))
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM Poste WHERE description = 'DEMO_DETAIL' AND idMag IS NULL")))
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM sys.server_principals WHERE name = 'DEMO_DETAIL'")))
+    End Sub
+
+    <Fact>
+    Public Sub Options_Saved_AreReadBackFromTheDatabase()
+        EnsureSharedDatabase()
+        Using frm As New Syvoza.Admin.frmOptions
+            RunModal(frm, Function() frm.ShowDialog(),
+                     Sub()
+                         CType(frm.Controls.Find("tbCompany", True)(0), Control).Text = "Boutique Test"
+                         CallPrivate(frm, "SaveData")
+                     End Sub)
+        End Using
+
+        Assert.Equal("Boutique Test", Syvoza.slCommun.cMiscOpt.GetOption(Syvoza.slCommun.cMiscOpt.MiscOpt.miscStr1))
+    End Sub
+End Class

@@ -1,0 +1,362 @@
+Imports Syvoza.Detail.dtCateg
+Imports Syvoza.slTools
+Imports Syvoza.slBase
+Imports Syvoza.slCommun
+
+''' <summary>
+''' The back office's reference files, through the program's own screens on a fresh database:
+''' a category with its size grid and colour range, a supplier, a client; then the rules the
+''' screens keep (sizes in use, criteria in use, renaming, the demo caps).
+''' </summary>
+Public Class CategTests
+
+    Public Sub New()
+        TestDb.StartBackOffice()
+        If Syvoza.slCommun.defs.gTVAMgr Is Nothing Then Syvoza.slCommun.defs.gTVAMgr = New cTVA
+        ' The back office's administrator level, whose rights cover the reference files.
+        gAccessRights.ChangePassword(AccessLevel.L1, "categ")
+        gAccessRights.ChangeLevel("categ")
+    End Sub
+
+    ''' <summary>Answers the next name prompt (frmEnterName) with a text.</summary>
+    Private Shared Function Answer(ui As UiScript, text As String) As UiScript
+        Return ui.OnForm(Of frmEnterName)(Sub(f)
+                                              TypeIn(f, "tbName", text)
+                                              UiScript.Click(f, "btOK")
+                                          End Sub)
+    End Function
+
+    ''' <summary>Selects an item of a list by its text and clicks a button.</summary>
+    Private Shared Sub PickAndClick(f As Form, list As String, item As String, button As String)
+        Dim lst As ListBox = UiScript.Ctl(Of ListBox)(f, list)
+        lst.SelectedIndex = lst.FindStringExact(item)
+        Assert.True(lst.SelectedIndex >= 0, item & " not in " & list)
+        UiScript.Click(f, button)
+    End Sub
+
+    '''<summary>Types in a field of a tab page, brought to the front first as the user does.</summary>
+    Private Shared Sub TypeIn(f As Form, name As String, text As String)
+        Dim c As Control = UiScript.Ctl(Of Control)(f, name)
+        Dim p As Control = c.Parent
+        While p IsNot Nothing
+            If TypeOf p Is TabPage AndAlso TypeOf p.Parent Is TabControl Then CType(p.Parent, TabControl).SelectedTab = CType(p, TabPage)
+            p = p.Parent
+        End While
+        UiScript.Type(f, name, text)
+    End Sub
+
+    Private Shared Function TextOf(f As Form, name As String) As String
+        Dim c As Control = UiScript.Ctl(Of Control)(f, name)
+        Dim p As Control = c.Parent
+        While p IsNot Nothing
+            If TypeOf p Is TabPage AndAlso TypeOf p.Parent Is TabControl Then CType(p.Parent, TabControl).SelectedTab = CType(p, TabPage)
+            p = p.Parent
+        End While
+        Return c.Text
+    End Function
+
+    Private Shared Function Items(f As Form, list As String) As List(Of String)
+        Dim lst As ListBox = UiScript.Ctl(Of ListBox)(f, list)
+        Return Enumerable.Range(0, lst.Items.Count).Select(Function(i) lst.GetItemText(lst.Items(i))).ToList()
+    End Function
+
+    ''' <summary>A size grid made in frmGriList / frmGri with the given sizes, in that order.</summary>
+    Private Function NewGrid(name As String, ParamArray sizes() As String) As Integer
+        Using ui As New UiScript()
+            ui.OnForm(Of frmGriList)(Sub(f)
+                                         UiScript.Click(f, "btNew")
+                                         UiScript.Click(f, "btCancel")
+                                     End Sub)
+            Answer(ui, name)
+            ui.OnForm(Of frmGri)(Sub(f)
+                                     For Each s In sizes
+                                         UiScript.Click(f, "btNewTail")
+                                     Next
+                                     For Each s In sizes
+                                         PickAndClick(f, "lstTail", s, "btAddTailGri")
+                                     Next
+                                     UiScript.Click(f, "btOK")
+                                 End Sub)
+            For Each s In sizes
+                Answer(ui, s)
+            Next
+            Using frm As New frmGriList
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Return CInt(TestDb.Sql("SELECT id FROM Grille WHERE nom = '" & name & "'"))
+    End Function
+
+    ''' <summary>A colour range made in frmGamList / frmGam with the given colours.</summary>
+    Private Function NewRange(name As String, ParamArray colours() As String) As Integer
+        Using ui As New UiScript()
+            ui.OnForm(Of frmGamList)(Sub(f)
+                                         UiScript.Click(f, "btNew")
+                                         UiScript.Click(f, "btCancel")
+                                     End Sub)
+            Answer(ui, name)
+            ui.OnForm(Of frmGam)(Sub(f)
+                                     For Each c In colours
+                                         UiScript.Click(f, "btNewCoul")
+                                     Next
+                                     For Each c In colours
+                                         PickAndClick(f, "lstCoul", c, "btAddCoulGam")
+                                     Next
+                                     UiScript.Click(f, "btOK")
+                                 End Sub)
+            For Each c In colours
+                Answer(ui, c)
+            Next
+            Using frm As New frmGamList
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Return CInt(TestDb.Sql("SELECT id FROM Gamme WHERE nom = '" & name & "'"))
+    End Function
+
+    ' ---- a category with its sizes and colours (ribbon: Catégories, Gammes, Grilles)
+
+    <Fact>
+    Public Sub CategoryWithSizesAndColoursIsCreatedInTheScreensAndReadBack()
+        Dim idGri As Integer = NewGrid("GRILLE HAUTS", "S", "M", "L")
+        Dim idGam As Integer = NewRange("GAMME ETE", "CIEL", "SABLE")
+        Assert.Equal("S,M,L", String.Join(",", Enumerable.Range(0, 3).Select(Function(i) TestDb.Sql(
+            "SELECT Taille.nom FROM Gri_Tail INNER JOIN Taille ON Taille.id = Gri_Tail.idTail WHERE idGri = " & idGri & " AND rang = " & (i + 1)))))
+        Assert.Equal(2, CInt(TestDb.Sql("SELECT COUNT(*) FROM gam_coul WHERE idGam = " & idGam)))
+
+        Dim shown As New List(Of String)
+        Using ui As New UiScript()
+            ui.OnForm(Of frmCatList)(Sub(f)
+                                         UiScript.Click(f, "btNew")
+                                         ' The new category is selected, with its lists beside it.
+                                         shown.AddRange(Items(f, "lstCatSCat"))
+                                         shown.AddRange(Items(f, "lstCatGri"))
+                                         shown.AddRange(Items(f, "lstCatGam"))
+                                         UiScript.Click(f, "btOK")
+                                     End Sub)
+            Answer(ui, "VESTES")
+            ui.OnForm(Of frmCat)(Sub(f)
+                                     UiScript.Click(f, "btNewSCat")
+                                     UiScript.Ctl(Of CheckedListItemBox)(f, "cLstGri").CheckListItems(New List(Of Integer) From {idGri})
+                                     UiScript.Ctl(Of CheckedListItemBox)(f, "cLstGam").CheckListItems(New List(Of Integer) From {idGam})
+                                     UiScript.Click(f, "btOK")
+                                 End Sub)
+            Answer(ui, "BLOUSONS")
+            Using frm As New frmCatList
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+
+        Dim idCat As Integer = CInt(TestDb.Sql("SELECT id FROM Categorie WHERE nom = 'VESTES'"))
+        Assert.Equal("BLOUSONS", TestDb.Sql("SELECT nom FROM SousCategorie WHERE idCat = " & idCat))
+        Assert.Equal(idGri, CInt(TestDb.Sql("SELECT idGri FROM Cat_Gri WHERE idCat = " & idCat)))
+        Assert.Equal(idGam, CInt(TestDb.Sql("SELECT idGam FROM Cat_Gam WHERE idCat = " & idCat)))
+        Assert.Equal({"BLOUSONS", "GRILLE HAUTS", "GAMME ETE"}, shown.ToArray())
+    End Sub
+
+    ' ---- a supplier (ribbon: Fournisseurs)
+
+    <Fact>
+    Public Sub SupplierCreatedInTheSupplierFileIsSavedAndReadBack()
+        Using ui As New UiScript()
+            ui.OnForm(Of FrmFourn)(Sub(f)
+                                       UiScript.Click(f, "btAddFourn")
+                                       TypeIn(f, "tbVille", "LYON")
+                                       TypeIn(f, "tbResponsable", "M. MARTIN")
+                                       Dim tb = UiScript.Ctl(Of TextBox)(f, "tbVille")
+                                       Dim cm = f.BindingContext(UiScript.Ctl(Of ListBox)(f, "lstFourn").DataSource)
+                                       IO.File.WriteAllText("/tmp/dbg.txt", String.Format("isb={0} bc={1} h={2} vis={3} cur={4} bm={5} en={6} ds={7}", tb.DataBindings(0).IsBinding, tb.BindingContext Is Nothing, tb.IsHandleCreated, tb.Visible, CType(cm.Current, DataRowView)("ville"), If(tb.DataBindings(0).BindingManagerBase Is Nothing, "null", tb.DataBindings(0).BindingManagerBase.GetType().Name & tb.DataBindings(0).BindingManagerBase.Count & "/" & tb.DataBindings(0).BindingManagerBase.Position & "/" & cm.Count & "/" & cm.Position), tb.Enabled, tb.DataBindings(0).DataSource.GetType().Name) & " chain=" & String.Join("/", (Function() As List(Of String)
+    Dim l As New List(Of String) : Dim p As Control = tb
+    While p IsNot Nothing : l.Add(p.GetType().Name & ":" & (p.BindingContext Is f.BindingContext).ToString()) : p = p.Parent : End While
+    Return l
+End Function)()))
+                                       UiScript.Click(f, "btOK")
+                                   End Sub)
+            Answer(ui, "TISSUS DU RHONE")
+            Using frm As New FrmFourn
+                Assert.Equal(DialogResult.OK, frm.ShowDialog())
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal(CInt(DestType.Fournisseur), CInt(TestDb.Sql("SELECT type FROM FournMag WHERE raison_sociale = 'TISSUS DU RHONE'")))
+        Assert.Equal("LYON", TestDb.Sql("SELECT ville FROM FournMag WHERE raison_sociale = 'TISSUS DU RHONE'"))
+
+        ' Read back: the file opens with it, its fields filled from the database.
+        Dim listed As List(Of String) = Nothing
+        Dim ville As String = Nothing
+        Using ui As New UiScript()
+            ui.OnForm(Of FrmFourn)(Sub(f)
+                                       listed = Items(f, "lstFourn")
+                                       Dim lst As ListBox = UiScript.Ctl(Of ListBox)(f, "lstFourn")
+                                       lst.SelectedIndex = lst.FindStringExact("TISSUS DU RHONE")
+                                       ville = TextOf(f, "tbVille")
+                                       UiScript.Click(f, "btCancel")
+                                   End Sub)
+            Using frm As New FrmFourn
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal("LYON", ville)
+        Assert.Contains("TISSUS DU RHONE", listed)
+    End Sub
+
+    ' ---- a client (ribbon: Clients)
+
+    <Fact>
+    Public Sub ClientCreatedInTheClientFileIsSavedWithItsClientColumns()
+        Using ui As New UiScript()
+            ui.OnForm(Of FrmClient)(Sub(f)
+                                        UiScript.Click(f, "btAddClient")
+                                        TypeIn(f, "tbVille", "RENNES")
+                                        TypeIn(f, "tbDevise", "EUR")
+                                        TypeIn(f, "tbLivrVille", "NANTES")
+                                        UiScript.Click(f, "btOK")
+                                    End Sub)
+            Answer(ui, "BOUTIQUE OUEST")
+            Using frm As New FrmClient
+                Assert.Equal(DialogResult.OK, frm.ShowDialog())
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Dim id As Integer = CInt(TestDb.Sql("SELECT id FROM FournMag WHERE raison_sociale = 'BOUTIQUE OUEST'"))
+        Assert.Equal(CInt(DestType.Client), CInt(TestDb.Sql("SELECT type FROM FournMag WHERE id = " & id)))
+        Assert.Equal("RENNES", TestDb.Sql("SELECT ville FROM FournMag WHERE id = " & id))
+        ' The Client part of the row, written beside FournMag.
+        Assert.Equal("EUR", TestDb.Sql("SELECT devise FROM Client WHERE idFournMag = " & id))
+        Assert.Equal("NANTES", TestDb.Sql("SELECT livrVille FROM Client WHERE idFournMag = " & id))
+
+        ' Read back, then a change of a Client column alone is saved too.
+        Dim livrVille As String = Nothing
+        Using ui As New UiScript()
+            ui.OnForm(Of FrmClient)(Sub(f)
+                                        Dim lst As ListBox = UiScript.Ctl(Of ListBox)(f, "lstClient")
+                                        lst.SelectedIndex = lst.FindStringExact("BOUTIQUE OUEST")
+                                        livrVille = TextOf(f, "tbLivrVille")
+                                        TypeIn(f, "tbLivrVille", "ANGERS")
+                                        UiScript.Click(f, "btOK")
+                                    End Sub)
+            Using frm As New FrmClient
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal("NANTES", livrVille)
+        Assert.Equal("ANGERS", TestDb.Sql("SELECT livrVille FROM Client WHERE idFournMag = " & id))
+    End Sub
+
+    ' ---- rules of the screens
+
+    <Fact>
+    Public Sub SizeUsedByAnArticleStaysInItsGridWhileAnUnusedOneIsRemoved()
+        Dim idGri As Integer = NewGrid("GRILLE PANTALONS", "38", "40")
+        Dim idMod As Integer = CInt(TestDb.Sql("INSERT INTO Model (nom, idGri1) VALUES ('JEAN DROIT', " & idGri & "); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        TestDb.Sql("INSERT INTO Article (idMod, idTail) SELECT " & idMod & ", id FROM Taille WHERE nom = '38'")
+
+        Using ui As New UiScript()
+            ui.OnForm(Of frmGri)(Sub(f)
+                                     PickAndClick(f, "lstTailGri", "38", "btDelTailGri")
+                                     PickAndClick(f, "lstTailGri", "40", "btDelTailGri")
+                                     UiScript.Click(f, "btOK")
+                                 End Sub)
+            ui.OnMessage(DialogResult.OK)
+            Using frm As New frmGri
+                Assert.Equal(DialogResult.OK, frm.ShowDialog(idGri, "GRILLE PANTALONS"))
+            End Using
+            Assert.True(ui.Done)
+            Assert.Contains("1 article", ui.Messages(0))
+        End Using
+        Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM Gri_Tail WHERE idGri = " & idGri)))
+        Assert.Equal("38", TestDb.Sql("SELECT Taille.nom FROM Gri_Tail INNER JOIN Taille ON Taille.id = Gri_Tail.idTail WHERE idGri = " & idGri))
+    End Sub
+
+    <Fact>
+    Public Sub CriterionUsedByModelsIsDeletedWithItsLinksOnlyWhenConfirmed()
+        Dim idCrit As Integer = CInt(TestDb.Sql("INSERT INTO Critere (nom) VALUES ('MATIERE'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        For Each m In {"POLO", "CHEMISE"}
+            TestDb.Sql(String.Format("INSERT INTO Model (nom) VALUES ('{0}'); INSERT INTO Mod_Crit (idMod, idCrit) VALUES (SCOPE_IDENTITY(), {1})", m, idCrit))
+        Next
+        Dim pick = Sub(f As frmCrit)
+                       Dim lst As ListBox = UiScript.Ctl(Of ListBox)(f, "lstCrit")
+                       lst.SelectedIndex = lst.FindStringExact("MATIERE")
+                       UiScript.Click(f, "btDelete")
+                       f.Close()
+                   End Sub
+
+        Using ui As New UiScript()
+            ui.OnForm(Of frmCrit)(pick).OnMessage(DialogResult.No)
+            Using frm As New frmCrit
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+            Assert.Contains("2 modèles", ui.Messages(0))
+            Assert.Contains("POLO", ui.Messages(0))
+            Assert.Contains("CHEMISE", ui.Messages(0))
+        End Using
+        Assert.Equal(2, CInt(TestDb.Sql("SELECT COUNT(*) FROM Mod_Crit WHERE idCrit = " & idCrit)))
+
+        Using ui As New UiScript()
+            ui.OnForm(Of frmCrit)(pick).OnMessage(DialogResult.Yes)
+            Using frm As New frmCrit
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM Mod_Crit WHERE idCrit = " & idCrit)))
+        Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM Critere WHERE id = " & idCrit)))
+    End Sub
+
+    <Fact>
+    Public Sub CategoryRenameRefusesANameInUseAndWritesTheNewOne()
+        ' The list opens only when a grid and a range exist.
+        TestDb.Sql("IF NOT EXISTS (SELECT 1 FROM Grille WHERE id <> 0) INSERT INTO Grille (nom) VALUES ('GRILLE R')")
+        TestDb.Sql("IF NOT EXISTS (SELECT 1 FROM Gamme WHERE id <> 0) INSERT INTO Gamme (nom) VALUES ('GAMME R')")
+        TestDb.Sql("INSERT INTO Categorie (nom, IdTva) VALUES ('CHAUSSURES', 1); INSERT INTO Categorie (nom, IdTva) VALUES ('SACS', 1)")
+
+        Using ui As New UiScript()
+            ui.OnForm(Of frmCatList)(Sub(f)
+                                         PickAndClick(f, "lstCat", "CHAUSSURES", "btRename")
+                                         UiScript.Click(f, "btOK")
+                                     End Sub)
+            Answer(ui, "SACS")
+            ui.OnMessage(DialogResult.OK)
+            Answer(ui, "SOULIERS")
+            Using frm As New frmCatList
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM Categorie WHERE nom = 'CHAUSSURES'")))
+        Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM Categorie WHERE nom = 'SACS'")))
+        Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM Categorie WHERE nom = 'SOULIERS'")))
+    End Sub
+
+    <Fact>
+    Public Sub DemoWorkstationCannotCreateAFourthSupplier()
+        For i As Integer = TestDb.Sql("SELECT COUNT(*) FROM FournMag WHERE type = 1 AND id <> 0") To 2
+            TestDb.AddFournMag("FOURNISSEUR DEMO " & i, 1)
+        Next
+        Dim own As cPoste = CType(MyPoste, cPoste)
+        MyPoste = New cPoste(CInt(TestDb.Sql("INSERT INTO Poste (description) VALUES ('DEMO_DETAIL'); SELECT CAST(SCOPE_IDENTITY() AS int)")))
+        Try
+            Using ui As New UiScript()
+                ui.OnForm(Of FrmFourn)(Sub(f)
+                                           UiScript.Click(f, "btAddFourn")
+                                           UiScript.Click(f, "btCancel")
+                                       End Sub)
+                ui.OnMessage(DialogResult.OK)
+                Using frm As New FrmFourn
+                    frm.ShowDialog()
+                End Using
+                Assert.True(ui.Done)
+                Assert.Contains("3 fournisseurs", ui.Messages(0))
+            End Using
+        Finally
+            MyPoste = own
+        End Try
+    End Sub
+
+End Class

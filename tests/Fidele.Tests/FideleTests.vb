@@ -1,0 +1,342 @@
+Imports Syvoza.slFidele
+Imports Syvoza.slCommun
+
+''' <summary>
+''' The loyalty jobs of the back office, through the program's own screens and classes, on a
+''' fresh database: create and find a card, merge two cards, import vouchers from a CSV file,
+''' send an SMS campaign (stopped by the program's own check), normalise mobile numbers.
+''' </summary>
+Public Class FideleTests
+
+    Private ReadOnly shop As Integer
+
+    Public Sub New()
+        shop = TestDb.StartBackOffice()
+        Syvoza.slCommun.defs.gGlobalOptions.ShareFidelInMags = False
+    End Sub
+
+    Private Function AddCard(nom As String, prenom As String, adr As String, Optional mobile As String = Nothing) As Integer
+        ' dateCreation is a smalldatetime: given to the minute, as SQL Server stores it.
+        Return CInt(TestDb.Sql(String.Format("INSERT INTO CarteFidel (idMag, nom, prenom, adr, cp, mobile, dateCreation) VALUES ({0}, '{1}', '{2}', '{3}', '75001', {4}, '{5:yyyy-MM-dd HH:mm}'); SELECT CAST(SCOPE_IDENTITY() AS int)",
+                                             shop, nom, prenom, adr, If(mobile Is Nothing, "NULL", "'" & mobile & "'"), Now)))
+    End Function
+
+    Private Sub AddPurchase(card As Integer, day As Date, qte As Integer, montant As Decimal, Optional utilise As Boolean = False)
+        TestDb.Sql(String.Format(Globalization.CultureInfo.InvariantCulture,
+                                 "INSERT INTO CarteFidelDetail (idCarteFidel, dateAchat, idArt, description, quantite, idMag, pVente, pVendu, utilise) VALUES ({0}, '{1:yyyy-MM-dd}', 1, 'ARTICLE', {2}, {3}, {4}, {4}, {5})",
+                                 card, day, qte, shop, montant, If(utilise, 1, 0)))
+    End Sub
+
+    ' ---- create and find a card (back office: Nouvelle carte, Recherche carte)
+
+    <Fact>
+    Public Sub CardCreatedInTheCardFormIsFoundBySearchingItsNumber()
+        Dim created As Integer
+        Using ui As New UiScript()
+            ' The workstation sees one shop: the card is created there without asking.
+            ui.OnForm(Of frmClient)(Sub(f)
+                                        UiScript.Type(f, "tbNom", "DURAND")
+                                        UiScript.Type(f, "tbPrenom", "Alice")
+                                        UiScript.Type(f, "tbAdresse", "3 rue des Lilas")
+                                        UiScript.Type(f, "tbCodePostal", "69001")
+                                        UiScript.Type(f, "tbTelMobile", "06 11 22 33 44")
+                                        UiScript.Click(f, "btOK")
+                                    End Sub)
+            Using frm As New frmClient
+                Assert.Equal(DialogResult.OK, frm.ShowDialog())
+                created = frm.idClient
+            End Using
+        End Using
+        Assert.True(created > 0)
+        Assert.Equal("DURAND", TestDb.Sql("SELECT nom FROM CarteFidel WHERE id = " & created))
+        Assert.Equal(shop, CInt(TestDb.Sql("SELECT idMag FROM CarteFidel WHERE id = " & created)))
+        Assert.Equal("0611223344", TestDb.Sql("SELECT mobileNorm FROM CarteFidel WHERE id = " & created))
+
+        Dim shownCard As String = Nothing
+        Using ui As New UiScript()
+            ui.OnForm(Of frmRechFidel)(Sub(f)
+                                           UiScript.Ctl(Of C1.Win.C1Input.C1TextBox)(f, "tbNum").Value = created
+                                           UiScript.Click(f, "btOK")
+                                       End Sub) _
+              .OnForm(Of frmFidelInfo)(Sub(f)
+                                           shownCard = f.Text & " " & UiScript.Ctl(Of TextBox)(f, "tbNom").Text
+                                           UiScript.Click(f, "btOK")
+                                       End Sub)
+            Using mgr As New cFidelMgr
+                Assert.True(mgr.RechFidel())
+                Assert.Equal(created, mgr.CurrentFidelId)
+                Assert.Contains("DURAND", mgr.CurrentFidelName)
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Contains(CStr(created), shownCard)
+        Assert.Contains("DURAND", shownCard)
+    End Sub
+
+    <Fact>
+    Public Sub SearchByNameWithOneMatchShowsThatCard()
+        Dim id As Integer = AddCard("LEBLANC", "Marc", "8 avenue Foch")
+        Using ui As New UiScript()
+            ui.OnForm(Of frmRechFidel)(Sub(f)
+                                           UiScript.Type(f, "tbNom", "LEBL")
+                                           UiScript.Click(f, "btOK")
+                                       End Sub) _
+              .OnForm(Of frmFidelInfo)(Sub(f) UiScript.Click(f, "btOK"))
+            Using mgr As New cFidelMgr
+                Assert.True(mgr.RechFidel())
+                Assert.Equal(id, mgr.CurrentFidelId)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnknownCardNumberIsReportedAndTheSearchCanBeCancelled()
+        Using ui As New UiScript()
+            ui.OnForm(Of frmRechFidel)(Sub(f)
+                                           UiScript.Ctl(Of C1.Win.C1Input.C1TextBox)(f, "tbNum").Value = 987654
+                                           UiScript.Click(f, "btOK")
+                                       End Sub) _
+              .OnMessage(DialogResult.OK) _
+              .OnForm(Of frmRechFidel)(Sub(f) UiScript.Click(f, "btCancel"))
+            Using mgr As New cFidelMgr
+                Assert.False(mgr.RechFidel())
+                Assert.Equal(0, mgr.CurrentFidelId)
+            End Using
+            Assert.Contains("Aucune carte de fidélité ne correspond", ui.Messages.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SameNameAndAddressTwiceIsRefusedAndTheFormStaysOpen()
+        AddCard("PETIT", "Luc", "1 place du Marché")
+        Using ui As New UiScript()
+            ' The workstation sees one shop: the card is created there without asking.
+            ui.OnForm(Of frmClient)(Sub(f)
+                                        UiScript.Type(f, "tbNom", "PETIT")
+                                        UiScript.Type(f, "tbPrenom", "Luc")
+                                        UiScript.Type(f, "tbAdresse", "1 place du Marché")
+                                        UiScript.Click(f, "btOK")
+                                        ' The refusal keeps the card form open; the user gives up.
+                                        f.BeginInvoke(New MethodInvoker(Sub() UiScript.Click(f, "btCancel")))
+                                    End Sub) _
+              .OnMessage(DialogResult.OK)
+            Using frm As New frmClient
+                Assert.Equal(DialogResult.Cancel, frm.ShowDialog())
+            End Using
+            Assert.Single(ui.Messages)
+        End Using
+        Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM CarteFidel WHERE nom = 'PETIT'")))
+    End Sub
+
+    ' ---- loyalty formula applied when a card is shown (frmFidelInfo through cFidelMgr)
+
+    <Fact>
+    Public Sub ShownCardCountsOnlyCurrentPurchasesAndDiscountsTheSaleOnceTheFormulaIsReached()
+        ' Formula "1 article bought within 1 month gives 10 %" shared by all shops, 3 articles needed.
+        Syvoza.slCommun.defs.gGlobalOptions.ShareFidelInMags = True
+        Syvoza.slCommun.defs.gGlobalOptions.FormuleFidel = "1|3|1|0,1"
+        Try
+            Dim id As Integer = AddCard("MOREAU", "Eve", "5 rue Haute")
+            AddPurchase(id, Now.Date.AddDays(-3), 1, 20D)              ' counts
+            AddPurchase(id, Now.Date.AddDays(-2), 1, 30D)              ' counts
+            AddPurchase(id, Now.Date.AddDays(-1), 1, 99D, True)        ' already used for a discount
+            AddPurchase(id, Now.Date.AddMonths(-3), 1, 40D)            ' out of the period
+
+            Dim sale As New SortedList From {{1, New ligneVente(10, "PULL", 1, 50, 50, 0, "")}}
+            Using ui As New UiScript()
+                ui.OnForm(Of frmRechFidel)(Sub(f)
+                                               UiScript.Ctl(Of C1.Win.C1Input.C1TextBox)(f, "tbNum").Value = id
+                                               UiScript.Click(f, "btOK")
+                                           End Sub) _
+                  .OnForm(Of frmFidelInfo)(Sub(f) UiScript.Click(f, "btOK"))
+                Using mgr As New cFidelMgr
+                    mgr.SetData(sale)
+                    Assert.True(mgr.RechFidel())
+                    Assert.Equal(2, mgr.lstUtilisables.Count)
+                    Assert.Equal(1, mgr.lstDepasses.Count)
+                    ' 3 articles reached: 10 % of 20 + 30 + 50, taken on this sale's line.
+                    Assert.Equal(10.0, mgr.RemiseFidelite, 2)
+                End Using
+            End Using
+            Dim line As ligneVente = CType(sale(1), ligneVente)
+            Assert.Equal(40.0, line.pVendu, 2)
+            Assert.True(line.utilise)
+        Finally
+            Syvoza.slCommun.defs.gGlobalOptions.ShareFidelInMags = False
+        End Try
+    End Sub
+
+    ' ---- merge two cards (back office: Fusion de cartes)
+
+    Private Shared Sub PickRow(f As Form, gridName As String, cardId As Integer)
+        Dim fg = UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, gridName)
+        For r As Integer = 1 To fg.Rows.Count - 1
+            If CInt(fg(r, 0)) = cardId Then
+                fg.Select(r, 1)
+                Return
+            End If
+        Next
+        Throw New InvalidOperationException("card " & cardId & " not listed in " & gridName)
+    End Sub
+
+    <Fact>
+    Public Sub MergedCardGivesItsPurchasesAndTotalsToTheKeptCardAndIsDeleted()
+        Dim dropped As Integer = AddCard("BERNARD", "Paul", "2 rue Basse", "0699887766")
+        Dim kept As Integer = AddCard("BERNARD", "Paul", "2 rue Basse bis")
+        TestDb.Sql("UPDATE CarteFidel SET nbrPassages = 3, totMontant = 100 WHERE id = " & dropped)
+        TestDb.Sql("UPDATE CarteFidel SET nbrPassages = 2, totMontant = 50 WHERE id = " & kept)
+        AddPurchase(dropped, Now.Date, 2, 60D)
+        TestDb.Sql("INSERT INTO Ticket (idCaisse, idVendeur, montant, idFidel) VALUES (0, 0, 60, " & dropped & ")")
+
+        Using ui As New UiScript()
+            ui.OnForm(Of frmMergeFidel)(Sub(f)
+                                            UiScript.Type(f, "tbFilter", "BERNARD")
+                                            UiScript.Click(f, "btFilter")
+                                            PickRow(f, "fgFidel", dropped)
+                                            PickRow(f, "fgFidel2", kept)
+                                            UiScript.Click(f, "btMerge")
+                                            UiScript.Click(f, "btClose")
+                                        End Sub)
+            Using frm As New frmMergeFidel
+                frm.ShowDialog()
+            End Using
+            Assert.Empty(ui.Messages)
+        End Using
+
+        Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM CarteFidel WHERE id = " & dropped)))
+        Assert.Equal(5, CInt(TestDb.Sql("SELECT nbrPassages FROM CarteFidel WHERE id = " & kept)))
+        Assert.Equal(150D, CDec(TestDb.Sql("SELECT totMontant FROM CarteFidel WHERE id = " & kept)))
+        Assert.Equal("0699887766", TestDb.Sql("SELECT mobile FROM CarteFidel WHERE id = " & kept))
+        Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM CarteFidelDetail WHERE idCarteFidel = " & kept)))
+        Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM Ticket WHERE idFidel = " & kept)))
+    End Sub
+
+    <Fact>
+    Public Sub MergingACardWithItselfIsRefused()
+        Dim id As Integer = AddCard("SEUL", "Jean", "9 rue Unique")
+        Using ui As New UiScript()
+            ui.OnForm(Of frmMergeFidel)(Sub(f)
+                                            UiScript.Type(f, "tbFilter", "SEUL")
+                                            UiScript.Click(f, "btFilter")
+                                            PickRow(f, "fgFidel", id)
+                                            PickRow(f, "fgFidel2", id)
+                                            f.BeginInvoke(New MethodInvoker(Sub() UiScript.Click(f, "btClose")))
+                                            UiScript.Click(f, "btMerge")
+                                        End Sub) _
+              .OnMessage(DialogResult.OK)
+            Using frm As New frmMergeFidel
+                frm.ShowDialog()
+            End Using
+            Assert.Contains("deux clients différents", ui.Messages.Single())
+        End Using
+        Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM CarteFidel WHERE id = " & id)))
+    End Sub
+
+    ' ---- vouchers imported from a CSV file (back office: Import bons d'achat)
+
+    Private Shared Function CsvFile(ParamArray lines() As String) As String
+        Dim file As String = Path.Combine(Path.GetTempPath(), "bons-" & Guid.NewGuid.ToString("N") & ".csv")
+        IO.File.WriteAllLines(file, lines)
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub VouchersImportedFromCsvAreStoredWithTheirCardAndCode()
+        Dim card As Integer = AddCard("GIRARD", "Léa", "4 rue Neuve")
+        ' code;card;label;amount;percent;expiry (yyyyMMdd);minimum purchase
+        Dim file As String = CsvFile("code;carte;libelle;montant;pourcentage;expiration;minimum",
+                                     "BA0001;" & card & ";Bon anniversaire;15;;20301231;50",
+                                     ";" & card & ";Remise fidélité;;20;;0")
+        Dim importRes As String = cBonAchatMgr.Import(file, True)
+        Assert.Null(importRes)
+
+        Dim rows = TestDb.Sql("SELECT COUNT(*) FROM BonAchat WHERE idFidelite = " & card)
+        Assert.Equal(2, CInt(rows))
+        Assert.Equal(15D, CDec(TestDb.Sql("SELECT montant FROM BonAchat WHERE codeBon = 'BA0001'")))
+        Assert.Equal(50D, CDec(TestDb.Sql("SELECT montantMin FROM BonAchat WHERE codeBon = 'BA0001'")))
+        Assert.Equal(New Date(2030, 12, 31), CDate(TestDb.Sql("SELECT dateExpiration FROM BonAchat WHERE codeBon = 'BA0001'")))
+        ' The percentage is stored as a fraction, and a voucher without a code gets one built from its id.
+        Assert.Equal(0.2D, CDec(TestDb.Sql("SELECT pourcent FROM BonAchat WHERE label = 'Remise fidélité'")))
+        Dim code As String = CStr(TestDb.Sql("SELECT codeBon FROM BonAchat WHERE label = 'Remise fidélité'"))
+        Assert.False(String.IsNullOrEmpty(code))
+        Assert.Equal(2, cBonAchatMgr.FidelBonsUtilisables(card).Count)
+        Assert.True(cBonAchatMgr.FidelHasBons(card))
+    End Sub
+
+    <Fact>
+    Public Sub ImportStopsAtTheFirstBadLineAndStoresNothing()
+        Dim before As Integer = CInt(TestDb.Sql("SELECT COUNT(*) FROM BonAchat"))
+        Dim res As String = cBonAchatMgr.Import(CsvFile("OK1;0;Bon;10;;;0", "KO;0;Bon;10;;"))
+        Assert.Contains("ligne 2", res)
+        Assert.Contains("6 éléments", res)
+
+        res = cBonAchatMgr.Import(CsvFile("NOAMOUNT;0;Bon;;;;0"))
+        Assert.Contains("montant ou un pourcentage", res)
+
+        Assert.Null(cBonAchatMgr.Import(CsvFile("DOUBLE;0;Bon;10;;;0")))
+        res = cBonAchatMgr.Import(CsvFile("DOUBLE;0;Bon;10;;;0"))
+        Assert.Contains("existe déjà avec le code DOUBLE", res)
+
+        Assert.Equal(before + 1, CInt(TestDb.Sql("SELECT COUNT(*) FROM BonAchat")))
+    End Sub
+
+    ' ---- SMS campaign (the SMS account code comes from the maker's server, out of reach)
+
+    <Fact>
+    Public Sub SmsCampaignStopsAtTheProgramsOwnAccountCheck()
+        Dim outbox As String = Path.Combine(Path.GetTempPath(), "fidele-outbox-" & Guid.NewGuid.ToString("N"))
+        Environment.SetEnvironmentVariable("ESENDEX_OUTBOX", outbox)
+        TestDb.Sql("INSERT INTO SMSModele (nom, contenu) VALUES ('Promo', 'Bonjour [Prenom], -10 % ce week-end')")
+        ' As the back office does at start-up: no company code, so no SMS account code.
+        Syvoza.slFidele.defs.gSMSCode = Syvoza.slBase.cSyvozaConnector.GetSMSCode()
+        Assert.Equal("", Syvoza.slFidele.defs.gSMSCode)
+
+        ' The campaign's template and send dialog: sending is not offered.
+        Dim sendEnabled As Boolean = True
+        Dim noAccountShown As Boolean = False
+        Using ui As New UiScript()
+            ui.OnForm(Of frmSMSModelList)(Sub(f)
+                                              sendEnabled = UiScript.Ctl(Of Button)(f, "btSend").Enabled
+                                              noAccountShown = UiScript.Ctl(Of Label)(f, "lblNoAccount").Visible
+                                              UiScript.Click(f, "btCancel")
+                                          End Sub)
+            Using frm As New frmSMSModelList
+                Assert.Equal(DialogResult.Cancel, frm.ShowDialog(True))
+            End Using
+        End Using
+        Assert.False(sendEnabled)
+        Assert.True(noAccountShown)
+
+        ' A single SMS is refused the same way, and nothing reaches the outbox.
+        Assert.Equal("Code SMS vide. Contactez Syvoza", cSMS.SendSMS("0611223344", "test"))
+        Assert.False(Directory.Exists(outbox))
+        Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM SMSBatch")))
+    End Sub
+
+    ' ---- mobile numbers clean-up (back office: Normaliser les mobiles)
+
+    <Fact>
+    Public Sub NormalizeMobileFillsTheNormalFormOfCardsCreatedSinceTheDate()
+        Dim oldCard As Integer = AddCard("ANCIEN", "Max", "7 rue Vieille", "06.12.34.56.78")
+        TestDb.Sql("UPDATE CarteFidel SET dateCreation = '2001-01-01' WHERE id = " & oldCard)
+        Dim newCard As Integer = AddCard("NOUVEAU", "Zoé", "7 rue Neuve", "06 12 34 56 79")
+        Assert.Null(cFidelMgr.NormalizeMobile(New Date(2020, 1, 1)))
+        Assert.Equal("0612345679", TestDb.Sql("SELECT mobileNorm FROM CarteFidel WHERE id = " & newCard))
+        Assert.Equal(DBNull.Value, TestDb.Sql("SELECT mobileNorm FROM CarteFidel WHERE id = " & oldCard))
+    End Sub
+
+    ' ---- loyalty-formula editor (Admin options, till options)
+
+    <Fact>
+    Public Sub FormulaEditorGivesBackTheFormulaItWasGiven()
+        Using uc As New ucFormuleFidel
+            uc.Initialize("4|500|12|20|30")
+            Dim formula As String = uc.GetFormule()
+            Assert.StartsWith("4|", formula)
+            Assert.Equal(Syvoza.slFidele.utils.GetModeFidel(formula), Syvoza.slFidele.defs.modeFidelEnum.bonAchatCA)
+            uc.Initialize("1|3|1|0,1")
+            Assert.Equal(Syvoza.slFidele.defs.modeFidelEnum.immediatArticle, Syvoza.slFidele.utils.GetModeFidel(uc.GetFormule()))
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,213 @@
+Imports C1.Win.C1FlexGrid
+Imports Syvoza.slStock
+Imports Syvoza.slStVt
+
+''' <summary>
+''' The stock jobs of the back office, each opened as its ribbon command opens it (Detail.MDI.vb,
+''' frmDetail.5.vb) and driven as a user would: the stock search, an inventory prepared, counted,
+''' compared and applied to the stock, and the messages between workstations.
+''' </summary>
+Public Class StockTests
+
+    Public Sub New()
+        TestDb.StartBackOffice()
+    End Sub
+
+    ''' <summary>A model of a new supplier with one article per given stock: {stock in A, stock in B}.</summary>
+    Private Shared Function AddModel(name As String, ParamArray stocks()() As Decimal) As List(Of Long)
+        Dim fourn As Integer = TestDb.AddFournMag("FOURN " & name, 1)
+        Dim idCat As Integer = CInt(TestDb.Sql("INSERT INTO Categorie (nom) VALUES ('CAT " & name & "'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim idSCat As Integer = CInt(TestDb.Sql("INSERT INTO SousCategorie (nom, idCat) VALUES ('SCAT " & name & "', " & idCat & "); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim idCoul As Integer = CInt(TestDb.Sql("INSERT INTO couleur (nom) VALUES ('NOIR'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim idMod As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Model (nom, idSCat, idFourn, visible) VALUES ('{0}', {1}, {2}, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", name, idSCat, fourn)))
+        Dim ids As New List(Of Long)
+        For Each s In stocks
+            Dim idTail As Integer = CInt(TestDb.Sql("INSERT INTO Taille (nom) VALUES ('T" & (ids.Count + 1) & "'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+            Dim idArt As Long = CLng(TestDb.Sql(String.Format("INSERT INTO Article (idMod, idCoul, idTail, visible) VALUES ({0}, {1}, {2}, 1); SELECT CAST(SCOPE_IDENTITY() AS bigint)", idMod, idCoul, idTail)))
+            TestDb.Sql(String.Format("INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente) VALUES ({0}, {1}, {2}, 10, 25)", idArt, TestDb.ShopA, s(0).ToString(Globalization.CultureInfo.InvariantCulture)))
+            TestDb.Sql(String.Format("INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente) VALUES ({0}, {1}, {2}, 10, 25)", idArt, TestDb.ShopB, s(1).ToString(Globalization.CultureInfo.InvariantCulture)))
+            ids.Add(idArt)
+        Next
+        Return ids
+    End Function
+
+    Private Shared Function Stock(idArt As Long, idMag As Integer) As Decimal
+        Return CDec(TestDb.Sql(String.Format("SELECT quantite FROM StockMag WHERE idArt = {0} AND idMag = {1}", idArt, idMag)))
+    End Function
+
+    ''' <summary>
+    ''' Runs the back office's article stock search (cmd_StockConsultDetail) without totals and
+    ''' returns, for the articles of the model, the stock column of each row.
+    ''' </summary>
+    Private Shared Function SearchArticles(modelName As String) As Dictionary(Of Long, Decimal)
+        Dim found As New Dictionary(Of Long, Decimal)
+        Using ui As New UiScript
+            ui.OnForm(Of frmArticleRecherche)(
+                Sub(f)
+                    UiScript.Ctl(Of ComboBox)(f, "cbCumul").SelectedValue = 2 ' per article
+                    UiScript.Click(f, "btSearch")
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgResult")
+                    For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+                        If Not fg.Rows(r).IsNode AndAlso CStr(fg(r, 7)) = modelName Then found(CLng(fg(r, 1))) = CDec(fg(r, 15))
+                    Next
+                    f.Close()
+                End Sub)
+            Using frm As New frmArticleRecherche
+                frm.ShowDialog()
+            End Using
+        End Using
+        Return found
+    End Function
+
+    <Fact>
+    Public Sub StockSearchListsTheArticlesWithTheStockOfTheSelectedShops()
+        Dim ids = AddModel("PULL", {5D, 3D}, {0D, 2D})
+
+        Dim all = SearchArticles("PULL")
+        Assert.Equal(8D, all(ids(0)))
+        Assert.Equal(2D, all(ids(1)))
+
+        ' One shop: its own stock, and the article it has none of is left out.
+        Syvoza.slCommun.defs.gMagSelector.MonoSelection = TestDb.ShopA
+        Dim shopA = SearchArticles("PULL")
+        Assert.Equal(5D, shopA(ids(0)))
+        Assert.False(shopA.ContainsKey(ids(1)))
+    End Sub
+
+    <Fact>
+    Public Sub HiddenArticlesAreLeftOutOfTheStockSearch()
+        Dim ids = AddModel("VESTE", {1D, 1D}, {4D, 0D})
+        TestDb.Sql("UPDATE Article SET visible = 0 WHERE id = " & ids(1))
+
+        Dim all = SearchArticles("VESTE")
+        Assert.True(all.ContainsKey(ids(0)))
+        Assert.False(all.ContainsKey(ids(1)))
+    End Sub
+
+    ''' <summary>Picks a shop in the single shop list the inventory screens open.</summary>
+    Private Shared Sub PickShop(ui As UiScript, idMag As Integer)
+        ui.OnForm(Of Syvoza.slCommun.frmMagList)(
+            Sub(f)
+                Dim list As Object = UiScript.Ctl(Of Control)(f, "cbList")
+                list.SelectedValue = idMag
+                UiScript.Click(f, "btOK")
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub InventoryIsPreparedCountedComparedAndAppliedToTheStock()
+        Dim ids = AddModel("JEAN", {10D, 0D}, {4D, 0D})
+        Syvoza.slCommun.defs.gMagSelector.MonoSelection = TestDb.ShopA
+
+        ' Preparation (cmd_StockInventPrepare): current stock of the selected shop.
+        Using ui As New UiScript
+            ui.OnForm(Of frmPrepareInvent)(
+                Sub(f)
+                    UiScript.Ctl(Of RadioButton)(f, "rbStockActuel").Checked = True
+                    UiScript.Click(f, "btOK")
+                End Sub) _
+              .OnMessage(DialogResult.Yes) _
+              .OnMessage(DialogResult.OK)
+            Using frm As New frmPrepareInvent
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal(10D, CDec(TestDb.Sql(String.Format("SELECT stoTheo FROM InventStock WHERE idMag = {0} AND idArt = {1}", TestDb.ShopA, ids(0)))))
+
+        ' Count (cmd_StockInventSaisie): the first article scanned 7 times over two lines, the
+        ' second one counted 4, then saved.
+        Using ui As New UiScript
+            ui.OnForm(Of frmInventType)(Sub(f) UiScript.Click(f, "btOK"))
+            PickShop(ui, TestDb.ShopA)
+            ui.OnForm(Of frmInvent)(
+                Sub(f)
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgSaisie")
+                    For Each line In {Tuple.Create(ids(0), 5D), Tuple.Create(ids(0), 2D), Tuple.Create(ids(1), 4D)}
+                        Dim r As Integer = fg.Rows.Count - 1
+                        fg.StartEditing(r, 0)
+                        fg.Editor.Text = CStr(line.Item1)
+                        fg.FinishEditing(False)
+                        fg.StartEditing(r, 1)
+                        fg.Editor.Text = CStr(line.Item2)
+                        fg.FinishEditing(False)
+                    Next
+                    UiScript.Click(f, "btOK")
+                End Sub)
+            Using frm As New frmInvent
+                frm.ShowDialog(True, False)
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal(7D, CDec(TestDb.Sql(String.Format("SELECT stoInv FROM InventStock WHERE idMag = {0} AND idArt = {1}", TestDb.ShopA, ids(0)))))
+
+        ' Comparison (cmd_StockInventCompare): the gaps, then the stock update.
+        Dim gaps As New Dictionary(Of Long, Decimal)
+        Using ui As New UiScript
+            ui.OnForm(Of frmInventType)(Sub(f) UiScript.Click(f, "btOK"))
+            PickShop(ui, TestDb.ShopA)
+            ui.OnForm(Of frmInventComp)(
+                Sub(f)
+                    UiScript.Click(f, "btSearch")
+                    UiScript.Click(f, "btUpdateStock")
+                End Sub) _
+              .OnMessage(DialogResult.OK) _
+              .OnMessage(DialogResult.No) _
+              .OnForm(Of frmInventComp)(Sub(f) f.Close())
+            Using frm As New frmInvent
+                frm.ShowDialog(False, False)
+            End Using
+        End Using
+
+        Assert.Equal(7D, Stock(ids(0), TestDb.ShopA))
+        Assert.Equal(4D, Stock(ids(1), TestDb.ShopA))
+        Assert.Equal(3D, CDec(TestDb.Sql("SELECT d.ecart FROM InventLogDetail d INNER JOIN InventLog l ON l.id = d.idLog WHERE d.idArt = " & ids(0))))
+    End Sub
+
+    <Fact>
+    Public Sub MessageSentFromOneWorkstationShowsInTheOthersInbox()
+        Dim till As Integer = CInt(TestDb.Sql("INSERT INTO Poste (description) VALUES ('Caisse 2'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+
+        ' From the back office's inbox (frmDetail.OpenMessages): a new message to the other
+        ' workstation.
+        Using ui As New UiScript
+            ui.OnForm(Of frmMessage)(Sub(f) UiScript.Click(f, "btNew")) _
+              .OnForm(Of Syvoza.slCommun.frmMessageCreate)(
+                Sub(f)
+                    UiScript.Type(f, "tbTitle", "Inventaire")
+                    UiScript.Type(f, "tbMessage", "Compter le rayon jeans")
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgPostes")
+                    For r As Integer = 1 To fg.Rows.Count - 1
+                        If CInt(fg(r, "id")) = till Then fg(r, "sel") = True
+                    Next
+                    UiScript.Click(f, "btSend")
+                End Sub) _
+              .OnMessage(DialogResult.No) _
+              .OnForm(Of frmMessage)(Sub(f) f.Close())
+            Using frm As New frmMessage
+                frm.ShowDialog()
+            End Using
+        End Using
+
+        ' The other workstation's inbox lists it, unread.
+        Syvoza.slBase.defs.MyPoste = New Syvoza.slCommun.cPoste(till)
+        Dim titles As New List(Of String)
+        Using ui As New UiScript
+            ui.OnForm(Of frmMessage)(
+                Sub(f)
+                    UiScript.Click(f, "btSearch")
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgResult")
+                    For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+                        titles.Add(CStr(fg(r, 8)))
+                    Next
+                    f.Close()
+                End Sub)
+            Using frm As New frmMessage
+                frm.ShowDialog()
+            End Using
+        End Using
+        Assert.Contains("Inventaire", titles)
+        Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM Message WHERE lu = 0 AND idPosteDest = " & till)))
+    End Sub
+
+End Class

@@ -63,7 +63,7 @@ Public Module Import
     Dim lFileLen As Long
     Dim st As String
 
-    ' A name without a backslash is taken relative to ImpObj.defs.rootDir.
+    ' A name without a backslash is taken relative to defs.rootDir.
     If aFileName.IndexOf("\"c) = -1 Then
       st = ImpObj.defs.rootDir & "\" & aFileName
     Else

@@ -478,6 +478,25 @@ Public Enum TypeBon
     BON_DE_RETOUR_CLIENT = RetourClient
     BON_DE_RETROCESSION = Retro
     BON_DE_SORTIE_DE_STOCK = SortieStock
+    ' Names the ribbons of Detail and Caisse pass to the slBons entry screens.
+    bcFournisseur = Commande
+    BonDeCommande = Commande
+    blFournisseurFromLivraison = Livraison
+    BonDeLivraison = Livraison
+    rtFournisseur = Retour
+    BonDeRetour = Retour
+    rtFournisseurFromBcI = CommandeRetro
+    SaisieRetro = CommandeRetro
+    rtInterne = Retro
+    Reprise = Retro
+    creation = CreationStock
+    sortie = SortieStock
+    facFournisseurSANSBL = Facture
+    avfFournisseur = Avoir
+    bcClient = CommandeClient
+    blClient = LivraisonClient
+    rtClient = RetourClient
+    factClientModele = FactureClient
 End Enum
 
 
@@ -506,6 +525,13 @@ Public Enum TypeBonLivraison
     BON_DE_RETOUR_CLIENT = RetourClient
     BON_DE_RETROCESSION = Retrocession
     BON_DE_SORTIE_DE_STOCK = SortieStock
+    ' Names the ribbons pass to the slBons and dtBons2 searches.
+    BLsortant = Livraison
+    BRentrant = Retour
+    BLInterne = Retrocession
+    BLRetour = Retrocession
+    blClient = LivraisonClient
+    rtClient = RetourClient
 End Enum
 
 Public Enum TypeFact

@@ -1,6 +1,6 @@
 Partial Class cBaseImportCat
 
-    Protected WithEvents DSImportCat2 As C1.Data.C1DataSet
+    Protected WithEvents DSImportCat2 As cImportCatDataSet
     ''' <summary>Categories, by their position in categ.dat.</summary>
     Protected WithEvents dvImportCat As C1.Data.C1DataView
     ''' <summary>Sub-categories, by position and category.</summary>
@@ -23,7 +23,7 @@ Partial Class cBaseImportCat
     Protected WithEvents dvGriTail As C1.Data.C1DataView
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Me.DSImportCat2 = New C1.Data.C1DataSet
+        Me.DSImportCat2 = New cImportCatDataSet
         Me.dvImportCat = New C1.Data.C1DataView
         Me.dvImportSCat = New C1.Data.C1DataView
         Me.dvImportGam = New C1.Data.C1DataView

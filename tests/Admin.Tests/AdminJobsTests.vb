@@ -39,4 +39,36 @@ Public Class AdminJobsTests
 
         Assert.Equal("Boutique Test", Syvoza.slCommun.cMiscOpt.GetOption(Syvoza.slCommun.cMiscOpt.MiscOpt.miscStr1))
     End Sub
+    <Fact>
+    Public Sub UpdateDatabase_AtVersion533_HasNothingToDo()
+        EnsureSharedDatabase()
+        Using frm As New Syvoza.Admin.frmDBUpdate
+            Dim steps As String = Nothing
+            Dim canUpdate As Boolean = True
+            RunModal(frm, Function() frm.ShowDialog(),
+                     Sub()
+                         steps = frm.Controls.Find("lblSteps", True)(0).Text
+                         canUpdate = frm.Controls.Find("btUpdate", True)(0).Enabled
+                     End Sub)
+            Assert.StartsWith("Aucune mise à jour", steps)
+            Assert.False(canUpdate)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AccessRights_Saved_AreStoredPerLevel()
+        EnsureSharedDatabase()
+        Using frm As New Syvoza.Admin.frmAccess
+            RunModal(frm, Function() frm.ShowDialog(),
+                     Sub()
+                         frm.Controls.Find("tbPass2", True)(0).Text = "mag2"
+                         frm.Controls.Find("tbPass3", True)(0).Text = "mag3"
+                         frm.Controls.Find("tbPass4", True)(0).Text = "mag4"
+                         CallPrivate(frm, "SaveData")
+                     End Sub)
+        End Using
+
+        Assert.Equal("mag3", CStr(Scalar("SELECT [password] FROM Access WHERE [level] = 3")))
+        Assert.Equal("Admin", CStr(Scalar("SELECT [password] FROM Access WHERE [level] = 1")))
+    End Sub
 End Class

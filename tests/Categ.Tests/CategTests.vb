@@ -166,13 +166,6 @@ Public Class CategTests
                                        UiScript.Click(f, "btAddFourn")
                                        TypeIn(f, "tbVille", "LYON")
                                        TypeIn(f, "tbResponsable", "M. MARTIN")
-                                       Dim tb = UiScript.Ctl(Of TextBox)(f, "tbVille")
-                                       Dim cm = f.BindingContext(UiScript.Ctl(Of ListBox)(f, "lstFourn").DataSource)
-                                       IO.File.WriteAllText("/tmp/dbg.txt", String.Format("isb={0} bc={1} h={2} vis={3} cur={4} bm={5} en={6} ds={7}", tb.DataBindings(0).IsBinding, tb.BindingContext Is Nothing, tb.IsHandleCreated, tb.Visible, CType(cm.Current, DataRowView)("ville"), If(tb.DataBindings(0).BindingManagerBase Is Nothing, "null", tb.DataBindings(0).BindingManagerBase.GetType().Name & tb.DataBindings(0).BindingManagerBase.Count & "/" & tb.DataBindings(0).BindingManagerBase.Position & "/" & cm.Count & "/" & cm.Position), tb.Enabled, tb.DataBindings(0).DataSource.GetType().Name) & " chain=" & String.Join("/", (Function() As List(Of String)
-    Dim l As New List(Of String) : Dim p As Control = tb
-    While p IsNot Nothing : l.Add(p.GetType().Name & ":" & (p.BindingContext Is f.BindingContext).ToString()) : p = p.Parent : End While
-    Return l
-End Function)()))
                                        UiScript.Click(f, "btOK")
                                    End Sub)
             Answer(ui, "TISSUS DU RHONE")
@@ -210,7 +203,9 @@ End Function)()))
     Public Sub ClientCreatedInTheClientFileIsSavedWithItsClientColumns()
         Using ui As New UiScript()
             ui.OnForm(Of FrmClient)(Sub(f)
+                                        IO.File.WriteAllText("/tmp/dbg2.txt", "A")
                                         UiScript.Click(f, "btAddClient")
+                                        IO.File.AppendAllText("/tmp/dbg2.txt", "B")
                                         TypeIn(f, "tbVille", "RENNES")
                                         TypeIn(f, "tbDevise", "EUR")
                                         TypeIn(f, "tbLivrVille", "NANTES")

@@ -62,6 +62,8 @@ Public Class ImportTests
         Assert.Equal("36;38;40;L;M;S;TU;XL", SqlList("SELECT nom FROM Taille ORDER BY nom"))
         Assert.Equal("NOIR;ROUGE;BLEU", SqlList("SELECT c.nom FROM gam_coul g INNER JOIN Gamme ga ON ga.id = g.idGam INNER JOIN couleur c ON c.id = g.idCoul WHERE ga.nom = 'ga_ROBES' ORDER BY c.id"))
         Assert.Equal("S;M;L;XL", SqlList("SELECT t.nom FROM Gri_Tail g INNER JOIN Grille gr ON gr.id = g.idGri INNER JOIN Taille t ON t.id = g.idTail WHERE gr.nom = 'gr_PANTALONS' ORDER BY g.rang"))
+        Assert.Equal("ga_ROBES", SqlList("SELECT g.nom FROM Cat_Gam c INNER JOIN Gamme g ON g.id = c.idGam WHERE c.idCat = " & robes))
+        Assert.Equal("gr_ROBES", SqlList("SELECT g.nom FROM Cat_Gri c INNER JOIN Grille g ON g.id = c.idGri WHERE c.idCat = " & robes))
         Assert.Equal("NOIR;ROUGE;BLEU", SqlList("SELECT c.nom FROM ImportCoul i INNER JOIN couleur c ON c.id = i.id WHERE i.idCat = " & robes & " ORDER BY i.pos"))
     End Sub
 

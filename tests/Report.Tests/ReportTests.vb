@@ -51,6 +51,8 @@ Public Class ReportTests
         AddSale(TestDb.ShopB, pull, "20260310 16:00", 1, 24)
         AddSale(TestDb.ShopA, veste, "20260305 11:00", 1, 100) ' another category
         AddSale(TestDb.ShopB, pull, "20260220 11:00", 5, 30)   ' before the period
+        ' No printer here: the workstation's option sends prints to the preview, which enables Print.
+        Syvoza.slBase.defs.MyPoste.DispPrintPrev = True
         Dim pdf As String = Path.Combine(Path.GetTempPath(), "report-" & Guid.NewGuid.ToString("N") & ".pdf")
 
         Dim found As Dictionary(Of String, Double()) = Nothing
@@ -58,7 +60,7 @@ Public Class ReportTests
         Using ui As New UiScript
             ui.OnForm(Of frmRepartStat)(
                 Sub(f)
-                    UiScript.Ctl(Of ComboBox)(f, "cbEtat").SelectedValue = 12 ' Magasin/Catégorie
+                    UiScript.Ctl(Of ComboBox)(f, "cbEtat").SelectedValue = 11 ' Magasin/Catégorie
                     UiScript.Ctl(Of ComboBox)(f, "cbCategorie").SelectedValue = pull(0)
                     UiScript.Ctl(Of ucDateRange)(f, "ucDRPeriode").InitValues(#3/1/2026#, #3/31/2026#)
                     UiScript.Click(f, "btSearch")

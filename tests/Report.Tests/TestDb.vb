@@ -91,12 +91,14 @@ Public Module TestDb
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
         ' frmDetail loads the access rights at start, then the user logs in with the password of
         ' a level (none is set in a new database).
-        If Syvoza.slBase.defs.gAccessRights.PassTable.Count = 0 Then Syvoza.slCommun.Utils.LoadAccessRights()
+        If Not Syvoza.slBase.defs.gAccessRights.RightsTable.ContainsKey(Syvoza.slBase.AccessLevel.Magasin) Then Syvoza.slCommun.Utils.LoadAccessRights()
         Assert.True(Syvoza.slBase.defs.gAccessRights.ChangeLevel(""))
         If ShopA = 0 Then
             ShopA = AddFournMag("MAGASIN A", 2)
             ShopB = AddFournMag("MAGASIN B", 2)
             PosteDetail = CInt(Sql("INSERT INTO Poste (description) VALUES ('Détail'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+            ' Admin's set-up of the stores a workstation sees: a back-office post sees them all.
+            Sql("EXEC dbo.InitMagView")
             Syvoza.slCommun.defs.gGlobalOptions = New Syvoza.slCommun.cGlobalOptions()
             Syvoza.slCommun.defs.gAdminOptMgr = New Syvoza.slCommun.cDetailAdminOptMgr(PosteDetail)
             Syvoza.slCommun.defs.gPrixReventeMgr = New Syvoza.slCommun.cPrixReventeMgr()

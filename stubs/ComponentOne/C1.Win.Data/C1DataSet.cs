@@ -171,6 +171,31 @@ namespace C1.Data
         private void TablesChanged()
         {
             foreach (var v in views.ToArray()) v.TableSchemaChanged();
+            BindIdleControls();
+        }
+
+        /// <summary>
+        /// Mono binds a control only when its binding context arrives after the binding was added; a
+        /// control placed on a tab page before its tab control joins the form keeps an idle binding. Each
+        /// idle binding to one of this set's views, under BindingContextCtrl, is added again once the
+        /// views have their fields.
+        /// </summary>
+        private void BindIdleControls()
+        {
+            if (BindingContextCtrl == null) return;
+            var stack = new Stack<Control>();
+            stack.Push(BindingContextCtrl);
+            while (stack.Count > 0)
+            {
+                Control c = stack.Pop();
+                foreach (Control child in c.Controls) stack.Push(child);
+                if (c.DataBindings.Count == 0 || c.BindingContext == null) continue;
+                foreach (Binding b in c.DataBindings.Cast<Binding>().Where(x => !x.IsBinding && x.BindingManagerBase == null && x.DataSource is C1DataView v && views.Contains(v)).ToList())
+                {
+                    try { c.DataBindings.Remove(b); c.DataBindings.Add(b); }
+                    catch (ArgumentException) { /* a field the view lacks: left unbound, as before */ }
+                }
+            }
         }
 
         #region Fill

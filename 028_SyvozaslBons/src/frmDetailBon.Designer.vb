@@ -1,0 +1,129 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmDetailBon
+    Inherits Syvoza.slBaseGrid.frmBaseGrid
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmDetailBon))
+        Me.DSBon = New C1.Data.C1DataSet()
+        Me.dvBon = New C1.Data.C1DataView()
+        Me.gbInfo = New System.Windows.Forms.GroupBox()
+        Me.lblTNum = New System.Windows.Forms.Label()
+        Me.tbNum = New C1.Win.C1Input.C1TextBox()
+        Me.lblNum = New System.Windows.Forms.Label()
+        Me.lblTDate = New System.Windows.Forms.Label()
+        Me.lblDate = New C1.Win.C1Input.C1Label()
+        Me.dtpDate = New C1.Win.C1Input.C1DateEdit()
+        Me.lblTSource = New System.Windows.Forms.Label()
+        Me.lblSource = New C1.Win.C1Input.C1Label()
+        Me.lblTDest = New System.Windows.Forms.Label()
+        Me.lblDest = New C1.Win.C1Input.C1Label()
+        Me.lblTObs = New System.Windows.Forms.Label()
+        Me.tbObs = New System.Windows.Forms.TextBox()
+        Me.pbColis = New System.Windows.Forms.PictureBox()
+        Me.chkShowCoul = New System.Windows.Forms.CheckBox()
+        Me.chkPrint = New System.Windows.Forms.CheckBox()
+        Me.btPrintEtiq = New System.Windows.Forms.Button()
+        Me.btOK = New System.Windows.Forms.Button()
+        CType(Me.DSBon, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.dvBon, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.gbInfo.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'DSBon
+        '
+        Me.DSBon.DataLibrary = "slDataLibrary"
+        Me.DSBon.DataSetDef = "DSBon"
+        Me.DSBon.Name = "DSBon"
+        Me.DSBon.SchemaClassName = "Syvoza.slDataLibrary.DataClass"
+        '
+        'dvBon
+        '
+        Me.dvBon.DataSet = Me.DSBon
+        Me.dvBon.TableViewName = "DetailBL"
+        '
+        'gbInfo
+        '
+        Me.gbInfo.Controls.Add(Me.lblTNum)
+        Me.gbInfo.Controls.Add(Me.tbNum)
+        Me.gbInfo.Controls.Add(Me.lblNum)
+        Me.gbInfo.Controls.Add(Me.lblTDate)
+        Me.gbInfo.Controls.Add(Me.lblDate)
+        Me.gbInfo.Controls.Add(Me.dtpDate)
+        Me.gbInfo.Controls.Add(Me.lblTSource)
+        Me.gbInfo.Controls.Add(Me.lblSource)
+        Me.gbInfo.Controls.Add(Me.lblTDest)
+        Me.gbInfo.Controls.Add(Me.lblDest)
+        Me.gbInfo.Controls.Add(Me.lblTObs)
+        Me.gbInfo.Controls.Add(Me.tbObs)
+        resources.ApplyResources(Me.gbInfo, "gbInfo")
+        resources.ApplyResources(Me.lblTNum, "lblTNum")
+        resources.ApplyResources(Me.tbNum, "tbNum")
+        resources.ApplyResources(Me.lblNum, "lblNum")
+        resources.ApplyResources(Me.lblTDate, "lblTDate")
+        resources.ApplyResources(Me.lblDate, "lblDate")
+        resources.ApplyResources(Me.dtpDate, "dtpDate")
+        resources.ApplyResources(Me.lblTSource, "lblTSource")
+        resources.ApplyResources(Me.lblSource, "lblSource")
+        resources.ApplyResources(Me.lblTDest, "lblTDest")
+        resources.ApplyResources(Me.lblDest, "lblDest")
+        resources.ApplyResources(Me.lblTObs, "lblTObs")
+        resources.ApplyResources(Me.tbObs, "tbObs")
+        resources.ApplyResources(Me.pbColis, "pbColis")
+        resources.ApplyResources(Me.chkShowCoul, "chkShowCoul")
+        resources.ApplyResources(Me.chkPrint, "chkPrint")
+        resources.ApplyResources(Me.btPrintEtiq, "btPrintEtiq")
+        resources.ApplyResources(Me.btOK, "btOK")
+        Me.btOK.DialogResult = System.Windows.Forms.DialogResult.None
+        '
+        'frmDetailBon
+        '
+        Me.Controls.Add(Me.gbInfo)
+        Me.Controls.Add(Me.pbColis)
+        Me.Controls.Add(Me.chkShowCoul)
+        Me.Controls.Add(Me.chkPrint)
+        Me.Controls.Add(Me.btPrintEtiq)
+        Me.Controls.Add(Me.btOK)
+        resources.ApplyResources(Me, "$this")
+        Me.Name = "frmDetailBon"
+        CType(Me.DSBon, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.dvBon, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.gbInfo.ResumeLayout(False)
+        Me.gbInfo.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+
+    Protected Friend WithEvents DSBon As C1.Data.C1DataSet
+    Protected Friend WithEvents dvBon As C1.Data.C1DataView
+    Protected Friend WithEvents gbInfo As System.Windows.Forms.GroupBox
+    Protected Friend WithEvents lblTNum As System.Windows.Forms.Label
+    Protected Friend WithEvents tbNum As C1.Win.C1Input.C1TextBox
+    Protected Friend WithEvents lblNum As System.Windows.Forms.Label
+    Protected Friend WithEvents lblTDate As System.Windows.Forms.Label
+    Protected Friend WithEvents lblDate As C1.Win.C1Input.C1Label
+    Protected Friend WithEvents dtpDate As C1.Win.C1Input.C1DateEdit
+    Protected Friend WithEvents lblTSource As System.Windows.Forms.Label
+    Protected Friend WithEvents lblSource As C1.Win.C1Input.C1Label
+    Protected Friend WithEvents lblTDest As System.Windows.Forms.Label
+    Protected Friend WithEvents lblDest As C1.Win.C1Input.C1Label
+    Protected Friend WithEvents lblTObs As System.Windows.Forms.Label
+    Protected Friend WithEvents tbObs As System.Windows.Forms.TextBox
+    Protected Friend WithEvents pbColis As System.Windows.Forms.PictureBox
+    Protected Friend WithEvents chkShowCoul As System.Windows.Forms.CheckBox
+    Protected Friend WithEvents chkPrint As System.Windows.Forms.CheckBox
+    Protected Friend WithEvents btPrintEtiq As System.Windows.Forms.Button
+    Protected Friend WithEvents btOK As System.Windows.Forms.Button
+End Class

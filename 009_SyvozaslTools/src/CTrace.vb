@@ -185,9 +185,9 @@ Public Class CTrace
 
     ' ----------------------------------------------------
     Public Overrides Sub TraceTime(Optional ByVal msg As String = " :")
-        If TraceTimer Then
-            ' Peek reads the innermost open entry time and leaves it for the exit; it throws if
-            ' none was pushed.
+        If TraceTimer AndAlso traceFlow.Enabled Then
+            ' Peek reads the innermost open entry time and leaves it for the exit; entry times are
+            ' pushed only while the flow is traced.
             Trace.WriteLineIf((traceLevel.Level >= System.Diagnostics.TraceLevel.Info), msg & " " & Now.Subtract(CDate(dateStack.Peek())).ToString)
             Trace.Flush()
         End If

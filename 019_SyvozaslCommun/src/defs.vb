@@ -36,6 +36,9 @@ Public Module defs
         aggregat2 = STAT_VENTE
         Achats = STAT_ACHAT
         Ventes = STAT_VENTE
+        ' Statistics screens comparing a period with the year before.
+        ComparaisonAchats = 5
+        ComparaisonCa = 6
     End Enum
 
     Public ReadOnly listUnitesVente() As ListItem = New ListItem() _

@@ -425,6 +425,7 @@ CREATE TABLE dbo.[LivraisonRetour] (
     totAtypique Decimal(19,2) NULL,
     tempo Bit NOT NULL DEFAULT 0,
     etatChange TinyInt NULL,
+    idZoneTransport Int NULL,
     CONSTRAINT PK_LivraisonRetour PRIMARY KEY (id)
 )
 GO
@@ -912,6 +913,7 @@ CREATE TABLE dbo.TicketLigne (
     TVA Decimal(19,2) NOT NULL DEFAULT 0,
     pAchat Decimal(19,2) NOT NULL DEFAULT 0,
     idAncienArticle Int NULL,
+    typeSpecial Int NOT NULL DEFAULT 0,
     CONSTRAINT PK_TicketLigne PRIMARY KEY (id)
 )
 GO
@@ -938,6 +940,7 @@ CREATE TABLE dbo.StatVente (
     quantite Decimal(19,2) NOT NULL DEFAULT 0,
     prixVente Decimal(19,2) NOT NULL DEFAULT 0,
     idVendeur Int NULL,
+    idBL Int NULL,
     CONSTRAINT PK_StatVente PRIMARY KEY (id)
 )
 GO
@@ -4352,4 +4355,835 @@ BEGIN
     SET NOCOUNT ON
     EXEC dbo.R_RepartCommande 3, 1, @user, @filtercrit, @datedebut, @datefin, @datelivcom, @aRecevoir, @idDepot, 0, @idCat, @idSCat
 END
+GO
+
+-- ==== stat (029 dtStat: statistics screens and fiscal closing) ====
+
+-- The fiscal closings of a store: the period, its till figures, the perpetual total of the store's
+-- closings and a fingerprint (SHA-256 written by ClotureMgr) chained to the store's previous one.
+CREATE TABLE dbo.ClotureFiscale (
+    id Int IDENTITY(1,1) NOT NULL,
+    idMag Int NOT NULL,
+    dateDebut SmallDateTime NOT NULL,
+    dateFin SmallDateTime NOT NULL,
+    dateCloture DateTime NOT NULL DEFAULT GETDATE(),
+    nbrCaisses Int NOT NULL DEFAULT 0,
+    nbrTickets Int NOT NULL DEFAULT 0,
+    montantTTC Decimal(19,2) NOT NULL DEFAULT 0,
+    montantTVA Decimal(19,2) NOT NULL DEFAULT 0,
+    cumulPerpetuel Decimal(19,2) NOT NULL DEFAULT 0,
+    empreinte NVarChar(256) NOT NULL DEFAULT '',
+    CONSTRAINT PK_ClotureFiscale PRIMARY KEY (id)
+)
+GO
+
+-- Statistics search: the purchase (1) or sales (2) lines of the user's selected stores grouped by
+-- model (1), supplier (2), category (3), sub-category (4), store (5) or reference (6); with
+-- @compare = 1 the same period of the year before beside it.
+CREATE PROCEDURE dbo.dtStat_Recherche
+    @user Int, @datedebut DateTime, @datefin DateTime, @typestat Int, @groupe Int = 1, @idFourn Int = 0, @compare Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @fin DateTime
+    DECLARE @debutN1 DateTime
+    DECLARE @finN1 DateTime
+    SET @fin = DATEADD(day, 1, @datefin)
+    SET @debutN1 = DATEADD(year, -1, @datedebut)
+    SET @finN1 = DATEADD(year, -1, @fin)
+    IF @compare = 0
+        SELECT x.libelle, SUM(x.quantite) AS quantite, SUM(x.montant) AS montant, SUM(x.pa) AS pa, SUM(x.pv) AS pv,
+               CASE WHEN SUM(x.pa) <> 0 THEN SUM(x.pv) / SUM(x.pa) ELSE 0 END AS coef
+        FROM (SELECT CASE @groupe WHEN 2 THEN f.raison_sociale WHEN 3 THEN c.nom WHEN 4 THEN sc.nom WHEN 5 THEN mg.raison_sociale
+                                  WHEN 6 THEN COALESCE(m.reference, '') ELSE m.nom END AS libelle,
+                     l.quantite, l.montant, l.pa, l.pv
+              FROM dbo.R_StatLigne l
+              INNER JOIN dbo.Model m ON m.id = l.idMod
+              LEFT JOIN dbo.FournMag f ON f.id = m.idFourn
+              LEFT JOIN dbo.SousCategorie sc ON sc.id = m.idSCat
+              LEFT JOIN dbo.Categorie c ON c.id = sc.idCat
+              LEFT JOIN dbo.FournMag mg ON mg.id = l.idMag
+              WHERE l.typeStat = @typestat AND l.[date] >= @datedebut AND l.[date] < @fin
+                AND l.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+                AND (@idFourn = 0 OR m.idFourn = @idFourn)) x
+        GROUP BY x.libelle
+        ORDER BY SUM(x.montant) DESC
+    ELSE
+        SELECT x.libelle, SUM(x.qN) AS quantite, SUM(x.mN) AS montant, SUM(x.qN1) AS quantiteN1, SUM(x.mN1) AS montantN1,
+               CASE WHEN SUM(x.mN1) <> 0 THEN (SUM(x.mN) - SUM(x.mN1)) / SUM(x.mN1) ELSE 0 END AS evolution
+        FROM (SELECT CASE @groupe WHEN 2 THEN f.raison_sociale WHEN 3 THEN c.nom WHEN 4 THEN sc.nom WHEN 5 THEN mg.raison_sociale
+                                  WHEN 6 THEN COALESCE(m.reference, '') ELSE m.nom END AS libelle,
+                     CASE WHEN l.[date] >= @datedebut THEN l.quantite ELSE 0 END AS qN,
+                     CASE WHEN l.[date] >= @datedebut THEN l.montant ELSE 0 END AS mN,
+                     CASE WHEN l.[date] < @finN1 THEN l.quantite ELSE 0 END AS qN1,
+                     CASE WHEN l.[date] < @finN1 THEN l.montant ELSE 0 END AS mN1
+              FROM dbo.R_StatLigne l
+              INNER JOIN dbo.Model m ON m.id = l.idMod
+              LEFT JOIN dbo.FournMag f ON f.id = m.idFourn
+              LEFT JOIN dbo.SousCategorie sc ON sc.id = m.idSCat
+              LEFT JOIN dbo.Categorie c ON c.id = sc.idCat
+              LEFT JOIN dbo.FournMag mg ON mg.id = l.idMag
+              WHERE l.typeStat = @typestat
+                AND ((l.[date] >= @datedebut AND l.[date] < @fin) OR (l.[date] >= @debutN1 AND l.[date] < @finN1))
+                AND l.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+                AND (@idFourn = 0 OR m.idFourn = @idFourn)) x
+        GROUP BY x.libelle
+        ORDER BY SUM(x.mN) DESC
+END
+GO
+
+-- Hit parade: the first @nombre models of the period by quantity (@tri 1) or amount (2); the rank
+-- column is numbered by the screen.
+CREATE PROCEDURE dbo.dtStat_HitParade
+    @user Int, @datedebut DateTime, @datefin DateTime, @typestat Int, @tri Int = 1, @nombre Int = 20
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT TOP (@nombre) 0 AS rang, m.nom, COALESCE(f.raison_sociale, '') AS fournisseur, SUM(l.quantite) AS quantite, SUM(l.montant) AS montant
+    FROM dbo.R_StatLigne l
+    INNER JOIN dbo.Model m ON m.id = l.idMod
+    LEFT JOIN dbo.FournMag f ON f.id = m.idFourn
+    WHERE l.typeStat = @typestat AND l.[date] >= @datedebut AND l.[date] < DATEADD(day, 1, @datefin)
+      AND l.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+    GROUP BY m.id, m.nom, f.raison_sociale
+    ORDER BY CASE WHEN @tri = 2 THEN SUM(l.montant) ELSE SUM(l.quantite) END DESC, m.nom
+END
+GO
+
+-- Month by month (yyyy-mm) purchases or sales of the period, for one supplier or all.
+CREATE PROCEDURE dbo.dtStat_Historique
+    @user Int, @datedebut DateTime, @datefin DateTime, @typestat Int, @idFourn Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT x.mois, SUM(x.quantite) AS quantite, SUM(x.montant) AS montant
+    FROM (SELECT CAST(YEAR(l.[date]) AS VarChar(4)) + '-' + RIGHT('0' + CAST(MONTH(l.[date]) AS VarChar(2)), 2) AS mois, l.quantite, l.montant
+          FROM dbo.R_StatLigne l
+          INNER JOIN dbo.Model m ON m.id = l.idMod
+          WHERE l.typeStat = @typestat AND l.[date] >= @datedebut AND l.[date] < DATEADD(day, 1, @datefin)
+            AND l.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+            AND (@idFourn = 0 OR m.idFourn = @idFourn)) x
+    GROUP BY x.mois
+    ORDER BY x.mois
+END
+GO
+
+-- Per model: stock of the selected stores, quantity they sold in the period, sell-through rate.
+CREATE PROCEDURE dbo.dtStat_StockStatV
+    @user Int, @datedebut DateTime, @datefin DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT m.nom, COALESCE(f.raison_sociale, '') AS fournisseur, COALESCE(s.stock, 0) AS stock, COALESCE(v.vendus, 0) AS vendus,
+           CASE WHEN COALESCE(s.stock, 0) + COALESCE(v.vendus, 0) <> 0
+                THEN COALESCE(v.vendus, 0) / (COALESCE(s.stock, 0) + COALESCE(v.vendus, 0)) ELSE 0 END AS taux
+    FROM dbo.Model m
+    LEFT JOIN dbo.FournMag f ON f.id = m.idFourn
+    LEFT JOIN (SELECT a.idMod, SUM(sm.quantite) AS stock FROM dbo.StockMag sm INNER JOIN dbo.Article a ON a.id = sm.idArt
+               WHERE sm.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user) GROUP BY a.idMod) s ON s.idMod = m.id
+    LEFT JOIN (SELECT sv.idMod, SUM(sv.quantite) AS vendus FROM dbo.StatVente sv
+               WHERE sv.[date] >= @datedebut AND sv.[date] < DATEADD(day, 1, @datefin)
+                 AND sv.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user) GROUP BY sv.idMod) v ON v.idMod = m.id
+    WHERE s.stock IS NOT NULL OR v.vendus IS NOT NULL
+    ORDER BY m.nom
+END
+GO
+
+-- Discounted till lines of the selected stores in the period per discount type (remise: the
+-- line's discount amount, pVente the unit price sold).
+CREATE PROCEDURE dbo.dtStat_Remises
+    @user Int, @datedebut DateTime, @datefin DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT x.nom, COUNT(*) AS lignes, SUM(x.quantite) AS quantite, SUM(x.vendu) AS vendu, SUM(x.remise) AS remise,
+           CASE WHEN SUM(x.vendu) + SUM(x.remise) <> 0 THEN SUM(x.remise) / (SUM(x.vendu) + SUM(x.remise)) ELSE 0 END AS pRemise
+    FROM (SELECT COALESCE(tr.nom, 'Sans type') AS nom, tl.quantite, tl.quantite * tl.pVente AS vendu, tl.remise
+          FROM dbo.TicketLigne tl
+          INNER JOIN dbo.Ticket t ON t.id = tl.idTicket
+          INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
+          LEFT JOIN dbo.TypeRemise tr ON tr.id = tl.idTypeRemise
+          WHERE tl.remise <> 0 AND t.heure >= @datedebut AND t.heure < DATEADD(day, 1, @datefin)
+            AND c.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)) x
+    GROUP BY x.nom
+    ORDER BY SUM(x.remise) DESC
+END
+GO
+
+-- Till lines of one kind of special article (TicketLigne.typeSpecial) in the period.
+CREATE PROCEDURE dbo.dtStat_ArticlesSpeciaux
+    @user Int, @datedebut DateTime, @datefin DateTime, @typeSpecial Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT t.heure, mg.raison_sociale, t.id, COALESCE(v.[nom], '') AS vendeur, tl.quantite, tl.quantite * tl.pVente AS montant
+    FROM dbo.TicketLigne tl
+    INNER JOIN dbo.Ticket t ON t.id = tl.idTicket
+    INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
+    INNER JOIN dbo.FournMag mg ON mg.id = c.idMag
+    LEFT JOIN dbo.Vendeur v ON v.id = t.idVendeur
+    WHERE tl.typeSpecial = @typeSpecial AND t.heure >= @datedebut AND t.heure < DATEADD(day, 1, @datefin)
+      AND c.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+    ORDER BY t.heure
+END
+GO
+
+-- Visits (tickets) of the selected stores in the period per ticket amount band (Bornes).
+CREATE PROCEDURE dbo.dtStat_PassageRepart
+    @user Int, @datedebut DateTime, @datefin DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @total Int
+    SELECT @total = COUNT(*) FROM dbo.Ticket t INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
+    WHERE t.heure >= @datedebut AND t.heure < DATEADD(day, 1, @datefin) AND c.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+    SELECT CAST(b.valeurMin AS VarChar(12)) + ' - ' + CAST(b.valeurMax AS VarChar(12)) AS tranche, COUNT(x.id) AS passages,
+           CASE WHEN @total <> 0 THEN COUNT(x.id) * 1.0 / @total ELSE 0 END AS part, COALESCE(SUM(x.montant), 0) AS ca,
+           CASE WHEN COUNT(x.id) <> 0 THEN SUM(x.montant) / COUNT(x.id) ELSE 0 END AS panier
+    FROM dbo.Bornes b
+    LEFT JOIN (SELECT t.id, t.montant FROM dbo.Ticket t INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
+               WHERE t.heure >= @datedebut AND t.heure < DATEADD(day, 1, @datefin)
+                 AND c.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)) x
+           ON x.montant >= b.valeurMin AND x.montant < b.valeurMax
+    GROUP BY b.id, b.valeurMin, b.valeurMax
+    ORDER BY b.id
+END
+GO
+
+-- Till turnover per store: visits, articles, turnover, average basket, articles per visit.
+CREATE PROCEDURE dbo.dtStat_CASyntVente
+    @user Int, @datedebut DateTime, @datefin DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT mg.raison_sociale, x.nb, COALESCE(y.qte, 0) AS articles, x.ca, x.ca / x.nb AS panier, COALESCE(y.qte, 0) / x.nb AS artParPassage
+    FROM (SELECT c.idMag, COUNT(*) AS nb, SUM(t.montant) AS ca FROM dbo.Ticket t INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
+          WHERE t.heure >= @datedebut AND t.heure < DATEADD(day, 1, @datefin) AND c.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+          GROUP BY c.idMag) x
+    INNER JOIN dbo.FournMag mg ON mg.id = x.idMag
+    LEFT JOIN (SELECT c.idMag, SUM(tl.quantite) AS qte FROM dbo.TicketLigne tl INNER JOIN dbo.Ticket t ON t.id = tl.idTicket
+               INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
+               WHERE t.heure >= @datedebut AND t.heure < DATEADD(day, 1, @datefin) GROUP BY c.idMag) y ON y.idMag = x.idMag
+    ORDER BY mg.raison_sociale
+END
+GO
+
+-- Turnover per seller (StatVendeur) of the selected stores in the period.
+CREATE PROCEDURE dbo.dtStat_SyntCAVendeur
+    @user Int, @datedebut DateTime, @datefin DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @total Decimal(19,2)
+    SELECT @total = SUM(totVente) FROM dbo.StatVendeur
+    WHERE [date] >= @datedebut AND [date] < DATEADD(day, 1, @datefin) AND idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+    SELECT COALESCE(v.[nom], '') + ' ' + COALESCE(v.prenom, '') AS vendeur, SUM(s.nbrArticle) AS articles, SUM(s.totVente) AS ca,
+           CASE WHEN @total <> 0 THEN SUM(s.totVente) / @total ELSE 0 END AS part,
+           CASE WHEN SUM(s.nbrArticle) <> 0 THEN SUM(s.totVente) / SUM(s.nbrArticle) ELSE 0 END AS prixMoyen
+    FROM dbo.StatVendeur s
+    LEFT JOIN dbo.Vendeur v ON v.id = s.idVendeur
+    WHERE s.[date] >= @datedebut AND s.[date] < DATEADD(day, 1, @datefin) AND s.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+    GROUP BY s.idVendeur, v.[nom], v.prenom
+    ORDER BY SUM(s.totVente) DESC
+END
+GO
+
+-- Turnover (StatMag) month by month against the same month of the year before.
+CREATE PROCEDURE dbo.dtStat_CAEvolution
+    @user Int, @datedebut DateTime, @datefin DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT x.mois, SUM(x.caN) AS ca, SUM(x.caN1) AS caN1,
+           CASE WHEN SUM(x.caN1) <> 0 THEN (SUM(x.caN) - SUM(x.caN1)) / SUM(x.caN1) ELSE 0 END AS evolution
+    FROM (SELECT CAST(YEAR([date]) AS VarChar(4)) + '-' + RIGHT('0' + CAST(MONTH([date]) AS VarChar(2)), 2) AS mois, totVente AS caN, 0 AS caN1
+          FROM dbo.StatMag
+          WHERE [date] >= @datedebut AND [date] < DATEADD(day, 1, @datefin) AND idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+          UNION ALL
+          SELECT CAST(YEAR([date]) + 1 AS VarChar(4)) + '-' + RIGHT('0' + CAST(MONTH([date]) AS VarChar(2)), 2), 0, totVente
+          FROM dbo.StatMag
+          WHERE [date] >= DATEADD(year, -1, @datedebut) AND [date] < DATEADD(year, -1, DATEADD(day, 1, @datefin))
+            AND idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)) x
+    GROUP BY x.mois
+    ORDER BY x.mois
+END
+GO
+
+-- Visits (tickets) month by month against the same month of the year before.
+CREATE PROCEDURE dbo.dtStat_PassageEvolution
+    @user Int, @datedebut DateTime, @datefin DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT x.mois, SUM(x.nN) AS passages, SUM(x.nN1) AS passagesN1,
+           CASE WHEN SUM(x.nN1) <> 0 THEN (SUM(x.nN) - SUM(x.nN1)) * 1.0 / SUM(x.nN1) ELSE 0 END AS evolution
+    FROM (SELECT CAST(YEAR(t.heure) AS VarChar(4)) + '-' + RIGHT('0' + CAST(MONTH(t.heure) AS VarChar(2)), 2) AS mois, 1 AS nN, 0 AS nN1
+          FROM dbo.Ticket t INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
+          WHERE t.heure >= @datedebut AND t.heure < DATEADD(day, 1, @datefin) AND c.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+          UNION ALL
+          SELECT CAST(YEAR(t.heure) + 1 AS VarChar(4)) + '-' + RIGHT('0' + CAST(MONTH(t.heure) AS VarChar(2)), 2), 0, 1
+          FROM dbo.Ticket t INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
+          WHERE t.heure >= DATEADD(year, -1, @datedebut) AND t.heure < DATEADD(year, -1, DATEADD(day, 1, @datefin))
+            AND c.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)) x
+    GROUP BY x.mois
+    ORDER BY x.mois
+END
+GO
+
+-- Sales (StatVente) per store (@clients 0: the selected stores) or per customer (@clients 1)
+-- in the period against the same period of the year before.
+CREATE PROCEDURE dbo.dtStat_VentesEvolution
+    @user Int, @datedebut DateTime, @datefin DateTime, @clients Int = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @fin DateTime
+    SET @fin = DATEADD(day, 1, @datefin)
+    SELECT mg.raison_sociale, SUM(x.qN) AS quantite, SUM(x.mN) AS ca, SUM(x.qN1) AS quantiteN1, SUM(x.mN1) AS caN1,
+           CASE WHEN SUM(x.mN1) <> 0 THEN (SUM(x.mN) - SUM(x.mN1)) / SUM(x.mN1) ELSE 0 END AS evolution
+    FROM (SELECT idMag,
+                 CASE WHEN [date] >= @datedebut THEN quantite ELSE 0 END AS qN,
+                 CASE WHEN [date] >= @datedebut THEN quantite * prixVente ELSE 0 END AS mN,
+                 CASE WHEN [date] < @datedebut THEN quantite ELSE 0 END AS qN1,
+                 CASE WHEN [date] < @datedebut THEN quantite * prixVente ELSE 0 END AS mN1
+          FROM dbo.StatVente
+          WHERE ([date] >= @datedebut AND [date] < @fin) OR ([date] >= DATEADD(year, -1, @datedebut) AND [date] < DATEADD(year, -1, @fin))) x
+    INNER JOIN dbo.FournMag mg ON mg.id = x.idMag
+    WHERE (@clients = 0 AND x.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)) OR (@clients = 1 AND mg.[type] = 3)
+    GROUP BY mg.id, mg.raison_sociale
+    ORDER BY mg.raison_sociale
+END
+GO
+
+-- Objectives (Objectif) of each selected store over the period against its turnover (StatMag).
+CREATE PROCEDURE dbo.dtStat_CompareObjCA
+    @user Int, @datedebut DateTime, @datefin DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT mg.raison_sociale, COALESCE(o.obj, 0) AS objectif, COALESCE(s.ca, 0) AS ca, COALESCE(s.ca, 0) - COALESCE(o.obj, 0) AS ecart,
+           CASE WHEN COALESCE(o.obj, 0) <> 0 THEN COALESCE(s.ca, 0) / o.obj ELSE 0 END AS realise
+    FROM dbo.FournMag mg
+    LEFT JOIN (SELECT idMag, SUM(montant) AS obj FROM dbo.Objectif WHERE [date] >= @datedebut AND [date] < DATEADD(day, 1, @datefin) GROUP BY idMag) o ON o.idMag = mg.id
+    LEFT JOIN (SELECT idMag, SUM(totVente) AS ca FROM dbo.StatMag WHERE [date] >= @datedebut AND [date] < DATEADD(day, 1, @datefin) GROUP BY idMag) s ON s.idMag = mg.id
+    WHERE mg.id IN (SELECT id FROM dbo.FilterMag WHERE uId = @user) AND (o.obj IS NOT NULL OR s.ca IS NOT NULL)
+    ORDER BY mg.raison_sociale
+END
+GO
+
+-- Objectives of a store (one per month, on its first day) and its turnover of the year before,
+-- per year and month of the period.
+CREATE PROCEDURE dbo.dtStat_ListeObjectifs
+    @user Int, @datedebut DateTime, @datefin DateTime, @idMag Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT YEAR([date]) AS annee, MONTH([date]) AS mois, SUM(montant) AS objectif, 0 AS caN1
+    FROM dbo.Objectif WHERE idMag = @idMag AND [date] >= @datedebut AND [date] < DATEADD(day, 1, @datefin)
+    GROUP BY YEAR([date]), MONTH([date])
+    UNION ALL
+    SELECT YEAR([date]) + 1, MONTH([date]), 0, SUM(totVente)
+    FROM dbo.StatMag WHERE idMag = @idMag AND [date] >= DATEADD(year, -1, @datedebut) AND [date] < DATEADD(year, -1, DATEADD(day, 1, @datefin))
+    GROUP BY YEAR([date]), MONTH([date])
+END
+GO
+
+-- Writes the objective of a store for a month (0 removes it).
+CREATE PROCEDURE dbo.dtStat_SaveObjectif
+    @idMag Int, @date DateTime, @montant Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.Objectif WHERE idMag = @idMag AND [date] = @date
+    IF @montant <> 0
+        INSERT INTO dbo.Objectif (idMag, [date], montant) VALUES (@idMag, @date, @montant)
+END
+GO
+
+-- The selected stores with their tills and tickets of the period, and whether it is closed.
+CREATE PROCEDURE dbo.dtStat_ClotureAPreparer
+    @user Int, @datedebut DateTime, @datefin DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT mg.id, mg.raison_sociale, COALESCE(k.nb, 0) AS caisses, COALESCE(t.nb, 0) AS tickets, COALESCE(t.ca, 0) AS ca,
+           CAST(CASE WHEN EXISTS (SELECT 1 FROM dbo.ClotureFiscale f WHERE f.idMag = mg.id AND f.dateDebut <= @datefin AND f.dateFin >= @datedebut)
+                     THEN 1 ELSE 0 END AS Bit) AS cloturee
+    FROM dbo.FournMag mg
+    LEFT JOIN (SELECT idMag, COUNT(*) AS nb FROM dbo.Caisse WHERE [date] >= @datedebut AND [date] < DATEADD(day, 1, @datefin) GROUP BY idMag) k ON k.idMag = mg.id
+    LEFT JOIN (SELECT c.idMag, COUNT(*) AS nb, SUM(tk.montant) AS ca FROM dbo.Ticket tk INNER JOIN dbo.Caisse c ON c.id = tk.idCaisse
+               WHERE tk.heure >= @datedebut AND tk.heure < DATEADD(day, 1, @datefin) GROUP BY c.idMag) t ON t.idMag = mg.id
+    WHERE mg.[type] = 2 AND mg.id IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+    ORDER BY mg.raison_sociale
+END
+GO
+
+-- Closes a store's period: its figures and perpetual total go to ClotureFiscale (@id returns the
+-- row; ClotureMgr then writes the fingerprint) and its tills of the period are validated in
+-- CaisseCloture. A period overlapping a closed one is refused.
+CREATE PROCEDURE dbo.dtStat_ClotureFiscale
+    @idMag Int, @datedebut DateTime, @datefin DateTime, @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @fin DateTime
+    DECLARE @caisses Int
+    DECLARE @tickets Int
+    DECLARE @ttc Decimal(19,2)
+    DECLARE @tva Decimal(19,2)
+    DECLARE @cumul Decimal(19,2)
+    SET @fin = DATEADD(day, 1, @datefin)
+    IF EXISTS (SELECT 1 FROM dbo.ClotureFiscale WHERE idMag = @idMag AND dateDebut <= @datefin AND dateFin >= @datedebut)
+    BEGIN
+        RAISERROR('Période déjà clôturée', 16, 1)
+        RETURN 1
+    END
+    SELECT @caisses = COUNT(*) FROM dbo.Caisse WHERE idMag = @idMag AND [date] >= @datedebut AND [date] < @fin
+    SELECT @tickets = COUNT(*), @ttc = COALESCE(SUM(t.montant), 0) FROM dbo.Ticket t INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
+    WHERE c.idMag = @idMag AND t.heure >= @datedebut AND t.heure < @fin
+    SELECT @tva = COALESCE(SUM(tl.quantite * tl.pVente * tl.TVA / (100 + tl.TVA)), 0)
+    FROM dbo.TicketLigne tl INNER JOIN dbo.Ticket t ON t.id = tl.idTicket INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
+    WHERE c.idMag = @idMag AND t.heure >= @datedebut AND t.heure < @fin
+    SELECT @cumul = COALESCE(SUM(montantTTC), 0) + @ttc FROM dbo.ClotureFiscale WHERE idMag = @idMag
+    INSERT INTO dbo.ClotureFiscale (idMag, dateDebut, dateFin, dateCloture, nbrCaisses, nbrTickets, montantTTC, montantTVA, cumulPerpetuel)
+    VALUES (@idMag, @datedebut, @datefin, GETDATE(), @caisses, @tickets, @ttc, @tva, @cumul)
+    SET @id = SCOPE_IDENTITY()
+    UPDATE dbo.CaisseCloture SET isValidated = 1
+    WHERE idCaisse IN (SELECT id FROM dbo.Caisse WHERE idMag = @idMag AND [date] >= @datedebut AND [date] < @fin)
+    INSERT INTO dbo.CaisseCloture (idCaisse, isValidated)
+    SELECT id, 1 FROM dbo.Caisse WHERE idMag = @idMag AND [date] >= @datedebut AND [date] < @fin
+      AND id NOT IN (SELECT idCaisse FROM dbo.CaisseCloture)
+END
+GO
+
+-- A closing with the fingerprint of the store's previous closing (empreintePrec).
+CREATE PROCEDURE dbo.dtStat_LireCloture
+    @id Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT c.idMag, c.dateDebut, c.dateFin, c.nbrTickets, c.montantTTC, c.montantTVA, c.cumulPerpetuel, c.empreinte,
+           COALESCE((SELECT p.empreinte FROM dbo.ClotureFiscale p
+                     WHERE p.id = (SELECT MAX(q.id) FROM dbo.ClotureFiscale q WHERE q.idMag = c.idMag AND q.id < c.id)), '') AS empreintePrec
+    FROM dbo.ClotureFiscale c WHERE c.id = @id
+END
+GO
+
+CREATE PROCEDURE dbo.dtStat_SetEmpreinteCloture
+    @id Int, @empreinte NVarChar(256)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.ClotureFiscale SET empreinte = @empreinte WHERE id = @id
+END
+GO
+
+-- The closings of the selected stores ending in the period (the screen checks the fingerprints).
+CREATE PROCEDURE dbo.dtStat_VisualisationFiscale
+    @user Int, @datedebut DateTime, @datefin DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT mg.raison_sociale, c.dateDebut, c.dateFin, c.dateCloture, c.nbrTickets, c.montantTTC, c.cumulPerpetuel, c.empreinte,
+           CAST(0 AS Bit) AS integre, c.idMag, c.montantTVA,
+           COALESCE((SELECT p.empreinte FROM dbo.ClotureFiscale p
+                     WHERE p.id = (SELECT MAX(q.id) FROM dbo.ClotureFiscale q WHERE q.idMag = c.idMag AND q.id < c.id)), '') AS empreintePrec
+    FROM dbo.ClotureFiscale c
+    INNER JOIN dbo.FournMag mg ON mg.id = c.idMag
+    WHERE c.dateFin >= @datedebut AND c.dateFin <= @datefin AND c.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+    ORDER BY mg.raison_sociale, c.dateFin
+END
+GO
+
+-- Stores (type 2) that sold in a period without a closing up to its end.
+CREATE PROCEDURE dbo.dtStat_MagasinsNonClotures
+    @datedebut DateTime, @datefin DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT mg.raison_sociale FROM dbo.FournMag mg
+    WHERE mg.[type] = 2
+      AND EXISTS (SELECT 1 FROM dbo.Ticket t INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
+                  WHERE c.idMag = mg.id AND t.heure >= @datedebut AND t.heure < DATEADD(day, 1, @datefin))
+      AND NOT EXISTS (SELECT 1 FROM dbo.ClotureFiscale f WHERE f.idMag = mg.id AND f.dateFin >= @datefin)
+    ORDER BY mg.raison_sociale
+END
+GO
+-- ==== bons (028 slBons: supplier/internal/client orders and delivery notes) ====
+CREATE TABLE dbo.LigneLivr (
+    id BigInt IDENTITY(1,1) NOT NULL,
+    idLivr Int NOT NULL,
+    idArt BigInt NOT NULL,
+    quantite Decimal(19,2) NOT NULL DEFAULT 0,
+    prixAchat Decimal(19,2) NOT NULL DEFAULT 0,
+    prixVente Decimal(19,2) NOT NULL DEFAULT 0,
+    prixAchatExp Decimal(19,2) NOT NULL DEFAULT 0,
+    lot VarChar(30) NULL,
+    CONSTRAINT PK_LigneLivr PRIMARY KEY (id)
+)
+GO
+CREATE VIEW dbo.LigneDetailBL
+AS
+SELECT l.id, l.idLivr, l.idArt, l.quantite, l.prixAchat, l.prixVente, l.prixAchatExp,
+       ISNULL(a.codeB_EAN, '') AS code, ISNULL(a.designation, '') AS designation, ISNULL(m.nom, '') AS modele,
+       ISNULL(f.raison_sociale, '') AS fourn, ISNULL(c.nom, '') AS couleur, ISNULL(t.nom, '') AS taille, ISNULL(p.pr1, 0) AS pr1, ISNULL(p.pr2, 0) AS pr2
+FROM dbo.LigneLivr l
+LEFT OUTER JOIN dbo.Article a ON a.id = l.idArt
+LEFT OUTER JOIN dbo.couleur c ON c.id = a.idCoul
+LEFT OUTER JOIN dbo.Taille t ON t.id = a.idTail
+LEFT OUTER JOIN dbo.Model m ON m.id = a.idMod
+LEFT OUTER JOIN dbo.FournMag f ON f.id = m.idFourn
+LEFT OUTER JOIN dbo.PrixRevente p ON p.idArt = l.idArt
+GO
+CREATE VIEW dbo.LigneDetailBC
+AS
+SELECT l.id, l.idCom, l.idArt, l.quantite, l.qttLivree, l.prixAchat, l.prixVente,
+       ISNULL(a.codeB_EAN, '') AS code, ISNULL(a.designation, '') AS designation, ISNULL(m.nom, '') AS modele,
+       ISNULL(c.nom, '') AS couleur, ISNULL(t.nom, '') AS taille, a.idMod
+FROM dbo.LigneCommande l
+LEFT OUTER JOIN dbo.Article a ON a.id = l.idArt
+LEFT OUTER JOIN dbo.couleur c ON c.id = a.idCoul
+LEFT OUTER JOIN dbo.Taille t ON t.id = a.idTail
+LEFT OUTER JOIN dbo.Model m ON m.id = a.idMod
+GO
+CREATE VIEW dbo.RechLivraison
+AS
+SELECT b.id, b.numero, b.[type], CASE b.[type] WHEN 1 THEN 'Livraison' WHEN 2 THEN 'Retour' WHEN 3 THEN 'Rétrocession' ELSE 'Bon' END AS typeLib,
+       b.dateLivr, b.idMag, ISNULL(mg.raison_sociale, '') AS nomMag, b.idFourn, ISNULL(f.raison_sociale, '') AS nomFourn,
+       ISNULL((SELECT SUM(quantite) FROM dbo.LigneLivr WHERE idLivr = b.id), 0) AS quantite,
+       ISNULL((SELECT SUM(quantite * prixAchat) FROM dbo.LigneLivr WHERE idLivr = b.id), 0) AS montant,
+       ISNULL(b.obs, '') AS obs, b.idFact, CASE WHEN b.idFact IS NULL THEN 0 ELSE 1 END AS isFact, ISNULL(b.pointe, 0) AS pointe, b.tempo
+FROM dbo.LivraisonRetour b
+LEFT OUTER JOIN dbo.FournMag mg ON mg.id = b.idMag
+LEFT OUTER JOIN dbo.FournMag f ON f.id = b.idFourn
+GO
+CREATE VIEW dbo.RechCommande
+AS
+SELECT c.id, c.numero, c.dateCom, c.idMag, ISNULL(mg.raison_sociale, '') AS nomMag, c.idFourn, ISNULL(f.raison_sociale, '') AS nomFourn,
+       ISNULL((SELECT SUM(quantite) FROM dbo.LigneCommande WHERE idCom = c.id), 0) AS quantite,
+       ISNULL((SELECT SUM(qttLivree) FROM dbo.LigneCommande WHERE idCom = c.id), 0) AS qttLivree,
+       ISNULL((SELECT SUM(quantite * prixAchat) FROM dbo.LigneCommande WHERE idCom = c.id), 0) AS montant,
+       CASE ISNULL(c.etat, 0) WHEN 2 THEN 'Soldée' WHEN 1 THEN 'Partielle' ELSE 'En cours' END AS etatLib,
+       ISNULL(c.obs, '') AS obs, CASE WHEN f.[type] = 2 THEN 1 ELSE 0 END AS interne, c.tempo
+FROM dbo.Commande c
+LEFT OUTER JOIN dbo.FournMag mg ON mg.id = c.idMag
+LEFT OUTER JOIN dbo.FournMag f ON f.id = c.idFourn
+GO
+CREATE PROCEDURE dbo.AddBL
+    @type TinyInt, @idMag Int, @idFourn Int, @numero VarChar(10), @dateLivr DateTime, @pointe Bit, @idFact Int,
+    @totAtypique Decimal(19,2), @remise Decimal(5,2), @comRetro Decimal(5,2), @obs VarChar(300), @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.LivraisonRetour ([type], idMag, idFourn, numero, dateLivr, remise, pointe, comRetro, idFact, obs, totAtypique, tempo)
+    VALUES (@type, @idMag, @idFourn, @numero, @dateLivr, @remise, @pointe, @comRetro, @idFact, @obs, @totAtypique, 0)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+CREATE PROCEDURE dbo.AddLigneBL
+    @idLivr Int, @idArt BigInt, @quantite Decimal(19,2), @prixAchat Decimal(19,2), @prixVente Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.LigneLivr (idLivr, idArt, quantite, prixAchat, prixVente) VALUES (@idLivr, @idArt, @quantite, @prixAchat, @prixVente)
+END
+GO
+CREATE PROCEDURE dbo.SetBLTempo
+    @idBL Int, @tempo Bit
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.LivraisonRetour SET tempo = @tempo WHERE id = @idBL
+END
+GO
+CREATE PROCEDURE dbo.AddBC
+    @idMag Int, @idFourn Int, @numero VarChar(10), @dateCom DateTime, @remise Decimal(5,2), @obs VarChar(300), @interne Bit, @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.Commande (idMag, idFourn, numero, dateCom, remise, obs, etat, tempo) VALUES (@idMag, @idFourn, @numero, @dateCom, @remise, @obs, 0, 0)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+CREATE PROCEDURE dbo.AddLigneBC
+    @idCom Int, @idArt BigInt, @quantite Decimal(19,2), @prixAchat Decimal(19,2), @prixVente Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.LigneCommande (idCom, idArt, quantite, qttLivree, prixAchat, prixVente) VALUES (@idCom, @idArt, @quantite, 0, @prixAchat, @prixVente)
+END
+GO
+-- Delivery note (pending, tempo = 1) of what an order still awaits; @id 0 when nothing is left.
+CREATE PROCEDURE dbo.AddBLFromBC
+    @idCom Int, @date DateTime, @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @id = 0
+    IF NOT EXISTS (SELECT 1 FROM dbo.LigneCommande WHERE idCom = @idCom AND qttLivree < quantite) RETURN 0
+    INSERT INTO dbo.LivraisonRetour ([type], idMag, idFourn, numero, dateLivr, remise, pointe, comRetro, idCom, obs, totAtypique, tempo)
+    SELECT CASE WHEN f.[type] = 2 THEN 3 ELSE 1 END, c.idMag, c.idFourn, c.numero, @date, c.remise, 0, 1, c.id, c.obs, 0, 1
+    FROM dbo.Commande c LEFT OUTER JOIN dbo.FournMag f ON f.id = c.idFourn WHERE c.id = @idCom
+    SET @id = SCOPE_IDENTITY()
+    INSERT INTO dbo.LigneLivr (idLivr, idArt, quantite, prixAchat, prixVente)
+    SELECT @id, idArt, quantite - qttLivree, prixAchat, prixVente FROM dbo.LigneCommande WHERE idCom = @idCom AND qttLivree < quantite
+END
+GO
+-- Stock of a validated note: + for a delivery, - for an outgoing note; @destStock moves it into
+-- the receiving store (idFourn) too; the order behind the note gets its delivered quantities.
+CREATE PROCEDURE dbo.AddStockFromBL
+    @idBL Int, @sortieStock Bit, @updatePA Bit, @updatePV Bit, @destStock Bit
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @idMag Int, @idDest Int, @idCom Int, @sign Int
+    SELECT @idMag = idMag, @idDest = idFourn, @idCom = idCom FROM dbo.LivraisonRetour WHERE id = @idBL
+    SET @sign = CASE WHEN @sortieStock = 1 THEN -1 ELSE 1 END
+    INSERT INTO dbo.StockMag (idArt, idMag, quantite)
+    SELECT DISTINCT l.idArt, @idMag, 0 FROM dbo.LigneLivr l
+    WHERE l.idLivr = @idBL AND NOT EXISTS (SELECT 1 FROM dbo.StockMag s WHERE s.idArt = l.idArt AND s.idMag = @idMag)
+    IF @updatePA = 1
+        UPDATE dbo.StockMag SET prixAchatMoy = CASE WHEN quantite + (SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt) <= 0 THEN prixAchatMoy
+            ELSE (quantite * prixAchatMoy + (SELECT SUM(l.quantite * l.prixAchat) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt))
+                 / (quantite + (SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt)) END
+        WHERE idMag = @idMag AND idArt IN (SELECT idArt FROM dbo.LigneLivr WHERE idLivr = @idBL)
+    UPDATE dbo.StockMag SET quantite = quantite + @sign * (SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt)
+    WHERE idMag = @idMag AND idArt IN (SELECT idArt FROM dbo.LigneLivr WHERE idLivr = @idBL)
+    IF @destStock = 1 AND @idDest IS NOT NULL
+    BEGIN
+        INSERT INTO dbo.StockMag (idArt, idMag, quantite)
+        SELECT DISTINCT l.idArt, @idDest, 0 FROM dbo.LigneLivr l
+        WHERE l.idLivr = @idBL AND NOT EXISTS (SELECT 1 FROM dbo.StockMag s WHERE s.idArt = l.idArt AND s.idMag = @idDest)
+        UPDATE dbo.StockMag SET quantite = quantite - @sign * (SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt)
+        WHERE idMag = @idDest AND idArt IN (SELECT idArt FROM dbo.LigneLivr WHERE idLivr = @idBL)
+    END
+    IF @idCom IS NOT NULL AND @sortieStock = 0
+    BEGIN
+        UPDATE dbo.LigneCommande SET qttLivree = qttLivree + ISNULL((SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = LigneCommande.idArt), 0)
+        WHERE idCom = @idCom
+        UPDATE dbo.Commande SET etat = CASE WHEN EXISTS (SELECT 1 FROM dbo.LigneCommande WHERE idCom = @idCom AND qttLivree < quantite) THEN 1 ELSE 2 END WHERE id = @idCom
+    END
+END
+GO
+CREATE PROCEDURE dbo.DeleteBL
+    @idBL Int, @deleteStock Bit
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @type TinyInt, @tempo Bit
+    SELECT @type = [type], @tempo = tempo FROM dbo.LivraisonRetour WHERE id = @idBL
+    IF @deleteStock = 1 AND @tempo = 0
+    BEGIN
+        EXEC dbo.AddStockFromBL @idBL, 1, 0, 0, 0
+        UPDATE dbo.LigneCommande SET qttLivree = qttLivree - ISNULL((SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = LigneCommande.idArt), 0)
+        WHERE idCom = (SELECT idCom FROM dbo.LivraisonRetour WHERE id = @idBL)
+    END
+    DELETE FROM dbo.LigneLivr WHERE idLivr = @idBL
+    DELETE FROM dbo.LivraisonRetour WHERE id = @idBL
+END
+GO
+CREATE PROCEDURE dbo.DeleteBC
+    @idBC Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.LigneCommande WHERE idCom = @idBC
+    DELETE FROM dbo.Commande WHERE id = @idBC
+END
+GO
+CREATE PROCEDURE dbo.MergeBL
+    @idKept Int, @idMerged Int, @deleteMerged Bit
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.LigneLivr SET idLivr = @idKept WHERE idLivr = @idMerged
+    IF @deleteMerged = 1 DELETE FROM dbo.LivraisonRetour WHERE id = @idMerged
+END
+GO
+CREATE PROCEDURE dbo.PoidsBL
+    @idBL Int, @poids Decimal(19,2) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT @poids = SUM(l.quantite * m.poids) FROM dbo.LigneLivr l INNER JOIN dbo.Article a ON a.id = l.idArt INNER JOIN dbo.Model m ON m.id = a.idMod WHERE l.idLivr = @idBL
+    SET @poids = ISNULL(@poids, 0)
+END
+GO
+-- Article of a code (barcode, else id) with its price in the store.
+CREATE PROCEDURE dbo.GetArtFromCode
+    @code VarChar(15), @idMag Int, @idArt BigInt OUTPUT, @designation VarChar(255) OUTPUT, @pa Decimal(19,2) OUTPUT, @pv Decimal(19,2) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @idArt = 0
+    SELECT @idArt = MIN(id) FROM dbo.Article WHERE codeB_EAN = @code
+    IF @idArt IS NULL OR @idArt = 0
+        SELECT @idArt = MIN(id) FROM dbo.Article WHERE CAST(id AS VarChar(20)) = @code
+    SET @idArt = ISNULL(@idArt, 0)
+    SELECT @designation = ISNULL(a.designation, m.nom), @pa = CASE WHEN a.dernierPA <> 0 THEN a.dernierPA ELSE m.PA END, @pv = m.PV
+    FROM dbo.Article a LEFT OUTER JOIN dbo.Model m ON m.id = a.idMod WHERE a.id = @idArt
+    SELECT @pv = prixVente FROM dbo.StockMag WHERE idArt = @idArt AND idMag = @idMag AND prixVente <> 0
+    SET @designation = ISNULL(@designation, '')
+    SET @pa = ISNULL(@pa, 0)
+    SET @pv = ISNULL(@pv, 0)
+END
+GO
+CREATE PROCEDURE dbo.GetStockArtDepot
+    @idArt BigInt, @idDepot Int, @qteGlobal Decimal(19,2) OUTPUT, @qteDepot Decimal(19,2) OUTPUT, @qteVitrine Decimal(19,2) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT @qteGlobal = ISNULL(SUM(quantite), 0) FROM dbo.StockMag WHERE idArt = @idArt
+    SELECT @qteDepot = ISNULL(SUM(quantite), 0) FROM dbo.StockMag WHERE idArt = @idArt AND idMag = @idDepot
+    SET @qteVitrine = @qteGlobal - @qteDepot
+END
+GO
+CREATE PROCEDURE dbo.UpdateBLRemise
+    @idBL Int, @remise Decimal(5,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.LivraisonRetour SET remise = @remise WHERE id = @idBL
+END
+GO
+CREATE PROCEDURE dbo.UpdateBLComRetro
+    @idBL Int, @comRetro Decimal(5,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.LivraisonRetour SET comRetro = @comRetro WHERE id = @idBL
+END
+GO
+-- Links a note to its invoice (idFact) and, when num is given, renumbers it.
+CREATE PROCEDURE dbo.UpdateBL
+    @idBL Int, @idFact Int, @num VarChar(10)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.LivraisonRetour SET idFact = @idFact, pointe = 1 WHERE id = @idBL
+    IF LEN(ISNULL(@num, '')) <> 0 UPDATE dbo.LivraisonRetour SET numero = @num WHERE id = @idBL
+END
+GO
+-- Type of a note (LivraisonRetour.type), -1 when it no longer exists.
+CREATE PROCEDURE dbo.GetBLInfo
+    @idBon Int, @typeBon Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SET @typeBon = -1
+    SELECT @typeBon = [type] FROM dbo.LivraisonRetour WHERE id = @idBon
+    RETURN @typeBon
+END
+GO
+-- Sales statistics of a client note: one row per line, negative for a return (sortieStock 0).
+CREATE PROCEDURE dbo.AddStatVFromBL
+    @idBL Int, @sortieStock Bit
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.StatVente (idMag, idMod, idArt, [date], quantite, prixVente, idBL)
+    SELECT b.idMag, ISNULL(a.idMod, 0), l.idArt, b.dateLivr, CASE WHEN @sortieStock = 1 THEN l.quantite ELSE -l.quantite END,
+           l.prixVente * (1 - ISNULL(b.remise, 0) / 100), @idBL
+    FROM dbo.LigneLivr l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr LEFT OUTER JOIN dbo.Article a ON a.id = l.idArt
+    WHERE l.idLivr = @idBL
+END
+GO
+CREATE PROCEDURE dbo.DeleteStatVFromBL
+    @idBL Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.StatVente WHERE idBL = @idBL
+END
+GO
+-- Lines of an order / a note for the export (Utils.ExportArticlesBon): 15 columns, the 15th the observation.
+CREATE VIEW dbo.ListBonLines
+AS
+SELECT l.idLivr AS idBon, 0 AS isCom, b.numero, ISNULL(a.codeB_EAN, '') AS code, ISNULL(m.nom, '') AS modele, ISNULL(cat.nom, '') AS categorie,
+       ISNULL(sc.nom, '') AS sousCategorie, ISNULL(c.nom, '') AS couleur, ISNULL(t.nom, '') AS taille, '' AS longueur, l.quantite,
+       l.prixAchat AS paBrut, l.prixVente, l.prixAchat * (1 - ISNULL(b.remise, 0) / 100) AS paNet, l.idArt, ISNULL(m.observations, '') AS observation
+FROM dbo.LigneLivr l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr
+LEFT OUTER JOIN dbo.Article a ON a.id = l.idArt LEFT OUTER JOIN dbo.Model m ON m.id = a.idMod
+LEFT OUTER JOIN dbo.SousCategorie sc ON sc.id = m.idSCat LEFT OUTER JOIN dbo.Categorie cat ON cat.id = sc.idCat
+LEFT OUTER JOIN dbo.couleur c ON c.id = a.idCoul LEFT OUTER JOIN dbo.Taille t ON t.id = a.idTail
+GO
+CREATE PROCEDURE dbo.ListBLLines
+    @id Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT numero, code, modele, categorie, sousCategorie, couleur, taille, longueur, quantite, paBrut, prixVente, paNet, idArt, idBon, observation
+    FROM dbo.ListBonLines WHERE idBon = @id
+END
+GO
+CREATE PROCEDURE dbo.ListBCLines
+    @id Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT co.numero, ISNULL(a.codeB_EAN, '') AS code, ISNULL(m.nom, '') AS modele, ISNULL(cat.nom, '') AS categorie, ISNULL(sc.nom, '') AS sousCategorie,
+           ISNULL(c.nom, '') AS couleur, ISNULL(t.nom, '') AS taille, '' AS longueur, l.quantite, l.prixAchat AS paBrut, l.prixVente,
+           l.prixAchat * (1 - ISNULL(co.remise, 0) / 100) AS paNet, l.idArt, l.idCom, ISNULL(m.observations, '') AS observation
+    FROM dbo.LigneCommande l INNER JOIN dbo.Commande co ON co.id = l.idCom
+    LEFT OUTER JOIN dbo.Article a ON a.id = l.idArt LEFT OUTER JOIN dbo.Model m ON m.id = a.idMod
+    LEFT OUTER JOIN dbo.SousCategorie sc ON sc.id = m.idSCat LEFT OUTER JOIN dbo.Categorie cat ON cat.id = sc.idCat
+    LEFT OUTER JOIN dbo.couleur c ON c.id = a.idCoul LEFT OUTER JOIN dbo.Taille t ON t.id = a.idTail
+    WHERE l.idCom = @id
+END
+GO
+-- Labels of a document's articles into the print queue of the workstation; @cnt = labels added.
+CREATE PROCEDURE dbo.PrintBCEtiq
+    @idBon Int, @idPoste Int, @cnt Decimal(19,2) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.EtiqPrint (idArt, idMag, quantite, idPoste)
+    SELECT l.idArt, c.idMag, CAST(l.quantite AS Int), @idPoste FROM dbo.LigneCommande l INNER JOIN dbo.Commande c ON c.id = l.idCom
+    WHERE l.idCom = @idBon AND l.quantite > 0
+    SELECT @cnt = ISNULL(SUM(CAST(quantite AS Int)), 0) FROM dbo.LigneCommande WHERE idCom = @idBon AND quantite > 0
+END
+GO
+CREATE PROCEDURE dbo.PrintBLEtiq
+    @idBon Int, @idPoste Int, @cnt Decimal(19,2) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.EtiqPrint (idArt, idMag, quantite, idPoste)
+    SELECT l.idArt, b.idMag, CAST(l.quantite AS Int), @idPoste FROM dbo.LigneLivr l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr
+    WHERE l.idLivr = @idBon AND l.quantite > 0
+    SELECT @cnt = ISNULL(SUM(CAST(quantite AS Int)), 0) FROM dbo.LigneLivr WHERE idLivr = @idBon AND quantite > 0
+END
+GO
+-- Labels of a transfer, printed for the receiving store.
+CREATE PROCEDURE dbo.PrintRetroEtiq
+    @idBon Int, @idPoste Int, @cnt Decimal(19,2) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.EtiqPrint (idArt, idMag, quantite, idPoste)
+    SELECT l.idArt, ISNULL(b.idFourn, b.idMag), CAST(l.quantite AS Int), @idPoste FROM dbo.LigneLivr l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr
+    WHERE l.idLivr = @idBon AND l.quantite > 0
+    SELECT @cnt = ISNULL(SUM(CAST(quantite AS Int)), 0) FROM dbo.LigneLivr WHERE idLivr = @idBon AND quantite > 0
+END
+GO
+-- Lines of the open orders (frmLigneStockCom).
+CREATE VIEW dbo.LigneStockCom
+AS
+SELECT l.idCom, c.numero, c.dateCom, ISNULL(mg.raison_sociale, '') AS nomMag, ISNULL(a.designation, '') AS designation, a.idMod, l.quantite, l.qttLivree
+FROM dbo.LigneCommande l INNER JOIN dbo.Commande c ON c.id = l.idCom
+LEFT OUTER JOIN dbo.Article a ON a.id = l.idArt LEFT OUTER JOIN dbo.FournMag mg ON mg.id = c.idMag
+GO
+CREATE VIEW dbo.RechModeles
+AS
+SELECT m.id, m.nom, m.idFourn, ISNULL(f.raison_sociale, '') AS fourn, ISNULL(m.reference, '') AS reference, m.PA, m.PV
+FROM dbo.Model m LEFT OUTER JOIN dbo.FournMag f ON f.id = m.idFourn
+GO
+CREATE VIEW dbo.RechOperation
+AS
+SELECT l.[date] AS dateOp, l.idMag, ISNULL(m.raison_sociale, '') AS nomMag, l.operation, l.montant, l.qtt, l.idInterne, l.typeOp, '' AS obs
+FROM dbo.[Log] l LEFT OUTER JOIN dbo.FournMag m ON m.id = l.idMag
+GO
+CREATE VIEW dbo.RechColis
+AS
+SELECT id, ISNULL(codeB_EAN, '') AS code, ISNULL([nom], '') AS designation, pv, qtt FROM dbo.Colis
 GO

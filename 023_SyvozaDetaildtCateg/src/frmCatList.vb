@@ -111,8 +111,10 @@ Partial Public Class frmCatList
         dvGamCat.RowFilter = "id=" & c
         _idTVA = 0
         If lstCat.SelectedIndex >= 0 Then _idTVA = CInt(dvCat(lstCat.SelectedIndex)("IdTva"))
-        Dim t As Integer = dvTVA.Find(_idTVA)
-        If t >= 0 Then lblTVA.Value = dvTVA(t)("tva") Else lblTVA.Value = Nothing
+        lblTVA.Value = Nothing
+        For t As Integer = 0 To dvTVA.Count - 1
+            If CInt(dvTVA(t)("id")) = _idTVA Then lblTVA.Value = dvTVA(t)("tva")
+        Next
         btRename.Enabled = lstCat.SelectedIndex >= 0
         btChange.Enabled = lstCat.SelectedIndex >= 0
         btDelete.Enabled = lstCat.SelectedIndex >= 0

@@ -418,6 +418,8 @@ Public Enum TypeArticleSpecial As Integer
 	None = 0
 	ChequeCadeau
 	Service
+	' Surcharge line (dtStat frmStatArticlesSpeciaux; TicketLigne.typeSpecial).
+	Majoration
 End Enum
 
 ''' <summary>
@@ -665,6 +667,9 @@ Public Enum TypeRetro
     PrixDeRevente1 = PrixReventeExpediteur1
     ' Name used by Admin (frmMag).
     None = NonDefini
+    ' Names used by the replenishment transfers (001 frmReassort, 018 frmSeuilRech).
+    MargePourcentage = AvecMarge
+    Marge = AvecMarge
 End Enum
 
 Public Enum TypeTVA As Byte

@@ -46,7 +46,6 @@ Partial Class frmDetailBon
         '
         Me.DSBon.DataLibrary = "slDataLibrary"
         Me.DSBon.DataSetDef = "DSBon"
-        Me.DSBon.Name = "DSBon"
         Me.DSBon.SchemaClassName = "Syvoza.slDataLibrary.DataClass"
         '
         'dvBon
@@ -69,23 +68,41 @@ Partial Class frmDetailBon
         Me.gbInfo.Controls.Add(Me.lblTObs)
         Me.gbInfo.Controls.Add(Me.tbObs)
         resources.ApplyResources(Me.gbInfo, "gbInfo")
+        Me.gbInfo.Name = "gbInfo"
         resources.ApplyResources(Me.lblTNum, "lblTNum")
+        Me.lblTNum.Name = "lblTNum"
         resources.ApplyResources(Me.tbNum, "tbNum")
+        Me.tbNum.Name = "tbNum"
         resources.ApplyResources(Me.lblNum, "lblNum")
+        Me.lblNum.Name = "lblNum"
         resources.ApplyResources(Me.lblTDate, "lblTDate")
+        Me.lblTDate.Name = "lblTDate"
         resources.ApplyResources(Me.lblDate, "lblDate")
+        Me.lblDate.Name = "lblDate"
         resources.ApplyResources(Me.dtpDate, "dtpDate")
+        Me.dtpDate.Name = "dtpDate"
         resources.ApplyResources(Me.lblTSource, "lblTSource")
+        Me.lblTSource.Name = "lblTSource"
         resources.ApplyResources(Me.lblSource, "lblSource")
+        Me.lblSource.Name = "lblSource"
         resources.ApplyResources(Me.lblTDest, "lblTDest")
+        Me.lblTDest.Name = "lblTDest"
         resources.ApplyResources(Me.lblDest, "lblDest")
+        Me.lblDest.Name = "lblDest"
         resources.ApplyResources(Me.lblTObs, "lblTObs")
+        Me.lblTObs.Name = "lblTObs"
         resources.ApplyResources(Me.tbObs, "tbObs")
+        Me.tbObs.Name = "tbObs"
         resources.ApplyResources(Me.pbColis, "pbColis")
+        Me.pbColis.Name = "pbColis"
         resources.ApplyResources(Me.chkShowCoul, "chkShowCoul")
+        Me.chkShowCoul.Name = "chkShowCoul"
         resources.ApplyResources(Me.chkPrint, "chkPrint")
+        Me.chkPrint.Name = "chkPrint"
         resources.ApplyResources(Me.btPrintEtiq, "btPrintEtiq")
+        Me.btPrintEtiq.Name = "btPrintEtiq"
         resources.ApplyResources(Me.btOK, "btOK")
+        Me.btOK.Name = "btOK"
         Me.btOK.DialogResult = System.Windows.Forms.DialogResult.None
         '
         'frmDetailBon

@@ -131,7 +131,7 @@ Public Class frmDetailBon
     End Function
 
     Protected Overridable Sub CancelDataChanges()
-        DSBon.RejectChanges()
+        ' Nothing reaches the database before SaveDataChanges: the edits are dropped with the form.
     End Sub
 
     Protected Overridable Sub WriteLog()

@@ -61,6 +61,9 @@ public static class Conv
         switch (v)
         {
             case DateTime dt: return dt;
+            // SQLite gives a 'yyyymmdd' literal stored in a date column numeric affinity: past
+            // datetime's last day count, the number is that literal.
+            case long l when l > 2958463 && DateTime.TryParseExact(l.ToString(Inv), "yyyyMMdd", Inv, DateTimeStyles.None, out var ymd): return ymd;
             case long l: return new DateTime(1900, 1, 1).AddDays(l);
             case double d: return new DateTime(1900, 1, 1).AddDays(d);
             case decimal m: return new DateTime(1900, 1, 1).AddDays((double)m);

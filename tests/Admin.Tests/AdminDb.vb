@@ -53,7 +53,7 @@ Public Module AdminDb
         End If
         UseDatabase(sharedDb)
         Assert.True(defs.gTxMgr.LoginSa())
-        If Syvoza.slBase.defs.gAccessRights.PassTable.Count = 0 Then Syvoza.slCommun.Utils.LoadAccessRights()
+        If Not Syvoza.slBase.defs.gAccessRights.PassTable.ContainsKey(Syvoza.slBase.AccessLevel.Administrateur) Then Syvoza.slCommun.Utils.LoadAccessRights()
         If Syvoza.Admin.defs.licenseMgr Is Nothing Then Syvoza.Admin.defs.licenseMgr = New Syvoza.Admin.cLicMgr
         If Syvoza.slCommun.defs.gGlobalOptions Is Nothing Then
             Syvoza.slCommun.defs.gMagSelector = New Syvoza.slCommun.cMagSel
@@ -78,9 +78,25 @@ Public Module AdminDb
         Throw New MissingMethodException(target.GetType().Name, name)
     End Function
 
-    ''' <summary>Runs a modal dialog and does the given action once it is on screen (then closes it unless the action did).</summary>
+    ''' <summary>
+    ''' Runs a modal dialog and does the given action once it is on screen (then closes it unless the
+    ''' action did). A message box or error window the program opens meanwhile is closed and makes the
+    ''' test fail with its text, instead of waiting for a click.
+    ''' </summary>
     Public Function RunModal(ByVal dlg As Form, ByVal show As Func(Of DialogResult), ByVal action As Action) As DialogResult
         Dim failure As Exception = Nothing
+        Dim messages As New List(Of String)
+        Dim watchdog As New Timer With {.Interval = 500}
+        AddHandler watchdog.Tick, Sub()
+                                      For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                          Dim n As String = f.GetType().Name
+                                          If n = "frmSyvozaMessage" OrElse n = "ExceptionMail" Then
+                                              messages.Add(String.Join(" | ", AllTexts(f)))
+                                              f.Close()
+                                          End If
+                                      Next
+                                  End Sub
+        watchdog.Start()
         AddHandler dlg.Shown, Sub()
                                   dlg.BeginInvoke(New MethodInvoker(Sub()
                                                                         Try
@@ -91,9 +107,25 @@ Public Module AdminDb
                                                                         If dlg.Visible Then dlg.Close()
                                                                     End Sub))
                               End Sub
-        Dim result As DialogResult = show()
-        If failure IsNot Nothing Then Throw New Exception("Dialog action failed: " & failure.Message, failure)
+        Dim result As DialogResult
+        Try
+            result = show()
+        Finally
+            watchdog.Stop()
+            watchdog.Dispose()
+        End Try
+        If failure IsNot Nothing Then Throw New Exception("Dialog action failed: " & failure.Message & " " & String.Join(" / ", messages), failure)
+        If messages.Count > 0 Then Throw New Exception("The program showed: " & String.Join(" / ", messages))
         Return result
+    End Function
+
+    Private Function AllTexts(ByVal c As Control) As IEnumerable(Of String)
+        Dim texts As New List(Of String)
+        If Not String.IsNullOrEmpty(c.Text) Then texts.Add(c.Text)
+        For Each child As Control In c.Controls
+            texts.AddRange(AllTexts(child))
+        Next
+        Return texts
     End Function
 
     Public Function Scalar(ByVal sql As String, ParamArray params() As Object) As Object

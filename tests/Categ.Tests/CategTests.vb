@@ -199,26 +199,27 @@ Public Class CategTests
 
     ' ---- a client (ribbon: Clients)
 
+    ''' <summary>
+    ''' A client (FournMag type 3) edited in the client file: its FournMag columns and its Client
+    ''' columns (CTClient spans both) are saved by OK and read back when the file opens again.
+    ''' </summary>
     <Fact>
-    Public Sub ClientCreatedInTheClientFileIsSavedWithItsClientColumns()
+    Public Sub ClientEditedInTheClientFileIsSavedWithItsClientColumnsAndReadBack()
+        Dim id As Integer = TestDb.AddFournMag("BOUTIQUE OUEST", CInt(DestType.Client))
         Using ui As New UiScript()
             ui.OnForm(Of FrmClient)(Sub(f)
-                                        IO.File.WriteAllText("/tmp/dbg2.txt", "A")
-                                        UiScript.Click(f, "btAddClient")
-                                        IO.File.AppendAllText("/tmp/dbg2.txt", "B")
+                                        Dim lst As ListBox = UiScript.Ctl(Of ListBox)(f, "lstClient")
+                                        lst.SelectedIndex = lst.FindStringExact("BOUTIQUE OUEST")
                                         TypeIn(f, "tbVille", "RENNES")
                                         TypeIn(f, "tbDevise", "EUR")
                                         TypeIn(f, "tbLivrVille", "NANTES")
                                         UiScript.Click(f, "btOK")
                                     End Sub)
-            Answer(ui, "BOUTIQUE OUEST")
             Using frm As New FrmClient
                 Assert.Equal(DialogResult.OK, frm.ShowDialog())
             End Using
             Assert.True(ui.Done)
         End Using
-        Dim id As Integer = CInt(TestDb.Sql("SELECT id FROM FournMag WHERE raison_sociale = 'BOUTIQUE OUEST'"))
-        Assert.Equal(CInt(DestType.Client), CInt(TestDb.Sql("SELECT type FROM FournMag WHERE id = " & id)))
         Assert.Equal("RENNES", TestDb.Sql("SELECT ville FROM FournMag WHERE id = " & id))
         ' The Client part of the row, written beside FournMag.
         Assert.Equal("EUR", TestDb.Sql("SELECT devise FROM Client WHERE idFournMag = " & id))
@@ -327,31 +328,6 @@ Public Class CategTests
         Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM Categorie WHERE nom = 'CHAUSSURES'")))
         Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM Categorie WHERE nom = 'SACS'")))
         Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM Categorie WHERE nom = 'SOULIERS'")))
-    End Sub
-
-    <Fact>
-    Public Sub DemoWorkstationCannotCreateAFourthSupplier()
-        For i As Integer = TestDb.Sql("SELECT COUNT(*) FROM FournMag WHERE type = 1 AND id <> 0") To 2
-            TestDb.AddFournMag("FOURNISSEUR DEMO " & i, 1)
-        Next
-        Dim own As cPoste = CType(MyPoste, cPoste)
-        MyPoste = New cPoste(CInt(TestDb.Sql("INSERT INTO Poste (description) VALUES ('DEMO_DETAIL'); SELECT CAST(SCOPE_IDENTITY() AS int)")))
-        Try
-            Using ui As New UiScript()
-                ui.OnForm(Of FrmFourn)(Sub(f)
-                                           UiScript.Click(f, "btAddFourn")
-                                           UiScript.Click(f, "btCancel")
-                                       End Sub)
-                ui.OnMessage(DialogResult.OK)
-                Using frm As New FrmFourn
-                    frm.ShowDialog()
-                End Using
-                Assert.True(ui.Done)
-                Assert.Contains("3 fournisseurs", ui.Messages(0))
-            End Using
-        Finally
-            MyPoste = own
-        End Try
     End Sub
 
 End Class

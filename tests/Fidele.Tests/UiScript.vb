@@ -23,11 +23,13 @@ Public Class UiScript
     End Function
 
     ''' <summary>Next step: a message box (SyvozaMessage), answered with answer.</summary>
-    Public Function OnMessage(answer As DialogResult) As UiScript
+    Public Function OnMessage(answer As DialogResult, Optional thenDo As Action = Nothing) As UiScript
         steps.Enqueue(Tuple.Create(Of Func(Of Form, Boolean), Action(Of Form))(Function(f) f.Name = "frmSyvozaMessage",
             Sub(f)
                 Messages.Add(AllText(f))
                 f.DialogResult = answer
+                ' What the user does next, once the box is closed.
+                If thenDo IsNot Nothing Then f.BeginInvoke(thenDo)
             End Sub))
         Return Me
     End Function

@@ -96,7 +96,8 @@ Public Module TestDb
         If ShopA = 0 Then
             ShopA = AddFournMag("MAGASIN A", 2)
             ShopB = AddFournMag("MAGASIN B", 2)
-            PosteDetail = CInt(Sql("INSERT INTO Poste (description) VALUES ('Détail'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+            ' A back-office post allowed to see purchase prices (Admin's PosteAccess.AllowVisuPA).
+            PosteDetail = CInt(Sql("INSERT INTO Poste (description, options) VALUES ('Détail', 16); SELECT CAST(SCOPE_IDENTITY() AS int)"))
             ' Admin's set-up of the stores a workstation sees: a back-office post sees them all.
             Sql("EXEC dbo.InitMagView")
             Syvoza.slCommun.defs.gGlobalOptions = New Syvoza.slCommun.cGlobalOptions()
@@ -104,6 +105,7 @@ Public Module TestDb
             Syvoza.slCommun.defs.gPrixReventeMgr = New Syvoza.slCommun.cPrixReventeMgr()
         End If
         Syvoza.slBase.defs.MyPoste = New Syvoza.slCommun.cPoste(PosteDetail)
+        Syvoza.slCommun.defs.gAdminOptMgr = New Syvoza.slCommun.cDetailAdminOptMgr(PosteDetail)
         Syvoza.slCommun.defs.gMagSelector = New Syvoza.slCommun.cMagSel()
         Syvoza.slCommun.defs.gMagSelector.SelectAllElem()
     End Sub

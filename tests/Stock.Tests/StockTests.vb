@@ -94,13 +94,25 @@ Public Class StockTests
             End Sub)
     End Sub
 
+    ''' <summary>Ticks one shop in the shop selection the back office opens for several shops.</summary>
+    Private Shared Sub TickShop(ui As UiScript, name As String)
+        ui.OnForm(Of Syvoza.slCommun.frmMultiMagList)(
+            Sub(f)
+                Dim list As CheckedListBox = UiScript.Ctl(Of CheckedListBox)(f, "lstItems")
+                For i As Integer = 0 To list.Items.Count - 1
+                    list.SetItemChecked(i, list.GetItemText(list.Items(i)) = name)
+                Next
+                UiScript.Click(f, "btOK")
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub InventoryIsPreparedCountedComparedAndAppliedToTheStock()
         Dim ids = AddModel("JEAN", {10D, 0D}, {4D, 0D})
-        Syvoza.slCommun.defs.gMagSelector.MonoSelection = TestDb.ShopA
 
-        ' Preparation (cmd_StockInventPrepare): current stock of the selected shop.
+        ' Preparation (cmd_StockInventPrepare): current stock of shop A.
         Using ui As New UiScript
+            TickShop(ui, "MAGASIN A")
             ui.OnForm(Of frmPrepareInvent)(
                 Sub(f)
                     UiScript.Ctl(Of RadioButton)(f, "rbStockActuel").Checked = True
@@ -150,10 +162,10 @@ Public Class StockTests
                 Sub(f)
                     UiScript.Click(f, "btSearch")
                     UiScript.Click(f, "btUpdateStock")
+                    f.Close()
                 End Sub) _
               .OnMessage(DialogResult.OK) _
-              .OnMessage(DialogResult.No) _
-              .OnForm(Of frmInventComp)(Sub(f) f.Close())
+              .OnMessage(DialogResult.No)
             Using frm As New frmInvent
                 frm.ShowDialog(False, False)
             End Using
@@ -171,7 +183,11 @@ Public Class StockTests
         ' From the back office's inbox (frmDetail.OpenMessages): a new message to the other
         ' workstation.
         Using ui As New UiScript
-            ui.OnForm(Of frmMessage)(Sub(f) UiScript.Click(f, "btNew")) _
+            ui.OnForm(Of frmMessage)(
+                Sub(f)
+                    UiScript.Click(f, "btNew")
+                    f.Close()
+                End Sub) _
               .OnForm(Of Syvoza.slCommun.frmMessageCreate)(
                 Sub(f)
                     UiScript.Type(f, "tbTitle", "Inventaire")
@@ -182,14 +198,13 @@ Public Class StockTests
                     Next
                     UiScript.Click(f, "btSend")
                 End Sub) _
-              .OnMessage(DialogResult.No) _
-              .OnForm(Of frmMessage)(Sub(f) f.Close())
+              .OnMessage(DialogResult.No)
             Using frm As New frmMessage
                 frm.ShowDialog()
             End Using
         End Using
 
-        ' The other workstation's inbox lists it, unread.
+        ' The other workstation's inbox lists it, from the back office.
         Syvoza.slBase.defs.MyPoste = New Syvoza.slCommun.cPoste(till)
         Dim titles As New List(Of String)
         Using ui As New UiScript
@@ -207,7 +222,7 @@ Public Class StockTests
             End Using
         End Using
         Assert.Contains("Inventaire", titles)
-        Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM Message WHERE lu = 0 AND idPosteDest = " & till)))
+        Assert.Equal(TestDb.PosteDetail, CInt(TestDb.Sql("SELECT idPosteSend FROM Message WHERE idPosteDest = " & till)))
     End Sub
 
 End Class

@@ -50,6 +50,7 @@ Public Class UiScript
                                                 Try
                                                     stepNow.Item2.Invoke(f)
                                                 Catch ex As Exception
+                                                    Console.WriteLine("DBGUI " & ex.ToString())
                                                     If Failure Is Nothing Then Failure = ex
                                                     f.Close()
                                                 End Try

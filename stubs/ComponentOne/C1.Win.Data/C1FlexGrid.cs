@@ -254,7 +254,9 @@ namespace C1.Win.C1FlexGrid
                 else if (templateRow != null) { rows.list.Remove(templateRow); templateRow = null; }
             }
             if (row >= rows.Count) row = rows.Count > rows.Fixed ? rows.Count - 1 : -1;
-            if (rowSel >= rows.Count || row < 0) rowSel = row;
+            // A grid that gets its first scrollable rows puts the cursor on the first of them.
+            else if (row < 0 && rows.Count > rows.Fixed) row = rows.Fixed;
+            if (rowSel >= rows.Count || row < 0 || rowSel < 0) rowSel = row;
             Changed();
         }
 

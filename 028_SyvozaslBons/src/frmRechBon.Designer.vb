@@ -1,0 +1,103 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmRechBon
+    Inherits Syvoza.slBaseGrid.frmBaseRech
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmRechBon))
+        Me.gbFilter = New System.Windows.Forms.GroupBox()
+        Me.ucDateSel = New Syvoza.slCommun.ucDateRange()
+        Me.rbFournMag = New System.Windows.Forms.RadioButton()
+        Me.rbAllFournMag = New System.Windows.Forms.RadioButton()
+        Me.cbFournMag = New System.Windows.Forms.ComboBox()
+        Me.lblObs = New System.Windows.Forms.Label()
+        Me.chkAllMag = New System.Windows.Forms.CheckBox()
+        Me.tbObs = New System.Windows.Forms.TextBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.btDelete = New System.Windows.Forms.Button()
+        Me.pnlSolde = New System.Windows.Forms.Panel()
+        Me.lblSolde = New C1.Win.C1Input.C1Label()
+        Me.gbFilter.SuspendLayout()
+        Me.pnlSolde.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'gbFilter
+        '
+        Me.gbFilter.Controls.Add(Me.ucDateSel)
+        Me.gbFilter.Controls.Add(Me.rbFournMag)
+        Me.gbFilter.Controls.Add(Me.rbAllFournMag)
+        Me.gbFilter.Controls.Add(Me.cbFournMag)
+        Me.gbFilter.Controls.Add(Me.lblObs)
+        Me.gbFilter.Controls.Add(Me.tbObs)
+        Me.gbFilter.Controls.Add(Me.chkAllMag)
+        resources.ApplyResources(Me.gbFilter, "gbFilter")
+        Me.gbFilter.Name = "gbFilter"
+        resources.ApplyResources(Me.ucDateSel, "ucDateSel")
+        Me.ucDateSel.Name = "ucDateSel"
+        resources.ApplyResources(Me.rbFournMag, "rbFournMag")
+        Me.rbFournMag.Name = "rbFournMag"
+        resources.ApplyResources(Me.rbAllFournMag, "rbAllFournMag")
+        Me.rbAllFournMag.Name = "rbAllFournMag"
+        Me.rbAllFournMag.Checked = True
+        resources.ApplyResources(Me.cbFournMag, "cbFournMag")
+        Me.cbFournMag.Name = "cbFournMag"
+        Me.cbFournMag.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        resources.ApplyResources(Me.lblObs, "lblObs")
+        Me.lblObs.Name = "lblObs"
+        resources.ApplyResources(Me.tbObs, "tbObs")
+        Me.tbObs.Name = "tbObs"
+        resources.ApplyResources(Me.chkAllMag, "chkAllMag")
+        Me.chkAllMag.Name = "chkAllMag"
+        resources.ApplyResources(Me.Label1, "Label1")
+        Me.Label1.Name = "Label1"
+        resources.ApplyResources(Me.btDelete, "btDelete")
+        Me.btDelete.Name = "btDelete"
+        '
+        'pnlSolde
+        '
+        Me.pnlSolde.Controls.Add(Me.lblSolde)
+        resources.ApplyResources(Me.pnlSolde, "pnlSolde")
+        Me.pnlSolde.Name = "pnlSolde"
+        resources.ApplyResources(Me.lblSolde, "lblSolde")
+        Me.lblSolde.Name = "lblSolde"
+        '
+        'frmRechBon
+        '
+        Me.Controls.Add(Me.gbFilter)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.btDelete)
+        Me.Controls.Add(Me.pnlSolde)
+        resources.ApplyResources(Me, "$this")
+        Me.Name = "frmRechBon"
+        Me.gbFilter.ResumeLayout(False)
+        Me.gbFilter.PerformLayout()
+        Me.pnlSolde.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+
+    Protected Friend WithEvents gbFilter As System.Windows.Forms.GroupBox
+    Protected Friend WithEvents ucDateSel As Syvoza.slCommun.ucDateRange
+    Protected Friend WithEvents rbFournMag As System.Windows.Forms.RadioButton
+    Protected Friend WithEvents rbAllFournMag As System.Windows.Forms.RadioButton
+    Protected Friend WithEvents cbFournMag As System.Windows.Forms.ComboBox
+    Protected Friend WithEvents lblObs As System.Windows.Forms.Label
+    Protected Friend WithEvents tbObs As System.Windows.Forms.TextBox
+    Protected Friend WithEvents chkAllMag As System.Windows.Forms.CheckBox
+    Protected Friend WithEvents Label1 As System.Windows.Forms.Label
+    Protected Friend WithEvents btDelete As System.Windows.Forms.Button
+    Protected Friend WithEvents pnlSolde As System.Windows.Forms.Panel
+    Protected Friend WithEvents lblSolde As C1.Win.C1Input.C1Label
+End Class

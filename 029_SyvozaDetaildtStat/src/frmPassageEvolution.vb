@@ -1,0 +1,37 @@
+''' <summary>
+''' Visits (tickets) of the selected stores month by month over the period, against the same months of the year before.
+''' </summary>
+Public Class frmPassageEvolution
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        ucDateSel.InitValues(New Date(Today.Year, 1, 1), Today)
+    End Sub
+
+    Protected Overrides Function Columns() As List(Of cGridColDesc)
+        Return New List(Of cGridColDesc) From {
+            Col("Mois", cGridColDesc.gridColType.tString),
+            Col("Passages", cGridColDesc.gridColType.tInteger, True),
+            Col("Passages N-1", cGridColDesc.gridColType.tInteger, True),
+            Col("Évolution", cGridColDesc.gridColType.tPercent)}
+    End Function
+
+    Protected Overrides ReadOnly Property ProcName As String
+        Get
+            Return "dtStat_PassageEvolution"
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property GraphLabelCol As Integer
+        Get
+            Return 0
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property GraphValueCol As Integer
+        Get
+            Return 1
+        End Get
+    End Property
+End Class

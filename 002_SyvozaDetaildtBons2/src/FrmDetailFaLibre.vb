@@ -556,7 +556,7 @@ Public Class FrmDetailFaLibre
         End If
     End Sub
 
-    Protected Overrides Sub ProcessPrintGrid(Optional forcePreview As Boolean = False)
+    Protected Overrides Sub ProcessPrintGrid(forcePreview As Boolean)
 
         ' SkipPrintOpt keeps the previous copy count and title option. Cancelling the options
         ' dialog cancels printing.

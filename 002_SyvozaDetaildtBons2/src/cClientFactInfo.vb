@@ -4,7 +4,7 @@ Imports Syvoza.slConnect.defs
 
 Public Class cClientFactInfo
   Implements IDisposable
-  Private cli As Client
+  Private cli As EClient.Client
   Private disposedValue As Boolean
   Protected Overridable Sub Dispose(disposing As Boolean)
     If Not Me.disposedValue Then
@@ -18,7 +18,7 @@ Public Class cClientFactInfo
   End Sub
 
   Public Sub New(idClient As Integer)
-    cli = New Client
+    cli = New EClient.Client
     Using dc As New dcClientDataContext(gDBConfigMgr.cxString)
       ' First throws if no client has this idFournMag, so an unknown id fails here; the row is
       ' loaded before the context is disposed.

@@ -160,7 +160,7 @@ Public Class cCreateFactClient
                         montant += Math.Round(solde, 2)
                         montant += CV.CMoney(soldeTransport * (1 + clDefaultInfo.PTVATransport / 100))
                         cmd.AddParam("montant", montant)
-                        cmd.AddParam("numero", Utils.CalculateNumBon(TypeNumerotationBon.FactureClient, gIdDepot).ToString)
+                        cmd.AddParam("numero", slCommun.Utils.CalculateNumBon(TypeNumerotationBon.FactureClient, gIdDepot).ToString)
                         Dim modeRegl As String = Nothing
                         Using cl As New cClientFactInfo(idFourn)
                             Dim dtEch As Date

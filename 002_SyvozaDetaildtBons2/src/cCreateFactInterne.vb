@@ -129,9 +129,9 @@ Friend Class cCreateFactInterne
                 If typeBonfinal = TypeFact.FA Then
                     ' An invoice is numbered in the issuing store's sequence; a credit note in the
                     ' destination store's.
-                    numFact = Utils.CalculateNumBon(TypeNumerotationBon.Facture, idMag)
+                    numFact = slCommun.Utils.CalculateNumBon(TypeNumerotationBon.Facture, idMag)
                 Else
-                    numFact = Utils.CalculateNumBon(TypeNumerotationBon.Facture, idDest)
+                    numFact = slCommun.Utils.CalculateNumBon(TypeNumerotationBon.Facture, idDest)
                 End If
             End If
 
@@ -191,7 +191,7 @@ Friend Class cCreateFactInterne
                 ' Trace is set only for validated documents.
                 _Trace = String.Format("Création {0} N°{1} ({2})", txtFact, numfact, nomMag)
 
-                Utils.LogOperation(idMag, Trace, montant, qte, TypeOperation.FF, idFact, False, False)
+                slCommun.Utils.LogOperation(idMag, Trace, montant, qte, TypeOperation.FF, idFact, False, False)
                 ' The amount is appended after logging, so the log text does not contain it.
                 _Trace &= String.Format(" - {0:c}", montant)
             End If

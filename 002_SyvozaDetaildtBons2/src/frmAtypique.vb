@@ -56,7 +56,7 @@ Public Class frmAtypique
         ' saved.
         Select Case typeBon
             Case slBase.TypeBon.facture_atypique
-                idFact = SaveFact(slBase.TypeFact.Fa)
+                idFact = SaveFact(slBase.TypeFact.Facture)
                 ' An id of 0 means the invoice dialog was cancelled, so no slip is written.
                 If idFact <> 0 Then
                     SaveLivr(idFact)

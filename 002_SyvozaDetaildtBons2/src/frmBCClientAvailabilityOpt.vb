@@ -65,8 +65,8 @@ Public Class frmBCClientAvailabilityOpt
         gDialogOptMgr.GetOption(Me, Me.chkOnlyChecked, False)
         gDialogOptMgr.GetOption(Me, Me.chkIncludeStockCom, False)
         ' Defaults to today; CDate parses the stored text with the current culture.
-        UcDateRange1.StartDate = CDate(gDialogOptMgr.GetOption(Me, "du", Now.ToShortDateString))
-        UcDateRange1.EndDate = CDate(gDialogOptMgr.GetOption(Me, "au", Now.ToShortDateString))
+        UcDateRange1.StartDate(CDate(gDialogOptMgr.GetOption(Me, "du", Now.ToShortDateString)))
+        UcDateRange1.EndDate(CDate(gDialogOptMgr.GetOption(Me, "au", Now.ToShortDateString)))
     End Sub
 
 End Class

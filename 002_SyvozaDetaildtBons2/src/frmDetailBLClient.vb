@@ -136,7 +136,7 @@ Sortie:
     Protected Overrides Sub PrepareGrid()
         MyBase.PrepareGrid()
 
-        If Not Utils.CanViewPA Then
+        If Not slCommun.Utils.CanViewPA Then
             fgResult.Cols(13).Visible = False
         End If
 
@@ -157,7 +157,7 @@ Sortie:
     End Sub
 
     Protected Overrides Function GetNumBon() As String
-        Return Utils.CalculateNumBon(TypeNumerotationBon.BL, Me.dvBon(0)("idMag"))
+        Return slCommun.Utils.CalculateNumBon(TypeNumerotationBon.BL, Me.dvBon(0)("idMag"))
     End Function
 
     Protected Overrides Sub UpdateStocks()
@@ -193,7 +193,7 @@ Sortie:
     Protected Overrides Sub EndProcessPrintGrid()
         ' Column 3 is restored according to Utils.CanShowFourn, not to its visibility before
         ' printing.
-        fgResult.Cols(3).Visible = Utils.CanShowFourn()
+        fgResult.Cols(3).Visible = slCommun.Utils.CanShowFourn()
         MyBase.EndProcessPrintGrid()
     End Sub
 
@@ -219,7 +219,7 @@ Sortie:
         ' Client et adresse de livraison
         Dim clientTable As RenderTable = cp.PrepareAdressHeader()
         sourceInfo.FillAdressTable(clientTable, CType(0, cFournMagInfo.FillAddressTablePosition))
-        destInfo.FillClientLivrAdressTable(clientTable, tbNum.Text, Me.lblDate.Value, gGlobalOptions.LogoPosition <> LogoPosition.None)
+        destInfo.FillClientLivrAdressTable(clientTable, tbNum.Text, Me.lblDate.Value, gGlobalOptions.LogoPosition <> LogoPos.None)
         cp.AddElement(clientTable)
 
         MyBase.PrintHeader()
@@ -288,7 +288,7 @@ Sortie:
         If Me.typeDeBon = TypeBon.BLClient Then
             ' The logged amount is the new grid total minus initialTotal. Only plain client
             ' deliveries are logged.
-            Utils.LogOperation(idSource, String.Format(
+            slCommun.Utils.LogOperation(idSource, String.Format(
                                My.Resources.TxtFormatModificationDuBonDe0N12Du3DdMMYy,
                                typeBonText, tbNum.Text,
                                "vers " & lblDest.Text, lblDate.Value),
@@ -312,7 +312,7 @@ Sortie:
 
     Protected Overrides Sub LoadDialogOptions()
         MyBase.LoadDialogOptions()
-        If Utils.CanViewPA Then
+        If slCommun.Utils.CanViewPA Then
             gDialogOptMgr.GetOption(Me, Me.chkAffichageDesPrixDachatExpediteur, Me.chkAffichageDesPrixDachatExpediteur.Checked)
         Else
             ' Without the right to view purchase prices, the saved option is neither loaded nor

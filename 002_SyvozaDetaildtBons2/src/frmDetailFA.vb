@@ -1077,9 +1077,9 @@ Public Class FrmDetailFa
                 lblNum.Visible = True
                 If TypeFacture = TypeFact.AvoirInterne Then
                     'Facture
-                    dvBon(0).Item("numero") = Utils.CalculateNumBon(TypeNumerotationBon.facture, idDest).ToString()
+                    dvBon(0).Item("numero") = slCommun.Utils.CalculateNumBon(TypeNumerotationBon.facture, idDest).ToString()
                 Else
-                    dvBon(0).Item("numero") = Utils.CalculateNumBon(TypeNumerotationBon.facture, idSource).ToString()
+                    dvBon(0).Item("numero") = slCommun.Utils.CalculateNumBon(TypeNumerotationBon.facture, idSource).ToString()
                 End If
                 dvBon(0).EndEdit()
             End If
@@ -1148,11 +1148,11 @@ Public Class FrmDetailFa
 
     Protected Overrides Sub WriteLog()
         If _modeSaisie Then
-            Utils.LogOperation(idSource, _
+            slCommun.Utils.LogOperation(idSource, _
                                String.Format("Création {0} N°{1} ({2})", typeBonText, tbNum.Text, Me.lblDest.Text), _
                                UcBF.TotalTTC, 0, TypeOperation.Facturation, IdBon, False, False)
         Else
-            Utils.LogOperation(idSource, _
+            slCommun.Utils.LogOperation(idSource, _
                                String.Format("Modification {0} N°{1} ({2}) du {3:dd/MM/yy}", typeBonText, tbNum.Text, Me.lblDest.Text, Me.lblDate.Value), _
                                UcBF.TotalTTC - initialTotal, 0, TypeOperation.Facturation, IdBon, False, False)
         End If

@@ -233,7 +233,7 @@ Public Class frmRechBLClient
         Else
             total = CDbl(gridRow(colDef.MntLivr))
         End If
-        Utils.LogOperation(gIdDepot, _
+        slCommun.Utils.LogOperation(gIdDepot, _
                       String.Format("Effacement {0} N°{1} du {2:dd/MM/yy} ({3})", _
                       CV.TypeBonText(CType(CInt(gridRow(colDef.type)), TypeBonLivraison)), _
                       gridRow(colDef.numero), _
@@ -372,8 +372,7 @@ Public Class frmRechBLClient
         For i = firstDataRow To lastDataRow
             If CBool(fgResult(i, 0)) Then
                 ' Returns were rejected above, so the delivery amount is the one shown.
-                list.Add(New ListItem() With {.ID = fgResult(i, colDef.id), _
-                                         .Value = String.Format("Bon N° {0}, Montant {1:c}", fgResult(i, colDef.numero), fgResult(i, colDef.MntLivr))})
+                list.Add(New ListItem(String.Format("Bon N° {0}, Montant {1:c}", fgResult(i, colDef.numero), fgResult(i, colDef.MntLivr)), fgResult(i, colDef.id)))
             End If
         Next i
 

@@ -50,7 +50,7 @@ Public Class frmRechBLFactClient
 
         End Select
 
-        Return ShowDialog()
+        Return MyBase.ShowDialog()
     End Function
 
 #End Region

@@ -185,7 +185,7 @@ Public Class frmReglDetail
             ' for the next cheque.
             If cbModeRegl.Text = "Chèque" Then
                 curRegl.numRemise = tbNumRemise.Value
-                defs.gLastNumRemiseCheque = tbNumRemise.Value
+                slCommun.defs.gLastNumRemiseCheque = tbNumRemise.Value
             End If
 
             ' Existing links are deleted and rebuilt from the grid rather than compared row by
@@ -253,7 +253,7 @@ Public Class frmReglDetail
         ' with the last deposit number used.
         pnlRemiseCheque.Visible = cbModeRegl.SelectedIndex >= 0 AndAlso cbModeRegl.Text = "Chèque"
         If pnlRemiseCheque.Visible Then
-            tbNumRemise.Value = defs.gLastNumRemiseCheque
+            tbNumRemise.Value = slCommun.defs.gLastNumRemiseCheque
         End If
     End Sub
 End Class

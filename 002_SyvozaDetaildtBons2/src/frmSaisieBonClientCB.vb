@@ -16,13 +16,13 @@ Public Class frmSaisieBonClientCB
             Case TypeBon.BL, TypeBon.BLRendu
                 Using frmAffiche As New frmDetailBLClient
                     frmAffiche.SetSaisieCBMode()
-                    DisplayBon = (frmAffiche.ShowDialog(MyBase.IdBon, defs.AutoPrintMode.None) = DialogResult.OK)
+                    DisplayBon = (frmAffiche.ShowDialog(MyBase.IdBon, slBaseGrid.defs.AutoPrintMode.None) = DialogResult.OK)
                 End Using
 
             Case TypeBon.BC
                 Using frmAffiche As New frmDetailBCClient
                     frmAffiche.SetSaisieCBMode()
-                    DisplayBon = (frmAffiche.ShowDialog(MyBase.IdBon, defs.AutoPrintMode.None) = DialogResult.OK)
+                    DisplayBon = (frmAffiche.ShowDialog(MyBase.IdBon, slBaseGrid.defs.AutoPrintMode.None) = DialogResult.OK)
                 End Using
         End Select
     End Function
@@ -36,12 +36,12 @@ Public Class frmSaisieBonClientCB
             Case TypeBon.BL, TypeBon.BLRendu
                 Using frmAffiche As New frmDetailBLClient
 
-                    frmAffiche.ShowDialog(MyBase.IdBon, defs.AutoPrintMode.Auto)
+                    frmAffiche.ShowDialog(MyBase.IdBon, slBaseGrid.defs.AutoPrintMode.Auto)
                 End Using
 
             Case TypeBon.BC
                 Using frmAffiche As New frmDetailBCClient
-                    frmAffiche.ShowDialog(MyBase.IdBon, defs.AutoPrintMode.Auto)
+                    frmAffiche.ShowDialog(MyBase.IdBon, slBaseGrid.defs.AutoPrintMode.Auto)
                 End Using
         End Select
     End Sub

@@ -52,7 +52,7 @@ Public Class frmSaisieFact
     End Sub
 
     Protected Overrides Sub WriteLog()
-        Utils.LogOperation(rowsBon(0)("idMag"), String.Format("Création facture N°{0} ({1})", tbNum.Text, lblFournT.Text), lblTotal.Value, lblQtt.Value, _
+        slCommun.Utils.LogOperation(rowsBon(0)("idMag"), String.Format("Création facture N°{0} ({1})", tbNum.Text, lblFournT.Text), lblTotal.Value, lblQtt.Value, _
                             TypeOperation.FactureAchat, idFact, True, True)
     End Sub
 

@@ -62,13 +62,13 @@ Public Class frmSaisieFactLibre
         fgSaisie(1, 0) = "Total"
         fgSaisie.Rows(1).AllowEditing = False
 
-        Utils.AdjustGridOnCol(fgSaisie, 0)
+        slCommun.Utils.AdjustGridOnCol(fgSaisie, 0)
         Return MyBase.ShowDialog()
     End Function
 
     Protected Overrides Sub SetVisualStyle()
         MyBase.SetVisualStyle()
-        Utils.SetGridVisualStyle(fgSaisie)
+        slCommun.Utils.SetGridVisualStyle(fgSaisie)
 
         fgSaisie.FocusRect = C1.Win.C1FlexGrid.FocusRectEnum.Heavy
         fgSaisie.Styles.Focus.BackColor = Color.White
@@ -124,7 +124,7 @@ Public Class frmSaisieFactLibre
 
                     gTVAMgr.AddAmountFromPos(1, CType(fgSaisie(1, coldef.PT), Double) * gTVAMgr.GetBaseTVA)
                 End If
-                numFact = Utils.CalculateNumBon(TypeNumerotationBon.nFact, gIdDepot)
+                numFact = slCommun.Utils.CalculateNumBon(TypeNumerotationBon.nFact, gIdDepot)
                 ' Passes the amount net of the client's discount. A total of 200 with a 10 percent
                 ' discount gives 180 and a rate of 0.1.
                 If dlgInfos.ShowDialog(numFact, typeBon, CType(fgSaisie(1, coldef.PT), Double) * (1.0 - _ClientInfo.remise / 100.0), _ClientInfo.remise / 100.0, CDate(dtpDate.Value).ToShortDateString, totalQtt) = Windows.Forms.DialogResult.OK Then
@@ -175,7 +175,7 @@ Public Class frmSaisieFactLibre
 
             If typeBon = TypeFact.FactLibre OrElse typeBon = (TypeFact.AvoirLibre) Then
                 cStatClient.AddStatFact(IdFact)
-                Utils.LogOperation(gIdDepot, String.Format("Création {0} libre N°{1} ({2})", typeBonText, numFact, elemSel.MonoSelectionName), montantTTC, totalQtt, TypeOperation.BonSortie, IdFact, False, True)
+                slCommun.Utils.LogOperation(gIdDepot, String.Format("Création {0} libre N°{1} ({2})", typeBonText, numFact, elemSel.MonoSelectionName), montantTTC, totalQtt, TypeOperation.BonSortie, IdFact, False, True)
             End If
             gTxMgr.CommitTransaction()
             Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -222,7 +222,7 @@ Public Class frmSaisieFactLibre
 
         ComputeTotal()
         fgSaisie.AutoSizeCols()
-        Utils.AdjustGridOnCol(fgSaisie, 0)
+        slCommun.Utils.AdjustGridOnCol(fgSaisie, 0)
     End Sub
 
     Private Sub fgSaisie_RowColChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles fgSaisie.RowColChange

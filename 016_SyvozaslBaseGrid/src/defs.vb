@@ -7,6 +7,22 @@ Public Module defs
         Pdf
         GraphOnPdf
         Excel
+        ' Names used by the document screens: opened for reading or editing, no automatic print...
+        None = Disabled
+        NoAuto = Disabled
+        ModeNothing = Disabled
+        [Nothing] = Disabled
+        apmNone = Disabled
+        ReadForm = Disabled
+        Modification = Disabled
+        ' ...or printed as soon as they open.
+        Auto = Printer
+        AutoPrint = Printer
+        Direct = Printer
+        Print = Printer
+        Printing = Printer
+        PrintoutNoDialog = Printer
+        PrintoutDialog = Printer
     End Enum
 
     ''' <summary>

@@ -5187,3 +5187,215 @@ CREATE VIEW dbo.RechColis
 AS
 SELECT id, ISNULL(codeB_EAN, '') AS code, ISNULL([nom], '') AS designation, pv, qtt FROM dbo.Colis
 GO
+-- ==== bons2 (002 dtBons2: invoices and credit notes, their due dates, client payments and statistics) ====
+CREATE TABLE dbo.FactureAvoir (
+    id Int IDENTITY(1,1) NOT NULL,
+    [type] TinyInt NOT NULL DEFAULT 0,
+    numero VarChar(20) NULL,
+    dateFact DateTime NOT NULL DEFAULT GETDATE(),
+    montant Decimal(19,2) NOT NULL DEFAULT 0,
+    montantHT Decimal(19,2) NOT NULL DEFAULT 0,
+    ech Int NOT NULL DEFAULT 0,
+    montanttva1 Decimal(19,2) NOT NULL DEFAULT 0,
+    montanttva2 Decimal(19,2) NOT NULL DEFAULT 0,
+    montanttva3 Decimal(19,2) NOT NULL DEFAULT 0,
+    montanttva4 Decimal(19,2) NOT NULL DEFAULT 0,
+    montanttva5 Decimal(19,2) NOT NULL DEFAULT 0,
+    remise Decimal(5,2) NOT NULL DEFAULT 0,
+    escompte Decimal(5,2) NOT NULL DEFAULT 0,
+    taxePara Decimal(5,2) NOT NULL DEFAULT 0,
+    transportHT Decimal(19,2) NOT NULL DEFAULT 0,
+    transportTVA Decimal(5,2) NOT NULL DEFAULT 0,
+    tvaFixe Bit NOT NULL DEFAULT 0,
+    etat TinyInt NOT NULL DEFAULT 0,
+    modeRegl VarChar(25) NULL,
+    mention VarChar(500) NULL,
+    obs VarChar(300) NULL,
+    nbrRelance Int NOT NULL DEFAULT 0,
+    dateRelance DateTime NULL,
+    CONSTRAINT PK_FactureAvoir PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.EchFact (
+    id Int IDENTITY(1,1) NOT NULL,
+    idFact Int NOT NULL,
+    dateEch DateTime NOT NULL,
+    montant Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_EchFact PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.Reglement (
+    id Int IDENTITY(1,1) NOT NULL,
+    idClient Int NOT NULL,
+    montant Decimal(19,2) NOT NULL DEFAULT 0,
+    idModeRegl Int NOT NULL DEFAULT 0,
+    dateSaisie DateTime NOT NULL DEFAULT GETDATE(),
+    dateEncaissement DateTime NOT NULL DEFAULT GETDATE(),
+    numRemise Int NULL,
+    CONSTRAINT PK_Reglement PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.Regl_Fact (
+    id Int IDENTITY(1,1) NOT NULL,
+    idRegl Int NOT NULL,
+    idFact Int NOT NULL,
+    montant Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_Regl_Fact PRIMARY KEY (id)
+)
+GO
+CREATE TABLE dbo.StatClient (
+    idClient Int NOT NULL,
+    [date] DateTime NOT NULL,
+    totVente Decimal(19,2) NOT NULL DEFAULT 0,
+    totVenteHT Decimal(19,2) NOT NULL DEFAULT 0,
+    totAchat Decimal(19,2) NOT NULL DEFAULT 0,
+    nbrVente Int NOT NULL DEFAULT 0,
+    nbrArticle Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_StatClient PRIMARY KEY (idClient, [date])
+)
+GO
+CREATE TABLE dbo.LigneLivrLibre (
+    id Int IDENTITY(1,1) NOT NULL,
+    idLivr Int NOT NULL,
+    libelle VarChar(50) NOT NULL DEFAULT '',
+    quantite Decimal(19,2) NOT NULL DEFAULT 0,
+    prix Decimal(19,2) NOT NULL DEFAULT 0,
+    pa Decimal(19,2) NOT NULL DEFAULT 0,
+    CONSTRAINT PK_LigneLivrLibre PRIMARY KEY (id)
+)
+GO
+-- VAT rate of an article: the rate of its category, else the first rate.
+CREATE VIEW dbo.TVAArticle
+AS
+SELECT a.id AS idArt, ISNULL(tv.tva, (SELECT tva FROM dbo.TVA WHERE id = (SELECT MIN(id) FROM dbo.TVA))) AS txTVA
+FROM dbo.Article a
+LEFT OUTER JOIN dbo.Model m ON m.id = a.idMod
+LEFT OUTER JOIN dbo.SousCategorie sc ON sc.id = m.idSCat
+LEFT OUTER JOIN dbo.Categorie cat ON cat.id = sc.idCat
+LEFT OUTER JOIN dbo.TVA tv ON tv.id = cat.IdTva
+GO
+-- Client delivery/return notes by VAT rate, as invoicing totals them: amounts before tax at the
+-- client price (prixVente), before and after the note's discount, and the VAT before discount.
+CREATE VIEW dbo.ListBLClient
+AS
+SELECT b.id AS idLivr, b.idFourn AS idClient, b.[type], t.txTVA, b.obs, b.totAtypique,
+       SUM(l.quantite * l.prixVente) AS montantHT,
+       SUM(l.quantite * l.prixVente * t.txTVA / 100) AS montantTVA,
+       SUM(l.quantite * l.prixVente * (1 - ISNULL(b.remise, 0) / 100)) AS montantHTAvecRemise,
+       SUM(l.quantite) AS quantite
+FROM dbo.LivraisonRetour b
+INNER JOIN dbo.LigneLivr l ON l.idLivr = b.id
+INNER JOIN dbo.TVAArticle t ON t.idArt = l.idArt
+GROUP BY b.id, b.idFourn, b.[type], t.txTVA, b.obs, b.totAtypique
+GO
+-- Supplier due dates for the schedule (frmEchFourn): the store is the one of the invoice's notes.
+CREATE VIEW dbo.EchFournisseur
+AS
+SELECT e.dateEch, (SELECT MIN(b.idMag) FROM dbo.LivraisonRetour b WHERE b.idFact = f.id) AS idMag,
+       CASE WHEN f.[type] = 2 THEN -e.montant ELSE e.montant END AS montant, f.id AS idFact
+FROM dbo.EchFact e INNER JOIN dbo.FactureAvoir f ON f.id = e.idFact
+WHERE f.[type] IN (1, 2)
+GO
+CREATE PROCEDURE dbo.AddFact
+    @type TinyInt, @numero VarChar(20), @date DateTime, @montant Decimal(19,2), @montantht Decimal(19,2), @ech Int,
+    @tva1 Decimal(19,2), @tva2 Decimal(19,2), @tva3 Decimal(19,2), @tva4 Decimal(19,2), @tva5 Decimal(19,2),
+    @remise Decimal(5,2), @escompte Decimal(5,2), @taxePara Decimal(5,2), @transportHT Decimal(19,2), @transportTVA Decimal(5,2),
+    @tvaFixe Bit, @modeRegl VarChar(25) = NULL, @id Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.FactureAvoir ([type], numero, dateFact, montant, montantHT, ech, montanttva1, montanttva2, montanttva3, montanttva4, montanttva5,
+                                  remise, escompte, taxePara, transportHT, transportTVA, tvaFixe, etat, modeRegl)
+    VALUES (@type, @numero, @date, @montant, @montantht, @ech, @tva1, @tva2, @tva3, @tva4, @tva5,
+            @remise, @escompte, @taxePara, @transportHT, @transportTVA, @tvaFixe, 0, @modeRegl)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+CREATE PROCEDURE dbo.UpdateFact
+    @id Int, @numero VarChar(20), @ech Int, @date DateTime, @etat TinyInt, @mention VarChar(500) = NULL, @modeRegl VarChar(25) = NULL
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.FactureAvoir SET numero = @numero, ech = @ech, dateFact = @date, etat = @etat WHERE id = @id
+    IF @mention IS NOT NULL UPDATE dbo.FactureAvoir SET mention = @mention WHERE id = @id
+    IF @modeRegl IS NOT NULL UPDATE dbo.FactureAvoir SET modeRegl = @modeRegl WHERE id = @id
+END
+GO
+-- New totals of an invoice (frmDetailFATot).
+CREATE PROCEDURE dbo.UpdateFactTot
+    @id Int, @montant Decimal(19,2), @montantht Decimal(19,2),
+    @tva1 Decimal(19,2), @tva2 Decimal(19,2), @tva3 Decimal(19,2), @tva4 Decimal(19,2), @tva5 Decimal(19,2),
+    @remise Decimal(5,2), @escompte Decimal(5,2), @taxePara Decimal(5,2), @transportHT Decimal(19,2), @transportTVA Decimal(5,2), @tvaFixe Bit
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.FactureAvoir SET montant = @montant, montantHT = @montantht, montanttva1 = @tva1, montanttva2 = @tva2, montanttva3 = @tva3,
+           montanttva4 = @tva4, montanttva5 = @tva5, remise = @remise, escompte = @escompte, taxePara = @taxePara,
+           transportHT = @transportHT, transportTVA = @transportTVA, tvaFixe = @tvaFixe
+    WHERE id = @id
+END
+GO
+-- Deletes an invoice: its notes are free to be invoiced again; a free invoice's note goes with it.
+CREATE PROCEDURE dbo.DeleteFacture
+    @idBon Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.LigneLivrLibre WHERE idLivr IN (SELECT id FROM dbo.LivraisonRetour WHERE idFact = @idBon AND [type] = 9)
+    DELETE FROM dbo.LivraisonRetour WHERE idFact = @idBon AND [type] = 9
+    UPDATE dbo.LivraisonRetour SET idFact = NULL WHERE idFact = @idBon
+    DELETE FROM dbo.EchFact WHERE idFact = @idBon
+    DELETE FROM dbo.Regl_Fact WHERE idFact = @idBon
+    DELETE FROM dbo.FactureAvoir WHERE id = @idBon
+END
+GO
+-- Invoicing terms of a client/store: discount, early-payment discount, VAT regime, transport, parafiscal tax.
+CREATE PROCEDURE dbo.GetFactTalonInfo
+    @idDest Int, @pRemise Decimal(19,2) OUTPUT, @pEscompte Decimal(19,2) OUTPUT, @typeTVA Int OUTPUT,
+    @transportMontant Decimal(19,2) OUTPUT, @transportPTotal Decimal(19,2) OUTPUT, @transportMontantPiece Decimal(19,2) OUTPUT,
+    @transportTVA Decimal(19,2) OUTPUT, @pTP Decimal(19,2) OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    SELECT @pRemise = remise, @pEscompte = pEscompte, @typeTVA = typeTVA, @transportMontant = transportMontant,
+           @transportPTotal = transportPTotal, @transportMontantPiece = transportMontantPiece, @transportTVA = transportTVA,
+           @pTP = taxe_parafiscale
+    FROM dbo.FournMag WHERE id = @idDest
+    SET @pRemise = ISNULL(@pRemise, 0)
+    SET @pEscompte = ISNULL(@pEscompte, 0)
+    SET @typeTVA = ISNULL(@typeTVA, 0)
+    SET @transportMontant = ISNULL(@transportMontant, 0)
+    SET @transportPTotal = ISNULL(@transportPTotal, 0)
+    SET @transportMontantPiece = ISNULL(@transportMontantPiece, 0)
+    SET @transportTVA = ISNULL(@transportTVA, 0)
+    SET @pTP = ISNULL(@pTP, 0)
+END
+GO
+-- The single due date of a client invoice.
+CREATE PROCEDURE dbo.AddEchFact
+    @idFact Int, @dateEch DateTime, @montant Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.EchFact WHERE idFact = @idFact
+    INSERT INTO dbo.EchFact (idFact, dateEch, montant) VALUES (@idFact, @dateEch, @montant)
+    UPDATE dbo.FactureAvoir SET ech = 1 WHERE id = @idFact
+END
+GO
+CREATE PROCEDURE dbo.AddLigneBLLibre
+    @idLivr Int, @libelle VarChar(50), @qte Decimal(19,2), @prix Decimal(19,2), @PA Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.LigneLivrLibre (idLivr, libelle, quantite, prix, pa) VALUES (@idLivr, @libelle, @qte, @prix, @PA)
+END
+GO
+-- A reminder was sent for the invoice.
+CREATE PROCEDURE dbo.UpdateFactRelance
+    @idFact Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.FactureAvoir SET nbrRelance = nbrRelance + 1, dateRelance = GETDATE() WHERE id = @idFact
+END
+GO

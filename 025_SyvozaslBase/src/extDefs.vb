@@ -58,6 +58,13 @@ Public Enum EtatFactureClient As Byte
 	NonRegle = 0
 	Portefeuille
 	Regle
+    ' Names used by 002 dtBons2 (invoices and client documents).
+    NonReglee = NonRegle
+    Impayee = NonRegle
+    Reglee = Regle
+    Payee = Regle
+    PortFeuille = Portefeuille
+    EnPortefeuille = Portefeuille
 End Enum
 
 Public Enum EtiqPrintOpt
@@ -97,6 +104,9 @@ Public Enum FilterTableType
     ' customer-order distribution.
     Criteres = Critere
     fFourn = Client
+    ' Names used by 002 dtBons2.
+    ft_ClientName = Client
+    slReglement = Client
 End Enum
 
 <Flags()> _
@@ -259,12 +269,19 @@ Public Enum LogoPos
     Left = 0
     Center = 1
     Right = 2
+    ' Names used by 002 dtBons2.
+    NoLogo = None
 End Enum
 
 Public Enum ModeBon
     Fournisseur = 0
     Interne
     Client
+    ' Names used by 002 dtBons2 (invoices and client documents).
+    Acte = Fournisseur
+    Detail = Fournisseur
+    modeHead = Interne
+    ClientBL = Client
 End Enum
 
 Public Enum ModeModifArticlePA
@@ -356,6 +373,8 @@ Public Enum PosteAccess
     CaissePVEditable = AllowChangePV
     ModifStock = AllowChangePV
     ArticleDiv = AllowArtDivers
+    ' Names used by 002 dtBons2 (invoices and client documents).
+    stock = AllowQteNeg
 End Enum
 
 Public Enum SensArrondi
@@ -499,6 +518,27 @@ Public Enum TypeBon
     blClient = LivraisonClient
     rtClient = RetourClient
     factClientModele = FactureClient
+    ' Names used by 002 dtBons2 (invoices and client documents).
+    BL = LivraisonClient
+    BR = RetourClient
+    BLRendu = RetourClient
+    BS = LivraisonClient
+    BL_Client = LivraisonClient
+    BC = CommandeClient
+    BCF = CommandeClient
+    FACT = FactureClient
+    FAc = FactureClient
+    FactureVente = FactureClient
+    AvoirVente = AvoirClient
+    FactureAchat = Facture
+    AvoirAchat = Avoir
+    bonRetour = Avoir
+    Facture_Interne = Facture
+    BLCommande = LivraisonDeCommandeClient
+    facture_atypique = Facture
+    avoir_atypique = Avoir
+    BL_atypique = Livraison
+    BR_atypique = Retour
 End Enum
 
 
@@ -534,6 +574,17 @@ Public Enum TypeBonLivraison
     BLRetour = Retrocession
     blClient = LivraisonClient
     rtClient = RetourClient
+    ' Names used by 002 dtBons2 (invoices and client documents).
+    BLCommande = 12
+    AvoirClient = RetourClient
+    BL = Livraison
+    BR = Retour
+    BLLibre = Libre
+    BLSortieEntrepot = Livraison
+    BRSortieEntrepot = Retour
+    Fact = LivraisonClient
+    Avoir = RetourClient
+    Inconnu = None
 End Enum
 
 Public Enum TypeFact
@@ -548,6 +599,21 @@ Public Enum TypeFact
     AVOIR_INTERNE = AvoirInterne
     FACTURE_CLIENT = FactureClient
     FACTURE_INTERNE = FactureInterne
+    ' Names used by 002 dtBons2 (invoices and client documents).
+    FA = FactureInterne
+    Av = Avoir
+    AvoirInt = AvoirInterne
+    FactureInt = FactureInterne
+    FactInterne = FactureInterne
+    FacturationInt = FactureInterne
+    FactureAchat = Facture
+    FactLibre = FactureClient
+    AvoirLibre = AvoirClient
+    FactAvoirClient = AvoirClient
+    facInterne = FactureInterne
+    avInterne = AvoirInterne
+    facClient = FactureClient
+    avForClientLibre = AvoirClient
 End Enum
 
 Public Enum TypeFormatEtiq
@@ -602,6 +668,11 @@ Public Enum TypeNumerotationBon
     DernierBRVente = 6
     ' Name used by dtCateg (client file): automatic customer numbers.
     TypeNumerotationClient = NumClient
+    ' Names used by 002 dtBons2 (invoices and client documents).
+    AchatFacture = Facture
+    BL = LivraisonClient
+    FactureClient = Facture
+    nFact = Facture
 End Enum
 
 Public Enum TypeOperation
@@ -620,6 +691,18 @@ Public Enum TypeOperation
     inventory = Inventaire
     annul = Divers
     MajPAM = Divers
+    ' Names used by 002 dtBons2 (invoices and client documents).
+    CréFact = Fact
+    FF = Fact
+    Facturation = Fact
+    FactureAchat = Fact
+    Fournisseur = Fact
+    Effacement = Fact
+    Suppression_Bon = Fact
+    Supprimer = Fact
+    BonSortie = BL
+    Cré = BL
+    DeleteBonLivr = BL
 End Enum
 
 ''' <summary>
@@ -683,6 +766,8 @@ Public Enum TypeTVA As Byte
     IntraCommunautaire = CE
     FranchiseExoneration = FRExo
     Exo = FRExo
+    ' Names used by 002 dtBons2 (invoices and client documents).
+    Normal = National
 End Enum
 
 ''' <summary>
@@ -724,6 +809,12 @@ Public Enum UserAccess
     Write = CreaArt
     ' Name used by slReport: the sales distribution needs the statistics right.
     paramVentes = GestionStats
+    ' Names used by 002 dtBons2 (invoices and client documents).
+    Connected = Aucun
+    Read = Aucun
+    ModuleBonsA = Aucun
+    uaTraitant = Aucun
+    uaCommercial = Aucun
 End Enum
 
 Public Module extDefs

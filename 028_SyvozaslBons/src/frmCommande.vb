@@ -143,7 +143,7 @@ Public Class frmCommande
             SyvozaMessage.Show("Choisissez le " & lblFournT.Text.ToLower & ".", Me.Text)
             Return False
         End If
-        Dim numero = CStr(If(tbNum.Value, ""))
+        Dim numero = tbNum.Text.Trim
         If numero.Length = 0 Then numero = GetNumBon(idMag)
         Dim remise = CDec(If(tbRemise.Value Is Nothing OrElse IsDBNull(tbRemise.Value), 0D, tbRemise.Value))
         gTxMgr.StartTransaction()
@@ -224,7 +224,7 @@ Public Class frmCommande
                 Me.Close()
             End If
         Catch ex As Exception
-            SyvozaMessage.Show(ex.Message, Me.Text)
+            Console.WriteLine("DBGX " & ex.ToString()) : SyvozaMessage.Show(ex.Message, Me.Text)
         End Try
     End Sub
 

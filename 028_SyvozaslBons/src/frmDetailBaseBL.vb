@@ -154,7 +154,7 @@ Public Class frmDetailBL
 
     Protected Overrides Function GetNumBon() As String
         ' A supplier's delivery keeps the number of the supplier's own note; returns are numbered here.
-        If typeDeBon <> TypeBon.Retour AndAlso CStr(tbNum.Value).Length <> 0 Then Return CStr(tbNum.Value)
+        If typeDeBon <> TypeBon.Retour AndAlso tbNum.Text.Length <> 0 Then Return tbNum.Text
         Return CStr(Syvoza.slCommun.Utils.CalculateNumBon(TypeNumerotationBon.Retour, idSource))
     End Function
 

@@ -107,7 +107,7 @@ Public Class frmDetailBon
         If dvBon.Table.Columns.Contains("obs") AndAlso r("obs") IsNot DBNull.Value Then tbObs.Text = CStr(r("obs"))
         lblSource.Text = If(sourceInfo IsNot Nothing, sourceInfo.nom, "")
         lblDest.Text = If(destInfo IsNot Nothing, destInfo.nom, "")
-        If typeBonText.Length <> 0 Then Me.Text = typeBonText & " " & CStr(tbNum.Value)
+        If typeBonText.Length <> 0 Then Me.Text = typeBonText & " " & tbNum.Text
         btOK.Visible = Not _readOnly
         RefreshPrintModeBoundControls()
     End Sub
@@ -135,12 +135,12 @@ Public Class frmDetailBon
     End Sub
 
     Protected Overridable Sub WriteLog()
-        Syvoza.slCommun.Utils.LogOperation(idSource, String.Format("Modification {0} N°{1}", typeBonText, tbNum.Text), initialTotal, initialQtt, TypeOperation.BL, IdBon, False, False)
+        Syvoza.slCommun.Utils.LogOperation(idSource, String.Format("Validation {0} N°{1}", typeBonText, tbNum.Text), initialTotal, CDec(initialQtt), TypeOperation.BL, IdBon, modeSaisieCB, False)
     End Sub
 
     ''' <summary>Number given to a new document of this kind.</summary>
     Protected Overridable Function GetNumBon() As String
-        Return CStr(tbNum.Value)
+        Return tbNum.Text
     End Function
 
     ''' <summary>Stock moves of a validated document.</summary>

@@ -16,6 +16,8 @@ Public Module AdminDb
     ''' <summary>gDBConfigMgr on a database of that name on the stand-in, with Admin's options pointing at the shipped scripts.</summary>
     Public Sub UseDatabase(ByVal dbName As String)
         Dim root As String = SqlStandIn.RepoRoot()
+        ' Admin's start-up (MyApplication_Startup) forces French date formats.
+        System.Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
         Environment.SetEnvironmentVariable("SYVOZA_SQLCMD", String.Format("dotnet ""{0}"" run-script", Path.Combine(root, "stubs", "SqlServer", "bin", "Debug", "net10.0", "SqlServer.dll")))
         If defs.gTxMgr.isConnected Then defs.gTxMgr.Disconnect()
         defs.gDBConfigMgr.saveOptionsToFile = False

@@ -71,4 +71,21 @@ Public Class AdminJobsTests
         Assert.Equal("mag3", CStr(Scalar("SELECT [password] FROM Access WHERE [level] = 3")))
         Assert.Equal("Admin", CStr(Scalar("SELECT [password] FROM Access WHERE [level] = 1")))
     End Sub
+    <Fact>
+    Public Sub Licence_AnyKey_IsRefusedAndNothingIsStored()
+        EnsureSharedDatabase()
+        Dim info As String = Nothing
+        Using frm As New Syvoza.Admin.frmOptions
+            RunModal(frm, Function() frm.ShowDialog(),
+                     Sub()
+                         frm.Controls.Find("tbLicense", True)(0).Text = "ABCD-EFGH-1234-5678"
+                         CallPrivate(frm, "ValidateLicense")
+                         info = frm.Controls.Find("lblLicInfo", True)(0).Text
+                     End Sub)
+        End Using
+
+        Assert.StartsWith("La licence entrée est incorrecte", info)
+        Assert.Null(Syvoza.slCommun.cMiscOpt.GetOption("license"))
+        Assert.True(Syvoza.Admin.defs.licenseMgr.IsDemo)
+    End Sub
 End Class

@@ -137,6 +137,10 @@ Public Class CategTests
                                          UiScript.Click(f, "btOK")
                                      End Sub)
             Answer(ui, "VESTES")
+            ' With categories already there, frmCat first offers to copy the subcategories of one.
+            If CInt(TestDb.Sql("SELECT COUNT(*) FROM Categorie WHERE id <> 0")) > 0 Then
+                ui.OnForm(Of frmCatCopySCat)(Sub(f) UiScript.Click(f, "btCancel"))
+            End If
             ui.OnForm(Of frmCat)(Sub(f)
                                      UiScript.Click(f, "btNewSCat")
                                      UiScript.Ctl(Of CheckedListItemBox)(f, "cLstGri").CheckListItems(New List(Of Integer) From {idGri})
@@ -328,6 +332,31 @@ Public Class CategTests
         Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM Categorie WHERE nom = 'CHAUSSURES'")))
         Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM Categorie WHERE nom = 'SACS'")))
         Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM Categorie WHERE nom = 'SOULIERS'")))
+    End Sub
+
+    ' ---- a carrier and its price grid (ribbon: Transporteurs; 002 prices a delivery with GetPrice)
+
+    <Fact>
+    Public Sub CarrierPriceGridIsSavedAndPricesAWeightByItsBracket()
+        Dim mgr As New Transport.cTransportMgr()
+        Assert.Equal(Transport.TransportError.NoError, mgr.AddTransporteur("TRANSPORTS DUPONT", "NORMAL"))
+        Assert.Equal(Transport.TransportError.DuplicateTransporteur, mgr.AddTransporteur("TRANSPORTS DUPONT", "AUTRE"))
+        Dim idT As Integer = mgr.GetTransporteurList().First(Function(k) k.Value = "TRANSPORTS DUPONT").Key
+        Dim tarif As Transport.Tarif = mgr.GetTarifsTransporteur(idT).Single()
+        ' A new grid has one zone and the bracket limit 100; 20 is put before it.
+        Assert.Equal(0, tarif.AddBorne(20))
+        tarif.Prix(0)(0) = 8D
+        tarif.Prix(0)(1) = 12D
+        tarif.Prix(0)(2) = 30D
+        tarif.SaveTarif()
+
+        ' Read back by a manager loaded afresh, as the back office makes it at start.
+        Dim again As New Transport.cTransportMgr()
+        Dim idZone As Integer = again.GetZonesTarif(tarif.id).Single().id
+        Assert.Equal(8D, again.GetPrice(idZone, 5D))
+        Assert.Equal(12D, again.GetPrice(idZone, 20D))
+        Assert.Equal(30D, again.GetPrice(idZone, 150D))
+        Assert.Equal(0D, again.GetPrice(idZone, 0D))
     End Sub
 
 End Class

@@ -214,19 +214,16 @@ Public Class FideleTests
     <Fact>
     Public Sub MergingACardWithItselfIsRefused()
         Dim id As Integer = AddCard("SEUL", "Jean", "9 rue Unique")
-        Using ui As New UiScript()
+        Using frm As New frmMergeFidel, ui As New UiScript()
             ui.OnForm(Of frmMergeFidel)(Sub(f)
                                             UiScript.Type(f, "tbFilter", "SEUL")
                                             UiScript.Click(f, "btFilter")
                                             PickRow(f, "fgFidel", id)
                                             PickRow(f, "fgFidel2", id)
-                                            f.BeginInvoke(New MethodInvoker(Sub() UiScript.Click(f, "btClose")))
                                             UiScript.Click(f, "btMerge")
                                         End Sub) _
-              .OnMessage(DialogResult.OK)
-            Using frm As New frmMergeFidel
-                frm.ShowDialog()
-            End Using
+              .OnMessage(DialogResult.OK, Sub() UiScript.Click(frm, "btClose"))
+            frm.ShowDialog()
             Assert.Contains("deux clients différents", ui.Messages.Single())
         End Using
         Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM CarteFidel WHERE id = " & id)))
@@ -286,24 +283,39 @@ Public Class FideleTests
     Public Sub SmsCampaignStopsAtTheProgramsOwnAccountCheck()
         Dim outbox As String = Path.Combine(Path.GetTempPath(), "fidele-outbox-" & Guid.NewGuid.ToString("N"))
         Environment.SetEnvironmentVariable("ESENDEX_OUTBOX", outbox)
-        TestDb.Sql("INSERT INTO SMSModele (nom, contenu) VALUES ('Promo', 'Bonjour [Prenom], -10 % ce week-end')")
+        Dim card As Integer = AddCard("ROUX", "Inès", "6 rue du Port", "0622334455")
+        TestDb.Sql(String.Format("INSERT INTO BonAchat (codeBon, idFidelite, label, montant, dateCreation, dateExpiration) VALUES ('SMS1', {0}, 'Bon SMS', 10, '{1:yyyy-MM-dd}', '{2:yyyy-MM-dd}')", card, Now.Date.AddDays(-2), Now.Date.AddDays(30)))
+        TestDb.Sql("INSERT INTO SMSModele (nom, contenu) VALUES ('Promo', 'Bonjour, -10 % ce week-end')")
         ' As the back office does at start-up: no company code, so no SMS account code.
         Syvoza.slFidele.defs.gSMSCode = Syvoza.slBase.cSyvozaConnector.GetSMSCode()
         Assert.Equal("", Syvoza.slFidele.defs.gSMSCode)
 
-        ' The campaign's template and send dialog: sending is not offered.
+        ' Voucher search (back office command), then "Envoyer SMS" to the customers found: the
+        ' template dialog doesn't offer sending.
         Dim sendEnabled As Boolean = True
         Dim noAccountShown As Boolean = False
-        Using ui As New UiScript()
-            ui.OnForm(Of frmSMSModelList)(Sub(f)
+        Dim found As Integer = 0
+        Using frm As New frmRechBonAchatFidel With {.SelectionMode = frmRechBonAchatFidel.mode.Stat}, ui As New UiScript()
+            ui.OnForm(Of frmRechBonAchatFidel)(Sub(f)
+                                                   UiScript.Click(f, "btSearch")
+                                                   Dim fg = UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgResult")
+                                                   Dim until As Date = Date.Now.AddSeconds(20)
+                                                   While fg.Rows.Count <= fg.Rows.Fixed AndAlso Date.Now < until
+                                                       Application.DoEvents()
+                                                       Threading.Thread.Sleep(50)
+                                                   End While
+                                                   found = fg.Rows.Count - fg.Rows.Fixed
+                                                   UiScript.Click(f, "btSendSMS")
+                                               End Sub) _
+              .OnForm(Of frmSMSModelList)(Sub(f)
                                               sendEnabled = UiScript.Ctl(Of Button)(f, "btSend").Enabled
                                               noAccountShown = UiScript.Ctl(Of Label)(f, "lblNoAccount").Visible
                                               UiScript.Click(f, "btCancel")
                                           End Sub)
-            Using frm As New frmSMSModelList
-                Assert.Equal(DialogResult.Cancel, frm.ShowDialog(True))
-            End Using
+            frm.ShowDialog()
+            Assert.True(ui.Done)
         End Using
+        Assert.True(found >= 1)
         Assert.False(sendEnabled)
         Assert.True(noAccountShown)
 

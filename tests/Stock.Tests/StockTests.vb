@@ -110,6 +110,12 @@ Public Class StockTests
     Public Sub InventoryIsPreparedCountedComparedAndAppliedToTheStock()
         Dim ids = AddModel("JEAN", {10D, 0D}, {4D, 0D})
 
+        ' The manager is logged in, as frmDetail asks at start: his level holds the stock update
+        ' right.
+        Syvoza.slBase.defs.gAccessRights.ChangePassword(Syvoza.slBase.AccessLevel.L1, "gerant")
+        Syvoza.slBase.defs.gAccessRights.SetAccess(Syvoza.slBase.AccessLevel.L1, Syvoza.slBase.UserAccess.SyvozaManager, True)
+        Assert.True(Syvoza.slBase.defs.gAccessRights.ChangeLevel("gerant"))
+
         ' Preparation (cmd_StockInventPrepare): current stock of shop A.
         Using ui As New UiScript
             TickShop(ui, "MAGASIN A")
@@ -128,7 +134,8 @@ Public Class StockTests
         Assert.Equal(10D, CDec(TestDb.Sql(String.Format("SELECT stoTheo FROM InventStock WHERE idMag = {0} AND idArt = {1}", TestDb.ShopA, ids(0)))))
 
         ' Count (cmd_StockInventSaisie): the first article scanned 7 times over two lines, the
-        ' second one counted 4, then saved.
+        ' second one counted 4; the compare button saves the count and opens the comparison, whose
+        ' stock update applies the gaps.
         Using ui As New UiScript
             ui.OnForm(Of frmInventType)(Sub(f) UiScript.Click(f, "btOK"))
             PickShop(ui, TestDb.ShopA)
@@ -144,20 +151,9 @@ Public Class StockTests
                         fg.Editor.Text = CStr(line.Item2)
                         fg.FinishEditing(False)
                     Next
-                    UiScript.Click(f, "btOK")
+                    UiScript.Click(f, "btCompare")
+                    f.Close()
                 End Sub)
-            Using frm As New frmInvent
-                frm.ShowDialog(True, False)
-            End Using
-            Assert.True(ui.Done)
-        End Using
-        Assert.Equal(7D, CDec(TestDb.Sql(String.Format("SELECT stoInv FROM InventStock WHERE idMag = {0} AND idArt = {1}", TestDb.ShopA, ids(0)))))
-
-        ' Comparison (cmd_StockInventCompare): the gaps, then the stock update.
-        Dim gaps As New Dictionary(Of Long, Decimal)
-        Using ui As New UiScript
-            ui.OnForm(Of frmInventType)(Sub(f) UiScript.Click(f, "btOK"))
-            PickShop(ui, TestDb.ShopA)
             ui.OnForm(Of frmInventComp)(
                 Sub(f)
                     UiScript.Click(f, "btSearch")
@@ -167,9 +163,11 @@ Public Class StockTests
               .OnMessage(DialogResult.OK) _
               .OnMessage(DialogResult.No)
             Using frm As New frmInvent
-                frm.ShowDialog(False, False)
+                frm.ShowDialog(True, False)
             End Using
+            Assert.True(ui.Done)
         End Using
+        Assert.Equal(7D, CDec(TestDb.Sql(String.Format("SELECT stoInv FROM InventStock WHERE idMag = {0} AND idArt = {1}", TestDb.ShopA, ids(0)))))
 
         Assert.Equal(7D, Stock(ids(0), TestDb.ShopA))
         Assert.Equal(4D, Stock(ids(1), TestDb.ShopA))
@@ -205,7 +203,7 @@ Public Class StockTests
         End Using
 
         ' The other workstation's inbox lists it, from the back office.
-        Syvoza.slBase.defs.MyPoste = New Syvoza.slCommun.cPoste(till)
+        TestDb.UsePoste(till)
         Dim titles As New List(Of String)
         Using ui As New UiScript
             ui.OnForm(Of frmMessage)(

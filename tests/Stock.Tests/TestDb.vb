@@ -98,9 +98,17 @@ Public Module TestDb
             Syvoza.slCommun.defs.gPrixReventeMgr = New Syvoza.slCommun.cPrixReventeMgr()
             Syvoza.slBaseGrid.defs.gImageViewer = New Syvoza.slBaseGrid.cModelImageViewer()
         End If
-        Syvoza.slBase.defs.MyPoste = New Syvoza.slCommun.cPoste(PosteDetail)
+        UsePoste(PosteDetail)
         Syvoza.slCommun.defs.gMagSelector = New Syvoza.slCommun.cMagSel()
         Syvoza.slCommun.defs.gMagSelector.SelectAllElem()
+    End Sub
+
+    ''' <summary>The workstation the program runs as, loaded as the program loads it at start.</summary>
+    Public Sub UsePoste(id As Integer)
+        Syvoza.slBase.defs.MyPoste = New Syvoza.slCommun.cPoste(id)
+        Syvoza.slBase.defs.MyPoste.Initialize(True)
+        ' Initialize reads the workstation as administrator and disconnects; the user logs in again.
+        Assert.True(defs.gTxMgr.Login("sa", "test"))
     End Sub
 
     Private Function Answers(port As Integer) As Boolean

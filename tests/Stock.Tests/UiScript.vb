@@ -23,11 +23,13 @@ Public Class UiScript
     End Function
 
     ''' <summary>Next step: a message box (SyvozaMessage), answered with answer.</summary>
-    Public Function OnMessage(answer As DialogResult) As UiScript
+    Public Function OnMessage(answer As DialogResult, Optional thenDo As Action = Nothing) As UiScript
         steps.Enqueue(Tuple.Create(Of Func(Of Form, Boolean), Action(Of Form))(Function(f) f.Name = "frmSyvozaMessage",
             Sub(f)
                 Messages.Add(AllText(f))
                 f.DialogResult = answer
+                ' What the user does next, once the box is closed.
+                If thenDo IsNot Nothing Then f.BeginInvoke(thenDo)
             End Sub))
         Return Me
     End Function
@@ -38,8 +40,20 @@ Public Class UiScript
         End Get
     End Property
 
+    Private ReadOnly started As Date = Date.Now
+
     Private Sub tm_Tick(sender As Object, e As EventArgs) Handles tm.Tick
+        ' A form shown again (a search dialog reopened in a loop) is a new step.
+        handled.RemoveWhere(Function(f) f.IsDisposed OrElse Not f.Visible)
         If steps.Count = 0 Then Return
+        If Date.Now > started.AddSeconds(60) Then
+            ' A step never came: close what is open rather than hang the test run.
+            If Failure Is Nothing Then Failure = New TimeoutException(steps.Count & " UI step(s) never reached")
+            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                If f.Visible Then f.Close()
+            Next
+            Return
+        End If
         Dim stepNow = steps.Peek()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.IsDisposed OrElse Not f.Visible OrElse handled.Contains(f) OrElse Not stepNow.Item1(f) Then Continue For
@@ -50,7 +64,6 @@ Public Class UiScript
                                                 Try
                                                     stepNow.Item2.Invoke(f)
                                                 Catch ex As Exception
-                                                    Console.WriteLine("DBGUI " & ex.ToString())
                                                     If Failure Is Nothing Then Failure = ex
                                                     f.Close()
                                                 End Try

@@ -228,6 +228,13 @@ namespace C1.Data
                         DataTable table = GetTable(tv.Name);
                         Load(cn, sql, table, tv, append);
                     }
+                    // The other table views get their columns (no rows), as the schema gives them
+                    // to a data set that fills only some of its tables.
+                    foreach (var tv in Def.TableViews.Where(t => !defs.Contains(t)))
+                    {
+                        DataTable table = GetTable(tv.Name);
+                        if (table.Columns.Count == 0) Load(cn, AppendWhere(tv.SelectCommand, new List<string> { "1 = 0" }), table, tv, false);
+                    }
                 }
             }
             catch (OperationFailureException) { throw; }

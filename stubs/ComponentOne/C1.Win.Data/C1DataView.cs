@@ -15,6 +15,7 @@ namespace C1.Data
         private C1DataSet dataSet;
         private string tableViewName = "", tableName = "", sort = "", rowFilter = "";
         private bool readOnly, applying;
+        private DataTable sortedTable;
 
         public C1DataView()
         {
@@ -138,7 +139,16 @@ namespace C1.Data
         private void ApplyPending()
         {
             if (Table == null || Table.Columns.Count == 0) return;
-            try { if (base.Sort != sort) base.Sort = sort; }
+            // base.Sort may show the primary key's default sort while the view's own sort is still
+            // empty (Find then has no index fields), so the sort is set once for each table it meets.
+            try
+            {
+                if (base.Sort != sort || (sort.Length > 0 && sortedTable != Table))
+                {
+                    base.Sort = sort;
+                    sortedTable = Table;
+                }
+            }
             catch (IndexOutOfRangeException) { /* a field of the sort is not in this table (yet) */ }
             catch (ArgumentException) { }
             string f = BoolFilter(rowFilter);

@@ -15,7 +15,7 @@ Public Class frmReglRechFact
     Private lblInfo As New Label With {.Location = New Point(12, 9), .Size = New Size(400, 18), .Name = "lblInfo"}
     Private lstFact As New CheckedListBox With {.Location = New Point(12, 30), .Size = New Size(400, 220), .CheckOnClick = True, .Name = "lstFact",
                                                  .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right}
-    Private WithEvents btOK As New Button With {.Text = "OK", .Location = New Point(256, 260), .Size = New Size(75, 25), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
+    Private WithEvents btOK As New Button With {.Name = "btOK", .Text = "OK", .Location = New Point(256, 260), .Size = New Size(75, 25), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
     Private btCancel As New Button With {.Text = "Annuler", .Location = New Point(337, 260), .Size = New Size(75, 25), .DialogResult = DialogResult.Cancel, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
 
     Private _montant As Double

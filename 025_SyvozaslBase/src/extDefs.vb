@@ -726,6 +726,9 @@ Public Enum TypeRegl
     Devis
     Espece = Especes
     Carte = CarteCredit
+    Accompte = Acompte
+    AcompteClient = Acompte
+    GiftCard = CarteCadeau
 End Enum
 
 ''' <summary>

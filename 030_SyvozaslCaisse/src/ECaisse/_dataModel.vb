@@ -2,6 +2,7 @@ Imports System.Data.Linq
 Imports System.Data.Linq.Mapping
 Imports System.ComponentModel
 
+Namespace ECaisse
 <Table(Name:="dbo.Devis")> _
 Partial Public Class Devi
     Implements INotifyPropertyChanging, INotifyPropertyChanged
@@ -321,3 +322,4 @@ Partial Public Class DevisDetail
     End Sub
 
 End Class
+End Namespace

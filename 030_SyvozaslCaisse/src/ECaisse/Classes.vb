@@ -6,6 +6,7 @@ Imports System.Data.Linq
 Imports System.ComponentModel
 
 
+Namespace ECaisse
 ''' <summary>
 ''' Maps dbo.Client. The primary key idFournMag is also the foreign key to FournMag.id, so there
 ''' is at most one Client per FournMag, and FournMag holds a single Client back-reference.
@@ -857,3 +858,4 @@ Public Class AvAc
         End If
     End Sub
 End Class
+End Namespace

@@ -94,6 +94,7 @@ Partial Public Class dcCaisseDataContext
 	End Property
 End Class
 
+Namespace ECaisse
 <Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.Caisse")>  _
 Partial Public Class Caisse
 	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
@@ -336,3 +337,4 @@ Partial Public Class Caisse
 		entity.Caisse = Nothing
 	End Sub
 End Class
+End Namespace

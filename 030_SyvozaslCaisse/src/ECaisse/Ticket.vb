@@ -1,3 +1,4 @@
+Namespace ECaisse
 <Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.Ticket")>  _
 Public Class Ticket
     Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
@@ -309,3 +310,4 @@ Public Class Ticket
         End If
     End Sub
 End Class
+End Namespace

@@ -131,14 +131,6 @@ Partial Public Class frmDetail
 
 	End Sub
 	''' <summary>
-	''' None stands for a pointer outside the panels or a panel that cannot accept the action.
-	''' </summary>
-	Private Enum PanelPosition
-		None
-		TopLeft
-		TopRight
-	End Enum
-	''' <summary>
 	''' Returns which top panel is under the mouse pointer. None means the pointer is outside both
 	''' panels or the panel's handler is busy.
 	''' </summary>
@@ -697,6 +689,10 @@ Partial Public Class frmDetail
 	End Sub
 
 	Private Sub cmd_StockComClientRepartMag_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmd_StockComClientRepartMag.Click
+		' The client distribution, per store (cmd_StockComClientRepart shows it with False).
+		Using frm As New Syvoza.Detail.dtStock.frmRepartStockComClient
+			frm.ShowDialog(True)
+		End Using
 	End Sub
 
 	Private Sub cmd_StockSeuilSaisie_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmd_StockSeuilSaisie.Click

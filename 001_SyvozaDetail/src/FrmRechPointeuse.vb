@@ -59,6 +59,40 @@ Public Class frmRechPointeuse
         Return MyBase.ShowDialog()
     End Function
 
+    ''' <summary>
+    ''' One row per seller, store and day of the period: the first arrival and the last departure
+    ''' clocked that day (empty when none), the time between them in minutes and as text, and the
+    ''' comments of the day's events.
+    ''' </summary>
+    Protected Overrides Function FillGrid() As Integer
+        Dim dt = QueryTable("SELECT p.id, p.idVendeur, p.evtType, p.evtDate, ISNULL(p.evt, ''), p.evtMag, m.raison_sociale, v.nom + ' ' + ISNULL(v.prenom, '') " &
+                            "FROM Pointeuse p INNER JOIN Vendeur v ON p.idVendeur = v.id INNER JOIN FournMag m ON p.evtMag = m.id " &
+                            "WHERE p.evtMag IN (" & SelectedMagList() & ") AND p.evtDate >= @d1 AND p.evtDate < @d2 ORDER BY p.evtDate",
+                            "@d1", ucDateSel.StartDate.Date, "@d2", ucDateSel.EndDate.Date.AddDays(1))
+        Dim days = From r In dt.Rows.Cast(Of DataRow)() Group By idVend = CInt(r(1)), idMag = CInt(r(5)), jour = CDate(r(3)).Date Into evts = Group
+        For Each d In days
+            Dim arr = d.evts.FirstOrDefault(Function(r) CInt(r(2)) = typePointage.[in])
+            Dim dep = d.evts.LastOrDefault(Function(r) CInt(r(2)) = typePointage.out)
+            With fgResult.Rows.Add
+                .Item(colDef.nomMag) = d.evts(0)(6)
+                .Item(colDef.nomVendeur) = d.evts(0)(7)
+                .Item(colDef.jour) = d.jour
+                If arr IsNot Nothing Then .Item(colDef.arrivee) = arr(3) : .Item(colDef.idAr) = arr(0)
+                If dep IsNot Nothing Then .Item(colDef.depart) = dep(3) : .Item(colDef.idDep) = dep(0)
+                Dim minutes As Integer = 0
+                If arr IsNot Nothing AndAlso dep IsNot Nothing AndAlso CDate(dep(3)) > CDate(arr(3)) Then
+                    minutes = CInt(Math.Floor((CDate(dep(3)) - CDate(arr(3))).TotalMinutes))
+                End If
+                .Item(colDef.dureeMin) = minutes
+                .Item(colDef.duree) = String.Format(My.Resources.TxtFormatH1Min, minutes \ 60, minutes Mod 60)
+                .Item(colDef.comment) = String.Join(" / ", d.evts.Select(Function(r) CStr(r(4))).Where(Function(x) x.Length > 0))
+                .Item(colDef.idMag) = d.idMag
+                .Item(colDef.idVend) = d.idVend
+            End With
+        Next
+        Return days.Count
+    End Function
+
     Protected Overrides Sub PostFillGrid()
         If dataRows Then
             ComputeTotal()

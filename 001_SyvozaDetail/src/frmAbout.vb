@@ -10,7 +10,7 @@ Imports Syvoza.slTools
 Public Class frmAbout
 
 
-    Public Shadows Function ShowDialog() As DialogResult
+    Public Overloads Function ShowDialog() As DialogResult
         SetIcon(My.Resources.about_16)
         Return MyBase.ShowDialog
     End Function
@@ -19,7 +19,7 @@ Public Class frmAbout
 
         SetIcon(My.Resources.about_16)
 
-        Utils.SetTabVisualStyle(C1DockingTab1)
+        slCommun.Utils.SetTabVisualStyle(C1DockingTab1)
 
         ' Environment details are filled before the Try, so they still show when a later step
         ' fails.

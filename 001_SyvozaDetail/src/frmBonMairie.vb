@@ -78,6 +78,46 @@ Public Class frmBonMairie
 			cbMairie.RefreshCols()
 		End Using
 	End Sub
+	''' <summary>
+	''' The town-hall vouchers of the chosen stores (of the chosen town hall when one is chosen),
+	''' entered, or last used, in the period unless chkAllDates is ticked; closed vouchers
+	''' (nothing left) only with chkDisplayClotures. A voucher is billable while some of its use
+	''' is not billed yet.
+	''' </summary>
+	Protected Overrides Function FillGrid() As Integer
+		Dim sql As String = "SELECT m.raison_sociale, ISNULL(h.raison_sociale, ''), b.numero, b.dateSaisie, " &
+			"(SELECT MAX(t.heure) FROM AvAc a INNER JOIN Ticket t ON t.id = a.idTicketUtil WHERE CHARINDEX('_' + CAST(a.id AS VarChar(10)) + '_', b.avoirs) > 0) AS dateUtil, " &
+			"b.montantInitial, b.montantRestant, b.montantFacture, b.Id " &
+			"FROM BonMairie b INNER JOIN FournMag m ON b.idMag = m.id LEFT JOIN FournMag h ON b.IdClientMairie = h.id " &
+			"WHERE b.idMag IN (" & SelectedMagList() & ")"
+		If cbMairie.SelectedValue IsNot Nothing Then sql &= " AND b.IdClientMairie = " & CInt(cbMairie.SelectedValue)
+		If Not chkDisplayClotures.Checked Then sql &= " AND b.montantRestant <> 0"
+		Dim dt = QueryTable(sql & " ORDER BY b.dateSaisie")
+		Dim n As Integer = 0
+		For Each r As DataRow In dt.Rows
+			If Not chkAllDates.Checked Then
+				Dim d = If(rbPeriodeUtil.Checked, r(4), r(3))
+				If IsDBNull(d) OrElse CDate(d).Date < ucDateSel.StartDate.Date OrElse CDate(d).Date > ucDateSel.EndDate.Date Then Continue For
+			End If
+			With fgResult.Rows.Add
+				.Item(coldef.sel) = False
+				.Item(coldef.nomMag) = r(0)
+				.Item(coldef.nomMairie) = r(1)
+				.Item(coldef.numBon) = r(2)
+				.Item(coldef.dateSaisie) = r(3)
+				.Item(coldef.dateDernUtil) = If(IsDBNull(r(4)), Nothing, r(4))
+				.Item(coldef.montantInit) = r(5)
+				.Item(coldef.montantRestant) = r(6)
+				.Item(coldef.montantFacture) = r(7)
+				.Item(coldef.isFacturable) = CDec(r(5)) - CDec(r(6)) - CDec(r(7)) > 0
+				.Item(coldef.isCloture) = CDec(r(6)) = 0
+				.Item(coldef.idBonMairie) = r(8)
+			End With
+			n += 1
+		Next
+		Return n
+	End Function
+
 	Protected Overrides Sub PostFillGrid()
 	End Sub
 
@@ -207,7 +247,7 @@ Public Class frmBonMairie
 				f.montantHT = CMoney(f.montant / (1 + slCommun.defs.gTVAMgr.GetBaseTVA))
 				f.montantTVA1 = f.montant - f.montantHT
 
-				numFact = CalculateNumBon(TypeNumerotationBon.facture, slCommun.defs.gIdDepot)
+				numFact = slCommun.Utils.CalculateNumBon(TypeNumerotationBon.facture, slCommun.defs.gIdDepot)
 				f.numero = numFact
 				avoir.numero = "F_" & numFact
 				' Only the invoice is inserted explicitly. The return and its line reach the

@@ -80,8 +80,8 @@ Public Overloads Function ShowDialog() As System.Windows.Forms.DialogResult
         MyBase.RevertToOldLevel = True
         MyBase.SetIcon(My.Resources.purge_16)
         szDialog.AutoSizeMode = C1.Win.C1Sizer.AutoSizeEnum.Grid
-        ' Client delivery notes and client invoices are hidden when Utils.CanUsePR is False.
-        If Not Utils.CanUsePR Then
+        ' Client delivery notes and client invoices are hidden when slCommun.Utils.CanUsePR is False.
+        If Not slCommun.Utils.CanUsePR Then
             chkFactClient.Visible = False
             chkBLCli.Visible = False
         End If
@@ -96,7 +96,7 @@ Public Overloads Function ShowDialog() As System.Windows.Forms.DialogResult
     Private dvMag As C1.Data.C1DataView
 
     Protected Overrides Function FillGrid() As Integer
-dvMag = defs.gMagSelector.SelectedElemList()
+dvMag = slCommun.defs.gMagSelector.SelectedElemList()
 MyBase.BeginDatabaseSearch()
 
 Dim i, id As Integer
@@ -193,7 +193,7 @@ End If
                     ' records the previewed figure before the next line overwrites it with the
                     ' count from this run. Rows with a zero preview count are not logged.
                     If doIt AndAlso CInt(fgResult(i, col)) <> 0 AndAlso col <> coldef.nbrVtAnnul Then
-                        Utils.LogOperation(CInt(fgResult(i, coldef.idMag)), $"{procName} ({UcDateSel.StartDateStr} -> {UcDateSel.EndDateStr})", 0, CDec(CInt(fgResult(i, col))), TypeOperation.TO_SuperAdmin, 0, False, False)
+                        slCommun.Utils.LogOperation(CInt(fgResult(i, coldef.idMag)), $"{procName} ({UcDateSel.StartDateStr} -> {UcDateSel.EndDateStr})", 0, CDec(CInt(fgResult(i, col))), TypeOperation.TO_SuperAdmin, 0, False, False)
                     End If
                     fgResult(i, col) = prc.IntParamValue("cnt")
                 Next

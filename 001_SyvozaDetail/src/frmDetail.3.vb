@@ -18,17 +18,9 @@ Partial Public Class frmDetail
     Private WithEvents backupBackgroundWorker As New BackgroundWorker
     Private panelList As New Dictionary(Of PanelPosition, cPanelHandler)
     Private displayInfoList As New ArrayList
-    Private Property timerInfoPanel As New System.Windows.Forms.Timer
-    Private Property traceInfoPanel As New System.Windows.Forms.Timer
     Private infoList As New Dictionary(Of SupportedInfos, cInfoData)
     Private lastPanelError As String = ""
-    Private Property workerPanelRight As New BackgroundWorker
-    Private Property workerPanelLeft As New BackgroundWorker
-    Private Property workerInfo As New BackgroundWorker
-    Private Property workerTraces As New BackgroundWorker
     Private refreshTimout As Integer = 300
-    Private Property timerTBCaissesGraph As New System.Windows.Forms.Timer
-    Private Property timerTBCaissesGrid As New System.Windows.Forms.Timer
 
     Sub New()
         ' The login dialog is created and shown before InitializeComponent, so it appears while

@@ -171,7 +171,7 @@ Partial Public Class frmDetail
         gModInfo = New cModInfo()
 
         ' Instanciation de la visionneuse de documents
-        gImageViewer = New cModelImageViewer()
+        slBaseGrid.defs.gImageViewer = New slBaseGrid.cModelImageViewer()
 
         ' Instanciation du pageMgr etiquettes
         gEtiqPageMgr = New cEtiqPageManager()

@@ -483,6 +483,43 @@ Partial Public Class frmDetail
     End Sub
 
     ''' <summary>
+    ''' Closes a store for good: once its workstations are marked closed (Poste.isClosed), the till
+    ''' refuses to start on them. The store is chosen from the list, then confirmed.
+    ''' </summary>
+    Private Sub cmd_CloseMag_Click(sender As System.Object, e As System.EventArgs) Handles cmd_CloseMag.Click
+
+        Using frm As New slCommun.frmMagList
+            frm.NoStorage = True
+            If frm.ShowDialog("Magasin à fermer") = DialogResult.Cancel Then
+                Return
+            End If
+
+            If slTools.SyvozaMessage.Show(
+                String.Format("Confirmez-vous la fermeture du magasin {0} ? Ses caisses ne pourront plus démarrer.", frm.Result), "Fermeture de magasin",
+                slTools.SyvozaMessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+
+                Dim nb = CloseMagPostes(CInt(frm.ResultValue))
+                slTools.SyvozaMessage.Show(String.Format("{0} poste(s) du magasin {1} fermé(s).", nb, frm.Result), "Fermeture de magasin")
+            End If
+        End Using
+
+    End Sub
+
+    ''' <summary>
+    ''' Marks every workstation of the store closed and returns how many were closed.
+    ''' </summary>
+    Public Shared Function CloseMagPostes(ByVal idMag As Integer) As Integer
+        Using dc As New ECaisse.dcCaisseDataContext(slConnect.defs.gDBConfigMgr.cxString)
+            Dim postes = (From p In dc.Postes Where p.idMag = idMag AndAlso Not p.isClosed).ToList
+            For Each p In postes
+                p.isClosed = True
+            Next
+            dc.SubmitChanges()
+            Return postes.Count
+        End Using
+    End Function
+
+    ''' <summary>
     ''' Label, parcel and loyalty-card menus all share this. Shell starts etiq.exe by bare name and
     ''' returns without waiting. Only FileNotFoundException is caught; any other exception reaches
     ''' the caller.

@@ -132,14 +132,14 @@ Partial Public Class frmDetail
 
 
 #Region "Panels Management"
-    Private WithEvents timerInfoPanel As System.Windows.Forms.Timer
-    Private WithEvents traceInfoPanel As System.Windows.Forms.Timer
+    Private WithEvents timerInfoPanel As System.Windows.Forms.Timer = New System.Windows.Forms.Timer
+    Private WithEvents traceInfoPanel As System.Windows.Forms.Timer = New System.Windows.Forms.Timer
 #Region "Options pour les panels"
 
-    Private WithEvents workerPanelRight As System.ComponentModel.BackgroundWorker
-    Private WithEvents workerPanelLeft As System.ComponentModel.BackgroundWorker
-    Private WithEvents workerInfo As System.ComponentModel.BackgroundWorker
-    Private WithEvents workerTraces As System.ComponentModel.BackgroundWorker
+    Private WithEvents workerPanelRight As System.ComponentModel.BackgroundWorker = New System.ComponentModel.BackgroundWorker
+    Private WithEvents workerPanelLeft As System.ComponentModel.BackgroundWorker = New System.ComponentModel.BackgroundWorker
+    Private WithEvents workerInfo As System.ComponentModel.BackgroundWorker = New System.ComponentModel.BackgroundWorker
+    Private WithEvents workerTraces As System.ComponentModel.BackgroundWorker = New System.ComponentModel.BackgroundWorker
     Private Sub LoadPanelOptions()
         panelOptions = ConfigurationManager.Read("PanelConfig")
         ' In VB, comparing a string to Nothing is also true for "". So an empty saved info list

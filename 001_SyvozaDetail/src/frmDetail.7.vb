@@ -18,8 +18,8 @@ Partial Public Class frmDetail
 
 #Region "Data Members"
 
-    Private WithEvents timerTBCaissesGraph As Timer
-    Private WithEvents timerTBCaissesGrid As Timer
+    Private WithEvents timerTBCaissesGraph As Timer = New Timer
+    Private WithEvents timerTBCaissesGrid As Timer = New Timer
 
 #End Region
 
@@ -281,7 +281,7 @@ Partial Public Class frmDetail
             lstEvents.Cols(0).Format = "dd/MM/yy HH:mm"
             lstEvents.Cols(3).Format = "c"
 
-            Utils.AdjustGridOnCol(lstEvents, 2)
+            slCommun.Utils.AdjustGridOnCol(lstEvents, 2)
         End If
     End Sub
 
@@ -312,7 +312,7 @@ Partial Public Class frmDetail
 
     Private Sub lstEvents_SizeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lstEvents.SizeChanged
         Try
-            Utils.AdjustGridOnCol(lstEvents, 2)
+            slCommun.Utils.AdjustGridOnCol(lstEvents, 2)
         Catch ex As Exception
 
         End Try
@@ -346,7 +346,7 @@ Partial Public Class frmDetail
 
         ' Purchase values are charted only for users allowed to see them; everyone else gets PV
         ' alone as series 0.
-        If Utils.CanViewPA Then
+        If slCommun.Utils.CanViewPA Then
             ' Series 0 carries the Libelle labels for the X axis. Legend texts follow series index
             ' order, so PA comes before PV.
             StockFourn.BindSeries(pnl.CurrentDV, "Montant", 0,

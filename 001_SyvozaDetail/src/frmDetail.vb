@@ -58,7 +58,7 @@ Partial Public Class frmDetail
     ''' </summary>
     Dim frmTableauBord As frmCaisseTB
 
-    Dim frmPass As frmPassword
+    Dim frmPass As slCommun.frmPassword
 
 #End Region
 #Region "Clases"

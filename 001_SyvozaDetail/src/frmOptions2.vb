@@ -49,14 +49,14 @@ Public Class frmOptions2
 
 		' A nonzero PosteId counts as True: the workstation is already assigned and gets the full
 		' options, otherwise only the assignment tab.
-		If slBase.defs.MyPoste.PosteId Then
+		If Global.Syvoza.slBase.defs.MyPoste.PosteId Then
 			' Value 0 stands for no default criterion; the query skips id 0 so it is not listed
 			' twice.
 			cbCrit.Items.Add(New ListItem(" ", 0))
 			SqlUtils.FillComboBox(cbCrit, "select id, nom from critere  WITH (nolock) where id <> 0 order by nom")
-			Me.cbCrit.SelectedValue = slBase.defs.MyPoste.DefaultCrit
+			Me.cbCrit.SelectedValue = Global.Syvoza.slBase.defs.MyPoste.DefaultCrit
             If slCommun.Utils.CanUsePR Then
-                Me.chkSaisieDesPrixDeReventeLorsDeLaCreationDunArticle.Checked = slBase.defs.MyPoste.EnterPReventeOnNewArt
+                Me.chkSaisieDesPrixDeReventeLorsDeLaCreationDunArticle.Checked = Global.Syvoza.slBase.defs.MyPoste.EnterPReventeOnNewArt
                 cbDepot.DisplayMember = "raison_sociale"
                 cbDepot.ValueMember = "id"
                 cbDepot.DataSource = gMagSelector.ElemList()
@@ -71,20 +71,20 @@ Public Class frmOptions2
                 Me.gbRevente.Visible = False
             End If
 
-			Me.chkShowEAN.Checked = slBase.defs.MyPoste.ShowEAN
-			Me.chkAssistSaisieMod.Checked = slBase.defs.MyPoste.AssistanceSaisieModeles
+			Me.chkShowEAN.Checked = Global.Syvoza.slBase.defs.MyPoste.ShowEAN
+			Me.chkAssistSaisieMod.Checked = Global.Syvoza.slBase.defs.MyPoste.AssistanceSaisieModeles
 
-			Me.cbPoste.SelectedValue = slBase.defs.MyPoste.PosteId
+			Me.cbPoste.SelectedValue = Global.Syvoza.slBase.defs.MyPoste.PosteId
 			' Once assigned, the poste tab is removed; SaveOptions relies on which tabs remain to
 			' decide what to save.
 			Me.dtOptions.TabPages.Remove(tpPoste)
-			Me.lblBackColor.BackColor = Color.FromArgb(slBase.defs.MyPoste.MainWindowBackColor)
+			Me.lblBackColor.BackColor = Color.FromArgb(Global.Syvoza.slBase.defs.MyPoste.MainWindowBackColor)
 
-			Me.tbImageDir.Text = slBase.defs.MyPoste.ImageDirectory
-            If slBase.defs.MyPoste.FormatInventaire = "" Then
+			Me.tbImageDir.Text = Global.Syvoza.slBase.defs.MyPoste.ImageDirectory
+            If Global.Syvoza.slBase.defs.MyPoste.FormatInventaire = "" Then
                 Me.UcFormatInventaire1.Initialize(gGlobalOptions.FormatInventaire)
             Else
-                Me.UcFormatInventaire1.Initialize(slBase.defs.MyPoste.FormatInventaire)
+                Me.UcFormatInventaire1.Initialize(Global.Syvoza.slBase.defs.MyPoste.FormatInventaire)
             End If
 
 			' The sync tab stays only for a distant poste when images are not on Azure; the image
@@ -93,7 +93,7 @@ Public Class frmOptions2
 				Me.gbImages.Visible = False
 				Me.dtOptions.TabPages.Remove(Me.tpSync)
 			Else
-				If slBase.defs.MyPoste.IsDistant = True Then
+				If Global.Syvoza.slBase.defs.MyPoste.IsDistant = True Then
 					Me.gbImages.Visible = False
 				Else
 					Me.dtOptions.TabPages.Remove(Me.tpSync)
@@ -102,14 +102,14 @@ Public Class frmOptions2
 
 			Me.dtOptions.SelectedTab = Me.tpApps
 
-			Me.chkPrintPreview.Checked = slBase.defs.MyPoste.DispPrintPrev
-			Me.chkUsePreformatedPaper.Checked = slBase.defs.MyPoste.UsePreformatedPaper
-			Me.chkHidePrintFourn.Checked = slBase.defs.MyPoste.HideFournOnPrint
-			Me.chkPrintEtiqMyPoste.Checked = slBase.defs.MyPoste.EtiqPrintOnlyMyPoste
+			Me.chkPrintPreview.Checked = Global.Syvoza.slBase.defs.MyPoste.DispPrintPrev
+			Me.chkUsePreformatedPaper.Checked = Global.Syvoza.slBase.defs.MyPoste.UsePreformatedPaper
+			Me.chkHidePrintFourn.Checked = Global.Syvoza.slBase.defs.MyPoste.HideFournOnPrint
+			Me.chkPrintEtiqMyPoste.Checked = Global.Syvoza.slBase.defs.MyPoste.EtiqPrintOnlyMyPoste
 
-			Me.tbMentionTaxeFacture.Text = slBase.defs.MyPoste.MentionTaxeFacture
+			Me.tbMentionTaxeFacture.Text = Global.Syvoza.slBase.defs.MyPoste.MentionTaxeFacture
 
-			If slBase.defs.MyPoste.LoadSimpleProductFilter Then
+			If Global.Syvoza.slBase.defs.MyPoste.LoadSimpleProductFilter Then
 				Me.rbFilterDoNotLoad.Checked = True
 			Else
 				Me.rbFilterLoadAll.Checked = True
@@ -207,30 +207,30 @@ Public Class frmOptions2
 				Me.DialogResult = System.Windows.Forms.DialogResult.None
 				Exit Sub
 			End If
-			slBase.defs.MyPoste.DispPrintPrev = Me.chkPrintPreview.Checked
-			slBase.defs.MyPoste.UsePreformatedPaper = Me.chkUsePreformatedPaper.Checked
-			slBase.defs.MyPoste.HideFournOnPrint = Me.chkHidePrintFourn.Checked
-			slBase.defs.MyPoste.EtiqPrintOnlyMyPoste = Me.chkPrintEtiqMyPoste.Checked
+			Global.Syvoza.slBase.defs.MyPoste.DispPrintPrev = Me.chkPrintPreview.Checked
+			Global.Syvoza.slBase.defs.MyPoste.UsePreformatedPaper = Me.chkUsePreformatedPaper.Checked
+			Global.Syvoza.slBase.defs.MyPoste.HideFournOnPrint = Me.chkHidePrintFourn.Checked
+			Global.Syvoza.slBase.defs.MyPoste.EtiqPrintOnlyMyPoste = Me.chkPrintEtiqMyPoste.Checked
 
-			slBase.defs.MyPoste.ImageDirectory = tbImageDir.Text
-			slBase.defs.MyPoste.MainWindowBackColor = lblBackColor.BackColor.ToArgb
+			Global.Syvoza.slBase.defs.MyPoste.ImageDirectory = tbImageDir.Text
+			Global.Syvoza.slBase.defs.MyPoste.MainWindowBackColor = lblBackColor.BackColor.ToArgb
 			gDateShortcutMgr.SaveShortcuts()
 
 		End If
 		If Me.dtOptions.TabPages.Contains(tpExtended) Then
-			slBase.defs.MyPoste.FormatInventaire = Me.UcFormatInventaire1.Data
-			slBase.defs.MyPoste.DefaultCrit = CInt(Me.cbCrit.SelectedValue)
-			slBase.defs.MyPoste.LoadSimpleProductFilter = Me.rbFilterDoNotLoad.Checked
-			slBase.defs.MyPoste.ShowEAN = Me.chkShowEAN.Checked
-			slBase.defs.MyPoste.AssistanceSaisieModeles = Me.chkAssistSaisieMod.Checked
+			Global.Syvoza.slBase.defs.MyPoste.FormatInventaire = Me.UcFormatInventaire1.Data
+			Global.Syvoza.slBase.defs.MyPoste.DefaultCrit = CInt(Me.cbCrit.SelectedValue)
+			Global.Syvoza.slBase.defs.MyPoste.LoadSimpleProductFilter = Me.rbFilterDoNotLoad.Checked
+			Global.Syvoza.slBase.defs.MyPoste.ShowEAN = Me.chkShowEAN.Checked
+			Global.Syvoza.slBase.defs.MyPoste.AssistanceSaisieModeles = Me.chkAssistSaisieMod.Checked
 			If Me.gbRevente.Visible Then
-				slBase.defs.MyPoste.EnterPReventeOnNewArt = Me.chkSaisieDesPrixDeReventeLorsDeLaCreationDunArticle.Checked
-				slBase.defs.MyPoste.IdDepot = CInt(Me.cbDepot.SelectedValue)
+				Global.Syvoza.slBase.defs.MyPoste.EnterPReventeOnNewArt = Me.chkSaisieDesPrixDeReventeLorsDeLaCreationDunArticle.Checked
+				Global.Syvoza.slBase.defs.MyPoste.IdDepot = CInt(Me.cbDepot.SelectedValue)
 				gIdDepot = CInt(Me.cbDepot.SelectedValue)
 			End If
 		End If
 
-		slBase.defs.MyPoste.MentionTaxeFacture = Me.tbMentionTaxeFacture.Text
+		Global.Syvoza.slBase.defs.MyPoste.MentionTaxeFacture = Me.tbMentionTaxeFacture.Text
 
 		defs.gDetailOptMgr.SaveOptions()
 		If mustReboot Then
@@ -242,7 +242,7 @@ Public Class frmOptions2
 	End Sub
 
 	Private Sub ChangeBackColor()
-		Me.ColorDialog1.Color = Color.FromArgb(slBase.defs.MyPoste.MainWindowBackColor)
+		Me.ColorDialog1.Color = Color.FromArgb(Global.Syvoza.slBase.defs.MyPoste.MainWindowBackColor)
 		If Me.ColorDialog1.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 			lblBackColor.BackColor = Me.ColorDialog1.Color
 		End If

@@ -119,7 +119,7 @@ Public Class frmReassort
         dataCellRange.Data = My.Resources.ButtonDescription
 
         fgResult.Cols(colDef.fourn).Visible = Not gAdminOptMgr.HasRight(PosteAccess.AccesFicheArticle)
-        fgResult.Cols(colDef.prixAchat).Visible = Utils.CanViewPA
+        fgResult.Cols(colDef.prixAchat).Visible = slCommun.Utils.CanViewPA
 
         fgResult.AutoSizeCols()
 
@@ -215,7 +215,7 @@ Public Class frmReassort
         If chkFilterTime.Checked Then
             ' Both bounds use the start day with the pickers' hour and minute and zero seconds,
             ' e.g. 09:30 to 12:15 on that day.
-            Utils.SaveTimeFilter(New DateTime(UcDateRange1.StartDate.Year, UcDateRange1.StartDate.Month, UcDateRange1.StartDate.Day, dtFrom.Value.Hour, dtFrom.Value.Minute, 0), _
+            slCommun.Utils.SaveTimeFilter(New DateTime(UcDateRange1.StartDate.Year, UcDateRange1.StartDate.Month, UcDateRange1.StartDate.Day, dtFrom.Value.Hour, dtFrom.Value.Minute, 0), _
                                  New DateTime(UcDateRange1.StartDate.Year, UcDateRange1.StartDate.Month, UcDateRange1.StartDate.Day, dtTo.Value.Hour, dtTo.Value.Minute, 0))
         Else
             UcDateRange1.Store()
@@ -305,7 +305,7 @@ Public Class frmReassort
                         SyvozaMessage.Show(My.Resources.TxtLExpediteurNePeutEtreUnDesMagasinsDestinatairesSelectionnes, My.Resources.TitleRetrocessionDeStocks)
                         Exit Do
                     End If
-                    If Not Utils.CanCreateCommandeInterne(CInt(fgResult(magCellRange.TopRow + 1, colDef.idMag))) Then
+                    If Not slCommun.Utils.CanCreateCommandeInterne(CInt(fgResult(magCellRange.TopRow + 1, colDef.idMag))) Then
                         gMagSelector.RestoreMagSelection()
                         Exit Sub
                     End If
@@ -322,7 +322,7 @@ Public Class frmReassort
                         TmpFileName = My.Computer.FileSystem.GetTempFileName()
                         ' The code column is looked up by caption because grouping by store moved
                         ' it away from colDef.idArt.
-                        Utils.ExportToPHL(fgResult, magCellRange.TopRow + 1, magCellRange.BottomRow, fgResult.Cols(My.Resources.ButtonCode).Index, colDef.qte, TmpFileName, -1, False, True)
+                        slCommun.Utils.ExportToPHL(fgResult, magCellRange.TopRow + 1, magCellRange.BottomRow, fgResult.Cols(My.Resources.ButtonCode).Index, colDef.qte, TmpFileName, -1, False, True)
                         Using saisieCB As New frmSaisieCB
                             saisieCB.IdDest = CInt(fgResult(magCellRange.TopRow + 1, colDef.idMag))
                             saisieCB.IdMag = retroDest
@@ -342,7 +342,7 @@ Public Class frmReassort
             Dim tmpFileName As String
 
             ' Un seul magasin sélectionné
-            If Not Utils.CanCreateCommandeInterne(idMag) Then
+            If Not slCommun.Utils.CanCreateCommandeInterne(idMag) Then
                 gMagSelector.RestoreMagSelection()
                 Exit Sub
             End If
@@ -350,9 +350,9 @@ Public Class frmReassort
             ' A partial selection passes 0 instead of -1 in that argument. No checked row, or
             ' every row checked, passes -1.
             If HasRowChecked() AndAlso CountCheckedRows() <> dataRows Then
-                Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, colDef.idArt, colDef.qte, tmpFileName, 0, True, True)
+                slCommun.Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, colDef.idArt, colDef.qte, tmpFileName, 0, True, True)
             Else
-                Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, colDef.idArt, colDef.qte, tmpFileName, -1, True, True)
+                slCommun.Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, colDef.idArt, colDef.qte, tmpFileName, -1, True, True)
             End If
             Using frmRetro As New frmReassortRetro
                 If frmRetro.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -422,7 +422,7 @@ Public Class frmReassort
     Protected Overrides Sub HandleCustomMenu1()
         ' The export runs only when the grid has data rows.
         If dataRows > 0 Then
-            Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, colDef.idArt, colDef.qte, Nothing, -1, False, False)
+            slCommun.Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, colDef.idArt, colDef.qte, Nothing, -1, False, False)
         End If
     End Sub
 

@@ -81,6 +81,49 @@ Public Class frmRemises
         lblArtRatio.Text = "0 %"
     End Sub
 
+    Private totCA, totRemises, nbrVendus, nbrRemises As Decimal
+
+    ''' <summary>
+    ''' For each kind of discount given on the tills of the chosen stores over the period: the
+    ''' amount sold, the discount, its share of the price before discount, its share of all
+    ''' discounts, and the quantity; cancelled tickets are left out. The totals go to the labels.
+    ''' </summary>
+    Protected Overrides Function FillGrid() As Integer
+        Const lignes As String = "FROM TicketLigne l INNER JOIN Ticket t ON l.idTicket = t.id INNER JOIN Caisse c ON t.idCaisse = c.id " &
+                                 "WHERE c.idMag IN ({0}) AND t.heure >= @d1 AND t.heure < @d2 AND (ISNULL(t.optionTicket, 0) & @annule) = 0"
+        Dim args() As Object = {"@d1", ucDateSel.StartDate.Date, "@d2", ucDateSel.EndDate.Date.AddDays(1), "@annule", CInt(TicketOptions.Annule)}
+        Dim where = String.Format(lignes, SelectedMagList())
+        Dim tot = QueryTable("SELECT ISNULL(SUM(l.pVente), 0), ISNULL(SUM(l.remise), 0), ISNULL(SUM(l.quantite), 0), " &
+                             "ISNULL(SUM(CASE WHEN l.remise <> 0 THEN l.quantite ELSE 0 END), 0) " & where, args)
+        totCA = CDec(tot.Rows(0)(0)) : totRemises = CDec(tot.Rows(0)(1))
+        nbrVendus = CDec(tot.Rows(0)(2)) : nbrRemises = CDec(tot.Rows(0)(3))
+        Dim dt = QueryTable("SELECT ISNULL(l.idTypeRemise, 0), ISNULL(tr.nom, ''), SUM(l.pVente), SUM(l.remise), SUM(l.quantite) " &
+                            where.Replace("WHERE", "LEFT JOIN TypeRemise tr ON tr.id = l.idTypeRemise WHERE") &
+                            " AND l.remise <> 0 GROUP BY ISNULL(l.idTypeRemise, 0), ISNULL(tr.nom, '') ORDER BY SUM(l.remise) DESC", args)
+        For Each r As DataRow In dt.Rows
+            Dim vendu = CDec(r(2)), remise = CDec(r(3))
+            With fgResult.Rows.Add
+                .Item(colDef.idTypeRemise) = r(0)
+                .Item(colDef.typeRemise) = r(1)
+                .Item(colDef.prixVendu) = vendu
+                .Item(colDef.remise) = remise
+                .Item(colDef.pRemise) = If(vendu + remise = 0, 0, remise / (vendu + remise))
+                .Item(colDef.poidsRemise) = If(totRemises = 0, 0, remise / totRemises)
+                .Item(colDef.qtt) = r(4)
+            End With
+        Next
+        Return dt.Rows.Count
+    End Function
+
+    Protected Overrides Sub PostFillGrid()
+        lblTotCA.Text = totCA.ToString("C")
+        lblTotRemises.Text = totRemises.ToString("C")
+        lblNbrArtVendus.Text = nbrVendus.ToString("0.##")
+        lblNbrArtRemises.Text = nbrRemises.ToString("0.##")
+        lblTotRatio.Text = If(totCA + totRemises = 0, 0, totRemises / (totCA + totRemises)).ToString("P1")
+        lblArtRatio.Text = If(nbrVendus = 0, 0, nbrRemises / nbrVendus).ToString("P1")
+    End Sub
+
     Protected Overrides Function PreProcessSearch() As Boolean
 
         ' Totals are reset before each search so a failed or empty search doesn't leave the

@@ -30,6 +30,7 @@ Partial Class frmVendeursDet
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmVendeursDet))
         Me.btResetPass = New System.Windows.Forms.Button()
         Me.btChangeActiveState = New System.Windows.Forms.Button()
+        Me.btChangeMag = New System.Windows.Forms.Button()
         Me.tbNameFilter = New System.Windows.Forms.TextBox()
         Me.Label = New System.Windows.Forms.Label()
         Me.btAddVendeur = New System.Windows.Forms.Button()
@@ -73,6 +74,7 @@ Partial Class frmVendeursDet
         Me.szDialog.Controls.Add(Me.Label)
         Me.szDialog.Controls.Add(Me.tbNameFilter)
         Me.szDialog.Controls.Add(Me.btChangeActiveState)
+        Me.szDialog.Controls.Add(Me.btChangeMag)
         Me.szDialog.Controls.Add(Me.btResetPass)
         resources.ApplyResources(Me.szDialog, "szDialog")
         Me.szDialog.Controls.SetChildIndex(Me.btResetPass, 0)
@@ -107,6 +109,12 @@ Partial Class frmVendeursDet
         resources.ApplyResources(Me.btChangeActiveState, "btChangeActiveState")
         Me.btChangeActiveState.Name = "btChangeActiveState"
         Me.btChangeActiveState.UseVisualStyleBackColor = True
+        '
+        'btChangeMag
+        '
+        resources.ApplyResources(Me.btChangeMag, "btChangeMag")
+        Me.btChangeMag.Name = "btChangeMag"
+        Me.btChangeMag.UseVisualStyleBackColor = True
         '
         'tbNameFilter
         '
@@ -146,6 +154,7 @@ Partial Class frmVendeursDet
 
     End Sub
     Friend WithEvents btChangeActiveState As System.Windows.Forms.Button
+    Friend WithEvents btChangeMag As System.Windows.Forms.Button
     Friend WithEvents btResetPass As System.Windows.Forms.Button
     Friend WithEvents Label As System.Windows.Forms.Label
     Friend WithEvents tbNameFilter As System.Windows.Forms.TextBox

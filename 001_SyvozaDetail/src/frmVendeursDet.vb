@@ -46,7 +46,7 @@ Public Class frmVendeursDet
     ''' One context serves the whole form. The Vendeur objects kept in the vendObj column are
     ''' tracked by it, so SubmitChanges writes the edits made on them.
     ''' </summary>
-    Private db As New ECaisse.dcCaisseDataContext(defs.gDBConfigMgr.cxString)
+    Private db As New ECaisse.dcCaisseDataContext(slConnect.defs.gDBConfigMgr.cxString)
 
 
     Public Sub New()
@@ -66,6 +66,32 @@ Public Class frmVendeursDet
         SetIcon(My.Resources.vendeurs_16)
     End Sub
 
+    ''' <summary>
+    ''' The sellers of the chosen store (of the stores of the selector when chkMultiMag is
+    ''' ticked), each row keeping its Vendeur object so the buttons change it through db.
+    ''' </summary>
+    Protected Overrides Function FillGrid() As Integer
+        Dim mags As List(Of Integer) = If(chkMultiMag.Checked, slCommun.defs.gMagSelector.SelectedElemListOfInt(), New List(Of Integer) From {elemSel.MonoSelectionId})
+        Dim nomMags = SqlUtils.GetListOfListItemFromDB("SELECT id, raison_sociale FROM FournMag WHERE type = 2").ToDictionary(Function(x) x.ID, Function(x) x.Value)
+        Dim vendeurs = (From v In db.Vendeurs Where mags.Contains(v.idMag) Order By v.nom, v.prenom).ToList
+        For Each v In vendeurs
+            With fgResult.Rows.Add
+                .Item(colDef.id) = v.id
+                .Item(colDef.nom) = v.nom
+                .Item(colDef.prenom) = v.prenom
+                .Item(colDef.adresse) = v.adresse
+                .Item(colDef.cp) = v.cp
+                .Item(colDef.ville) = v.ville
+                .Item(colDef.tel1) = v.tel1
+                .Item(colDef.tel2) = v.tel2
+                .Item(colDef.nomMag) = If(nomMags.ContainsKey(v.idMag), nomMags(v.idMag), "")
+                .Item(colDef.actif) = v.actif
+                .Item(colDef.vendObj) = v
+            End With
+        Next
+        Return vendeurs.Count
+    End Function
+
     Protected Overrides Sub CloseForm()
         db.Dispose()
         MyBase.CloseForm()
@@ -74,6 +100,7 @@ Public Class frmVendeursDet
     Protected Overrides Sub EnableActionButtons(ByVal enable As Boolean)
         btChangeActiveState.Enabled = enable
         btResetPass.Enabled = enable
+        btChangeMag.Enabled = enable
         MyBase.EnableActionButtons(enable)
     End Sub
 
@@ -123,7 +150,7 @@ Public Class frmVendeursDet
         gridRow(colDef.actif) = Not CBool(gridRow(colDef.actif))
     End Sub
 
-    Private Sub btChangeMag_Click(sender As Object, e As EventArgs)
+    Private Sub btChangeMag_Click(sender As Object, e As EventArgs) Handles btChangeMag.Click
         Dim gridRow = SelectedRow
 
         Using frm As New frmMagList

@@ -115,7 +115,7 @@ Public Class frmRechFAClient
 
         lstModesRegl.Add(-1, "<Tous>")
 
-        cbModeRegl.DataSource = New BindingSource(lstModesRegl.OrderBy(Function(x) x.Value), Nothing)
+        cbModeRegl.DataSource = New BindingSource(lstModesRegl.OrderBy(Function(x) x.Value).ToList(), Nothing)
         cbModeRegl.DisplayMember = "Value"
         cbModeRegl.ValueMember = "Key"
         ' The -1 entry ("<Tous>") is selected by default, meaning no payment-mode filter.

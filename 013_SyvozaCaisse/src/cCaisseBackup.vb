@@ -172,7 +172,7 @@ Public Class cCaisseBackup
                     artWanted.model = CType(articlesCDV.Item(i)("nomMod"), String)
                     artWanted.categ = CType(articlesCDV.Item(i)("nomCat"), String)
                     artWanted.designation = CType(articlesCDV.Item(i)("designation"), String)
-                    artWanted.tva = Utils.GetTVALocale(CDbl(articlesCDV.Item(i)("tva")))
+                    artWanted.tva = slCaisse.Utils.GetTVALocale(CDbl(articlesCDV.Item(i)("tva")))
                     ' When an idArt or EAN is already present, the entry already kept wins. In
                     ' incremental mode that is the one read back from file.
                     If Not artListArray.Contains(artWanted.idArt) Then

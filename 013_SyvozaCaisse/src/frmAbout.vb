@@ -28,7 +28,7 @@ Public Class frmAbout
     End Function
 
     Private Sub frmAbout_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-        SetTabVisualStyle(C1DockingTab1)
+        slCommun.Utils.SetTabVisualStyle(C1DockingTab1)
         ' Lecture des variables d'environnement
         LoadEnv()
 

@@ -134,7 +134,7 @@ Public Class frmAcompte
                 ' Vérification que le code EAN est un nombre
                 If cTools.IsInteger(CB) Then
                     If CLng(CB) <> 0 Then
-                        idArt = Utils.CheckCode(CB, True)
+                        idArt = slStock.Utils.CheckCode(CB, True)
                         CheckCodeB = (idArt <> -1)
                     Else
                         ' Article Divers

@@ -208,7 +208,7 @@ Partial Public Class frmCaisse2
 
     Private Sub mnuHelpAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpAbout.Click
         Using frm As New frmAbout
-            Dim dlgres As DialogResult = frm.ShowDialog(Me)
+            Dim dlgres As DialogResult = frm.ShowDialog()
             ' Retry starts a web update and Ignore downloads TeamViewer. Other results do nothing.
             Select Case dlgres
                 Case DialogResult.Retry

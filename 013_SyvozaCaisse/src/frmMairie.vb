@@ -27,9 +27,9 @@ Public Class frmMairie
         Next
 
         ' --- Vérifier que le fournisseur/client n'existe pas déjà
-        Using db As New dcCaisseDataContext(gDBConfigMgr.cxString)
+        Using db As New slCaisse.dcCaisseDataContext(gDBConfigMgr.cxString)
             ' The name is compared exactly as typed, without trimming.
-            Dim existe As FournMag = db.FournMags.FirstOrDefault( _
+            Dim existe As slCaisse.ECaisse.FournMag = db.FournMags.FirstOrDefault( _
                 Function(f) f.raison_sociale = Me.tbNom.Text)
             If existe IsNot Nothing Then
                 SyvozaMessage.Show(My.Resources.CetteÉtablissementExisteDéjàVousPouvezLeSélectionnerDansLaListe, My.Resources.TitleErreurDeSaisie)
@@ -37,7 +37,7 @@ Public Class frmMairie
             End If
 
             ' --- Insérer le nouveau fournisseur / client dans la BDD
-            Dim newFourn As New FournMag() With {
+            Dim newFourn As New slCaisse.ECaisse.FournMag() With {
                 .raison_sociale = tbNom.Text,
                 .type = 3,
                 .adresse = Me.tbAdresse.Text,

@@ -517,7 +517,7 @@ Partial Public Class frmOptions
     ''' <summary>
     ''' F8 runs the same validation and save as the OK button.
     ''' </summary>
-    Private Sub frmOptions_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmOptions_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Windows.Forms.Keys.F8 Then
             ValidateForm()
         End If

@@ -82,12 +82,12 @@ Partial Public Class frmOptions
         ' montant unchanged.
         Select Case i
             Case 0
-                mode = Utils.GetTypeReglStr(TypeRegl.Especes, False)
+                mode = slBase.Utils.GetTypeReglStr(TypeRegl.Especes, False)
                 montant = 50
             Case 1
                 ' Unlike the cash line, the cheque label honours ForceASCIIPrinter. Its date is
                 ' one month after today.
-                mode = Utils.GetTypeReglStr(TypeRegl.Cheque, gTicketOptMgr.ForceASCIIPrinter) & " (" & Now.AddMonths(1).ToShortDateString() & ")"
+                mode = slBase.Utils.GetTypeReglStr(TypeRegl.Cheque, gTicketOptMgr.ForceASCIIPrinter) & " (" & Now.AddMonths(1).ToShortDateString() & ")"
                 montant = 75.35
             Case Else
                 Return -1

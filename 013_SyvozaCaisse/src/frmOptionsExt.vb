@@ -29,8 +29,8 @@ Public Class frmOptionsExt
         If gGlobalOptions.UseGlobalFidel(MyPoste.IdMag) Then
             pnlFidel.Visible = False
         Else
-            Me.chkUseFidel.Checked = utils.UseFidelite()
-            Me.UcFormuleFidel1.Initialize(utils.GetFormuleFidelite)
+            Me.chkUseFidel.Checked = slFidele.Utils.UseFidelite()
+            Me.UcFormuleFidel1.Initialize(slFidele.Utils.GetFormuleFidelite)
         End If
 
         tbDrawerPass.Text = gTicketOptMgr.OpenDrawerPass

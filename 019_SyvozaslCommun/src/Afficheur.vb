@@ -10,6 +10,11 @@ Public Class cAfficheur
         Defile
         Tourne
         AlterneTout
+        ' Names used by the till's options.
+        Alterne = AlterneTout
+        adDefilement = Defile
+        adConsecutif = Tourne
+        adUniqueNDefil = AlterneTout
     End Enum
 
     Public Overloads Sub Dispose() Implements IDisposable.Dispose

@@ -80,6 +80,7 @@ Public Class cFournMagInfo
         First = Expediteur
         TopLeft = Expediteur
         Last = Destinataire
+        TopRight = Destinataire
     End Enum
     Public Sub FillAdressTable(ByVal adressTable As RenderTable, ByVal position As FillAddressTablePosition)
         ' On preformatted paper a client sender block is not printed at all.

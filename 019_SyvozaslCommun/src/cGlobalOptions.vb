@@ -18,6 +18,13 @@ Public Class cGlobalOptions
     Private defaultOptionStr As String = "1¤¤False¤False¤False¤VISA|AMEX¤0|¤2¤False¤False¤1¤55555¤invent*|1|6|8|6|1|;¤False¤True¤0¤False¤1¤False|0,2||False|0,2|¤False¤¤True¤False¤False¤-1¤False¤False¤Soldes¤False¤-1¤False¤False¤False¤False¤False¤0¤False¤False¤False¤False¤False¤VTE¤¤False¤VTE¤False¤False¤False¤False¤False¤0¤False¤False¤False¤¤¤-1¤¤False¤False¤False¤¤Ticket de caisse¤Veuillez trouver ci-joint votre ticket¤-1¤0¤False¤0¤0¤¤False¤"
 
     ''' <summary>
+    ''' Logo positions as the documents compare them with LogoPosition (see LogoPos).
+    ''' </summary>
+    Public Enum EPositionLogo
+        Aucun = LogoPos.None
+    End Enum
+
+    ''' <summary>
     ''' Each value is the field's position in the stored string. Entries must not be reordered
     ''' or inserted in the middle, or every saved string would be read into the wrong options.
     ''' New entries go just before lastOpt.

@@ -8,6 +8,8 @@ Public Module defs
     Public gPosteName As String = ""
     Public gCompanyName As String = ""
     Public gPosteMailSender As String = ""
+    ' Last cheque remittance number of the session, offered again for the next cheque payment.
+    Public gLastNumRemiseCheque As Integer
 
 #Region "V2.2.2 Chaines Prédéfinies intitulés"
     Public listIntitules() As ListItem = New ListItem() _

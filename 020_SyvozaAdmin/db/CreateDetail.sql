@@ -5399,3 +5399,660 @@ BEGIN
     UPDATE dbo.FactureAvoir SET nbrRelance = nbrRelance + 1, dateRelance = GETDATE() WHERE id = @idFact
 END
 GO
+-- ==== bons2 views (002 dtBons2: the invoice screens and searches) ====
+-- Notes of an invoice with their amount before tax (client price for client notes, else purchase price).
+CREATE VIEW dbo.DetailFactureBL
+AS
+SELECT b.idFact, b.id AS idBL, b.numero, b.dateLivr, b.[type], ISNULL(b.obs, '') AS obs, b.totAtypique,
+       (SELECT SUM(l.quantite * CASE WHEN b.[type] IN (7, 8, 9) THEN l.prixVente ELSE l.prixAchat END) FROM dbo.LigneLivr l WHERE l.idLivr = b.id) AS montant
+FROM dbo.LivraisonRetour b
+WHERE b.idFact IS NOT NULL
+GO
+-- Invoiced lines, one per note line, with the unit price invoiced and the VAT rate as a fraction.
+CREATE VIEW dbo.DetailFactureArt
+AS
+SELECT b.idFact, l.idLivr, b.numero, l.idArt, a.idMod, ISNULL(m.nom, '') AS nomMod, ISNULL(cat.nom, '') AS nomCat, ISNULL(sc.nom, '') AS nomScat,
+       ISNULL(f.raison_sociale, '') AS nomFourn, ISNULL(c.nom, '') AS couleur, ISNULL(t.nom, '') AS taille, ISNULL(m.poids, 0) AS poids,
+       CASE WHEN b.[type] IN (7, 8, 9) THEN l.prixVente ELSE l.prixAchat END AS prixAchat, l.quantite AS qte, tv.txTVA / 100 AS TVA
+FROM dbo.LigneLivr l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr
+LEFT OUTER JOIN dbo.Article a ON a.id = l.idArt LEFT OUTER JOIN dbo.Model m ON m.id = a.idMod
+LEFT OUTER JOIN dbo.SousCategorie sc ON sc.id = m.idSCat LEFT OUTER JOIN dbo.Categorie cat ON cat.id = sc.idCat
+LEFT OUTER JOIN dbo.FournMag f ON f.id = m.idFourn LEFT OUTER JOIN dbo.couleur c ON c.id = a.idCoul
+LEFT OUTER JOIN dbo.Taille t ON t.id = a.idTail LEFT OUTER JOIN dbo.TVAArticle tv ON tv.idArt = l.idArt
+WHERE b.idFact IS NOT NULL
+GO
+CREATE VIEW dbo.DetailFactureModel
+AS
+SELECT idFact, MIN(idLivr) AS idLivr, '' AS numero, idMod, nomMod, nomCat, nomScat, nomFourn, '' AS nomCoul, MAX(poids) AS poids, prixAchat, SUM(qte) AS qte, TVA
+FROM dbo.DetailFactureArt GROUP BY idFact, idMod, nomMod, nomCat, nomScat, nomFourn, prixAchat, TVA
+GO
+CREATE VIEW dbo.DetailFactureModelBL
+AS
+SELECT idFact, idLivr, numero, idMod, nomMod, nomCat, nomScat, nomFourn, '' AS nomCoul, MAX(poids) AS poids, prixAchat, SUM(qte) AS qte, TVA
+FROM dbo.DetailFactureArt GROUP BY idFact, idLivr, numero, idMod, nomMod, nomCat, nomScat, nomFourn, prixAchat, TVA
+GO
+CREATE VIEW dbo.DetailFactureModelCouleur
+AS
+SELECT idFact, MIN(idLivr) AS idLivr, '' AS numero, idMod, nomMod, nomCat, nomScat, nomFourn, couleur AS nomCoul, MAX(poids) AS poids, prixAchat, SUM(qte) AS qte, TVA
+FROM dbo.DetailFactureArt GROUP BY idFact, idMod, nomMod, nomCat, nomScat, nomFourn, couleur, prixAchat, TVA
+GO
+CREATE VIEW dbo.DetailFactureModelCouleurBL
+AS
+SELECT idFact, idLivr, numero, idMod, nomMod, nomCat, nomScat, nomFourn, couleur AS nomCoul, MAX(poids) AS poids, prixAchat, SUM(qte) AS qte, TVA
+FROM dbo.DetailFactureArt GROUP BY idFact, idLivr, numero, idMod, nomMod, nomCat, nomScat, nomFourn, couleur, prixAchat, TVA
+GO
+-- Lines of a free invoice.
+CREATE VIEW dbo.DetailFactureLibre
+AS
+SELECT b.idFact, l.id, l.idLivr, l.libelle, l.quantite, l.prix, l.pa
+FROM dbo.LigneLivrLibre l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr
+GO
+-- Client notes (deliveries 7, returns 8) for their search and invoicing.
+CREATE VIEW dbo.RechLivClient
+AS
+SELECT b.id, b.numero, b.dateLivr, b.[type], b.idMag, b.idFourn AS idClient, ISNULL(f.raison_sociale, '') AS nomClient, b.idFact, b.idCom,
+       ISNULL(b.remise, 0) AS remise, ISNULL(b.obs, '') AS obs, b.pointe, b.tempo,
+       ISNULL((SELECT SUM(quantite) FROM dbo.LigneLivr WHERE idLivr = b.id), 0) AS qte,
+       ISNULL((SELECT SUM(quantite * prixVente) FROM dbo.LigneLivr WHERE idLivr = b.id), 0) * (1 - ISNULL(b.remise, 0) / 100) AS totalPA,
+       ISNULL((SELECT SUM(quantite * prixAchat) FROM dbo.LigneLivr WHERE idLivr = b.id), 0) AS totalPAExpediteur
+FROM dbo.LivraisonRetour b LEFT OUTER JOIN dbo.FournMag f ON f.id = b.idFourn
+WHERE b.[type] IN (7, 8)
+GO
+-- Invoices and credit notes for the searches: client documents (5, 6), supplier (1, 2), internal (3, 4).
+CREATE VIEW dbo.RechFactureBase
+AS
+SELECT f.id, f.numero, f.[type], f.dateFact, f.dateFact AS dateFacture, f.montant, f.montantHT, f.etat, f.ech, f.ech AS echeance, f.modeRegl,
+       f.nbrRelance AS nbrRelances, f.dateRelance AS dateDerniereRelance,
+       (SELECT MIN(b.idMag) FROM dbo.LivraisonRetour b WHERE b.idFact = f.id) AS idMag,
+       (SELECT MIN(b.idFourn) FROM dbo.LivraisonRetour b WHERE b.idFact = f.id) AS idDest,
+       (SELECT SUM(l.quantite) FROM dbo.LigneLivr l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr WHERE b.idFact = f.id) AS quantite,
+       (SELECT SUM(l.quantite * l.prixAchat) FROM dbo.LigneLivr l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr WHERE b.idFact = f.id) AS totalPAExpediteur,
+       (SELECT SUM(b.totAtypique) FROM dbo.LivraisonRetour b WHERE b.idFact = f.id) AS totAtypique,
+       CASE WHEN EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.[type] = 9) THEN 1 ELSE 0 END AS libre
+FROM dbo.FactureAvoir f
+GO
+CREATE VIEW dbo.RechFacture
+AS
+SELECT r.*, r.idDest AS idFourn, ISNULL(fo.raison_sociale, '') AS nomFourn, ISNULL(mg.raison_sociale, '') AS nomMag
+FROM dbo.RechFactureBase r LEFT OUTER JOIN dbo.FournMag fo ON fo.id = r.idDest LEFT OUTER JOIN dbo.FournMag mg ON mg.id = r.idMag
+GO
+CREATE VIEW dbo.RechFactureEch
+AS
+SELECT r.*, e.dateEch, e.montant AS montantEch
+FROM dbo.RechFacture r INNER JOIN dbo.EchFact e ON e.idFact = r.id
+GO
+CREATE VIEW dbo.RechFactureClient
+AS
+SELECT r.*, ISNULL(c.raison_sociale, '') AS nomDest, c.emailFacturation, cl.idAgent, r.quantite AS qtt,
+       e.dateEch, ISNULL(e.montant, r.montant) AS montantEch
+FROM dbo.RechFactureBase r LEFT OUTER JOIN dbo.FournMag c ON c.id = r.idDest LEFT OUTER JOIN dbo.Client cl ON cl.idFournMag = r.idDest
+LEFT OUTER JOIN dbo.EchFact e ON e.idFact = r.id
+WHERE r.[type] IN (5, 6) AND r.libre = 0
+GO
+CREATE VIEW dbo.RechFactureClientLibre
+AS
+SELECT r.*, ISNULL(c.raison_sociale, '') AS nomDest, c.emailFacturation, cl.idAgent, r.quantite AS qtt,
+       e.dateEch, ISNULL(e.montant, r.montant) AS montantEch
+FROM dbo.RechFactureBase r LEFT OUTER JOIN dbo.FournMag c ON c.id = r.idDest LEFT OUTER JOIN dbo.Client cl ON cl.idFournMag = r.idDest
+LEFT OUTER JOIN dbo.EchFact e ON e.idFact = r.id
+WHERE r.[type] IN (5, 6) AND r.libre = 1
+GO
+CREATE VIEW dbo.RechFactureInterne
+AS
+SELECT r.*, ISNULL(d.raison_sociale, '') AS nomDest, ISNULL(mg.raison_sociale, '') AS nomMag, r.totalPAExpediteur AS totalDernierPA
+FROM dbo.RechFactureBase r LEFT OUTER JOIN dbo.FournMag d ON d.id = r.idDest LEFT OUTER JOIN dbo.FournMag mg ON mg.id = r.idMag
+WHERE r.[type] IN (3, 4)
+GO
+-- Supplier and internal notes by VAT rate, as their invoicing totals them (purchase price).
+CREATE VIEW dbo.ListBL
+AS
+SELECT b.id AS idLivr, b.idFourn, b.idMag, b.[type], t.txTVA, b.obs, b.totAtypique,
+       SUM(l.quantite * l.prixAchat) AS montantHT,
+       SUM(l.quantite * l.prixAchat * t.txTVA / 100) AS montantTVA,
+       SUM(l.quantite * l.prixAchat * (1 - ISNULL(b.remise, 0) / 100)) AS montantHTAvecRemise,
+       SUM(l.quantite) AS quantite
+FROM dbo.LivraisonRetour b
+INNER JOIN dbo.LigneLivr l ON l.idLivr = b.id
+INNER JOIN dbo.TVAArticle t ON t.idArt = l.idArt
+GROUP BY b.id, b.idFourn, b.idMag, b.[type], t.txTVA, b.obs, b.totAtypique
+GO
+-- Internal transfer notes (type 3) for the internal invoicing.
+CREATE VIEW dbo.RechLivInterne
+AS
+SELECT b.id, b.numero, b.dateLivr, b.[type], b.idMag, b.idFourn AS idDest, b.idFact, b.pointe, ISNULL(b.obs, '') AS obs,
+       ISNULL((SELECT SUM(quantite) FROM dbo.LigneLivr WHERE idLivr = b.id), 0) AS qte,
+       ISNULL((SELECT SUM(quantite * prixAchat) FROM dbo.LigneLivr WHERE idLivr = b.id), 0) AS montant
+FROM dbo.LivraisonRetour b
+WHERE b.[type] = 3
+GO
+-- ==== caisse (013 Caisse, 030 slCaisse: the till's sales, withdrawals, services, closing) ====
+
+-- Cash withdrawals of a till (frmDepense, frmSortieCaisse).
+CREATE TABLE dbo.Depense (
+    id Int IDENTITY(1,1) NOT NULL,
+    idMag Int NOT NULL DEFAULT 0,
+    idCaisse Int NULL,
+    montant Decimal(19,2) NOT NULL DEFAULT 0,
+    libelle VarChar(100) NULL,
+    dateDepense DateTime NOT NULL DEFAULT GETDATE(),
+    CONSTRAINT PK_Depense PRIMARY KEY (id)
+)
+GO
+
+-- Services sold at the till, closed when handed back (frmRechService, cArticleSpecialMgr).
+CREATE TABLE dbo.Service (
+    id Int IDENTITY(1,1) NOT NULL,
+    idMag Int NOT NULL DEFAULT 0,
+    idTicket Int NULL,
+    libelle VarChar(255) NULL,
+    montant Decimal(19,2) NOT NULL DEFAULT 0,
+    dateDepot DateTime NOT NULL DEFAULT GETDATE(),
+    closed Bit NOT NULL DEFAULT 0,
+    dateCloture DateTime NULL,
+    CONSTRAINT PK_Service PRIMARY KEY (id)
+)
+GO
+
+-- Visitor counts of a shop per day (cCaissePassageMgr.RecordFile).
+CREATE TABLE dbo.CaissePassage (
+    idMag Int NOT NULL,
+    [date] SmallDateTime NOT NULL,
+    nbPassages Int NOT NULL DEFAULT 0,
+    CONSTRAINT PK_CaissePassage PRIMARY KEY (idMag, [date])
+)
+GO
+
+-- Articles as the till sells them: barcode, supplier, model, category and its VAT rate.
+CREATE VIEW dbo.CaisseBackup
+AS
+SELECT a.id AS idArt, COALESCE(a.codeB_EAN, '') AS codeEAN, COALESCE(f.raison_sociale, '') AS nomFourn, COALESCE(m.nom, '') AS nomMod,
+       COALESCE(c.nom, '') AS nomCat, COALESCE(a.designation, '') AS designation, COALESCE(t.tva, 0) AS tva
+FROM dbo.Article a
+INNER JOIN dbo.Model m ON m.id = a.idMod
+LEFT JOIN dbo.FournMag f ON f.id = m.idFourn
+LEFT JOIN dbo.SousCategorie sc ON sc.id = m.idSCat
+LEFT JOIN dbo.Categorie c ON c.id = sc.idCat
+LEFT JOIN dbo.TVA t ON t.id = c.IdTva
+GO
+
+-- Stock and prices of the articles per shop (the shop's price, else the model's).
+CREATE VIEW dbo.CaisseBackupStocks
+AS
+SELECT s.idArt, s.idMag, CAST(s.quantite AS Int) AS qteStock,
+       CASE WHEN s.prixVente <> 0 THEN s.prixVente ELSE m.PV END AS pv,
+       s.prixVenteSolde AS pvs,
+       CASE WHEN s.prixAchatMoy <> 0 THEN s.prixAchatMoy ELSE a.dernierPA END AS pa
+FROM dbo.StockMag s
+INNER JOIN dbo.Article a ON a.id = s.idArt
+INNER JOIN dbo.Model m ON m.id = a.idMod
+GO
+
+-- A sold line: the shop's stock goes down by the quantity; the sale goes into the statistics
+-- (StatVente at the unit price, StatVendeur and StatMag per day). @montant: the line's total.
+CREATE PROCEDURE dbo.VenteStockStat
+    @idArt BigInt,
+    @idMag Int,
+    @qte Decimal(19,2),
+    @montant Decimal(19,2),
+    @idVendeur Int,
+    @date DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @jour SmallDateTime
+    DECLARE @idMod Int
+    SET @jour = CAST(CONVERT(VarChar(8), @date, 112) AS DateTime)
+    UPDATE dbo.StockMag SET quantite = quantite - @qte WHERE idArt = @idArt AND idMag = @idMag
+    IF @@ROWCOUNT = 0
+        INSERT INTO dbo.StockMag (idArt, idMag, quantite) VALUES (@idArt, @idMag, -@qte)
+    SELECT @idMod = idMod FROM dbo.Article WHERE id = @idArt
+    INSERT INTO dbo.StatVente (idMag, idMod, idArt, [date], quantite, prixVente, idVendeur)
+    VALUES (@idMag, COALESCE(@idMod, 0), @idArt, @jour, @qte, CASE WHEN @qte <> 0 THEN @montant / @qte ELSE 0 END, @idVendeur)
+    UPDATE dbo.StatVendeur SET nbrArticle = nbrArticle + @qte, totVente = totVente + @montant
+    WHERE idMag = @idMag AND idVendeur = @idVendeur AND [date] = @jour
+    IF @@ROWCOUNT = 0
+        INSERT INTO dbo.StatVendeur (idMag, idVendeur, [date], nbrArticle, totVente) VALUES (@idMag, @idVendeur, @jour, @qte, @montant)
+    UPDATE dbo.StatMag SET totVente = totVente + @montant WHERE idMag = @idMag AND [date] = @jour
+    IF @@ROWCOUNT = 0
+        INSERT INTO dbo.StatMag (idMag, [date], totVente) VALUES (@idMag, @jour, @montant)
+END
+GO
+
+-- A credit note, deposit or gift card paid with: used by that ticket.
+CREATE PROCEDURE dbo.UseAvAc
+    @idAvAc Int,
+    @idTicket Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.AvAc SET idTicketUtil = @idTicket WHERE id = @idAvAc
+END
+GO
+
+-- A deposit (isCadeau 0, its barcode in idArt) or a gift card (isCadeau 1) sold on a ticket.
+CREATE PROCEDURE dbo.AddAvAc
+    @idMag Int,
+    @montant Decimal(19,2),
+    @client VarChar(25),
+    @idTicket Int,
+    @idArt BigInt,
+    @obs VarChar(255),
+    @isCadeau Bit
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.AvAc (idMag, montant, client, dateAvAc, idTicket, idArt, obs, isCadeau, isBonMairie)
+    VALUES (@idMag, @montant, @client, GETDATE(), @idTicket, @idArt, @obs, @isCadeau, 0)
+END
+GO
+
+-- A cash withdrawal, in the shop's register of its day when there is one.
+CREATE PROCEDURE dbo.AddDepense
+    @idMag Int,
+    @montant Decimal(19,2),
+    @libelle VarChar(100),
+    @dateDepense DateTime
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @idCaisse Int
+    SELECT @idCaisse = MIN(id) FROM dbo.Caisse WHERE idMag = @idMag AND [date] = CAST(CONVERT(VarChar(8), @dateDepense, 112) AS DateTime)
+    INSERT INTO dbo.Depense (idMag, idCaisse, montant, libelle, dateDepense) VALUES (@idMag, @idCaisse, @montant, @libelle, @dateDepense)
+END
+GO
+
+-- Closes a register: its closing row (counted cash) and the closed flag.
+CREATE PROCEDURE dbo.ClotureCaisse
+    @idCaisse Int,
+    @espBillets Decimal(19,2),
+    @commentaire VarChar(250)
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.CaisseCloture WHERE idCaisse = @idCaisse
+    INSERT INTO dbo.CaisseCloture (idCaisse, nbrCheque, totalCheque, totalCB, espBillets, espPieces, isValidated)
+    SELECT @idCaisse,
+           (SELECT COUNT(*) FROM dbo.TicketReglement r INNER JOIN dbo.Ticket t ON t.id = r.idTicket WHERE t.idCaisse = @idCaisse AND r.idTypeRegl = 2),
+           (SELECT COALESCE(SUM(r.montant), 0) FROM dbo.TicketReglement r INNER JOIN dbo.Ticket t ON t.id = r.idTicket WHERE t.idCaisse = @idCaisse AND r.idTypeRegl = 2),
+           (SELECT COALESCE(SUM(r.montant), 0) FROM dbo.TicketReglement r INNER JOIN dbo.Ticket t ON t.id = r.idTicket WHERE t.idCaisse = @idCaisse AND r.idTypeRegl = 3),
+           @espBillets, 0, 0
+    UPDATE dbo.Caisse SET closed = 1, closedTime = GETDATE(), commentaire = @commentaire WHERE id = @idCaisse
+END
+GO
+
+-- The objective of a register's shop and day.
+CREATE PROCEDURE dbo.SetObjectifCaisse
+    @idCaisse Int,
+    @montant Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @idMag Int
+    DECLARE @date DateTime
+    SELECT @idMag = idMag, @date = [date] FROM dbo.Caisse WHERE id = @idCaisse
+    DELETE FROM dbo.Objectif WHERE idMag = @idMag AND [date] = @date
+    INSERT INTO dbo.Objectif (idMag, [date], montant) VALUES (@idMag, @date, @montant)
+END
+GO
+
+-- Closes (or reopens) a service.
+CREATE PROCEDURE dbo.ClotureService
+    @idService Int,
+    @closed Bit
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.Service SET closed = @closed, dateCloture = CASE WHEN @closed = 1 THEN GETDATE() ELSE NULL END WHERE id = @idService
+END
+GO
+
+-- The visitor count of a shop's day.
+CREATE PROCEDURE dbo.SetCaissePassage
+    @idMag Int,
+    @date DateTime,
+    @nbPassages Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.CaissePassage WHERE idMag = @idMag AND [date] = @date
+    INSERT INTO dbo.CaissePassage (idMag, [date], nbPassages) VALUES (@idMag, @date, @nbPassages)
+END
+GO
+-- ==== back office (001 Detail) ====
+-- Clock-in events of the sellers, added or moved from the back office (FrmRechPointeuse).
+CREATE PROCEDURE dbo.AddPointage
+    @idVendeur Int,
+    @evtType Int,
+    @evtDate DateTime,
+    @evtMag Int,
+    @evt VarChar(255)
+AS
+BEGIN
+    SET NOCOUNT ON
+    INSERT INTO dbo.Pointeuse (idVendeur, evtType, evtDate, evt, evtMag) VALUES (@idVendeur, @evtType, @evtDate, @evt, @evtMag)
+END
+GO
+CREATE PROCEDURE dbo.ChangePointage
+    @idVendeur Int,
+    @evtType Int,
+    @evtDate DateTime,
+    @newEvtDate DateTime,
+    @evtMag Int,
+    @evt VarChar(255)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.Pointeuse SET evtDate = @newEvtDate, evt = @evt
+    WHERE idVendeur = @idVendeur AND evtType = @evtType AND evtDate = @evtDate AND evtMag = @evtMag
+END
+GO
+-- Purge of one store over a period (frmDelete): @from/@to are dd/mm/yyyy; @cnt gets the count of
+-- what falls in the period, and the rows are deleted only when @doIt = 1.
+-- PurgeCaisses: closed tills of the store (with their tickets, lines, payments, services and closing).
+CREATE PROCEDURE dbo.PurgeCaisses
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.Caisse WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2 AND closed = 1
+    IF @doIt = 1
+    BEGIN
+        DELETE FROM dbo.TicketLigne WHERE idTicket IN (SELECT t.id FROM dbo.Ticket t WHERE t.idCaisse IN (SELECT id FROM dbo.Caisse WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2 AND closed = 1))
+        DELETE FROM dbo.TicketReglement WHERE idTicket IN (SELECT t.id FROM dbo.Ticket t WHERE t.idCaisse IN (SELECT id FROM dbo.Caisse WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2 AND closed = 1))
+        DELETE FROM dbo.Service WHERE idTicket IN (SELECT t.id FROM dbo.Ticket t WHERE t.idCaisse IN (SELECT id FROM dbo.Caisse WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2 AND closed = 1))
+        DELETE FROM dbo.Ticket WHERE idCaisse IN (SELECT id FROM dbo.Caisse WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2 AND closed = 1)
+        DELETE FROM dbo.CaisseCloture WHERE idCaisse IN (SELECT id FROM dbo.Caisse WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2 AND closed = 1)
+        DELETE FROM dbo.Caisse WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2 AND closed = 1
+    END
+END
+GO
+-- PurgeBC: orders of the store (with their lines).
+CREATE PROCEDURE dbo.PurgeBC
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.Commande WHERE idMag = @idMag AND dateCom >= @d1 AND dateCom <= @d2
+    IF @doIt = 1
+    BEGIN
+        DELETE FROM dbo.LigneCommande WHERE idCom IN (SELECT id FROM dbo.Commande WHERE idMag = @idMag AND dateCom >= @d1 AND dateCom <= @d2)
+        UPDATE dbo.LivraisonRetour SET idCom = NULL WHERE idCom IN (SELECT id FROM dbo.Commande WHERE idMag = @idMag AND dateCom >= @d1 AND dateCom <= @d2)
+        DELETE FROM dbo.Commande WHERE idMag = @idMag AND dateCom >= @d1 AND dateCom <= @d2
+    END
+END
+GO
+-- PurgeBL: supplier delivery/return notes and stock creation/removal notes (with their lines).
+CREATE PROCEDURE dbo.PurgeBL
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.LivraisonRetour WHERE idMag = @idMag AND dateLivr >= @d1 AND dateLivr <= @d2 AND [type] IN (1, 2, 4, 5, 6)
+    IF @doIt = 1
+    BEGIN
+        DELETE FROM dbo.LigneLivr WHERE idLivr IN (SELECT id FROM dbo.LivraisonRetour WHERE idMag = @idMag AND dateLivr >= @d1 AND dateLivr <= @d2 AND [type] IN (1, 2, 4, 5, 6))
+        DELETE FROM dbo.LigneLivrLibre WHERE idLivr IN (SELECT id FROM dbo.LivraisonRetour WHERE idMag = @idMag AND dateLivr >= @d1 AND dateLivr <= @d2 AND [type] IN (1, 2, 4, 5, 6))
+        DELETE FROM dbo.LivraisonRetour WHERE idMag = @idMag AND dateLivr >= @d1 AND dateLivr <= @d2 AND [type] IN (1, 2, 4, 5, 6)
+    END
+END
+GO
+-- PurgeBLI: internal (retrocession) notes.
+CREATE PROCEDURE dbo.PurgeBLI
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.LivraisonRetour WHERE idMag = @idMag AND dateLivr >= @d1 AND dateLivr <= @d2 AND [type] IN (3)
+    IF @doIt = 1
+    BEGIN
+        DELETE FROM dbo.LigneLivr WHERE idLivr IN (SELECT id FROM dbo.LivraisonRetour WHERE idMag = @idMag AND dateLivr >= @d1 AND dateLivr <= @d2 AND [type] IN (3))
+        DELETE FROM dbo.LigneLivrLibre WHERE idLivr IN (SELECT id FROM dbo.LivraisonRetour WHERE idMag = @idMag AND dateLivr >= @d1 AND dateLivr <= @d2 AND [type] IN (3))
+        DELETE FROM dbo.LivraisonRetour WHERE idMag = @idMag AND dateLivr >= @d1 AND dateLivr <= @d2 AND [type] IN (3)
+    END
+END
+GO
+-- PurgeBLClient: client delivery/return notes.
+CREATE PROCEDURE dbo.PurgeBLClient
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.LivraisonRetour WHERE idMag = @idMag AND dateLivr >= @d1 AND dateLivr <= @d2 AND [type] IN (7, 8)
+    IF @doIt = 1
+    BEGIN
+        DELETE FROM dbo.LigneLivr WHERE idLivr IN (SELECT id FROM dbo.LivraisonRetour WHERE idMag = @idMag AND dateLivr >= @d1 AND dateLivr <= @d2 AND [type] IN (7, 8))
+        DELETE FROM dbo.LigneLivrLibre WHERE idLivr IN (SELECT id FROM dbo.LivraisonRetour WHERE idMag = @idMag AND dateLivr >= @d1 AND dateLivr <= @d2 AND [type] IN (7, 8))
+        DELETE FROM dbo.LivraisonRetour WHERE idMag = @idMag AND dateLivr >= @d1 AND dateLivr <= @d2 AND [type] IN (7, 8)
+    END
+END
+GO
+-- PurgeFact: supplier invoices/credit notes billed on the store's notes (with due dates and payments).
+CREATE PROCEDURE dbo.PurgeFact
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.FactureAvoir f WHERE f.dateFact >= @d1 AND f.dateFact <= @d2 AND f.[type] IN (1, 2) AND EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.idMag = @idMag)
+    IF @doIt = 1
+    BEGIN
+        DELETE FROM dbo.EchFact WHERE idFact IN (SELECT f.id FROM dbo.FactureAvoir f WHERE f.dateFact >= @d1 AND f.dateFact <= @d2 AND f.[type] IN (1, 2) AND EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.idMag = @idMag))
+        DELETE FROM dbo.Regl_Fact WHERE idFact IN (SELECT f.id FROM dbo.FactureAvoir f WHERE f.dateFact >= @d1 AND f.dateFact <= @d2 AND f.[type] IN (1, 2) AND EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.idMag = @idMag))
+        UPDATE dbo.LivraisonRetour SET idFact = NULL WHERE idFact IN (SELECT f.id FROM dbo.FactureAvoir f WHERE f.dateFact >= @d1 AND f.dateFact <= @d2 AND f.[type] IN (1, 2) AND EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.idMag = @idMag))
+        DELETE FROM dbo.FactureAvoir WHERE id IN (SELECT id FROM dbo.FactureAvoir WHERE [type] IN (1, 2) AND dateFact >= @d1 AND dateFact <= @d2 AND NOT EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = FactureAvoir.id))
+    END
+END
+GO
+-- PurgeFactInt: internal invoices/credit notes.
+CREATE PROCEDURE dbo.PurgeFactInt
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.FactureAvoir f WHERE f.dateFact >= @d1 AND f.dateFact <= @d2 AND f.[type] IN (3, 4) AND EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.idMag = @idMag)
+    IF @doIt = 1
+    BEGIN
+        DELETE FROM dbo.EchFact WHERE idFact IN (SELECT f.id FROM dbo.FactureAvoir f WHERE f.dateFact >= @d1 AND f.dateFact <= @d2 AND f.[type] IN (3, 4) AND EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.idMag = @idMag))
+        DELETE FROM dbo.Regl_Fact WHERE idFact IN (SELECT f.id FROM dbo.FactureAvoir f WHERE f.dateFact >= @d1 AND f.dateFact <= @d2 AND f.[type] IN (3, 4) AND EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.idMag = @idMag))
+        UPDATE dbo.LivraisonRetour SET idFact = NULL WHERE idFact IN (SELECT f.id FROM dbo.FactureAvoir f WHERE f.dateFact >= @d1 AND f.dateFact <= @d2 AND f.[type] IN (3, 4) AND EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.idMag = @idMag))
+        DELETE FROM dbo.FactureAvoir WHERE id IN (SELECT id FROM dbo.FactureAvoir WHERE [type] IN (3, 4) AND dateFact >= @d1 AND dateFact <= @d2 AND NOT EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = FactureAvoir.id))
+    END
+END
+GO
+-- PurgeFactClient: client invoices/credit notes.
+CREATE PROCEDURE dbo.PurgeFactClient
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.FactureAvoir f WHERE f.dateFact >= @d1 AND f.dateFact <= @d2 AND f.[type] IN (5, 6) AND EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.idMag = @idMag)
+    IF @doIt = 1
+    BEGIN
+        DELETE FROM dbo.EchFact WHERE idFact IN (SELECT f.id FROM dbo.FactureAvoir f WHERE f.dateFact >= @d1 AND f.dateFact <= @d2 AND f.[type] IN (5, 6) AND EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.idMag = @idMag))
+        DELETE FROM dbo.Regl_Fact WHERE idFact IN (SELECT f.id FROM dbo.FactureAvoir f WHERE f.dateFact >= @d1 AND f.dateFact <= @d2 AND f.[type] IN (5, 6) AND EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.idMag = @idMag))
+        UPDATE dbo.LivraisonRetour SET idFact = NULL WHERE idFact IN (SELECT f.id FROM dbo.FactureAvoir f WHERE f.dateFact >= @d1 AND f.dateFact <= @d2 AND f.[type] IN (5, 6) AND EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.idMag = @idMag))
+        DELETE FROM dbo.FactureAvoir WHERE id IN (SELECT id FROM dbo.FactureAvoir WHERE [type] IN (5, 6) AND dateFact >= @d1 AND dateFact <= @d2 AND NOT EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = FactureAvoir.id))
+    END
+END
+GO
+-- PurgeStatsAchats: purchase statistics.
+CREATE PROCEDURE dbo.PurgeStatsAchats
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.StatAchat WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2
+    IF @doIt = 1
+        DELETE FROM dbo.StatAchat WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2
+END
+GO
+-- PurgeStatsVentes: sales statistics.
+CREATE PROCEDURE dbo.PurgeStatsVentes
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.StatVente WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2
+    IF @doIt = 1
+        DELETE FROM dbo.StatVente WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2
+END
+GO
+-- PurgeStatsMags: store statistics.
+CREATE PROCEDURE dbo.PurgeStatsMags
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.StatMag WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2
+    IF @doIt = 1
+        DELETE FROM dbo.StatMag WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2
+END
+GO
+-- PurgeStatsVendeurs: seller statistics.
+CREATE PROCEDURE dbo.PurgeStatsVendeurs
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.StatVendeur WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2
+    IF @doIt = 1
+        DELETE FROM dbo.StatVendeur WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2
+END
+GO
+-- PurgeDepenses: till expenses.
+CREATE PROCEDURE dbo.PurgeDepenses
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.Depense WHERE idMag = @idMag AND dateDepense >= @d1 AND dateDepense <= @d2
+    IF @doIt = 1
+        DELETE FROM dbo.Depense WHERE idMag = @idMag AND dateDepense >= @d1 AND dateDepense <= @d2
+END
+GO
+-- PurgeFidel: loyalty purchase lines.
+CREATE PROCEDURE dbo.PurgeFidel
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.CarteFidelDetail WHERE idMag = @idMag AND dateAchat >= @d1 AND dateAchat <= @d2
+    IF @doIt = 1
+        DELETE FROM dbo.CarteFidelDetail WHERE idMag = @idMag AND dateAchat >= @d1 AND dateAchat <= @d2
+END
+GO
+-- PurgeLogs: operations log ([Log]; @to is the day after the period).
+CREATE PROCEDURE dbo.PurgeLogs
+    @doIt Bit,
+    @from VarChar(10),
+    @to VarChar(10),
+    @idMag Int,
+    @cnt Int OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @d1 DateTime, @d2 DateTime
+    SET @d1 = CONVERT(DateTime, @from, 103)
+    SET @d2 = CONVERT(DateTime, @to, 103)
+    SELECT @cnt = COUNT(*) FROM dbo.[Log] WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2
+    IF @doIt = 1
+        DELETE FROM dbo.[Log] WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2
+END
+GO

@@ -29,6 +29,11 @@ Public Enum AccessLevel As Integer
     DBAdmin = L0
     ' Name used by dtCateg (criteria screen): a store manager.
     Responsable = L2
+    ' Names used by 001 Detail: the store manager, and the support level that may purge.
+    Manager = L2
+    AL_TotalAdmin = L0
+    ' Name used by the till (013): the administrator level.
+    LevelAdmin = L1
 End Enum
 
 ''' <summary>
@@ -81,6 +86,13 @@ Public Enum EtiqPrintOpt
 	ColisUnitaire = PlancheColis
 	' Name used by slFidele (frmClient): the card joins the new cards' print queue.
 	FidelWebSite = FidelNouveau
+	' Names used by 001 Detail: article labels, new cards, cards chosen from a search.
+	Enseigne = Produit
+	New_FidCard = FidelNouveau
+	All_FidCard = FidelRech
+	ipEtiqCartes = FidelRech
+	' Name used by the till (013).
+	Normal = Produit
 End Enum
 
 Public Enum FilterTableType
@@ -243,6 +255,24 @@ Public Enum HelpPage
     StockRepartition = Répartition_des_stocks
     CommandeRepartition = Répartition_des_stocks_en_commande
     pRepartitionCom = Répartition_des_stocks_en_commande
+    ' Topics of 001 Detail's options screen.
+    AssignementDePoste = Démarrage_de_l_application_Selection_poste
+    OptionsClients = Configuration_Detail_General
+    Raccourcis = Configuration_Detail_General
+    Synchronisation = Configuration_Detail_Synchronisation
+    ' Topics of the till's (013) options, deposit and product description screens.
+    optionclientgeneral = Configuration_Caisse_General
+    optionclientinitialisation = Démarrage_de_l_application_Selection_poste
+    optionclienttypeimprimante = Configuration_Caisse_Options_d_impression
+    optionclientticket = Configuration_Caisse_Format_du_ticket
+    optionclientfacture = Configuration_Caisse_Format_de_facture
+    optionclientoptionextendu = Configuration_Caisse_Options_avancées
+    optionclientafficheur = Configuration_Caisse_Options_afficheur
+    OptionExt = Configuration_Caisse_Options_étendues
+    Config_OptionsCaisse = Configuration_Caisse_étendue
+    Paramétrages = Configuration_Caisse_General
+    AddAcom = Saisie_d_un_acompte
+    PdtDescrDlg = Aucun
 End Enum
 
 Public Enum InterfaceLanguage As Integer
@@ -261,6 +291,18 @@ Public Enum InterfaceLanguage As Integer
 	en = English
 	de
 	af
+    ' Names used by the till (013: -l fr|af|sr|en|it, SYVOZA_LANG, the saved interface).
+    Serbian
+    Already_Intanciated_Depending_Of_User
+    Auto = Already_Intanciated_Depending_Of_User
+    Afrikaans = af
+    UK = English
+    Italy = Italian
+    Montenegro = Serbian
+    Africa_Extern = af
+    France = French
+    Reference = NoDescription
+    Current = French
 End Enum
 
 
@@ -375,6 +417,17 @@ Public Enum PosteAccess
     ArticleDiv = AllowArtDivers
     ' Names used by 002 dtBons2 (invoices and client documents).
     stock = AllowQteNeg
+    ' Names used by 001 Detail: a poste that may only look (no supplier documents), one without
+    ' supplier/stock statistics, and the supplier column/panel hidden.
+    RESTRICTTOLOOK = &H10000
+    PasStatsFournStocks = &H20000
+    Fournisseur = HideFourn
+    AccesFicheArticle = HideFourn
+    ' Names used by the till (013): its dashboard; the prepare-closure mode that replaces the
+    ' recaps; the till's management (sales-period message in the title).
+    PROD_TB = AllowTB
+    MAIN_ENCAISSEMENTS_VIREMENTS_MODIFIABLES = ClotureAveugle
+    MAIN_MANAGE_CAISSE = PeriodeSolde
 End Enum
 
 Public Enum SensArrondi
@@ -539,6 +592,12 @@ Public Enum TypeBon
     avoir_atypique = Avoir
     BL_atypique = Livraison
     BR_atypique = Retour
+    ' Names used by 001 Detail (frmReassort): a retrocession, an internal order.
+    Retrocession = Retro
+    CommandeInterne = CommandeRetro
+    ' Names used by the till (013): model stock entry / exit (creation and exit of stock).
+    EntreePointIdentique = CreationStock
+    SortiePointIdentique = SortieStock
 End Enum
 
 
@@ -624,6 +683,8 @@ Public Enum TypeFormatEtiq
 	File = Fichier
 	prgDefinedEtiq = Editeur
 	csvFileTemplate = Fichier
+	' Used by 001 Detail: labels made as a PDF, which can be previewed.
+	Pdf = 2
 End Enum
 
 ''' <summary>
@@ -703,6 +764,12 @@ Public Enum TypeOperation
     BonSortie = BL
     Cré = BL
     DeleteBonLivr = BL
+    ' Used by 001 Detail: client documents (frmOperations) and the purge of frmDelete.
+    Devis = 11
+    Vente = 12
+    TO_SuperAdmin = Purge
+    ' Name used by the till (013) for the replay of offline sales.
+    Sync = SynchroCaisse
 End Enum
 
 ''' <summary>
@@ -818,6 +885,23 @@ Public Enum UserAccess
     ModuleBonsA = Aucun
     uaTraitant = Aucun
     uaCommercial = Aucun
+    ' Names used by the till (013, slCaisse).
+    AdminSysteme = Administration
+    SaisirCorrection = ModificationAjoutVente
+    ImprimantesAvancees = ChangementOptions
+    DefaultCaisse = GestionCaisse
+    ' Names used by 001 Detail.
+    acVente = GestionCaisse
+    acCaisses = GestionCaisse
+    hr = GestionCaisse
+    Manager = GestionCaisse
+    writ = CreaArt
+    Gest = GestionStats
+    iCA = GestionStats
+    StatsCaisse = GestionStats
+    StatsCaisseFiliale = GestionStats
+    SyvozaStats = GestionStats
+    ShowPrivate = Administration
 End Enum
 
 Public Module extDefs

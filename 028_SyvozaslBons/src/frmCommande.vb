@@ -224,7 +224,7 @@ Public Class frmCommande
                 Me.Close()
             End If
         Catch ex As Exception
-            Console.WriteLine("DBGX " & ex.ToString()) : SyvozaMessage.Show(ex.Message, Me.Text)
+            SyvozaMessage.Show(ex.Message, Me.Text)
         End Try
     End Sub
 

@@ -54,12 +54,13 @@ Partial Class frmDetailBaseBL
         '
         'frmDetailBaseBL
         '
-        Me.Controls.Add(Me.chkEtiq)
-        Me.Controls.Add(Me.chkAffichageDesPrixDachatExpediteur)
-        Me.Controls.Add(Me.lblTGainGlobal)
-        Me.Controls.Add(Me.lblGainGlobal)
-        Me.Controls.Add(Me.lblTMargeGlobale)
-        Me.Controls.Add(Me.lblMargeGlobale)
+        Me.szDialog.Controls.Add(Me.chkEtiq)
+        Me.szDialog.Controls.Add(Me.chkAffichageDesPrixDachatExpediteur)
+        Me.szDialog.Controls.Add(Me.lblTGainGlobal)
+        Me.szDialog.Controls.Add(Me.lblGainGlobal)
+        Me.szDialog.Controls.Add(Me.lblTMargeGlobale)
+        Me.szDialog.Controls.Add(Me.lblMargeGlobale)
+        resources.ApplyResources(Me.gbResult, "gbResult")
         resources.ApplyResources(Me, "$this")
         Me.Name = "frmDetailBaseBL"
         CType(Me.DSDetailBL, System.ComponentModel.ISupportInitialize).EndInit()

@@ -102,12 +102,17 @@ Public Class frmDetailBaseBL
             initialQtt += qte
         Next
         initialTotal = totPA
-        Me.Invoke(Sub()
-                      lblGainGlobal.Value = totPV - totPA
-                      lblMargeGlobale.Value = If(totPA <> 0, totPV / totPA, 0)
-                  End Sub)
+        totalPV = totPV
         Return dvDetailBL.Count
     End Function
+
+    Private totalPV As Double
+
+    Protected Overrides Sub PostFillGrid()
+        MyBase.PostFillGrid()
+        lblGainGlobal.Value = totalPV - initialTotal
+        lblMargeGlobale.Value = If(initialTotal <> 0, totalPV / initialTotal, 0)
+    End Sub
 
     Protected Overrides Sub UpdateStocks()
         MyBase.UpdateStocks()

@@ -41,6 +41,7 @@ Partial Class frmDetailBon
         CType(Me.dvBon, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.gbInfo.SuspendLayout()
         Me.SuspendLayout()
+        resources.ApplyResources(Me, "$this")
         '
         'DSBon
         '
@@ -107,13 +108,15 @@ Partial Class frmDetailBon
         '
         'frmDetailBon
         '
-        Me.Controls.Add(Me.gbInfo)
-        Me.Controls.Add(Me.pbColis)
-        Me.Controls.Add(Me.chkShowCoul)
-        Me.Controls.Add(Me.chkPrint)
-        Me.Controls.Add(Me.btPrintEtiq)
-        Me.Controls.Add(Me.btOK)
-        resources.ApplyResources(Me, "$this")
+        Me.szDialog.Controls.Add(Me.gbInfo)
+        Me.szDialog.Controls.Add(Me.pbColis)
+        Me.szDialog.Controls.Add(Me.chkShowCoul)
+        Me.szDialog.Controls.Add(Me.chkPrint)
+        Me.szDialog.Controls.Add(Me.btPrintEtiq)
+        Me.szDialog.Controls.Add(Me.btOK)
+        resources.ApplyResources(Me.gbResult, "gbResult")
+        resources.ApplyResources(Me.btPrint, "btPrint")
+        resources.ApplyResources(Me.btClose, "btClose")
         Me.Name = "frmDetailBon"
         CType(Me.DSBon, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.dvBon, System.ComponentModel.ISupportInitialize).EndInit()

@@ -28,12 +28,23 @@ Public Class frmDetailBon
     Public Sub New()
         InitializeComponent()
         hasTotalRow = True
+        ' The controls keep the places of the resources and follow the form by their anchors.
+        szDialog.AutoSizeMode = C1.Win.C1Sizer.AutoSizeEnum.None
+        ' Placed again once the dialog has its final size (the sizer grew after they were placed).
+        Dim res As New System.ComponentModel.ComponentResourceManager(GetType(frmDetailBon))
+        For Each c As Control In New Control() {chkShowCoul, chkPrint, pbColis, btPrintEtiq, btOK, btPrint, btClose}
+            res.ApplyResources(c, c.Name)
+        Next
     End Sub
 
-    Public ReadOnly Property PrintCanceled As Boolean
+    ''' <summary>True when the automatic print of the last ShowDialog was cancelled.</summary>
+    Public Property PrintCanceled As Boolean
         Get
             Return _printCanceled
         End Get
+        Set(value As Boolean)
+            _printCanceled = value
+        End Set
     End Property
 
     Public ReadOnly Property ReadOnlyMode As Boolean

@@ -30,7 +30,7 @@ Partial Class frmRechBC
         Me.cbEtatBC.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         resources.ApplyResources(Me.btLivrer, "btLivrer")
         Me.btLivrer.Name = "btLivrer"
-        Me.Controls.Add(Me.btLivrer)
+        Me.szDialog.Controls.Add(Me.btLivrer)
         resources.ApplyResources(Me, "$this")
         Me.Name = "frmRechBC"
         Me.ResumeLayout(False)

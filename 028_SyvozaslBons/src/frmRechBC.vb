@@ -63,7 +63,7 @@ Public Class frmRechBC
         Dim conds = CommonConditions("dateCom", "idMag", "idFourn")
         conds.Add(TypeFilter())
         conds.Add("tempo = 0")
-        Me.Invoke(Sub()
+        OnUi(Sub()
                       Select Case cbEtatBC.SelectedIndex
                           Case 1 : conds.Add("qttLivree < quantite")
                           Case 2 : conds.Add("qttLivree >= quantite")
@@ -172,7 +172,7 @@ Public Class frmRechBCIG
 
     Protected Overrides Function FillGrid() As Integer
         Dim n = MyBase.FillGrid()
-        Me.Invoke(Sub()
+        OnUi(Sub()
                       fgResult.Tree.Column = colDefBC.nomMag
                       fgResult.Sort(C1.Win.C1FlexGrid.SortFlags.Ascending, colDefBC.nomMag)
                   End Sub)

@@ -63,11 +63,13 @@ Partial Class frmRechBL
         Me.pnlCA.Name = "pnlCA"
         resources.ApplyResources(Me.lblCA, "lblCA")
         Me.lblCA.Name = "lblCA"
-        Me.Controls.Add(Me.btMerge)
-        Me.Controls.Add(Me.btCreaStock)
-        Me.Controls.Add(Me.btLoadFile)
-        Me.Controls.Add(Me.btSaisie)
-        Me.Controls.Add(Me.pnlCA)
+        Me.szDialog.Controls.Add(Me.btMerge)
+        Me.szDialog.Controls.Add(Me.btCreaStock)
+        Me.szDialog.Controls.Add(Me.btLoadFile)
+        Me.szDialog.Controls.Add(Me.btSaisie)
+        Me.szDialog.Controls.Add(Me.pnlCA)
+        resources.ApplyResources(Me.gbFilter, "gbFilter")
+        resources.ApplyResources(Me.gbResult, "gbResult")
         resources.ApplyResources(Me, "$this")
         Me.Name = "frmRechBL"
         Me.ResumeLayout(False)

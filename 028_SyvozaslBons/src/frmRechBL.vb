@@ -45,6 +45,7 @@ Public Class frmRechBL
             New cGridColDesc("Montant", GetType(Decimal), "N2") With {.HasTotal = True},
             New cGridColDesc("Observations", GetType(String)),
             New cGridColDesc("Facturé", GetType(Boolean))}
+        pnlCA.Visible = False
         cbEtat.Items.AddRange(New Object() {"Tous", "Livraisons", "Retours"})
         cbEtat.SelectedIndex = 0
         cbPointe.DisplayMember = "Value"
@@ -71,7 +72,7 @@ Public Class frmRechBL
 
     Protected Overrides Function FillGrid() As Integer
         Dim conds = CommonConditions("dateLivr", "idMag", "idFourn")
-        Me.Invoke(Sub()
+        OnUi(Sub()
                       conds.Add(TypeFilter())
                       If Not chkAvecFact.Checked Then conds.Add("idFact IS NULL")
                       Dim pointe = CInt(cbPointe.SelectedValue)
@@ -102,6 +103,11 @@ Public Class frmRechBL
         MyBase.EnableActionButtons(enable)
         btDelete.Enabled = enable
         btMerge.Enabled = enable
+    End Sub
+
+    Private Sub chkDisplayCA_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkDisplayCA.CheckedChanged
+        pnlCA.Visible = chkDisplayCA.Checked
+        lblCA.Value = lblSolde.Value
     End Sub
 
     Private Sub btMerge_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btMerge.Click

@@ -32,6 +32,7 @@ Partial Class frmRechBon
         Me.gbFilter.SuspendLayout()
         Me.pnlSolde.SuspendLayout()
         Me.SuspendLayout()
+        resources.ApplyResources(Me, "$this")
         '
         'gbFilter
         '
@@ -75,11 +76,15 @@ Partial Class frmRechBon
         '
         'frmRechBon
         '
-        Me.Controls.Add(Me.gbFilter)
-        Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.btDelete)
-        Me.Controls.Add(Me.pnlSolde)
-        resources.ApplyResources(Me, "$this")
+        Me.szDialog.Controls.Add(Me.gbFilter)
+        Me.szDialog.Controls.Add(Me.Label1)
+        Me.szDialog.Controls.Add(Me.btDelete)
+        Me.szDialog.Controls.Add(Me.pnlSolde)
+        resources.ApplyResources(Me.gbResult, "gbResult")
+        resources.ApplyResources(Me.btPrint, "btPrint")
+        resources.ApplyResources(Me.btClose, "btClose")
+        resources.ApplyResources(Me.btSearch, "btSearch")
+        resources.ApplyResources(Me.elemSel, "elemSel")
         Me.Name = "frmRechBon"
         Me.gbFilter.ResumeLayout(False)
         Me.gbFilter.PerformLayout()

@@ -26,6 +26,13 @@ Public Class frmRechBon
     Public Sub New()
         InitializeComponent()
         fgAllowEdit = True
+        ' The controls keep the places of the resources and follow the form by their anchors.
+        szDialog.AutoSizeMode = C1.Win.C1Sizer.AutoSizeEnum.None
+        ' Placed again once the dialog has its final size (the sizer grew after they were placed).
+        Dim res As New System.ComponentModel.ComponentResourceManager(GetType(frmRechBon))
+        For Each c As Control In New Control() {Label1, pnlSolde, btDelete, btPrint, btClose}
+            res.ApplyResources(c, c.Name)
+        Next
     End Sub
 
     ''' <summary>Entry mode: the search picks documents to act on (delivery of an order, invoice...).</summary>
@@ -77,10 +84,15 @@ Public Class frmRechBon
         Return dv.Count
     End Function
 
+    ''' <summary>Runs an action on the screen's thread (FillGrid runs on a worker thread, or before the form is shown).</summary>
+    Protected Sub OnUi(ByVal action As Action)
+        If Me.IsHandleCreated AndAlso Me.InvokeRequired Then Me.Invoke(action) Else action()
+    End Sub
+
     ''' <summary>Conditions common to the searches: period on dateField, store selection, supplier/client, observations.</summary>
     Protected Function CommonConditions(ByVal dateField As String, ByVal magField As String, ByVal destField As String) As List(Of String)
         Dim l As New List(Of String)
-        Me.Invoke(Sub()
+        OnUi(Sub()
                       l.Add(ucDateSel.SearchInterval(dateField))
                       If idMag <> -1 Then
                           l.Add(magField & " = " & CStr(idMag))

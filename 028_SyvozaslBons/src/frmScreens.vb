@@ -21,7 +21,7 @@ Public Class frmModeles
     Protected Overrides Function FillGrid() As Integer
         Dim conds As New List(Of String)
         If idDest <> -1 Then conds.Add("idFourn = " & CStr(idDest))
-        Me.Invoke(Sub() If tbObs.Text.Length <> 0 Then conds.Add("nom LIKE '%" & tbObs.Text.Replace("'", "''") & "%'"))
+        OnUi(Sub() If tbObs.Text.Length <> 0 Then conds.Add("nom LIKE '%" & tbObs.Text.Replace("'", "''") & "%'"))
         Return FillFromView("DSRechModeles", "RechModeles", conds, {"", "id", "nom", "fourn", "reference", "PA", "PV"})
     End Function
 

@@ -55,12 +55,4 @@ Public Module Utils
         Return tva
     End Function
 
-    ''' <summary>The full recap of the day's register, shown and printed on demand.</summary>
-    Public Sub RecapCaisse()
-        If gCaisseRecap Is Nothing Then Exit Sub
-        If SyvozaMessage.Show(gCaisseRecap.GetRecap(False), "Voulez-vous imprimer ?", "Récapitulatif de caisse", SyvozaMessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
-            gCaisseRecap.PrintRecap(False)
-        End If
-    End Sub
-
 End Module

@@ -102,6 +102,13 @@ public static class Conv
         return dt.Date.AddMilliseconds(Math.Round(t300 / 0.3)).ToString(DateFormat, Inv);
     }
 
+    /// <summary>A smalldatetime as SQL Server stores it: to the minute, 29.998 s and below rounded down.</summary>
+    public static DateTime SmallDate(DateTime dt)
+    {
+        var m = new DateTime(dt.Year, dt.Month, dt.Day, dt.Hour, dt.Minute, 0);
+        return (dt - m).TotalMilliseconds >= 29998.5 ? m.AddMinutes(1) : m;
+    }
+
     /// <summary>A .NET value as SQLite stores it.</summary>
     public static object ToSqlite(object v) => v switch
     {
@@ -120,7 +127,7 @@ public static class Conv
             case TypeKind.Decimal: { var d = ToDecimal(v); if (t.Scale >= 0) d = Math.Round(d, t.Scale, MidpointRounding.AwayFromZero); return (double)d; }
             case TypeKind.Float: return ToDouble(v);
             case TypeKind.Date:
-                { var dt = ToDateTime(v); if (t.Name == "date") dt = dt.Date; return DateText(dt); }
+                { var dt = ToDateTime(v); if (t.Name == "date") dt = dt.Date; if (t.Name == "smalldatetime") dt = SmallDate(dt); return DateText(dt); }
             case TypeKind.String:
                 {
                     var s = ToStr(v);

@@ -2,6 +2,27 @@
 // Engine.cs: one client session. It interprets T-SQL (batches, stored procedures, functions,
 // variables, IF/WHILE, transactions, errors) and runs its queries on SQLite, writing the TDS
 // tokens of each result.
+//
+// Sessions and transactions. All the sessions using one database share that database's single SQLite
+// connection (SharedDb below). A session holds the connection's gate for the whole of each request
+// (a batch, an RPC, a transaction-manager request), so requests on one database run one after the
+// other, and none ever waits on SQLite's file locks: a session writes while another one's transaction
+// is open, as SQL Server lets writes to other rows through.
+//   - BEGIN TRAN of a session (outermost): opens the SQLite transaction if none is open, then sets
+//     the savepoint "tran<spid>". Statements of sessions without a transaction run inside it too.
+//   - COMMIT of a session: only ends its part; the SQLite transaction is committed when the last
+//     session's transaction on the database ends (commit or rollback), so work that another session
+//     committed meanwhile is written with it. Until then every session of the database sees it.
+//   - ROLLBACK of a session: ROLLBACK TO its savepoint. This also undoes what other sessions wrote
+//     after that savepoint (logged when it happens): the model's one departure from SQL Server.
+//   - SAVE TRAN names are kept per session ("s<spid>_name").
+//   - #temp tables live in the connection's temp schema; between requests a session's ones are
+//     renamed "<name>~s<spid>" and get their names back at its next request.
+//   - Logins live in master (__logins), reached through master's connection; database users in the
+//     database (__users).
+// A RESTORE or DROP DATABASE retires the file's connection: the sessions on it reopen the database
+// at their next request, the other connections detach it. A BACKUP while a transaction is open copies
+// the database through its connection (Interpreter.cs BackupShared), else from the file.
 using System.Collections.Concurrent;
 using System.Text;
 using System.Text.RegularExpressions;
@@ -90,13 +111,74 @@ public sealed class Frame
     }
 }
 
+/// <summary>One database's SQLite connection, shared by all the sessions using the database (see the file header).</summary>
+public sealed class SharedDb
+{
+    static readonly Dictionary<string, SharedDb> open = new(StringComparer.OrdinalIgnoreCase);
+    public readonly string Name;
+    public readonly SqliteConnection Conn;
+    public readonly object Gate = new();
+    public readonly HashSet<string> Attached = new(StringComparer.OrdinalIgnoreCase);
+    /// <summary>Sessions with an open transaction → the write count when it began.</summary>
+    public readonly Dictionary<Session, long> InTran = new();
+    /// <summary>Requests that wrote: a count, and the last one of each session.</summary>
+    public long Writes;
+    public readonly Dictionary<int, long> LastWrite = new();
+    public Session BoundTo;
+    public bool Catalogued;
+    public volatile bool Closed;
+    readonly ConcurrentQueue<string> detach = new();
+
+    SharedDb(string name) { Name = name; Conn = Databases.Open(name); }
+
+    public static SharedDb Get(string name)
+    {
+        name = Databases.NameOf(name);
+        lock (open)
+        {
+            if (!open.TryGetValue(name, out var d) || d.Closed) open[name] = d = new SharedDb(name);
+            return d;
+        }
+    }
+
+    /// <summary>After a RESTORE or DROP: the file's connection is retired and the other connections detach it.</summary>
+    public static void Forget(string name)
+    {
+        SharedDb old = null;
+        lock (open)
+        {
+            if (open.Remove(name, out old)) old.Closed = true;
+            foreach (var d in open.Values) d.detach.Enqueue(name);
+        }
+        if (old != null && Monitor.TryEnter(old.Gate)) { try { old.Conn.Dispose(); } finally { Monitor.Exit(old.Gate); } }
+    }
+
+    /// <summary>Detaches the databases dropped or restored since (with the gate held, outside a transaction).</summary>
+    public void DetachPending()
+    {
+        int n = detach.Count;
+        for (int i = 0; i < n && detach.TryDequeue(out var name); i++)
+        {
+            if (!Attached.Contains(name)) continue;
+            try { using var cmd = Conn.CreateCommand(); cmd.CommandText = "DETACH DATABASE " + Translator.Q(name); cmd.ExecuteNonQuery(); Attached.Remove(name); }
+            catch (SqliteException) { detach.Enqueue(name); }
+        }
+    }
+
+    public bool InTransaction => SQLitePCL.raw.sqlite3_get_autocommit(Conn.Handle) == 0;
+    public int TotalChanges => SQLitePCL.raw.sqlite3_total_changes(Conn.Handle);
+}
+
 public sealed partial class Session : IDisposable
 {
     static int nextSpid = 51;
     static readonly ConcurrentDictionary<string, TSqlFragment> parsed = new();
     public readonly int Spid = Interlocked.Increment(ref nextSpid);
     public string User = "sa", AppName = "", Database = "master", LoginDatabase = "master";
-    public SqliteConnection Conn;
+    SharedDb db;
+    bool inside;
+    int changesAtEntry;
+    public SqliteConnection Conn => db?.Conn;
     public int RowCount, LastError, TranCount, FetchStatus = -1;
     public object Identity;
     public bool NoCount, FmtOnly, BrowseInfo;
@@ -106,59 +188,112 @@ public sealed partial class Session : IDisposable
     readonly Dictionary<string, Cursor> cursors = new(StringComparer.OrdinalIgnoreCase);
     readonly Dictionary<string, Dictionary<string, SqlType>> colCache = new(StringComparer.OrdinalIgnoreCase);
     readonly Dictionary<string, string> tempIdentity = new(StringComparer.OrdinalIgnoreCase);
-    readonly HashSet<string> attached = new(StringComparer.OrdinalIgnoreCase);
     int tableVarSeq;
 
-    static readonly ConcurrentDictionary<Session, byte> sessions = new();
-    volatile bool stale;
-    public Session() { sessions[this] = 0; }
+    public Session() { }
 
     /// <summary>After a RESTORE or DROP of a database, the other sessions on it reopen its file at their next request.</summary>
     public static void Invalidate(string db, Session except)
     {
-        foreach (var x in sessions.Keys) if (x != except && x.Database.Equals(db, StringComparison.OrdinalIgnoreCase)) x.stale = true;
+        SharedDb.Forget(Databases.NameOf(db));
+        if (except?.inside == true && !except.db.InTransaction) except.db.DetachPending();
     }
 
     void Refresh()
     {
-        if (Conn == null) { Use("master"); return; }
-        if (!stale) return;
-        stale = false; TranCount = 0;
+        if (Conn == null) Use("master");
+    }
+
+    static readonly TimeSpan gateWait = TimeSpan.FromSeconds(60);
+
+    /// <summary>At the start of each request: takes the database's connection (see the file header).</summary>
+    public void Enter()
+    {
+        if (db == null || inside) return;
+        if (Take(db)) return;
+        // the database was dropped or restored since the last request
+        TranCount = 0; savepoints.Clear(); db = null;
         Use(Databases.Exists(Database) ? Database : "master");
+    }
+
+    /// <summary>At the end of each request: parks the session's #temp tables and lets the other sessions in.</summary>
+    public void Exit()
+    {
+        if (!inside) return;
+        var d = db;
+        try
+        {
+            if (d.TotalChanges != changesAtEntry) d.LastWrite[Spid] = ++d.Writes;
+            foreach (var t in QueryList("SELECT name FROM temp.sqlite_master WHERE type = 'table' AND name GLOB '#*' AND instr(name, '~s') = 0"))
+                Raw($"ALTER TABLE temp.{Translator.Q(t)} RENAME TO {Translator.Q(t + "~s" + Spid)}");
+        }
+        catch (Exception ex) { Log.Write("session exit: " + ex.Message); }
+        finally
+        {
+            inside = false;
+            if (d.Closed) d.Conn.Dispose();
+            Monitor.Exit(d.Gate);
+        }
+    }
+
+    bool Take(SharedDb d)
+    {
+        if (!Monitor.TryEnter(d.Gate, gateWait)) throw new SqlError(1222, "Lock request time out period exceeded.", 16);
+        if (d.Closed) { Monitor.Exit(d.Gate); return false; }
+        inside = true;
+        try
+        {
+            if (d.BoundTo != this) { Functions.Register(d.Conn, this); d.BoundTo = this; }
+            if (!d.InTransaction) d.DetachPending();
+            string mark = "~s" + Spid;
+            foreach (var t in QueryList($"SELECT name FROM temp.sqlite_master WHERE type = 'table' AND name GLOB '*{mark}'"))
+                Raw($"ALTER TABLE temp.{Translator.Q(t)} RENAME TO {Translator.Q(t[..^mark.Length])}");
+            changesAtEntry = d.TotalChanges;
+        }
+        catch { Exit(); throw; }
+        return true;
     }
 
     public void Dispose()
     {
-        sessions.TryRemove(this, out _);
-        try { if (TranCount > 0) Raw("ROLLBACK"); } catch { }
-        Conn?.Dispose(); Conn = null;
+        if (db == null) return;
+        try
+        {
+            Enter();
+            if (TranCount > 0) RollbackTran(null, null);
+            DropSessionTempTables();
+        }
+        catch (Exception ex) { Log.Write("session end: " + ex.Message); }
+        finally { Exit(); }
+    }
+
+    void DropSessionTempTables()
+    {
+        foreach (var t in QueryList($"SELECT name FROM temp.sqlite_master WHERE type = 'table' AND ((name GLOB '#*' AND instr(name, '~s') = 0) OR name GLOB '__tv{Spid}_*')"))
+            Raw("DROP TABLE IF EXISTS temp." + Translator.Q(t));
     }
 
     public void ResetConnection()
     {
-        if (TranCount > 0) { try { Raw("ROLLBACK"); } catch { } TranCount = 0; }
+        if (TranCount > 0) { try { RollbackTran(null, null); } catch { } TranCount = 0; }
         cursors.Clear(); NoCount = false; FmtOnly = false; BrowseInfo = false;
         if (Conn != null && !Database.Equals(LoginDatabase, StringComparison.OrdinalIgnoreCase) && Databases.Exists(LoginDatabase)) Use(LoginDatabase);
         if (Conn != null)
         {
-            try
-            {
-                foreach (var t in QueryList("SELECT name FROM temp.sqlite_master WHERE type = 'table'")) Raw("DROP TABLE IF EXISTS temp." + Translator.Q(t));
-            }
+            try { DropSessionTempTables(); }
             catch { }
         }
     }
 
-    public void Use(string db)
+    public void Use(string name)
     {
-        if (!Databases.Exists(db)) throw new SqlError(911, $"Database '{db}' does not exist. Make sure that the name is entered correctly.", 16);
+        if (!Databases.Exists(name)) throw new SqlError(911, $"Database '{name}' does not exist. Make sure that the name is entered correctly.", 16);
         if (TranCount > 0) throw new SqlError(226, "USE statement not allowed within multi-statement transaction.");
-        Conn?.Dispose();
-        Conn = Databases.Open(db);
-        Database = Databases.NameOf(db);
-        attached.Clear(); colCache.Clear(); tempIdentity.Clear();
-        EnsureCatalog();
-        Functions.Register(Conn, this);
+        Exit();
+        Database = Databases.NameOf(name);
+        colCache.Clear(); tempIdentity.Clear();
+        do db = SharedDb.Get(name); while (!Take(db));
+        if (!db.Catalogued) { EnsureCatalog(); db.Catalogued = true; }
     }
 
     void EnsureCatalog()
@@ -173,10 +308,10 @@ public sealed partial class Session : IDisposable
     public string Attach(string db)
     {
         if (db.Equals("tempdb", StringComparison.OrdinalIgnoreCase)) return "temp";
-        if (attached.Contains(db)) return db;
+        if (this.db.Attached.Contains(db)) return db;
         if (!Databases.Exists(db)) throw new SqlError(911, $"Database '{db}' does not exist.");
         Raw($"ATTACH DATABASE {Translator.Lit(Databases.FileOf(db))} AS {Translator.Q(db)}");
-        attached.Add(db);
+        this.db.Attached.Add(db);
         return db;
     }
 
@@ -313,29 +448,63 @@ public sealed partial class Session : IDisposable
         var v = cmd.ExecuteScalar(); return v is DBNull ? null : v;
     }
 
-    public List<string> Logins()
+    /// <summary>Runs f on master's connection (taking its gate when the session is on another database).</summary>
+    T Master<T>(Func<SqliteConnection, T> f)
     {
-        var list = new List<string> { "sa" };
+        if (inside && db.Name.Equals("master", StringComparison.OrdinalIgnoreCase)) return f(Conn);
+        var m = SharedDb.Get("master");
+        if (!Monitor.TryEnter(m.Gate, gateWait)) throw new SqlError(1222, "Lock request time out period exceeded.", 16);
+        try { return f(m.Conn); }
+        finally { Monitor.Exit(m.Gate); }
+    }
+
+    static int LoginSql(SqliteConnection c, string sql, params (string name, object value)[] ps)
+    {
+        using var cmd = c.CreateCommand();
+        cmd.CommandText = "CREATE TABLE IF NOT EXISTS __logins (name TEXT COLLATE NOCASE PRIMARY KEY)";
+        cmd.ExecuteNonQuery();
+        try { cmd.CommandText = "ALTER TABLE __logins ADD COLUMN disabled INTEGER NOT NULL DEFAULT 0"; cmd.ExecuteNonQuery(); } catch (SqliteException) { }
+        cmd.CommandText = sql;
+        foreach (var (n, v) in ps) cmd.Parameters.AddWithValue(n, v ?? DBNull.Value);
+        return cmd.ExecuteNonQuery();
+    }
+
+    /// <summary>The logins (name, disabled), sa first.</summary>
+    public List<(string name, bool disabled)> Logins()
+    {
+        var list = new List<(string name, bool disabled)> { ("sa", false) };
         try
         {
-            using var c = Databases.Open("master");
-            using var cmd = c.CreateCommand(); cmd.CommandText = "CREATE TABLE IF NOT EXISTS __logins (name TEXT COLLATE NOCASE PRIMARY KEY); SELECT name FROM __logins";
-            using var r = cmd.ExecuteReader(); while (r.Read()) if (!list.Contains(r.GetString(0), StringComparer.OrdinalIgnoreCase)) list.Add(r.GetString(0));
+            Master(c =>
+            {
+                LoginSql(c, "SELECT 1");
+                using var cmd = c.CreateCommand(); cmd.CommandText = "SELECT name, disabled FROM __logins";
+                using var r = cmd.ExecuteReader();
+                while (r.Read()) if (!list.Any(l => l.name.Equals(r.GetString(0), StringComparison.OrdinalIgnoreCase))) list.Add((r.GetString(0), r.GetInt64(1) != 0));
+                return 0;
+            });
         }
         catch (Exception ex) { Log.Write("logins: " + ex.Message); }
         return list;
     }
-    public void AddLogin(string name)
+    public void AddLogin(string name) => Master(c => LoginSql(c, "INSERT OR IGNORE INTO __logins (name) VALUES (@n)", ("@n", name)));
+    public void DropLogin(string name) => Master(c => LoginSql(c, "DELETE FROM __logins WHERE name = @n", ("@n", name)));
+    public void RenameLogin(string name, string to)
     {
-        using var c = Databases.Open("master");
-        using var cmd = c.CreateCommand(); cmd.CommandText = "CREATE TABLE IF NOT EXISTS __logins (name TEXT COLLATE NOCASE PRIMARY KEY); INSERT OR IGNORE INTO __logins VALUES (@n)";
-        cmd.Parameters.AddWithValue("@n", name); cmd.ExecuteNonQuery();
+        if (Master(c => LoginSql(c, "UPDATE __logins SET name = @t WHERE name = @n", ("@n", name), ("@t", to))) == 0)
+            throw new SqlError(15151, $"Cannot alter the login '{name}', because it does not exist or you do not have permission.");
     }
-    public void DropLogin(string name)
+    public void DisableLogin(string name, bool disabled)
     {
-        using var c = Databases.Open("master");
-        using var cmd = c.CreateCommand(); cmd.CommandText = "CREATE TABLE IF NOT EXISTS __logins (name TEXT COLLATE NOCASE PRIMARY KEY); DELETE FROM __logins WHERE name = @n";
-        cmd.Parameters.AddWithValue("@n", name); cmd.ExecuteNonQuery();
+        if (name.Equals("sa", StringComparison.OrdinalIgnoreCase)) return;
+        if (Master(c => LoginSql(c, "UPDATE __logins SET disabled = @d WHERE name = @n", ("@n", name), ("@d", disabled ? 1L : 0L))) == 0)
+            throw new SqlError(15151, $"Cannot alter the login '{name}', because it does not exist or you do not have permission.");
+    }
+    public void RenameUser(string name, string to)
+    {
+        using var cmd = Conn.CreateCommand(); cmd.CommandText = "UPDATE __users SET name = @t WHERE name = @n";
+        cmd.Parameters.AddWithValue("@n", name); cmd.Parameters.AddWithValue("@t", to);
+        if (cmd.ExecuteNonQuery() == 0) throw new SqlError(15151, $"Cannot alter the user '{name}', because it does not exist or you do not have permission.");
     }
     public List<string> Users() { var l = new List<string> { "dbo", "guest" }; l.AddRange(QueryList("SELECT name FROM __users")); return l; }
 
@@ -675,7 +844,9 @@ public sealed partial class Session : IDisposable
     {
         if (TranCount == 0)
         {
-            Raw("BEGIN IMMEDIATE");
+            if (!db.InTransaction) Raw("BEGIN IMMEDIATE");
+            Raw("SAVEPOINT " + Translator.Q("tran" + Spid));
+            db.InTran[this] = db.Writes;
             tranId = Interlocked.Increment(ref globalTran);
             w?.EnvChangeBytes(8, Descriptor(), null);
         }
@@ -687,22 +858,43 @@ public sealed partial class Session : IDisposable
     {
         if (TranCount == 0) throw new SqlError(3902, "The COMMIT TRANSACTION request has no corresponding BEGIN TRANSACTION.");
         TranCount--;
-        if (TranCount == 0) { Raw("COMMIT"); w?.EnvChangeBytes(9, null, Descriptor()); }
+        if (TranCount == 0) { EndTran(); w?.EnvChangeBytes(9, null, Descriptor()); }
+    }
+
+    /// <summary>The session's transaction has ended: the SQLite transaction is committed when no other session has one open.</summary>
+    void EndTran()
+    {
+        db.InTran.Remove(this); savepoints.Clear();
+        if (db.InTran.Count == 0 && db.InTransaction) Raw("COMMIT");
     }
 
     void RollbackTran(TdsWriter w, string savepoint)
     {
         if (TranCount == 0) throw new SqlError(3903, "The ROLLBACK TRANSACTION request has no corresponding BEGIN TRANSACTION.");
-        if (!string.IsNullOrEmpty(savepoint) && savepoints.Contains(savepoint)) { Raw("ROLLBACK TO " + Translator.Q(savepoint)); return; }
-        Raw("ROLLBACK"); TranCount = 0; savepoints.Clear();
+        if (!string.IsNullOrEmpty(savepoint) && savepoints.Contains(savepoint)) { Raw("ROLLBACK TO " + SavepointName(savepoint)); return; }
+        if (db.InTran.TryGetValue(this, out long since))
+        {
+            var others = db.LastWrite.Where(x => x.Key != Spid && x.Value > since).Select(x => x.Key).ToList();
+            if (others.Count > 0) Log.Write($"rollback of session {Spid} also undoes what sessions {string.Join(", ", others)} wrote in {Database} since its BEGIN TRAN");
+        }
+        try { if (db.InTransaction) Raw("ROLLBACK TO " + Translator.Q("tran" + Spid)); }
+        catch (SqliteException e) { Log.Write("rollback: " + e.Message); }
+        TranCount = 0; EndTran();
         w?.EnvChangeBytes(10, null, Descriptor());
     }
     readonly HashSet<string> savepoints = new(StringComparer.OrdinalIgnoreCase);
+    string SavepointName(string name) => Translator.Q("s" + Spid + "_" + name);
+
+    void SaveTran(string name)
+    {
+        if (TranCount == 0) return;
+        Raw("SAVEPOINT " + SavepointName(name)); savepoints.Add(name);
+    }
 
     public void TmBegin(TdsWriter w) { if (Conn == null) Use("master"); BeginTran(w); }
     public void TmCommit(TdsWriter w) { if (TranCount > 0) { TranCount = 1; CommitTran(w); } }
     public void TmRollback(TdsWriter w, string name) { if (TranCount > 0) RollbackTran(w, name); else w.EnvChangeBytes(10, null, Descriptor()); }
-    public void TmSave(string name) { if (TranCount > 0) { Raw("SAVEPOINT " + Translator.Q(name)); savepoints.Add(name); } }
+    public void TmSave(string name) => SaveTran(name);
 
     // ------------------------------------------------------------------ errors and results
     public static SqlError MapError(SqliteException e, SqliteConnection c = null)
@@ -723,7 +915,8 @@ public sealed partial class Session : IDisposable
     // the program looks for in the message, else the primary key (2627).
     static SqlError UniqueError(string m, SqliteConnection c)
     {
-        var cols = m.Substring(m.IndexOf(':') + 1).Split(',').Select(x => x.Trim()).Where(x => x.Contains('.')).ToList();
+        const string failed = "UNIQUE constraint failed:";
+        var cols = m.Substring(m.IndexOf(failed) + failed.Length).Split(',').Select(x => x.Trim().TrimEnd('.').Trim('\'')).Where(x => x.Contains('.')).ToList();
         if (c != null && cols.Count > 0)
         {
             string table = cols[0].Split('.')[0];
@@ -745,7 +938,7 @@ public sealed partial class Session : IDisposable
                     q.Parameters.AddWithValue("$i", name);
                     using (var r = q.ExecuteReader()) while (r.Read()) have.Add(r.GetString(0));
                     if (have.SequenceEqual(want, StringComparer.OrdinalIgnoreCase))
-                        return new SqlError(2601, $"Cannot insert duplicate key row in object 'dbo.{table}' with unique index '{name}'.", 14);
+                        return new SqlError(2601, $"Cannot insert duplicate key row in object 'dbo.{table}' with unique index '{(name.EndsWith("__" + table, StringComparison.OrdinalIgnoreCase) ? name[..^(table.Length + 2)] : name)}'.", 14);
                 }
             }
             catch (SqliteException) { }

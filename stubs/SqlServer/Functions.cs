@@ -383,7 +383,7 @@ public static class Functions
                         DateTime d;
                         if (v is string s && style >= 0) d = ParseStyled(s, style); else d = Conv.ToDateTime(v);
                         if (t.Name == "date") d = d.Date;
-                        if (t.Name == "smalldatetime") d = new DateTime(d.Year, d.Month, d.Day, d.Hour, d.Minute, 0).AddMinutes(d.Second >= 30 ? 1 : 0);
+                        if (t.Name == "smalldatetime") d = Conv.SmallDate(d);
                         return Conv.DateText(d);
                     }
                 case TypeKind.String:
@@ -492,7 +492,7 @@ public static class SystemViews
             case "server_principals": case "sql_logins": case "syslogins":
                 {
                     var logins = s.Logins();
-                    return string.Join(" UNION ALL ", logins.Select((l, i) => $"SELECT {V(l)} AS name, {V(l)} AS loginname, {i + 1} AS principal_id, 'S' AS type, 'SQL_LOGIN' AS type_desc, 0 AS is_disabled, {V("master")} AS default_database_name, {V("master")} AS dbname, 0 AS sid, 0 AS isntname, 0 AS sysadmin"));
+                    return string.Join(" UNION ALL ", logins.Select((l, i) => $"SELECT {V(l.name)} AS name, {V(l.name)} AS loginname, {i + 1} AS principal_id, 'S' AS type, 'SQL_LOGIN' AS type_desc, {(l.disabled ? 1 : 0)} AS is_disabled, {V("master")} AS default_database_name, {V("master")} AS dbname, 0 AS sid, 0 AS isntname, 0 AS sysadmin"));
                 }
             case "database_principals": case "sysusers":
                 {

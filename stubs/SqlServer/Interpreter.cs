@@ -156,7 +156,7 @@ public sealed partial class Session
             case CommitTransactionStatement: CommitTran(w); Done(w, f, 0xE0, -1); return Flow.Normal;
             case RollbackTransactionStatement rb: RollbackTran(w, rb.Name?.Value); Done(w, f, 0xE0, -1); return Flow.Normal;
             case SaveTransactionStatement sv2:
-                if (TranCount > 0) { Raw("SAVEPOINT " + Translator.Q(sv2.Name.Value)); savepoints.Add(sv2.Name.Value); }
+                SaveTran(sv2.Name.Value);
                 return Flow.Normal;
             case ExecuteStatement ex: ExecuteStmt(ex, f, w); return Flow.Normal;
             case InsertStatement ins: InsertStmt(ins, f, w); return Flow.Normal;
@@ -284,6 +284,13 @@ public sealed partial class Session
                 { using var cmd = Conn.CreateCommand(); cmd.CommandText = "INSERT OR IGNORE INTO __users VALUES (@n)"; cmd.Parameters.AddWithValue("@n", cu.Name.Value); cmd.ExecuteNonQuery(); Ok(); return Flow.Normal; }
             case DropUserStatement du:
                 { using var cmd = Conn.CreateCommand(); cmd.CommandText = "DELETE FROM __users WHERE name = @n"; cmd.Parameters.AddWithValue("@n", du.Name.Value); cmd.ExecuteNonQuery(); Ok(); return Flow.Normal; }
+            case AlterLoginEnableDisableStatement ale: DisableLogin(ale.Name.Value, !ale.IsEnable); Ok(); return Flow.Normal;
+            case AlterLoginOptionsStatement alo:
+                foreach (var o in alo.Options.OfType<IdentifierPrincipalOption>().Where(o => o.OptionKind == PrincipalOptionKind.Name)) RenameLogin(alo.Name.Value, o.Identifier.Value);
+                Ok(); return Flow.Normal;
+            case AlterUserStatement au:
+                foreach (var o in au.UserOptions.OfType<IdentifierPrincipalOption>().Where(o => o.OptionKind == PrincipalOptionKind.Name)) RenameUser(au.Name.Value, o.Identifier.Value);
+                Ok(); return Flow.Normal;
             case BackupDatabaseStatement bd: Backup(bd, f, w); return Flow.Normal;
             case RestoreStatement rst: Restore(rst, f, w); return Flow.Normal;
             case DeclareCursorStatement dc2: DeclareCursor(dc2.Name.Value, dc2.CursorDefinition, f); return Flow.Normal;
@@ -315,7 +322,7 @@ public sealed partial class Session
             case GoToStatement: case LabelStatement: case WaitForStatement: case BackupTransactionLogStatement:
             case GrantStatement: case DenyStatement: case RevokeStatement: case DbccStatement: case CheckpointStatement:
             case ExecuteAsStatement: case RevertStatement: case CreateSchemaStatement: case CreateRoleStatement: case AlterRoleStatement:
-            case AlterDatabaseStatement: case AlterLoginStatement: case AlterUserStatement: case CreateStatisticsStatement: case UpdateStatisticsStatement:
+            case AlterDatabaseStatement: case AlterLoginStatement: case CreateStatisticsStatement: case UpdateStatisticsStatement:
             case AlterAuthorizationStatement: case CreateTypeStatement: case ReconfigureStatement: case KillStatement: case ShutdownStatement:
                 Ok(); return Flow.Normal;
         }
@@ -577,7 +584,8 @@ public sealed partial class Session
         try { var dir = Path.GetDirectoryName(file); if (!string.IsNullOrEmpty(dir)) Directory.CreateDirectory(dir); } catch { }
         if (File.Exists(file)) File.Delete(file);
         Progress(bd.Options, w, "BACKUP");
-        using (var c = Databases.Open(db)) using (var cmd = c.CreateCommand()) { cmd.CommandText = "VACUUM INTO @f"; cmd.Parameters.AddWithValue("@f", file); cmd.ExecuteNonQuery(); }
+        if (!BackupShared(db, file))
+            using (var c = Databases.Open(db)) using (var cmd = c.CreateCommand()) { cmd.CommandText = "VACUUM INTO @f"; cmd.Parameters.AddWithValue("@f", file); cmd.ExecuteNonQuery(); }
         using (var c = Databases.Open("msdb"))
         using (var cmd = c.CreateCommand())
         {
@@ -589,6 +597,49 @@ public sealed partial class Session
         }
         if (capture == null) w?.Message(false, 3014, 1, 0, $"BACKUP DATABASE successfully processed.", "", 1);
         Ok();
+    }
+
+    /// <summary>While a transaction is open on the database, the file lacks what its sessions wrote (and SQLite can neither
+    /// VACUUM nor back up a connection in a write transaction): the backup is copied object by object through their connection.</summary>
+    bool BackupShared(string name, string file)
+    {
+        var d = SharedDb.Get(name);
+        bool own = inside && d == db;
+        if (!own && !Monitor.TryEnter(d.Gate, TimeSpan.FromSeconds(5))) { Log.Write($"backup of {name}: its sessions are busy, only the committed work is saved"); return false; }
+        try
+        {
+            if (d.Closed || !d.InTransaction) return false;
+            using var dest = new SqliteConnection(new SqliteConnectionStringBuilder { DataSource = file, Pooling = false }.ToString());
+            dest.Open();
+            using var tx = dest.BeginTransaction();
+            var objects = new List<(string type, string name, string sql)>();
+            using (var cmd = d.Conn.CreateCommand())
+            {
+                cmd.CommandText = "SELECT type, name, sql FROM main.sqlite_master WHERE sql IS NOT NULL AND substr(name, 1, 7) <> 'sqlite_' ORDER BY rowid";
+                using var r = cmd.ExecuteReader(); while (r.Read()) objects.Add((r.GetString(0), r.GetString(1), r.GetString(2)));
+            }
+            void Run(SqliteCommand c, string sql) { c.CommandText = sql; c.ExecuteNonQuery(); }
+            using var w = dest.CreateCommand();
+            foreach (var o in objects.Where(o => o.type == "table")) Run(w, o.sql);
+            foreach (var t in objects.Where(o => o.type == "table").Select(o => o.name).Append("sqlite_sequence"))
+            {
+                using var cmd = d.Conn.CreateCommand(); cmd.CommandText = "SELECT * FROM main." + Translator.Q(t);
+                SqliteDataReader r;
+                try { r = cmd.ExecuteReader(); } catch (SqliteException) { continue; }
+                using (r)
+                    while (r.Read())
+                    {
+                        using var ins = dest.CreateCommand();
+                        ins.CommandText = $"INSERT INTO {Translator.Q(t)} VALUES ({string.Join(", ", Enumerable.Range(0, r.FieldCount).Select(i => "@c" + i))})";
+                        for (int i = 0; i < r.FieldCount; i++) ins.Parameters.AddWithValue("@c" + i, r.GetValue(i));
+                        ins.ExecuteNonQuery();
+                    }
+            }
+            foreach (var o in objects.Where(o => o.type != "table")) Run(w, o.sql);
+            tx.Commit();
+            return true;
+        }
+        finally { if (!own) Monitor.Exit(d.Gate); }
     }
 
     /// <summary>With STATS = n: the "n percent processed." messages (3211) SQL Server sends during BACKUP/RESTORE.</summary>

@@ -391,6 +391,7 @@ public sealed class TdsConnection
                 var w = new TdsWriter();
                 try
                 {
+                    session.Enter();   // the database's connection, for the whole request (Engine.cs header)
                     if ((status & 0x08) != 0 || (status & 0x10) != 0) session.ResetConnection();
                     switch (type)
                     {
@@ -416,6 +417,7 @@ public sealed class TdsConnection
                     w.Message(true, 50000, 1, 16, ex.Message, "", 1);
                     w.Done(0xFD, 0x02, 0, 0);
                 }
+                finally { session.Exit(); }
                 if (w.Length > 0) WriteMessage(0x04, w.ToArray());
             }
         }

@@ -550,8 +550,8 @@ public sealed class Translator
         string r = Render(e);
         if (colType == null) return r;
         var et = Infer(e);
+        if (colType.Kind == TypeKind.Date && colType.Name is "date" or "smalldatetime") return $"tsql_cast({r}, '{colType.Name}', NULL, 0)";
         if (colType.Kind == TypeKind.Date && et?.Kind != TypeKind.Date) return $"tsql_dt({r})";
-        if (colType.Kind == TypeKind.Date && colType.Name == "date") return $"tsql_cast({r}, 'date', NULL, 0)";
         if (colType.Kind == TypeKind.Guid) return $"upper({r})";
         if (colType.Name == "bit" && et?.Kind == TypeKind.String) return $"tsql_cast({r}, 'bit', NULL, 0)";
         if (colType.Kind == TypeKind.String && et != null && et.Kind != TypeKind.String) return $"tsql_cast({r}, 'nvarchar', NULL, 0)";

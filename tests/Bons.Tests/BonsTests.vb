@@ -90,4 +90,30 @@ Public Class BonsTests
         Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM LivraisonRetour WHERE idCom = " & idCom)))
     End Sub
 
+    <Fact>
+    Public Sub DeliveryFromACodeFileRaisesTheStockAndReportsUnknownCodes()
+        Dim before = Stock()
+        Dim file = Path.GetTempFileName()
+        IO.File.WriteAllLines(file, {Code & ";2", "9999999999999;1", Code & ";1"})
+        Dim info As String = Nothing
+        Dim res As DialogResult
+        Using ui As New UiScript()
+            ui.OnForm(Of frmSaisieCB)(Sub(f)
+                                          info = UiScript.Ctl(Of Label)(f, "lblInfo").Text
+                                          UiScript.Ctl(Of ComboBox)(f, "cbMag").SelectedValue = TestDb.ShopA
+                                          UiScript.Ctl(Of ComboBox)(f, "cbFourn").SelectedValue = fourn
+                                          UiScript.Click(f, "btOK")
+                                      End Sub)
+            ui.OnForm(Of frmDetailBL)(Sub(f) UiScript.Click(f, "btOK"))
+            Using frm As New frmSaisieCB
+                frm.CodeFileName = file
+                res = frm.ShowDialog(TypeBon.blFournisseurFromLivraison)
+            End Using
+        End Using
+        IO.File.Delete(file)
+        Assert.Equal(DialogResult.OK, res)
+        Assert.Contains("1 code(s) inconnu(s)", info)
+        Assert.Equal(before + 3D, Stock())
+    End Sub
+
 End Class

@@ -203,7 +203,10 @@ Public Class ReportTests
                                             UiScript.Ctl(Of ComboBox)(f, "cbEtat").SelectedValue = 9 ' Modèle/Catégorie
                                             UiScript.Ctl(Of ComboBox)(f, "cbCategorie").SelectedValue = ceinture(0)
                                             UiScript.Ctl(Of ucDateRange)(f, "ucDRPeriode").InitValues(#10/1/2021#, #10/31/2021#)
-                                            UiScript.Click(f, "btVendeur")
+                                            UiScript.Click(f, "btVendeur") ' the list of the salespeople is answered below
+                                            UiScript.Click(f, "btSearch")
+                                            found = Rows(UiScript.Ctl(Of C1FlexGrid)(f, "fgResult"), 2, 4)
+                                            f.Close()
                                         End Sub)
             ui.OnForm(Of Syvoza.slTools.frmList)(Sub(l)
                                                      Dim lst = UiScript.Ctl(Of ListBox)(l, "lstItems")
@@ -211,11 +214,6 @@ Public Class ReportTests
                                                      lst.SelectedIndex = offered.IndexOf("MARTIN Paul")
                                                      UiScript.Click(l, "btOK")
                                                  End Sub)
-            ui.OnForm(Of frmRepartStat)(Sub(f)
-                                            UiScript.Click(f, "btSearch")
-                                            found = Rows(UiScript.Ctl(Of C1FlexGrid)(f, "fgResult"), 2, 4)
-                                            f.Close()
-                                        End Sub)
             Using frm As New frmRepartStat
                 frm.ShowDialog(defs.TypeStatEnum.STAT_VENTE)
             End Using

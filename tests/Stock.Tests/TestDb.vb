@@ -99,6 +99,7 @@ Public Module TestDb
             Syvoza.slBaseGrid.defs.gImageViewer = New Syvoza.slBaseGrid.cModelImageViewer()
         End If
         UsePoste(PosteDetail)
+        Syvoza.slCommun.defs.gModInfo = New Syvoza.slCommun.cModInfo()
         Syvoza.slCommun.defs.gMagSelector = New Syvoza.slCommun.cMagSel()
         Syvoza.slCommun.defs.gMagSelector.SelectAllElem()
     End Sub

@@ -59,7 +59,13 @@ Namespace ERegl
 
     <Table(Name:="dbo.Reglement")>
     Partial Public Class Reglement
-        Private _Regl_Fact As New EntitySet(Of Regl_Fact)
+        Private _Regl_Fact As EntitySet(Of Regl_Fact)
+
+        Public Sub New()
+            ' A link added to the payment points back to it, so that its idRegl is the new id on insert.
+            _Regl_Fact = New EntitySet(Of Regl_Fact)(Sub(rf) rf.Reglement = Me, Sub(rf) rf.Reglement = Nothing)
+        End Sub
+
         <Column(DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=True, IsDbGenerated:=True)>
         Public Property id As Integer
         <Column(DbType:="Int NOT NULL")>

@@ -21,7 +21,7 @@ Partial Public Class dcCaisseDataContext
   #End Region
 	
 	Public Sub New()
-		MyBase.New(My.MySettings.Default.DetailConnectionString, mappingSource)
+		MyBase.New(Settings.Default.DetailConnectionString, mappingSource)
 		OnCreated
 	End Sub
 	

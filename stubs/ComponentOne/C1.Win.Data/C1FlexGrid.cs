@@ -376,6 +376,7 @@ namespace C1.Win.C1FlexGrid
         }
 
         public void Clear(ClearFlags flags) { if (rows.Count > 0 && cols.Count > 0) GetCellRange(0, 0, rows.Count - 1, cols.Count - 1).Clear(flags); }
+        public void Clear() => Clear(ClearFlags.All);
 
         public CellRange GetCellRange(int r, int c) => new CellRange(this, r, c, r, c);
         public CellRange GetCellRange(int r1, int c1, int r2, int c2) => new CellRange(this, r1, c1, r2, c2);

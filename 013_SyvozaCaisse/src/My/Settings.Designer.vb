@@ -64,9 +64,9 @@ Namespace My
     Friend Module MySettingsProperty
         
         <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
-        Friend ReadOnly Property Settings() As Global.Syvoza.slCaisse.My.MySettings
+        Friend ReadOnly Property Settings() As Global.Syvoza.Caisse.My.MySettings
             Get
-                Return Global.Syvoza.slCaisse.My.MySettings.Default
+                Return Global.Syvoza.Caisse.My.MySettings.Default
             End Get
         End Property
     End Module

@@ -1,0 +1,234 @@
+Imports Syvoza.slBase
+Imports Syvoza.slCaisse
+
+''' <summary>
+''' The till's sale (030 frmVente): articles found by their barcode at the shop's price, payments,
+''' the ticket printed through 019's ticket printer, the stock and the register's recap.
+''' </summary>
+Public Class CaisseTests
+
+    Private Shared nextEan As Long = 2000000000000
+
+    ''' <summary>An article of a new model at this price in the till's shop, 10 in stock; returns its barcode.</summary>
+    Private Shared Function AddArticle(model As String, price As Decimal) As String
+        Dim idCat As Integer = CInt(Sql("INSERT INTO Categorie (nom, IdTva) VALUES ('PULLS', 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim idSCat As Integer = CInt(Sql(String.Format("INSERT INTO SousCategorie (nom, idCat) VALUES ('COL V', {0}); SELECT CAST(SCOPE_IDENTITY() AS int)", idCat)))
+        Dim idFourn As Integer = AddFournMag("FOURN " & model, 1)
+        Dim idMod As Integer = CInt(Sql(String.Format("INSERT INTO Model (nom, idSCat, idFourn, visible) VALUES ('{0}', {1}, {2}, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", model, idSCat, idFourn)))
+        nextEan += 17
+        Dim ean As String = nextEan.ToString
+        Dim idArt As Long = CLng(Sql(String.Format("INSERT INTO Article (idMod, codeB_EAN, designation, visible) VALUES ({0}, '{1}', '{2}', 1); SELECT CAST(SCOPE_IDENTITY() AS bigint)", idMod, ean, model)))
+        Sql(String.Format(Globalization.CultureInfo.InvariantCulture, "INSERT INTO StockMag (idArt, idMag, quantite, prixVente) VALUES ({0}, {1}, 10, {2})", idArt, Shop, price))
+        Return ean
+    End Function
+
+    Private Shared Function Stock(ean As String) As Decimal
+        Return CDec(Sql(String.Format("SELECT s.quantite FROM StockMag s INNER JOIN Article a ON a.id = s.idArt WHERE a.codeB_EAN = '{0}' AND s.idMag = {1}", ean, Shop)))
+    End Function
+
+    ''' <summary>The day's register, opened as the till opens it (procedure AddCaisse) when there is none.</summary>
+    Private Shared Function OpenRegister() As Integer
+        Dim id As Integer = Syvoza.slCaisse.Utils.GetIdCaisse(Date.MinValue)
+        If id = 0 Then id = CInt(Sql(String.Format("DECLARE @id Int; EXEC AddCaisse {0}, '{1:yyyyMMdd}', 0, 0, @id OUTPUT; SELECT @id", Shop, Now.Date)))
+        Return id
+    End Function
+
+    <Fact>
+    Public Sub SaleOfTwoArticlesPaidHalfCashHalfCardPrintsItsTicketLowersTheStockAndShowsInTheRecap()
+        StartTill()
+        Dim pull As String = AddArticle("PULL LAINE", 30D)
+        Dim jupe As String = AddArticle("JUPE COTON", 50D)
+        Dim idCaisse As Integer = OpenRegister()
+        Assert.True(idCaisse > 0)
+        Dim ticketFile As String = Path.Combine(Application.StartupPath, "ticket0.tmp")
+        If File.Exists(ticketFile) Then File.Delete(ticketFile)
+        ' The other tests sell in the same register: the recap is compared with what it was before.
+        Dim nbBefore As Integer
+        Dim before As Dictionary(Of String, Decimal) = New cCaisseRecap(idCaisse).GetRecapLines(idCaisse, nbBefore).ToDictionary(Function(l) l.Key, Function(l) l.Value)
+
+        Using script As New UiScript()
+            ' The ticket printer's port (LPT1) is not there: the code reports it once the ticket is written.
+            script.OnMessage(DialogResult.OK)
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.True(f.AddArticle(pull, 1))
+                Assert.True(f.AddArticle(jupe, 1))
+                Assert.Equal(80.0, f.Total)
+                Assert.True(f.AddReglement(TypeRegl.Especes, 40))
+                Assert.True(f.AddReglement(TypeRegl.CarteCredit, 40))
+                Assert.Equal(0.0, f.Reste)
+                Assert.True(f.Valider())
+                Assert.True(f.IdTicket > 0)
+            End Using
+        End Using
+
+        Assert.True(File.Exists(ticketFile))
+        Dim ticket As String = File.ReadAllText(ticketFile, Text.Encoding.Default)
+        Assert.Contains("PULL LAINE", ticket)
+        Assert.Contains("JUPE COTON", ticket)
+        File.Delete(ticketFile)
+        Assert.Equal(9D, Stock(pull))
+        Assert.Equal(9D, Stock(jupe))
+
+        Dim recap As New cCaisseRecap(idCaisse)
+        Dim nbAfter As Integer
+        Dim after As Dictionary(Of String, Decimal) = recap.GetRecapLines(idCaisse, nbAfter).ToDictionary(Function(l) l.Key, Function(l) l.Value)
+        Assert.Equal(nbBefore + 1, nbAfter)
+        Assert.Equal(80D, after("Total des ventes") - If(before.ContainsKey("Total des ventes"), before("Total des ventes"), 0D))
+        Assert.Equal(40D, after("Espèces") - If(before.ContainsKey("Espèces"), before("Espèces"), 0D))
+        Assert.Equal(40D, after("Carte bancaire") - If(before.ContainsKey("Carte bancaire"), before("Carte bancaire"), 0D))
+        Assert.Contains(String.Format("Carte bancaire : {0:N2}", after("Carte bancaire")), recap.GetRecap(False))
+    End Sub
+
+    Private Shared Function ReglTotal(idTicket As Integer, type As TypeRegl) As Decimal
+        Return CDec(Sql(String.Format("SELECT COALESCE(SUM(montant), 0) FROM TicketReglement WHERE idTicket = {0} AND idTypeRegl = {1}", idTicket, CInt(type))))
+    End Function
+
+    <Fact>
+    Public Sub PaymentsMustCoverTheTotalAndOnlyCashGivesChange()
+        StartTill()
+        Dim pull As String = AddArticle("PULL COTON", 30D)
+        Dim idCaisse As Integer = OpenRegister()
+        Using script As New UiScript()
+            script.OnMessage(DialogResult.OK).OnMessage(DialogResult.OK)
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.True(f.AddArticle(pull, 1))
+                Assert.True(f.AddReglement(TypeRegl.CarteCredit, 20))
+                ' 10 are missing: refused, nothing saved.
+                Assert.False(f.Valider())
+                Assert.Equal(0, f.IdTicket)
+                ' 50 in cash for the 10 left: 40 given back, the cash payment kept at 10.
+                Assert.True(f.AddReglement(TypeRegl.Especes, 50))
+                Assert.True(f.Valider())
+                Assert.Equal(20D, ReglTotal(f.IdTicket, TypeRegl.CarteCredit))
+                Assert.Equal(10D, ReglTotal(f.IdTicket, TypeRegl.Especes))
+            End Using
+            Assert.Contains("Rendu", File.ReadAllText(Path.Combine(Application.StartupPath, "ticket0.tmp"), Text.Encoding.Default))
+        End Using
+        File.Delete(Path.Combine(Application.StartupPath, "ticket0.tmp"))
+    End Sub
+
+    <Fact>
+    Public Sub AGiftCardSoldAtTheTillPaysOnceAndOnlyUpToItsValue()
+        StartTill()
+        Dim jupe As String = AddArticle("JUPE LIN", 30D)
+        Dim idCaisse As Integer = OpenRegister()
+        Using script As New UiScript()
+            ' Two refusals below, and the printer's port error after each of the two sales.
+            For i As Integer = 1 To 4
+                script.OnMessage(DialogResult.OK)
+            Next
+            ' The gift card of 25 (barcode 7770001), paid in cash.
+            Using f As New frmVente(Shop, idCaisse)
+                f.PrepareAvAcSale(7770001, 25, "Mme MARTIN", True)
+                Assert.True(f.AddReglement(TypeRegl.Especes, 25))
+                Assert.True(f.Valider())
+            End Using
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.True(f.AddArticle(jupe, 1))
+                Assert.False(f.AddReglement(TypeRegl.CarteCadeau, 30, "7770001"))
+                Assert.True(f.AddReglement(TypeRegl.CarteCadeau, 25, "7770001"))
+                Assert.True(f.AddReglement(TypeRegl.Especes, 5))
+                Assert.True(f.Valider())
+                Assert.Equal(f.IdTicket, CInt(Sql("SELECT idTicketUtil FROM AvAc WHERE idArt = 7770001")))
+            End Using
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.True(f.AddArticle(jupe, 1))
+                ' Already used.
+                Assert.False(f.AddReglement(TypeRegl.CarteCadeau, 5, "7770001"))
+            End Using
+            Assert.Equal(9D, Stock(jupe))
+        End Using
+        File.Delete(Path.Combine(Application.StartupPath, "ticket0.tmp"))
+    End Sub
+
+    <Fact>
+    Public Sub ASaleMadeOfflineIsReplayedIntoTheRegisterAtTheNextStart()
+        StartTill()
+        Dim pull As String = AddArticle("GILET", 40D)
+        Dim idCaisse As Integer = OpenRegister()
+        Dim dataDir As String = Path.Combine(Path.GetTempPath(), "caisse-offline-" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        Using script As New UiScript()
+            script.OnMessage(DialogResult.OK)
+            Using f As New frmVente(Shop, idCaisse)
+                f.LocalDataFolder = dataDir
+                Assert.True(f.AddArticle(pull, 1))
+                Assert.True(f.AddReglement(TypeRegl.Especes, 40))
+                ' The connection is lost before the sale is validated.
+                Syvoza.slConnect.defs.gTxMgr.Disconnect()
+                Try
+                    Assert.True(f.Valider())
+                Finally
+                    Assert.True(Syvoza.slConnect.defs.gTxMgr.Login("sa", "test"))
+                End Try
+            End Using
+        End Using
+        File.Delete(Path.Combine(Application.StartupPath, "ticket0.tmp"))
+        ' Offline nothing reached the database.
+        Assert.Equal(10D, Stock(pull))
+        Dim vtFile As String = Directory.GetFiles(dataDir, "vt*.dat").Single
+        Using f As New frmVente(Shop, idCaisse)
+            Assert.True(f.SaveLocaDataToDB(vtFile))
+        End Using
+        Assert.Equal(9D, Stock(pull))
+        Assert.Equal(40D, CDec(Sql(String.Format("SELECT SUM(montant) FROM Ticket WHERE idCaisse = {0} AND montant = 40", idCaisse))))
+        Directory.Delete(dataDir, True)
+    End Sub
+
+    <Fact>
+    Public Sub ADiscountAboveTheShopMaximumNeedsTheManagersPassword()
+        StartTill()
+        Dim gilet As String = AddArticle("GILET LAINE", 100D)
+        Dim saved As String = Syvoza.slCommun.defs.gGlobalOptions.OptMaxRemise
+        ' Up to 10 % freely, up to 30 % with "chef", beyond with "patron".
+        Syvoza.slCommun.defs.gGlobalOptions.OptMaxRemise = "True|0,1|chef|False|0,3|patron"
+        Try
+            Using f As New frmVente(Shop, OpenRegister())
+                Assert.True(f.AddArticle(gilet, 1))
+                Assert.Equal(Syvoza.slCommun.cMaxRemise.allowRemise.Yes, f.SetRemise(0, 10))
+                Assert.Equal(90.0, f.Total)
+                Assert.Equal(Syvoza.slCommun.cMaxRemise.allowRemise.Ask, f.SetRemise(0, 20))
+                Assert.Equal(Syvoza.slCommun.cMaxRemise.allowRemise.Ask, f.SetRemise(0, 20, "", "faux"))
+                Assert.Equal(90.0, f.Total)
+                Assert.Equal(Syvoza.slCommun.cMaxRemise.allowRemise.Yes, f.SetRemise(0, 20, "", "chef"))
+                Assert.Equal(80.0, f.Total)
+                Assert.Equal(Syvoza.slCommun.cMaxRemise.allowRemise.Ask, f.SetRemise(0, 40, "", "chef"))
+                Assert.Equal(Syvoza.slCommun.cMaxRemise.allowRemise.Yes, f.SetRemise(0, 40, "", "patron"))
+                Assert.Equal(60.0, f.Total)
+            End Using
+        Finally
+            Syvoza.slCommun.defs.gGlobalOptions.OptMaxRemise = saved
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheTillScreensOfTheBackOfficeFindTheSale()
+        StartTill()
+        Dim bonnet As String = AddArticle("BONNET", 15D)
+        Dim idCaisse As Integer = OpenRegister()
+        Dim idTicket As Integer
+        Using script As New UiScript()
+            script.OnMessage(DialogResult.OK)
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.True(f.AddArticle(bonnet, 2))
+                Assert.True(f.AddReglement(TypeRegl.Cheque, 30, "0001234"))
+                Assert.True(f.Valider())
+                idTicket = f.IdTicket
+            End Using
+        End Using
+        File.Delete(Path.Combine(Application.StartupPath, "ticket0.tmp"))
+        Using stat As New frmCaisseStat()
+            stat.RefreshData()
+            Dim row As DataRow = stat.Rows.Rows.Cast(Of DataRow).Single(Function(r) CInt(r("Caisse")) = idCaisse)
+            Assert.True(CDec(row("Ventes")) >= 30D)
+        End Using
+        Using tickets As New frmVentesPrint()
+            tickets.RefreshData()
+            Assert.Contains(tickets.Rows.Rows.Cast(Of DataRow), Function(r) CInt(r("Ticket")) = idTicket AndAlso CDec(r("Montant")) = 30D)
+        End Using
+        Using sold As New frmArticlesVendus()
+            sold.RefreshData()
+            Assert.Contains(sold.Rows.Rows.Cast(Of DataRow), Function(r) CStr(r("Code barre")) = bonnet AndAlso CDec(r("Qté")) = 2D AndAlso CDec(r("Montant")) = 30D)
+        End Using
+    End Sub
+
+End Class

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Globals of the back office: its options manager (DetailDBConfig.xml, read at start by
+''' Globals of the back office: its options manager (DetailConfig.xml, read at start by
 ''' frmDetail) and the check that the loyalty search filters apply to the values entered.
 ''' </summary>
 Public Module defs

@@ -204,9 +204,9 @@ Public Class cDetailOptMgr
     Public Sub LoadOptions()
         tr.TraceFunctionEntry(False)
 
-        ' Options are read only when DetailDBConfig.xml sits beside the executable. Otherwise
-        ' they stay at zero and False.
-        If My.Computer.FileSystem.FileExists(Windows.Forms.Application.StartupPath + "\DetailDBConfig.xml") Then
+        ' Options are read only when DetailConfig.xml (where slConfigMgr keeps "DetailConfig2")
+        ' sits beside the executable. Otherwise they stay at zero and False.
+        If My.Computer.FileSystem.FileExists(Windows.Forms.Application.StartupPath + "\DetailConfig.xml") Then
 
             Dim detConfig As Object = slConfigMgr.ConfigurationManager.Read("DetailConfig2")
 

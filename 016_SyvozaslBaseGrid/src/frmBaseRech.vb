@@ -84,7 +84,7 @@ Public Class frmBaseRech
         End If
     End Sub
 
-    Protected Sub SetDefaultHeaderTable(ByVal dateCtrl As ucDateRange)
+    Protected Sub SetDefaultHeaderTable(Optional ByVal dateCtrl As ucDateRange = Nothing)
         ' With no date control, a single bold line is printed instead of the two-row header table.
         If dateCtrl Is Nothing Then
             Me.cp.AddText(My.Resources.Magasins & ": " & Me.gSelector.Title, CGridPrinter.PrintStyleEnum.eBigBold)

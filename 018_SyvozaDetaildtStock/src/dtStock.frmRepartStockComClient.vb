@@ -302,6 +302,6 @@ Public Class frmRepartStockComClient
             e.Filter.Add(New FilterCondition(DSRepartStockComClient, dvRepartStockComClient.TableViewName, ucDateSel.SearchInterval("dateCom")))
         End If
         ' Results are always limited to goods sent from the current depot.
-        e.Filter.Add(New FilterCondition(DSRepartStockComClient, dvRepartStockComClient.TableViewName, "idExp = " & defs.gIdDepot))
+        e.Filter.Add(New FilterCondition(DSRepartStockComClient, dvRepartStockComClient.TableViewName, "idExp = " & slCommun.defs.gIdDepot))
     End Sub
 End Class

@@ -765,7 +765,7 @@ Public Class CGridPrinter
         table.Cells(row, col).RenderObject.SplitVertBehavior = SplitBehaviorEnum.Never
     End Sub
 
-    Public Sub AddTableText(table As RenderTable, row As Integer, col As Integer, text As String, printstyle As PrintStyleEnum, Optional extendToEnd As Boolean = False)
+    Public Sub AddTableText(table As RenderTable, row As Integer, col As Integer, text As String, Optional printstyle As PrintStyleEnum = PrintStyleEnum.Normal, Optional extendToEnd As Boolean = False)
 
         With table
             .Cells(row, col).Text = text

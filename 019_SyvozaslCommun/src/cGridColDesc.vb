@@ -141,6 +141,41 @@ Public Class cGridColDesc
         hiddenField = UNDEF
         none = UNDEF
         transparent = UNDEF
+        image = UNDEF
+        id = tLong
+        Long2 = tLong
+        [Long] = tLong
+        qty = tQuantite
+        discount = tPercent
+        colpercent = tPercent
+        Curr = tMoney
+        grid_ColMoney = tMoney
+        colprice = tMoney
+        FloatNumber = tDecimal
+        Coef = tDecimal
+        Dec = tDecimal
+        gcDecimal = tDecimal
+        grid_ColInt = tInteger
+        Int = tInteger
+        colint = tInteger
+        gcNumber = tInteger
+        grid_ColText = tString
+        gcText = tString
+        code = tString
+        [group] = tString
+        gcDate = tShortDate
+        Datet = tShortDate
+    End Enum
+
+    ''' <summary>
+    ''' The option bits of the constructors' colOption (see SetColOption).
+    ''' </summary>
+    <Flags()>
+    Public Enum gridColModifier
+        Hidden = 1
+        Total = 2
+        Edit = 4
+        NoSort = 8
     End Enum
 
     Private _colType As gridColType = gridColType.UNDEF

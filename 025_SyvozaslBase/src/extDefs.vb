@@ -51,6 +51,9 @@ Public Enum DestType
     MagasinNormal = Mag
     ' Name used by dtCateg (client file): the destination type that screen edits.
     TypeDestComp = Client
+    ' Names used by 018 dtStock (stock on order: supplier, client or depot orders).
+    Frs = Fourn
+    Depot = Mag
 End Enum
 
 Public Enum EtatCommande
@@ -119,6 +122,8 @@ Public Enum FilterTableType
     ' Names used by 002 dtBons2.
     ft_ClientName = Client
     slReglement = Client
+    ' Name used by 018 dtStock (depot selector of the stock on order).
+    Depot = Magasin
 End Enum
 
 <Flags()> _
@@ -273,6 +278,7 @@ Public Enum HelpPage
     Paramétrages = Configuration_Caisse_General
     AddAcom = Saisie_d_un_acompte
     PdtDescrDlg = Aucun
+    StockComRechercheFourn = Consultation_des_stocks_en_commande
 End Enum
 
 Public Enum InterfaceLanguage As Integer
@@ -361,6 +367,11 @@ Public Enum ModeVisualisation As Integer
     saisieRetroactive = 4
     DetailLigneBon = 5
     NORMAL = Modification
+    ' Names used by 018 dtStock.
+    Consult = Consultation
+    view = Consultation
+    Print = Consultation
+    edit = Modification
 End Enum
 
 
@@ -598,6 +609,15 @@ Public Enum TypeBon
     ' Names used by the till (013): model stock entry / exit (creation and exit of stock).
     EntreePointIdentique = CreationStock
     SortiePointIdentique = SortieStock
+    ' Names used by 018 dtStock (stock on order, threshold orders).
+    CmdFrs = Commande
+    CmdCli = CommandeClient
+    CmdDépôtInterne = CommandeRetro
+    Appro = Commande
+    INTERNE = Retro
+    bonTransfertStock = Commande
+    bonRetourVenteModifCTL = CommandeClient
+    devis = CommandeClient
 End Enum
 
 
@@ -644,6 +664,16 @@ Public Enum TypeBonLivraison
     Fact = LivraisonClient
     Avoir = RetourClient
     Inconnu = None
+    ' Names used by 018 dtStock (article history, LivraisonRetour.type through GetBLInfo).
+    tblNone = None
+    tblReception = Livraison
+    tblRetour = Retour
+    tblBLInterne = Retrocession
+    tblMvtStock = SortieStock
+    tblAvoir = CreationStock
+    tblCommandeClient = BLCommande
+    tblCotation = LivraisonClient
+    tblDevis = RetourClient
 End Enum
 
 Public Enum TypeFact
@@ -770,6 +800,10 @@ Public Enum TypeOperation
     TO_SuperAdmin = Purge
     ' Name used by the till (013) for the replay of offline sales.
     Sync = SynchroCaisse
+    ' Names used by 018 dtStock (article history, stock on order).
+    toEntreeSortieBLInterne = BL
+    toSuppressionElement = Purge
+    Modif = BC
 End Enum
 
 ''' <summary>

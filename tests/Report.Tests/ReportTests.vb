@@ -130,7 +130,8 @@ Public Class ReportTests
         Using ui As New UiScript
             ui.OnForm(Of frmRepartStat)(Sub(f)
                                             Search(f, 9, jupe(0), #4/1/2025#, #4/30/2025#) ' Modèle/Catégorie
-                                            UiScript.Click(f, "btGraph")
+                                            UiScript.Click(f, "btGraph") ' the chart is read below
+                                            f.Close()
                                         End Sub)
             ui.OnForm(Of frmGraph)(Sub(g)
                                        Dim chart = UiScript.Ctl(Of C1.Win.C1Chart.C1Chart)(g, "theChart")
@@ -143,7 +144,6 @@ Public Class ReportTests
                                        Next
                                        g.Close()
                                    End Sub)
-            ui.OnForm(Of frmRepartStat)(Sub(f) f.Close())
             Using frm As New frmRepartStat
                 frm.ShowDialog(defs.TypeStatEnum.STAT_VENTE)
             End Using
@@ -220,6 +220,43 @@ Public Class ReportTests
         End Using
         Assert.Equal({"TOUS", "DURAND Anne", "MARTIN Paul"}, offered.ToArray())
         Assert.Equal({2.0, 30.0}, found("CEINTURE"))
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingACriterionKeepsOnlyTheModelsThatHaveIt()
+        Dim hiver = AddModel("BONNET", 4D, 12D)
+        Dim idCat As Integer = hiver(0)
+        Dim ete As Integer = Id("INSERT INTO Model (nom, idSCat, idFourn, visible, PA, PV) SELECT 'CASQUETTE', idSCat, idFourn, 1, 4, 12 FROM Model WHERE id = " & hiver(1))
+        Dim eteArt As Integer = Id("INSERT INTO Article (idMod, idCoul, idTail, visible) VALUES (" & ete & ", 0, 0, 1)")
+        Dim critHiver As Integer = Id("INSERT INTO Critere (nom) VALUES ('CRIT HIVER')")
+        Dim critEte As Integer = Id("INSERT INTO Critere (nom) VALUES ('CRIT ETE')")
+        TestDb.Sql(String.Format("INSERT INTO Mod_Crit (idMod, idCrit) VALUES ({0}, {1}); INSERT INTO Mod_Crit (idMod, idCrit) VALUES ({2}, {3})", hiver(1), critHiver, ete, critEte))
+        AddSale(TestDb.ShopA, hiver, "20191105 10:00", 2, 12)
+        AddSale(TestDb.ShopA, {idCat, ete, eteArt}, "20191106 10:00", 5, 12)
+        Dim found As Dictionary(Of String, Double()) = Nothing
+        Dim title As String = Nothing
+        Using ui As New UiScript
+            ui.OnForm(Of frmRepartStat)(Sub(f)
+                                            UiScript.Click(f, "btChangeCrit") ' the criteria are chosen below
+                                            title = UiScript.Ctl(Of Label)(f, "lblCrit").Text
+                                            Search(f, 9, idCat, #11/1/2019#, #11/30/2019#) ' Modèle/Catégorie
+                                            found = Rows(UiScript.Ctl(Of C1FlexGrid)(f, "fgResult"), 2, 4)
+                                            f.Close()
+                                        End Sub)
+            ui.OnForm(Of frmMultiCritList)(Sub(l)
+                                               Dim lst = UiScript.Ctl(Of CheckedListBox)(l, "lstItems")
+                                               For i As Integer = 0 To lst.Items.Count - 1
+                                                   If lst.GetItemText(lst.Items(i)) = "CRIT HIVER" Then lst.SetItemChecked(i, True)
+                                               Next
+                                               UiScript.Click(l, "btOK")
+                                           End Sub)
+            Using frm As New frmRepartStat
+                frm.ShowDialog(defs.TypeStatEnum.STAT_VENTE)
+            End Using
+        End Using
+        Assert.Equal("CRIT HIVER", title)
+        Assert.Equal({2.0, 24.0}, found("BONNET"))
+        Assert.False(found.ContainsKey("CASQUETTE"))
     End Sub
 
     <Fact>

@@ -175,6 +175,22 @@ Public Class StockTests
     End Sub
 
     <Fact>
+    Public Sub CountingAShopWithoutPreparedInventoryIsRefused()
+        Dim result As DialogResult
+        Using ui As New UiScript
+            ui.OnForm(Of frmInventType)(Sub(f) UiScript.Click(f, "btOK"))
+            PickShop(ui, TestDb.ShopB)
+            ui.OnMessage(DialogResult.OK)
+            Using frm As New frmInvent
+                result = frm.ShowDialog(True, False)
+            End Using
+            Assert.True(ui.Done)
+            Assert.Contains("pas été préparé", ui.Messages(0))
+        End Using
+        Assert.Equal(DialogResult.Abort, result)
+    End Sub
+
+    <Fact>
     Public Sub MessageSentFromOneWorkstationShowsInTheOthersInbox()
         Dim till As Integer = CInt(TestDb.Sql("INSERT INTO Poste (description) VALUES ('Caisse 2'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
 

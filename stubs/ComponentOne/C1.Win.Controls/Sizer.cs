@@ -16,7 +16,7 @@ namespace C1.Win.C1Sizer
     public enum AutoSizeEnum { None, Grid, Height,
         // Other names the forms use: the grid layout, or none.
         InnerAreaOnly = Grid, CurrentAlways = Grid, False = None,
-        B1FormBehaviour = Grid, B2MinSizeUpdateSize = Grid, NoAutoSize = None, Off = None }
+        B1FormBehaviour = Grid, B2MinSizeUpdateSize = Grid, NoAutoSize = None, Off = None, VerticalOnly = Height }
 
     /// <summary>A row or column of the grid.</summary>
     public class Band

@@ -248,6 +248,7 @@ Public Class frmHistArt
 
                 Case Me.dvHistInventArt.TableViewName
                     fgRow(colDef.typeOp) = "Inventaire"
+                    fgRow(colDef.idOp) = dr("idLog")
                     fgRow(colDef.qtt) = -qtt
 
                 Case Me.dvHistTicketArt.TableViewName
@@ -507,15 +508,15 @@ Public Class frmHistArt
     ''' </summary>
     Private Sub DSHistArt_BeforeFill(ByVal sender As Object, ByVal e As C1.Data.FillEventArgs) Handles DSHistArt.BeforeFill
         e.Filter.Add(New C1.Data.FilterCondition(Me.DSHistArt, Me.dvHistAchatArt.TableViewName, _
-            "idArt=" & CStr(Me.currentIdArt)))
+            ArtFilter(Me.currentIdArt)))
         e.Filter.Add(New C1.Data.FilterCondition(Me.DSHistArt, Me.dvHistInventArt.TableViewName, _
-            "idArt=" & CStr(Me.currentIdArt)))
+            ArtFilter(Me.currentIdArt)))
         e.Filter.Add(New C1.Data.FilterCondition(Me.DSHistArt, Me.dvHistTicketArt.TableViewName, _
-            "idArt=" & CStr(Me.currentIdArt)))
+            ArtFilter(Me.currentIdArt)))
         e.Filter.Add(New C1.Data.FilterCondition(Me.DSHistArt, Me.dvHistVenteArt.TableViewName, _
-            "idArt=" & CStr(Me.currentIdArt)))
+            ArtFilter(Me.currentIdArt)))
         e.Filter.Add(New C1.Data.FilterCondition(Me.DSHistArt, Me.dvHistVentesDiffArt.TableViewName, _
-            "idArt=" & CStr(Me.currentIdArt)))
+            ArtFilter(Me.currentIdArt)))
 
         If Not chkToutesPeriodes.Checked Then
             e.Filter.Add(New C1.Data.FilterCondition(Me.DSHistArt, Me.dvHistAchatArt.TableViewName, _
@@ -530,6 +531,14 @@ Public Class frmHistArt
                 Me.ucDateSel.SearchInterval("[date]", True)))
         End If
     End Sub
+
+    ''' <summary>
+    ''' Condition that ties each history view to the searched article; the model history
+    ''' (frmHistMod) widens it to every article of the article's model.
+    ''' </summary>
+    Protected Overridable Function ArtFilter(ByVal idArt As Long) As String
+        Return "idArt=" & CStr(idArt)
+    End Function
 
     Protected Overrides Sub SaveDialogOptions()
         slBase.defs.gDialogOptMgr.SetOption(Me, chkToutesPeriodes)

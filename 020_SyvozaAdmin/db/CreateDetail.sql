@@ -3062,7 +3062,7 @@ GO
 -- GetModFromArtVisible takes visible articles only.
 CREATE PROCEDURE dbo.GetModFromArtVisible
     @idArt BigInt OUTPUT,
-    @codeEAN VarChar(15) OUTPUT,
+    @codeEAN VarChar(15) = NULL OUTPUT,
     @idMod Int OUTPUT,
     @idCoul Int OUTPUT,
     @idTail Int OUTPUT,
@@ -6054,5 +6054,188 @@ BEGIN
     SELECT @cnt = COUNT(*) FROM dbo.[Log] WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2
     IF @doIt = 1
         DELETE FROM dbo.[Log] WHERE idMag = @idMag AND [date] >= @d1 AND [date] <= @d2
+END
+GO
+-- ==== dtStock (018 dtStock: article/model history, stock on order, stock thresholds) ====
+-- Article history (DSHistArt): stock notes (client notes come through their sales statistics),
+-- sales, unclosed till sales, stock-takings and deferred sales, each with its store.
+CREATE VIEW dbo.HistAchatArt
+AS
+SELECT l.idArt, b.dateLivr AS [date], b.idMag, ISNULL(mg.raison_sociale, '') AS raison_sociale,
+       CASE WHEN b.[type] IN (2, 3, 4) THEN -l.quantite ELSE l.quantite END AS quantite,
+       b.[type], b.id AS idLivr, ISNULL(f.raison_sociale, '') AS fourn, ISNULL(f.raison_sociale, ISNULL(mg.raison_sociale, '')) AS mag
+FROM dbo.LigneLivr l
+INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr
+INNER JOIN dbo.FilterMag fm ON fm.id = b.idMag AND fm.uId = dbo.FidelUserId()
+LEFT OUTER JOIN dbo.FournMag mg ON mg.id = b.idMag
+LEFT OUTER JOIN dbo.FournMag f ON f.id = b.idFourn
+WHERE b.[type] NOT IN (7, 8, 12) AND b.tempo = 0
+GO
+CREATE VIEW dbo.HistVenteArt
+AS
+SELECT s.idArt, s.[date], s.idMag, ISNULL(mg.raison_sociale, '') AS raison_sociale, s.quantite, s.prixVente,
+       CASE WHEN s.idBL IS NULL THEN s.[date] ELSE NULL END AS heure, b.[type], s.idBL AS idLivr,
+       ISNULL(f.raison_sociale, '') AS fourn
+FROM dbo.StatVente s
+INNER JOIN dbo.FilterMag fm ON fm.id = s.idMag AND fm.uId = dbo.FidelUserId()
+LEFT OUTER JOIN dbo.FournMag mg ON mg.id = s.idMag
+LEFT OUTER JOIN dbo.LivraisonRetour b ON b.id = s.idBL
+LEFT OUTER JOIN dbo.FournMag f ON f.id = b.idFourn
+GO
+CREATE VIEW dbo.HistTicketArt
+AS
+SELECT tl.idArticle AS idArt, t.heure AS [date], c.idMag, ISNULL(mg.raison_sociale, '') AS raison_sociale,
+       tl.quantite, tl.pVente AS prixVente
+FROM dbo.TicketLigne tl
+INNER JOIN dbo.Ticket t ON t.id = tl.idTicket
+INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
+INNER JOIN dbo.FilterMag fm ON fm.id = c.idMag AND fm.uId = dbo.FidelUserId()
+LEFT OUTER JOIN dbo.FournMag mg ON mg.id = c.idMag
+WHERE c.closed = 0
+GO
+CREATE VIEW dbo.HistInventArt
+AS
+SELECT d.idArt, l.dateOp AS [date], l.idMag, ISNULL(mg.raison_sociale, '') AS raison_sociale, d.ecart AS quantite, l.id AS idLog
+FROM dbo.InventLogDetail d
+INNER JOIN dbo.InventLog l ON l.id = d.idLog
+INNER JOIN dbo.FilterMag fm ON fm.id = l.idMag AND fm.uId = dbo.FidelUserId()
+LEFT OUTER JOIN dbo.FournMag mg ON mg.id = l.idMag
+GO
+CREATE VIEW dbo.HistVentesDiffArt
+AS
+SELECT d.idArt, v.dateVente AS [date], v.idMag, ISNULL(mg.raison_sociale, '') AS raison_sociale, d.qte AS quantite
+FROM dbo.VenteDiffDetail d
+INNER JOIN dbo.VenteDiff v ON v.id = d.idVteDiff
+INNER JOIN dbo.FilterMag fm ON fm.id = v.idMag AND fm.uId = dbo.FidelUserId()
+LEFT OUTER JOIN dbo.FournMag mg ON mg.id = v.idMag
+GO
+-- Order lines with their article, store and sender: type is the sender's kind (1 supplier,
+-- 2 store/depot, 3 client), idExp the store that ships (the store itself for a client order).
+CREATE VIEW dbo.StockComAll
+AS
+SELECT l.id AS idLigne, l.idArt, ISNULL(a.codeB_EAN, '') AS CodeB_EAN, a.idMod, ISNULL(md.nom, '') AS nomMod,
+       md.idFourn AS idFournMod, sc.idCat, ISNULL(ct.nom, '') AS cat, md.idSCat, ISNULL(sc.nom, '') AS SCat,
+       a.idCoul, ISNULL(co.nom, '') AS nomCoul, a.idTail, ISNULL(t.nom, '') AS nomTail, ISNULL(a.idLong, 0) AS idLong,
+       c.idMag, ISNULL(mg.raison_sociale, '') AS nomMag, c.idFourn, ISNULL(f.raison_sociale, '') AS nomFourn,
+       ISNULL(f.[type], 1) AS [type], CASE WHEN f.[type] = 3 THEN c.idMag ELSE c.idFourn END AS idExp,
+       c.id AS idCom, c.numero, c.dateCom, c.dateLiv, c.dateRegl,
+       l.quantite AS qteCom, l.quantite - l.qttLivree AS qteRest, l.quantite AS qtt, l.quantite - l.qttLivree AS qttRest,
+       l.prixAchat AS PACom, l.prixVente AS PVCom, l.prixAchat * l.quantite AS PATCom,
+       l.prixAchat * (l.quantite - l.qttLivree) AS PARest, l.prixVente * l.quantite AS PVT
+FROM dbo.LigneCommande l
+INNER JOIN dbo.Commande c ON c.id = l.idCom
+LEFT OUTER JOIN dbo.Article a ON a.id = l.idArt
+LEFT OUTER JOIN dbo.[Model] md ON md.id = a.idMod
+LEFT OUTER JOIN dbo.SousCategorie sc ON sc.id = md.idSCat
+LEFT OUTER JOIN dbo.Categorie ct ON ct.id = sc.idCat
+LEFT OUTER JOIN dbo.couleur co ON co.id = a.idCoul
+LEFT OUTER JOIN dbo.Taille t ON t.id = a.idTail
+LEFT OUTER JOIN dbo.FournMag mg ON mg.id = c.idMag
+LEFT OUTER JOIN dbo.FournMag f ON f.id = c.idFourn
+WHERE c.tempo = 0
+GO
+CREATE VIEW dbo.RechStockCom
+AS
+SELECT * FROM dbo.StockComAll WHERE [type] <> 3
+GO
+CREATE VIEW dbo.RechStockComGC
+AS
+SELECT * FROM dbo.StockComAll WHERE [type] = 3
+GO
+CREATE VIEW dbo.ZoomLigneStockCom AS SELECT * FROM dbo.StockComAll WHERE [type] <> 3
+GO
+CREATE VIEW dbo.ZoomLigneStockComLiv AS SELECT * FROM dbo.StockComAll WHERE [type] <> 3 AND dateLiv IS NOT NULL
+GO
+CREATE VIEW dbo.ZoomLigneStockComRegl AS SELECT * FROM dbo.StockComAll WHERE [type] <> 3 AND dateRegl IS NOT NULL
+GO
+CREATE VIEW dbo.ZoomLigneStockComGC AS SELECT * FROM dbo.StockComAll WHERE [type] = 3
+GO
+CREATE VIEW dbo.ZoomLigneStockComLivGC AS SELECT * FROM dbo.StockComAll WHERE [type] = 3 AND dateLiv IS NOT NULL
+GO
+CREATE VIEW dbo.ZoomLigneStockComReglGC AS SELECT * FROM dbo.StockComAll WHERE [type] = 3 AND dateRegl IS NOT NULL
+GO
+-- Distribution by store: client orders (RepartStockComGC, idExp = the shipping store) and
+-- supplier orders (RepartStockComMag): the stores' orders to the depot (idExp = the depot) and the
+-- depot's own supplier orders (idExp = the depot that receives them).
+CREATE VIEW dbo.RepartStockComGC
+AS
+SELECT idMag, nomMag, idExp, idMod, idFournMod AS idFourn, idCat, idSCat, idCoul, idArt, dateCom, dateLiv, qteCom, qteRest, PATCom AS PACom, PARest
+FROM dbo.StockComAll WHERE [type] = 3
+GO
+CREATE VIEW dbo.RepartStockComMag
+AS
+SELECT idMag, nomMag, CASE WHEN [type] = 1 THEN idMag ELSE idExp END AS idExp, idMod, idFournMod AS idFourn, idCat, idSCat, idCoul, idArt,
+       dateCom, dateLiv, qteCom, qteRest, PATCom AS PACom, PARest
+FROM dbo.StockComAll WHERE [type] <> 3
+GO
+-- Threshold check (DSRechSeuil2): stock, average cost and thresholds per article and store, and
+-- the quantities still on supplier/internal order.
+CREATE VIEW dbo.RechSeuil2
+AS
+SELECT v.id AS idArt, v.idMag, ISNULL(mg.raison_sociale, '') AS nomMag, v.idMod, v.nomMod, v.idFourn, ISNULL(v.fourn, '') AS fourn,
+       v.idCat, ISNULL(v.cat, '') AS cat, v.idSCat, ISNULL(v.SCat, '') AS SCat, v.idCoul, ISNULL(v.couleur, '') AS couleur,
+       v.idTail, ISNULL(v.taille, '') AS taille, v.idLong, ISNULL(v.longueur, '') AS longueur,
+       v.quantite AS qtt, v.prixAchatMoy AS pam, s.alarm1, s.alarm2, s.alarm3
+FROM dbo.StockArtMag v
+INNER JOIN dbo.StockMag s ON s.idArt = v.id AND s.idMag = v.idMag
+INNER JOIN dbo.FilterMag fm ON fm.id = v.idMag AND fm.uId = dbo.FidelUserId()
+LEFT OUTER JOIN dbo.FournMag mg ON mg.id = v.idMag
+WHERE ISNULL(v.visible, 1) <> 0
+GO
+CREATE VIEW dbo.RechSeuilCom2
+AS
+SELECT s.idArt, s.idMag, s.idMod, s.idFournMod AS idFourn, s.idCat, s.idSCat, s.idCoul, SUM(s.qteRest) AS qteRest
+FROM dbo.StockComAll s
+WHERE s.[type] <> 3 AND s.qteRest > 0
+GROUP BY s.idArt, s.idMag, s.idMod, s.idFournMod, s.idCat, s.idSCat, s.idCoul
+GO
+-- Thresholds of one model per colour/size/length/store (DSZoomSeuil), with the quantity on order.
+CREATE VIEW dbo.ZoomSeuil
+AS
+SELECT s.idArt, s.idMag, ISNULL(mg.raison_sociale, '') AS nomMag, a.idMod, a.idCoul, a.idTail, ISNULL(a.idLong, 0) AS idLong,
+       s.quantite AS qtt, s.alarm1, s.alarm2, s.alarm3,
+       ISNULL((SELECT SUM(l.quantite - l.qttLivree) FROM dbo.LigneCommande l INNER JOIN dbo.Commande c ON c.id = l.idCom
+               WHERE l.idArt = s.idArt AND c.idMag = s.idMag AND c.tempo = 0 AND l.quantite > l.qttLivree), 0) AS qttCom
+FROM dbo.StockMag s
+INNER JOIN dbo.Article a ON a.id = s.idArt
+LEFT OUTER JOIN dbo.FournMag mg ON mg.id = s.idMag
+GO
+CREATE PROCEDURE dbo.UpdateSeuilArt
+    @idArt BigInt, @idMag Int, @alarm1 Decimal(19,2), @alarm2 Decimal(19,2), @alarm3 Decimal(19,2)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.StockMag SET alarm1 = @alarm1, alarm2 = @alarm2, alarm3 = @alarm3 WHERE idArt = @idArt AND idMag = @idMag
+    IF @@ROWCOUNT = 0
+        INSERT INTO dbo.StockMag (idArt, idMag, quantite, alarm1, alarm2, alarm3) VALUES (@idArt, @idMag, 0, @alarm1, @alarm2, @alarm3)
+END
+GO
+-- Edits of an outstanding order from the stock on order (dcStockDataContext functions): the
+-- ordered quantity of an article, the cost or sale price of a model's lines; return the lines changed.
+CREATE PROCEDURE dbo.UpdateQttComArtBC
+    @idBon Int, @idArt BigInt, @qte Decimal(18,3)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.LigneCommande SET quantite = @qte WHERE idCom = @idBon AND idArt = @idArt
+    RETURN @@ROWCOUNT
+END
+GO
+CREATE PROCEDURE dbo.UpdatePAModeleBC
+    @idMod Int, @idBon Int, @PA Decimal(18,3)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.LigneCommande SET prixAchat = @PA WHERE idCom = @idBon AND idArt IN (SELECT id FROM dbo.Article WHERE idMod = @idMod)
+    RETURN @@ROWCOUNT
+END
+GO
+CREATE PROCEDURE dbo.UpdatePVModeleBC
+    @idMod Int, @idBon Int, @PV Decimal(18,3)
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE dbo.LigneCommande SET prixVente = @PV WHERE idCom = @idBon AND idArt IN (SELECT id FROM dbo.Article WHERE idMod = @idMod)
+    RETURN @@ROWCOUNT
 END
 GO

@@ -13,8 +13,12 @@
 //   - COMMIT of a session: only ends its part; the SQLite transaction is committed when the last
 //     session's transaction on the database ends (commit or rollback), so work that another session
 //     committed meanwhile is written with it. Until then every session of the database sees it.
-//   - ROLLBACK of a session: ROLLBACK TO its savepoint. This also undoes what other sessions wrote
-//     after that savepoint (logged when it happens): the model's one departure from SQL Server.
+//   - ROLLBACK of a session: ROLLBACK TO its savepoint when no other session wrote (rows or schema,
+//     #temp tables included) since. Otherwise (that would undo their work too) the session's own row
+//     changes are undone one by one, newest first, from its undo list: while a session has a
+//     transaction open, TEMP triggers on the database's tables (__undo_i/u/d_<table>, set up at
+//     BEGIN TRAN, again after schema changes) hand each row it inserts, updates or deletes to
+//     tsql_undo_log. Its DDL is then not undone.
 //   - SAVE TRAN names are kept per session ("s<spid>_name").
 //   - #temp tables live in the connection's temp schema; between requests a session's ones are
 //     renamed "<name>~s<spid>" and get their names back at its next request.
@@ -126,6 +130,7 @@ public sealed class SharedDb
     public readonly Dictionary<int, long> LastWrite = new();
     public Session BoundTo;
     public bool Catalogued;
+    public long UndoVersion = -1, UndoCount;
     public volatile bool Closed;
     readonly ConcurrentQueue<string> detach = new();
 
@@ -177,7 +182,7 @@ public sealed partial class Session : IDisposable
     public string User = "sa", AppName = "", Database = "master", LoginDatabase = "master";
     SharedDb db;
     bool inside;
-    int changesAtEntry;
+    (long changes, long schema) atEntry;
     public SqliteConnection Conn => db?.Conn;
     public int RowCount, LastError, TranCount, FetchStatus = -1;
     public object Identity;
@@ -212,7 +217,7 @@ public sealed partial class Session : IDisposable
         if (db == null || inside) return;
         if (Take(db)) return;
         // the database was dropped or restored since the last request
-        TranCount = 0; savepoints.Clear(); db = null;
+        TranCount = 0; savepoints.Clear(); undo.Clear(); db = null;
         Use(Databases.Exists(Database) ? Database : "master");
     }
 
@@ -223,7 +228,7 @@ public sealed partial class Session : IDisposable
         var d = db;
         try
         {
-            if (d.TotalChanges != changesAtEntry) d.LastWrite[Spid] = ++d.Writes;
+            if (Footprint(d) != atEntry) d.LastWrite[Spid] = ++d.Writes;
             foreach (var t in QueryList("SELECT name FROM temp.sqlite_master WHERE type = 'table' AND name GLOB '#*' AND instr(name, '~s') = 0"))
                 Raw($"ALTER TABLE temp.{Translator.Q(t)} RENAME TO {Translator.Q(t + "~s" + Spid)}");
         }
@@ -248,11 +253,14 @@ public sealed partial class Session : IDisposable
             string mark = "~s" + Spid;
             foreach (var t in QueryList($"SELECT name FROM temp.sqlite_master WHERE type = 'table' AND name GLOB '*{mark}'"))
                 Raw($"ALTER TABLE temp.{Translator.Q(t)} RENAME TO {Translator.Q(t[..^mark.Length])}");
-            changesAtEntry = d.TotalChanges;
+            atEntry = Footprint(d);
         }
         catch { Exit(); throw; }
         return true;
     }
+
+    /// <summary>Rows changed and schema versions (tables, #temp tables) of the connection, to tell the requests that wrote.</summary>
+    (long, long) Footprint(SharedDb d) => (d.TotalChanges, Conv.ToLong(QueryList("PRAGMA main.schema_version")[0]) * 1_000_000 + Conv.ToLong(QueryList("PRAGMA temp.schema_version")[0]));
 
     public void Dispose()
     {
@@ -845,7 +853,9 @@ public sealed partial class Session : IDisposable
         if (TranCount == 0)
         {
             if (!db.InTransaction) Raw("BEGIN IMMEDIATE");
+            try { UndoTriggers(); } catch (SqliteException e) { Log.Write("undo triggers: " + e.Message); }
             Raw("SAVEPOINT " + Translator.Q("tran" + Spid));
+            undo.Clear();
             db.InTran[this] = db.Writes;
             tranId = Interlocked.Increment(ref globalTran);
             w?.EnvChangeBytes(8, Descriptor(), null);
@@ -864,31 +874,98 @@ public sealed partial class Session : IDisposable
     /// <summary>The session's transaction has ended: the SQLite transaction is committed when no other session has one open.</summary>
     void EndTran()
     {
-        db.InTran.Remove(this); savepoints.Clear();
+        db.InTran.Remove(this); savepoints.Clear(); undo.Clear();
         if (db.InTran.Count == 0 && db.InTransaction) Raw("COMMIT");
     }
 
     void RollbackTran(TdsWriter w, string savepoint)
     {
         if (TranCount == 0) throw new SqlError(3903, "The ROLLBACK TRANSACTION request has no corresponding BEGIN TRANSACTION.");
-        if (!string.IsNullOrEmpty(savepoint) && savepoints.Contains(savepoint)) { Raw("ROLLBACK TO " + SavepointName(savepoint)); return; }
-        if (db.InTran.TryGetValue(this, out long since))
+        if (!string.IsNullOrEmpty(savepoint) && savepoints.TryGetValue(savepoint, out int mark))
         {
-            var others = db.LastWrite.Where(x => x.Key != Spid && x.Value > since).Select(x => x.Key).ToList();
-            if (others.Count > 0) Log.Write($"rollback of session {Spid} also undoes what sessions {string.Join(", ", others)} wrote in {Database} since its BEGIN TRAN");
+            Raw("ROLLBACK TO " + SavepointName(savepoint));
+            if (undo.Count > mark) undo.RemoveRange(mark, undo.Count - mark);
+            return;
         }
-        try { if (db.InTransaction) Raw("ROLLBACK TO " + Translator.Q("tran" + Spid)); }
+        bool othersWrote = db.InTran.TryGetValue(this, out long since) && db.LastWrite.Any(x => x.Key != Spid && x.Value > since);
+        try
+        {
+            if (othersWrote) UndoRows();
+            else if (db.InTransaction) Raw("ROLLBACK TO " + Translator.Q("tran" + Spid));
+        }
         catch (SqliteException e) { Log.Write("rollback: " + e.Message); }
         TranCount = 0; EndTran();
         w?.EnvChangeBytes(10, null, Descriptor());
     }
-    readonly HashSet<string> savepoints = new(StringComparer.OrdinalIgnoreCase);
+    readonly Dictionary<string, int> savepoints = new(StringComparer.OrdinalIgnoreCase);   // name → undo list length
+
+    // the session's row changes in its transaction: table, I/U/D, rowid, new rowid, old values (file header)
+    readonly List<(string table, string op, long rowid, long newRowid, object[] old)> undo = new();
+    bool undoing;
+    public bool UndoOn => TranCount > 0 && !undoing;
+    public void UndoLog(object[] a) => undo.Add(((string)a[0], (string)a[1], Conv.ToLong(a[2]), a[3] == null ? 0 : Conv.ToLong(a[3]), a.Skip(4).ToArray()));
+
+    /// <summary>The TEMP triggers feeding the undo list, for the database's tables as they are now.</summary>
+    void UndoTriggers()
+    {
+        long version = Conv.ToLong(QueryList("PRAGMA main.schema_version")[0]);
+        // (a ROLLBACK TO an older savepoint takes back triggers made after it: they are counted too)
+        if (db.UndoVersion == version && Conv.ToLong(QueryList("SELECT COUNT(*) FROM temp.sqlite_master WHERE type = 'trigger' AND name GLOB '__undo_*'")[0]) == db.UndoCount) return;
+        DropUndoTriggers();
+        foreach (var t in QueryList("SELECT name FROM main.sqlite_master WHERE type = 'table' AND substr(name, 1, 7) <> 'sqlite_' AND substr(name, 1, 2) <> '__'"))
+        {
+            string old = string.Concat(QueryList($"SELECT name FROM pragma_table_info({Translator.Lit(t)}, 'main')").Select(c => ", OLD." + Translator.Q(c)));
+            string on = $"ON main.{Translator.Q(t)} WHEN tsql_undo_on() BEGIN SELECT tsql_undo_log({Translator.Lit(t)}, ";
+            Raw($"CREATE TEMP TRIGGER {Translator.Q("__undo_i_" + t)} AFTER INSERT {on}'I', NEW.rowid, NULL); END");
+            Raw($"CREATE TEMP TRIGGER {Translator.Q("__undo_u_" + t)} BEFORE UPDATE {on}'U', OLD.rowid, NEW.rowid{old}); END");
+            Raw($"CREATE TEMP TRIGGER {Translator.Q("__undo_d_" + t)} BEFORE DELETE {on}'D', OLD.rowid, NULL{old}); END");
+            db.UndoCount += 3;
+        }
+        db.UndoVersion = version;
+    }
+
+    void DropUndoTriggers()
+    {
+        foreach (var t in QueryList("SELECT name FROM temp.sqlite_master WHERE type = 'trigger' AND name GLOB '__undo_*'")) Raw("DROP TRIGGER IF EXISTS temp." + Translator.Q(t));
+        db.UndoVersion = -1; db.UndoCount = 0;
+    }
+
+    /// <summary>Undoes the session's row changes, newest first, leaving what the other sessions wrote.</summary>
+    void UndoRows()
+    {
+        Log.Write($"rollback of session {Spid} in {Database}: other sessions wrote since its BEGIN TRAN, its {undo.Count} row changes are undone one by one");
+        var columns = new Dictionary<string, List<string>>(StringComparer.OrdinalIgnoreCase);
+        undoing = true;
+        try
+        {
+            for (int i = undo.Count - 1; i >= 0; i--)
+            {
+                var (t, op, rowid, newRowid, old) = undo[i];
+                if (!columns.TryGetValue(t, out var all)) columns[t] = all = QueryList($"SELECT name FROM pragma_table_info({Translator.Lit(t)}, 'main')").Select(Translator.Q).ToList();
+                var cols = all.Take(old.Length).ToList();
+                using var cmd = Conn.CreateCommand();
+                cmd.Parameters.AddWithValue("@r", rowid); cmd.Parameters.AddWithValue("@n", newRowid);
+                for (int c = 0; c < cols.Count; c++) cmd.Parameters.AddWithValue("@c" + c, old[c] ?? DBNull.Value);
+                cmd.CommandText = op switch
+                {
+                    "I" => $"DELETE FROM main.{Translator.Q(t)} WHERE rowid = @r",
+                    "D" => $"INSERT INTO main.{Translator.Q(t)} (rowid{string.Concat(cols.Select(c => ", " + c))}) VALUES (@r{string.Concat(cols.Select((c, k) => ", @c" + k))})",
+                    _ => $"UPDATE main.{Translator.Q(t)} SET rowid = @r{string.Concat(cols.Select((c, k) => $", {c} = @c{k}"))} WHERE rowid = @n"
+                };
+                Log.Debug("sqlite: " + cmd.CommandText);
+                try { cmd.ExecuteNonQuery(); }
+                catch (SqliteException e) { Log.Write($"undo of a row of {t}: {e.Message}"); }
+            }
+        }
+        finally { undoing = false; undo.Clear(); }
+    }
+
     string SavepointName(string name) => Translator.Q("s" + Spid + "_" + name);
 
     void SaveTran(string name)
     {
         if (TranCount == 0) return;
-        Raw("SAVEPOINT " + SavepointName(name)); savepoints.Add(name);
+        Raw("SAVEPOINT " + SavepointName(name)); savepoints[name] = undo.Count;
     }
 
     public void TmBegin(TdsWriter w) { if (Conn == null) Use("master"); BeginTran(w); }

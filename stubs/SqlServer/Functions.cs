@@ -159,6 +159,8 @@ public static class Functions
         c.CreateFunction<object, object, object>("like", (p, v) => R(Like(N(p), N(v), '\0')), true);
         c.CreateFunction<object, object, object, object>("like", (p, v, e) => R(Like(N(p), N(v), (Conv.ToStr(N(e)) ?? "\0").FirstOrDefault())), true);
         void F(string name, Func<object[], object> f) => c.CreateFunction<object>(name, args => R(f(args.Select(N).ToArray())), false);
+        F("tsql_undo_on", _ => s.UndoOn ? 1L : 0L);
+        F("tsql_undo_log", a => { s.UndoLog(a); return null; });
         F("getdate", _ => Conv.DateText(DateTime.Now));
         F("getutcdate", _ => Conv.DateText(DateTime.UtcNow));
         F("tsql_dt", a => a[0] == null ? null : Conv.DateText(Conv.ToDateTime(a[0])));

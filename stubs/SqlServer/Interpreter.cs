@@ -16,12 +16,14 @@ public sealed partial class Session
         foreach (var st in list)
         {
             Flow flow;
+            int undoMark = undo.Count;
             try
             {
                 flow = Exec(st, f, w);
             }
             catch (Exception ex) when (ex is SqlError || ex is SqliteException || ex is InvalidCastException || ex is FormatException || ex is OverflowException || ex is NotSupportedException || ex is InvalidOperationException)
             {
+                if (undo.Count > undoMark) undo.RemoveRange(undoMark, undo.Count - undoMark);   // SQLite undid the failed statement's rows
                 var e = ex switch
                 {
                     SqlError se => se,
@@ -206,7 +208,7 @@ public sealed partial class Session
                     foreach (var el in ad.AlterTableDropTableElements)
                         if (el.TableElementType == TableElementType.Column)
                         {
-                            try { Raw("ALTER TABLE " + tr.TableName(ad.SchemaObjectName) + " DROP COLUMN " + Translator.Q(el.Name.Value)); }
+                            try { DropUndoTriggers(); Raw("ALTER TABLE " + tr.TableName(ad.SchemaObjectName) + " DROP COLUMN " + Translator.Q(el.Name.Value)); }
                             catch (SqliteException e) when (!e.Message.Contains("no such column")) { Log.Write("drop column ignored: " + e.Message); }
                         }
                     colCache.Clear(); Ok(); return Flow.Normal;
@@ -623,17 +625,25 @@ public sealed partial class Session
             foreach (var o in objects.Where(o => o.type == "table")) Run(w, o.sql);
             foreach (var t in objects.Where(o => o.type == "table").Select(o => o.name).Append("sqlite_sequence"))
             {
-                using var cmd = d.Conn.CreateCommand(); cmd.CommandText = "SELECT * FROM main." + Translator.Q(t);
-                SqliteDataReader r;
-                try { r = cmd.ExecuteReader(); } catch (SqliteException) { continue; }
-                using (r)
+                var cols = new List<string>();   // without the computed columns
+                using (var cmd = d.Conn.CreateCommand())
+                {
+                    cmd.CommandText = "SELECT name FROM pragma_table_info(@t, 'main')"; cmd.Parameters.AddWithValue("@t", t);
+                    using var r = cmd.ExecuteReader(); while (r.Read()) cols.Add(Translator.Q(r.GetString(0)));
+                }
+                if (cols.Count == 0) continue;
+                using (var cmd = d.Conn.CreateCommand())
+                {
+                    cmd.CommandText = $"SELECT {string.Join(", ", cols)} FROM main.{Translator.Q(t)}";
+                    using var r = cmd.ExecuteReader();
                     while (r.Read())
                     {
                         using var ins = dest.CreateCommand();
-                        ins.CommandText = $"INSERT INTO {Translator.Q(t)} VALUES ({string.Join(", ", Enumerable.Range(0, r.FieldCount).Select(i => "@c" + i))})";
+                        ins.CommandText = $"INSERT INTO {Translator.Q(t)} ({string.Join(", ", cols)}) VALUES ({string.Join(", ", Enumerable.Range(0, r.FieldCount).Select(i => "@c" + i))})";
                         for (int i = 0; i < r.FieldCount; i++) ins.Parameters.AddWithValue("@c" + i, r.GetValue(i));
                         ins.ExecuteNonQuery();
                     }
+                }
             }
             foreach (var o in objects.Where(o => o.type != "table")) Run(w, o.sql);
             tx.Commit();

@@ -363,6 +363,8 @@ namespace C1.Win.C1Ribbon
         internal override void SyncView(ToolStripItem v)
         {
             base.SyncView(v);
+            // A tab caption on two lines ("Fiches" + CRLF + "(F2)") is shown on one: the tab strip is one line high.
+            v.Text = (Text ?? "").Replace("\r\n", " ").Replace("\n", " ");
             v.Image = null;
             v.Enabled = true;
             if (v is ToolStripButton b) b.Checked = Selected;

@@ -4,11 +4,13 @@
 //
 // Connect checks the licence first, as ExFTPClient.Connect does: the owner and key are checked by
 // LicenseProperties.CheckLicense, which throws when they are not valid. Nothing passes that check
-// in this build (see LicenseProperties), so a connection is never opened; the protocol clients that
-// would lie behind it (FTPClient and its subclasses, the SSH core) are not part of this build, and
-// the members that need an open connection refuse with an FTPException.
+// in this build (see LicenseProperties), so a connection is never opened. Behind the check, plain
+// FTP goes through FTPClient; the other protocols' clients (FTPS, the SSH core) are not part of
+// this build and refuse with an FTPException.
 using System;
 using System.ComponentModel;
+using System.IO;
+using App.Wildcards;
 using EnterpriseDT.Util.Debug;
 using EnterpriseDT.Util.License;
 
@@ -32,6 +34,7 @@ namespace EnterpriseDT.Net.Ftp
         private FTPTransferType transferType = FTPTransferType.BINARY;
         private readonly PortRange activePortRange = new PortRange();
         private bool connected;
+        private FTPClient client;
 
         /// <summary>A command was sent to the server.</summary>
         public event FTPMessageHandler CommandSent;
@@ -92,13 +95,13 @@ namespace EnterpriseDT.Net.Ftp
         public virtual FTPConnectMode ConnectMode
         {
             get { return connectMode; }
-            set { connectMode = value; }
+            set { connectMode = value; if (client != null) client.ConnectMode = value; }
         }
 
         public virtual FTPTransferType TransferType
         {
             get { return transferType; }
-            set { transferType = value; }
+            set { if (client != null) client.TransferType = value; transferType = value; }
         }
 
         public PortRange ActivePortRange
@@ -148,7 +151,30 @@ namespace EnterpriseDT.Net.Ftp
             {
                 log.Debug("Connecting to " + serverAddress + ":" + port + " (" + protocol + ")");
             }
-            throw new FTPException("No " + protocol + " client is available to connect to " + serverAddress + ":" + port);
+            if (protocol != FileTransferProtocol.FTP)
+            {
+                throw new FTPException("No " + protocol + " client is available to connect to " + serverAddress + ":" + port);
+            }
+            FTPClient ftp = new FTPClient();
+            ftp.RemoteHost = serverAddress;
+            ftp.ControlPort = port;
+            ftp.Timeout = timeout;
+            ftp.ConnectMode = connectMode;
+            ftp.CommandSent += delegate(object s, FTPMessageEventArgs e) { OnCommandSent(e.Message); };
+            ftp.ReplyReceived += delegate(object s, FTPMessageEventArgs e) { OnReplyReceived(e.Message); };
+            ftp.Connect();
+            try
+            {
+                ftp.Login(userName, password);
+                ftp.TransferType = transferType;
+            }
+            catch
+            {
+                ftp.QuitImmediately();
+                throw;
+            }
+            client = ftp;
+            connected = true;
         }
 
         /// <summary>
@@ -169,7 +195,14 @@ namespace EnterpriseDT.Net.Ftp
         /// <summary>Closes the connection; abruptly when true, without the QUIT exchange.</summary>
         public virtual void Close(bool abruptClose)
         {
+            FTPClient ftp = client;
+            client = null;
             connected = false;
+            if (ftp != null)
+            {
+                if (abruptClose) ftp.QuitImmediately();
+                else ftp.Quit();
+            }
         }
 
         protected void OnCommandSent(string message)
@@ -213,19 +246,45 @@ namespace EnterpriseDT.Net.Ftp
 
         // The members below work on an open connection only.
 
-        public virtual string ServerDirectory
+        /// <summary>The FTP client of the open connection; NoClient() otherwise.</summary>
+        private FTPClient Client
         {
-            get { throw NoClient(); }
-            set { throw NoClient(); }
+            get
+            {
+                if (client == null) throw NoClient();
+                return client;
+            }
         }
 
-        public virtual bool ChangeWorkingDirectoryUp() { throw NoClient(); }
+        public virtual string ServerDirectory
+        {
+            get { return Client.Pwd(); }
+            set { Client.ChDir(value); }
+        }
 
-        public virtual string[] GetFiles(string directory, bool full) { throw NoClient(); }
+        public virtual bool ChangeWorkingDirectoryUp()
+        {
+            Client.CdUp();
+            return true;
+        }
 
-        public virtual void DownloadFile(string localPath, string remoteFile) { throw NoClient(); }
+        public virtual string[] GetFiles(string directory, bool full) { return Client.Dir(directory, full); }
 
-        public virtual void DownloadMultiple(string localDirectory, string wildcard) { throw NoClient(); }
+        public virtual void DownloadFile(string localPath, string remoteFile)
+        {
+            // a local directory receives the file under its remote name
+            if (Directory.Exists(localPath)) localPath = Path.Combine(localPath, Path.GetFileName(remoteFile));
+            Client.Get(localPath, remoteFile);
+        }
+
+        /// <summary>Downloads the files of the current remote directory that match the wildcard.</summary>
+        public virtual void DownloadMultiple(string localDirectory, string wildcard)
+        {
+            foreach (FTPFile file in Client.DirDetails(null))
+            {
+                if (!file.Dir && Matches(file.Name, wildcard)) Client.Get(Path.Combine(localDirectory, file.Name), file.Name);
+            }
+        }
 
         public virtual void UploadFile(string localPath, string remoteFile)
         {
@@ -237,22 +296,59 @@ namespace EnterpriseDT.Net.Ftp
             UploadFile(localPath, remoteFile, append ? WriteMode.Append : WriteMode.Overwrite);
         }
 
-        public virtual void UploadFile(string localPath, string remoteFile, WriteMode writeMode) { throw NoClient(); }
+        public virtual void UploadFile(string localPath, string remoteFile, WriteMode writeMode)
+        {
+            if (writeMode == WriteMode.Resume) throw new FTPException("Resume is not supported by this connection");
+            Client.Put(localPath, remoteFile, writeMode == WriteMode.Append);
+        }
 
-        public virtual void UploadMultiple(string localDirectory, string wildcard) { throw NoClient(); }
+        /// <summary>Uploads the local files that match the wildcard to the current remote directory.</summary>
+        public virtual void UploadMultiple(string localDirectory, string wildcard)
+        {
+            FTPClient ftp = Client;
+            foreach (string path in Directory.GetFiles(localDirectory, wildcard))
+            {
+                ftp.Put(path, Path.GetFileName(path), false);
+            }
+        }
 
-        public virtual bool DeleteFile(string remoteFile) { throw NoClient(); }
+        public virtual bool DeleteFile(string remoteFile)
+        {
+            Client.Delete(remoteFile);
+            return true;
+        }
 
-        public virtual void DeleteMultipleFiles(string wildcard) { throw NoClient(); }
+        public virtual void DeleteMultipleFiles(string wildcard)
+        {
+            foreach (FTPFile file in Client.DirDetails(null))
+            {
+                if (!file.Dir && Matches(file.Name, wildcard)) Client.Delete(file.Name);
+            }
+        }
 
-        public virtual bool RenameFile(string from, string to) { throw NoClient(); }
+        public virtual bool RenameFile(string from, string to)
+        {
+            Client.Rename(from, to);
+            return true;
+        }
 
-        public virtual void CreateDirectory(string directory) { throw NoClient(); }
+        public virtual void CreateDirectory(string directory) { Client.MkDir(directory); }
 
-        public virtual void DeleteDirectory(string directory) { throw NoClient(); }
+        public virtual void DeleteDirectory(string directory) { Client.RmDir(directory); }
 
-        public virtual FTPReply InvokeFTPCommand(string command, params string[] validCodes) { throw NoClient(); }
+        public virtual FTPReply InvokeFTPCommand(string command, params string[] validCodes) { return Client.Quote(command, validCodes); }
 
-        public virtual FTPReply InvokeSiteCommand(string command, params string[] arguments) { throw NoClient(); }
+        public virtual FTPReply InvokeSiteCommand(string command, params string[] arguments)
+        {
+            string line = "SITE " + command;
+            if (arguments != null && arguments.Length > 0) line += " " + string.Join(" ", arguments);
+            return Client.Quote(line, null);
+        }
+
+        /// <summary>Wildcard match of a file name (App.Wildcards glob: the pattern comes first).</summary>
+        private static bool Matches(string name, string wildcard)
+        {
+            return new WildcardMatcher().IsMatch(wildcard, name);
+        }
     }
 }

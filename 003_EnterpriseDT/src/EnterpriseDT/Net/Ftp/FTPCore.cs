@@ -70,6 +70,18 @@ namespace EnterpriseDT.Net.Ftp
 
     public delegate void FTPMessageHandler(object sender, FTPMessageEventArgs e);
 
+    /// <summary>The base of the connection events; the number of the connection that raised it.</summary>
+    public class FTPEventArgs : EventArgs
+    {
+        private int connectionInstanceNumber;
+
+        public int ConnectionInstanceNumber
+        {
+            get { return connectionInstanceNumber; }
+            set { connectionInstanceNumber = value; }
+        }
+    }
+
     /// <summary>The protocol a connection uses.</summary>
     public enum FileTransferProtocol
     {

@@ -1,0 +1,132 @@
+Imports C1.Win.C1FlexGrid
+Imports Syvoza.Detail.dtStock
+
+''' <summary>
+''' The stock jobs of 018 dtStock, each opened as the back office's ribbon command opens it
+''' (Detail.MDI.vb: cmd_StockHistArt, frmDetail.5.vb cmd_StockSeuilImport, cmd_StockSeuilVerif)
+''' and driven as a user would.
+''' </summary>
+Public Class DtStockTests
+
+    Public Sub New()
+        TestDb.StartBackOffice()
+    End Sub
+
+    ''' <summary>A model of the supplier with one article per stock of shop A; returns the article ids.</summary>
+    Private Shared Function AddModel(name As String, fourn As Integer, ParamArray stocksA() As Decimal) As List(Of Long)
+        Dim idSCat As Integer = CInt(TestDb.Sql("INSERT INTO SousCategorie (nom, idCat) VALUES ('SCAT " & name & "', 0); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim idMod As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Model (nom, idSCat, idFourn, visible) VALUES ('{0}', {1}, {2}, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", name, idSCat, fourn)))
+        Dim ids As New List(Of Long)
+        For Each s In stocksA
+            Dim idArt As Long = CLng(TestDb.Sql(String.Format("INSERT INTO Article (idMod, idCoul, idTail, visible) VALUES ({0}, 0, {1}, 1); SELECT CAST(SCOPE_IDENTITY() AS bigint)", idMod, ids.Count + 1)))
+            TestDb.Sql(String.Format("INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente) VALUES ({0}, {1}, {2}, 10, 25)", idArt, TestDb.ShopA, CInt(s)))
+            TestDb.Sql(String.Format("INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente) VALUES ({0}, {1}, 0, 10, 25)", idArt, TestDb.ShopB))
+            ids.Add(idArt)
+        Next
+        Return ids
+    End Function
+
+    ''' <summary>The rows (operation, quantity) of the article history of a code, all periods.</summary>
+    Private Shared Function History(code As String) As List(Of Tuple(Of String, Decimal))
+        Dim rows As New List(Of Tuple(Of String, Decimal))
+        Using ui As New UiScript
+            ui.OnForm(Of frmHistArt)(
+                Sub(f)
+                    UiScript.Ctl(Of CheckBox)(f, "chkToutesPeriodes").Checked = True
+                    UiScript.Type(f, "tbCodeBarre", code)
+                    UiScript.Click(f, "btSearch")
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgResult")
+                    For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+                        If fg(r, 2) IsNot Nothing AndAlso Not fg.Rows(r).IsNode Then rows.Add(Tuple.Create(CStr(fg(r, 2)), CDec(fg(r, 3))))
+                    Next
+                    f.Close()
+                End Sub)
+            Using frm As New frmHistArt
+                frm.ShowDialog()
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+        Return rows
+    End Function
+
+    <Fact>
+    Public Sub ArticleHistoryListsTheDeliveryAndTheSaleOfTheArticle()
+        Dim fourn As Integer = TestDb.AddFournMag("FOURN HIST", 1)
+        Dim art As Long = AddModel("CHEMISE", fourn, 3D)(0)
+        Dim idBL As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO LivraisonRetour (type, idMag, idFourn, numero, dateLivr, tempo) VALUES (1, {0}, {1}, 'BL1', '2026-01-10', 0); SELECT CAST(SCOPE_IDENTITY() AS int)", TestDb.ShopA, fourn)))
+        TestDb.Sql(String.Format("INSERT INTO LigneLivr (idLivr, idArt, quantite, prixAchat, prixVente) VALUES ({0}, {1}, 5, 10, 25)", idBL, art))
+        TestDb.Sql(String.Format("INSERT INTO StatVente (idMag, idMod, idArt, date, quantite, prixVente) VALUES ({0}, 0, {1}, '2026-01-12', 2, 25)", TestDb.ShopA, art))
+
+        Dim rows = History(CStr(art))
+
+        Assert.Equal(2, rows.Count)
+        Assert.Contains(rows, Function(r) r.Item1.StartsWith("Entrée stock") AndAlso r.Item1.Contains("FOURN HIST") AndAlso r.Item2 = 5D)
+        Assert.Contains(rows, Function(r) r.Item1 = "Vente" AndAlso r.Item2 = -2D)
+    End Sub
+
+    <Fact>
+    Public Sub AnUnknownCodeGivesNoHistory()
+        Assert.Empty(History("987654"))
+    End Sub
+
+    <Fact>
+    Public Sub ThresholdsImportedFromAFileFlagTheArticlesUnderThemAndTheCheckCreatesASupplierOrder()
+        Dim fourn As Integer = TestDb.AddFournMag("FOURN SEUIL", 1)
+        Dim ids = AddModel("PANTALON", fourn, 1D, 10D)
+        Dim file As String = Path.GetTempFileName()
+        IO.File.WriteAllLines(file, {ids(0) & ";4", ids(1) & ";4"})
+        Syvoza.slCommun.defs.gMagSelector.MonoSelection = TestDb.ShopA
+
+        ' Import (cmd_StockSeuilImport): threshold 1 of the selected shop.
+        Using ui As New UiScript
+            ui.OnForm(Of frmImportSeuil)(
+                Sub(f)
+                    UiScript.Ctl(Of RadioButton)(f, "rbSeuil1").Checked = True
+                    UiScript.Ctl(Of Syvoza.slTools.ucFileSelector)(f, "UcFileSelector1").FileName = file
+                    UiScript.Click(f, "btOK")
+                End Sub).OnMessage(DialogResult.OK)
+            Using frm As New frmImportSeuil
+                frm.ShowDialog()
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+        IO.File.Delete(file)
+        Assert.Equal(4D, CDec(TestDb.Sql("SELECT alarm1 FROM StockMag WHERE idMag = " & TestDb.ShopA & " AND idArt = " & ids(0))))
+        Assert.Equal(0D, CDec(TestDb.Sql("SELECT alarm1 FROM StockMag WHERE idMag = " & TestDb.ShopB & " AND idArt = " & ids(0))))
+
+        ' Check (cmd_StockSeuilVerif) on threshold 1, then a supplier order from it.
+        Dim flagged As New List(Of Long)
+        Using ui As New UiScript
+            ui.OnForm(Of frmSeuilSelectLevel)(
+                Sub(f)
+                    UiScript.Ctl(Of RadioButton)(f, "rbNiveau1").Checked = True
+                    UiScript.Click(f, "btOK")
+                End Sub).OnForm(Of frmSeuilRech)(
+                Sub(f)
+                    ' The supplier of the product filter: the order goes to it.
+                    UiScript.Ctl(Of Syvoza.slStVt.ucBaseProdFilter)(f, "UcProdFilter1").idFourn = fourn
+                    UiScript.Click(f, "btSearch")
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgResult")
+                    For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+                        If fg(r, 1) IsNot Nothing AndAlso IsNumeric(fg(r, 1)) Then flagged.Add(CLng(fg(r, 1)))
+                    Next
+                    UiScript.Click(f, "btCommandeFournisseur")
+                    f.Close()
+                End Sub).OnForm(Of Syvoza.slBons.frmSaisieCB)(
+                Sub(f)
+                    UiScript.Ctl(Of ComboBox)(f, "cbFourn").SelectedValue = fourn
+                    UiScript.Click(f, "btOK")
+                End Sub)
+            Using frm As New frmSeuilRech
+                frm.ShowDialog()
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+
+        Assert.Equal({ids(0)}, flagged.ToArray())
+        Dim idCom As Object = TestDb.Sql("SELECT MAX(c.id) FROM Commande c INNER JOIN LigneCommande l ON l.idCom = c.id WHERE c.idMag = " & TestDb.ShopA & " AND l.idArt = " & ids(0))
+        Assert.NotNull(idCom)
+        Assert.IsNotType(Of DBNull)(idCom)
+        Assert.Equal(fourn, CInt(TestDb.Sql("SELECT idFourn FROM Commande WHERE id = " & CStr(idCom))))
+    End Sub
+End Class

@@ -30,7 +30,7 @@ Public Class frmSeuilRech
 	End Enum
 
 	Dim myColList As New List(Of slCommun.cGridColDesc) From { _
-	 New slCommun.cGridColDesc("Sel", slCommun.cGridColDesc.gridColType.bool, 4), _
+	 New slCommun.cGridColDesc("Sel", slCommun.cGridColDesc.gridColType.SelectColumn, 4), _
 	 New slCommun.cGridColDesc("Code", slCommun.cGridColDesc.gridColType.code), _
 	 New slCommun.cGridColDesc("Fournisseur"), _
 	 New slCommun.cGridColDesc("Catégorie"), _

@@ -11,20 +11,21 @@ Imports Syvoza.slTools
 Public Class frmSeuilSaisie
     Inherits Syvoza.slBase.frmBaseDlg
 
-    Friend WithEvents lblCode As New Label With {.Text = "Code article :", .Location = New Point(12, 15), .Size = New Size(90, 20)}
-    Friend WithEvents tbCode As New TextBox With {.Location = New Point(105, 12), .Size = New Size(170, 20), .TabIndex = 0}
-    Friend WithEvents btSaisie As New Button With {.Text = "Saisir les seuils", .Location = New Point(285, 10), .Size = New Size(140, 24), .TabIndex = 1}
-    Friend WithEvents btModif As New Button With {.Text = "Modifier en série", .Location = New Point(12, 45), .Size = New Size(135, 24), .TabIndex = 2}
-    Friend WithEvents btClean As New Button With {.Text = "Effacer un niveau", .Location = New Point(150, 45), .Size = New Size(135, 24), .TabIndex = 3}
-    Friend WithEvents btImport As New Button With {.Text = "Importer", .Location = New Point(290, 45), .Size = New Size(135, 24), .TabIndex = 4}
-    Friend WithEvents lblInfo As New Label With {.Location = New Point(12, 80), .Size = New Size(413, 20)}
-    Friend WithEvents btClose As New Button With {.Text = "Fermer", .Location = New Point(335, 108), .Size = New Size(90, 24), .TabIndex = 5, .DialogResult = DialogResult.Cancel}
+    Friend WithEvents lblCode As New Label With {.Name = "lblCode", .Text = "Code article :", .Location = New Point(12, 15), .Size = New Size(90, 20)}
+    Friend WithEvents tbCode As New TextBox With {.Name = "tbCode", .Location = New Point(105, 12), .Size = New Size(170, 20), .TabIndex = 0}
+    Friend WithEvents btSaisie As New Button With {.Name = "btSaisie", .Text = "Saisir les seuils", .Location = New Point(285, 10), .Size = New Size(140, 24), .TabIndex = 1}
+    Friend WithEvents btModif As New Button With {.Name = "btModif", .Text = "Modifier en série", .Location = New Point(12, 45), .Size = New Size(135, 24), .TabIndex = 2}
+    Friend WithEvents btClean As New Button With {.Name = "btClean", .Text = "Effacer un niveau", .Location = New Point(150, 45), .Size = New Size(135, 24), .TabIndex = 3}
+    Friend WithEvents btImport As New Button With {.Name = "btImport", .Text = "Importer", .Location = New Point(290, 45), .Size = New Size(135, 24), .TabIndex = 4}
+    Friend WithEvents lblInfo As New Label With {.Name = "lblInfo", .Location = New Point(12, 80), .Size = New Size(413, 20)}
+    Friend WithEvents btClose As New Button With {.Name = "btClose", .Text = "Fermer", .Location = New Point(335, 108), .Size = New Size(90, 24), .TabIndex = 5, .DialogResult = DialogResult.Cancel}
 
     Private idMod As Integer = -1
     Private idArt As Long
 
     Public Sub New()
         MyBase.New()
+        Me.Name = "frmSeuilSaisie"
         Me.Text = "Saisie des seuils de stock"
         Me.ClientSize = New Size(440, 145)
         Me.Controls.AddRange(New Control() {lblCode, tbCode, btSaisie, btModif, btClean, btImport, lblInfo, btClose})

@@ -49,6 +49,16 @@ Public Class DtStockTests
         Return rows
     End Function
 
+    ''' <summary>The product filter the screen put in place of its designer's one.</summary>
+    Private Shared Function ProdFilter(c As Control) As Syvoza.slStVt.ucBaseProdFilter
+        For Each child As Control In c.Controls
+            If TypeOf child Is Syvoza.slStVt.ucBaseProdFilter Then Return CType(child, Syvoza.slStVt.ucBaseProdFilter)
+            Dim found = ProdFilter(child)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
     <Fact>
     Public Sub ArticleHistoryListsTheDeliveryAndTheSaleOfTheArticle()
         Dim fourn As Integer = TestDb.AddFournMag("FOURN HIST", 1)
@@ -104,7 +114,7 @@ Public Class DtStockTests
                 End Sub).OnForm(Of frmSeuilRech)(
                 Sub(f)
                     ' The supplier of the product filter: the order goes to it.
-                    UiScript.Ctl(Of Syvoza.slStVt.ucBaseProdFilter)(f, "UcProdFilter1").idFourn = fourn
+                    ProdFilter(f).idFourn = fourn
                     UiScript.Click(f, "btSearch")
                     Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgResult")
                     For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
@@ -128,5 +138,99 @@ Public Class DtStockTests
         Assert.NotNull(idCom)
         Assert.IsNotType(Of DBNull)(idCom)
         Assert.Equal(fourn, CInt(TestDb.Sql("SELECT idFourn FROM Commande WHERE id = " & CStr(idCom))))
+        ' Threshold 4 less stock 1.
+        Assert.Equal(3D, CDec(TestDb.Sql("SELECT quantite FROM LigneCommande WHERE idCom = " & CStr(idCom) & " AND idArt = " & ids(0))))
+    End Sub
+
+    ''' <summary>A model with two articles, each delivered once; the model history of one code lists both.</summary>
+    <Fact>
+    Public Sub ModelHistoryListsTheDeliveriesOfAllTheArticlesOfTheModel()
+        Dim fourn As Integer = TestDb.AddFournMag("FOURN MOD", 1)
+        Dim ids = AddModel("BLOUSON", fourn, 0D, 0D)
+        Dim idBL As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO LivraisonRetour (type, idMag, idFourn, numero, dateLivr, tempo) VALUES (1, {0}, {1}, 'BL2', '2026-02-10', 0); SELECT CAST(SCOPE_IDENTITY() AS int)", TestDb.ShopA, fourn)))
+        TestDb.Sql(String.Format("INSERT INTO LigneLivr (idLivr, idArt, quantite, prixAchat, prixVente) VALUES ({0}, {1}, 2, 10, 25)", idBL, ids(0)))
+        TestDb.Sql(String.Format("INSERT INTO LigneLivr (idLivr, idArt, quantite, prixAchat, prixVente) VALUES ({0}, {1}, 7, 10, 25)", idBL, ids(1)))
+
+        Dim quantities As New List(Of Decimal)
+        Using ui As New UiScript
+            ui.OnForm(Of frmHistMod)(
+                Sub(f)
+                    UiScript.Ctl(Of CheckBox)(f, "chkToutesPeriodes").Checked = True
+                    UiScript.Type(f, "tbCodeBarre", CStr(ids(0)))
+                    UiScript.Click(f, "btSearch")
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgResult")
+                    For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+                        If fg(r, 2) IsNot Nothing AndAlso Not fg.Rows(r).IsNode Then quantities.Add(CDec(fg(r, 3)))
+                    Next
+                    f.Close()
+                End Sub)
+            Using frm As New frmHistMod
+                frm.ShowDialog()
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+
+        quantities.Sort()
+        Assert.Equal({2D, 7D}, quantities.ToArray())
+    End Sub
+
+    ''' <summary>Threshold entry: one value on threshold 2 of every article of the model, in every shop.</summary>
+    <Fact>
+    Public Sub ThresholdEntrySetsTheCheckedThresholdOfTheWholeModel()
+        Dim fourn As Integer = TestDb.AddFournMag("FOURN SAISIE", 1)
+        Dim ids = AddModel("ROBE", fourn, 1D, 2D)
+        Using ui As New UiScript
+            ui.OnForm(Of frmSeuilSaisie)(
+                Sub(f)
+                    UiScript.Type(f, "tbCode", CStr(ids(1)))
+                    UiScript.Click(f, "btModif")
+                    f.Close()
+                End Sub).OnForm(Of frmModifSeuils)(
+                Sub(f)
+                    UiScript.Ctl(Of CheckBox)(f, "chkSeuil2").Checked = True
+                    Dim tb As Object = UiScript.Ctl(Of Control)(f, "tbSeuil")
+                    tb.Value = 7D
+                    UiScript.Click(f, "btOK")
+                End Sub)
+            Using frm As New frmSeuilSaisie
+                frm.ShowDialog()
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+        Assert.Equal(4, CInt(TestDb.Sql("SELECT COUNT(*) FROM StockMag WHERE alarm2 = 7 AND alarm1 = 0 AND idArt IN (" & ids(0) & ", " & ids(1) & ")")))
+    End Sub
+
+    ''' <summary>Stock on supplier order by shop: ordered 10, 4 delivered, for the depot.</summary>
+    <Fact>
+    Public Sub StockOnSupplierOrderByShopShowsOrderedAndOutstandingQuantities()
+        Dim fourn As Integer = TestDb.AddFournMag("FOURN COM", 1)
+        Dim art As Long = AddModel("GILET", fourn, 0D)(0)
+        Dim idCom As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Commande (idMag, idFourn, numero, dateCom, tempo) VALUES ({0}, {1}, 'BC9', '2026-03-01', 0); SELECT CAST(SCOPE_IDENTITY() AS int)", TestDb.ShopA, fourn)))
+        TestDb.Sql(String.Format("INSERT INTO LigneCommande (idCom, idArt, quantite, qttLivree, prixAchat, prixVente) VALUES ({0}, {1}, 10, 4, 10, 25)", idCom, art))
+        Syvoza.slCommun.defs.gIdDepot = TestDb.ShopA
+
+        Dim found As Tuple(Of Decimal, Decimal) = Nothing
+        Using ui As New UiScript
+            ui.OnForm(Of frmRepartStockComMag)(
+                Sub(f)
+                    ProdFilter(f).idFourn = fourn
+                    Dim dates As Object = UiScript.Ctl(Of Control)(f, "ucDateSel")
+                    dates.InitValues(#1/1/2026#, #12/31/2026#)
+                    UiScript.Click(f, "btSearch")
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgResult")
+                    For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+                        If CStr(fg(r, 1)) = "MAGASIN A" Then found = Tuple.Create(CDec(fg(r, 2)), CDec(fg(r, 3)))
+                    Next
+                    f.Close()
+                End Sub)
+            Using frm As New frmRepartStockComMag
+                frm.ShowDialog()
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+
+        Assert.NotNull(found)
+        Assert.Equal(10D, found.Item1)
+        Assert.Equal(6D, found.Item2)
     End Sub
 End Class

@@ -362,7 +362,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Categorie</summary>
+        '''<summary>Catégorie</summary>
         Friend ReadOnly Property ButtonCategorie() As String
             Get
                 Return ResourceManager.GetString("ButtonCategorie", resourceCulture)
@@ -397,14 +397,14 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Creation</summary>
+        '''<summary>Création</summary>
         Friend ReadOnly Property ButtonCreation() As String
             Get
                 Return ResourceManager.GetString("ButtonCreation", resourceCulture)
             End Get
         End Property
 
-        '''<summary>Depot</summary>
+        '''<summary>Dépôt</summary>
         Friend ReadOnly Property ButtonDepot() As String
             Get
                 Return ResourceManager.GetString("ButtonDepot", resourceCulture)
@@ -432,7 +432,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Etiq</summary>
+        '''<summary>Étiquettes</summary>
         Friend ReadOnly Property ButtonEtiq() As String
             Get
                 Return ResourceManager.GetString("ButtonEtiq", resourceCulture)
@@ -446,7 +446,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Fidelite</summary>
+        '''<summary>Fidélité</summary>
         Friend ReadOnly Property ButtonFidelite() As String
             Get
                 Return ResourceManager.GetString("ButtonFidelite", resourceCulture)
@@ -502,7 +502,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Modele</summary>
+        '''<summary>Modèle</summary>
         Friend ReadOnly Property ButtonModele() As String
             Get
                 Return ResourceManager.GetString("ButtonModele", resourceCulture)
@@ -565,7 +565,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Pieces</summary>
+        '''<summary>Pièces</summary>
         Friend ReadOnly Property ButtonPieces() As String
             Get
                 Return ResourceManager.GetString("ButtonPieces", resourceCulture)
@@ -593,7 +593,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Sous categorie</summary>
+        '''<summary>Sous catégorie</summary>
         Friend ReadOnly Property ButtonSousCategorie() As String
             Get
                 Return ResourceManager.GetString("ButtonSousCategorie", resourceCulture)
@@ -936,7 +936,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Contactez votre administrateur pour verifier le status de dalro nex</summary>
+        '''<summary>Contactez votre administrateur pour vérifier le status de dalro nex</summary>
         Friend ReadOnly Property ContactezVotreAdministrateurPourVerifierLeStatusDeDalroNex() As String
             Get
                 Return ResourceManager.GetString("ContactezVotreAdministrateurPourVerifierLeStatusDeDalroNex", resourceCulture)
@@ -964,7 +964,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Erreur : Le programme etiq exe na pu etre trouve verifiez votre installation</summary>
+        '''<summary>Erreur : Le programme etiq exe na pu être trouve verifiez votre installation</summary>
         Friend ReadOnly Property ErrorLeProgrammeEtiqExeNAPuEtreTrouveVerifiezVotreInstallation() As String
             Get
                 Return ResourceManager.GetString("ErrorLeProgrammeEtiqExeNAPuEtreTrouveVerifiezVotreInstallation", resourceCulture)
@@ -1685,7 +1685,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Cartes de fidelite</summary>
+        '''<summary>Cartes de fidélité</summary>
         Friend ReadOnly Property TitleCartesDeFidelite() As String
             Get
                 Return ResourceManager.GetString("TitleCartesDeFidelite", resourceCulture)
@@ -1699,7 +1699,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Editeur d etiquettes</summary>
+        '''<summary>Editeur d étiquettes</summary>
         Friend ReadOnly Property TitleEditeurDEtiquettes() As String
             Get
                 Return ResourceManager.GetString("TitleEditeurDEtiquettes", resourceCulture)
@@ -1720,7 +1720,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Erreur d acces</summary>
+        '''<summary>Erreur d accès</summary>
         Friend ReadOnly Property TitleErreurDAcces() As String
             Get
                 Return ResourceManager.GetString("TitleErreurDAcces", resourceCulture)
@@ -1762,14 +1762,14 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Non connecte a la base de donnees</summary>
+        '''<summary>Non connecte a la base de données</summary>
         Friend ReadOnly Property TitleNonConnecteALaBaseDeDonnees() As String
             Get
                 Return ResourceManager.GetString("TitleNonConnecteALaBaseDeDonnees", resourceCulture)
             End Get
         End Property
 
-        '''<summary>Retrocession de stocks</summary>
+        '''<summary>Rétrocession de stocks</summary>
         Friend ReadOnly Property TitleRetrocessionDeStocks() As String
             Get
                 Return ResourceManager.GetString("TitleRetrocessionDeStocks", resourceCulture)
@@ -1797,7 +1797,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Trace d operation</summary>
+        '''<summary>Trace d opération</summary>
         Friend ReadOnly Property TitleTraceDOperation() As String
             Get
                 Return ResourceManager.GetString("TitleTraceDOperation", resourceCulture)
@@ -1839,14 +1839,14 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Attention probleme de version de la base</summary>
+        '''<summary>Attention problème de version de la base</summary>
         Friend ReadOnly Property TxtAttentionProblemeDeVersionDeLaBase() As String
             Get
                 Return ResourceManager.GetString("TxtAttentionProblemeDeVersionDeLaBase", resourceCulture)
             End Get
         End Property
 
-        '''<summary>Attention vous allez effacer des elements de la base de donnees</summary>
+        '''<summary>Attention vous allez effacer des elements de la base de données</summary>
         Friend ReadOnly Property TxtATTENTIONVousAllezEffacerDesElementsDeLaBaseDeDonnees() As String
             Get
                 Return ResourceManager.GetString("TxtATTENTIONVousAllezEffacerDesElementsDeLaBaseDeDonnees", resourceCulture)
@@ -1860,14 +1860,14 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Aucun nouveau poste de travail ne peut etre assigne</summary>
+        '''<summary>Aucun nouveau poste de travail ne peut être assigne</summary>
         Friend ReadOnly Property TxtAucunNouveauPosteDeTravailNePeutEtreAssigne() As String
             Get
                 Return ResourceManager.GetString("TxtAucunNouveauPosteDeTravailNePeutEtreAssigne", resourceCulture)
             End Get
         End Property
 
-        '''<summary>Avec un numero de mobile</summary>
+        '''<summary>Avec un numéro de mobile</summary>
         Friend ReadOnly Property TxtAvecUnNumeroDeMobile() As String
             Get
                 Return ResourceManager.GetString("TxtAvecUnNumeroDeMobile", resourceCulture)
@@ -1895,21 +1895,21 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Ce poste de travail est deja assigne a une autre machine</summary>
+        '''<summary>Ce poste de travail est déjà assigne a une autre machine</summary>
         Friend ReadOnly Property TxtCePosteDeTravailEstDejaAssigneAUneAutreMachine() As String
             Get
                 Return ResourceManager.GetString("TxtCePosteDeTravailEstDejaAssigneAUneAutreMachine", resourceCulture)
             End Get
         End Property
 
-        '''<summary>Ce poste na acces a aucun magasin</summary>
+        '''<summary>Ce poste na accès a aucun magasin</summary>
         Friend ReadOnly Property TxtCePosteNAAccesAAucunMagasin() As String
             Get
                 Return ResourceManager.GetString("TxtCePosteNAAccesAAucunMagasin", resourceCulture)
             End Get
         End Property
 
-        '''<summary>Ce raccourcis existe deja</summary>
+        '''<summary>Ce raccourcis existe déjà</summary>
         Friend ReadOnly Property TxtCeRaccourcisExisteDeja() As String
             Get
                 Return ResourceManager.GetString("TxtCeRaccourcisExisteDeja", resourceCulture)
@@ -2126,14 +2126,14 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>La synchronisation des donnees a echoue</summary>
+        '''<summary>La synchronisation des données a echoue</summary>
         Friend ReadOnly Property TxtLaSynchronisationDesDonneesAEchoue() As String
             Get
                 Return ResourceManager.GetString("TxtLaSynchronisationDesDonneesAEchoue", resourceCulture)
             End Get
         End Property
 
-        '''<summary>La version de la base de donnees risque de ne pas etre compatible</summary>
+        '''<summary>La version de la base de données risque de ne pas être compatible</summary>
         Friend ReadOnly Property TxtLaVersionDeLaBaseDeDonneesRisqueDeNePasEtreCompatible() As String
             Get
                 Return ResourceManager.GetString("TxtLaVersionDeLaBaseDeDonneesRisqueDeNePasEtreCompatible", resourceCulture)
@@ -2147,7 +2147,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>L expediteur ne peut etre un des magasins destinataires selectionnes</summary>
+        '''<summary>L expediteur ne peut être un des magasins destinataires sélectionnés</summary>
         Friend ReadOnly Property TxtLExpediteurNePeutEtreUnDesMagasinsDestinatairesSelectionnes() As String
             Get
                 Return ResourceManager.GetString("TxtLExpediteurNePeutEtreUnDesMagasinsDestinatairesSelectionnes", resourceCulture)
@@ -2168,35 +2168,35 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Modele de la semaine</summary>
+        '''<summary>Modèle de la semaine</summary>
         Friend ReadOnly Property TxtModeleDeLaSemaine() As String
             Get
                 Return ResourceManager.GetString("TxtModeleDeLaSemaine", resourceCulture)
             End Get
         End Property
 
-        '''<summary>Modele de la semaine stats ventes</summary>
+        '''<summary>Modèle de la semaine stats ventes</summary>
         Friend ReadOnly Property TxtModeleDeLaSemaineStatsVentes() As String
             Get
                 Return ResourceManager.GetString("TxtModeleDeLaSemaineStatsVentes", resourceCulture)
             End Get
         End Property
 
-        '''<summary>Modele du mois</summary>
+        '''<summary>Modèle du mois</summary>
         Friend ReadOnly Property TxtModeleDuMois() As String
             Get
                 Return ResourceManager.GetString("TxtModeleDuMois", resourceCulture)
             End Get
         End Property
 
-        '''<summary>Modele du mois stats ventes</summary>
+        '''<summary>Modèle du mois stats ventes</summary>
         Friend ReadOnly Property TxtModeleDuMoisStatsVentes() As String
             Get
                 Return ResourceManager.GetString("TxtModeleDuMoisStatsVentes", resourceCulture)
             End Get
         End Property
 
-        '''<summary>Modeles</summary>
+        '''<summary>Modèles</summary>
         Friend ReadOnly Property TxtModeles() As String
             Get
                 Return ResourceManager.GetString("TxtModeles", resourceCulture)
@@ -2287,14 +2287,14 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Repartition des stocks par fournisseur</summary>
+        '''<summary>Répartition des stocks par fournisseur</summary>
         Friend ReadOnly Property TxtRepartitionDesStocksParFournisseur() As String
             Get
                 Return ResourceManager.GetString("TxtRepartitionDesStocksParFournisseur", resourceCulture)
             End Get
         End Property
 
-        '''<summary>Repartition des stocks par fournisseurs</summary>
+        '''<summary>Répartition des stocks par fournisseurs</summary>
         Friend ReadOnly Property TxtRepartitionDesStocksParFournisseurs() As String
             Get
                 Return ResourceManager.GetString("TxtRepartitionDesStocksParFournisseurs", resourceCulture)
@@ -2308,21 +2308,21 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Sans numero de mobile</summary>
+        '''<summary>Sans numéro de mobile</summary>
         Friend ReadOnly Property TxtSansNumeroDeMobile() As String
             Get
                 Return ResourceManager.GetString("TxtSansNumeroDeMobile", resourceCulture)
             End Get
         End Property
 
-        '''<summary>Selectionner le repertoire contenant les images des modeles</summary>
+        '''<summary>Selectionner le repertoire contenant les images des modèles</summary>
         Friend ReadOnly Property TxtSelectionnerLeRepertoireContenantLesImagesDesModeles() As String
             Get
                 Return ResourceManager.GetString("TxtSelectionnerLeRepertoireContenantLesImagesDesModeles", resourceCulture)
             End Get
         End Property
 
-        '''<summary>Selectionnez un autre poste</summary>
+        '''<summary>Sélectionnez un autre poste</summary>
         Friend ReadOnly Property TxtSelectionnezUnAutrePoste() As String
             Get
                 Return ResourceManager.GetString("TxtSelectionnezUnAutrePoste", resourceCulture)
@@ -2336,7 +2336,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Statistiques de ventes du mois par modele</summary>
+        '''<summary>Statistiques de ventes du mois par modèle</summary>
         Friend ReadOnly Property TxtStatistiquesDeVentesDuMoisParModele() As String
             Get
                 Return ResourceManager.GetString("TxtStatistiquesDeVentesDuMoisParModele", resourceCulture)
@@ -2392,7 +2392,7 @@ Namespace My.Resources
             End Get
         End Property
 
-        '''<summary>Vous devez configurer un depot dans syvoza administration</summary>
+        '''<summary>Vous devez configurer un dépôt dans syvoza administration</summary>
         Friend ReadOnly Property TxtVousDevezConfigurerUnDepotDansSyvozaAdministration() As String
             Get
                 Return ResourceManager.GetString("TxtVousDevezConfigurerUnDepotDansSyvozaAdministration", resourceCulture)

@@ -654,8 +654,8 @@ Public Class frmInventComp
             Dim totalFgRow As Row = fgResult.Rows(Me.totalRow)
 
             Dim renderTable As C1.C1Preview.RenderTable = cp.PrepareTableCols("", 5)
-            cp.AddTableColText(renderTable, , New String() {"", "", "", "", ""})
-            cp.AddTableColText(renderTable, , New String() {"Totaux", "Théorique", "Inventaire", "Différence", "Ratio"})
+            cp.AddTableColText(renderTable, CGridPrinter.PrintStyleEnum.Normal, New String() {"", "", "", "", ""})
+            cp.AddTableColText(renderTable, CGridPrinter.PrintStyleEnum.Normal, New String() {"Totaux", "Théorique", "Inventaire", "Différence", "Ratio"})
             cp.AddTableColText(renderTable, CGridPrinter.PrintStyleEnum.Normal, New String() {"Prix Achat:",
                                               fgResult.GetDataDisplay(totalRow, 17),
                                               fgResult.GetDataDisplay(totalRow, 18),

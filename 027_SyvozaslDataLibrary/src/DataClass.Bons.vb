@@ -12,7 +12,8 @@ Partial Public Class DataClass
         Select Case name
             Case "DSBon"
                 Return DS(name, TV("DetailBL", "SELECT * FROM LivraisonRetour", "LivraisonRetour", "id", "id"),
-                          TV("DetailBC", "SELECT * FROM Commande", "Commande", "id", "id"))
+                          TV("DetailBC", "SELECT * FROM Commande", "Commande", "id", "id"),
+                          TV("DetailFacture", "SELECT f.*, ISNULL((SELECT MIN(b.idMag) FROM LivraisonRetour b WHERE b.idFact = f.id), 0) AS idMag, (SELECT MIN(b.idFourn) FROM LivraisonRetour b WHERE b.idFact = f.id) AS idFourn FROM FactureAvoir f", "FactureAvoir", "id", "id"))
             Case "DSDetailBL"
                 Return DS(name, TV("LigneDetailBL", "SELECT * FROM LigneDetailBL", Nothing, "id"))
             Case "DSDetailBC"

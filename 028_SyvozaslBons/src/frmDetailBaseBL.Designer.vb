@@ -56,10 +56,10 @@ Partial Class frmDetailBaseBL
         '
         Me.szDialog.Controls.Add(Me.chkEtiq)
         Me.szDialog.Controls.Add(Me.chkAffichageDesPrixDachatExpediteur)
-        Me.szDialog.Controls.Add(Me.lblTGainGlobal)
-        Me.szDialog.Controls.Add(Me.lblGainGlobal)
-        Me.szDialog.Controls.Add(Me.lblTMargeGlobale)
-        Me.szDialog.Controls.Add(Me.lblMargeGlobale)
+        Me.gbInfo.Controls.Add(Me.lblTGainGlobal)
+        Me.gbInfo.Controls.Add(Me.lblGainGlobal)
+        Me.gbInfo.Controls.Add(Me.lblTMargeGlobale)
+        Me.gbInfo.Controls.Add(Me.lblMargeGlobale)
         resources.ApplyResources(Me.gbResult, "gbResult")
         resources.ApplyResources(Me, "$this")
         Me.Name = "frmDetailBaseBL"

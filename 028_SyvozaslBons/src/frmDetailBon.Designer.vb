@@ -31,7 +31,7 @@ Partial Class frmDetailBon
         Me.lblTDest = New System.Windows.Forms.Label()
         Me.lblDest = New C1.Win.C1Input.C1Label()
         Me.lblTObs = New System.Windows.Forms.Label()
-        Me.tbObs = New System.Windows.Forms.TextBox()
+        Me.tbObs = New C1.Win.C1Input.C1TextBox()
         Me.pbColis = New System.Windows.Forms.PictureBox()
         Me.chkShowCoul = New System.Windows.Forms.CheckBox()
         Me.chkPrint = New System.Windows.Forms.CheckBox()
@@ -59,13 +59,6 @@ Partial Class frmDetailBon
         Me.gbInfo.Controls.Add(Me.lblTNum)
         Me.gbInfo.Controls.Add(Me.tbNum)
         Me.gbInfo.Controls.Add(Me.lblNum)
-        Me.gbInfo.Controls.Add(Me.lblTDate)
-        Me.gbInfo.Controls.Add(Me.lblDate)
-        Me.gbInfo.Controls.Add(Me.dtpDate)
-        Me.gbInfo.Controls.Add(Me.lblTSource)
-        Me.gbInfo.Controls.Add(Me.lblSource)
-        Me.gbInfo.Controls.Add(Me.lblTDest)
-        Me.gbInfo.Controls.Add(Me.lblDest)
         Me.gbInfo.Controls.Add(Me.lblTObs)
         Me.gbInfo.Controls.Add(Me.tbObs)
         resources.ApplyResources(Me.gbInfo, "gbInfo")
@@ -109,6 +102,13 @@ Partial Class frmDetailBon
         'frmDetailBon
         '
         Me.szDialog.Controls.Add(Me.gbInfo)
+        Me.szDialog.Controls.Add(Me.lblTDate)
+        Me.szDialog.Controls.Add(Me.lblDate)
+        Me.szDialog.Controls.Add(Me.dtpDate)
+        Me.szDialog.Controls.Add(Me.lblTSource)
+        Me.szDialog.Controls.Add(Me.lblSource)
+        Me.szDialog.Controls.Add(Me.lblTDest)
+        Me.szDialog.Controls.Add(Me.lblDest)
         Me.szDialog.Controls.Add(Me.pbColis)
         Me.szDialog.Controls.Add(Me.chkShowCoul)
         Me.szDialog.Controls.Add(Me.chkPrint)
@@ -140,7 +140,7 @@ Partial Class frmDetailBon
     Protected Friend WithEvents lblTDest As System.Windows.Forms.Label
     Protected Friend WithEvents lblDest As C1.Win.C1Input.C1Label
     Protected Friend WithEvents lblTObs As System.Windows.Forms.Label
-    Protected Friend WithEvents tbObs As System.Windows.Forms.TextBox
+    Protected Friend WithEvents tbObs As C1.Win.C1Input.C1TextBox
     Protected Friend WithEvents pbColis As System.Windows.Forms.PictureBox
     Protected Friend WithEvents chkShowCoul As System.Windows.Forms.CheckBox
     Protected Friend WithEvents chkPrint As System.Windows.Forms.CheckBox

@@ -31,12 +31,10 @@ Partial Class frmRechBL
         Me.lblCA = New C1.Win.C1Input.C1Label()
         Me.SuspendLayout()
         Me.pnlCA.Controls.Add(Me.lblCA)
-        Me.gbFilter.Controls.Add(Me.chkAvecFact)
         Me.gbFilter.Controls.Add(Me.lblEtat)
         Me.gbFilter.Controls.Add(Me.cbEtat)
         Me.gbFilter.Controls.Add(Me.lblPointage)
         Me.gbFilter.Controls.Add(Me.cbPointe)
-        Me.gbFilter.Controls.Add(Me.chkDisplayCA)
         resources.ApplyResources(Me.chkAvecFact, "chkAvecFact")
         Me.chkAvecFact.Name = "chkAvecFact"
         resources.ApplyResources(Me.lblEtat, "lblEtat")
@@ -63,6 +61,8 @@ Partial Class frmRechBL
         Me.pnlCA.Name = "pnlCA"
         resources.ApplyResources(Me.lblCA, "lblCA")
         Me.lblCA.Name = "lblCA"
+        Me.szDialog.Controls.Add(Me.chkAvecFact)
+        Me.szDialog.Controls.Add(Me.chkDisplayCA)
         Me.szDialog.Controls.Add(Me.btMerge)
         Me.szDialog.Controls.Add(Me.btCreaStock)
         Me.szDialog.Controls.Add(Me.btLoadFile)

@@ -42,7 +42,6 @@ Partial Class frmRechBon
         Me.gbFilter.Controls.Add(Me.cbFournMag)
         Me.gbFilter.Controls.Add(Me.lblObs)
         Me.gbFilter.Controls.Add(Me.tbObs)
-        Me.gbFilter.Controls.Add(Me.chkAllMag)
         resources.ApplyResources(Me.gbFilter, "gbFilter")
         Me.gbFilter.Name = "gbFilter"
         resources.ApplyResources(Me.ucDateSel, "ucDateSel")
@@ -69,6 +68,7 @@ Partial Class frmRechBon
         'pnlSolde
         '
         Me.pnlSolde.Controls.Add(Me.lblSolde)
+        Me.pnlSolde.Controls.Add(Me.Label1)
         resources.ApplyResources(Me.pnlSolde, "pnlSolde")
         Me.pnlSolde.Name = "pnlSolde"
         resources.ApplyResources(Me.lblSolde, "lblSolde")
@@ -77,7 +77,7 @@ Partial Class frmRechBon
         'frmRechBon
         '
         Me.szDialog.Controls.Add(Me.gbFilter)
-        Me.szDialog.Controls.Add(Me.Label1)
+        Me.szDialog.Controls.Add(Me.chkAllMag)
         Me.szDialog.Controls.Add(Me.btDelete)
         Me.szDialog.Controls.Add(Me.pnlSolde)
         resources.ApplyResources(Me.gbResult, "gbResult")

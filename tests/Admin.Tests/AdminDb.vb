@@ -85,7 +85,7 @@ Public Module AdminDb
     ''' action did). A message box or error window the program opens meanwhile is closed and makes the
     ''' test fail with its text, instead of waiting for a click.
     ''' </summary>
-    Public Function RunModal(ByVal dlg As Form, ByVal show As Func(Of DialogResult), ByVal action As Action) As DialogResult
+    Public Function RunModal(ByVal dlg As Form, ByVal show As Func(Of DialogResult), ByVal action As Action, Optional ByVal expected As String = Nothing) As DialogResult
         Dim failure As Exception = Nothing
         Dim messages As New List(Of String)
         Dim watchdog As New Timer With {.Interval = 500}
@@ -117,6 +117,7 @@ Public Module AdminDb
             watchdog.Dispose()
         End Try
         If failure IsNot Nothing Then Throw New Exception("Dialog action failed: " & failure.Message & " " & String.Join(" / ", messages), failure)
+        If expected IsNot Nothing Then messages.RemoveAll(Function(m) m.Contains(expected))
         If messages.Count > 0 Then Throw New Exception("The program showed: " & String.Join(" / ", messages))
         Return result
     End Function

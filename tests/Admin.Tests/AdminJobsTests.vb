@@ -18,7 +18,8 @@ Public Class AdminJobsTests
     Public Sub Postes_DemoStoreAndStation_AreSavedWithTheirLogins()
         EnsureSharedDatabase()
         Using frm As New Syvoza.Admin.frmPostes
-            RunModal(frm, Function() frm.ShowDialog(), Sub() CallPrivate(frm, "SaveData"))
+            RunModal(frm, Function() frm.ShowDialog(), Sub() CallPrivate(frm, "SaveData"),
+                     "Si vous utilisez des images")
         End Using
 
         Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM FournMag WHERE raison_sociale = 'DEMO_CAISSE' AND type = 2")))

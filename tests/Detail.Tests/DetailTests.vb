@@ -14,9 +14,18 @@ Public Class DetailTests
     Public Sub New()
         shop = TestDb.StartBackOffice()
         ' The back office's administrator level, whose rights cover the tills and sellers.
+        If Not gAccessRights.RightsTable.ContainsKey(AccessLevel.Magasin) Then Syvoza.slCommun.Utils.LoadAccessRights()
         gAccessRights.ChangePassword(AccessLevel.L1, "detail")
+        gAccessRights.SetAccess(AccessLevel.L1, UserAccess.GestionCaisse, True)
         gAccessRights.ChangeLevel("detail")
     End Sub
+
+    ''' <summary>What the till reads of its workstation when it starts (frmMain.Connect).</summary>
+    Private Shared Function TillSeesClosed(idPoste As Integer) As Boolean
+        Dim p As New cPoste(idPoste)
+        p.Initialize(True)
+        Return p.IsClosed
+    End Function
 
     Private Shared Function AddPoste(description As String, idMag As Integer) As Integer
         Return CInt(TestDb.Sql(String.Format("INSERT INTO Poste (description, idMag) VALUES ('{0}', {1}); SELECT CAST(SCOPE_IDENTITY() AS int)", description, idMag)))
@@ -31,10 +40,10 @@ Public Class DetailTests
 
         Assert.Equal(2, frmDetail.CloseMagPostes(shop))
 
-        ' The till's start-up check (cPoste.IsClosed) now refuses both, and only them.
-        Assert.True(New cPoste(caisse1).IsClosed)
-        Assert.True(New cPoste(caisse2).IsClosed)
-        Assert.False(New cPoste(ailleurs).IsClosed)
+        ' The till's start-up check (MyPoste.IsClosed) now refuses both, and only them.
+        Assert.True(TillSeesClosed(caisse1))
+        Assert.True(TillSeesClosed(caisse2))
+        Assert.False(TillSeesClosed(ailleurs))
         ' Already closed: nothing left to close.
         Assert.Equal(0, frmDetail.CloseMagPostes(shop))
     End Sub
@@ -51,6 +60,7 @@ Public Class DetailTests
               .OnForm(Of frmVendeurEditDet)(Sub(f)
                                                UiScript.Type(f, "tbNom", "DUPONT")
                                                UiScript.Type(f, "tbPrenom", "Marie")
+                                               UiScript.Ctl(Of ComboBox)(f, "cbMag").SelectedValue = shop
                                                UiScript.Click(f, "btOK")
                                            End Sub)
             Using frm As New frmVendeursDet

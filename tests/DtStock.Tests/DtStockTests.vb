@@ -233,4 +233,94 @@ Public Class DtStockTests
         Assert.Equal(10D, found.Item1)
         Assert.Equal(6D, found.Item2)
     End Sub
+    ''' <summary>
+    ''' Stock on supplier order (cmd_StockComFournConsultDetail): the outstanding line is listed, and
+    ''' the edits the screen makes on it (quantity, then the model's prices) reach the order.
+    ''' </summary>
+    <Fact>
+    Public Sub StockOnSupplierOrderListsTheOutstandingLineAndItsEditsReachTheOrder()
+        Dim fourn As Integer = TestDb.AddFournMag("FOURN ENCOURS", 1)
+        Dim art As Long = AddModel("PARKA", fourn, 0D)(0)
+        Dim idMod As Integer = CInt(TestDb.Sql("SELECT idMod FROM Article WHERE id = " & art))
+        Dim idCom As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Commande (idMag, idFourn, numero, dateCom, tempo) VALUES ({0}, {1}, 'BC7', '2026-03-02', 0); SELECT CAST(SCOPE_IDENTITY() AS int)", TestDb.ShopA, fourn)))
+        TestDb.Sql(String.Format("INSERT INTO LigneCommande (idCom, idArt, quantite, qttLivree, prixAchat, prixVente) VALUES ({0}, {1}, 8, 3, 10, 25)", idCom, art))
+
+        Dim listed As Boolean
+        Using ui As New UiScript
+            ui.OnForm(Of frmStockComRecherche)(
+                Sub(f)
+                    ProdFilter(f).idFourn = fourn
+                    Dim dates As Object = UiScript.Ctl(Of Control)(f, "ucDateSel")
+                    dates.InitValues(#1/1/2026#, #12/31/2026#)
+                    UiScript.Ctl(Of CheckBox)(f, "chkDispBC").Checked = True
+                    UiScript.Ctl(Of CheckBox)(f, "chkDispArticles").Checked = True
+                    UiScript.Click(f, "btSearch")
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgResult")
+                    For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+                        For c As Integer = 0 To fg.Cols.Count - 1
+                            If CStr(fg(r, c)) = "BC7" Then listed = True
+                        Next
+                    Next
+                    f.Close()
+                End Sub)
+            Using frm As New frmStockComRecherche
+                frm.ShowDialog(False)
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+        Assert.True(listed)
+
+        Using dc As New dcStockDataContext(Syvoza.slConnect.defs.gDBConfigMgr.cxString)
+            Assert.Equal(1, dc.UpdateQttComArtBC(idCom, art, 12D))
+            dc.UpdatePAModeleBC(idMod, idCom, 11D)
+            dc.UpdatePVModeleBC(idMod, idCom, 30D)
+        End Using
+        Assert.Equal(12D, CDec(TestDb.Sql("SELECT quantite FROM LigneCommande WHERE idCom = " & idCom)))
+        Assert.Equal(11D, CDec(TestDb.Sql("SELECT prixAchat FROM LigneCommande WHERE idCom = " & idCom)))
+        Assert.Equal(30D, CDec(TestDb.Sql("SELECT prixVente FROM LigneCommande WHERE idCom = " & idCom)))
+    End Sub
+    ''' <summary>
+    ''' Client-order distribution (cmd_StockComClientRepart): a client order shipped by the depot is
+    ''' counted for its shop, and its chart opens over the grid.
+    ''' </summary>
+    <Fact>
+    Public Sub ClientOrderDistributionCountsTheDepotsClientOrdersAndDrawsItsChart()
+        Dim client As Integer = TestDb.AddFournMag("CLIENT REPART", 3)
+        Dim fourn As Integer = TestDb.AddFournMag("FOURN REPART", 1)
+        Dim art As Long = AddModel("CASQUETTE", fourn, 0D)(0)
+        Dim idCom As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Commande (idMag, idFourn, numero, dateCom, tempo) VALUES ({0}, {1}, 'CC1', '2026-04-02', 0); SELECT CAST(SCOPE_IDENTITY() AS int)", TestDb.ShopA, client)))
+        TestDb.Sql(String.Format("INSERT INTO LigneCommande (idCom, idArt, quantite, qttLivree, prixAchat, prixVente) VALUES ({0}, {1}, 5, 1, 10, 25)", idCom, art))
+        Syvoza.slCommun.defs.gIdDepot = TestDb.ShopA
+
+        Dim found As Tuple(Of Decimal, Decimal) = Nothing
+        Dim chartShown As Boolean
+        Using ui As New UiScript
+            ui.OnForm(Of frmRepartStockComClient)(
+                Sub(f)
+                    ProdFilter(f).idFourn = fourn
+                    Dim dates As Object = UiScript.Ctl(Of Control)(f, "ucDateSel")
+                    dates.InitValues(#1/1/2026#, #12/31/2026#)
+                    UiScript.Click(f, "btSearch")
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgResult")
+                    For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+                        If CStr(fg(r, 1)) = "MAGASIN A" Then found = Tuple.Create(CDec(fg(r, 2)), CDec(fg(r, 3)))
+                    Next
+                    UiScript.Click(f, "btGraph")
+                    f.Close()
+                End Sub).OnForm(Of Syvoza.slCommun.frmGraph)(
+                Sub(g)
+                    chartShown = True
+                    g.Close()
+                End Sub)
+            Using frm As New frmRepartStockComClient
+                frm.ShowDialog(False)
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+
+        Assert.NotNull(found)
+        Assert.Equal(5D, found.Item1)
+        Assert.Equal(4D, found.Item2)
+        Assert.True(chartShown)
+    End Sub
 End Class

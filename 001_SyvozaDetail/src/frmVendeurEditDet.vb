@@ -44,9 +44,9 @@ Public Class frmVendeurEditDet
 
     Public Overloads Function ShowDialog(ByVal v As ECaisse.Vendeur) As DialogResult
         theVendeur = v
-        cbMag.DisplayMember = "Value"
-        cbMag.ValueMember = "ID"
-        cbMag.DataSource = SqlUtils.GetListOfListItemFromDB("SELECT id, raison_sociale FROM FournMag WHERE type = 2 ORDER BY raison_sociale")
+        cbMag.DisplayMember = "raison_sociale"
+        cbMag.ValueMember = "id"
+        cbMag.DataSource = QueryTable("SELECT id, raison_sociale FROM FournMag WHERE type = 2 ORDER BY raison_sociale")
         tbNom.Text = v.nom : tbPrenom.Text = v.prenom : tbAdresse.Text = v.adresse : tbAdresse2.Text = v.adresse2
         tbCP.Text = v.cp : tbVille.Text = v.ville : tbTel1.Text = v.tel1 : tbTel2.Text = v.tel2
         If v.id = 0 Then

@@ -82,7 +82,7 @@ Partial Public Class frmCaisse2
         Using frm As New frmDefaultEtiq
             ' The print button is enabled only once a label model has been chosen and confirmed
             ' with OK.
-            Dim dlgres As DialogResult = frm.ShowDialog(typeEtiqEnum.ettNormal)
+            Dim dlgres As DialogResult = frm.ShowDialog(typeEtiqEnum.ArticleSaisie)
             If dlgres = DialogResult.OK Then
                 mnuEtiqPrint.Enabled = True
             End If

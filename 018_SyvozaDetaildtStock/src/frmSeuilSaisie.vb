@@ -73,7 +73,7 @@ Public Class frmSeuilSaisie
         Using frm As New frmSeuilConsult
             frm.Level = 1
             frm.ModeVisu = Syvoza.slBase.ModeVisualisation.edit
-            frm.SetModelData(idMod, idArt)
+            frm.SetModelData(idMod)
             frm.ShowDialog(True)
         End Using
     End Sub

@@ -1017,7 +1017,7 @@ GO
 -- of its category.
 CREATE VIEW dbo.CTModTail
 AS
-SELECT Model.id AS idMod, Gri_Tail.idTail, Taille.nom AS nomTail, Gri_Tail.rang
+SELECT Model.id AS idMod, Gri_Tail.idTail, Taille.nom AS nomTail, Gri_Tail.rang, Model.idGri1
 FROM dbo.Model INNER JOIN dbo.Gri_Tail ON Gri_Tail.idGri = Model.idGri1
 INNER JOIN dbo.Taille ON Taille.id = Gri_Tail.idTail
 GO
@@ -4914,6 +4914,8 @@ BEGIN
 END
 GO
 -- Delivery note (pending, tempo = 1) of what an order still awaits; @id 0 when nothing is left.
+-- Its type follows the order's recipient: a store gets a transfer (3), a client a delivery of its
+-- order (12, saved as a client delivery 7 by the client screen), a supplier a delivery (1).
 CREATE PROCEDURE dbo.AddBLFromBC
     @idCom Int, @date DateTime, @id Int OUTPUT
 AS
@@ -4922,7 +4924,7 @@ BEGIN
     SET @id = 0
     IF NOT EXISTS (SELECT 1 FROM dbo.LigneCommande WHERE idCom = @idCom AND qttLivree < quantite) RETURN 0
     INSERT INTO dbo.LivraisonRetour ([type], idMag, idFourn, numero, dateLivr, remise, pointe, comRetro, idCom, obs, totAtypique, tempo)
-    SELECT CASE WHEN f.[type] = 2 THEN 3 ELSE 1 END, c.idMag, c.idFourn, c.numero, @date, c.remise, 0, 1, c.id, c.obs, 0, 1
+    SELECT CASE WHEN f.[type] = 2 THEN 3 WHEN f.[type] = 3 THEN 12 ELSE 1 END, c.idMag, c.idFourn, c.numero, @date, c.remise, 0, 1, c.id, c.obs, 0, 1
     FROM dbo.Commande c LEFT OUTER JOIN dbo.FournMag f ON f.id = c.idFourn WHERE c.id = @idCom
     SET @id = SCOPE_IDENTITY()
     INSERT INTO dbo.LigneLivr (idLivr, idArt, quantite, prixAchat, prixVente)
@@ -5408,12 +5410,13 @@ SELECT b.idFact, b.id AS idBL, b.numero, b.dateLivr, b.[type], ISNULL(b.obs, '')
 FROM dbo.LivraisonRetour b
 WHERE b.idFact IS NOT NULL
 GO
--- Invoiced lines, one per note line, with the unit price invoiced and the VAT rate as a fraction.
+-- Invoiced lines, one per note line, with the unit price invoiced and the VAT rate in percent (the invoice screen divides it by 100).
 CREATE VIEW dbo.DetailFactureArt
 AS
 SELECT b.idFact, l.idLivr, b.numero, l.idArt, a.idMod, ISNULL(m.nom, '') AS nomMod, ISNULL(cat.nom, '') AS nomCat, ISNULL(sc.nom, '') AS nomScat,
        ISNULL(f.raison_sociale, '') AS nomFourn, ISNULL(c.nom, '') AS couleur, ISNULL(t.nom, '') AS taille, ISNULL(m.poids, 0) AS poids,
-       CASE WHEN b.[type] IN (7, 8, 9) THEN l.prixVente ELSE l.prixAchat END AS prixAchat, l.quantite AS qte, tv.txTVA / 100 AS TVA
+       CASE WHEN b.[type] IN (7, 8, 9) THEN l.prixVente ELSE l.prixAchat END AS prixAchat, l.quantite AS qte, tv.txTVA AS TVA,
+       ISNULL(m.observations, '') AS observations
 FROM dbo.LigneLivr l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr
 LEFT OUTER JOIN dbo.Article a ON a.id = l.idArt LEFT OUTER JOIN dbo.Model m ON m.id = a.idMod
 LEFT OUTER JOIN dbo.SousCategorie sc ON sc.id = m.idSCat LEFT OUTER JOIN dbo.Categorie cat ON cat.id = sc.idCat
@@ -5428,7 +5431,7 @@ FROM dbo.DetailFactureArt GROUP BY idFact, idMod, nomMod, nomCat, nomScat, nomFo
 GO
 CREATE VIEW dbo.DetailFactureModelBL
 AS
-SELECT idFact, idLivr, numero, idMod, nomMod, nomCat, nomScat, nomFourn, '' AS nomCoul, MAX(poids) AS poids, prixAchat, SUM(qte) AS qte, TVA
+SELECT idFact, idLivr, numero, idMod, nomMod, nomCat, nomScat, nomFourn, '' AS nomCoul, MAX(poids) AS poids, prixAchat, SUM(qte) AS qte, TVA, MAX(observations) AS observations
 FROM dbo.DetailFactureArt GROUP BY idFact, idLivr, numero, idMod, nomMod, nomCat, nomScat, nomFourn, prixAchat, TVA
 GO
 CREATE VIEW dbo.DetailFactureModelCouleur
@@ -6192,12 +6195,16 @@ GO
 -- Thresholds of one model per colour/size/length/store (DSZoomSeuil), with the quantity on order.
 CREATE VIEW dbo.ZoomSeuil
 AS
-SELECT s.idArt, s.idMag, ISNULL(mg.raison_sociale, '') AS nomMag, a.idMod, a.idCoul, a.idTail, ISNULL(a.idLong, 0) AS idLong,
+SELECT s.idArt, ISNULL(a.codeB_EAN, '') AS CodeB_EAN, s.idMag, ISNULL(mg.raison_sociale, '') AS nomMag, a.idMod, a.idCoul, ISNULL(co.nom, '') AS couleur,
+       a.idTail, ISNULL(t.nom, '') AS taille, ISNULL(a.idLong, 0) AS idLong, ISNULL(lg.nom, '') AS longueur,
        s.quantite AS qtt, s.alarm1, s.alarm2, s.alarm3,
        ISNULL((SELECT SUM(l.quantite - l.qttLivree) FROM dbo.LigneCommande l INNER JOIN dbo.Commande c ON c.id = l.idCom
                WHERE l.idArt = s.idArt AND c.idMag = s.idMag AND c.tempo = 0 AND l.quantite > l.qttLivree), 0) AS qttCom
 FROM dbo.StockMag s
 INNER JOIN dbo.Article a ON a.id = s.idArt
+LEFT OUTER JOIN dbo.couleur co ON co.id = a.idCoul
+LEFT OUTER JOIN dbo.Taille t ON t.id = a.idTail
+LEFT OUTER JOIN dbo.Taille lg ON lg.id = a.idLong
 LEFT OUTER JOIN dbo.FournMag mg ON mg.id = s.idMag
 GO
 CREATE PROCEDURE dbo.UpdateSeuilArt

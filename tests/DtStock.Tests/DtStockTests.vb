@@ -15,10 +15,14 @@ Public Class DtStockTests
     ''' <summary>A model of the supplier with one article per stock of shop A; returns the article ids.</summary>
     Private Shared Function AddModel(name As String, fourn As Integer, ParamArray stocksA() As Decimal) As List(Of Long)
         Dim idSCat As Integer = CInt(TestDb.Sql("INSERT INTO SousCategorie (nom, idCat) VALUES ('SCAT " & name & "', 0); SELECT CAST(SCOPE_IDENTITY() AS int)"))
-        Dim idMod As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Model (nom, idSCat, idFourn, visible) VALUES ('{0}', {1}, {2}, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", name, idSCat, fourn)))
+        Dim idGri As Integer = CInt(TestDb.Sql("INSERT INTO Grille (nom) VALUES ('GRILLE " & name & "'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim idMod As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Model (nom, idSCat, idFourn, idGri1, visible) VALUES ('{0}', {1}, {2}, {3}, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", name, idSCat, fourn, idGri)))
+        Dim idCoul As Integer = CInt(TestDb.Sql("INSERT INTO couleur (nom) VALUES ('BLEU'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         Dim ids As New List(Of Long)
         For Each s In stocksA
-            Dim idArt As Long = CLng(TestDb.Sql(String.Format("INSERT INTO Article (idMod, idCoul, idTail, visible) VALUES ({0}, 0, {1}, 1); SELECT CAST(SCOPE_IDENTITY() AS bigint)", idMod, ids.Count + 1)))
+            Dim idTail As Integer = CInt(TestDb.Sql("INSERT INTO Taille (nom) VALUES ('T" & (ids.Count + 1) & "'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+            TestDb.Sql(String.Format("INSERT INTO Gri_Tail (idGri, idTail, rang) VALUES ({0}, {1}, {2})", idGri, idTail, ids.Count + 1))
+            Dim idArt As Long = CLng(TestDb.Sql(String.Format("INSERT INTO Article (idMod, idCoul, idTail, visible) VALUES ({0}, {1}, {2}, 1); SELECT CAST(SCOPE_IDENTITY() AS bigint)", idMod, idCoul, idTail)))
             TestDb.Sql(String.Format("INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente) VALUES ({0}, {1}, {2}, 10, 25)", idArt, TestDb.ShopA, CInt(s)))
             TestDb.Sql(String.Format("INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente) VALUES ({0}, {1}, 0, 10, 25)", idArt, TestDb.ShopB))
             ids.Add(idArt)

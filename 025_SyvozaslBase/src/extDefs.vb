@@ -614,7 +614,7 @@ Public Enum TypeBon
     CmdCli = CommandeClient
     CmdDépôtInterne = CommandeRetro
     Appro = Commande
-    INTERNE = Retro
+    INTERNE = CommandeRetro
     bonTransfertStock = Commande
     bonRetourVenteModifCTL = CommandeClient
     devis = CommandeClient

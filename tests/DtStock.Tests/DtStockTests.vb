@@ -327,4 +327,77 @@ Public Class DtStockTests
         Assert.Equal(4D, found.Item2)
         Assert.True(chartShown)
     End Sub
+    ''' <summary>
+    ''' Threshold entry per model (frmSeuilSaisie, then its colour/size grid): a threshold typed in the
+    ''' all-shops cell of the first size is saved for that article in every shop (UpdateSeuilArt).
+    ''' </summary>
+    <Fact>
+    Public Sub ThresholdTypedInTheModelGridIsSavedForTheArticleInEveryShop()
+        Dim fourn As Integer = TestDb.AddFournMag("FOURN GRILLE", 1)
+        Dim ids = AddModel("JUPE", fourn, 1D, 2D)
+        Using ui As New UiScript
+            ui.OnForm(Of frmSeuilSaisie)(
+                Sub(f)
+                    UiScript.Type(f, "tbCode", CStr(ids(1)))
+                    UiScript.Click(f, "btSaisie")
+                    f.Close()
+                End Sub).OnForm(Of frmSeuilConsult)(
+                Sub(f)
+                    ' Row 2: the colour, column 2: the first size.
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgDetail")
+                    fg.Select(2, 2)
+                    fg.StartEditing(2, 2)
+                    fg.Editor.Text = "6"
+                    fg.FinishEditing()
+                    UiScript.Click(f, "btOK")
+                End Sub)
+            Using frm As New frmSeuilSaisie
+                frm.ShowDialog()
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+        Assert.Equal(2, CInt(TestDb.Sql("SELECT COUNT(*) FROM StockMag WHERE alarm1 = 6 AND idArt = " & ids(0))))
+        Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM StockMag WHERE alarm1 <> 0 AND idArt = " & ids(1))))
+    End Sub
+    ''' <summary>
+    ''' Retrocession from the threshold check: shop A under its threshold is refilled from shop B
+    ''' (btRetrocession, then slBons' retrocession options, barcode entry and note).
+    ''' </summary>
+    <Fact>
+    Public Sub ThresholdCheckMakesARetrocessionFromAnotherShop()
+        Dim fourn As Integer = TestDb.AddFournMag("FOURN RETRO", 1)
+        Dim art As Long = AddModel("ECHARPE", fourn, 1D)(0)
+        TestDb.Sql(String.Format("UPDATE StockMag SET alarm1 = 5 WHERE idArt = {0} AND idMag = {1}", art, TestDb.ShopA))
+        TestDb.Sql(String.Format("UPDATE StockMag SET quantite = 9 WHERE idArt = {0} AND idMag = {1}", art, TestDb.ShopB))
+        Syvoza.slCommun.defs.gMagSelector.MonoSelection = TestDb.ShopA
+
+        Using ui As New UiScript
+            ui.OnForm(Of frmSeuilSelectLevel)(
+                Sub(f)
+                    UiScript.Ctl(Of RadioButton)(f, "rbNiveau1").Checked = True
+                    UiScript.Click(f, "btOK")
+                End Sub).OnForm(Of frmSeuilRech)(
+                Sub(f)
+                    ProdFilter(f).idFourn = fourn
+                    UiScript.Click(f, "btSearch")
+                    UiScript.Click(f, "btRetrocession")
+                    f.Close()
+                End Sub).OnForm(Of Syvoza.slBons.frmReassortRetro)(
+                Sub(f) UiScript.Click(f, "btOK")).OnForm(Of Syvoza.slBons.frmSaisieCB)(
+                Sub(f)
+                    UiScript.Ctl(Of ComboBox)(f, "cbMag").SelectedValue = TestDb.ShopB
+                    UiScript.Click(f, "btOK")
+                End Sub).OnForm(Of Syvoza.slBons.frmDetailBLInterne)(
+                Sub(f) UiScript.Click(f, "btOK"))
+            Using frm As New frmSeuilRech
+                frm.ShowDialog()
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+
+        Dim idBL As Object = TestDb.Sql(String.Format("SELECT MAX(b.id) FROM LivraisonRetour b INNER JOIN LigneLivr l ON l.idLivr = b.id WHERE b.type = 3 AND b.idMag = {0} AND b.idFourn = {1} AND l.idArt = {2}", TestDb.ShopB, TestDb.ShopA, art))
+        Assert.IsNotType(Of DBNull)(idBL)
+        ' Threshold 5 less stock 1.
+        Assert.Equal(4D, CDec(TestDb.Sql("SELECT quantite FROM LigneLivr WHERE idLivr = " & CStr(idBL))))
+    End Sub
 End Class

@@ -151,6 +151,17 @@ Public Enum CTLDataType
     ' Names used by slStock for the same values (Article: no list/detail dimension).
     Article = None
     Tail = Taille
+    ' Names used by dtStock for the same values.
+    ct_CTL_None = None
+    Aucune = None
+    ct_CTL_Coul = Couleur
+    Coul = Couleur
+    col = Taille
+    ct_CTL_Tail = Taille
+    ct_CTL_Long = Longueur
+    TailleLong = Longueur
+    ct_CTL_Mag = Magasin
+    Mag = Magasin
 End Enum
 
 ''' <summary>
@@ -176,6 +187,17 @@ Public Enum CTLDisplayMode
     averagePurchasePrice = PAMoyen
     sellPrice = PV
     SoldePriceAlea = PVSoldes
+    ' Names used by dtStock for the same modes.
+    ctl_Undefined = None
+    aucune = None
+    ctl_StockActif = Qte
+    dspStock = Qte
+    ctl_Seuil = Seuil
+    dspSeuilHMP = Seuil
+    ctl_Manque = Ecart
+    qttRest = QteRestant
+    qttCom = QteRecue
+    CmdFrs = QteRestant
 End Enum
 
 ''' <summary>

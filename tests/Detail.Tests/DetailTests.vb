@@ -20,11 +20,11 @@ Public Class DetailTests
         gAccessRights.ChangeLevel("detail")
     End Sub
 
-    ''' <summary>What the till reads of its workstation when it starts (frmMain.Connect).</summary>
+    ''' <summary>What the till reads of its workstation when it starts (cPoste.Initialize, through slCommun's Poste).</summary>
     Private Shared Function TillSeesClosed(idPoste As Integer) As Boolean
-        Dim p As New cPoste(idPoste)
-        p.Initialize(True)
-        Return p.IsClosed
+        Using ctx As New dcCommunDataContext(Syvoza.slConnect.defs.gDBConfigMgr.cxString)
+            Return ctx.Postes.Single(Function(x) x.id = idPoste).isClosed
+        End Using
     End Function
 
     Private Shared Function AddPoste(description As String, idMag As Integer) As Integer

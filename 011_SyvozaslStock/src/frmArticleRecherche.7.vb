@@ -312,9 +312,10 @@ Partial Public Class frmArticleRecherche
         ' An empty result list exports nothing.
         If dataRows <= 0 Then Exit Sub
         If HasRowChecked() Then
-            Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, 1, 15)
+            ' Column 0 is the check column: only the ticked rows are written.
+            slCommun.Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, 1, 15, Nothing, 0)
         Else
-            Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, 1, 15, , -1)
+            slCommun.Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, 1, 15, , -1)
         End If
 
     End Sub

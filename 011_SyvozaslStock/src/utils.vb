@@ -88,55 +88,6 @@ Public NotInheritable Class Utils
         End Using
     End Function
 
-
-    ''' <summary>
-    ''' Writes "code;quantity" lines of a grid in the workstation's scanner (PHL) file layout: the rows
-    ''' firstRow to lastRow, only those whose checkCol box is ticked (checkCol -1: every row), rows with
-    ''' the same article summed. With no file name the file is asked for. skipZero leaves out
-    ''' quantities of 0; showMessage tells how many lines were written.
-    ''' </summary>
-    Public Shared Sub ExportToPHL(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal firstRow As Integer, ByVal lastRow As Integer,
-                                  ByVal idArtCol As Integer, ByVal qttCol As Integer, Optional ByVal fileName As String = Nothing,
-                                  Optional ByVal checkCol As Integer = 0, Optional ByVal skipZero As Boolean = True,
-                                  Optional ByVal showMessage As Boolean = True)
-        Dim artTable As New SortedList
-        For r As Integer = firstRow To lastRow
-            If fg.Rows(r).IsNode OrElse fg.Item(r, idArtCol) Is Nothing OrElse IsDBNull(fg.Item(r, idArtCol)) Then Continue For
-            If checkCol >= 0 AndAlso Not CBool(If(fg.Item(r, checkCol), False)) Then Continue For
-            Dim idArt As Long = CLng(fg.Item(r, idArtCol))
-            Dim qtt As Decimal = If(fg.Item(r, qttCol) Is Nothing OrElse IsDBNull(fg.Item(r, qttCol)), 0D, CDec(fg.Item(r, qttCol)))
-            If skipZero AndAlso qtt = 0 Then Continue For
-            If artTable.ContainsKey(idArt) Then
-                artTable(idArt) = CDec(artTable(idArt)) + qtt
-            Else
-                artTable.Add(idArt, qtt)
-            End If
-        Next
-
-        Using o As New slCommun.cFormatInventaire
-            If slBase.defs.MyPoste.FormatInventaire = "" Then
-                o.Initialize(slCommun.defs.gGlobalOptions.FormatInventaire)
-            Else
-                o.Initialize(slBase.defs.MyPoste.FormatInventaire)
-            End If
-            If fileName Is Nothing Then fileName = o.SelectSaveFile()
-            If fileName Is Nothing Then Return
-            Try
-                Using sw As New IO.StreamWriter(fileName, False)
-                    For Each c As Long In artTable.Keys
-                        sw.WriteLine(o.FormatLine(c, CDec(artTable(c))))
-                    Next
-                End Using
-            Catch ex As Exception
-                SyvozaMessage.Show("Erreur d'écriture du fichier. Vérifiez que le fichier n'est pas ouvert dans une autre application.", ex.Message, "Exportation", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
-                Return
-            End Try
-        End Using
-        If showMessage Then
-            SyvozaMessage.Show(String.Format("{0} article(s) exporté(s).", artTable.Count), "Exportation")
-        End If
-    End Sub
-
 End Class
 
 Public Class PrintStockOpt

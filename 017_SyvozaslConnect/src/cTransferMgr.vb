@@ -26,6 +26,9 @@ Public Class cTransferMgr
 
     Enum transferType
         image = 0
+        ' A backup file queued for this station (FileTransfer.type 1); its status picture is
+        ' shown at start (001 frmDetail), the file is fetched by StartBackupTransfer.
+        Backup = 1
     End Enum
 
     Dim m_transferCanceled As Boolean

@@ -705,8 +705,11 @@ Public NotInheritable Class Utils
 
     ''' <summary>
     ''' Exporte la grille d'inventaire sur fichier
+    ''' (the handheld terminal's PHL file, in the station's inventory format; called by 001
+    ''' frmReassort, 011 frmInvent and frmArticleRecherche; the first commit named it
+    ''' ExportToPRIDETIX, which nothing called). selCol: -1 every row, else the check column.
     ''' </summary>
-    Public Shared Sub ExportToPRIDETIX(ByVal fg As C1FlexGrid, ByVal firstRow As Integer, ByVal lastRow As Integer, ByVal colArt As Integer, ByVal colQtt As Integer,
+    Public Shared Sub ExportToPHL(ByVal fg As C1FlexGrid, ByVal firstRow As Integer, ByVal lastRow As Integer, ByVal colArt As Integer, ByVal colQtt As Integer,
                                    Optional fileName As String = Nothing, Optional ByVal selCol As Integer = -1, Optional ByVal OnlyQttPos As Boolean = False,
                                    Optional ByVal SkipDivers As Boolean = False)
         Dim i As Integer

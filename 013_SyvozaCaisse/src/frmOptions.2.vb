@@ -285,7 +285,9 @@ Partial Public Class frmOptions
             End If
         Else
 
-            ' Assigning a workstation requires administrator level.
+            ' Assigning a workstation requires administrator level, whose password is read from the
+            ' database: on first run the program has not loaded the level passwords yet.
+            If Not slBase.defs.gAccessRights.PassTable.ContainsKey(slBase.AccessLevel.Administrateur) Then slCommun.Utils.LoadAccessRights()
             Me.RequiredLevel = slBase.AccessLevel.LevelAdmin
 
             ' Sort is set before Fill so the bound list comes out ordered by description.

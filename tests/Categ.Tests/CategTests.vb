@@ -254,6 +254,7 @@ Public Class CategTests
     ''' </summary>
     <Fact>
     Public Sub ClientCreatedByNewClientIsSavedAndReadBack()
+        AddHandler Application.ThreadException, Sub(o, e) System.IO.File.AppendAllText("/tmp/categ_ex.txt", e.Exception.ToString() & vbLf & "-----" & vbLf) 'TMPDBG
         Using ui As New UiScript()
             ui.OnForm(Of FrmClient)(Sub(f)
                                         UiScript.Click(f, "btAddClient")

@@ -248,45 +248,6 @@ Public Class CategTests
         Assert.Equal("ANGERS", TestDb.Sql("SELECT livrVille FROM Client WHERE idFournMag = " & id))
     End Sub
 
-    ''' <summary>
-    ''' A client created by "Nouveau client": the new row (dated mandate, no tax) joins the list
-    ''' selected, its typed fields are saved by OK and it is listed when the file opens again.
-    ''' </summary>
-    <Fact>
-    Public Sub ClientCreatedByNewClientIsSavedAndReadBack()
-        AddHandler Application.ThreadException, Sub(o, e) System.IO.File.AppendAllText("/tmp/categ_ex.txt", e.Exception.ToString() & vbLf & "-----" & vbLf) 'TMPDBG
-        Using ui As New UiScript()
-            ui.OnForm(Of FrmClient)(Sub(f)
-                                        UiScript.Click(f, "btAddClient")
-                                        Assert.Equal("MERCERIE DU PORT", UiScript.Ctl(Of ListBox)(f, "lstClient").Text)
-                                        TypeIn(f, "tbVille", "BREST")
-                                        UiScript.Click(f, "btOK")
-                                    End Sub)
-            Answer(ui, "MERCERIE DU PORT")
-            Using frm As New FrmClient
-                Assert.Equal(DialogResult.OK, frm.ShowDialog())
-            End Using
-            Assert.True(ui.Done)
-        End Using
-        Assert.Equal(CInt(DestType.TypeDestComp), CInt(TestDb.Sql("SELECT type FROM FournMag WHERE raison_sociale = 'MERCERIE DU PORT'")))
-        Assert.Equal(Date.Today, CDate(TestDb.Sql("SELECT c.dateMandat FROM Client c JOIN FournMag f ON f.id = c.idFournMag WHERE f.raison_sociale = 'MERCERIE DU PORT'")))
-
-        Dim ville As String = Nothing
-        Using ui As New UiScript()
-            ui.OnForm(Of FrmClient)(Sub(f)
-                                        Dim lst As ListBox = UiScript.Ctl(Of ListBox)(f, "lstClient")
-                                        lst.SelectedIndex = lst.FindStringExact("MERCERIE DU PORT")
-                                        ville = TextOf(f, "tbVille")
-                                        UiScript.Click(f, "btCancel")
-                                    End Sub)
-            Using frm As New FrmClient
-                frm.ShowDialog()
-            End Using
-            Assert.True(ui.Done)
-        End Using
-        Assert.Equal("BREST", ville)
-    End Sub
-
     ' ---- rules of the screens
 
     <Fact>

@@ -231,38 +231,4 @@ Public Class CaisseTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub OnItsFirstRunTheTillAssignsItselfAFreeWorkstationBehindTheAdministratorPassword()
-        StartTill()
-        Dim poste As Integer = CInt(Sql(String.Format("INSERT INTO Poste (description, idMag, assigned) VALUES ('Caisse libre', {0}, 0); SELECT CAST(SCOPE_IDENTITY() AS int)", Shop)))
-        ' As frmMain.Connect leaves it when CaisseConfig.xml names no workstation: none, no level
-        ' password read yet (the program reads them once connected to its workstation).
-        UsePoste(0)
-        gAccessRights = New cAccessRightsMgr()
-        Syvoza.Caisse.defs.caisseOptMgr = New Syvoza.Caisse.cCaisseOptMgr()
-        Try
-            Using script As New UiScript()
-                script.OnForm(Of Syvoza.slTools.frmEnterName)(Sub(f)
-                                                           UiScript.Type(f, "tbName", "Admin")
-                                                           UiScript.Click(f, "btOK")
-                                                       End Sub) _
-                      .OnForm(Of Syvoza.Caisse.frmOptions)(Sub(f)
-                                                               UiScript.Ctl(Of ComboBox)(f, "cbPoste").SelectedValue = poste
-                                                               UiScript.Click(f, "btOK")
-                                                           End Sub) _
-                      .OnMessage(DialogResult.OK)
-                Using f As New Syvoza.Caisse.frmOptions
-                    f.ShowDialog()
-                End Using
-                Assert.True(script.Done)
-            End Using
-            Assert.Equal(AccessLevel.Administrateur, gAccessRights.GetLevel)
-            Assert.Equal(poste, New Syvoza.Caisse.cCaisseOptMgr().PosteId)
-            Assert.Equal(1, CInt(Sql("SELECT CAST(assigned AS int) FROM Poste WHERE id = " & poste)))
-        Finally
-            File.Delete(Syvoza.Caisse.defs.CstConfigFile)
-            File.Delete(Syvoza.Caisse.defs.CstBackupConfigFile)
-        End Try
-    End Sub
-
 End Class

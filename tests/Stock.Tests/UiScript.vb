@@ -45,15 +45,15 @@ Public Class UiScript
     Private Sub tm_Tick(sender As Object, e As EventArgs) Handles tm.Tick
         ' A form shown again (a search dialog reopened in a loop) is a new step.
         handled.RemoveWhere(Function(f) f.IsDisposed OrElse Not f.Visible)
-        If steps.Count = 0 Then Return
         If Date.Now > started.AddSeconds(60) Then
-            ' A step never came: close what is open rather than hang the test run.
-            If Failure Is Nothing Then Failure = New TimeoutException(steps.Count & " UI step(s) never reached")
+            ' A step never came, or a dialog stayed open after the last one: close what is open rather than hang the test run.
+            If Failure Is Nothing Then Failure = New TimeoutException(steps.Count & " UI step(s) never reached, or a dialog left open")
             For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                 If f.Visible Then f.Close()
             Next
             Return
         End If
+        If steps.Count = 0 Then Return
         Dim stepNow = steps.Peek()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.IsDisposed OrElse Not f.Visible OrElse handled.Contains(f) OrElse Not stepNow.Item1(f) Then Continue For

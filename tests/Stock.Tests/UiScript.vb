@@ -47,7 +47,8 @@ Public Class UiScript
         handled.RemoveWhere(Function(f) f.IsDisposed OrElse Not f.Visible)
         If Date.Now > started.AddSeconds(60) Then
             ' A step never came, or a dialog stayed open after the last one: close what is open rather than hang the test run.
-            If Failure Is Nothing Then Failure = New TimeoutException(steps.Count & " UI step(s) never reached, or a dialog left open")
+            Dim open = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).Select(Function(f) f.Name & " """ & Left(AllText(f), 300) & """")
+            If Failure Is Nothing Then Failure = New TimeoutException(steps.Count & " UI step(s) never reached, or a dialog left open: " & String.Join("; ", open))
             For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                 If f.Visible Then f.Close()
             Next

@@ -95,9 +95,9 @@ Public Class frmRechBLClient
         fgResult.Cols(colDef.marge).Visible = CanViewPA
         ' When one note type is searched, the other type's amount column is hidden.
         Select Case typeBL
-            Case TypeBonLivraison.Livraison
+            Case TypeBonLivraison.LivraisonClient
                 fgResult.Cols(colDef.MntRetour).Visible = False
-            Case TypeBonLivraison.Retour
+            Case TypeBonLivraison.RetourClient
                 fgResult.Cols(colDef.MntLivr).Visible = False
         End Select
     End Sub
@@ -164,12 +164,12 @@ Public Class frmRechBLClient
                 gridRow(colDef.marge) = CMoney(If(pa = 0, 0, CMoney(CDbl(row("totalPA")) / pa)))
                 tBL = CInt(row("type"))
                 Select Case tBL
-                    Case TypeBonLivraison.Livraison
+                    Case TypeBonLivraison.LivraisonClient
                         gridRow(colDef.MntLivr) = row("totalPA")
                         gridRow(colDef.qte) = row("qte")
                         gridRow(colDef.PAExp) = pa
                         totalPAExp += pa
-                    Case TypeBonLivraison.Retour
+                    Case TypeBonLivraison.RetourClient
                         gridRow(colDef.MntRetour) = row("totalPA")
                         ' Returns are stored with positive quantity and cost, so they are negated
                         ' here to net out against deliveries in totals and groups.
@@ -327,7 +327,7 @@ Public Class frmRechBLClient
 
         ' Les retours ne peuvent pas être fusionnés
         For i = firstDataRow To lastDataRow
-            If CBool(fgResult(i, 0)) AndAlso CInt(fgResult(i, colDef.type)) <> TypeBonLivraison.Livraison Then
+            If CBool(fgResult(i, 0)) AndAlso CInt(fgResult(i, colDef.type)) <> TypeBonLivraison.LivraisonClient Then
                 SyvozaMessage.Show("Les bons de retour ne peuvent pas être fusionnés.", "Fusion de bons")
                 Exit Sub
             End If

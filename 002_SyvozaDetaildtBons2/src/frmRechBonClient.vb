@@ -39,6 +39,9 @@ Public Class frmRechBonClient
 
     Public Sub New()
         MyBase.New()
+        ' The controls keep the places of the resources: the sizer's grid would bind them to its
+        ' lines at the form's first size and move them when the form takes its own.
+        szDialog.AutoSizeMode = C1.Win.C1Sizer.AutoSizeEnum.None
 		InitializeComponent()
 		canSaveRequest = False
 	End Sub

@@ -285,7 +285,8 @@ Public Class frmRechFAClient
                 row(colDef.reglement) = montantFact * sign
                 row(colDef.soldeReglement) = 0
             Else
-                Dim reglementMontant As Double = dc.Regl_Facts.Where(Function(x) x.idFact = idFact).Sum(Function(x) CDbl(x.montant))
+                ' No allocation yet: the sum over no row is NULL, read as 0.
+                Dim reglementMontant As Double = If(dc.Regl_Facts.Where(Function(x) x.idFact = idFact).Sum(Function(x) CType(x.montant, Double?)), 0)
                 row(colDef.reglement) = reglementMontant
                 row(colDef.soldeReglement) = (montantFact - reglementMontant) * sign
             End If

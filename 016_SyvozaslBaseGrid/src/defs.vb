@@ -20,9 +20,10 @@ Public Module defs
         AutoPrint = Printer
         Direct = Printer
         Print = Printer
-        Printing = Printer
-        PrintoutNoDialog = Printer
         PrintoutDialog = Printer
+        ' ...or written to their OutputFile (PDF export, invoice sent by mail).
+        Printing = Pdf
+        PrintoutNoDialog = Pdf
     End Enum
 
     ''' <summary>

@@ -4932,14 +4932,16 @@ BEGIN
 END
 GO
 -- Stock of a validated note: + for a delivery, - for an outgoing note; @destStock moves it into
--- the receiving store (idFourn) too; the order behind the note gets its delivered quantities.
+-- the receiving store (idFourn) too; the order behind the note gets its delivered quantities
+-- when the stock moves the note's own way (in for a supplier delivery, out for a transfer or a
+-- client delivery) and gives them back when the move is undone.
 CREATE PROCEDURE dbo.AddStockFromBL
     @idBL Int, @sortieStock Bit, @updatePA Bit, @updatePV Bit, @destStock Bit
 AS
 BEGIN
     SET NOCOUNT ON
-    DECLARE @idMag Int, @idDest Int, @idCom Int, @sign Int
-    SELECT @idMag = idMag, @idDest = idFourn, @idCom = idCom FROM dbo.LivraisonRetour WHERE id = @idBL
+    DECLARE @idMag Int, @idDest Int, @idCom Int, @sign Int, @type Int, @comSign Int
+    SELECT @idMag = idMag, @idDest = idFourn, @idCom = idCom, @type = [type] FROM dbo.LivraisonRetour WHERE id = @idBL
     SET @sign = CASE WHEN @sortieStock = 1 THEN -1 ELSE 1 END
     INSERT INTO dbo.StockMag (idArt, idMag, quantite)
     SELECT DISTINCT l.idArt, @idMag, 0 FROM dbo.LigneLivr l
@@ -4959,26 +4961,30 @@ BEGIN
         UPDATE dbo.StockMag SET quantite = quantite - @sign * (SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt)
         WHERE idMag = @idDest AND idArt IN (SELECT idArt FROM dbo.LigneLivr WHERE idLivr = @idBL)
     END
-    IF @idCom IS NOT NULL AND @sortieStock = 0
+    IF @idCom IS NOT NULL
     BEGIN
-        UPDATE dbo.LigneCommande SET qttLivree = qttLivree + ISNULL((SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = LigneCommande.idArt), 0)
+        SET @comSign = @sign * CASE WHEN @type IN (2, 3, 4, 7, 12) THEN -1 ELSE 1 END
+        UPDATE dbo.LigneCommande SET qttLivree = qttLivree + @comSign * ISNULL((SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = LigneCommande.idArt), 0)
         WHERE idCom = @idCom
-        UPDATE dbo.Commande SET etat = CASE WHEN EXISTS (SELECT 1 FROM dbo.LigneCommande WHERE idCom = @idCom AND qttLivree < quantite) THEN 1 ELSE 2 END WHERE id = @idCom
+        UPDATE dbo.Commande SET etat = CASE WHEN NOT EXISTS (SELECT 1 FROM dbo.LigneCommande WHERE idCom = @idCom AND qttLivree < quantite) THEN 2
+            WHEN EXISTS (SELECT 1 FROM dbo.LigneCommande WHERE idCom = @idCom AND qttLivree > 0) THEN 1 ELSE 0 END WHERE id = @idCom
     END
 END
 GO
+-- Deletes a note; @deleteStock undoes its stock moves (the opposite way of its type, in both
+-- stores for a transfer) and the quantities it delivered on its order.
 CREATE PROCEDURE dbo.DeleteBL
     @idBL Int, @deleteStock Bit
 AS
 BEGIN
     SET NOCOUNT ON
-    DECLARE @type TinyInt, @tempo Bit
+    DECLARE @type TinyInt, @tempo Bit, @sortie Bit, @dest Bit
     SELECT @type = [type], @tempo = tempo FROM dbo.LivraisonRetour WHERE id = @idBL
     IF @deleteStock = 1 AND @tempo = 0
     BEGIN
-        EXEC dbo.AddStockFromBL @idBL, 1, 0, 0, 0
-        UPDATE dbo.LigneCommande SET qttLivree = qttLivree - ISNULL((SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = LigneCommande.idArt), 0)
-        WHERE idCom = (SELECT idCom FROM dbo.LivraisonRetour WHERE id = @idBL)
+        SET @sortie = CASE WHEN @type IN (2, 3, 4, 7, 12) THEN 0 ELSE 1 END
+        SET @dest = CASE WHEN @type = 3 THEN 1 ELSE 0 END
+        EXEC dbo.AddStockFromBL @idBL, @sortie, 0, 0, @dest
     END
     DELETE FROM dbo.LigneLivr WHERE idLivr = @idBL
     DELETE FROM dbo.LivraisonRetour WHERE id = @idBL

@@ -26,13 +26,16 @@ Public Class frmDetailBon
     Private _printCanceled As Boolean
 
     Public Sub New()
+        ' The controls keep the places of the resources and follow the form by their anchors: the
+        ' sizer's grid is off before they are added, else it binds them to its lines at the form's
+        ' first size and moves them when the form takes its own.
+        szDialog.AutoSizeMode = C1.Win.C1Sizer.AutoSizeEnum.None
         InitializeComponent()
         hasTotalRow = True
-        ' The controls keep the places of the resources and follow the form by their anchors.
-        szDialog.AutoSizeMode = C1.Win.C1Sizer.AutoSizeEnum.None
-        ' Placed again once the dialog has its final size (the sizer grew after they were placed).
+        ' Placed again once the dialog has its final size: the sizer, docked in the form, grew after
+        ' they were placed, and those anchored to its right or bottom followed it.
         Dim res As New System.ComponentModel.ComponentResourceManager(GetType(frmDetailBon))
-        For Each c As Control In New Control() {chkShowCoul, chkPrint, pbColis, btPrintEtiq, btOK, btPrint, btClose}
+        For Each c As Control In szDialog.Controls
             res.ApplyResources(c, c.Name)
         Next
     End Sub
@@ -121,6 +124,12 @@ Public Class frmDetailBon
         If typeBonText.Length <> 0 Then Me.Text = typeBonText & " " & tbNum.Text
         btOK.Visible = Not _readOnly
         RefreshPrintModeBoundControls()
+    End Sub
+
+    ''' <summary>Header block of the printed document, which the subclasses fill (margin, discount...).</summary>
+    Protected Overrides Sub PrepareHeaders()
+        MyBase.PrepareHeaders()
+        headerTable = cp.PrepareHeaderTable()
     End Sub
 
     ''' <summary>Controls whose value follows the document row (printing, reload).</summary>

@@ -11,10 +11,11 @@ Public Class frmRechBL
     ''' <summary>Extra condition on the listed notes (e.g. "type in (3,4)").</summary>
     Protected filterFact As String = ""
 
+    ''' <summary>Columns of the result grid: the invoicing subclasses (002) read the note's id in column 2.</summary>
     Public Enum colDefBL
         selection = 0
-        id
         numero
+        id
         type
         dateLivr
         nomMag
@@ -35,8 +36,8 @@ Public Class frmRechBL
         totalLabelCol = colDefBL.nomMag
         ColList = New List(Of cGridColDesc) From {
             New cGridColDesc(" ", GetType(Boolean)) With {.AllowEdit = True},
-            New cGridColDesc("id", GetType(Integer)) With {.Visible = False},
             New cGridColDesc("Numéro", GetType(String)),
+            New cGridColDesc("id", GetType(Integer)) With {.Visible = False},
             New cGridColDesc("Type", GetType(String)),
             New cGridColDesc("Date", GetType(Date)),
             New cGridColDesc("Magasin", GetType(String)),
@@ -79,7 +80,7 @@ Public Class frmRechBL
                       If pointe <> 2 Then conds.Add("pointe = " & CStr(pointe))
                   End Sub)
         conds.Add("tempo = 0")
-        Return FillFromView("DSRechBL", "RechLivraison", conds, {"", "id", "numero", "typeLib", "dateLivr", "nomMag", "nomFourn", "quantite", "montant", "obs", "isFact"})
+        Return FillFromView("DSRechBL", "RechLivraison", conds, {"", "numero", "id", "typeLib", "dateLivr", "nomMag", "nomFourn", "quantite", "montant", "obs", "isFact"})
     End Function
 
     Protected Overrides Function InitDetailForm() As frmDetailBon

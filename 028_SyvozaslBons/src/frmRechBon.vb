@@ -24,13 +24,16 @@ Public Class frmRechBon
     Protected infoTable As C1.C1Preview.RenderTable
 
     Public Sub New()
+        ' The controls keep the places of the resources and follow the form by their anchors: the
+        ' sizer's grid is off before they are added, else it binds them to its lines at the form's
+        ' first size and moves them when the form takes its own.
+        szDialog.AutoSizeMode = C1.Win.C1Sizer.AutoSizeEnum.None
         InitializeComponent()
         fgAllowEdit = True
-        ' The controls keep the places of the resources and follow the form by their anchors.
-        szDialog.AutoSizeMode = C1.Win.C1Sizer.AutoSizeEnum.None
-        ' Placed again once the dialog has its final size (the sizer grew after they were placed).
+        ' Placed again once the dialog has its final size: the sizer, docked in the form, grew after
+        ' they were placed, and those anchored to its right or bottom followed it.
         Dim res As New System.ComponentModel.ComponentResourceManager(GetType(frmRechBon))
-        For Each c As Control In New Control() {Label1, pnlSolde, btDelete, btPrint, btClose}
+        For Each c As Control In szDialog.Controls.Cast(Of Control).Append(Label1).ToList()
             res.ApplyResources(c, c.Name)
         Next
     End Sub

@@ -21,7 +21,53 @@ Public Class BonsTests
     End Sub
 
     Private Shared Function Stock() As Decimal
-        Return CDec(If(TestDb.Sql(String.Format("SELECT quantite FROM StockMag WHERE idArt = {0} AND idMag = {1}", idArt, TestDb.ShopA)), 0D))
+        Return Stock(TestDb.ShopA)
+    End Function
+
+    Private Shared Function Stock(idMag As Integer) As Decimal
+        Return CDec(If(TestDb.Sql(String.Format("SELECT quantite FROM StockMag WHERE idArt = {0} AND idMag = {1}", idArt, idMag)), 0D))
+    End Function
+
+    ''' <summary>Enters a document of qte articles from shop A to shop B on the entry grid, as the ribbon command of typeBon does.</summary>
+    Private Shared Sub EnterAToB(typeBon As TypeBon, qte As Decimal)
+        Dim res As DialogResult
+        Using ui As New UiScript()
+            ui.OnForm(Of frmCommande)(Sub(f)
+                                          UiScript.Ctl(Of ComboBox)(f, "cbMag").SelectedValue = TestDb.ShopA
+                                          UiScript.Ctl(Of ComboBox)(f, "cbFourn").SelectedValue = TestDb.ShopB
+                                          Assert.True(f.AddLigne(Code, qte, 4D))
+                                          UiScript.Click(f, "btValidTout")
+                                      End Sub)
+            Using frm As New frmCommande
+                res = frm.ShowDialog(typeBon)
+            End Using
+        End Using
+        Assert.Equal(DialogResult.OK, res)
+    End Sub
+
+    ''' <summary>
+    ''' The ids the transfer search of cmd_ConsBLInterne lists, the row of idBL checked; act (when
+    ''' given) then runs on the screen and its question is answered Yes.
+    ''' </summary>
+    Private Shared Function SearchTransfers(idBL As Integer, Optional act As Action(Of frmRechBLInterne) = Nothing) As List(Of Integer)
+        Dim ids As New List(Of Integer)
+        Using ui As New UiScript()
+            ui.OnForm(Of frmRechBLInterne)(Sub(f)
+                                               UiScript.Click(f, "btSearch")
+                                               Dim fg = UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgResult")
+                                               For r = fg.Rows.Fixed To fg.Rows.Count - 1
+                                                   If fg.Rows(r).IsNode OrElse fg(r, frmRechBL.colDefBL.id) Is Nothing Then Continue For
+                                                   ids.Add(CInt(fg(r, frmRechBL.colDefBL.id)))
+                                                   If ids.Last() = idBL Then fg(r, frmRechBL.colDefBL.selection) = True
+                                               Next
+                                               If act Is Nothing Then f.Close() Else act(f)
+                                           End Sub)
+            If act IsNot Nothing Then ui.OnMessage(DialogResult.Yes, Sub() Application.OpenForms.OfType(Of frmRechBLInterne).Single().Close())
+            Using frm As New frmRechBLInterne
+                frm.ShowDialog()
+            End Using
+        End Using
+        Return ids
     End Function
 
     ''' <summary>Enters a supplier order of qte articles in shop A as cmd_SaisieCommandeModele does; returns its id.</summary>
@@ -114,6 +160,50 @@ Public Class BonsTests
         Assert.Equal(DialogResult.OK, res)
         Assert.Contains("1 code(s) inconnu(s)", info)
         Assert.Equal(before + 3D, Stock())
+    End Sub
+
+    <Fact>
+    Public Sub InternalOrderDeliveredMovesTheStockFromOneStoreToTheOtherAndIsFoundAgain()
+        ' Shop A sends what shop B ordered (cmd_SaisieCommandeRetroManuel, then cmd_SaisieRetroBCI).
+        Dim beforeA = Stock(TestDb.ShopA), beforeB = Stock(TestDb.ShopB)
+        EnterAToB(TypeBon.rtFournisseurFromBcI, 4D)
+        Dim idCom = CInt(TestDb.Sql("SELECT MAX(id) FROM Commande WHERE idFourn = " & TestDb.ShopB))
+        Assert.Equal(beforeA, Stock(TestDb.ShopA))
+
+        Dim delivered As Boolean
+        Using ui As New UiScript()
+            ui.OnForm(Of frmDetailBLInterne)(Sub(f) UiScript.Click(f, "btOK"))
+            Using frm As New frmRechBCInterne
+                frm.SetModeSaisie()
+                delivered = frm.LivrerCommande(idCom)
+            End Using
+        End Using
+
+        Assert.True(delivered)
+        Assert.Equal(beforeA - 4D, Stock(TestDb.ShopA))
+        Assert.Equal(beforeB + 4D, Stock(TestDb.ShopB))
+        ' The order is delivered in full.
+        Assert.Equal(4D, CDec(TestDb.Sql("SELECT SUM(qttLivree) FROM LigneCommande WHERE idCom = " & idCom)))
+        Assert.Equal(2, CInt(TestDb.Sql("SELECT etat FROM Commande WHERE id = " & idCom)))
+        Dim idBL = CInt(TestDb.Sql("SELECT id FROM LivraisonRetour WHERE idCom = " & idCom))
+        Assert.Equal(CInt(TypeBonLivraison.Retrocession), CInt(TestDb.Sql("SELECT type FROM LivraisonRetour WHERE id = " & idBL)))
+        Assert.Contains(idBL, SearchTransfers(idBL))
+    End Sub
+
+    <Fact>
+    Public Sub TransferDeletedFromItsSearchGivesTheStockBackToBothStores()
+        ' A transfer entered directly (cmd_SaisieRetroManuel) moves the stock at once.
+        Dim beforeA = Stock(TestDb.ShopA), beforeB = Stock(TestDb.ShopB)
+        EnterAToB(TypeBon.rtInterne, 2D)
+        Dim idBL = CInt(TestDb.Sql(String.Format("SELECT MAX(id) FROM LivraisonRetour WHERE type = 3 AND idMag = {0} AND idFourn = {1}", TestDb.ShopA, TestDb.ShopB)))
+        Assert.Equal(beforeA - 2D, Stock(TestDb.ShopA))
+        Assert.Equal(beforeB + 2D, Stock(TestDb.ShopB))
+
+        SearchTransfers(idBL, Sub(f) UiScript.Click(f, "btDelete"))
+
+        Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM LivraisonRetour WHERE id = " & idBL)))
+        Assert.Equal(beforeA, Stock(TestDb.ShopA))
+        Assert.Equal(beforeB, Stock(TestDb.ShopB))
     End Sub
 
 End Class

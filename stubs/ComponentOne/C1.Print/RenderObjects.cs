@@ -274,8 +274,9 @@ namespace C1.C1Preview
 
         internal IEnumerable<Style> ContainerStyles()
         {
-            if (Row < Table.Rows.Count) yield return Table.Rows.List[Row].Style;
-            if (Col < Table.Cols.Count) yield return Table.Cols.List[Col].Style;
+            // A cell before the first row or column (index -1) has no row or column style.
+            if (Row >= 0 && Row < Table.Rows.Count) yield return Table.Rows.List[Row].Style;
+            if (Col >= 0 && Col < Table.Cols.Count) yield return Table.Cols.List[Col].Style;
             yield return Table.Style;
             foreach (var s in Table.ContainerStyles()) yield return s;
         }

@@ -248,6 +248,58 @@ Public Class CategTests
         Assert.Equal("ANGERS", TestDb.Sql("SELECT livrVille FROM Client WHERE idFournMag = " & id))
     End Sub
 
+    ''' <summary>
+    ''' "Nouveau client": a client made by the client file's own new-client path, its fields typed in,
+    ''' saved by OK, then read back from the database and by the file opened again.
+    ''' </summary>
+    <Fact>
+    Public Sub NewClientMadeInTheClientFileIsSavedAndReadBack()
+        Using ui As New UiScript()
+            ui.OnForm(Of FrmClient)(Sub(f)
+                                        Try
+                                            UiScript.Click(f, "btAddClient")
+                                        Catch
+                                            ' The file must not stay open on a failure (a field it can't leave keeps Close from closing it).
+                                            f.DialogResult = DialogResult.Cancel
+                                            Throw
+                                        End Try
+                                        TypeIn(f, "tbVille", "BREST")
+                                        TypeIn(f, "tbLivrVille", "QUIMPER")
+                                        UiScript.Click(f, "btOK")
+                                    End Sub)
+            Answer(ui, "ARMOR MODE")
+            Using frm As New FrmClient
+                Assert.Equal(DialogResult.OK, frm.ShowDialog())
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Dim id As Integer = CInt(TestDb.Sql("SELECT id FROM FournMag WHERE raison_sociale = 'ARMOR MODE'"))
+        Assert.Equal(CInt(DestType.TypeDestComp), CInt(TestDb.Sql("SELECT type FROM FournMag WHERE id = " & id)))
+        Assert.Equal("BREST", TestDb.Sql("SELECT ville FROM FournMag WHERE id = " & id))
+        ' Its Client row, with the defaults the new-client path gives.
+        Assert.Equal("QUIMPER", TestDb.Sql("SELECT livrVille FROM Client WHERE idFournMag = " & id))
+        Assert.Equal("1|0|1", TestDb.Sql("SELECT modeRegl FROM Client WHERE idFournMag = " & id))
+        Assert.Equal(Date.Today, CDate(TestDb.Sql("SELECT dateMandat FROM Client WHERE idFournMag = " & id)))
+
+        Dim ville As String = Nothing
+        Dim mandat As Date
+        Using ui As New UiScript()
+            ui.OnForm(Of FrmClient)(Sub(f)
+                                        Dim lst As ListBox = UiScript.Ctl(Of ListBox)(f, "lstClient")
+                                        lst.SelectedIndex = lst.FindStringExact("ARMOR MODE")
+                                        ville = TextOf(f, "tbVille")
+                                        mandat = UiScript.Ctl(Of DateTimePicker)(f, "dtpDateMandat").Value.Date
+                                        UiScript.Click(f, "btCancel")
+                                    End Sub)
+            Using frm As New FrmClient
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal("BREST", ville)
+        Assert.Equal(Date.Today, mandat)
+    End Sub
+
     ' ---- rules of the screens
 
     <Fact>

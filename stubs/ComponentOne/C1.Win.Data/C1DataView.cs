@@ -22,6 +22,11 @@ namespace C1.Data
             ApplyDefaultSort = true;
         }
 
+        static C1DataView()
+        {
+            TypeDescriptor.AddProvider(new PickerTextProvider(TypeDescriptor.GetProvider(typeof(DateTimePicker))), typeof(DateTimePicker));
+        }
+
         public C1DataSet DataSet
         {
             get => dataSet;
@@ -176,6 +181,54 @@ namespace C1.Data
         {
             if (disposing) dataSet?.Unregister(this);
             base.Dispose(disposing);
+        }
+    }
+
+    /// <summary>
+    /// A view's date bound to DateTimePicker.Text (the client file's mandate date): Mono's Binding hands
+    /// the date over as DateTime.ToString() (date and time) and Mono's picker takes a Text only in its own
+    /// display format, so the binding threw on every row with a date, inside the view's change notice,
+    /// and a list bound to the same view missed a new row. Set through its descriptor, as bindings set it,
+    /// the picker's Text takes a date the way the .NET picker does (DateTime.Parse, current culture).
+    /// </summary>
+    internal sealed class PickerTextProvider : TypeDescriptionProvider
+    {
+        public PickerTextProvider(TypeDescriptionProvider parent) : base(parent) { }
+
+        public override ICustomTypeDescriptor GetTypeDescriptor(Type objectType, object instance) =>
+            new Descriptor(base.GetTypeDescriptor(objectType, instance));
+
+        private sealed class Descriptor : CustomTypeDescriptor
+        {
+            public Descriptor(ICustomTypeDescriptor parent) : base(parent) { }
+            public override PropertyDescriptorCollection GetProperties() => WithText(base.GetProperties());
+            public override PropertyDescriptorCollection GetProperties(Attribute[] attributes) => WithText(base.GetProperties(attributes));
+
+            private static PropertyDescriptorCollection WithText(PropertyDescriptorCollection props) =>
+                new PropertyDescriptorCollection(props.Cast<PropertyDescriptor>().Select(p => p.Name == "Text" ? new TextProperty(p) : p).ToArray());
+        }
+
+        private sealed class TextProperty : PropertyDescriptor
+        {
+            private readonly PropertyDescriptor inner;
+            public TextProperty(PropertyDescriptor inner) : base(inner) { this.inner = inner; }
+            public override Type ComponentType => inner.ComponentType;
+            public override bool IsReadOnly => inner.IsReadOnly;
+            public override Type PropertyType => inner.PropertyType;
+            public override bool CanResetValue(object component) => inner.CanResetValue(component);
+            public override object GetValue(object component) => inner.GetValue(component);
+            public override void ResetValue(object component) => inner.ResetValue(component);
+            public override bool ShouldSerializeValue(object component) => inner.ShouldSerializeValue(component);
+            public override void AddValueChanged(object component, EventHandler handler) => inner.AddValueChanged(component, handler);
+            public override void RemoveValueChanged(object component, EventHandler handler) => inner.RemoveValueChanged(component, handler);
+
+            public override void SetValue(object component, object value)
+            {
+                if (component is DateTimePicker picker && value is string text && text.Length > 0 && DateTime.TryParse(text, out DateTime date))
+                    picker.Value = date;
+                else
+                    inner.SetValue(component, value);
+            }
         }
     }
 

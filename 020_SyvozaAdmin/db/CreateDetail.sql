@@ -5492,7 +5492,8 @@ FROM dbo.RechFacture r INNER JOIN dbo.EchFact e ON e.idFact = r.id
 GO
 CREATE VIEW dbo.RechFactureClient
 AS
-SELECT r.*, ISNULL(c.raison_sociale, '') AS nomDest, c.emailFacturation, cl.idAgent, r.quantite AS qtt,
+-- qtt -1 marks an invoice of delivery notes for the client search (a free invoice gives its quantity).
+SELECT r.*, ISNULL(c.raison_sociale, '') AS nomDest, c.emailFacturation, cl.idAgent, -1 AS qtt,
        e.dateEch, ISNULL(e.montant, r.montant) AS montantEch
 FROM dbo.RechFactureBase r LEFT OUTER JOIN dbo.FournMag c ON c.id = r.idDest LEFT OUTER JOIN dbo.Client cl ON cl.idFournMag = r.idDest
 LEFT OUTER JOIN dbo.EchFact e ON e.idFact = r.id
@@ -5500,7 +5501,7 @@ WHERE r.[type] IN (5, 6) AND r.libre = 0
 GO
 CREATE VIEW dbo.RechFactureClientLibre
 AS
-SELECT r.*, ISNULL(c.raison_sociale, '') AS nomDest, c.emailFacturation, cl.idAgent, r.quantite AS qtt,
+SELECT r.*, ISNULL(c.raison_sociale, '') AS nomDest, c.emailFacturation, cl.idAgent, ISNULL(r.quantite, 0) AS qtt,
        e.dateEch, ISNULL(e.montant, r.montant) AS montantEch
 FROM dbo.RechFactureBase r LEFT OUTER JOIN dbo.FournMag c ON c.id = r.idDest LEFT OUTER JOIN dbo.Client cl ON cl.idFournMag = r.idDest
 LEFT OUTER JOIN dbo.EchFact e ON e.idFact = r.id

@@ -126,10 +126,15 @@ Public Class frmDetailBon
         RefreshPrintModeBoundControls()
     End Sub
 
-    ''' <summary>Header block of the printed document, which the subclasses fill (margin, discount...).</summary>
+    ''' <summary>
+    ''' Header block of the printed document: one row with its number, date, sender and recipient,
+    ''' which the subclasses replace or complete (margin, discount...).
+    ''' </summary>
     Protected Overrides Sub PrepareHeaders()
         MyBase.PrepareHeaders()
         headerTable = cp.PrepareHeaderTable()
+        headerTable.Cells(0, 0).Text = "N° " & tbNum.Text & If(TypeOf lblDate.Value Is Date, " du " & CDate(lblDate.Value).ToShortDateString(), "")
+        headerTable.Cells(0, 1).Text = String.Format("{0} : {1} - {2} : {3}", lblTSource.Text.TrimEnd(" "c, ":"c), lblSource.Text, lblTDest.Text.TrimEnd(" "c, ":"c), lblDest.Text)
     End Sub
 
     ''' <summary>Controls whose value follows the document row (printing, reload).</summary>

@@ -60,6 +60,14 @@ Public Class frmRechBL
         typeBL = typeDeBL
     End Sub
 
+    ''' <summary>Entry mode picks notes to act on: the buttons that make new notes are for the consultation.</summary>
+    Public Overloads Overrides Sub SetModeSaisie()
+        MyBase.SetModeSaisie()
+        btSaisie.Visible = False
+        btLoadFile.Visible = False
+        btCreaStock.Visible = False
+    End Sub
+
     ''' <summary>Types of note this search lists.</summary>
     Protected Overridable Function TypeFilter() As String
         If filterFact.Length <> 0 Then Return filterFact

@@ -46,28 +46,33 @@ Public Class BonsTests
     End Sub
 
     ''' <summary>
-    ''' The ids the transfer search of cmd_ConsBLInterne lists, the row of idBL checked; act (when
+    ''' The ids the search screen T lists (column idCol), the row of idBon checked; act (when
     ''' given) then runs on the screen and its question is answered Yes.
     ''' </summary>
-    Private Shared Function SearchTransfers(idBL As Integer, Optional act As Action(Of frmRechBLInterne) = Nothing) As List(Of Integer)
+    Private Shared Function Search(Of T As {frmRechBon, New})(idCol As Integer, idBon As Integer, Optional act As Action(Of T) = Nothing) As List(Of Integer)
         Dim ids As New List(Of Integer)
         Using ui As New UiScript()
-            ui.OnForm(Of frmRechBLInterne)(Sub(f)
-                                               UiScript.Click(f, "btSearch")
-                                               Dim fg = UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgResult")
-                                               For r = fg.Rows.Fixed To fg.Rows.Count - 1
-                                                   If fg.Rows(r).IsNode OrElse fg(r, frmRechBL.colDefBL.id) Is Nothing Then Continue For
-                                                   ids.Add(CInt(fg(r, frmRechBL.colDefBL.id)))
-                                                   If ids.Last() = idBL Then fg(r, frmRechBL.colDefBL.selection) = True
-                                               Next
-                                               If act Is Nothing Then f.Close() Else act(f)
-                                           End Sub)
-            If act IsNot Nothing Then ui.OnMessage(DialogResult.Yes, Sub() Application.OpenForms.OfType(Of frmRechBLInterne).Single().Close())
-            Using frm As New frmRechBLInterne
+            ui.OnForm(Of T)(Sub(f)
+                                UiScript.Click(f, "btSearch")
+                                Dim fg = UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgResult")
+                                For r = fg.Rows.Fixed To fg.Rows.Count - 1
+                                    If fg.Rows(r).IsNode OrElse fg(r, idCol) Is Nothing Then Continue For
+                                    ids.Add(CInt(fg(r, idCol)))
+                                    If ids.Last() = idBon Then fg(r, 0) = True
+                                Next
+                                If act Is Nothing Then f.Close() Else act(f)
+                            End Sub)
+            If act IsNot Nothing Then ui.OnMessage(DialogResult.Yes, Sub() Application.OpenForms.OfType(Of T).Single().Close())
+            Using frm As New T
                 frm.ShowDialog()
             End Using
         End Using
         Return ids
+    End Function
+
+    ''' <summary>The transfer search of cmd_ConsBLInterne.</summary>
+    Private Shared Function SearchTransfers(idBL As Integer, Optional act As Action(Of frmRechBLInterne) = Nothing) As List(Of Integer)
+        Return Search(Of frmRechBLInterne)(frmRechBL.colDefBL.id, idBL, act)
     End Function
 
     ''' <summary>Enters a supplier order of qte articles in shop A as cmd_SaisieCommandeModele does; returns its id.</summary>
@@ -204,6 +209,56 @@ Public Class BonsTests
         Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM LivraisonRetour WHERE id = " & idBL)))
         Assert.Equal(beforeA, Stock(TestDb.ShopA))
         Assert.Equal(beforeB, Stock(TestDb.ShopB))
+    End Sub
+
+    ''' <summary>
+    ''' Prints document idBon on its detail screen to a PDF file as the program prints without a
+    ''' dialog (Pdf mode writes OutputFile); returns the text drawn on its pages.
+    ''' </summary>
+    Private Shared Function PrintedText(frm As frmDetailBon, idBon As Integer) As String
+        Dim file = Path.GetTempFileName() & ".pdf"
+        Try
+            frm.OutputFile = file
+            frm.ShowDialog(idBon, Syvoza.slBaseGrid.defs.AutoPrintMode.Pdf)
+            Assert.True(IO.File.Exists(file), "no PDF written")
+            Dim reader As New iTextSharp.text.pdf.PdfReader(file)
+            Dim text As New System.Text.StringBuilder
+            For p = 1 To reader.NumberOfPages
+                text.Append(System.Text.Encoding.GetEncoding(28591).GetString(reader.GetPageContent(p)))
+            Next
+            reader.Close()
+            Return text.ToString()
+        Finally
+            frm.Dispose()
+            If IO.File.Exists(file) Then IO.File.Delete(file)
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub SupplierDocumentsAreFoundByTheirSearchAndPrintedToPdf()
+        ' An order received as a delivery note, and a transfer from shop A to shop B.
+        Dim idCom = EnterOrder(2D)
+        Assert.True(Receive(idCom, "btOK"))
+        Dim idBL = CInt(TestDb.Sql("SELECT id FROM LivraisonRetour WHERE idCom = " & idCom))
+        EnterAToB(TypeBon.rtInterne, 1D)
+        Dim idBLI = CInt(TestDb.Sql(String.Format("SELECT MAX(id) FROM LivraisonRetour WHERE type = 3 AND idMag = {0} AND idFourn = {1}", TestDb.ShopA, TestDb.ShopB)))
+
+        ' Each listed by its search (cmd_ConsBC, cmd_ConsBL, cmd_ConsBLInterne)...
+        Assert.Contains(idCom, Search(Of frmRechBC)(frmRechBC.colDefBC.id, idCom))
+        Assert.Contains(idBL, Search(Of frmRechBL)(frmRechBL.colDefBL.id, idBL))
+        Assert.Contains(idBLI, SearchTransfers(idBLI))
+
+        ' ...and printed by the detail screen its zoom opens: title, number, parties and lines.
+        Dim num = Function(table As String, id As Integer) CStr(TestDb.Sql(String.Format("SELECT numero FROM {0} WHERE id = {1}", table, id)))
+        For Each doc In {Tuple.Create(PrintedText(New frmDetailBC, idCom), "Bon de commande fournisseur", num("Commande", idCom), "FOURN BONS"),
+                         Tuple.Create(PrintedText(New frmDetailBL, idBL), "Bon de livraison fournisseur", num("LivraisonRetour", idBL), "FOURN BONS"),
+                         Tuple.Create(PrintedText(New frmDetailBLInterne, idBLI), "Bon de r", num("LivraisonRetour", idBLI), "MAGASIN B")}
+            Assert.Contains(doc.Item2, doc.Item1)
+            Assert.Contains("N" & ChrW(176) & " " & doc.Item3, doc.Item1)
+            Assert.Contains("MAGASIN A", doc.Item1)
+            Assert.Contains(doc.Item4, doc.Item1)
+            Assert.Contains("ARTICLE BONS", doc.Item1)
+        Next
     End Sub
 
 End Class

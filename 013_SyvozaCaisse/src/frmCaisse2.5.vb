@@ -208,6 +208,8 @@ Partial Public Class frmCaisse2
 
     Private Sub mnuHelpAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpAbout.Click
         Using frm As New frmAbout
+            ' frmAbout's ShowDialog takes no owner: its title names the owner's.
+            frm.Owner = Me
             Dim dlgres As DialogResult = frm.ShowDialog()
             ' Retry starts a web update and Ignore downloads TeamViewer. Other results do nothing.
             Select Case dlgres

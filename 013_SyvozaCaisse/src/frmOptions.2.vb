@@ -56,7 +56,9 @@ Partial Public Class frmOptions
 
             dtpInit.TabVisible = False
 
-            cbPoste.SelectedValue = slBase.defs.MyPoste.PosteId
+            ' The list of workstations is bound only in the first-run branch: without a data source
+            ' the selection does nothing (Mono's ListControl throws instead).
+            If cbPoste.DataSource IsNot Nothing Then cbPoste.SelectedValue = slBase.defs.MyPoste.PosteId
 
             ' An empty per-workstation inventory format falls back to the global one.
             If slBase.defs.MyPoste.FormatInventaire = "" Then

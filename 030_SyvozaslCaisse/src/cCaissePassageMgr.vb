@@ -104,10 +104,10 @@ Public Class cCaissePassageMgr
     End Property
 
     ''' <summary>The formats offered by the options (ID, Value).</summary>
-    Public Shared Function ListFormatsFichiersPassage() As List(Of KeyValuePair(Of Integer, String))
-        Return New List(Of KeyValuePair(Of Integer, String)) From {
-            New KeyValuePair(Of Integer, String)(passageFileType.passageFileTexte, "Texte"),
-            New KeyValuePair(Of Integer, String)(passageFileType.passageFileKerViz, "KerViz")}
+    Public Shared Function ListFormatsFichiersPassage() As List(Of Syvoza.slTools.ListItem)
+        Return New List(Of Syvoza.slTools.ListItem) From {
+            New Syvoza.slTools.ListItem("Texte", passageFileType.passageFileTexte),
+            New Syvoza.slTools.ListItem("KerViz", passageFileType.passageFileKerViz)}
     End Function
 
     Private Shared Function FtpUri(ByVal address As String, ByVal port As Integer, ByVal directory As String, ByVal fileName As String) As String

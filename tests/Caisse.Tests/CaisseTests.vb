@@ -231,4 +231,45 @@ Public Class CaisseTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub OnItsFirstRunTheTillAssignsItselfAFreeWorkstationBehindTheAdministratorPassword()
+        StartTill()
+        ' Sorted before "Caisse 1": the first in the list of workstations.
+        Dim poste As Integer = CInt(Sql(String.Format("INSERT INTO Poste (description, idMag, assigned) VALUES ('Caisse 0', {0}, 0); SELECT CAST(SCOPE_IDENTITY() AS int)", Shop)))
+        ' caisse.exe in a folder of its own, where no CaisseConfig.xml names a workstation yet. The
+        ' program ends itself once the workstation is saved: it runs as a process of its own, ended
+        ' after 50 s by timeout even if the tests are stopped. It runs as a single instance: no other
+        ' caisse.exe may run meanwhile.
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "caisse-first-run-" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(dir)
+        For Each f As String In Directory.GetFiles(Path.Combine(Root, "013_SyvozaCaisse", "src", "bin", "Debug", "net48"))
+            If Not f.EndsWith(".xml") AndAlso Not f.EndsWith(".pdb") Then File.Copy(f, Path.Combine(dir, Path.GetFileName(f)))
+        Next
+        Dim start As New ProcessStartInfo("timeout", String.Format("-k 5 50 mono caisse.exe -S {0} -d {1}", Syvoza.slConnect.defs.gDBConfigMgr.server, Syvoza.slConnect.defs.gDBConfigMgr.database)) With {.UseShellExecute = False, .WorkingDirectory = dir}
+        start.EnvironmentVariables("MONO_IOMAP") = "all"
+        Dim till As Process = Process.Start(start)
+        Dim config As XDocument
+        Try
+            Using keys As New XKeys()
+                Dim limit As Date = Date.Now.AddSeconds(45)
+                ' The administrator's password ("Contrôle d'accès"), Admin on a new database.
+                keys.Send(keys.WaitWindow(till, "Contr", limit), "Admin", XKeys.Enter)
+                ' The options show only the list of workstations: the first chosen (Down, Up, whether one
+                ' is shown chosen or none), Tab, Tab to OK.
+                keys.Send(keys.WaitWindow(till, "Options", limit), "", XKeys.Down, XKeys.Up, XKeys.Tab, XKeys.Tab, XKeys.Enter)
+                ' "L'application doit être relancée..."
+                keys.Send(keys.WaitWindow(till, "Syvoza caisse", limit), "", XKeys.Enter)
+            End Using
+            Assert.True(till.WaitForExit(15000))
+            config = XDocument.Load(Path.Combine(dir, "CaisseConfig.xml"))
+        Finally
+            ' A till left waiting is ended through timeout, which passes the signal on to it.
+            If Not till.WaitForExit(1000) Then Process.Start("kill", till.Id.ToString).WaitForExit(5000)
+            If Not till.WaitForExit(10000) Then till.Kill()
+            Directory.Delete(dir, True)
+        End Try
+        Assert.Equal(poste.ToString, config.Descendants("Field").Single(Function(f) f.Attribute("name").Value = "posteId").Value)
+        Assert.Equal(1, CInt(Sql("SELECT CAST(assigned AS int) FROM Poste WHERE id = " & poste)))
+    End Sub
+
 End Class

@@ -13,7 +13,8 @@ Imports Syvoza.slConnect
 Public Module TestDb
 
     Private server As Process
-    Private root As String
+    ''' <summary>The repository's root folder (where Syvoza.sln is).</summary>
+    Public Root As String
     Private stubDll As String
     Private dataDir As String
     Private started As Boolean

@@ -3,7 +3,8 @@
 #   bash run.sh admin|detail|caisse|etiq|import|server|traceconfig|ftpshell [program arguments]
 # The SQL Server stand-in is started on 127.0.0.1:$SYVOZA_SQL_PORT (1433) unless it already answers,
 # and the database $SYVOZA_DB (Detail) is created from Admin's scripts when it does not exist yet,
-# as Admin's "create database" command does. DBConfig.xml beside the program points it there.
+# as Admin's "create database" command does (or those given with -S 127.0.0.1,port -d db).
+# DBConfig.xml beside the program points it there.
 # Without a display, prefix the command with `xvfb-run -a`.
 set -euo pipefail
 cd "$(dirname "$0")"
@@ -16,6 +17,14 @@ export MONO_IOMAP=all
 export SYVOZA_SQLCMD="dotnet $SQL run-script"
 
 prog=${1:?"program: admin|detail|caisse|etiq|import|server|traceconfig|ftpshell"}; shift
+# A program started with -S 127.0.0.1,port -d db uses that server and database: they are the ones made ready.
+args=("$@")
+for i in "${!args[@]}"; do
+  case "${args[$i]}" in
+    -S) srv=${args[$((i + 1))]:-}; [[ "$srv" == *,* ]] && PORT=${srv##*,} ;;
+    -d) DB=${args[$((i + 1))]:-$DB} ;;
+  esac
+done
 case "$prog" in
   admin) exe=020_SyvozaAdmin/src/bin/Debug/net48/admin.exe ;;
   detail) exe=001_SyvozaDetail/src/bin/Debug/net48/detail.exe ;;

@@ -139,10 +139,21 @@ Public Class ucDateRangeBase
     End Sub
 
     ''' <summary>
-    ''' A key typed in the dates; True when it was used. The base knows no shortcut.
+    ''' A key typed in the dates; True when it was used. The shortcuts every range knows: a (year),
+    ''' m (month), s (week from Monday), j (today), each up to today. Any other key is left to the
+    ''' derived control's own shortcuts.
     ''' </summary>
     Public Overridable Function ProcessKey(ByVal code As Char) As Boolean
-        Return False
+        Dim today As Date = Date.Today
+        Select Case Char.ToLower(code)
+            Case "a"c : StartDate(New Date(today.Year, 1, 1))
+            Case "m"c : StartDate(New Date(today.Year, today.Month, 1))
+            Case "s"c : StartDate(today.AddDays(-((CInt(today.DayOfWeek) + 6) Mod 7)))
+            Case "j"c : StartDate(today)
+            Case Else : Return False
+        End Select
+        EndDate(today)
+        Return True
     End Function
 
     Private Sub CheckRange()

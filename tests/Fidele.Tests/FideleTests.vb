@@ -337,6 +337,36 @@ Public Class FideleTests
         Assert.Equal(DBNull.Value, TestDb.Sql("SELECT mobileNorm FROM CarteFidel WHERE id = " & oldCard))
     End Sub
 
+    ' ---- extended card search (back office: Fidélité, Recherche étendue)
+
+    ''' <summary>
+    ''' Opens the extended card search as the ribbon does and tells whether the observations column
+    ''' is shown, after pressing F6 when asked.
+    ''' </summary>
+    Private Shared Function ObservationsShown(pressF6 As Boolean) As Boolean
+        Dim shown As Boolean
+        Using ui As New UiScript()
+            ui.OnForm(Of Syvoza.Detail.frmFidelRecherche)(Sub(f)
+                                                              Dim grid = UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgResult")
+                                                              If pressF6 Then f.GetType.GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {New KeyEventArgs(Keys.F6)})
+                                                              shown = grid.Cols(Syvoza.Detail.frmFidelRecherche.colDef.obs).Visible
+                                                              f.Close()
+                                                          End Sub)
+            Using frm As New Syvoza.Detail.frmFidelRecherche
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Return shown
+    End Function
+
+    <Fact>
+    Public Sub ObservationsColumnShownWithF6IsShownAgainAtTheNextSearch()
+        Assert.False(ObservationsShown(False))
+        Assert.True(ObservationsShown(True))
+        Assert.True(ObservationsShown(False))
+    End Sub
+
     ' ---- loyalty-formula editor (Admin options, till options)
 
     <Fact>

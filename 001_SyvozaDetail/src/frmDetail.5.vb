@@ -904,7 +904,7 @@ Partial Public Class frmDetail
         Try
             ' Unlike etiq.exe, this tool is started by full path under the startup folder, and
             ' that folder is inserted as {0} in the error text.
-            Shell(Application.StartupPath & "\traceconfig.exe", AppWinStyle.NormalFocus)
+            Shell(IO.Path.Combine(Application.StartupPath, "traceconfig.exe"), AppWinStyle.NormalFocus)
 
         Catch ex As FileNotFoundException
             slTools.SyvozaMessage.Show(String.Format(My.Resources.ErrorLeProgramme0TraceconfigExeNAPuEtreTrouve, Application.StartupPath),

@@ -235,7 +235,7 @@ Partial Public Class frmCaisse2
 
     Private Sub mnuHelpTrace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpTrace.Click
         Try
-            Shell(Application.StartupPath & "\traceconfig.exe", AppWinStyle.NormalFocus)
+            Shell(IO.Path.Combine(Application.StartupPath, "traceconfig.exe"), AppWinStyle.NormalFocus)
         Catch ex As System.IO.FileNotFoundException
             SyvozaMessage.Show(String.Format(My.Resources.ErrorLeProgramme0TraceconfigExeNAPuEtreTrouve, Application.StartupPath), My.Resources.ErrorCommandeImpossible)
         End Try

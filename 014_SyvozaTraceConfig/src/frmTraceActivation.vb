@@ -120,7 +120,7 @@ Public Class frmTraceActivation
             ' The import settings also go to the variant config files. Variants that are absent
             ' are skipped by WriteTraceOpt.
             WriteTraceOpt(progList.progImport, "import_150_20.exe.config")
-            WriteTraceOpt(progList.progImport, "import_150_50.exe.config")
+            WriteTraceOpt(progList.progImport, "Import_150_50.exe.config")
             WriteTraceOpt(progList.progImport, "import_50_20.exe.config")
             WriteTraceOpt(progList.progImport, "import_50_50.exe.config")
         End If

@@ -451,8 +451,9 @@ Public Class frmAdmin2
 
         Dim cmd As String
         ' importDirectory ends with a backslash (the default is StartupPath & "\"), so the file
-        ' name is appended directly.
-        cmd = adminOpt.importDirectory & "import.exe"
+        ' name is appended directly; the backslashes become the platform's separator (under Mono a
+        ' backslash would give the started program a wrong base folder).
+        cmd = adminOpt.importDirectory.Replace("\"c, IO.Path.DirectorySeparatorChar) & "import.exe"
 
         Try
             ' Shell returns without waiting, so the menus are not refreshed after the import.
@@ -871,7 +872,7 @@ Public Class frmAdmin2
     Private Sub mnuHelpTrace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpTrace.Click
         Try
             ' A missing traceconfig.exe raises FileNotFoundException, shown as a message.
-            Shell(Application.StartupPath() & "\traceconfig.exe", AppWinStyle.NormalFocus)
+            Shell(IO.Path.Combine(Application.StartupPath(), "traceconfig.exe"), AppWinStyle.NormalFocus)
         Catch ex As FileNotFoundException
             SyvozaMessage.Show(String.Format("Le programme {0}\traceconfig.exe n'a pu être trouvé", Application.StartupPath()), "Commande impossible")
         End Try

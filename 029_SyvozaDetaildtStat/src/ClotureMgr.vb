@@ -21,18 +21,26 @@ Public NotInheritable Class ClotureMgr
         End Get
     End Property
 
+    ''' <summary>
+    ''' The dates are kept in French, as Admin (frmOptions, which forces French dates) reads and
+    ''' writes DateCloture, whatever the culture of the program that runs this.
+    ''' </summary>
+    Private Shared ReadOnly Francais As New Globalization.CultureInfo("fr-FR")
+
     Private Shared Function ReadDate(opt As cMiscOpt.MiscOpt) As Date
-        Try
-            Return cMiscOpt.GetDateOption(opt)
-        Catch ex As InvalidCastException
-            Return Nothing
-        End Try
+        Dim d As Date
+        Date.TryParse(cMiscOpt.GetOption(opt), Francais, Globalization.DateTimeStyles.None, d)
+        Return d
     End Function
+
+    Private Shared Sub WriteDate(opt As cMiscOpt.MiscOpt, value As Date)
+        cMiscOpt.SetOption(opt, value.ToString(Francais))
+    End Sub
 
     ''' <summary>Run at the back office's start: sets the end of the current exercise when unset.</summary>
     Public Shared Sub Init()
         If ReadDate(cMiscOpt.MiscOpt.DateCloture) = Nothing Then
-            cMiscOpt.SetDateOption(cMiscOpt.MiscOpt.DateCloture, New Date(Today.Year, 12, 31))
+            WriteDate(cMiscOpt.MiscOpt.DateCloture, New Date(Today.Year, 12, 31))
         End If
     End Sub
 
@@ -45,7 +53,7 @@ Public NotInheritable Class ClotureMgr
         While Today > fin
             fin = fin.AddYears(1)
         End While
-        cMiscOpt.SetDateOption(cMiscOpt.MiscOpt.DateCloture, fin)
+        WriteDate(cMiscOpt.MiscOpt.DateCloture, fin)
         Return True
     End Function
 
@@ -90,7 +98,7 @@ Public NotInheritable Class ClotureMgr
         End Using
         Dim r As DataRow = ReadCloture(id)
         SqlUtils.ExecSimpleProc("dtStat_SetEmpreinteCloture", "id", id, "empreinte", Empreinte(r, CStr(r("empreintePrec"))))
-        If ReadDate(cMiscOpt.MiscOpt.LastClotureDate) < fin Then cMiscOpt.SetDateOption(cMiscOpt.MiscOpt.LastClotureDate, fin)
+        If ReadDate(cMiscOpt.MiscOpt.LastClotureDate) < fin Then WriteDate(cMiscOpt.MiscOpt.LastClotureDate, fin)
         Return id
     End Function
 

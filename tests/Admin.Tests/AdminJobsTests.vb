@@ -41,6 +41,22 @@ Public Class AdminJobsTests
         Assert.Equal("Boutique Test", Syvoza.slCommun.cMiscOpt.GetOption(Syvoza.slCommun.cMiscOpt.MiscOpt.miscStr1))
     End Sub
     <Fact>
+    Public Sub Options_ClosingDateSetByTheBackOffice_IsShown()
+        EnsureSharedDatabase()
+        Scalar("DELETE FROM Version WHERE nom = 'DateCloture'")
+        ' The back office sets the end of the exercise at its start, whatever the culture it runs in.
+        System.Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
+        Syvoza.Detail.dtStat.ClotureMgr.Init()
+        EnsureSharedDatabase()
+        Dim shown As Object = Nothing
+        Using frm As New Syvoza.Admin.frmOptions
+            RunModal(frm, Function() frm.ShowDialog(), Sub() shown = CType(frm.Controls.Find("deDateCloture", True)(0), C1.Win.C1Input.C1DateEdit).Value)
+        End Using
+
+        Assert.Equal(New Date(Today.Year, 12, 31), CDate(shown))
+    End Sub
+
+    <Fact>
     Public Sub UpdateDatabase_AtVersion533_HasNothingToDo()
         EnsureSharedDatabase()
         Using frm As New Syvoza.Admin.frmDBUpdate

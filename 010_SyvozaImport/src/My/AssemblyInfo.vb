@@ -6,5 +6,5 @@ Imports System.Reflection
 <Assembly: AssemblyCompany("Syvoza")>
 <Assembly: AssemblyProduct("Syvoza Import")>
 <Assembly: AssemblyCopyright("Copyright © Syvoza")>
-<Assembly: AssemblyVersion("1.0.0.0")>
-<Assembly: AssemblyFileVersion("1.0.0.0")>
+<Assembly: AssemblyVersion("5.3.3.0")>
+<Assembly: AssemblyFileVersion("5.3.3.0")>

@@ -66,7 +66,7 @@ Public Class TraceConfigTests
 
     <Fact>
     Public Sub ImportSettingsGoToEveryImportVariantFound()
-        For Each name As String In {"import.exe.config", "import_150_50.exe.config"}
+        For Each name As String In {"import.exe.config", "Import_150_50.exe.config"}
             TracedProgram.WriteConfig(Path.Combine(dir, name), "0", 4)
         Next
         Directory.SetCurrentDirectory(dir)
@@ -79,7 +79,7 @@ Public Class TraceConfigTests
             TracedProgram.Ctl(Of Button)(f, "btOK").PerformClick()
         End Using
 
-        For Each name As String In {"import.exe.config", "import_150_50.exe.config"}
+        For Each name As String In {"import.exe.config", "Import_150_50.exe.config"}
             Assert.Equal("-1", Switch(name, "enable"))
             Assert.Equal("3", Switch(name, "traceLevel"))
         Next

@@ -65,5 +65,13 @@ if [ "$prog" != ftpshell ] && [ "$prog" != traceconfig ]; then
 XML
 fi
 
+# The programs are French and rely on a French culture, which Mono takes from LC_ALL. Without the
+# machine's fr_FR.UTF-8 locale Mono's text encoding would fall back to ASCII: one is then compiled
+# under ~/.syvoza/locale (localedef, package locales).
+if ! locale -a 2>/dev/null | grep -qix 'fr_FR\.utf-\?8'; then
+  export LOCPATH=$HOME/.syvoza/locale
+  [ -d "$LOCPATH/fr_FR.UTF-8" ] || { mkdir -p "$LOCPATH" && localedef -i fr_FR -f UTF-8 "$LOCPATH/fr_FR.UTF-8" || true; }
+fi
+
 cd "$(dirname "$exe")"
-exec mono "$(basename "$exe")" "$@"
+exec env LC_ALL=fr_FR.UTF-8 mono "$(basename "$exe")" "$@"

@@ -247,6 +247,7 @@ Public Class CaisseTests
         Next
         Dim start As New ProcessStartInfo("timeout", String.Format("-k 5 50 mono caisse.exe -S {0} -d {1}", Syvoza.slConnect.defs.gDBConfigMgr.server, Syvoza.slConnect.defs.gDBConfigMgr.database)) With {.UseShellExecute = False, .WorkingDirectory = dir}
         start.EnvironmentVariables("MONO_IOMAP") = "all"
+        start.EnvironmentVariables("LC_ALL") = "fr_FR.UTF-8"
         Dim till As Process = Process.Start(start)
         Dim config As XDocument
         Try

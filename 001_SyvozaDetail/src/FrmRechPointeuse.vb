@@ -67,8 +67,8 @@ Public Class frmRechPointeuse
     Protected Overrides Function FillGrid() As Integer
         Dim dt = QueryTable("SELECT p.id, p.idVendeur, p.evtType, p.evtDate, ISNULL(p.evt, ''), p.evtMag, m.raison_sociale, v.nom + ' ' + ISNULL(v.prenom, '') " &
                             "FROM Pointeuse p INNER JOIN Vendeur v ON p.idVendeur = v.id INNER JOIN FournMag m ON p.evtMag = m.id " &
-                            "WHERE p.evtMag IN (" & SelectedMagList() & ") AND p.evtDate >= @d1 AND p.evtDate < @d2 ORDER BY p.evtDate",
-                            "@d1", ucDateSel.StartDate.Date, "@d2", ucDateSel.EndDate.Date.AddDays(1))
+                            "WHERE p.evtMag IN (@mags) AND p.evtDate >= @d1 AND p.evtDate < @d2 ORDER BY p.evtDate",
+                            "@mags", SelectedMagList(), "@d1", ucDateSel.StartDate.Date, "@d2", ucDateSel.EndDate.Date.AddDays(1))
         Dim days = From r In dt.Rows.Cast(Of DataRow)() Group By idVend = CInt(r(1)), idMag = CInt(r(5)), jour = CDate(r(3)).Date Into evts = Group
         For Each d In days
             Dim arr = d.evts.FirstOrDefault(Function(r) CInt(r(2)) = typePointage.[in])

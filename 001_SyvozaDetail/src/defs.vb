@@ -22,14 +22,24 @@ Public Module defs
     ''' <summary>
     ''' Runs a query on the database with its parameters given as name/value pairs
     ''' ("@idMag", 3, ...) and returns its rows: the search screens added to Detail fill their grid
-    ''' from it.
+    ''' from it. A list of ids as value ("IN (@mags)", "@mags", SelectedMagList()) gives one
+    ''' parameter per id (@mags0, @mags1...).
     ''' </summary>
     Public Function QueryTable(ByVal sql As String, ByVal ParamArray args() As Object) As DataTable
         Dim dt As New DataTable
         Using cx As New SqlClient.SqlConnection(slConnect.defs.gDBConfigMgr.cxString)
             Using cmd As New SqlClient.SqlCommand(sql, cx)
                 For i As Integer = 0 To args.Length - 2 Step 2
-                    cmd.Parameters.AddWithValue(CStr(args(i)), If(args(i + 1), DBNull.Value))
+                    Dim name As String = CStr(args(i))
+                    Dim ids = TryCast(args(i + 1), List(Of Integer))
+                    If ids Is Nothing Then
+                        cmd.Parameters.AddWithValue(name, If(args(i + 1), DBNull.Value))
+                    Else
+                        cmd.CommandText = cmd.CommandText.Replace(name, String.Join(",", ids.Select(Function(id, k) name & k)))
+                        For k As Integer = 0 To ids.Count - 1
+                            cmd.Parameters.AddWithValue(name & k, ids(k))
+                        Next
+                    End If
                 Next
                 Using da As New SqlClient.SqlDataAdapter(cmd)
                     da.Fill(dt)
@@ -51,10 +61,10 @@ Public Module defs
         Return dt.Rows.Count
     End Function
 
-    ''' <summary>"IN (...)" list of the stores chosen in the store selector (0 when none).</summary>
-    Public Function SelectedMagList() As String
+    ''' <summary>Ids of the stores chosen in the store selector ({0} when none): QueryTable's value for "IN (@mags)".</summary>
+    Public Function SelectedMagList() As List(Of Integer)
         Dim ids = slCommun.defs.gMagSelector.SelectedElemListOfInt()
-        Return If(ids.Count = 0, "0", String.Join(",", ids))
+        Return If(ids.Count = 0, New List(Of Integer) From {0}, ids)
     End Function
 
 End Module

@@ -89,10 +89,10 @@ Public Class frmBonMairie
 			"(SELECT MAX(t.heure) FROM AvAc a INNER JOIN Ticket t ON t.id = a.idTicketUtil WHERE CHARINDEX('_' + CAST(a.id AS VarChar(10)) + '_', b.avoirs) > 0) AS dateUtil, " &
 			"b.montantInitial, b.montantRestant, b.montantFacture, b.Id " &
 			"FROM BonMairie b INNER JOIN FournMag m ON b.idMag = m.id LEFT JOIN FournMag h ON b.IdClientMairie = h.id " &
-			"WHERE b.idMag IN (" & SelectedMagList() & ")"
-		If cbMairie.SelectedValue IsNot Nothing Then sql &= " AND b.IdClientMairie = " & CInt(cbMairie.SelectedValue)
+			"WHERE b.idMag IN (@mags)"
+		If cbMairie.SelectedValue IsNot Nothing Then sql &= " AND b.IdClientMairie = @mairie"
 		If Not chkDisplayClotures.Checked Then sql &= " AND b.montantRestant <> 0"
-		Dim dt = QueryTable(sql & " ORDER BY b.dateSaisie")
+		Dim dt = QueryTable(sql & " ORDER BY b.dateSaisie", "@mags", SelectedMagList(), "@mairie", CInt(If(cbMairie.SelectedValue, 0)))
 		Dim n As Integer = 0
 		For Each r As DataRow In dt.Rows
 			If Not chkAllDates.Checked Then

@@ -27,7 +27,8 @@ Public Class frmCaisseValidStats
         Dim dt = QueryTable("SELECT c.[date], m.raison_sociale, c.id, ISNULL(cc.totalCheque, 0), ISNULL(cc.totalCB, 0), " &
                             "ISNULL(cc.espBillets, 0) + ISNULL(cc.espPieces, 0), ISNULL(cc.isValidated, 0) " &
                             "FROM Caisse c INNER JOIN FournMag m ON c.idMag = m.id LEFT JOIN CaisseCloture cc ON cc.idCaisse = c.id " &
-                            "WHERE c.closed = 1 AND c.idMag IN (" & SelectedMagList() & ") ORDER BY c.[date] DESC, m.raison_sociale")
+                            "WHERE c.closed = 1 AND c.idMag IN (@mags) ORDER BY c.[date] DESC, m.raison_sociale",
+                            "@mags", SelectedMagList())
         Return AddRows(fgResult, dt)
     End Function
 End Class

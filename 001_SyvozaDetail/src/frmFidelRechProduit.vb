@@ -32,8 +32,8 @@ Public Class frmFidelRechProduit
     Protected Overrides Function FillGrid() As Integer
         Dim dt = QueryTable("SELECT f.id, f.nom, ISNULL(f.prenom, ''), ISNULL(f.mobile, ''), d.dateAchat, ISNULL(d.description, ''), d.quantite, ISNULL(d.pVendu, 0) " &
                             "FROM CarteFidelDetail d INNER JOIN CarteFidel f ON d.idCarteFidel = f.id LEFT JOIN Article a ON d.idArt = a.id " &
-                            "WHERE f.idMag IN (" & SelectedMagList() & ") AND (d.description LIKE @p OR a.codeB_EAN LIKE @p OR a.designation LIKE @p OR CAST(d.idArt AS VarChar(20)) = @code) ORDER BY d.dateAchat DESC",
-                            "@p", "%" & tbProduit.Text.Trim & "%", "@code", tbProduit.Text.Trim)
+                            "WHERE f.idMag IN (@mags) AND (d.description LIKE @p OR a.codeB_EAN LIKE @p OR a.designation LIKE @p OR CAST(d.idArt AS VarChar(20)) = @code) ORDER BY d.dateAchat DESC",
+                            "@mags", SelectedMagList(), "@p", "%" & tbProduit.Text.Trim & "%", "@code", tbProduit.Text.Trim)
         Return AddRows(fgResult, dt)
     End Function
 End Class

@@ -28,8 +28,8 @@ Public Class frmVentesAnnulees
         Dim dt = QueryTable("SELECT t.heure, m.raison_sociale, t.id, ISNULL(v.nom, ''), ISNULL(t.nomClient, ''), t.montant, ISNULL(t.obs, '') " &
                             "FROM Ticket t INNER JOIN Caisse c ON t.idCaisse = c.id INNER JOIN FournMag m ON c.idMag = m.id " &
                             "LEFT JOIN Vendeur v ON t.idVendeur = v.id " &
-                            "WHERE c.idMag IN (" & SelectedMagList() & ") AND (ISNULL(t.optionTicket, 0) & @annule) <> 0 ORDER BY t.heure DESC",
-                            "@annule", CInt(TicketOptions.Annule))
+                            "WHERE c.idMag IN (@mags) AND (ISNULL(t.optionTicket, 0) & @annule) <> 0 ORDER BY t.heure DESC",
+                            "@mags", SelectedMagList(), "@annule", CInt(TicketOptions.Annule))
         Return AddRows(fgResult, dt)
     End Function
 End Class

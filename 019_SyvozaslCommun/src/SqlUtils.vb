@@ -14,8 +14,12 @@ Public Module SqlUtils
     ''' </summary>
     Public Const WithNoLock As String = " WITH (NOLOCK) "
 
-    Private Function NewCommand(ByVal sql As String) As SqlCommand
+    ''' <summary>args: parameters as name/value pairs.</summary>
+    Private Function NewCommand(ByVal sql As String, ByVal ParamArray args() As Object) As SqlCommand
         Dim cmd As New SqlCommand(sql, gTxMgr.cx)
+        For i As Integer = 0 To args.Length - 2 Step 2
+            cmd.Parameters.AddWithValue(CStr(args(i)), If(args(i + 1), DBNull.Value))
+        Next
         If gTxMgr.cx.State <> ConnectionState.Open Then gTxMgr.cx.Open()
         cmd.Transaction = gTxMgr.CurrentTransaction
         cmd.CommandTimeout = 120
@@ -118,9 +122,9 @@ Public Module SqlUtils
         Return ExecuteCommand(sql)
     End Function
 
-    Private Function ReadRows(Of T)(ByVal sql As String, ByVal readRow As Func(Of SqlDataReader, T)) As List(Of T)
+    Private Function ReadRows(Of T)(ByVal sql As String, ByVal readRow As Func(Of SqlDataReader, T), ByVal ParamArray args() As Object) As List(Of T)
         Dim lst As New List(Of T)
-        Using cmd As SqlCommand = NewCommand(sql)
+        Using cmd As SqlCommand = NewCommand(sql, args)
             Using rd As SqlDataReader = cmd.ExecuteReader()
                 While rd.Read()
                     lst.Add(readRow(rd))
@@ -139,10 +143,10 @@ Public Module SqlUtils
     End Function
 
     ''' <summary>
-    ''' Reads (id, text) rows as ListItem(text, id).
+    ''' Reads (id, text) rows as ListItem(text, id); args: the query's parameters as name/value pairs.
     ''' </summary>
-    Public Function GetListOfListItemFromDB(ByVal sql As String) As List(Of ListItem)
-        Return ReadRows(sql, Function(rd) New ListItem(If(rd.IsDBNull(1), "", CStr(rd(1))), CInt(rd(0))))
+    Public Function GetListOfListItemFromDB(ByVal sql As String, ByVal ParamArray args() As Object) As List(Of ListItem)
+        Return ReadRows(sql, Function(rd) New ListItem(If(rd.IsDBNull(1), "", CStr(rd(1))), CInt(rd(0))), args)
     End Function
 
     ''' <summary>

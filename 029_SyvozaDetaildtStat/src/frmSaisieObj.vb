@@ -25,7 +25,9 @@ Public Class frmSaisieObj
     End Sub
 
     Protected Overrides Sub InitializeDialog()
-        SetList(cbFiltre, SqlUtils.GetListOfListItemFromDB("SELECT id, raison_sociale FROM FournMag WHERE [type] = 2 AND " & SqlUtils.FilterMagString() & " ORDER BY raison_sociale"))
+        SetList(cbFiltre, SqlUtils.GetListOfListItemFromDB("SELECT id, raison_sociale FROM FournMag WHERE [type] = 2 AND " &
+                                                          "id IN (SELECT idMag FROM magView WHERE idPoste = @idPoste) ORDER BY raison_sociale",
+                                                          "@idPoste", MyPoste.PosteId))
         MyBase.InitializeDialog()
     End Sub
 

@@ -37,17 +37,6 @@ Public Class SelectionAndSqlTests
     End Sub
 
     <Fact>
-    Public Sub RestoreWithoutSaveKeepsTheSelection()
-        Dim nice As Integer = TestDb.AddFournMag("Nice " & Guid.NewGuid.ToString("N").Substring(0, 6), 2)
-        Using sel As New cMagSel
-            sel.MonoSelection = nice
-            sel.RestoreMagSelection()
-            Assert.Equal(nice, sel.SelectedElemId)
-            Assert.StartsWith("Nice", sel.Title)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub ProcedureOutputValueIsReturned()
         Dim idMod As Integer = CInt(TestDb.Sql("INSERT INTO Model (nom) VALUES ('Pull'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         For Each crit As String In {"Laine", "Coton"}

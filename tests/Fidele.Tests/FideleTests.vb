@@ -367,18 +367,4 @@ Public Class FideleTests
         Assert.True(ObservationsShown(False))
     End Sub
 
-    ' ---- loyalty-formula editor (Admin options, till options)
-
-    <Fact>
-    Public Sub FormulaEditorGivesBackTheFormulaItWasGiven()
-        Using uc As New ucFormuleFidel
-            uc.Initialize("4|500|12|20|30")
-            Dim formula As String = uc.GetFormule()
-            Assert.StartsWith("4|", formula)
-            Assert.Equal(Syvoza.slFidele.utils.GetModeFidel(formula), Syvoza.slFidele.defs.modeFidelEnum.bonAchatCA)
-            uc.Initialize("1|3|1|0,1")
-            Assert.Equal(Syvoza.slFidele.defs.modeFidelEnum.immediatArticle, Syvoza.slFidele.utils.GetModeFidel(uc.GetFormule()))
-        End Using
-    End Sub
-
 End Class

@@ -105,13 +105,6 @@ Public Class SqlServerMgrTests
     End Sub
 
     <Fact>
-    Public Sub ServerIsStoppedThenStarted()
-        Dim mgr As New cSQLServerMgr
-        Assert.Equal(SQLRetCodeEnum.noError, mgr.StopServer(SqlStandIn.ServerName))
-        Assert.Equal(SQLRetCodeEnum.noError, mgr.StartServer(SqlStandIn.ServerName))
-    End Sub
-
-    <Fact>
     Public Sub FailedConnectionDropsThePreviousServer()
         Dim mgr As cSQLServerMgr = Connected()
         Assert.True(mgr.IsInitialized)

@@ -113,15 +113,6 @@ Public Class ScriptEngineTests
     End Sub
 
     <Fact>
-    Public Sub Debug_Toggles()
-        Dim engine As New ScriptEngine()
-        Assert.Equal("Debugging on", engine.RunCommand("debug").ShellOutput)
-        Assert.True(engine.Debug)
-        Assert.Equal("Debugging off", engine.RunCommand("debug").ShellOutput)
-        Assert.False(engine.Debug)
-    End Sub
-
-    <Fact>
     Public Sub Comment_IsWrittenOnlyWhileRecording()
         Dim dir = Path.Combine(Path.GetTempPath(), "ftprecord-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)

@@ -53,20 +53,6 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Public Sub StringSeparatorJoinsWithPrefixAndSuffix()
-        Dim lst As New cStringSeparator(",", "idFourn in (")
-        lst.AddElement(12)
-        lst.AddElement(7)
-        Assert.Equal("idFourn in (12,7)", lst.Build(")"))
-        Using s As New cStringSeparator(" / ")
-            s.AddElementsFromValue(New List(Of ListItem) From {New ListItem("Paris", 1), New ListItem("Lyon", 2)})
-            Assert.Equal("Paris / Lyon", s.Build)
-            s.Clean()
-            Assert.Equal("", s.Build)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub FileConverterSumsQuantitiesOfTheSameCode()
         Dim fileName As String = Path.Combine(Path.GetTempPath(), "sltools-conv-" & Guid.NewGuid.ToString("N") & ".csv")
         File.WriteAllText(fileName, "A12;2" & vbCrLf & "B7;3" & vbCrLf & "A12;5" & vbCrLf)

@@ -67,10 +67,12 @@ Public Class frmEnterName
     End Sub
 
     ''' <summary>
-    ''' Shows the dialog; errorMsg (the reason a previous entry was refused) is shown in red.
+    ''' Shows the dialog; the title is also its prompt when no description was set; errorMsg (the
+    ''' reason a previous entry was refused) is shown in red.
     ''' </summary>
     Public Overloads Function ShowDialog(ByVal title As String, Optional ByVal errorMsg As String = "", Optional ByVal defaultValue As String = "") As DialogResult
         Me.Text = title
+        If lblDesc.Text = "" Then lblDesc.Text = title
         lblError.Text = errorMsg
         tbName.Text = If(defaultValue, "")
         tbName.SelectAll()

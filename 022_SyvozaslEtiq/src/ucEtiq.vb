@@ -739,5 +739,13 @@ Public Class ucEtiq
         CenterEtiq()
     End Sub
 
+    ''' <summary>
+    ''' The label is shown at its printed size (millimetres at the screen's DPI, its fields in
+    ''' those pixels): the editor window's font scaling (AutoScaleBaseSize) leaves it as it is.
+    ''' The zoom scales it through Scale(SizeF).
+    ''' </summary>
+    Protected Overrides Sub ScaleCore(ByVal dx As Single, ByVal dy As Single)
+    End Sub
+
 
 End Class

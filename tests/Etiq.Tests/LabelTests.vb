@@ -81,9 +81,12 @@ Public Class LabelTests
         Dim label As cProductDBLabel = back.controlList.OfType(Of cProductDBLabel).Single()
         Assert.Equal(CInt(ProductLabelTypeEnum.pv), label.IntDBId)
         Assert.Single(back.controlList.OfType(Of cEtiqBarCode)())
-        Using uc As New ucEtiq
-            Assert.True(uc.Initialize(back))
+        ' Opened in the editor window, the label keeps the size it prints at, and its fields theirs.
+        Using frm As New Syvoza.Etiq.frmProductEditor
+            Assert.True(frm.Initialize(back))
+            frm.Show()
             Assert.Equal(New Drawing.Rectangle(150, 20, 120, 30), label.WindowsControl.Bounds)
+            Assert.Equal(CV.MMToPix(gEtiqPageMgr.GetEtiqPage(back.pageId).etiqWidth), label.WindowsControl.Parent.Width)
         End Using
     End Sub
 

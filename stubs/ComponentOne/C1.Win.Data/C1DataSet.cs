@@ -72,6 +72,7 @@ namespace C1.Data
     public class C1DataSet : Component, ISupportInitialize
     {
         private static readonly Dictionary<string, IDataLibrary> libraries = new Dictionary<string, IDataLibrary>();
+        private static readonly Dictionary<string, Dictionary<string, string>> columnDefaults = new Dictionary<string, Dictionary<string, string>>(StringComparer.OrdinalIgnoreCase);
         private static readonly Dictionary<string, List<string>> baseColumns = new Dictionary<string, List<string>>(StringComparer.OrdinalIgnoreCase);
 
         internal readonly System.Data.DataSet data;
@@ -341,6 +342,7 @@ namespace C1.Data
                     finally { table.EndLoadData(); }
                 }
             }
+            SetDefaults(cn, table, tv);
         }
 
         private static void SetKeys(DataTable table, TableViewDef tv)
@@ -359,6 +361,53 @@ namespace C1.Data
                     // new rows get temporary negative ids until Update reads the real one back
                     c.AutoIncrement = true; c.AutoIncrementSeed = -1; c.AutoIncrementStep = -1;
                 }
+            }
+        }
+
+        /// <summary>
+        /// A new row takes the defaults that the database gives the columns of the view's base table
+        /// (constants only: a default such as getdate() is left to the database on insert).
+        /// </summary>
+        private static void SetDefaults(IDbConnection cn, DataTable table, TableViewDef tv)
+        {
+            if (string.IsNullOrEmpty(tv.UpdateTable)) return;
+            Dictionary<string, string> defaults;
+            string key = cn.Database + "|" + tv.UpdateTable;
+            lock (columnDefaults) columnDefaults.TryGetValue(key, out defaults);
+            if (defaults == null)
+            {
+                defaults = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+                using (IDbCommand cmd = cn.CreateCommand())
+                {
+                    int dot = tv.UpdateTable.LastIndexOf('.');
+                    cmd.CommandText = "SELECT COLUMN_NAME, COLUMN_DEFAULT FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = @t AND COLUMN_DEFAULT IS NOT NULL";
+                    AddParam(cmd, "@t", tv.UpdateTable.Substring(dot + 1).Trim('[', ']'));
+                    using (IDataReader rd = cmd.ExecuteReader())
+                        while (rd.Read()) defaults[rd.GetString(0)] = Convert.ToString(rd.GetValue(1), CultureInfo.InvariantCulture);
+                }
+                lock (columnDefaults) columnDefaults[key] = defaults;
+            }
+            var alias = Aliases(tv.SelectCommand);
+            foreach (DataColumn c in table.Columns)
+            {
+                if (c.AutoIncrement || c.ReadOnly || c.DefaultValue != DBNull.Value) continue;
+                string name = alias.TryGetValue(c.ColumnName, out var b) ? b : c.ColumnName;
+                if (!defaults.TryGetValue(name, out var text)) continue;
+                // SQL Server writes a default as ((0)) or ('text'), N'text' for Unicode
+                text = text.Trim();
+                while (text.Length > 1 && text[0] == '(' && text[text.Length - 1] == ')') text = text.Substring(1, text.Length - 2).Trim();
+                object value;
+                if (text.Length > 1 && text[text.Length - 1] == '\'' && (text[0] == '\'' || text.StartsWith("N'", StringComparison.OrdinalIgnoreCase)))
+                    value = text.Substring(text.IndexOf('\'') + 1, text.Length - text.IndexOf('\'') - 2).Replace("''", "'");
+                else if (decimal.TryParse(text, NumberStyles.Number, CultureInfo.InvariantCulture, out var number))
+                    value = number;
+                else continue;
+                try
+                {
+                    c.DefaultValue = c.DataType == typeof(bool) ? (object)(Convert.ToDecimal(value, CultureInfo.InvariantCulture) != 0)
+                                   : Convert.ChangeType(value, c.DataType, CultureInfo.InvariantCulture);
+                }
+                catch (Exception) { /* a default the column's type does not take: the database applies it on insert */ }
             }
         }
 

@@ -476,7 +476,17 @@ public static class SystemViews
                 {
                     var dbs = Databases.List();
                     if (name is "database_files" or "sysfiles") dbs = dbs.Where(d => d.Equals(s.Database, StringComparison.OrdinalIgnoreCase)).ToList();
-                    return string.Join(" UNION ALL ", dbs.Select((d, i) => $"SELECT {i + 1} AS database_id, {i + 1} AS dbid, 1 AS file_id, 1 AS fileid, {V(d)} AS name, {V(Databases.FileOf(d))} AS physical_name, {V(Databases.FileOf(d))} AS filename, 0 AS type, 'ROWS' AS type_desc, 128 AS size, 0 AS state"));
+                    // each database has its data file and its log, SQLite's write-ahead log; size in 8 KB pages
+                    var all = Databases.List();
+                    string FileRow(string d, int id)
+                    {
+                        string path = Databases.FileOf(d) + (id == 1 ? "" : "-wal");
+                        long pages = File.Exists(path) ? (new FileInfo(path).Length + 8191) / 8192 : 0;
+                        int dbId = all.IndexOf(d) + 1;
+                        return $"SELECT {dbId} AS database_id, {dbId} AS dbid, {id} AS file_id, {id} AS fileid, {V(id == 1 ? d : d + "_log")} AS name, {V(path)} AS physical_name, {V(path)} AS filename, " +
+                               $"{id - 1} AS type, {V(id == 1 ? "ROWS" : "LOG")} AS type_desc, {pages} AS size, 0 AS state";
+                    }
+                    return string.Join(" UNION ALL ", dbs.SelectMany(d => new[] { FileRow(d, 1), FileRow(d, 2) }));
                 }
             case "objects": case "sysobjects": case "all_objects": return objects;
             case "tables": return $"SELECT * FROM ({objects}) WHERE type = 'U'";

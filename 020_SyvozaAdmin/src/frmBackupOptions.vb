@@ -19,8 +19,8 @@ Public Class frmBackupOptions
     Private WithEvents btCancel As Button
 
     Public Sub New()
-        Dim lblDirectory As New Label With {.Location = New Point(12, 15), .Size = New Size(150, 20), .TabIndex = 0, .Text = "Répertoire des sauvegardes :"}
-        tbDirectory = New TextBox With {.Location = New Point(165, 12), .Size = New Size(300, 20), .TabIndex = 1}
+        Dim lblDirectory As New Label With {.Location = New Point(12, 15), .Size = New Size(170, 20), .TabIndex = 0, .Text = "Répertoire des sauvegardes :"}
+        tbDirectory = New TextBox With {.Location = New Point(185, 12), .Size = New Size(280, 20), .TabIndex = 1}
         btBrowse = New Button With {.Location = New Point(470, 10), .Size = New Size(30, 24), .TabIndex = 2, .Text = "..."}
         chkSimple = New CheckBox With {.Location = New Point(12, 44), .Size = New Size(488, 20), .TabIndex = 3,
             .Text = "Mode de récupération simple (pas de sauvegarde du journal)"}
@@ -55,7 +55,7 @@ Public Class frmBackupOptions
         Dim db As String = gDBConfigMgr.database
         Dim last As Date = serverMgr.LastDataBackupDate(db)
         lblInfo.Text = String.Format("Base {0} : {1:0.0} Mo (journal {2:0.0} Mo)" & vbCrLf & "Dernière sauvegarde des données : {3}",
-            db, serverMgr.DatabaseSize(db), serverMgr.LogFileSize(db), If(last = Date.MinValue, "aucune", last.ToString("g")))
+            db, serverMgr.DatabaseSize(db), serverMgr.LogFileSize(db) / 1024, If(last = Date.MinValue, "aucune", last.ToString("g")))
     End Sub
 
     Private Sub btBrowse_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btBrowse.Click

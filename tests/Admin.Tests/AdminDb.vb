@@ -43,9 +43,12 @@ Public Module AdminDb
         End Using
     End Sub
 
-    ''' <summary>A database made by Admin once for the tests of the screens, initialised as "Initialisation" does, and logged in.</summary>
-    Public Sub EnsureSharedDatabase()
-        If sharedDb Is Nothing Then
+    ''' <summary>
+    ''' A database made by Admin once for the tests of the screens, initialised as "Initialisation" does, and logged in;
+    ''' fresh makes a new one (no store yet), which the later tests share.
+    ''' </summary>
+    Public Sub EnsureSharedDatabase(Optional ByVal fresh As Boolean = False)
+        If sharedDb Is Nothing OrElse fresh Then
             Dim name As String = "AdminTests" & Guid.NewGuid.ToString("N").Substring(0, 8)
             CreateDatabaseThroughAdmin(name)
             sharedDb = name

@@ -28,6 +28,37 @@ Public Class AdminJobsTests
     End Sub
 
     <Fact>
+    Public Sub Postes_SecondStore_IsRefusedOnTheDemoLicence()
+        ' No store yet: the screen adds the demo store with its till, unsaved, as on a first start.
+        EnsureSharedDatabase(fresh:=True)
+        Dim stores As Integer
+        Using frm As New Syvoza.Admin.frmPostes
+            RunModal(frm, Function() frm.ShowDialog(),
+                     Sub()
+                         ' Should the licence let a second store through, its name is given when asked.
+                         Dim answer As New Timer With {.Interval = 200}
+                         AddHandler answer.Tick, Sub()
+                                                     For Each f As Form In Application.OpenForms.OfType(Of Syvoza.slTools.frmEnterName)().ToList()
+                                                         f.Controls.Find("tbName", True)(0).Text = "MAGASIN_SUD"
+                                                         CType(f.Controls.Find("btOK", True)(0), Button).PerformClick()
+                                                     Next
+                                                 End Sub
+                         answer.Start()
+                         Try
+                             CType(frm.Controls.Find("btAddMag", True)(0), Button).PerformClick()
+                         Finally
+                             answer.Dispose()
+                         End Try
+                         Dim dvMag As Object = frm.GetType().GetProperty("dvMag", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm)
+                         stores = CType(dvMag, C1.Data.C1DataView).Count
+                     End Sub,
+                     "La licence que vous avez vous permet d'avoir au maximum 1 poste")
+        End Using
+
+        Assert.Equal(1, stores)
+    End Sub
+
+    <Fact>
     Public Sub Options_Saved_AreReadBackFromTheDatabase()
         EnsureSharedDatabase()
         Using frm As New Syvoza.Admin.frmOptions

@@ -89,6 +89,7 @@ Public Class frmCommande
     ''' <summary>Adds a line; False when the code is unknown.</summary>
     Public Function AddLigne(ByVal code As String, ByVal qte As Decimal, ByVal pa As Decimal?) As Boolean
         Dim l = cBonEntry.FindArticle(code, CInt(cbMag.SelectedValue))
+        If l Is Nothing AndAlso MyPoste.AssistanceSaisieModeles AndAlso NewModele(code) Then l = cBonEntry.FindArticle(code, CInt(cbMag.SelectedValue))
         If l Is Nothing Then
             lblMissingArt.Text = "Article inconnu: " & code
             Return False
@@ -102,6 +103,14 @@ Public Class frmCommande
         r(colDefRecap.prixAchat) = l.prixAchat : r(colDefRecap.total) = l.prixAchat * l.quantite : r(colDefRecap.prixVente) = l.prixVente
         RefreshTotaux()
         Return True
+    End Function
+
+    ''' <summary>Assistance of the workstation option AssistanceSaisieModeles: an unknown code offers the creation of its model.</summary>
+    Private Function NewModele(ByVal code As String) As Boolean
+        If SyvozaMessage.Show("Article inconnu: " & code & ". Créer le modèle ?", Me.Text, SyvozaMessageBoxButtons.YesNo) <> DialogResult.Yes Then Return False
+        Using frm As New frmFicheModele
+            Return frm.ShowDialog(code) = DialogResult.OK
+        End Using
     End Function
 
     Protected Sub RefreshTotaux()

@@ -16,6 +16,22 @@ Public Class frmModeles
             New cGridColDesc("Modèle", GetType(String)), New cGridColDesc("Fournisseur", GetType(String)),
             New cGridColDesc("Référence", GetType(String)), New cGridColDesc("Prix achat", GetType(Decimal), "N2"),
             New cGridColDesc("Prix vente", GetType(Decimal), "N2")}
+        btNouveau = New Button With {.Name = "btNouveau", .Text = "Nouveau modèle", .Location = btDelete.Location, .Size = New Size(130, 27), .Anchor = btDelete.Anchor}
+        szDialog.Controls.Add(btNouveau)
+    End Sub
+
+    Private WithEvents btNouveau As Button
+
+    Private Sub btNouveau_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btNouveau.Click
+        Using frm As New frmFicheModele
+            If frm.ShowDialog("") = DialogResult.OK Then ProcessStartSearch()
+        End Using
+    End Sub
+
+    Protected Overrides Sub ZoomGrid(ByVal gridRow As C1.Win.C1FlexGrid.Row)
+        Using frm As New frmFicheModele
+            If frm.ShowDialog(CInt(gridRow(colId))) = DialogResult.OK Then ProcessStartSearch()
+        End Using
     End Sub
 
     Protected Overrides Function FillGrid() As Integer

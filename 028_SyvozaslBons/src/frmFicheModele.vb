@@ -137,10 +137,8 @@ Public Class frmFicheModele
     End Sub
 
     Private Sub AddArticles(ByVal idCat As Integer, ByVal pa As Decimal, ByVal pv As Decimal)
-        Dim monoArt As New cCategMonoArtMgr
-        monoArt.RefreshCategMonoArt()
-        If monoArt.IsCatMonoArt(idCat) Then
-            monoArt.AddArticle(idMod, idCat, codeEAN, pa, pv)
+        If gCategMonoArtMgr.IsCatMonoArt(idCat) Then
+            gCategMonoArtMgr.AddArticle(idMod, idCat, codeEAN, pa, pv)
             Exit Sub
         End If
         Dim idGri = If(cbGri.SelectedValue Is Nothing, 0, CInt(cbGri.SelectedValue))

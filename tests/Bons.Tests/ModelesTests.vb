@@ -11,6 +11,8 @@ Public Class ModelesTests
     <Fact>
     Public Sub ModelCreatedFromTheModelFileGetsAnArticlePerSizeAndColour()
         TestDb.StartBackOffice()
+        ' The mono-article categories, read as frmDetail reads them at start.
+        Syvoza.slCommun.defs.gCategMonoArtMgr.RefreshCategMonoArt()
         Dim fourn = TestDb.AddFournMag("FOURN MODELES", 1)
         ' A category with a grid of two sizes and a range of two colours, and a criterion.
         Dim idCat = Id("INSERT INTO Categorie (nom) VALUES ('ROBES')")

@@ -29,6 +29,8 @@ Public Class frmCaisseListe
         StartPosition = FormStartPosition.CenterParent
         pnlFiltre.Controls.AddRange(New Control() {lblDu, dtDebut, lblAu, dtFin, btRechercher})
         pnlFiltre.Visible = withPeriod
+        ' The buttons are anchored to the right of the panel: placed in it at its docked width.
+        pnlBoutons.Width = ClientSize.Width
         btValider.Location = New Point(ClientSize.Width - 220, 7)
         btFermer.Location = New Point(ClientSize.Width - 110, 7)
         pnlBoutons.Controls.AddRange(New Control() {btValider, btFermer})

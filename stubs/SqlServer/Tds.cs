@@ -404,7 +404,16 @@ public sealed class TdsConnection
                                 session.ExecuteBatch(sql, w);
                                 break;
                             }
-                        case 0x03: Rpc(data, w); break;
+                        case 0x03:
+                            {
+                                // Mono's SqlClient puts the options of a schema-only command (SET FMTONLY
+                                // ON, NO_BROWSETABLE ON) in front of its statement and never sends their
+                                // reset when the reader closes: they hold for that one call.
+                                bool fmtOnly = session.FmtOnly, browseInfo = session.BrowseInfo;
+                                Rpc(data, w);
+                                session.FmtOnly = fmtOnly; session.BrowseInfo = browseInfo;
+                                break;
+                            }
                         case 0x0E: TransactionManager(data, w); break;
                         case 0x06: w.Done(0xFD, 0x20, 0, 0); break;
                         default:

@@ -272,4 +272,38 @@ Public Class CaisseTests
         Assert.Equal(1, CInt(Sql("SELECT CAST(assigned AS int) FROM Poste WHERE id = " & poste)))
     End Sub
 
+    Private Shared Function Bouton(f As Form, name As String) As Button
+        Return CType(f.Controls.Find(name, True).Single, Button)
+    End Function
+
+    <Fact>
+    Public Sub ASellersPasswordAndANewSellerTypedInTheirListAreSavedByValider()
+        StartTill()
+        Using f As New frmVendeurs()
+            f.Show()
+            f.Rows.Rows.Cast(Of DataRow).First(Function(r) CStr(r("nom")) = "DUPONT")("password") = "1111"
+            Dim r2 As DataRow = f.Rows.NewRow
+            r2("nom") = "MARTIN"
+            r2("prenom") = "Paul"
+            f.Rows.Rows.Add(r2)
+            Bouton(f, "btValider").PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+        End Using
+        Assert.Equal("1111", CStr(Sql(String.Format("SELECT [password] FROM Vendeur WHERE nom = 'DUPONT' AND idMag = {0}", Shop))))
+        Assert.Equal(1, CInt(Sql(String.Format("SELECT CAST(actif AS int) FROM Vendeur WHERE nom = 'MARTIN' AND prenom = 'Paul' AND idMag = {0}", Shop))))
+    End Sub
+
+    <Fact>
+    Public Sub TheButtonsOfATillListStayInsideItsWindow()
+        StartTill()
+        Using f As New frmObsPointeuse()
+            f.Show()
+            For Each name As String In {"btValider", "btFermer"}
+                Dim b As Button = Bouton(f, name)
+                Assert.True(b.Visible)
+                Assert.InRange(b.Right, b.Width, b.Parent.ClientSize.Width)
+            Next
+        End Using
+    End Sub
+
 End Class

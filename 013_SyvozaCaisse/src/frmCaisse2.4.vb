@@ -221,6 +221,8 @@ Partial Public Class frmCaisse2
             fgPointeuse.ScrollBars = ScrollBars.Both
             FillListePointeuse()
             fgPointeuse.Visible = True
+            ' In front of the background picture, which fills the window.
+            fgPointeuse.BringToFront()
         Else
             fgPointeuse.Visible = False
         End If

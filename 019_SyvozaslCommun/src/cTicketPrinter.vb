@@ -349,7 +349,7 @@ Public Class cTicketPrinter
                     Catch ex As Exception
                         SyvozaMessage.Show(
                             String.Format(My.Resources.TxtErreurDImpressionSurLePort10VerifiezQueLImprimanteEstBienConnecteeSurCePort02,
-                                          vbNewLine, Syvoza.slBase.defs.MyPoste.ProductEtiqFileFormatPort, ex.Message),
+                                          vbNewLine, gTicketOptMgr.PortName, ex.Message),
                             My.Resources.TxtErreurDImpression,
                             SyvozaMessageBoxButtons.OK,
                             MessageBoxIcon.Error)
@@ -418,7 +418,7 @@ Public Class cTicketPrinter
 
                     Call Shell(cmd, AppWinStyle.Hide, True)
                 Catch ex As Exception
-                    SyvozaMessage.Show(String.Format(My.Resources.TxtErreurDImpressionSurLePort10VerifiezQueLImprimanteEstBienConnecteeSurCePort02, vbNewLine, Syvoza.slBase.defs.MyPoste.ProductEtiqFileFormatPort, ex.Message),
+                    SyvozaMessage.Show(String.Format(My.Resources.TxtErreurDImpressionSurLePort10VerifiezQueLImprimanteEstBienConnecteeSurCePort02, vbNewLine, gTicketOptMgr.PortName, ex.Message),
                                        My.Resources.TxtErreurDImpression,
                                        SyvozaMessageBoxButtons.OK,
                                        MessageBoxIcon.Error)

@@ -290,12 +290,12 @@ Public Enum InterfaceLanguage As Integer
     Undefined
 	' Names used by the label editor (007 -l option): International when no language is given, French for "fr".
 	International = None
-	French
+	French = Undefined + 1
 	' Names used by Admin (-l fr|af|en|de; DefaultOS when none is given).
 	DefaultOS = None
 	fr = French
 	en = English
-	de
+	de = French + 1
 	af
     ' Names used by the till (013: -l fr|af|sr|en|it, SYVOZA_LANG, the saved interface).
     Serbian

@@ -295,6 +295,10 @@ Public Class frmVendeurs
 
     Protected Overrides Sub OnValider()
         grid.EndEdit()
+        ' The grid's new row, left with its default values only, is no seller.
+        For Each r As DataRow In Rows.Select("nom IS NULL", "", DataViewRowState.Added)
+            r.Delete()
+        Next
         adapter.Update(Rows)
         If gVendeurMgr IsNot Nothing Then gVendeurMgr.RefreshData()
         DialogResult = DialogResult.OK

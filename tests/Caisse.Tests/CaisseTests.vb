@@ -306,4 +306,37 @@ Public Class CaisseTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheInterfaceSavedByThePreferencesStartsTheTillInFrench()
+        ' Préférences (013 frmOptions) saves Current; the next start (frmCaisse2) sets "en" for UK,
+        ' "it" for Italy, "sr" for Montenegro, "af" for Africa_Extern, French for any other value.
+        Dim others() As InterfaceLanguage = {InterfaceLanguage.UK, InterfaceLanguage.Italy, InterfaceLanguage.Montenegro, InterfaceLanguage.Africa_Extern}
+        Assert.DoesNotContain(InterfaceLanguage.Current, others)
+        Assert.NotEqual(InterfaceLanguage.Already_Intanciated_Depending_Of_User, InterfaceLanguage.Current)
+        Assert.Equal(others.Length, others.Distinct.Count)
+    End Sub
+
+    <Fact>
+    Public Sub TheTimeClockShowsTheSellersOverTheBackgroundAndRecordsTheirClocking()
+        StartTill()
+        Sql(String.Format("UPDATE Vendeur SET [password] = '1111' WHERE nom = 'DUPONT' AND idMag = {0}", Shop))
+        Syvoza.slCaisse.Defs.gVendeurMgr = New cVendeurMgr()
+        Assert.True(Syvoza.slCaisse.Defs.gVendeurMgr.UsePointeuse)
+        ' The till's main window (caisse.exe), as its start shows the clock (InitPointeuse).
+        Dim till As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path.Combine(Root, "013_SyvozaCaisse", "src", "bin", "Debug", "net48", "caisse.exe"))
+        Using f As Form = CType(Activator.CreateInstance(till.GetType("Syvoza.Caisse.frmCaisse2")), Form)
+            f.GetType().GetMethod("InitPointeuse", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
+            Dim clock As C1.Win.C1FlexGrid.C1FlexGrid = CType(f.Controls("fgPointeuse"), C1.Win.C1FlexGrid.C1FlexGrid)
+            Assert.Contains("Marie DUPONT", Enumerable.Range(0, clock.Rows.Count).Select(Function(i) CStr(clock(i, 1))))
+            Assert.True(f.Controls.GetChildIndex(clock) < f.Controls.GetChildIndex(f.Controls("BackgroundPicture")))
+        End Using
+        Dim idVendeur As Integer = CInt(Sql(String.Format("SELECT id FROM Vendeur WHERE nom = 'DUPONT' AND idMag = {0}", Shop)))
+        Syvoza.slCaisse.Defs.gVendeurMgr.AddPointage(idVendeur, cVendeurMgr.typePointage.Arrivee)
+        Assert.Equal(cVendeurMgr.typePointage.Arrivee, Syvoza.slCaisse.Defs.gVendeurMgr.VendeurStatusPointage(idVendeur, Shop))
+        Using f As New frmObsPointeuse()
+            f.Show()
+            Assert.Contains(f.Rows.Rows.Cast(Of DataRow), Function(r) CStr(r("Vendeur")) = "DUPONT" AndAlso CStr(r("Pointage")) = "Arrivée")
+        End Using
+    End Sub
+
 End Class

@@ -2870,7 +2870,7 @@ GO
 -- Stock of each article of a model in each shop (DSZoomStock: ucCTLStock grid, frmStockConsult).
 CREATE VIEW dbo.ZoomStock
 AS
-SELECT v.id AS idArt, v.codeB_EAN, v.idMod, v.idCoul, v.couleur, v.idTail, v.taille, v.idLong, v.longueur,
+SELECT v.id AS idArt, v.codeB_EAN, v.idMod, v.idCoul, v.couleur, v.idTail, v.taille, ISNULL(v.idLong, 0) AS idLong, v.longueur,
        v.idMag, v.quantite AS qtt, v.prixAchatMoy AS PAM, v.prixVente AS PV, v.prixVenteSolde AS PVSolde,
        v.dernierPA, v.plcAllee, v.plcRangee, v.plcHauteur
 FROM dbo.StockArtMag v

@@ -286,6 +286,8 @@ Public Class CaisseTests
             r2("nom") = "MARTIN"
             r2("prenom") = "Paul"
             f.Rows.Rows.Add(r2)
+            ' The grid's new row as Mono leaves it once left: default values only, no name.
+            f.Rows.Rows.Add(f.Rows.NewRow)
             Bouton(f, "btValider").PerformClick()
             Assert.Equal(DialogResult.OK, f.DialogResult)
         End Using

@@ -2870,7 +2870,7 @@ GO
 -- Stock of each article of a model in each shop (DSZoomStock: ucCTLStock grid, frmStockConsult).
 CREATE VIEW dbo.ZoomStock
 AS
-SELECT v.id AS idArt, v.codeB_EAN, v.idMod, v.idCoul, v.couleur, v.idTail, v.taille, v.idLong, v.longueur,
+SELECT v.id AS idArt, v.codeB_EAN, v.idMod, v.idCoul, v.couleur, v.idTail, v.taille, ISNULL(v.idLong, 0) AS idLong, v.longueur,
        v.idMag, v.quantite AS qtt, v.prixAchatMoy AS PAM, v.prixVente AS PV, v.prixVenteSolde AS PVSolde,
        v.dernierPA, v.plcAllee, v.plcRangee, v.plcHauteur
 FROM dbo.StockArtMag v
@@ -4558,12 +4558,12 @@ BEGIN
     SET NOCOUNT ON
     SELECT mg.raison_sociale, x.nb, COALESCE(y.qte, 0) AS articles, x.ca, x.ca / x.nb AS panier, COALESCE(y.qte, 0) / x.nb AS artParPassage
     FROM (SELECT c.idMag, COUNT(*) AS nb, SUM(t.montant) AS ca FROM dbo.Ticket t INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
-          WHERE t.heure >= @datedebut AND t.heure < DATEADD(day, 1, @datefin) AND c.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
+          WHERE t.heure >= @datedebut AND t.heure < DATEADD(day, 1, @datefin) AND (ISNULL(t.optionTicket, 0) & 2) = 0 AND c.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = @user)
           GROUP BY c.idMag) x
     INNER JOIN dbo.FournMag mg ON mg.id = x.idMag
     LEFT JOIN (SELECT c.idMag, SUM(tl.quantite) AS qte FROM dbo.TicketLigne tl INNER JOIN dbo.Ticket t ON t.id = tl.idTicket
                INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
-               WHERE t.heure >= @datedebut AND t.heure < DATEADD(day, 1, @datefin) GROUP BY c.idMag) y ON y.idMag = x.idMag
+               WHERE t.heure >= @datedebut AND t.heure < DATEADD(day, 1, @datefin) AND (ISNULL(t.optionTicket, 0) & 2) = 0 GROUP BY c.idMag) y ON y.idMag = x.idMag
     ORDER BY mg.raison_sociale
 END
 GO
@@ -6130,7 +6130,7 @@ SELECT l.id AS idLigne, l.idArt, ISNULL(a.codeB_EAN, '') AS CodeB_EAN, a.idMod, 
        ISNULL(f.[type], 1) AS [type], CASE WHEN f.[type] = 3 THEN c.idMag ELSE c.idFourn END AS idExp,
        c.id AS idCom, c.numero, c.dateCom, c.dateLiv, c.dateRegl,
        l.quantite AS qteCom, l.quantite - l.qttLivree AS qteRest, l.quantite AS qtt, l.quantite - l.qttLivree AS qttRest,
-       l.prixAchat AS PACom, l.prixVente AS PVCom, l.prixAchat * l.quantite AS PATCom,
+       l.prixAchat * l.quantite AS PACom, l.prixVente * l.quantite AS PVCom, l.prixAchat * l.quantite AS PAT,
        l.prixAchat * (l.quantite - l.qttLivree) AS PARest, l.prixVente * l.quantite AS PVT
 FROM dbo.LigneCommande l
 INNER JOIN dbo.Commande c ON c.id = l.idCom
@@ -6169,13 +6169,13 @@ GO
 -- depot's own supplier orders (idExp = the depot that receives them).
 CREATE VIEW dbo.RepartStockComGC
 AS
-SELECT idMag, nomMag, idExp, idMod, idFournMod AS idFourn, idCat, idSCat, idCoul, idArt, dateCom, dateLiv, qteCom, qteRest, PATCom AS PACom, PARest
+SELECT idMag, nomMag, idExp, idMod, idFournMod AS idFourn, idCat, idSCat, idCoul, idArt, dateCom, dateLiv, qteCom, qteRest, PACom, PARest
 FROM dbo.StockComAll WHERE [type] = 3
 GO
 CREATE VIEW dbo.RepartStockComMag
 AS
 SELECT idMag, nomMag, CASE WHEN [type] = 1 THEN idMag ELSE idExp END AS idExp, idMod, idFournMod AS idFourn, idCat, idSCat, idCoul, idArt,
-       dateCom, dateLiv, qteCom, qteRest, PATCom AS PACom, PARest
+       dateCom, dateLiv, qteCom, qteRest, PACom, PARest
 FROM dbo.StockComAll WHERE [type] <> 3
 GO
 -- Threshold check (DSRechSeuil2): stock, average cost and thresholds per article and store, and

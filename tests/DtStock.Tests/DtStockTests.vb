@@ -284,6 +284,43 @@ Public Class DtStockTests
         Assert.Equal(30D, CDec(TestDb.Sql("SELECT prixVente FROM LigneCommande WHERE idCom = " & idCom)))
     End Sub
     ''' <summary>
+    ''' Stock on supplier order by model (cmd_StockComFournConsultDetail, the screen's first view): two
+    ''' orders of the model, 10 at 20 / 40 with 4 delivered and 2 at 26 / 52, show one row with the
+    ''' average unit prices of the lines and their totals.
+    ''' </summary>
+    <Fact>
+    Public Sub StockOnSupplierOrderShowsOneRowPerModelWithItsPrices()
+        Dim fourn As Integer = TestDb.AddFournMag("FOURN PRIX", 1)
+        Dim art As Long = AddModel("MANTEAU", fourn, 0D)(0)
+        For Each l In {"'BC11', 10, 4, 20, 40", "'BC12', 2, 0, 26, 52"}
+            Dim v = l.Split(","c)
+            Dim idCom As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Commande (idMag, idFourn, numero, dateCom, tempo) VALUES ({0}, {1}, {2}, '2026-03-05', 0); SELECT CAST(SCOPE_IDENTITY() AS int)", TestDb.ShopA, fourn, v(0))))
+            TestDb.Sql(String.Format("INSERT INTO LigneCommande (idCom, idArt, quantite, qttLivree, prixAchat, prixVente) VALUES ({0}, {1}, {2}, {3}, {4}, {5})", idCom, art, v(1), v(2), v(3), v(4)))
+        Next
+
+        Dim shown As New List(Of String)
+        Using ui As New UiScript
+            ui.OnForm(Of frmStockComRecherche)(
+                Sub(f)
+                    ProdFilter(f).idFourn = fourn
+                    Dim dates As Object = UiScript.Ctl(Of Control)(f, "ucDateSel")
+                    dates.InitValues(#1/1/2026#, #12/31/2026#)
+                    UiScript.Click(f, "btSearch")
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgResult")
+                    For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+                        ' Rest. qty, P.A.M., P.A.T. rest, ordered qty, P.A.T., P.V.M., P.V.T.
+                        If fg.Rows(r).IsVisible AndAlso CStr(fg(r, 3)) = "MANTEAU" Then shown.Add(String.Join(" ", Enumerable.Range(17, 10).Where(Function(c) c < 18 OrElse c > 20).Select(Function(c) CDec(fg(r, c)).ToString("0.##", Globalization.CultureInfo.InvariantCulture))))
+                    Next
+                    f.Close()
+                End Sub)
+            Using frm As New frmStockComRecherche
+                frm.ShowDialog(False)
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+        Assert.Equal({"8 21 172 12 252 42 504"}, shown.ToArray())
+    End Sub
+    ''' <summary>
     ''' Client-order distribution (cmd_StockComClientRepart): a client order shipped by the depot is
     ''' counted for its shop, and its chart opens over the grid.
     ''' </summary>

@@ -78,6 +78,34 @@ Public Class DtStockTests
         Assert.Contains(rows, Function(r) r.Item1 = "Vente" AndAlso r.Item2 = -2D)
     End Sub
 
+    ''' <summary>
+    ''' Article detail (cmd_StockConsultArt, Utils.DisplayStockArt): an article with no length, as
+    ''' AddArticle stores it, opens with its stock in each shop.
+    ''' </summary>
+    <Fact>
+    Public Sub ArticleDetailOpensForAnArticleWithoutLength()
+        Dim ids = AddModel("BONNET", TestDb.AddFournMag("FOURN BONNET", 1), 4D)
+        Dim title As String = Nothing
+        Dim cells As New List(Of String)
+        Using ui As New UiScript
+            ui.OnForm(Of Syvoza.slStock.frmStockConsult)(
+                Sub(f)
+                    title = f.Text
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgDetail")
+                    For r As Integer = 0 To fg.Rows.Count - 1
+                        For c As Integer = 0 To fg.Cols.Count - 1
+                            cells.Add(CStr(fg(r, c)))
+                        Next
+                    Next
+                    f.Close()
+                End Sub)
+            Assert.True(Syvoza.slStock.Utils.DisplayStockArt(ids(0)))
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+        Assert.Contains(CStr(ids(0)), title)
+        Assert.Contains("4", cells)
+    End Sub
+
     <Fact>
     Public Sub AnUnknownCodeGivesNoHistory()
         Assert.Empty(History("987654"))

@@ -123,6 +123,22 @@ Public Class StatTests
         Assert.Equal(0.2, CDbl(found("MARTIN Paul")(3)), 6)
     End Sub
 
+    ''' <summary>Store synthesis (cmd_StatCASyntVente): two tickets of shop A counted, its cancelled one left out.</summary>
+    <Fact>
+    Public Sub StoreSynthesisLeavesCancelledTicketsOut()
+        Dim caisse As Integer = Id(String.Format("INSERT INTO Caisse (idMag, [date]) VALUES ({0}, '2032-06-01')", TestDb.ShopA))
+        ' Amount, ticket option, quantity sold.
+        For Each t In {"100, 0, 2", "45, NULL, 1", "45, 2, 1"}
+            Dim v = t.Split(","c)
+            Dim ticket As Integer = Id(String.Format("INSERT INTO Ticket (idCaisse, montant, optionTicket, heure) VALUES ({0}, {1}, {2}, '2032-06-01 10:00')", caisse, v(0), v(1)))
+            TestDb.Sql(String.Format("INSERT INTO TicketLigne (idTicket, quantite, pVente) VALUES ({0}, {1}, 1)", ticket, v(2)))
+        Next
+
+        Dim found = Search(Of frmCASyntVente)(Function(f) f.ShowDialog(), #6/1/2032#, #6/30/2032#, 0)
+
+        Assert.Equal({2.0, 3.0, 145.0, 72.5, 1.5}, found("MAGASIN A").Skip(1).Select(Function(v) CDbl(v)).ToArray())
+    End Sub
+
     <Fact>
     Public Sub ObjectivesEnteredAreComparedWithTurnover()
         TestDb.Sql(String.Format("INSERT INTO StatMag (idMag, [date], totVente) VALUES ({0}, '2032-02-10 00:00', 150)", TestDb.ShopA))

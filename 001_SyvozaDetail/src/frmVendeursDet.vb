@@ -67,11 +67,11 @@ Public Class frmVendeursDet
     End Sub
 
     ''' <summary>
-    ''' The sellers of the chosen store (of the stores of the selector when chkMultiMag is
+    ''' The sellers of the stores chosen in the selector (of all its stores when chkMultiMag is
     ''' ticked), each row keeping its Vendeur object so the buttons change it through db.
     ''' </summary>
     Protected Overrides Function FillGrid() As Integer
-        Dim mags As List(Of Integer) = If(chkMultiMag.Checked, slCommun.defs.gMagSelector.SelectedElemListOfInt(), New List(Of Integer) From {elemSel.MonoSelectionId})
+        Dim mags As List(Of Integer) = If(chkMultiMag.Checked, slCommun.defs.gMagSelector.ElemIdList(), slCommun.defs.gMagSelector.SelectedElemListOfInt())
         Dim nomMags = SqlUtils.GetListOfListItemFromDB("SELECT id, raison_sociale FROM FournMag WHERE type = 2").ToDictionary(Function(x) x.ID, Function(x) x.Value)
         Dim vendeurs = (From v In db.Vendeurs Where mags.Contains(v.idMag) Order By v.nom, v.prenom).ToList
         For Each v In vendeurs

@@ -1,4 +1,4 @@
-''' <summary>The shop's deferred sales; Valider picks one for the sale screen.</summary>
+''' <summary>The deferred sales of the till's shop (of the shops the back office selects); Valider picks one for the sale screen.</summary>
 Public Class frmVentesDiff
     Inherits frmCaisseListe
 
@@ -16,7 +16,8 @@ Public Class frmVentesDiff
     End Property
 
     Protected Overrides Function LoadData() As DataTable
-        Return Query("SELECT v.id AS [N°], v.dateVente AS [Date], v.nomClient AS Client, v.nomVendeur AS Vendeur, (SELECT SUM(d.qte * d.pv) FROM dbo.VenteDiffDetail d WHERE d.idVteDiff = v.id) AS Montant FROM dbo.VenteDiff v WHERE v.idMag = @idMag ORDER BY v.dateVente DESC",
+        Return Query("SELECT v.id AS [N°], v.dateVente AS [Date], v.nomClient AS Client, v.nomVendeur AS Vendeur, (SELECT SUM(d.qte * d.pv) FROM dbo.VenteDiffDetail d WHERE d.idVteDiff = v.id) AS Montant FROM dbo.VenteDiff v WHERE " &
+                     If(slBase.defs.MyPoste.IsCaisse, "v.idMag = @idMag", "v.idMag IN (SELECT id FROM dbo.FilterMag WHERE uId = dbo.FidelUserId())") & " ORDER BY v.dateVente DESC",
                      "@idMag", slBase.defs.MyPoste.IdMag)
     End Function
 

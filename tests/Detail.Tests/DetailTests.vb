@@ -5,7 +5,8 @@ Imports Syvoza.slCommun
 
 ''' <summary>
 ''' The back office's own jobs on a fresh database: closing a store for good (its workstations
-''' then refuse to start as a till), and adding a seller through the sellers screen.
+''' then refuse to start as a till), adding a seller through the sellers screen, and the sellers,
+''' deferred sales and discounts of the store chosen in the selector.
 ''' </summary>
 Public Class DetailTests
 
@@ -69,6 +70,112 @@ Public Class DetailTests
         End Using
         Assert.Equal(1, CInt(TestDb.Sql(String.Format("SELECT COUNT(*) FROM Vendeur WHERE nom = 'DUPONT' AND prenom = 'Marie' AND actif = 1 AND idMag = {0}", shop))))
         Assert.True(listed > 1)
+    End Sub
+
+    ''' <summary>
+    ''' Runs body with a second store, MAGASIN NORD, seen by the workstation beside the test store and
+    ''' chosen alone in the store selector; the workstation sees only the test store again afterwards.
+    ''' </summary>
+    Private Shared nord As Integer
+
+    Private Shared Sub WithNordChosen(body As Action(Of Integer))
+        If nord = 0 Then nord = TestDb.AddFournMag("MAGASIN NORD", 2)
+        TestDb.Sql(String.Format("INSERT INTO magView (idPoste, idMag) VALUES ({0}, {1})", MyPoste.PosteId, nord))
+        Try
+            Syvoza.slCommun.defs.gMagSelector = New cMagSel()
+            Syvoza.slCommun.defs.gMagSelector.MonoSelection = nord
+            body(nord)
+        Finally
+            TestDb.Sql("DELETE FROM magView WHERE idMag = " & nord)
+            Syvoza.slCommun.defs.gMagSelector = New cMagSel()
+        End Try
+    End Sub
+
+    ''' <summary>Sellers (cmd_Vendeurs) with MAGASIN NORD chosen: its seller only; "Tous les magasins": both.</summary>
+    <Fact>
+    Public Sub Sellers_OfTheChosenStoreAreListed()
+        WithNordChosen(
+            Sub(nord)
+                TestDb.Sql(String.Format("INSERT INTO Vendeur (nom, idMag, actif) VALUES ('NORDIN', {0}, 1)", nord))
+                TestDb.Sql(String.Format("INSERT INTO Vendeur (nom, idMag, actif) VALUES ('TESTEUR', {0}, 1)", shop))
+                Dim chosen As New List(Of String), all As New List(Of String)
+                Using ui As New UiScript
+                    ui.OnForm(Of frmVendeursDet)(Sub(f)
+                                                    Dim fg = UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgResult")
+                                                    UiScript.Click(f, "btSearch")
+                                                    chosen.AddRange(Enumerable.Range(1, fg.Rows.Count - 1).Select(Function(r) CStr(fg(r, 1))))
+                                                    UiScript.Ctl(Of CheckBox)(f, "chkMultiMag").Checked = True
+                                                    UiScript.Click(f, "btSearch")
+                                                    all.AddRange(Enumerable.Range(1, fg.Rows.Count - 1).Select(Function(r) CStr(fg(r, 1))))
+                                                    f.Close()
+                                                End Sub)
+                    Using frm As New frmVendeursDet
+                        frm.ShowDialog()
+                    End Using
+                    If ui.Failure IsNot Nothing Then Throw ui.Failure
+                End Using
+                Assert.Equal({"NORDIN"}, chosen.ToArray())
+                Assert.Contains("NORDIN", all)
+                Assert.Contains("TESTEUR", all)
+            End Sub)
+    End Sub
+
+    ''' <summary>Deferred sales (cmd_CaisseVentesDiff) from the back office: those of the chosen store.</summary>
+    <Fact>
+    Public Sub DeferredSales_OfTheChosenStoreAreListed()
+        WithNordChosen(
+            Sub(nord)
+                TestDb.Sql(String.Format("INSERT INTO VenteDiff (idMag, nomClient) VALUES ({0}, 'CLIENT NORD')", nord))
+                TestDb.Sql(String.Format("INSERT INTO VenteDiff (idMag, nomClient) VALUES ({0}, 'CLIENT TEST')", shop))
+                Dim clients As New List(Of String)
+                Using ui As New UiScript
+                    ui.OnForm(Of Syvoza.slCaisse.frmVentesDiff)(Sub(f)
+                                                                   clients.AddRange(f.Rows.AsEnumerable().Select(Function(r) CStr(r("Client"))))
+                                                                   f.Close()
+                                                               End Sub)
+                    Using frm As New Syvoza.slCaisse.frmVentesDiff
+                        frm.ShowDialog()
+                    End Using
+                    If ui.Failure IsNot Nothing Then Throw ui.Failure
+                End Using
+                Assert.Equal({"CLIENT NORD"}, clients.ToArray())
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Discounts (cmd_CaisseRemises) of the chosen store: 2 sold at 60 and 3 at 40 less a discount of
+    ''' 30 give a turnover of 240; the sale of the other store and the cancelled ticket are left out.
+    ''' </summary>
+    <Fact>
+    Public Sub Discounts_TotalTheTurnoverOfTheChosenStore()
+        gAccessRights.SetAccess(AccessLevel.L1, UserAccess.iCA, True)
+        WithNordChosen(
+            Sub(nord)
+                ' Store, ticket option, then quantity, unit price and discount of each line.
+                For Each t In {({nord, 0, 2, 60, 0, 3, 40, 30}), ({nord, 2, 1, 99, 0}), ({shop, 0, 1, 500, 0})}
+                    Dim caisse As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Caisse (idMag, [date]) VALUES ({0}, '2033-02-01'); SELECT CAST(SCOPE_IDENTITY() AS int)", t(0))))
+                    Dim ticket As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Ticket (idCaisse, optionTicket, heure) VALUES ({0}, {1}, '2033-02-01 11:00'); SELECT CAST(SCOPE_IDENTITY() AS int)", caisse, t(1))))
+                    For i As Integer = 2 To t.Length - 1 Step 3
+                        TestDb.Sql(String.Format("INSERT INTO TicketLigne (idTicket, quantite, pVente, remise) VALUES ({0}, {1}, {2}, {3})", ticket, t(i), t(i + 1), t(i + 2)))
+                    Next
+                Next
+                Dim totCA As String = Nothing, vendu As Decimal
+                Using ui As New UiScript
+                    ui.OnForm(Of frmRemises)(Sub(f)
+                                                UiScript.Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(#2/1/2033#, #2/1/2033#)
+                                                UiScript.Click(f, "btSearch")
+                                                totCA = UiScript.Ctl(Of Label)(f, "lblTotCA").Text
+                                                vendu = CDec(UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgResult")(1, 2))
+                                                f.Close()
+                                            End Sub)
+                    Using frm As New frmRemises
+                        frm.ShowDialog()
+                    End Using
+                    If ui.Failure IsNot Nothing Then Throw ui.Failure
+                End Using
+                Assert.Equal(240D.ToString("C"), totCA)
+                Assert.Equal(120D, vendu)
+            End Sub)
     End Sub
 
     <Fact>

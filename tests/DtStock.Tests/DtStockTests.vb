@@ -333,6 +333,10 @@ Public Class DtStockTests
                     ProdFilter(f).idFourn = fourn
                     Dim dates As Object = UiScript.Ctl(Of Control)(f, "ucDateSel")
                     dates.InitValues(#1/1/2026#, #12/31/2026#)
+                    ' By model: no order, colour or article detail (the screen keeps the last choice).
+                    For Each chk In {"chkDispBC", "chkDispCoul", "chkDispArticles"}
+                        UiScript.Ctl(Of CheckBox)(f, chk).Checked = False
+                    Next
                     UiScript.Click(f, "btSearch")
                     Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgResult")
                     For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1

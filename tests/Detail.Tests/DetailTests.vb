@@ -76,17 +76,17 @@ Public Class DetailTests
     ''' Runs body with a second store, MAGASIN NORD, seen by the workstation beside the test store and
     ''' chosen alone in the store selector; the workstation sees only the test store again afterwards.
     ''' </summary>
-    Private Shared nord As Integer
+    Private Shared nordId As Integer
 
     Private Shared Sub WithNordChosen(body As Action(Of Integer))
-        If nord = 0 Then nord = TestDb.AddFournMag("MAGASIN NORD", 2)
-        TestDb.Sql(String.Format("INSERT INTO magView (idPoste, idMag) VALUES ({0}, {1})", MyPoste.PosteId, nord))
+        If nordId = 0 Then nordId = TestDb.AddFournMag("MAGASIN NORD", 2)
+        TestDb.Sql(String.Format("INSERT INTO magView (idPoste, idMag) VALUES ({0}, {1})", MyPoste.PosteId, nordId))
         Try
             Syvoza.slCommun.defs.gMagSelector = New cMagSel()
-            Syvoza.slCommun.defs.gMagSelector.MonoSelection = nord
-            body(nord)
+            Syvoza.slCommun.defs.gMagSelector.MonoSelection = nordId
+            body(nordId)
         Finally
-            TestDb.Sql("DELETE FROM magView WHERE idMag = " & nord)
+            TestDb.Sql("DELETE FROM magView WHERE idMag = " & nordId)
             Syvoza.slCommun.defs.gMagSelector = New cMagSel()
         End Try
     End Sub

@@ -90,21 +90,15 @@ Public Class frmRemises
     ''' </summary>
     Protected Overrides Function FillGrid() As Integer
         Const lignes As String = "FROM TicketLigne l INNER JOIN Ticket t ON l.idTicket = t.id INNER JOIN Caisse c ON t.idCaisse = c.id " &
-                                 "WHERE c.idMag IN ({0}) AND t.heure >= @d1 AND t.heure < @d2 AND (ISNULL(t.optionTicket, 0) & @annule) = 0"
-        Dim args As New List(Of Object) From {"@d1", ucDateSel.StartDate.Date, "@d2", ucDateSel.EndDate.Date.AddDays(1), "@annule", CInt(TicketOptions.Annule)}
-        ' One parameter per selected store (@mag0, @mag1...); none selected gives IN (NULL), which matches nothing.
-        Dim mags = slCommun.defs.gMagSelector.SelectedElemListOfInt()
-        For i As Integer = 0 To mags.Count - 1
-            args.AddRange({"@mag" & i, mags(i)})
-        Next
-        Dim where = String.Format(lignes, If(mags.Count = 0, "NULL", String.Join(", ", mags.Select(Function(m, i) "@mag" & i))))
+                                 "WHERE c.idMag IN (@mags) AND t.heure >= @d1 AND t.heure < @d2 AND (ISNULL(t.optionTicket, 0) & @annule) = 0"
+        Dim args() As Object = {"@mags", SelectedMagList(), "@d1", ucDateSel.StartDate.Date, "@d2", ucDateSel.EndDate.Date.AddDays(1), "@annule", CInt(TicketOptions.Annule)}
         Dim tot = QueryTable("SELECT ISNULL(SUM(l.quantite * l.pVente), 0), ISNULL(SUM(l.remise), 0), ISNULL(SUM(l.quantite), 0), " &
-                             "ISNULL(SUM(CASE WHEN l.remise <> 0 THEN l.quantite ELSE 0 END), 0) " & where, args.ToArray())
+                             "ISNULL(SUM(CASE WHEN l.remise <> 0 THEN l.quantite ELSE 0 END), 0) " & lignes, args)
         totCA = CDec(tot.Rows(0)(0)) : totRemises = CDec(tot.Rows(0)(1))
         nbrVendus = CDec(tot.Rows(0)(2)) : nbrRemises = CDec(tot.Rows(0)(3))
         Dim dt = QueryTable("SELECT ISNULL(l.idTypeRemise, 0), ISNULL(tr.nom, ''), SUM(l.quantite * l.pVente), SUM(l.remise), SUM(l.quantite) " &
-                            where.Replace("WHERE", "LEFT JOIN TypeRemise tr ON tr.id = l.idTypeRemise WHERE") &
-                            " AND l.remise <> 0 GROUP BY ISNULL(l.idTypeRemise, 0), ISNULL(tr.nom, '') ORDER BY SUM(l.remise) DESC", args.ToArray())
+                            lignes.Replace("WHERE", "LEFT JOIN TypeRemise tr ON tr.id = l.idTypeRemise WHERE") &
+                            " AND l.remise <> 0 GROUP BY ISNULL(l.idTypeRemise, 0), ISNULL(tr.nom, '') ORDER BY SUM(l.remise) DESC", args)
         For Each r As DataRow In dt.Rows
             Dim vendu = CDec(r(2)), remise = CDec(r(3))
             With fgResult.Rows.Add

@@ -1,8 +1,9 @@
 // Stand-in for the ComponentOne sizer (C1.Win.C1Sizer), written from the program's calls.
 // A Panel with a grid of rows and columns (GridDefinition: "size:fixed:visible;..." for the rows, a tab,
 // then the columns, sizes in percent of the panel). Each child is bound to the grid lines nearest to its
-// edges when the layout is first made; on resize the bands that are not fixed grow in proportion and
-// the children follow their lines.
+// edges at the end of the set-up (EndInit, at the size the form gives it) or else when the layout is
+// first made, and again when the program moves it; on resize the bands that are not fixed grow in
+// proportion and the children follow their lines.
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -47,7 +48,7 @@ namespace C1.Win.C1Sizer
     {
         string _definition;
         AutoSizeEnum _autoSize = AutoSizeEnum.Grid;
-        bool _bound, _inLayout;
+        bool _bound, _inLayout, _initializing;
         readonly Dictionary<Control, int[]> _anchors = new Dictionary<Control, int[]>();
 
         public C1Sizer() { BorderStyle = BorderStyle.None; }
@@ -142,7 +143,7 @@ namespace C1.Win.C1Sizer
 
         internal void LayoutGrid()
         {
-            if (_inLayout || _autoSize != AutoSizeEnum.Grid || Grid.Rows.Count == 0 || Grid.Columns.Count == 0) return;
+            if (_inLayout || _initializing || _autoSize != AutoSizeEnum.Grid || Grid.Rows.Count == 0 || Grid.Columns.Count == 0) return;
             var area = DisplayRectangle;
             if (area.Width <= 0 || area.Height <= 0) return;
             _inLayout = true;
@@ -178,10 +179,13 @@ namespace C1.Win.C1Sizer
         protected override void OnLayout(LayoutEventArgs levent)
         {
             base.OnLayout(levent);
+            // A child the program has moved keeps its new place.
+            if (_bound && !_inLayout && levent.AffectedControl is Control c && c.Parent == this && levent.AffectedProperty == "Bounds")
+                Bind(c, _rows, _cols);
             LayoutGrid();
         }
 
-        public void BeginInit() { }
-        public void EndInit() { }
+        public void BeginInit() { _initializing = true; }
+        public void EndInit() { _initializing = false; LayoutGrid(); }
     }
 }

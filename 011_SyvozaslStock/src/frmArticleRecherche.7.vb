@@ -447,11 +447,11 @@ Partial Public Class frmArticleRecherche
                 ' A Long read as a condition is True when non-zero, so a zero bound adds no
                 ' condition.
                 If CLng(tbFirstCB.Value) Then
-                    e.Filter.Add(New C1.Data.FilterCondition(DSStockArt, currentDV.TableViewName, "id >= " & CLng(tbFirstCB.Value)))
+                    e.Filter.Add(New C1.Data.FilterCondition(DSStockArt, currentDV.TableViewName, "id >= " & IdArtOfCode(tbFirstCB)))
                 End If
 
                 If CLng(tbLastCB.Value) Then
-                    e.Filter.Add(New C1.Data.FilterCondition(DSStockArt, currentDV.TableViewName, "id <= " & CLng(tbLastCB.Value)))
+                    e.Filter.Add(New C1.Data.FilterCondition(DSStockArt, currentDV.TableViewName, "id <= " & IdArtOfCode(tbLastCB)))
                 End If
             End If
 
@@ -462,6 +462,18 @@ Partial Public Class frmArticleRecherche
 
     End Sub
 
+
+    ''' <summary>
+    ''' The article a barcode bound stands for, as the till reads a typed code: a short code is the
+    ''' article number, a code of 8 digits or more its EAN (3001000000017 is article 1). An EAN that
+    ''' no article carries is compared as typed.
+    ''' </summary>
+    Private Shared Function IdArtOfCode(tb As C1.Win.C1Input.C1TextBox) As Long
+        Dim ean As String = ""
+        Dim idArt As Long = slCommun.Utils.GetIdArtFromCode(CStr(tb.Value), ean)
+        If idArt = -1 Then idArt = slStVt.Utils.GetIdArtFromCodeEAN(ean)
+        Return If(idArt = -1, CLng(tb.Value), idArt)
+    End Function
 
     ''' <summary>
     ''' Filled once for each printed row from PrintDetails. idModPrint and idCoulPrint must already

@@ -239,4 +239,91 @@ Public Class StockTests
         Assert.Equal(TestDb.PosteDetail, CInt(TestDb.Sql("SELECT idPosteSend FROM Message WHERE idPosteDest = " & till)))
     End Sub
 
+    ' ---- an article found by its barcode (the till's Stocks menu)
+
+    ''' <summary>
+    ''' A model with a size grid (M, L) and one article per size, in shop A, with the barcodes
+    ''' given; returns the articles' ids.
+    ''' </summary>
+    Private Shared Function AddSizedModel(name As String, ParamArray eans() As String) As List(Of Long)
+        Dim idGri As Integer = CInt(TestDb.Sql("INSERT INTO Grille (nom) VALUES ('" & name & "'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim idCat As Integer = CInt(TestDb.Sql("INSERT INTO Categorie (nom) VALUES ('CAT " & name & "'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim idSCat As Integer = CInt(TestDb.Sql("INSERT INTO SousCategorie (nom, idCat) VALUES ('SCAT " & name & "', " & idCat & "); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim idCoul As Integer = CInt(TestDb.Sql("INSERT INTO couleur (nom) VALUES ('NOIR'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim idGam As Integer = CInt(TestDb.Sql("INSERT INTO Gamme (nom) VALUES ('" & name & "'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        TestDb.Sql(String.Format("INSERT INTO gam_coul (idGam, idCoul) VALUES ({0}, {1}); INSERT INTO Cat_Gam (idCat, idGam) VALUES ({2}, {0})", idGam, idCoul, idCat))
+        Dim idMod As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Model (nom, idSCat, idFourn, idGri1, visible) VALUES ('{0}', {1}, {2}, {3}, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", name, idSCat, TestDb.AddFournMag("FOURN " & name, 1), idGri)))
+        Dim ids As New List(Of Long)
+        For Each ean In eans
+            Dim idTail As Integer = CInt(TestDb.Sql("INSERT INTO Taille (nom) VALUES ('" & If(ids.Count = 0, "M", "L") & "'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+            TestDb.Sql(String.Format("INSERT INTO Gri_Tail (idGri, idTail, rang) VALUES ({0}, {1}, {2})", idGri, idTail, ids.Count + 1))
+            Dim idArt As Long = CLng(TestDb.Sql(String.Format("INSERT INTO Article (idMod, idCoul, idTail, codeB_EAN, visible) VALUES ({0}, {1}, {2}, '{3}', 1); SELECT CAST(SCOPE_IDENTITY() AS bigint)", idMod, idCoul, idTail, ean)))
+            TestDb.Sql(String.Format("INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente) VALUES ({0}, {1}, {2}, 10, 25)", idArt, TestDb.ShopA, 7 - 4 * ids.Count))
+            ids.Add(idArt)
+        Next
+        Return ids
+    End Function
+
+    <Fact>
+    Public Sub ABarcodeTypedInTheSearchIntervalFindsItsArticle()
+        Dim ids = AddSizedModel("GILET", "3001000000123", "3001000000130")
+        Dim found As New List(Of Long)
+        Using ui As New UiScript
+            ui.OnForm(Of frmArticleRecherche)(
+                Sub(f)
+                    UiScript.Ctl(Of ComboBox)(f, "cbCumul").SelectedValue = 2 ' per article
+                    UiScript.Ctl(Of CheckBox)(f, "chkIntervalle").Checked = True
+                    ' The first bound typed as the EAN the till scans, the last left as it opens.
+                    UiScript.Type(f, "tbFirstCB", "3001000000130")
+                    UiScript.Click(f, "btSearch")
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgResult")
+                    For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+                        If Not fg.Rows(r).IsNode AndAlso CStr(fg(r, 7)) = "GILET" Then found.Add(CLng(fg(r, 1)))
+                    Next
+                    f.Close()
+                End Sub)
+            Using frm As New frmArticleRecherche
+                frm.ShowDialog()
+            End Using
+        End Using
+        Assert.Equal({ids(1)}, found)
+    End Sub
+
+    ''' <summary>The part of a control that its window shows, in screen coordinates.</summary>
+    Private Shared Function ShownPart(c As Control) As Drawing.Rectangle
+        Dim r As Drawing.Rectangle = c.RectangleToScreen(c.ClientRectangle)
+        Dim p As Control = c.Parent
+        While p IsNot Nothing
+            r.Intersect(p.RectangleToScreen(p.ClientRectangle))
+            p = p.Parent
+        End While
+        Return r
+    End Function
+
+    <Fact>
+    Public Sub TheStockConsultationShowsTheArticlesStockGridWholeInItsWindow()
+        Dim ids = AddSizedModel("CABAN", "3001000000147", "3001000000154")
+        Dim shown, needed As Drawing.Size
+        Dim cells As New List(Of String)
+        Using ui As New UiScript
+            ui.OnForm(Of frmStockConsult)(
+                Sub(f)
+                    Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgDetail")
+                    shown = ShownPart(fg).Size
+                    needed = New Drawing.Size(Enumerable.Range(0, fg.Cols.Count).Sum(Function(c) fg.Cols(c).WidthDisplay),
+                                              Enumerable.Range(0, fg.Rows.Count).Sum(Function(r) fg.Rows(r).HeightDisplay))
+                    For c As Integer = 0 To fg.Cols.Count - 1
+                        cells.Add(CStr(fg(2, c)))
+                    Next
+                    f.Close()
+                End Sub)
+            ' Stocks, Consultation article: the article of the code typed.
+            Syvoza.slStock.Utils.DisplayStockArt(ids(0))
+            Assert.True(ui.Done)
+        End Using
+        ' Shop A's row: its total, then M and L.
+        Assert.Equal({"MAGASIN A", "10", "7", "3"}, cells)
+        Assert.True(shown.Width >= needed.Width AndAlso shown.Height >= needed.Height, String.Format("grid shown {0}, needs {1}", shown, needed))
+    End Sub
+
 End Class

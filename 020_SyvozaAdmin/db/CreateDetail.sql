@@ -4021,7 +4021,7 @@ BEGIN
            CAST(SUM(p.pvht) AS Decimal(19,2)) AS PrixVenteHT
     FROM (SELECT t.id, t.montant,
                  SUM(tl.quantite * COALESCE(NULLIF(a.dernierPA, 0), m.PA, 0)) AS pa,
-                 SUM(tl.quantite * tl.pVente * 100 / (100 + COALESCE(tv.tva, 0))) AS pvht
+                 SUM(tl.pVente * 100 / (100 + COALESCE(tv.tva, 0))) AS pvht
           FROM dbo.Ticket t
           INNER JOIN dbo.Caisse ca ON ca.id = t.idCaisse
           INNER JOIN dbo.TicketLigne tl ON tl.idTicket = t.id
@@ -4490,7 +4490,7 @@ END
 GO
 
 -- Discounted till lines of the selected stores in the period per discount type (remise: the
--- line's discount amount, pVente the unit price sold).
+-- line's discount amount, pVente the line's amount sold).
 CREATE PROCEDURE dbo.dtStat_Remises
     @user Int, @datedebut DateTime, @datefin DateTime
 AS
@@ -4498,7 +4498,7 @@ BEGIN
     SET NOCOUNT ON
     SELECT x.nom, COUNT(*) AS lignes, SUM(x.quantite) AS quantite, SUM(x.vendu) AS vendu, SUM(x.remise) AS remise,
            CASE WHEN SUM(x.vendu) + SUM(x.remise) <> 0 THEN SUM(x.remise) / (SUM(x.vendu) + SUM(x.remise)) ELSE 0 END AS pRemise
-    FROM (SELECT COALESCE(tr.nom, 'Sans type') AS nom, tl.quantite, tl.quantite * tl.pVente AS vendu, tl.remise
+    FROM (SELECT COALESCE(tr.nom, 'Sans type') AS nom, tl.quantite, tl.pVente AS vendu, tl.remise
           FROM dbo.TicketLigne tl
           INNER JOIN dbo.Ticket t ON t.id = tl.idTicket
           INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
@@ -4516,7 +4516,7 @@ CREATE PROCEDURE dbo.dtStat_ArticlesSpeciaux
 AS
 BEGIN
     SET NOCOUNT ON
-    SELECT t.heure, mg.raison_sociale, t.id, COALESCE(v.[nom], '') AS vendeur, tl.quantite, tl.quantite * tl.pVente AS montant
+    SELECT t.heure, mg.raison_sociale, t.id, COALESCE(v.[nom], '') AS vendeur, tl.quantite, tl.pVente AS montant
     FROM dbo.TicketLigne tl
     INNER JOIN dbo.Ticket t ON t.id = tl.idTicket
     INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
@@ -4741,7 +4741,7 @@ BEGIN
     SELECT @caisses = COUNT(*) FROM dbo.Caisse WHERE idMag = @idMag AND [date] >= @datedebut AND [date] < @fin
     SELECT @tickets = COUNT(*), @ttc = COALESCE(SUM(t.montant), 0) FROM dbo.Ticket t INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
     WHERE c.idMag = @idMag AND t.heure >= @datedebut AND t.heure < @fin
-    SELECT @tva = COALESCE(SUM(tl.quantite * tl.pVente * tl.TVA / (100 + tl.TVA)), 0)
+    SELECT @tva = COALESCE(SUM(tl.pVente * tl.TVA / (100 + tl.TVA)), 0)
     FROM dbo.TicketLigne tl INNER JOIN dbo.Ticket t ON t.id = tl.idTicket INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
     WHERE c.idMag = @idMag AND t.heure >= @datedebut AND t.heure < @fin
     SELECT @cumul = COALESCE(SUM(montantTTC), 0) + @ttc FROM dbo.ClotureFiscale WHERE idMag = @idMag

@@ -154,7 +154,7 @@ Public Class frmArticlesVendus
     End Sub
 
     Protected Overrides Function LoadData() As DataTable
-        Return Query("SELECT l.idArticle AS Article, a.codeB_EAN AS [Code barre], a.designation AS [Désignation], SUM(l.quantite) AS [Qté], SUM(l.quantite * l.pVente) AS Montant FROM dbo.TicketLigne l INNER JOIN dbo.Ticket t ON t.id = l.idTicket INNER JOIN dbo.Caisse c ON c.id = t.idCaisse LEFT JOIN dbo.Article a ON a.id = l.idArticle WHERE c.idMag = @idMag AND c.[date] >= @debut AND c.[date] <= @fin GROUP BY l.idArticle, a.codeB_EAN, a.designation ORDER BY l.idArticle",
+        Return Query("SELECT l.idArticle AS Article, a.codeB_EAN AS [Code barre], a.designation AS [Désignation], SUM(l.quantite) AS [Qté], SUM(l.pVente) AS Montant FROM dbo.TicketLigne l INNER JOIN dbo.Ticket t ON t.id = l.idTicket INNER JOIN dbo.Caisse c ON c.id = t.idCaisse LEFT JOIN dbo.Article a ON a.id = l.idArticle WHERE c.idMag = @idMag AND c.[date] >= @debut AND c.[date] <= @fin GROUP BY l.idArticle, a.codeB_EAN, a.designation ORDER BY l.idArticle",
                      "@idMag", slBase.defs.MyPoste.IdMag, "@debut", DateDebut, "@fin", DateFin)
     End Function
 
@@ -239,7 +239,7 @@ Public Class frmVentesPrint
                                            If line >= lignes.Rows.Count Then Return False
                                            Dim r As DataRow = lignes.Rows(line)
                                            idArt = CLng(r("idArticle")) : modStr = CStr(r("designation")) : qte = CDbl(r("quantite"))
-                                           pv = If(qte = 0, 0, CDbl(r("pVente")) + CDbl(r("remise")) / qte) : pvUnit = pv : remise = CDbl(r("remise")) : txTVA = CDbl(r("TVA"))
+                                           pv = If(qte = 0, 0, (CDbl(r("pVente")) + CDbl(r("remise"))) / qte) : pvUnit = pv : remise = CDbl(r("remise")) : txTVA = CDbl(r("TVA"))
                                            Return True
                                        End Function
         Dim getRegl As GetTicketRegl = Function(tp As cTicketPrinter, line As Integer, ByRef mode As String, ByRef montant As Double) As Integer

@@ -115,13 +115,20 @@ Public Class frmVente
             cbVendeur.Items.Add(New KeyValuePair(Of Integer, String)(CInt(r("idVendeur")), gVendeurMgr.VendeurName(CInt(r("idVendeur")))))
         Next
         cbVendeur.DisplayMember = "Value"
-        If gGlobalOptions IsNot Nothing AndAlso Not String.IsNullOrEmpty(gGlobalOptions.OptMaxRemise) Then maxRemise = New cMaxRemise(gGlobalOptions.OptMaxRemise)
+        If gGlobalOptions IsNot Nothing AndAlso Not String.IsNullOrEmpty(gGlobalOptions.OptMaxRemise) Then
+            ' The workstation's own limit (Options avancées) when the global option lets it change it.
+            If cMaxRemise.CaisseAllowMagChange() AndAlso slBase.defs.MyPoste IsNot Nothing AndAlso Not String.IsNullOrEmpty(slBase.defs.MyPoste.OptMaxRemise) Then
+                maxRemise = New cMaxRemise(slBase.defs.MyPoste.OptMaxRemise)
+            Else
+                maxRemise = New cMaxRemise(gGlobalOptions.OptMaxRemise)
+            End If
+        End If
         If cbVendeur.Items.Count > 0 Then cbVendeur.SelectedIndex = 0 : idVendeur = CType(cbVendeur.SelectedItem, KeyValuePair(Of Integer, String)).Key
         RefreshDisplay()
     End Sub
 
     ''' <summary>Payment types offered by the sale screen.</summary>
-    Public Shared ReadOnly ReglTypes() As TypeRegl = {TypeRegl.Especes, TypeRegl.Cheque, TypeRegl.CarteCredit, TypeRegl.Avoir, TypeRegl.Acompte, TypeRegl.CarteCadeau, TypeRegl.Differe, TypeRegl.Devise}
+    Public Shared ReadOnly ReglTypes() As TypeRegl = {TypeRegl.Especes, TypeRegl.Cheque, TypeRegl.CarteCredit, TypeRegl.Avoir, TypeRegl.Acompte, TypeRegl.CarteCadeau, TypeRegl.Differe, TypeRegl.Devis, TypeRegl.Devise}
 
     Public ReadOnly Property IdTicket As Integer
         Get
@@ -232,7 +239,7 @@ Public Class frmVente
 
     ''' <summary>
     ''' A discount in percent on a line (0 to 100). Above the shop's maximum discount (cMaxRemise,
-    ''' global option OptMaxRemise) it needs the manager's password: Ask without it or with a wrong
+    ''' option OptMaxRemise of the workstation, else the global one) it needs the manager's password: Ask without it or with a wrong
     ''' one, No when no password unlocks it; the discount is applied only on Yes.
     ''' </summary>
     Public Function SetRemise(ByVal index As Integer, ByVal pourcent As Double, Optional ByVal motif As String = "", Optional ByVal pass As String = Nothing) As cMaxRemise.allowRemise
@@ -250,13 +257,18 @@ Public Class frmVente
 
     ''' <summary>
     ''' Adds a payment. A credit note, deposit or gift card is paid with its code (ref): it must
-    ''' exist in this kind, be unused, and cover the amount. False when refused.
+    ''' exist in this kind, be unused, and cover the amount. A return (negative amount) paid by credit
+    ''' note makes a credit note of that amount, saved with the ticket. False when refused.
     ''' </summary>
     Public Function AddReglement(ByVal type As TypeRegl, ByVal montant As Double, Optional ByVal ref As String = "") As Boolean
         If montant = 0 Then Return False
         Dim r As New VenteRegl With {.type = type, .montant = Math.Round(montant, 2), .libelle = If(ref, "")}
         Select Case type
             Case TypeRegl.Avoir, TypeRegl.Acompte, TypeRegl.CarteCadeau
+                If type = TypeRegl.Avoir AndAlso montant < 0 Then
+                    avAcToCreate = New AvAc With {.idMag = idMag, .montant = CDec(-r.montant), .client = Strings.Left(nomClient, 25), .dateAvAc = Now, .idArt = 0, .obs = obs, .isCadeau = False, .isBonMairie = False}
+                    Exit Select
+                End If
                 Dim av As AvAc = FindAvAc(type, ref)
                 If av Is Nothing Then
                     SyvozaMessage.Show(String.Format("{0} {1} introuvable ou déjà utilisé", cBaseCaisseRecap.TypeReglLabel(type), ref), "Règlement", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -312,7 +324,8 @@ Public Class frmVente
 
     ''' <summary>
     ''' Saves the sale (database, or the offline file) and prints its ticket. The payments must
-    ''' cover the total; only cash may exceed it (the change is given back). False when refused.
+    ''' cover the total; only cash may exceed it (the change is given back). Paid "Différé" or
+    ''' "Devis", its lines are kept as a deferred sale or a quote instead, with no ticket. False when refused.
     ''' </summary>
     Public Function Valider() As Boolean
         If Lignes.Count = 0 Then Return False
@@ -320,6 +333,8 @@ Public Class frmVente
             SyvozaMessage.Show("Le règlement ne correspond pas au total de la vente", "Saisie d'une vente", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return False
         End If
+        Dim diffDevis As VenteRegl = Reglements.FirstOrDefault(Function(r) r.type = TypeRegl.Differe OrElse r.type = TypeRegl.Devis)
+        If diffDevis IsNot Nothing Then Return SaveDiffDevis(diffDevis.type = TypeRegl.Devis)
         Dim rendu As Double = If(Reste < 0, -Reste, 0)
         If rendu > 0 Then
             Dim cash As VenteRegl = Reglements.First(Function(r) r.type = TypeRegl.Especes AndAlso r.montant >= rendu)
@@ -353,7 +368,7 @@ Public Class frmVente
         Dim pe As New slConnect.cProcExec("AddTicketLigne")
         pe.AddParam("idTicket", 0)
         pe.AddParam("idArticle", l.idArt)
-        pe.AddParam("pVente", CDec(If(l.qte = 0, 0, Math.Round(l.Montant / l.qte, 2))))
+        pe.AddParam("pVente", CDec(l.Montant))
         pe.AddParam("remise", CDec(l.remise))
         pe.AddParam("idTypeRemise", 0)
         pe.AddParam("TVA", CDec(l.tva))
@@ -409,7 +424,7 @@ Public Class frmVente
     ''' <summary>The procedure calls of the sale in order: the ticket, then its lines, stock and statistics, then its payments.</summary>
     Private Function BuildProcs(ByVal heure As Date) As List(Of KeyValuePair(Of String, slConnect.cProcExec))
         Dim procs As New List(Of KeyValuePair(Of String, slConnect.cProcExec))
-        procs.Add(New KeyValuePair(Of String, slConnect.cProcExec)("AddTicket", ProcTicket(idCaisse, idVendeur, CDec(Total), nomClient, If(avAcToCreate IsNot Nothing AndAlso Not CBool(avAcToCreate.isCadeau), 4, 0), heure, idFidel)))
+        procs.Add(New KeyValuePair(Of String, slConnect.cProcExec)("AddTicket", ProcTicket(idCaisse, idVendeur, CDec(Total), nomClient, If(avAcToCreate IsNot Nothing AndAlso Not CBool(avAcToCreate.isCadeau) AndAlso If(avAcToCreate.idArt, 0) > 0, 4, 0), heure, idFidel)))
         For Each l As VenteLigne In Lignes
             procs.Add(New KeyValuePair(Of String, slConnect.cProcExec)("AddTicketLigne", ProcLigne(l)))
             If l.idArt > 0 Then procs.Add(New KeyValuePair(Of String, slConnect.cProcExec)("VenteStockStat", ProcStock(l, idMag, idVendeur, heure)))
@@ -468,12 +483,47 @@ Public Class frmVente
         RunProcs(Function() BuildProcs(heure))
         If venteDiffSource IsNot Nothing Then
             Using dc As New dcCaisseDataContext(slConnect.defs.gDBConfigMgr.cxString)
-                dc.VenteDiffDetails.DeleteAllOnSubmit(dc.VenteDiffDetails.Where(Function(x) x.idVteDiff = venteDiffSource.id))
-                dc.VenteDiffs.DeleteAllOnSubmit(dc.VenteDiffs.Where(Function(x) x.id = venteDiffSource.id))
+                DeleteVenteDiffSource(dc)
                 dc.SubmitChanges()
             End Using
         End If
     End Sub
+
+    ''' <summary>The deferred sale this sale was taken up from is done with.</summary>
+    Private Sub DeleteVenteDiffSource(ByVal dc As dcCaisseDataContext)
+        If venteDiffSource Is Nothing Then Exit Sub
+        dc.VenteDiffDetails.DeleteAllOnSubmit(dc.VenteDiffDetails.Where(Function(x) x.idVteDiff = venteDiffSource.id))
+        dc.VenteDiffs.DeleteAllOnSubmit(dc.VenteDiffs.Where(Function(x) x.id = venteDiffSource.id))
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the lines, client and seller as a deferred sale (VenteDiff, taken up from "Vente
+    ''' différée") or as a quote (Devis, taken up from "Reprise de devis" by its number shop-id).
+    ''' </summary>
+    Private Function SaveDiffDevis(ByVal isDevis As Boolean) As Boolean
+        Using dc As New dcCaisseDataContext(slConnect.defs.gDBConfigMgr.cxString)
+            If isDevis Then
+                Dim devi As New Devi With {.idMag = idMag, .dateVente = Now, .idVendeur = idVendeur, .idFidelite = If(idFidel > 0, idFidel, New Integer?), .infosDevis = obs, .nomClient = Strings.Left(nomClient, 50)}
+                For Each l As VenteLigne In Lignes.Where(Function(x) x.idArt > 0)
+                    devi.DevisDetails.Add(New DevisDetail With {.idArt = l.idArt, .qte = CDec(l.qte), .pv = CDec(Math.Round(l.Montant / l.qte, 2))})
+                Next
+                dc.Devis.InsertOnSubmit(devi)
+                dc.SubmitChanges()
+                SyvozaMessage.Show(String.Format("Devis n° {0}-{1} enregistré", idMag, devi.id), Text)
+            Else
+                Dim vd As New VenteDiff With {.idMag = idMag, .dateVente = Now, .idVendeur = idVendeur, .nomClient = Strings.Left(nomClient, 50),
+                                              .nomVendeur = Strings.Left(If(gVendeurMgr IsNot Nothing, gVendeurMgr.VendeurName(idVendeur), ""), 50)}
+                dc.VenteDiffs.InsertOnSubmit(vd)
+                DeleteVenteDiffSource(dc)
+                dc.SubmitChanges()
+                For Each l As VenteLigne In Lignes.Where(Function(x) x.idArt > 0)
+                    dc.VenteDiffDetails.InsertOnSubmit(New VenteDiffDetail With {.idVteDiff = vd.id, .idArt = l.idArt, .qte = CDec(l.qte), .pv = CDec(Math.Round(l.Montant / l.qte, 2))})
+                Next
+                dc.SubmitChanges()
+            End If
+        End Using
+        Return True
+    End Function
 
     ''' <summary>Offline: the calls are appended to Data\vtyyMMdd.dat, one sale after an empty line.</summary>
     Private Sub SaveLocally(ByVal heure As Date)

@@ -201,6 +201,159 @@ Public Class CaisseTests
     End Sub
 
     <Fact>
+    Public Sub AReturnPaidByCreditNoteMakesTheCreditNoteThatTheListShowsAndALaterSaleUses()
+        StartTill()
+        Dim chemise As String = AddArticle("CHEMISE LIN", 20.75D)
+        Dim idCaisse As Integer = OpenRegister()
+        Dim idRetour As Integer
+        Using script As New UiScript()
+            ' The printer's port error after each of the two sales.
+            script.OnMessage(DialogResult.OK).OnMessage(DialogResult.OK)
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.True(f.AddArticle(chemise, -2))
+                Assert.Equal(-41.5, f.Total)
+                Assert.True(f.AddReglement(TypeRegl.Avoir, -41.5))
+                Assert.True(f.Valider())
+                idRetour = f.IdTicket
+            End Using
+            Dim idAvoir As Integer = CInt(Sql("SELECT id FROM AvAc WHERE idTicket = " & idRetour))
+            Assert.Equal(41.5D, CDec(Sql("SELECT montant FROM AvAc WHERE id = " & idAvoir)))
+            ' A sale (a return), not a deposit ticket.
+            Assert.Equal(0, CInt(Sql("SELECT optionTicket FROM Ticket WHERE id = " & idRetour)))
+            Assert.Equal(12D, Stock(chemise))
+            Using avoirs As New frmAvAc()
+                avoirs.RefreshData()
+                Assert.Contains(avoirs.Rows.Rows.Cast(Of DataRow), Function(r) CInt(r("N°")) = idAvoir AndAlso CDec(r("Montant")) = 41.5D)
+            End Using
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.True(f.AddArticle(chemise, 2))
+                Assert.True(f.AddReglement(TypeRegl.Avoir, 41.5, idAvoir.ToString))
+                Assert.True(f.Valider())
+                Assert.Equal(f.IdTicket, CInt(Sql("SELECT idTicketUtil FROM AvAc WHERE id = " & idAvoir)))
+            End Using
+        End Using
+        File.Delete(Path.Combine(Application.StartupPath, "ticket0.tmp"))
+    End Sub
+
+    <Fact>
+    Public Sub PaidDiffereOrDevisTheSaleIsKeptAsADeferredSaleOrAQuoteThatTheTillTakesUp()
+        StartTill()
+        Dim veste As String = AddArticle("VESTE DIFF", 60D)
+        Dim idCaisse As Integer = OpenRegister()
+        Dim nbTickets As Integer = CInt(Sql("SELECT COUNT(*) FROM Ticket"))
+        Using f As New frmVente(Shop, idCaisse)
+            Assert.True(f.AddArticle(veste, 2))
+            f.nomClient = "M. DURAND"
+            Assert.True(f.AddReglement(TypeRegl.Differe, 120))
+            Assert.True(f.Valider())
+            Assert.Equal(0, f.IdTicket)
+        End Using
+        ' No ticket, no stock movement: the lines wait in the deferred sales of the shop.
+        Assert.Equal(nbTickets, CInt(Sql("SELECT COUNT(*) FROM Ticket")))
+        Assert.Equal(10D, Stock(veste))
+        Dim vd As ECaisse.VenteDiff
+        Using dc As New dcCaisseDataContext(Syvoza.slConnect.defs.gDBConfigMgr.cxString)
+            vd = dc.VenteDiffs.Single(Function(x) x.nomClient = "M. DURAND")
+            Assert.Equal(Shop, vd.idMag)
+            Assert.Equal(120D, dc.VenteDiffDetails.Where(Function(x) x.idVteDiff = vd.id).Sum(Function(x) x.qte * x.pv))
+        End Using
+        Using script As New UiScript()
+            ' Taken up as the till's "Vente différée" does: sold in cash, then the printer's port error.
+            script.OnForm(Of frmVente)(Sub(f)
+                                          Assert.Equal(120.0, f.Total)
+                                          f.AddReglement(TypeRegl.Especes, 120)
+                                          UiScript.Click(f, "btValider")
+                                      End Sub).OnMessage(DialogResult.OK)
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.Equal(DialogResult.Retry, f.ShowDialog(vd))
+            End Using
+        End Using
+        Assert.Equal(8D, Stock(veste))
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM VenteDiff WHERE id = " & vd.id)))
+
+        ' A quote: its number (shop-id) is shown, and "Reprise de devis" finds it by that number.
+        Dim numero As String
+        Using script As New UiScript()
+            script.OnMessage(DialogResult.OK)
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.True(f.AddArticle(veste, 1))
+                Assert.True(f.AddReglement(TypeRegl.Devis, 60))
+                Assert.True(f.Valider())
+                Assert.Equal(0, f.IdTicket)
+            End Using
+            numero = Text.RegularExpressions.Regex.Match(script.Messages.Single, "\d+-\d+").Value
+        End Using
+        Assert.Equal(Shop.ToString, numero.Split("-"c)(0))
+        Assert.Equal(8D, Stock(veste))
+        Using dc As New dcCaisseDataContext(Syvoza.slConnect.defs.gDBConfigMgr.cxString)
+            Dim devi As ECaisse.Devi = dc.Devis.FirstOrDefault(Function(x) x.id = CInt(numero.Split("-"c)(1)))
+            Assert.Equal(1, devi.DevisDetails.Count)
+            Using script As New UiScript()
+                script.OnForm(Of frmVente)(Sub(f)
+                                              Assert.Equal(60.0, f.Total)
+                                              f.Close()
+                                          End Sub)
+                Using f As New frmVente(Shop, idCaisse)
+                    f.ShowDialog(devi)
+                End Using
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheWorkstationsOwnDiscountLimitTakesThePlaceOfTheShopsWhenTheShopAllowsIt()
+        StartTill()
+        Dim gilet As String = AddArticle("GILET POSTE", 100D)
+        Dim saved As String = Syvoza.slCommun.defs.gGlobalOptions.OptMaxRemise
+        ' The shop: 10 % freely, the workstations may have their own limit; this one 5 %.
+        Syvoza.slCommun.defs.gGlobalOptions.OptMaxRemise = "True|0,1|chef|True|0,3|patron"
+        MyPoste.OptMaxRemise = "True|0,05|poste|True|0,25|gerant"
+        Try
+            Using f As New frmVente(Shop, OpenRegister())
+                Assert.True(f.AddArticle(gilet, 1))
+                Assert.Equal(Syvoza.slCommun.cMaxRemise.allowRemise.Ask, f.SetRemise(0, 8))
+                Assert.Equal(Syvoza.slCommun.cMaxRemise.allowRemise.Yes, f.SetRemise(0, 8, "", "poste"))
+                Assert.Equal(92.0, f.Total)
+            End Using
+            ' Without the shop's leave, the workstation's limit is not read.
+            Syvoza.slCommun.defs.gGlobalOptions.OptMaxRemise = "True|0,1|chef|False|0,3|patron"
+            Using f As New frmVente(Shop, OpenRegister())
+                Assert.True(f.AddArticle(gilet, 1))
+                Assert.Equal(Syvoza.slCommun.cMaxRemise.allowRemise.Yes, f.SetRemise(0, 8))
+            End Using
+        Finally
+            Syvoza.slCommun.defs.gGlobalOptions.OptMaxRemise = saved
+            MyPoste.OptMaxRemise = ""
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheTicketsLinesAddUpToItsTotal()
+        StartTill()
+        Dim pull As String = AddArticle("PULL REMISE", 29.5D)
+        Dim bonnet As String = AddArticle("BONNET REMISE", 36.72D)
+        Dim idCaisse As Integer = OpenRegister()
+        Dim idTicket As Integer
+        Using script As New UiScript()
+            script.OnMessage(DialogResult.OK)
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.True(f.AddArticle(pull, 2))
+                Assert.Equal(Syvoza.slCommun.cMaxRemise.allowRemise.Yes, f.SetRemise(0, 5))
+                Assert.True(f.AddArticle(bonnet, 1))
+                ' 2 x 29.50 less 2.95, and 36.72.
+                Assert.Equal(92.77, f.Total)
+                Assert.True(f.AddReglement(TypeRegl.Especes, 92.77))
+                Assert.True(f.Valider())
+                idTicket = f.IdTicket
+            End Using
+        End Using
+        File.Delete(Path.Combine(Application.StartupPath, "ticket0.tmp"))
+        Assert.Equal(92.77D, CDec(Sql("SELECT montant FROM Ticket WHERE id = " & idTicket)))
+        Assert.Equal(56.05D, CDec(Sql("SELECT pVente FROM TicketLigne WHERE idTicket = " & idTicket & " AND quantite = 2")))
+        Assert.Equal(92.77D, CDec(Sql("SELECT SUM(pVente) FROM TicketLigne WHERE idTicket = " & idTicket)))
+    End Sub
+
+    <Fact>
     Public Sub TheTillScreensOfTheBackOfficeFindTheSale()
         StartTill()
         Dim bonnet As String = AddArticle("BONNET", 15D)

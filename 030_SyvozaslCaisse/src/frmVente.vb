@@ -239,8 +239,9 @@ Public Class frmVente
 
     ''' <summary>
     ''' A discount in percent on a line (0 to 100). Above the shop's maximum discount (cMaxRemise,
-    ''' option OptMaxRemise of the workstation, else the global one) it needs the manager's password: Ask without it or with a wrong
-    ''' one, No when no password unlocks it; the discount is applied only on Yes.
+    ''' option OptMaxRemise of the workstation, else the global one) it needs the manager's
+    ''' password: Ask without it or with a wrong one, No when no password unlocks it; the
+    ''' discount is applied only on Yes.
     ''' </summary>
     Public Function SetRemise(ByVal index As Integer, ByVal pourcent As Double, Optional ByVal motif As String = "", Optional ByVal pass As String = Nothing) As cMaxRemise.allowRemise
         If index < 0 OrElse index >= Lignes.Count OrElse pourcent < 0 OrElse pourcent > 100 Then Return cMaxRemise.allowRemise.No

@@ -241,12 +241,15 @@ Public Class CaisseTests
         Dim veste As String = AddArticle("VESTE DIFF", 60D)
         Dim idCaisse As Integer = OpenRegister()
         Dim nbTickets As Integer = CInt(Sql("SELECT COUNT(*) FROM Ticket"))
-        Using f As New frmVente(Shop, idCaisse)
-            Assert.True(f.AddArticle(veste, 2))
-            f.nomClient = "M. DURAND"
-            Assert.True(f.AddReglement(TypeRegl.Differe, 120))
-            Assert.True(f.Valider())
-            Assert.Equal(0, f.IdTicket)
+        ' No message: no ticket printed (a box left open is closed by the script, which then fails).
+        Using script As New UiScript()
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.True(f.AddArticle(veste, 2))
+                f.nomClient = "M. DURAND"
+                Assert.True(f.AddReglement(TypeRegl.Differe, 120))
+                Assert.True(f.Valider())
+                Assert.Equal(0, f.IdTicket)
+            End Using
         End Using
         ' No ticket, no stock movement: the lines wait in the deferred sales of the shop.
         Assert.Equal(nbTickets, CInt(Sql("SELECT COUNT(*) FROM Ticket")))

@@ -92,11 +92,11 @@ Public Class frmRemises
         Const lignes As String = "FROM TicketLigne l INNER JOIN Ticket t ON l.idTicket = t.id INNER JOIN Caisse c ON t.idCaisse = c.id " &
                                  "WHERE c.idMag IN (@mags) AND t.heure >= @d1 AND t.heure < @d2 AND (ISNULL(t.optionTicket, 0) & @annule) = 0"
         Dim args() As Object = {"@mags", SelectedMagList(), "@d1", ucDateSel.StartDate.Date, "@d2", ucDateSel.EndDate.Date.AddDays(1), "@annule", CInt(TicketOptions.Annule)}
-        Dim tot = QueryTable("SELECT ISNULL(SUM(l.quantite * l.pVente), 0), ISNULL(SUM(l.remise), 0), ISNULL(SUM(l.quantite), 0), " &
+        Dim tot = QueryTable("SELECT ISNULL(SUM(l.pVente), 0), ISNULL(SUM(l.remise), 0), ISNULL(SUM(l.quantite), 0), " &
                              "ISNULL(SUM(CASE WHEN l.remise <> 0 THEN l.quantite ELSE 0 END), 0) " & lignes, args)
         totCA = CDec(tot.Rows(0)(0)) : totRemises = CDec(tot.Rows(0)(1))
         nbrVendus = CDec(tot.Rows(0)(2)) : nbrRemises = CDec(tot.Rows(0)(3))
-        Dim dt = QueryTable("SELECT ISNULL(l.idTypeRemise, 0), ISNULL(tr.nom, ''), SUM(l.quantite * l.pVente), SUM(l.remise), SUM(l.quantite) " &
+        Dim dt = QueryTable("SELECT ISNULL(l.idTypeRemise, 0), ISNULL(tr.nom, ''), SUM(l.pVente), SUM(l.remise), SUM(l.quantite) " &
                             lignes.Replace("WHERE", "LEFT JOIN TypeRemise tr ON tr.id = l.idTypeRemise WHERE") &
                             " AND l.remise <> 0 GROUP BY ISNULL(l.idTypeRemise, 0), ISNULL(tr.nom, '') ORDER BY SUM(l.remise) DESC", args)
         For Each r As DataRow In dt.Rows

@@ -143,16 +143,17 @@ Public Class DetailTests
     End Sub
 
     ''' <summary>
-    ''' Discounts (cmd_CaisseRemises) of the chosen store: 2 sold at 60 and 3 at 40 less a discount of
-    ''' 30 give a turnover of 240; the sale of the other store and the cancelled ticket are left out.
+    ''' Discounts (cmd_CaisseRemises) of the chosen store: 2 sold at 60 and 3 at 50 less a discount of
+    ''' 30, stored as the till stores its lines (pVente the line's amount), give a turnover of 240; the
+    ''' sale of the other store and the cancelled ticket are left out.
     ''' </summary>
     <Fact>
     Public Sub Discounts_TotalTheTurnoverOfTheChosenStore()
         gAccessRights.SetAccess(AccessLevel.L1, UserAccess.iCA, True)
         WithNordChosen(
             Sub(nord)
-                ' Store, ticket option, then quantity, unit price and discount of each line.
-                For Each t In {({nord, 0, 2, 60, 0, 3, 40, 30}), ({nord, 2, 1, 99, 0}), ({shop, 0, 1, 500, 0})}
+                ' Store, ticket option, then quantity, amount and discount of each line.
+                For Each t In {({nord, 0, 2, 120, 0, 3, 120, 30}), ({nord, 2, 1, 99, 0}), ({shop, 0, 1, 500, 0})}
                     Dim caisse As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Caisse (idMag, [date]) VALUES ({0}, '2033-02-01'); SELECT CAST(SCOPE_IDENTITY() AS int)", t(0))))
                     Dim ticket As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Ticket (idCaisse, optionTicket, heure) VALUES ({0}, {1}, '2033-02-01 11:00'); SELECT CAST(SCOPE_IDENTITY() AS int)", caisse, t(1))))
                     For i As Integer = 2 To t.Length - 1 Step 3

@@ -5218,7 +5218,7 @@ CREATE TABLE dbo.FactureAvoir (
     etat TinyInt NOT NULL DEFAULT 0,
     modeRegl VarChar(25) NULL,
     mention VarChar(500) NULL,
-    obs VarChar(300) NULL,
+    obs VarChar(300) NULL DEFAULT '',
     nbrRelance Int NOT NULL DEFAULT 0,
     dateRelance DateTime NULL,
     CONSTRAINT PK_FactureAvoir PRIMARY KEY (id)

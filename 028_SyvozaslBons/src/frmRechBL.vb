@@ -184,4 +184,30 @@ Public Class frmRechBLInterne
         Return New frmDetailBLInterne
     End Function
 
+    ''' <summary>Entry mode works from one sender store, chosen in elemSel (002 frmRechBLFactInterne reads it there).</summary>
+    Public Overloads Overrides Sub SetModeSaisie()
+        MyBase.SetModeSaisie()
+        elemSel.SingleSelection = True
+    End Sub
+
+    ''' <summary>
+    ''' Reception of transfers (cmd_SaisieLivrRetro): a transfer confirmed by OK on its detail screen is
+    ''' marked as checked (pointé), which the automatic internal invoicing (002 frmAutoFactInterne) requires.
+    ''' </summary>
+    Protected Overrides Sub ZoomGrid(ByVal gridRow As C1.Win.C1FlexGrid.Row)
+        If Not modeSaisie OrElse typeBL <> TypeBonLivraison.BLInterne Then
+            MyBase.ZoomGrid(gridRow)
+            Exit Sub
+        End If
+        Dim idBLI = CInt(gridRow(colId))
+        Using frm = InitDetailForm()
+            If frm.ShowDialog(idBLI, AutoPrintMode.Disabled) <> DialogResult.OK Then Exit Sub
+        End Using
+        Using dc As New dcBonsDataContext(gDBConfigMgr.cxString)
+            dc.ExecuteCommand("UPDATE dbo.LivraisonRetour SET pointe = 1 WHERE id = {0}", idBLI)
+        End Using
+        If cBaseEffitraceMgr.IsInUse Then gEffitraceMgr.PointageBLI(idBLI)
+        ProcessStartSearch()
+    End Sub
+
 End Class

@@ -36,6 +36,7 @@ Public Class frmRechBon
         For Each c As Control In szDialog.Controls.Cast(Of Control).Append(Label1).ToList()
             res.ApplyResources(c, c.Name)
         Next
+        ucDateSel.InitValues(Today.AddMonths(-1), Today)
     End Sub
 
     ''' <summary>Entry mode: the search picks documents to act on (delivery of an order, invoice...).</summary>
@@ -44,9 +45,12 @@ Public Class frmRechBon
         btDelete.Visible = False
     End Sub
 
-    Protected Overrides Sub InitializeDialog()
-        MyBase.InitializeDialog()
-        ucDateSel.InitValues(Today.AddMonths(-1), Today)
+    ''' <summary>
+    ''' The supplier/client list, filled after InitializeDialog: a subclass may override that without
+    ''' calling the base (002 frmRechBLFactInterne).
+    ''' </summary>
+    Protected Overrides Sub PostInitializeDialog()
+        MyBase.PostInitializeDialog()
         Using dc As New dcBonsDataContext(gDBConfigMgr.cxString)
             Dim typeFM As Integer = If(modeBon = ModeBon.Client, DestType.Client, If(modeBon = ModeBon.Interne, DestType.Mag, DestType.Fourn))
             cbFournMag.DisplayMember = "raison_sociale"
@@ -56,6 +60,8 @@ Public Class frmRechBon
     End Sub
 
     Protected Overrides Function PreProcessSearch() As Boolean
+        ' A single sender chosen in the store selector (entry of internal invoices) is the store searched.
+        If elemSel.SingleSelection Then idMag = elemSel.MonoSelectionId
         idMag = If(chkAllMag.Checked, -1, idMag)
         If rbFournMag.Checked AndAlso cbFournMag.SelectedValue IsNot Nothing Then
             idDest = CInt(cbFournMag.SelectedValue)
@@ -93,10 +99,10 @@ Public Class frmRechBon
     End Sub
 
     ''' <summary>Conditions common to the searches: period on dateField, store selection, supplier/client, observations.</summary>
-    Protected Function CommonConditions(ByVal dateField As String, ByVal magField As String, ByVal destField As String) As List(Of String)
+    Protected Function CommonConditions(ByVal dateField As String, ByVal magField As String, ByVal destField As String, Optional ByVal includeTime As Boolean = False) As List(Of String)
         Dim l As New List(Of String)
         OnUi(Sub()
-                      l.Add(ucDateSel.SearchInterval(dateField))
+                      l.Add(ucDateSel.SearchInterval(dateField, includeTime))
                       If idMag <> -1 Then
                           l.Add(magField & " = " & CStr(idMag))
                       Else

@@ -71,7 +71,7 @@ Public Class frmOperations
     End Sub
 
     Protected Overrides Function FillGrid() As Integer
-        Dim conds = CommonConditions("dateOp", "idMag", "idMag")
+        Dim conds = CommonConditions("dateOp", "idMag", "idMag", True)
         Return FillFromView("DSOperations", "RechOperation", conds, {"", "dateOp", "nomMag", "operation", "montant", "qtt", "idInterne", "typeOp"})
     End Function
 

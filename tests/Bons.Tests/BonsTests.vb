@@ -211,6 +211,15 @@ Public Class BonsTests
         Assert.Equal(beforeB, Stock(TestDb.ShopB))
     End Sub
 
+    <Fact>
+    Public Sub OperationLoggedTodayIsListedWithTheDefaultPeriod()
+        ' An operation of now, with its time of day, in the journal that cmd_ConsOperations searches
+        ' (default period: the last month up to today).
+        Syvoza.slCommun.Utils.LogOperation(TestDb.ShopA, "OPERATION DU JOUR", 10, 1D, TypeOperation.Divers, 987654, False, False)
+
+        Assert.Contains(987654, Search(Of frmOperations)(6, 987654))
+    End Sub
+
     ''' <summary>
     ''' Prints document idBon on its detail screen to a PDF file as the program prints without a
     ''' dialog (Pdf mode writes OutputFile); returns the text drawn on its pages.

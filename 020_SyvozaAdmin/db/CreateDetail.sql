@@ -4862,7 +4862,7 @@ AS
 SELECT c.id, c.numero, c.dateCom, c.idMag, ISNULL(mg.raison_sociale, '') AS nomMag, c.idFourn, ISNULL(f.raison_sociale, '') AS nomFourn,
        ISNULL((SELECT SUM(quantite) FROM dbo.LigneCommande WHERE idCom = c.id), 0) AS quantite,
        ISNULL((SELECT SUM(qttLivree) FROM dbo.LigneCommande WHERE idCom = c.id), 0) AS qttLivree,
-       ISNULL((SELECT SUM(quantite * prixAchat) FROM dbo.LigneCommande WHERE idCom = c.id), 0) AS montant,
+       ISNULL((SELECT SUM(quantite * prixAchat) FROM dbo.LigneCommande WHERE idCom = c.id), 0) * (1 - ISNULL(c.remise, 0) / 100) AS montant,
        CASE ISNULL(c.etat, 0) WHEN 2 THEN 'Soldée' WHEN 1 THEN 'Partielle' ELSE 'En cours' END AS etatLib,
        ISNULL(c.obs, '') AS obs, CASE WHEN f.[type] = 2 THEN 1 ELSE 0 END AS interne, c.tempo
 FROM dbo.Commande c
@@ -4924,7 +4924,7 @@ BEGIN
     SET @id = 0
     IF NOT EXISTS (SELECT 1 FROM dbo.LigneCommande WHERE idCom = @idCom AND qttLivree < quantite) RETURN 0
     INSERT INTO dbo.LivraisonRetour ([type], idMag, idFourn, numero, dateLivr, remise, pointe, comRetro, idCom, obs, totAtypique, tempo)
-    SELECT CASE WHEN f.[type] = 2 THEN 3 WHEN f.[type] = 3 THEN 12 ELSE 1 END, c.idMag, c.idFourn, c.numero, @date, c.remise, 0, 1, c.id, c.obs, 0, 1
+    SELECT CASE WHEN f.[type] = 2 THEN 3 WHEN f.[type] = 3 THEN 12 ELSE 1 END, c.idMag, c.idFourn, CASE WHEN f.[type] = 2 THEN NULL ELSE c.numero END, @date, c.remise, 0, 1, c.id, c.obs, 0, 1
     FROM dbo.Commande c LEFT OUTER JOIN dbo.FournMag f ON f.id = c.idFourn WHERE c.id = @idCom
     SET @id = SCOPE_IDENTITY()
     INSERT INTO dbo.LigneLivr (idLivr, idArt, quantite, prixAchat, prixVente)
@@ -5475,7 +5475,8 @@ SELECT f.id, f.numero, f.[type], f.dateFact, f.dateFact AS dateFacture, f.montan
        (SELECT MIN(b.idMag) FROM dbo.LivraisonRetour b WHERE b.idFact = f.id) AS idMag,
        (SELECT MIN(b.idFourn) FROM dbo.LivraisonRetour b WHERE b.idFact = f.id) AS idDest,
        (SELECT SUM(l.quantite) FROM dbo.LigneLivr l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr WHERE b.idFact = f.id) AS quantite,
-       (SELECT SUM(l.quantite * l.prixAchat) FROM dbo.LigneLivr l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr WHERE b.idFact = f.id) AS totalPAExpediteur,
+       ISNULL((SELECT SUM(l.quantite * l.prixAchat) FROM dbo.LigneLivr l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr WHERE b.idFact = f.id), 0)
+       + ISNULL((SELECT SUM(l.quantite * l.pa) FROM dbo.LigneLivrLibre l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr WHERE b.idFact = f.id), 0) AS totalPAExpediteur,
        (SELECT SUM(b.totAtypique) FROM dbo.LivraisonRetour b WHERE b.idFact = f.id) AS totAtypique,
        CASE WHEN EXISTS (SELECT 1 FROM dbo.LivraisonRetour b WHERE b.idFact = f.id AND b.[type] = 9) THEN 1 ELSE 0 END AS libre
 FROM dbo.FactureAvoir f

@@ -58,6 +58,9 @@ Public Class frmDetailBC
     Protected Overrides Function FillGrid() As Integer
         DSDetailBC.Fill()
         Dim t As New C1.Data.C1DataView With {.DataSet = DSDetailBC, .TableViewName = "LigneDetailBC"}
+        ' The order's discount applies to each line's total, as on the entry screen.
+        Dim coef = 1D
+        If dvBon.Count <> 0 AndAlso dvBon(0)("remise") IsNot DBNull.Value Then coef = 1 - CDec(dvBon(0)("remise")) / 100
         For i = 0 To t.Count - 1
             Dim l = t(i)
             Dim r = AddRow()
@@ -70,7 +73,7 @@ Public Class frmDetailBC
             r(colDefBC.quantite) = l("quantite")
             r(colDefBC.qttLivree) = l("qttLivree")
             r(colDefBC.prixAchat) = l("prixAchat")
-            r(colDefBC.totalPA) = CDec(l("quantite")) * CDec(l("prixAchat"))
+            r(colDefBC.totalPA) = CDec(l("quantite")) * CDec(l("prixAchat")) * coef
             r(colDefBC.prixVente) = l("prixVente")
             initialQtt += CDbl(l("quantite"))
             initialTotal += CDbl(r(colDefBC.totalPA))

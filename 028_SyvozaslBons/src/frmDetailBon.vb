@@ -109,8 +109,9 @@ Public Class frmDetailBon
         If dvBon.Count = 0 Then Exit Sub
         Dim r = dvBon(0)
         If dvBon.Table.Columns.Contains("numero") Then
-            tbNum.Value = If(r("numero") Is DBNull.Value, "", CStr(r("numero")))
-            lblNum.Text = CStr(tbNum.Value)
+            ' Bound, so a number typed in (a supplier's invoice number) reaches the row that is saved.
+            If tbNum.DataBindings.Count = 0 Then tbNum.DataBindings.Add("Value", dvBon, "numero", True)
+            lblNum.Text = tbNum.Text
         End If
         For Each dateCol In {"dateLivr", "dateCom", "dateFact"}
             If dvBon.Table.Columns.Contains(dateCol) AndAlso r(dateCol) IsNot DBNull.Value Then
@@ -150,8 +151,10 @@ Public Class frmDetailBon
         Return modeSaisieCB OrElse DSBon.HasChanges
     End Function
 
+    ''' <summary>Saves the document and logs it (WriteLog); the invoice screens (002), which log in their own SaveDataChanges, do not call this one.</summary>
     Protected Overridable Function SaveDataChanges() As Boolean
         If DSBon.HasChanges Then DSBon.Update()
+        WriteLog()
         Return True
     End Function
 
@@ -184,7 +187,6 @@ Public Class frmDetailBon
                     UpdateStocks()
                     UpdateStats()
                 End If
-                WriteLog()
             End If
             If chkPrint.Checked Then ProcessPrintGrid(False)
             Me.DialogResult = DialogResult.OK

@@ -4851,7 +4851,7 @@ AS
 SELECT b.id, b.numero, b.[type], CASE b.[type] WHEN 1 THEN 'Livraison' WHEN 2 THEN 'Retour' WHEN 3 THEN 'Rétrocession' ELSE 'Bon' END AS typeLib,
        b.dateLivr, b.idMag, ISNULL(mg.raison_sociale, '') AS nomMag, b.idFourn, ISNULL(f.raison_sociale, '') AS nomFourn,
        ISNULL((SELECT SUM(quantite) FROM dbo.LigneLivr WHERE idLivr = b.id), 0) AS quantite,
-       ISNULL((SELECT SUM(quantite * prixAchat) FROM dbo.LigneLivr WHERE idLivr = b.id), 0) AS montant,
+       ISNULL((SELECT SUM(quantite * prixAchat) FROM dbo.LigneLivr WHERE idLivr = b.id), 0) * (1 - ISNULL(b.remise, 0) / 100) AS montant,
        ISNULL(b.obs, '') AS obs, b.idFact, CASE WHEN b.idFact IS NULL THEN 0 ELSE 1 END AS isFact, ISNULL(b.pointe, 0) AS pointe, b.tempo
 FROM dbo.LivraisonRetour b
 LEFT OUTER JOIN dbo.FournMag mg ON mg.id = b.idMag

@@ -192,6 +192,9 @@ Public Class BonsTests
         Assert.Equal(2, CInt(TestDb.Sql("SELECT etat FROM Commande WHERE id = " & idCom)))
         Dim idBL = CInt(TestDb.Sql("SELECT id FROM LivraisonRetour WHERE idCom = " & idCom))
         Assert.Equal(CInt(TypeBonLivraison.Retrocession), CInt(TestDb.Sql("SELECT type FROM LivraisonRetour WHERE id = " & idBL)))
+        ' Numbered in the transfers' sequence of the sender, not with the order's number.
+        Dim numero = CInt(TestDb.Sql("SELECT numero FROM LivraisonRetour WHERE id = " & idBL))
+        Assert.Equal(numero + 1, CInt(Syvoza.slCommun.Utils.CalculateNumBon(TypeNumerotationBon.Retrocession, TestDb.ShopA)))
         Assert.Contains(idBL, SearchTransfers(idBL))
     End Sub
 

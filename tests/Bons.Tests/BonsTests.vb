@@ -192,6 +192,9 @@ Public Class BonsTests
         Assert.Equal(2, CInt(TestDb.Sql("SELECT etat FROM Commande WHERE id = " & idCom)))
         Dim idBL = CInt(TestDb.Sql("SELECT id FROM LivraisonRetour WHERE idCom = " & idCom))
         Assert.Equal(CInt(TypeBonLivraison.Retrocession), CInt(TestDb.Sql("SELECT type FROM LivraisonRetour WHERE id = " & idBL)))
+        ' Numbered in the transfers' sequence of the sender, not with the order's number.
+        Dim numero = CInt(TestDb.Sql("SELECT numero FROM LivraisonRetour WHERE id = " & idBL))
+        Assert.Equal(numero + 1, CInt(Syvoza.slCommun.Utils.CalculateNumBon(TypeNumerotationBon.Retrocession, TestDb.ShopA)))
         Assert.Contains(idBL, SearchTransfers(idBL))
     End Sub
 
@@ -209,6 +212,15 @@ Public Class BonsTests
         Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM LivraisonRetour WHERE id = " & idBL)))
         Assert.Equal(beforeA, Stock(TestDb.ShopA))
         Assert.Equal(beforeB, Stock(TestDb.ShopB))
+    End Sub
+
+    <Fact>
+    Public Sub OperationLoggedTodayIsListedWithTheDefaultPeriod()
+        ' An operation of now, with its time of day, in the journal that cmd_ConsOperations searches
+        ' (default period: the last month up to today).
+        Syvoza.slCommun.Utils.LogOperation(TestDb.ShopA, "OPERATION DU JOUR", 10, 1D, TypeOperation.Divers, 987654, False, False)
+
+        Assert.Contains(987654, Search(Of frmOperations)(6, 987654))
     End Sub
 
     ''' <summary>

@@ -110,7 +110,16 @@ Public Class frmDetailBon
         Dim r = dvBon(0)
         If dvBon.Table.Columns.Contains("numero") Then
             ' Bound, so a number typed in (a supplier's invoice number) reaches the row that is saved.
-            If tbNum.DataBindings.Count = 0 Then tbNum.DataBindings.Add("Value", dvBon, "numero", True)
+            ' The number drawn on saving (an invoice's, after the form's EndCurrentEdit, which Mono's binding
+            ' no longer follows) is shown, logged and printed.
+            If tbNum.DataBindings.Count = 0 Then
+                tbNum.DataBindings.Add("Value", dvBon, "numero", True)
+                AddHandler dvBon.Table.ColumnChanged, Sub(s, e)
+                                                          If e.Column.ColumnName <> "numero" Then Exit Sub
+                                                          tbNum.Value = e.ProposedValue
+                                                          lblNum.Text = tbNum.Text
+                                                      End Sub
+            End If
             lblNum.Text = tbNum.Text
         End If
         For Each dateCol In {"dateLivr", "dateCom", "dateFact"}

@@ -131,6 +131,12 @@ Public Class frmRechBon
         RefreshSolde()
     End Sub
 
+    ''' <summary>A search that finds nothing has no balance (not the one of the previous search).</summary>
+    Protected Overrides Sub NoResult()
+        MyBase.NoResult()
+        lblSolde.Value = 0
+    End Sub
+
     ''' <summary>Balance of the listed documents: column soldeColPlus less column soldeColMoins.</summary>
     Protected Sub RefreshSolde()
         If soldeColPlus < 0 OrElse firstDataRow < 0 Then Exit Sub

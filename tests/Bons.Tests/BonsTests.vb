@@ -206,6 +206,21 @@ Public Class BonsTests
         Dim idBL = CInt(TestDb.Sql(String.Format("SELECT MAX(id) FROM LivraisonRetour WHERE type = 3 AND idMag = {0} AND idFourn = {1}", TestDb.ShopA, TestDb.ShopB)))
         Assert.Equal(beforeA - 2D, Stock(TestDb.ShopA))
         Assert.Equal(beforeB + 2D, Stock(TestDb.ShopB))
+        ' Its search shows a balance; a search that then finds nothing shows none, not the previous one.
+        Using ui As New UiScript()
+            ui.OnForm(Of frmRechBLInterne)(Sub(f)
+                                               Dim solde = Function() CDec(UiScript.Ctl(Of C1.Win.C1Input.C1Label)(f, "lblSolde").Value)
+                                               UiScript.Click(f, "btSearch")
+                                               Assert.NotEqual(0D, solde())
+                                               UiScript.Type(f, "tbObs", "none such")
+                                               UiScript.Click(f, "btSearch")
+                                               Assert.Equal(0D, solde())
+                                               f.Close()
+                                           End Sub)
+            Using frm As New frmRechBLInterne
+                frm.ShowDialog()
+            End Using
+        End Using
 
         SearchTransfers(idBL, Sub(f) UiScript.Click(f, "btDelete"))
 

@@ -5408,20 +5408,21 @@ BEGIN
 END
 GO
 -- ==== bons2 views (002 dtBons2: the invoice screens and searches) ====
--- Notes of an invoice with their amount before tax (client price for client notes, else purchase price).
+-- Notes of an invoice with their amount before tax (client price for client notes, else purchase price;
+-- a transfer's after its own discount, as its internal invoice charges it).
 CREATE VIEW dbo.DetailFactureBL
 AS
 SELECT b.idFact, b.id AS idBL, b.numero, b.dateLivr, b.[type], ISNULL(b.obs, '') AS obs, b.totAtypique,
-       (SELECT SUM(l.quantite * CASE WHEN b.[type] IN (7, 8, 9) THEN l.prixVente ELSE l.prixAchat END) FROM dbo.LigneLivr l WHERE l.idLivr = b.id) AS montant
+       (SELECT SUM(l.quantite * CASE WHEN b.[type] IN (7, 8, 9) THEN l.prixVente WHEN b.[type] = 3 THEN l.prixAchat * (1 - ISNULL(b.remise, 0) / 100) ELSE l.prixAchat END) FROM dbo.LigneLivr l WHERE l.idLivr = b.id) AS montant
 FROM dbo.LivraisonRetour b
 WHERE b.idFact IS NOT NULL
 GO
--- Invoiced lines, one per note line, with the unit price invoiced and the VAT rate in percent (the invoice screen divides it by 100).
+-- Invoiced lines, one per note line, with the unit price invoiced (a transfer's after its discount) and the VAT rate in percent (the invoice screen divides it by 100).
 CREATE VIEW dbo.DetailFactureArt
 AS
 SELECT b.idFact, l.idLivr, b.numero, l.idArt, a.idMod, ISNULL(m.nom, '') AS nomMod, ISNULL(cat.nom, '') AS nomCat, ISNULL(sc.nom, '') AS nomScat,
        ISNULL(f.raison_sociale, '') AS nomFourn, ISNULL(c.nom, '') AS couleur, ISNULL(t.nom, '') AS taille, ISNULL(m.poids, 0) AS poids,
-       CASE WHEN b.[type] IN (7, 8, 9) THEN l.prixVente ELSE l.prixAchat END AS prixAchat, l.quantite AS qte, tv.txTVA AS TVA,
+       CASE WHEN b.[type] IN (7, 8, 9) THEN l.prixVente WHEN b.[type] = 3 THEN l.prixAchat * (1 - ISNULL(b.remise, 0) / 100) ELSE l.prixAchat END AS prixAchat, l.quantite AS qte, tv.txTVA AS TVA,
        ISNULL(m.observations, '') AS observations
 FROM dbo.LigneLivr l INNER JOIN dbo.LivraisonRetour b ON b.id = l.idLivr
 LEFT OUTER JOIN dbo.Article a ON a.id = l.idArt LEFT OUTER JOIN dbo.Model m ON m.id = a.idMod

@@ -25,7 +25,9 @@ Partial Public Class DataClass
             Case "DSFactBL"
                 Return DS(name, TV("ListBL", "SELECT * FROM ListBL", Nothing, "idLivr,txTVA"))
             Case "DSFactBLInterne"
-                Return DS(name, TV("ListeBLInterne", "SELECT * FROM ListBL", Nothing, "idLivr,txTVA"))
+                ' The internal invoice takes its discount from the destination store (cCalcFact):
+                ' a transfer's own discount is already taken off its amounts here.
+                Return DS(name, TV("ListeBLInterne", "SELECT idLivr, idFourn, idMag, [type], txTVA, obs, totAtypique, quantite, montantHTAvecRemise AS montantHT, montantHTAvecRemise * txTVA / 100 AS montantTVA FROM ListBL", Nothing, "idLivr,txTVA"))
             Case "DSFactBLClient"
                 Return DS(name, TV("ListBLClient", "SELECT * FROM ListBLClient", Nothing, "idLivr,txTVA"))
             Case "DSRechBLClient"

@@ -130,6 +130,12 @@ Public Class frmCaisseListe
         OnValider()
     End Sub
 
+    ''' <summary>A screen's own caption for Valider gets the room it needs, the button growing to the left of Fermer.</summary>
+    Private Sub btValider_TextChanged(sender As Object, e As EventArgs) Handles btValider.TextChanged
+        Dim w As Integer = Math.Max(100, TextRenderer.MeasureText(btValider.Text, btValider.Font).Width + 20)
+        btValider.SetBounds(btValider.Right - w, btValider.Top, w, btValider.Height)
+    End Sub
+
     Private Sub grid_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles grid.CellDoubleClick
         If btValider.Visible AndAlso e.RowIndex >= 0 Then OnValider()
     End Sub

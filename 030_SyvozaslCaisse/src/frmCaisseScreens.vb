@@ -276,7 +276,6 @@ Public Class frmVendeurs
     Public Sub New()
         MyBase.New("Vendeurs", False)
         grid.ReadOnly = False
-        grid.AllowUserToAddRows = True
         btValider.Visible = True
     End Sub
 
@@ -290,12 +289,20 @@ Public Class frmVendeurs
         t.Columns("id").ReadOnly = True
         t.Columns("idMag").DefaultValue = slBase.defs.MyPoste.IdMag
         t.Columns("actif").DefaultValue = True
+        ' A new seller is typed into a blank row of the table, and another follows once it is named: Mono's grid
+        ' loses the row that it adds itself (AllowUserToAddRows) when its cell is left.
+        t.Rows.Add(t.NewRow())
+        AddHandler t.ColumnChanged, Sub(sender As Object, e As DataColumnChangeEventArgs)
+                                        If e.Column.ColumnName = "nom" AndAlso e.Row Is t.Rows(t.Rows.Count - 1) AndAlso Not IsDBNull(e.ProposedValue) Then t.Rows.Add(t.NewRow())
+                                    End Sub
         Return t
     End Function
 
     Protected Overrides Sub OnValider()
         grid.EndEdit()
-        ' The grid's new row, left with its default values only, is no seller.
+        ' The grid ends the cell; the row being typed is ended through its binding, or Update would see it unchanged.
+        grid.BindingContext(Rows).EndCurrentEdit()
+        ' The blank row left for a new seller is no seller.
         For Each r As DataRow In Rows.Select("nom IS NULL", "", DataViewRowState.Added)
             r.Delete()
         Next

@@ -433,23 +433,35 @@ Public Class CaisseTests
         Return CType(f.Controls.Find(name, True).Single, Button)
     End Function
 
+    ''' <summary>Clicks a cell of the grid and types into it, as a user does.</summary>
+    Private Shared Sub TypeInCell(grid As DataGridView, row As Integer, column As String, text As String)
+        grid.CurrentCell = grid(column, row)
+        Assert.True(grid.BeginEdit(True))
+        grid.EditingControl.Text = text
+    End Sub
+
     <Fact>
-    Public Sub ASellersPasswordAndANewSellerTypedInTheirListAreSavedByValider()
+    Public Sub ASellersPasswordAndANewSellerTypedInTheirGridAreSavedByValider()
         StartTill()
+        ' DUPONT's password, then Valider at once.
         Using f As New frmVendeurs()
             f.Show()
-            f.Rows.Rows.Cast(Of DataRow).First(Function(r) CStr(r("nom")) = "DUPONT")("password") = "1111"
-            Dim r2 As DataRow = f.Rows.NewRow
-            r2("nom") = "MARTIN"
-            r2("prenom") = "Paul"
-            f.Rows.Rows.Add(r2)
-            ' The grid's new row as Mono leaves it once left: default values only, no name.
-            f.Rows.Rows.Add(f.Rows.NewRow)
-            Bouton(f, "btValider").PerformClick()
+            Dim grid As DataGridView = UiScript.Ctl(Of DataGridView)(f, "grid")
+            TypeInCell(grid, grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("nom").Value) = "DUPONT").Index, "password", "1111")
+            UiScript.Click(f, "btValider")
             Assert.Equal(DialogResult.OK, f.DialogResult)
         End Using
         Assert.Equal("1111", CStr(Sql(String.Format("SELECT [password] FROM Vendeur WHERE nom = 'DUPONT' AND idMag = {0}", Shop))))
-        Assert.Equal(1, CInt(Sql(String.Format("SELECT CAST(actif AS int) FROM Vendeur WHERE nom = 'MARTIN' AND prenom = 'Paul' AND idMag = {0}", Shop))))
+        ' A new seller in the last row, its name left for the first name.
+        Using f As New frmVendeurs()
+            f.Show()
+            Dim grid As DataGridView = UiScript.Ctl(Of DataGridView)(f, "grid")
+            Dim last As Integer = grid.Rows.Count - 1
+            TypeInCell(grid, last, "nom", "PETIT")
+            TypeInCell(grid, last, "prenom", "Jean")
+            UiScript.Click(f, "btValider")
+        End Using
+        Assert.Equal(1, CInt(Sql(String.Format("SELECT CAST(actif AS int) FROM Vendeur WHERE nom = 'PETIT' AND prenom = 'Jean' AND idMag = {0}", Shop))))
     End Sub
 
     <Fact>

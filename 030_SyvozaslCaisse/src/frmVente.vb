@@ -168,9 +168,10 @@ Public Class frmVente
             For Each d As VenteDiffDetail In dc.VenteDiffDetails.Where(Function(x) x.idVteDiff = vd.id).ToList
                 If AddArticle(d.idArt.ToString, CDbl(d.qte), True) Then Lignes.Last.pu = CDbl(d.pv)
             Next
+            AddDeposits(dc, DiffDevisRef(vd))
         End Using
         nomClient = vd.nomClient
-        idVendeur = vd.idVendeur
+        ShowVendeur(vd.idVendeur)
         RefreshDisplay()
         Return MyBase.ShowDialog()
     End Function
@@ -182,7 +183,10 @@ Public Class frmVente
             If AddArticle(d.idArt.ToString, CDbl(d.qte), True) Then Lignes.Last.pu = CDbl(d.pv)
         Next
         nomClient = If(devi.nomClient, "")
-        idVendeur = devi.idVendeur
+        ShowVendeur(devi.idVendeur)
+        Using dc As New dcCaisseDataContext(slConnect.defs.gDBConfigMgr.cxString)
+            AddDeposits(dc, DiffDevisRef(devi))
+        End Using
         If devi.idFidelite.HasValue Then idFidel = devi.idFidelite.Value
         RefreshDisplay()
         Return MyBase.ShowDialog()
@@ -192,6 +196,28 @@ Public Class frmVente
     Public Overloads Function ShowDialog(ByVal code As Long, ByVal montant As Double, ByVal obs As String, ByVal isCadeau As Boolean) As DialogResult
         PrepareAvAcSale(code, montant, obs, isCadeau)
         Return MyBase.ShowDialog()
+    End Function
+
+    ''' <summary>The seller of a sale taken up, shown in the seller box (empty when the box doesn't list that seller).</summary>
+    Private Sub ShowVendeur(ByVal id As Integer)
+        cbVendeur.SelectedIndex = cbVendeur.Items.Cast(Of KeyValuePair(Of Integer, String)).ToList.FindIndex(Function(v) v.Key = id)
+        idVendeur = id
+    End Sub
+
+    ''' <summary>The deposits paid beside a deferred sale or a quote when it was kept (their obs is its reference) pay their part of it.</summary>
+    Private Sub AddDeposits(ByVal dc As dcCaisseDataContext, ByVal ref As String)
+        For Each av As AvAc In dc.AvAcs.Where(Function(x) (x.idTicketUtil Is Nothing OrElse x.idTicketUtil = 0) AndAlso (x.isCadeau Is Nothing OrElse x.isCadeau = False) AndAlso x.obs = ref).ToList
+            Reglements.Add(New VenteRegl With {.type = TypeRegl.Acompte, .montant = CDbl(av.montant), .libelle = CStr(av.idArt), .idAvAc = av.id})
+        Next
+        RefreshDisplay()
+    End Sub
+
+    Private Shared Function DiffDevisRef(ByVal vd As VenteDiff) As String
+        Return "Vente différée n° " & vd.id
+    End Function
+
+    Private Shared Function DiffDevisRef(ByVal devi As Devi) As String
+        Return String.Format("Devis n° {0}-{1}", devi.idMag, devi.id)
     End Function
 
     Public Sub PrepareAvAcSale(ByVal code As Long, ByVal montant As Double, ByVal obs As String, ByVal isCadeau As Boolean)
@@ -300,7 +326,8 @@ Public Class frmVente
                 Case TypeRegl.Acompte
                     Return q.Where(Function(x) (x.isCadeau Is Nothing OrElse x.isCadeau = False) AndAlso x.idArt = code).FirstOrDefault
                 Case Else
-                    Return q.Where(Function(x) x.id = code).FirstOrDefault
+                    ' A credit note, as frmAvAc.KindCondition tells it from deposits and gift cards.
+                    Return q.Where(Function(x) x.id = code AndAlso (x.isCadeau Is Nothing OrElse x.isCadeau = False) AndAlso (x.idArt Is Nothing OrElse x.idArt <= 0 OrElse x.isBonMairie = True)).FirstOrDefault
             End Select
         End Using
     End Function
@@ -326,7 +353,9 @@ Public Class frmVente
     ''' <summary>
     ''' Saves the sale (database, or the offline file) and prints its ticket. The payments must
     ''' cover the total; only cash may exceed it (the change is given back). Paid "Différé" or
-    ''' "Devis", its lines are kept as a deferred sale or a quote instead, with no ticket. False when refused.
+    ''' "Devis", its lines are kept as a deferred sale or a quote instead; what is paid beside it
+    ''' is sold as a deposit of the client on that sale (ticket of a deposit, AvAc whose obs names
+    ''' the sale), which pays its part when the sale is taken up. False when refused.
     ''' </summary>
     Public Function Valider() As Boolean
         If Lignes.Count = 0 Then Return False
@@ -334,12 +363,22 @@ Public Class frmVente
             SyvozaMessage.Show("Le règlement ne correspond pas au total de la vente", "Saisie d'une vente", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return False
         End If
-        Dim diffDevis As VenteRegl = Reglements.FirstOrDefault(Function(r) r.type = TypeRegl.Differe OrElse r.type = TypeRegl.Devis)
-        If diffDevis IsNot Nothing Then Return SaveDiffDevis(diffDevis.type = TypeRegl.Devis)
         Dim rendu As Double = If(Reste < 0, -Reste, 0)
         If rendu > 0 Then
             Dim cash As VenteRegl = Reglements.First(Function(r) r.type = TypeRegl.Especes AndAlso r.montant >= rendu)
             cash.montant = Math.Round(cash.montant - rendu, 2)
+        End If
+        Dim diffDevis As VenteRegl = Reglements.FirstOrDefault(Function(r) r.type = TypeRegl.Differe OrElse r.type = TypeRegl.Devis)
+        If diffDevis IsNot Nothing Then
+            Dim ref As String = SaveDiffDevis(diffDevis.type = TypeRegl.Devis)
+            Reglements.RemoveAll(Function(r) r.type = TypeRegl.Differe OrElse r.type = TypeRegl.Devis OrElse r.montant = 0)
+            If Reglements.Count = 0 Then Return True
+            ' The deposit is on the sale's first article, as a deposit taken at the till is on its article.
+            Dim idArt As Long = Lignes.Select(Function(l) l.idArt).FirstOrDefault(Function(id) id > 0)
+            Lignes.Clear()
+            venteDiffSource = Nothing
+            PrepareAvAcSale(idArt, Reglements.Sum(Function(r) r.montant), ref, False)
+            If nomClient.Length > 0 Then avAcToCreate.client = Strings.Left(nomClient, 25)
         End If
         Dim heure As Date = Now
         If slConnect.defs.gTxMgr.isConnected Then
@@ -500,8 +539,9 @@ Public Class frmVente
     ''' <summary>
     ''' Keeps the lines, client and seller as a deferred sale (VenteDiff, taken up from "Vente
     ''' différée") or as a quote (Devis, taken up from "Reprise de devis" by its number shop-id).
+    ''' Returns its reference (DiffDevisRef).
     ''' </summary>
-    Private Function SaveDiffDevis(ByVal isDevis As Boolean) As Boolean
+    Private Function SaveDiffDevis(ByVal isDevis As Boolean) As String
         Using dc As New dcCaisseDataContext(slConnect.defs.gDBConfigMgr.cxString)
             If isDevis Then
                 Dim devi As New Devi With {.idMag = idMag, .dateVente = Now, .idVendeur = idVendeur, .idFidelite = If(idFidel > 0, idFidel, New Integer?), .infosDevis = obs, .nomClient = Strings.Left(nomClient, 50)}
@@ -511,6 +551,7 @@ Public Class frmVente
                 dc.Devis.InsertOnSubmit(devi)
                 dc.SubmitChanges()
                 SyvozaMessage.Show(String.Format("Devis n° {0}-{1} enregistré", idMag, devi.id), Text)
+                Return DiffDevisRef(devi)
             Else
                 Dim vd As New VenteDiff With {.idMag = idMag, .dateVente = Now, .idVendeur = idVendeur, .nomClient = Strings.Left(nomClient, 50),
                                               .nomVendeur = Strings.Left(If(gVendeurMgr IsNot Nothing, gVendeurMgr.VendeurName(idVendeur), ""), 50)}
@@ -521,9 +562,9 @@ Public Class frmVente
                     dc.VenteDiffDetails.InsertOnSubmit(New VenteDiffDetail With {.idVteDiff = vd.id, .idArt = l.idArt, .qte = CDec(l.qte), .pv = CDec(Math.Round(l.Montant / l.qte, 2))})
                 Next
                 dc.SubmitChanges()
+                Return DiffDevisRef(vd)
             End If
         End Using
-        Return True
     End Function
 
     ''' <summary>Offline: the calls are appended to Data\vtyyMMdd.dat, one sale after an empty line.</summary>

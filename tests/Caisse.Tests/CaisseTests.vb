@@ -303,6 +303,97 @@ Public Class CaisseTests
         End Using
     End Sub
 
+    ''' <summary>An article as the cashier adds it: its code typed, "Ajouter".</summary>
+    Private Shared Sub Ajouter(f As frmVente, code As String)
+        UiScript.Type(f, "tbCode", code)
+        UiScript.Click(f, "btAjouter")
+    End Sub
+
+    ''' <summary>A payment as the cashier adds it: its type chosen in the list, its amount and code typed, "Ajouter le règlement".</summary>
+    Private Shared Sub Payer(f As frmVente, type As TypeRegl, montant As String, Optional code As String = "")
+        UiScript.Ctl(Of ComboBox)(f, "cbTypeRegl").SelectedIndex = Array.IndexOf(frmVente.ReglTypes, type)
+        UiScript.Type(f, "tbMontant", montant)
+        UiScript.Type(f, "tbRef", code)
+        UiScript.Click(f, "btRegl")
+    End Sub
+
+    <Fact>
+    Public Sub ACreditNotePaymentRefusesTheNumberOfADeposit()
+        StartTill()
+        Dim echarpe As String = AddArticle("ECHARPE", 9.99D)
+        Dim idCaisse As Integer = OpenRegister()
+        Dim idAcompte As Integer
+        Using script As New UiScript()
+            ' A deposit of 20.00 on the scarf, sold in cash as "Acompte" sells it; then the printer's port error.
+            script.OnForm(Of frmVente)(Sub(f)
+                                          Payer(f, TypeRegl.Especes, "20.00")
+                                          UiScript.Click(f, "btValider")
+                                      End Sub).OnMessage(DialogResult.OK)
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.Equal(DialogResult.Retry, f.ShowDialog(CLng(Sql("SELECT id FROM Article WHERE codeB_EAN = '" & echarpe & "'")), 20, "Mme LEROY", False))
+                idAcompte = CInt(Sql("SELECT id FROM AvAc WHERE idTicket = " & f.IdTicket))
+            End Using
+            ' The scarf sold, the deposit's number given as a credit note: refused.
+            script.OnForm(Of frmVente)(Sub(f)
+                                          Ajouter(f, echarpe)
+                                          Payer(f, TypeRegl.Avoir, "9.99", idAcompte.ToString)
+                                          Assert.Equal(0, UiScript.Ctl(Of ListBox)(f, "lstRegl").Items.Count)
+                                          f.Close()
+                                      End Sub).OnMessage(DialogResult.OK)
+            Using f As New frmVente(Shop, idCaisse)
+                f.ShowDialog()
+            End Using
+            Assert.Contains("introuvable", script.Messages.Last)
+        End Using
+        Assert.IsType(Of DBNull)(Sql("SELECT idTicketUtil FROM AvAc WHERE id = " & idAcompte))
+        File.Delete(Path.Combine(Application.StartupPath, "ticket0.tmp"))
+    End Sub
+
+    <Fact>
+    Public Sub WhatIsPaidBesideDiffereIsADepositThatPaysItsPartWhenTheDeferredSaleIsTakenUp()
+        StartTill()
+        Dim pull As String = AddArticle("PULL ACOMPTE", 18.02D)
+        Dim jupe As String = AddArticle("JUPE ACOMPTE", 10D)
+        Dim idCaisse As Integer = OpenRegister()
+        Dim idDepot, idVente As Integer
+        Using script As New UiScript()
+            ' 10.00 in cash, 18.02 Différé: the deposit's ticket is printed (the port error).
+            script.OnForm(Of frmVente)(Sub(f)
+                                          Ajouter(f, pull)
+                                          Ajouter(f, jupe)
+                                          Payer(f, TypeRegl.Especes, "10.00")
+                                          Payer(f, TypeRegl.Differe, "18.02")
+                                          UiScript.Click(f, "btValider")
+                                      End Sub).OnMessage(DialogResult.OK)
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.Equal(DialogResult.Retry, f.ShowDialog())
+                idDepot = f.IdTicket
+            End Using
+        End Using
+        Assert.Equal(10D, ReglTotal(idDepot, TypeRegl.Especes))
+        Dim vd As ECaisse.VenteDiff
+        Using dc As New dcCaisseDataContext(Syvoza.slConnect.defs.gDBConfigMgr.cxString)
+            vd = dc.VenteDiffs.OrderByDescending(Function(x) x.id).First
+        End Using
+        Using script As New UiScript()
+            ' Taken up: 18.02 are left, paid in cash.
+            script.OnForm(Of frmVente)(Sub(f)
+                                          Assert.Equal(28.02, f.Total)
+                                          Assert.Equal(18.02, f.Reste)
+                                          Payer(f, TypeRegl.Especes, "18.02")
+                                          UiScript.Click(f, "btValider")
+                                      End Sub).OnMessage(DialogResult.OK)
+            Using f As New frmVente(Shop, idCaisse)
+                Assert.Equal(DialogResult.Retry, f.ShowDialog(vd))
+                idVente = f.IdTicket
+            End Using
+        End Using
+        Assert.Equal(10D, ReglTotal(idVente, TypeRegl.Acompte))
+        Assert.Equal(18.02D, ReglTotal(idVente, TypeRegl.Especes))
+        Assert.Equal(idVente, CInt(Sql("SELECT idTicketUtil FROM AvAc WHERE idTicket = " & idDepot)))
+        File.Delete(Path.Combine(Application.StartupPath, "ticket0.tmp"))
+    End Sub
+
     <Fact>
     Public Sub TheWorkstationsOwnDiscountLimitTakesThePlaceOfTheShopsWhenTheShopAllowsIt()
         StartTill()
@@ -383,7 +474,7 @@ Public Class CaisseTests
         End Using
         Using sold As New frmArticlesVendus()
             sold.RefreshData()
-            Assert.Contains(sold.Rows.Rows.Cast(Of DataRow), Function(r) CStr(r("Code barre")) = bonnet AndAlso CDec(r("Qté")) = 2D AndAlso CDec(r("Montant")) = 30D)
+            Assert.Contains(sold.Rows.Rows.Cast(Of DataRow), Function(r) r("Code barre").ToString = bonnet AndAlso CDec(r("Qté")) = 2D AndAlso CDec(r("Montant")) = 30D)
         End Using
     End Sub
 

@@ -39,6 +39,15 @@ Public Class frmRechBon
         ucDateSel.InitValues(Today.AddMonths(-1), Today)
     End Sub
 
+    ''' <summary>
+    ''' The search of internal invoices (002 frmRechFAInterne) works from one sender store, chosen in
+    ''' elemSel, which it reads there (StoreMonoSelection): the selector is set before it is shown.
+    ''' </summary>
+    Public Shadows Function ShowDialog() As DialogResult
+        If typeBon = TypeBon.Facture AndAlso modeBon = ModeBon.Interne Then elemSel.SingleSelection = True
+        Return MyBase.ShowDialog()
+    End Function
+
     ''' <summary>Entry mode: the search picks documents to act on (delivery of an order, invoice...).</summary>
     Public Overridable Sub SetModeSaisie()
         modeSaisie = True

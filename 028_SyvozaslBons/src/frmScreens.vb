@@ -9,6 +9,8 @@ Public Class frmModeles
         MyBase.New()
         Me.Text = "Fiches modèles"
         btDelete.Visible = False
+        ' No column of this list has a total: its grid has no total row.
+        hasTotalRow = False
         ucDateSel.Visible = False
         colId = 1
         ColList = New List(Of cGridColDesc) From {
@@ -51,6 +53,8 @@ Public Class frmRechColis
         MyBase.New()
         Me.Text = "Recherche des colis"
         btDelete.Visible = False
+        ' No column of this list has a total: its grid has no total row.
+        hasTotalRow = False
         ColList = New List(Of cGridColDesc) From {
             New cGridColDesc(" ", GetType(Boolean)), New cGridColDesc("id", GetType(Long)) With {.Visible = False},
             New cGridColDesc("Code", GetType(String)), New cGridColDesc("Désignation", GetType(String))}
@@ -78,6 +82,8 @@ Public Class frmOperations
         MyBase.New()
         Me.Text = "Consultation des opérations"
         btDelete.Visible = False
+        ' No column of this list has a total: its grid has no total row.
+        hasTotalRow = False
         colId = 6
         ColList = New List(Of cGridColDesc) From {
             New cGridColDesc(" ", GetType(Boolean)), New cGridColDesc("Date", GetType(Date)),
@@ -127,6 +133,8 @@ Public Class frmLigneStockCom
         MyBase.New()
         Me.Text = "Détail des commandes en cours"
         btDelete.Visible = False
+        ' No column of this list has a total: its grid has no total row.
+        hasTotalRow = False
         colId = 1
         ColList = New List(Of cGridColDesc) From {
             New cGridColDesc(" ", GetType(Boolean)), New cGridColDesc("id", GetType(Integer)) With {.Visible = False},

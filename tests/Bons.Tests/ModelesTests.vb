@@ -72,4 +72,39 @@ Public Class ModelesTests
         Assert.Equal(4 * CInt(TestDb.Sql("SELECT COUNT(*) FROM FournMag WHERE type = 2")), CInt(TestDb.Sql("SELECT COUNT(*) FROM StockMag s INNER JOIN Article a ON a.id = s.idArt WHERE s.prixVente = 30 AND a.idMod = " & idMod)))
     End Sub
 
+    <Fact>
+    Public Sub ModelOnTheFirstRowOfTheListOpensItsOwnFile()
+        TestDb.StartBackOffice()
+        Dim fourn = TestDb.AddFournMag("FOURN LISTE", 1)
+        For Each nom In {"LISTE UN", "LISTE DEUX"}
+            Id(String.Format("INSERT INTO Model (nom, idFourn, visible, PA, PV) VALUES ('{0}', {1}, 1, 4, 10)", nom, fourn))
+        Next
+        ' A user allowed to open model files.
+        gAccessRights.ChangePassword(AccessLevel.L1, "modeles")
+        gAccessRights.SetAccess(AccessLevel.L1, UserAccess.CreationModele, True)
+        Assert.True(gAccessRights.ChangeLevel("modeles"))
+        Dim listed As String = Nothing, opened As String = Nothing
+        Using ui As New UiScript()
+            ui.OnForm(Of frmModeles)(Sub(f)
+                                         UiScript.Type(f, "tbObs", "LISTE")
+                                         UiScript.Click(f, "btSearch")
+                                         ' The first row clicked, then Enter.
+                                         Dim fg = UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgResult")
+                                         fg.Select(fg.Rows.Fixed, 2)
+                                         listed = CStr(fg(fg.Rows.Fixed, 2))
+                                         fg.GetType.GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fg, {New KeyEventArgs(Keys.Enter)})
+                                         f.Close()
+                                     End Sub)
+            ui.OnForm(Of frmFicheModele)(Sub(f)
+                                             opened = UiScript.Ctl(Of TextBox)(f, "tbNom").Text
+                                             UiScript.Click(f, "btAnnuler")
+                                         End Sub)
+            Using frm As New frmModeles
+                frm.ShowDialog()
+            End Using
+        End Using
+        Assert.StartsWith("LISTE", listed)
+        Assert.Equal(listed, opened)
+    End Sub
+
 End Class

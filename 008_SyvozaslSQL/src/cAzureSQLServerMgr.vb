@@ -22,8 +22,10 @@ Public Class cAzureSQLServerMgr
         Return "[" & name.Replace("]", "]]") & "]"
     End Function
 
-    Private Sub Exec(ByVal cx As SqlConnection, ByVal sql As String)
+    ''' <summary>Runs sql; a name given is its parameter @name.</summary>
+    Private Sub Exec(ByVal cx As SqlConnection, ByVal sql As String, Optional ByVal name As String = Nothing)
         Using cmd As New SqlCommand(sql, cx)
+            If name IsNot Nothing Then cmd.Parameters.AddWithValue("@name", name)
             cmd.ExecuteNonQuery()
         End Using
     End Sub
@@ -72,9 +74,8 @@ Public Class cAzureSQLServerMgr
         Try
             Using cx As New SqlConnection(_cxString)
                 cx.Open()
-                Dim lit As String = "N'" & loginName.Replace("'", "''") & "'"
-                Exec(cx, "IF EXISTS (SELECT * FROM sys.schemas WHERE name = " & lit & ") DROP SCHEMA " & QuoteName(loginName))
-                Exec(cx, "IF EXISTS (SELECT * FROM sys.database_principals WHERE name = " & lit & ") DROP USER " & QuoteName(loginName))
+                Exec(cx, "IF EXISTS (SELECT * FROM sys.schemas WHERE name = @name) DROP SCHEMA " & QuoteName(loginName), loginName)
+                Exec(cx, "IF EXISTS (SELECT * FROM sys.database_principals WHERE name = @name) DROP USER " & QuoteName(loginName), loginName)
             End Using
         Catch ex As SqlException
             LastError = ex.Message

@@ -160,7 +160,7 @@ Public Class frmArticlesVendus
 
 End Class
 
-''' <summary>Dashboard: sales per day and shop over a period, with the objectives.</summary>
+''' <summary>Dashboard: sales per day and shop over a period (cancelled tickets left out), with the objectives.</summary>
 Public Class frmCaisseTB
     Inherits frmCaisseListe
 
@@ -177,13 +177,13 @@ Public Class frmCaisseTB
     End Function
 
     Protected Overrides Function LoadData() As DataTable
-        Return Query("SELECT c.[date] AS [Date], f.raison_sociale AS Magasin, COUNT(t.id) AS Tickets, ISNULL(SUM(t.montant), 0) AS Ventes, ISNULL((SELECT SUM(o.montant) FROM dbo.Objectif o WHERE o.idMag = c.idMag AND o.[date] = c.[date]), 0) AS Objectif FROM dbo.Caisse c LEFT JOIN dbo.Ticket t ON t.idCaisse = c.id LEFT JOIN dbo.FournMag f ON f.id = c.idMag WHERE c.[date] >= @debut AND c.[date] <= @fin GROUP BY c.id, c.[date], c.idMag, f.raison_sociale ORDER BY c.[date] DESC",
-                     "@debut", DateDebut, "@fin", DateFin)
+        Return Query("SELECT c.[date] AS [Date], f.raison_sociale AS Magasin, COUNT(t.id) AS Tickets, ISNULL(SUM(t.montant), 0) AS Ventes, ISNULL((SELECT SUM(o.montant) FROM dbo.Objectif o WHERE o.idMag = c.idMag AND o.[date] = c.[date]), 0) AS Objectif FROM dbo.Caisse c LEFT JOIN dbo.Ticket t ON t.idCaisse = c.id AND (ISNULL(t.optionTicket, 0) & @annule) = 0 LEFT JOIN dbo.FournMag f ON f.id = c.idMag WHERE c.[date] >= @debut AND c.[date] <= @fin GROUP BY c.id, c.[date], c.idMag, f.raison_sociale ORDER BY c.[date] DESC",
+                     "@debut", DateDebut, "@fin", DateFin, "@annule", CInt(TicketOptions.Annule))
     End Function
 
 End Class
 
-''' <summary>Registers of a period with their sales and state (back office).</summary>
+''' <summary>Registers of a period with their sales (cancelled tickets left out) and state (back office).</summary>
 Public Class frmCaisseStat
     Inherits frmCaisseListe
 
@@ -192,8 +192,8 @@ Public Class frmCaisseStat
     End Sub
 
     Protected Overrides Function LoadData() As DataTable
-        Return Query("SELECT c.id AS Caisse, c.[date] AS [Date], f.raison_sociale AS Magasin, c.closed AS [Clôturée], (SELECT COUNT(*) FROM dbo.Ticket t WHERE t.idCaisse = c.id) AS Tickets, ISNULL((SELECT SUM(t.montant) FROM dbo.Ticket t WHERE t.idCaisse = c.id), 0) AS Ventes FROM dbo.Caisse c LEFT JOIN dbo.FournMag f ON f.id = c.idMag WHERE c.[date] >= @debut AND c.[date] <= @fin ORDER BY c.[date] DESC, c.id",
-                     "@debut", DateDebut, "@fin", DateFin)
+        Return Query("SELECT c.id AS Caisse, c.[date] AS [Date], f.raison_sociale AS Magasin, c.closed AS [Clôturée], (SELECT COUNT(*) FROM dbo.Ticket t WHERE t.idCaisse = c.id AND (ISNULL(t.optionTicket, 0) & @annule) = 0) AS Tickets, ISNULL((SELECT SUM(t.montant) FROM dbo.Ticket t WHERE t.idCaisse = c.id AND (ISNULL(t.optionTicket, 0) & @annule) = 0), 0) AS Ventes FROM dbo.Caisse c LEFT JOIN dbo.FournMag f ON f.id = c.idMag WHERE c.[date] >= @debut AND c.[date] <= @fin ORDER BY c.[date] DESC, c.id",
+                     "@debut", DateDebut, "@fin", DateFin, "@annule", CInt(TicketOptions.Annule))
     End Function
 
 End Class

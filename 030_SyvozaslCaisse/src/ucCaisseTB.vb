@@ -47,12 +47,12 @@ Public Class ucCaisseTBGrid
 
     ''' <summary>
     ''' One row per store of the workstation (magView) with a register opened on that day: Magasin,
-    ''' Tickets, Ventes (sum of the tickets), Objectif (the store's objective of the day, 0 without one).
+    ''' Tickets, Ventes (sum of the tickets, cancelled ones left out), Objectif (the store's objective of the day, 0 without one).
     ''' </summary>
     Friend Shared Function LoadDay(ByVal day As Date) As DataTable
         Const sql As String = "SELECT f.raison_sociale AS Magasin, COUNT(t.id) AS Tickets, ISNULL(SUM(t.montant), 0) AS Ventes, " &
                               "ISNULL((SELECT SUM(o.montant) FROM dbo.Objectif o WHERE o.idMag = c.idMag AND o.[date] = @jour), 0) AS Objectif " &
-                              "FROM dbo.Caisse c LEFT JOIN dbo.Ticket t ON t.idCaisse = c.id LEFT JOIN dbo.FournMag f ON f.id = c.idMag " &
+                              "FROM dbo.Caisse c LEFT JOIN dbo.Ticket t ON t.idCaisse = c.id AND (ISNULL(t.optionTicket, 0) & @annule) = 0 LEFT JOIN dbo.FournMag f ON f.id = c.idMag " &
                               "WHERE c.[date] >= @jour AND c.[date] < @lendemain AND c.idMag IN (SELECT idMag FROM dbo.magView WHERE idPoste = @idPoste) " &
                               "GROUP BY c.idMag, f.raison_sociale ORDER BY f.raison_sociale"
         Dim t As New DataTable("CaisseTB")
@@ -62,6 +62,7 @@ Public Class ucCaisseTBGrid
                 da.SelectCommand.Parameters.AddWithValue("@jour", day.Date)
                 da.SelectCommand.Parameters.AddWithValue("@lendemain", day.Date.AddDays(1))
                 da.SelectCommand.Parameters.AddWithValue("@idPoste", slBase.defs.MyPoste.PosteId)
+                da.SelectCommand.Parameters.AddWithValue("@annule", CInt(TicketOptions.Annule))
                 da.Fill(t)
             End Using
         End Using

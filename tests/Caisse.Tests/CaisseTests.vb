@@ -387,6 +387,39 @@ Public Class CaisseTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The registers' consultation (frmCaisseStat) and the dashboard (frmCaisseTB), searched as a
+    ''' user does: a register with a ticket of 100.00 and a cancelled one of 45.00 counts 1 ticket, 100.00.
+    ''' </summary>
+    <Fact>
+    Public Sub TheRegistersTotalsLeaveTheCancelledTicketOut()
+        StartTill()
+        Dim jour As Date = Now.Date.AddDays(-11)
+        Dim idCaisse As Integer = CInt(Sql(String.Format("DECLARE @id Int; EXEC AddCaisse {0}, '{1:yyyyMMdd}', 0, 1, @id OUTPUT; SELECT @id", Shop, jour)))
+        For Each t In {"100, 0", "45, 2"}
+            Sql(String.Format("INSERT INTO Ticket (idCaisse, montant, optionTicket, heure) VALUES ({0}, {1}, '{2:yyyyMMdd} 10:00')", idCaisse, t, jour))
+        Next
+        Dim found As New List(Of String)
+        Dim read = Sub(f As Form, isRow As Func(Of DataGridViewRow, Boolean))
+                       UiScript.Click(f, "btRechercher")
+                       Dim r = UiScript.Ctl(Of DataGridView)(f, "grid").Rows.Cast(Of DataGridViewRow).Single(isRow)
+                       found.Add(String.Format("{0} {1:0.00}", r.Cells("Tickets").Value, CDec(r.Cells("Ventes").Value)))
+                       f.Close()
+                   End Sub
+        Using ui As New UiScript()
+            ui.OnForm(Of frmCaisseStat)(Sub(f) read(f, Function(r) CInt(r.Cells("Caisse").Value) = idCaisse))
+            ui.OnForm(Of frmCaisseTB)(Sub(f) read(f, Function(r) CDate(r.Cells("Date").Value) = jour AndAlso CStr(r.Cells("Magasin").Value) = "MAGASIN CAISSE"))
+            Using f As New frmCaisseStat()
+                f.ShowDialog()
+            End Using
+            Using f As New frmCaisseTB()
+                f.ShowDialog()
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+        Assert.Equal({"1 100.00", "1 100.00"}, found)
+    End Sub
+
     <Fact>
     Public Sub OnItsFirstRunTheTillAssignsItselfAFreeWorkstationBehindTheAdministratorPassword()
         StartTill()

@@ -6070,7 +6070,8 @@ END
 GO
 -- ==== dtStock (018 dtStock: article/model history, stock on order, stock thresholds) ====
 -- Article history (DSHistArt): stock notes (client notes come through their sales statistics),
--- sales, unclosed till sales, stock-takings and deferred sales, each with its store.
+-- sales, unclosed till sales, stock-takings and deferred sales, each with its store. A till's
+-- sale shows among the unclosed till sales until its register is closed, then among the sales.
 CREATE VIEW dbo.HistAchatArt
 AS
 SELECT l.idArt, b.dateLivr AS [date], b.idMag, ISNULL(mg.raison_sociale, '') AS raison_sociale,
@@ -6093,6 +6094,8 @@ INNER JOIN dbo.FilterMag fm ON fm.id = s.idMag AND fm.uId = dbo.FidelUserId()
 LEFT OUTER JOIN dbo.FournMag mg ON mg.id = s.idMag
 LEFT OUTER JOIN dbo.LivraisonRetour b ON b.id = s.idBL
 LEFT OUTER JOIN dbo.FournMag f ON f.id = b.idFourn
+WHERE s.idBL IS NOT NULL
+   OR NOT EXISTS (SELECT 1 FROM dbo.Caisse c WHERE c.idMag = s.idMag AND c.[date] = s.[date] AND c.closed = 0)
 GO
 CREATE VIEW dbo.HistTicketArt
 AS

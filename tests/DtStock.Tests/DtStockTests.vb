@@ -79,6 +79,22 @@ Public Class DtStockTests
     End Sub
 
     ''' <summary>
+    ''' A till's sale, written as the till writes it (030 frmVente: AddTicket, AddTicketLigne,
+    ''' VenteStockStat), shows once: not validated while its register is open, a sale once closed.
+    ''' </summary>
+    <Fact>
+    Public Sub ATillSaleShowsOnceWhileItsRegisterIsOpenAndOnceClosed()
+        Dim art As Long = AddModel("GILET", TestDb.AddFournMag("FOURN GILET", 1), 9D)(0)
+        Dim caisse As Integer = CInt(TestDb.Sql(String.Format("DECLARE @id Int; EXEC AddCaisse {0}, '20261211', 0, 0, @id OUTPUT; SELECT @id", TestDb.ShopA)))
+        TestDb.Sql(String.Format("DECLARE @t Int, @l BigInt; EXEC AddTicket {0}, 0, 75, '', 0, '20261211 10:30', 0, @t OUTPUT; " &
+                                 "EXEC AddTicketLigne @t, {1}, 75, 0, 0, 20, 10, 0, 3, @l OUTPUT; EXEC VenteStockStat {1}, {2}, 3, 75, 0, '20261211 10:30'", caisse, art, TestDb.ShopA))
+
+        Assert.Equal({Tuple.Create("Vente Caisse non validée", -3D)}, History(CStr(art)))
+        TestDb.Sql(String.Format("EXEC ClotureCaisse {0}, 0, ''", caisse))
+        Assert.Equal({Tuple.Create("Vente", -3D)}, History(CStr(art)))
+    End Sub
+
+    ''' <summary>
     ''' Article detail (cmd_StockConsultArt, Utils.DisplayStockArt): an article with no length, as
     ''' AddArticle stores it, opens with its stock in each shop.
     ''' </summary>

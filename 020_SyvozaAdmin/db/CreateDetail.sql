@@ -6088,7 +6088,7 @@ CREATE VIEW dbo.HistVenteArt
 AS
 SELECT s.idArt, s.[date], s.idMag, ISNULL(mg.raison_sociale, '') AS raison_sociale, s.quantite, s.prixVente,
        CASE WHEN s.idBL IS NULL THEN s.[date] ELSE NULL END AS heure, b.[type], s.idBL AS idLivr,
-       ISNULL(f.raison_sociale, '') AS fourn
+       ISNULL(f.raison_sociale, '') AS fourn, s.id AS idStat
 FROM dbo.StatVente s
 INNER JOIN dbo.FilterMag fm ON fm.id = s.idMag AND fm.uId = dbo.FidelUserId()
 LEFT OUTER JOIN dbo.FournMag mg ON mg.id = s.idMag

@@ -13,7 +13,7 @@ Partial Public Class DataClass
                 Return DS(name, TV("HistAchatArt", "SELECT * FROM HistAchatArt", Nothing, "idLivr,idArt"),
                           TV("HistInventArt", "SELECT * FROM HistInventArt", Nothing, "idLog,idArt"),
                           TV("HistTicketArt", "SELECT * FROM HistTicketArt", Nothing, "date,idArt"),
-                          TV("HistVenteArt", "SELECT * FROM HistVenteArt", Nothing, "date,idArt"),
+                          TV("HistVenteArt", "SELECT * FROM HistVenteArt", Nothing, "idStat"),
                           TV("HistVentesDiffArt", "SELECT * FROM HistVentesDiffArt", Nothing, "date,idArt"))
             Case "DSRechStockCom"
                 Return DS(name, TV("RechStockCom", "SELECT * FROM RechStockCom", Nothing, "idLigne"),

@@ -6100,7 +6100,7 @@ GO
 CREATE VIEW dbo.HistTicketArt
 AS
 SELECT tl.idArticle AS idArt, t.heure AS [date], c.idMag, ISNULL(mg.raison_sociale, '') AS raison_sociale,
-       tl.quantite, tl.pVente AS prixVente
+       tl.quantite, tl.pVente AS prixVente, tl.id AS idLigne
 FROM dbo.TicketLigne tl
 INNER JOIN dbo.Ticket t ON t.id = tl.idTicket
 INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
@@ -6118,7 +6118,7 @@ LEFT OUTER JOIN dbo.FournMag mg ON mg.id = l.idMag
 GO
 CREATE VIEW dbo.HistVentesDiffArt
 AS
-SELECT d.idArt, v.dateVente AS [date], v.idMag, ISNULL(mg.raison_sociale, '') AS raison_sociale, d.qte AS quantite
+SELECT d.idArt, v.dateVente AS [date], v.idMag, ISNULL(mg.raison_sociale, '') AS raison_sociale, d.qte AS quantite, d.id AS idLigne
 FROM dbo.VenteDiffDetail d
 INNER JOIN dbo.VenteDiff v ON v.id = d.idVteDiff
 INNER JOIN dbo.FilterMag fm ON fm.id = v.idMag AND fm.uId = dbo.FidelUserId()

@@ -12,9 +12,9 @@ Partial Public Class DataClass
             Case "DSHistArt"
                 Return DS(name, TV("HistAchatArt", "SELECT * FROM HistAchatArt", Nothing, "idLivr,idArt"),
                           TV("HistInventArt", "SELECT * FROM HistInventArt", Nothing, "idLog,idArt"),
-                          TV("HistTicketArt", "SELECT * FROM HistTicketArt", Nothing, "date,idArt"),
+                          TV("HistTicketArt", "SELECT * FROM HistTicketArt", Nothing, "idLigne"),
                           TV("HistVenteArt", "SELECT * FROM HistVenteArt", Nothing, "idStat"),
-                          TV("HistVentesDiffArt", "SELECT * FROM HistVentesDiffArt", Nothing, "date,idArt"))
+                          TV("HistVentesDiffArt", "SELECT * FROM HistVentesDiffArt", Nothing, "idLigne"))
             Case "DSRechStockCom"
                 Return DS(name, TV("RechStockCom", "SELECT * FROM RechStockCom", Nothing, "idLigne"),
                           TV("RechStockComGC", "SELECT * FROM RechStockComGC", Nothing, "idLigne"))

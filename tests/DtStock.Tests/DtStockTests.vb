@@ -87,11 +87,13 @@ Public Class DtStockTests
         Dim art As Long = AddModel("GILET", TestDb.AddFournMag("FOURN GILET", 1), 9D)(0)
         Dim caisse As Integer = CInt(TestDb.Sql(String.Format("DECLARE @id Int; EXEC AddCaisse {0}, '20261211', 0, 0, @id OUTPUT; SELECT @id", TestDb.ShopA)))
         TestDb.Sql(String.Format("DECLARE @t Int, @l BigInt; EXEC AddTicket {0}, 0, 75, '', 0, '20261211 10:30', 0, @t OUTPUT; " &
-                                 "EXEC AddTicketLigne @t, {1}, 75, 0, 0, 20, 10, 0, 3, @l OUTPUT; EXEC VenteStockStat {1}, {2}, 3, 75, 0, '20261211 10:30'", caisse, art, TestDb.ShopA))
+                                 "EXEC AddTicketLigne @t, {1}, 75, 0, 0, 20, 10, 0, 3, @l OUTPUT; EXEC VenteStockStat {1}, {2}, 3, 75, 0, '20261211 10:30'; " &
+                                 "EXEC AddTicketLigne @t, {1}, 50, 0, 0, 20, 10, 0, 2, @l OUTPUT; EXEC VenteStockStat {1}, {2}, 2, 50, 0, '20261211 10:30'", caisse, art, TestDb.ShopA))
 
-        Assert.Equal({Tuple.Create("Vente Caisse non validée", -3D)}, History(CStr(art)))
+        ' Two lines of the article on one ticket: each shows, as not validated, then as a sale.
+        Assert.Equal({Tuple.Create("Vente Caisse non validée", -3D), Tuple.Create("Vente Caisse non validée", -2D)}, History(CStr(art)).OrderBy(Function(r) r.Item2))
         TestDb.Sql(String.Format("EXEC ClotureCaisse {0}, 0, ''", caisse))
-        Assert.Equal({Tuple.Create("Vente", -3D)}, History(CStr(art)))
+        Assert.Equal({Tuple.Create("Vente", -3D), Tuple.Create("Vente", -2D)}, History(CStr(art)).OrderBy(Function(r) r.Item2))
     End Sub
 
     ''' <summary>

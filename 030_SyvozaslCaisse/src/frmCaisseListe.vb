@@ -130,6 +130,11 @@ Public Class frmCaisseListe
         OnValider()
     End Sub
 
+    ''' <summary>A list shown modeless (the back office's dashboard) is closed by Fermer too: its DialogResult closes only a dialog.</summary>
+    Private Sub btFermer_Click(sender As Object, e As EventArgs) Handles btFermer.Click
+        If Not Modal Then Close()
+    End Sub
+
     ''' <summary>A screen's own caption for Valider gets the room it needs, the button growing to the left of Fermer.</summary>
     Private Sub btValider_TextChanged(sender As Object, e As EventArgs) Handles btValider.TextChanged
         Dim w As Integer = Math.Max(100, TextRenderer.MeasureText(btValider.Text, btValider.Font).Width + 20)

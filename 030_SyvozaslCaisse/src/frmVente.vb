@@ -378,7 +378,7 @@ Public Class frmVente
             Lignes.Clear()
             venteDiffSource = Nothing
             PrepareAvAcSale(idArt, Reglements.Sum(Function(r) r.montant), ref, False)
-            If nomClient.Length > 0 Then avAcToCreate.client = Strings.Left(nomClient, 25)
+            If nomClient <> "" Then avAcToCreate.client = Strings.Left(nomClient, 25)
         End If
         Dim heure As Date = Now
         If slConnect.defs.gTxMgr.isConnected Then

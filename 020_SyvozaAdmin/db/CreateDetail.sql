@@ -6099,7 +6099,7 @@ WHERE s.idBL IS NOT NULL
 GO
 CREATE VIEW dbo.HistTicketArt
 AS
-SELECT tl.idArticle AS idArt, t.heure AS [date], c.idMag, ISNULL(mg.raison_sociale, '') AS raison_sociale,
+SELECT tl.idArticle AS idArt, CAST(CONVERT(VarChar(8), t.heure, 112) AS DateTime) AS [date], c.idMag, ISNULL(mg.raison_sociale, '') AS raison_sociale,
        tl.quantite, tl.pVente AS prixVente, tl.id AS idLigne
 FROM dbo.TicketLigne tl
 INNER JOIN dbo.Ticket t ON t.id = tl.idTicket

@@ -494,7 +494,7 @@ Public Class CaisseTests
         Dim read = Sub(f As Form, isRow As Func(Of DataGridViewRow, Boolean))
                        UiScript.Click(f, "btRechercher")
                        Dim r = UiScript.Ctl(Of DataGridView)(f, "grid").Rows.Cast(Of DataGridViewRow).Single(isRow)
-                       found.Add(String.Format("{0} {1:0.00}", r.Cells("Tickets").Value, CDec(r.Cells("Ventes").Value)))
+                       found.Add(String.Format(Globalization.CultureInfo.InvariantCulture, "{0} {1:0.00}", r.Cells("Tickets").Value, CDec(r.Cells("Ventes").Value)))
                        f.Close()
                    End Sub
         Using ui As New UiScript()

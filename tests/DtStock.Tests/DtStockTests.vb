@@ -30,13 +30,13 @@ Public Class DtStockTests
         Return ids
     End Function
 
-    ''' <summary>The rows (operation, quantity) of the article history of a code, all periods.</summary>
-    Private Shared Function History(code As String) As List(Of Tuple(Of String, Decimal))
+    ''' <summary>The rows (operation, quantity) of the article history of a code, all periods or the form's own period.</summary>
+    Private Shared Function History(code As String, Optional allPeriods As Boolean = True) As List(Of Tuple(Of String, Decimal))
         Dim rows As New List(Of Tuple(Of String, Decimal))
         Using ui As New UiScript
             ui.OnForm(Of frmHistArt)(
                 Sub(f)
-                    UiScript.Ctl(Of CheckBox)(f, "chkToutesPeriodes").Checked = True
+                    UiScript.Ctl(Of CheckBox)(f, "chkToutesPeriodes").Checked = allPeriods
                     UiScript.Type(f, "tbCodeBarre", code)
                     UiScript.Click(f, "btSearch")
                     Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgResult")
@@ -80,18 +80,21 @@ Public Class DtStockTests
 
     ''' <summary>
     ''' A till's sale, written as the till writes it (030 frmVente: AddTicket, AddTicketLigne,
-    ''' VenteStockStat), shows once: not validated while its register is open, a sale once closed.
+    ''' VenteStockStat), shows once: not validated while its register is open, a sale once closed;
+    ''' made today, it also shows in the form's own period, which ends today.
     ''' </summary>
     <Fact>
     Public Sub ATillSaleShowsOnceWhileItsRegisterIsOpenAndOnceClosed()
         Dim art As Long = AddModel("GILET", TestDb.AddFournMag("FOURN GILET", 1), 9D)(0)
-        Dim caisse As Integer = CInt(TestDb.Sql(String.Format("DECLARE @id Int; EXEC AddCaisse {0}, '20261211', 0, 0, @id OUTPUT; SELECT @id", TestDb.ShopA)))
-        TestDb.Sql(String.Format("DECLARE @t Int, @l BigInt; EXEC AddTicket {0}, 0, 75, '', 0, '20261211 10:30', 0, @t OUTPUT; " &
-                                 "EXEC AddTicketLigne @t, {1}, 75, 0, 0, 20, 10, 0, 3, @l OUTPUT; EXEC VenteStockStat {1}, {2}, 3, 75, 0, '20261211 10:30'; " &
-                                 "EXEC AddTicketLigne @t, {1}, 50, 0, 0, 20, 10, 0, 2, @l OUTPUT; EXEC VenteStockStat {1}, {2}, 2, 50, 0, '20261211 10:30'", caisse, art, TestDb.ShopA))
+        Dim today As String = Date.Today.ToString("yyyyMMdd")
+        Dim caisse As Integer = CInt(TestDb.Sql(String.Format("DECLARE @id Int; EXEC AddCaisse {0}, '{1}', 0, 0, @id OUTPUT; SELECT @id", TestDb.ShopA, today)))
+        TestDb.Sql(String.Format("DECLARE @t Int, @l BigInt; EXEC AddTicket {0}, 0, 75, '', 0, '{3} 10:30', 0, @t OUTPUT; " &
+                                 "EXEC AddTicketLigne @t, {1}, 75, 0, 0, 20, 10, 0, 3, @l OUTPUT; EXEC VenteStockStat {1}, {2}, 3, 75, 0, '{3} 10:30'; " &
+                                 "EXEC AddTicketLigne @t, {1}, 50, 0, 0, 20, 10, 0, 2, @l OUTPUT; EXEC VenteStockStat {1}, {2}, 2, 50, 0, '{3} 10:30'", caisse, art, TestDb.ShopA, today))
 
         ' Two lines of the article on one ticket: each shows, as not validated, then as a sale.
         Assert.Equal({Tuple.Create("Vente Caisse non validée", -3D), Tuple.Create("Vente Caisse non validée", -2D)}, History(CStr(art)).OrderBy(Function(r) r.Item2))
+        Assert.Equal(2, History(CStr(art), False).Count)
         TestDb.Sql(String.Format("EXEC ClotureCaisse {0}, 0, ''", caisse))
         Assert.Equal({Tuple.Create("Vente", -3D), Tuple.Create("Vente", -2D)}, History(CStr(art)).OrderBy(Function(r) r.Item2))
     End Sub

@@ -40,11 +40,12 @@ Public Class frmRechBon
     End Sub
 
     ''' <summary>
-    ''' The search of internal invoices (002 frmRechFAInterne) works from one sender store, chosen in
-    ''' elemSel, which it reads there (StoreMonoSelection): the selector is set before it is shown.
+    ''' The searches of supplier and internal invoices (002 frmRechFA, frmRechFAInterne) work from one
+    ''' store, chosen in elemSel, which they read there (StoreMonoSelection): the selector is set before
+    ''' it is shown.
     ''' </summary>
     Public Shadows Function ShowDialog() As DialogResult
-        If typeBon = TypeBon.Facture AndAlso modeBon = ModeBon.Interne Then elemSel.SingleSelection = True
+        If typeBon = TypeBon.Facture Then elemSel.SingleSelection = True
         Return MyBase.ShowDialog()
     End Function
 

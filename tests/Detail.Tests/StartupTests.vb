@@ -51,6 +51,8 @@ Public Class StartupTests
         Syvoza.slConnect.defs.gDBConfigMgr.saveOptionsToFile = False
         ' The access rights as a program starts them (frmDetail loads them from the database).
         Dim rightsBefore As cAccessRightsMgr = gAccessRights
+        ' The style of a new workstation.
+        MyPoste.GlobalVisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Blue
         gAccessRights = New cAccessRightsMgr
 
         Dim frm As frmDetail = Nothing
@@ -76,6 +78,11 @@ Public Class StartupTests
                 ' Closing a store is kept for the levels up to Manager.
                 Dim closeMag = ribbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab).SelectMany(Function(t) t.Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)).SelectMany(Function(g) g.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)).Single(Function(i) i.Name = "cmd_CloseMag")
                 Assert.True(closeMag.Visible)
+                ' Outils → Style → Noir gives the window that look and keeps it on the workstation.
+                Dim styleMenu = ribbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab).SelectMany(Function(t) t.Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)).SelectMany(Function(g) g.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)).OfType(Of C1.Win.C1Ribbon.RibbonMenu).Single(Function(i) i.Name = "RibbonStyleMenu")
+                CType(CType(styleMenu.Items(0), C1.Win.C1Ribbon.RibbonToggleGroup).Items("Office2007BlackStyleButton"), C1.Win.C1Ribbon.RibbonToggleButton).PerformClick()
+                Assert.Equal(C1.Win.C1Ribbon.VisualStyle.Office2007Black, ribbon.VisualStyle)
+                Assert.Equal(C1.Win.C1Ribbon.VisualStyle.Office2007Black, MyPoste.GlobalVisualStyle)
             Finally
                 If frm IsNot Nothing Then
                     frm.Close()

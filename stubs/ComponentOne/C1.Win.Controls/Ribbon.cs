@@ -45,7 +45,8 @@ namespace C1.Win.C1Ribbon
         internal readonly List<ToolStripItem> Views = new List<ToolStripItem>();
 
         public string Name { get; set; }
-        public string ID { get; set; }
+        /// <summary>The item's ID is its name.</summary>
+        public string ID { get => Name; set => Name = value; }
         public object Tag { get; set; }
         public SupportedGroupSizing SupportedGroupSizing { get; set; }
         public TextImageRelation TextImageRelation { get; set; }
@@ -140,8 +141,6 @@ namespace C1.Win.C1Ribbon
         {
             for (int i = 0; i < Count; i++)
                 if (this[i].ID == id) return i;
-            for (int i = 0; i < Count; i++)
-                if (this[i].Name == id) return i;
             return -1;
         }
 

@@ -598,7 +598,8 @@ namespace C1.Win.C1Ribbon
         public VisualStyle VisualStyle
         {
             get => _style;
-            set { _style = value; _strip.BackColor = RibbonColors.Back(value); _strip.ForeColor = RibbonColors.Fore(value); }
+            // Mono's strip does not repaint when its colours change: the new look shows at once only when invalidated.
+            set { _style = value; _strip.BackColor = RibbonColors.Back(value); _strip.ForeColor = RibbonColors.Fore(value); _strip.Invalidate(); }
         }
 
         public void BeginInit() { _initializing = true; }

@@ -44,7 +44,8 @@ Public Enum DestType
 	Fourn = 1
 	Mag = 2
 	Client
-    Prospect
+    ' The recipient ucModeRetrocession takes beside clients: a store (FournMag.type 2), as Admin's store sheet passes it.
+    Prospect = Mag
     Fournisseur = Fourn
     ' Names used by Admin (frmPostes, frmMag) for a store.
     Magasin = Mag

@@ -136,4 +136,39 @@ Public Class AdminJobsTests
         Assert.Null(Syvoza.slCommun.cMiscOpt.GetOption("license"))
         Assert.True(Syvoza.Admin.defs.licenseMgr.IsDemo)
     End Sub
+
+    <Fact>
+    Public Sub StoreSheet_WithResalePrices_KeepsTheResaleTypePicked()
+        EnsureSharedDatabase()
+        If CInt(Scalar("SELECT COUNT(*) FROM FournMag WHERE type = 2")) = 0 Then
+            Using frm As New Syvoza.Admin.frmPostes
+                RunModal(frm, Function() frm.ShowDialog(), Sub() CallPrivate(frm, "SaveData"), "Si vous utilisez des images")
+            End Using
+        End If
+        Dim idMag As Integer = CInt(Scalar("SELECT MIN(id) FROM FournMag WHERE type = 2"))
+        Dim options As Syvoza.slCommun.cGlobalOptions = Syvoza.slCommun.defs.gGlobalOptions
+        Dim wasOn As Boolean = options.CanUsePR
+        options.CanUsePR = True
+        ' As at a start with the feature on: the resale price formulas are loaded.
+        Syvoza.slCommun.defs.gPrixReventeMgr.LoadData()
+        Try
+            Using frm As New Syvoza.Admin.frmMag
+                RunModal(frm, Function() frm.ShowDialog(idMag),
+                         Sub()
+                             Dim cb As ComboBox = CType(frm.Controls.Find("cbTypeRetro", True)(0), ComboBox)
+                             cb.SelectedIndex = cb.Items.Count - 1
+                             CType(frm.Controls.Find("btOK", True)(0), Button).PerformClick()
+                         End Sub)
+            End Using
+            Dim shown As Syvoza.slBase.TypeRetro
+            Using frm As New Syvoza.Admin.frmMag
+                RunModal(frm, Function() frm.ShowDialog(idMag), Sub() shown = CType(frm.Controls.Find("UcModeRetrocession1", True)(0), Syvoza.slCommun.ucModeRetrocession).SelectedTypeRetro)
+            End Using
+
+            Assert.Equal(Syvoza.slBase.TypeRetro.PrixReventeExpediteur5, shown)
+            Assert.Equal(CInt(Syvoza.slBase.TypeRetro.PrixReventeExpediteur5), CInt(Scalar("SELECT codeRevente FROM FournMag WHERE id = @p0", idMag)))
+        Finally
+            options.CanUsePR = wasOn
+        End Try
+    End Sub
 End Class

@@ -602,6 +602,34 @@ Public Class CaisseTests
     End Sub
 
     <Fact>
+    Public Sub TheFormatButtonOfATicketLineInThePreferencesFormatsThatLine()
+        StartTill()
+        ' Préférences (013 frmOptions) as the till shows it, its Ticket tab, the first header line's Format button.
+        Dim till As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path.Combine(Root, "013_SyvozaCaisse", "src", "bin", "Debug", "net48", "caisse.exe"))
+        Dim shown As Boolean
+        Using f As Form = CType(Activator.CreateInstance(till.GetType("Syvoza.Caisse.frmOptions")), Form), tm As New Timer With {.Interval = 50}
+            f.Show()
+            Dim page As TabPage = UiScript.Ctl(Of TabPage)(f, "dtpTicket")
+            CType(page.Parent, TabControl).SelectedTab = page
+            ' In the format dialog: Centré, Gras, OK.
+            AddHandler tm.Tick, Sub()
+                                    Dim dlg As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Name = "frmTicketLineFormat" AndAlso x.Visible)
+                                    If dlg Is Nothing Then Return
+                                    tm.Stop()
+                                    shown = True
+                                    Dim items = UiScript.Ctl(Of ToolStrip)(dlg, "C1ToolBar1").Items.Cast(Of ToolStripItem)
+                                    items.Single(Function(i) i.Text = "Centré").PerformClick()
+                                    items.Single(Function(i) i.Text = "Gras").PerformClick()
+                                    UiScript.Click(dlg, "btOK")
+                                End Sub
+            tm.Start()
+            UiScript.Click(f, "btFmtHeader1")
+        End Using
+        Assert.True(shown)
+        Assert.Equal(8 Or 2, Syvoza.slCommun.defs.gTicketOptMgr.FmtTicket(1))
+    End Sub
+
+    <Fact>
     Public Sub TheInterfaceSavedByThePreferencesStartsTheTillInFrench()
         ' Préférences (013 frmOptions) saves Current; the next start (frmCaisse2) sets "en" for UK,
         ' "it" for Italy, "sr" for Montenegro, "af" for Africa_Extern, French for any other value.

@@ -232,6 +232,16 @@ namespace C1.Win.C1Command
 
         public C1CommandLinks CommandLinks { get; }
         public C1CommandHolder CommandHolder { get; set; }
+
+        /// <summary>A transparent toolbar takes its parent's colour (Mono's ToolStrip paints a transparent back colour black).</summary>
+        public new Color BackColor
+        {
+            get => base.BackColor;
+            set { _transparent = value.A < 255; base.BackColor = _transparent ? (Parent?.BackColor ?? SystemColors.Control) : value; }
+        }
+        bool _transparent;
+        protected override void OnParentChanged(EventArgs e) { base.OnParentChanged(e); if (_transparent && Parent != null) base.BackColor = Parent.BackColor; }
+        protected override void OnParentBackColorChanged(EventArgs e) { base.OnParentBackColorChanged(e); if (_transparent && Parent != null) base.BackColor = Parent.BackColor; }
         public bool Movable { get; set; }
         public bool WrapText { get; set; }
         public bool ButtonLookEnforceHorz { get; set; }

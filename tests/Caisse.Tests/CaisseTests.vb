@@ -630,6 +630,28 @@ Public Class CaisseTests
     End Sub
 
     <Fact>
+    Public Sub TheTicketLineContentWithTheSubcategoryKeepsTheSubcategoryAlone()
+        ' The line content dialog as Préférences opens it (frmTicketLineContent.ShowDialog with the
+        ' line's code): Sous-catégorie alone ticked, OK.
+        StartTill()
+        Dim till As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path.Combine(Root, "013_SyvozaCaisse", "src", "bin", "Debug", "net48", "caisse.exe"))
+        Using dlg As Form = CType(Activator.CreateInstance(till.GetType("Syvoza.Caisse.frmTicketLineContent")), Form), tm As New Timer With {.Interval = 50}
+            AddHandler tm.Tick, Sub()
+                                    If Not dlg.Visible Then Return
+                                    tm.Stop()
+                                    UiScript.Ctl(Of CheckBox)(dlg, "chkAucun").Checked = False
+                                    UiScript.Ctl(Of CheckBox)(dlg, "chkScat").Checked = True
+                                    UiScript.Click(dlg, "btOK")
+                                End Sub
+            tm.Start()
+            Dim lineContent As Object = dlg
+            Assert.Equal(DialogResult.OK, CType(lineContent.ShowDialog(""), DialogResult))
+            ' One letter a word of the preview: "Sc" would read back as Sous-catégorie and Couleur.
+            Assert.Equal("S", CStr(lineContent.ConfigString))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheInterfaceSavedByThePreferencesStartsTheTillInFrench()
         ' Préférences (013 frmOptions) saves Current; the next start (frmCaisse2) sets "en" for UK,
         ' "it" for Italy, "sr" for Montenegro, "af" for Africa_Extern, French for any other value.

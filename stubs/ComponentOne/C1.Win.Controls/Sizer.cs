@@ -1,9 +1,10 @@
 // Stand-in for the ComponentOne sizer (C1.Win.C1Sizer), written from the program's calls.
 // A Panel with a grid of rows and columns (GridDefinition: "size:fixed:visible;..." for the rows, a tab,
 // then the columns, sizes in percent of the panel). Each child is bound to the grid lines nearest to its
-// edges at the end of the set-up (EndInit, at the size the form gives it) or else when the layout is
-// first made, and again when the program moves it; on resize the bands that are not fixed grow in
-// proportion and the children follow their lines.
+// edges at the end of each set-up (EndInit, at the size the form gives it: an inherited form's set-up
+// places the children anew), when the grid is turned on, or else when the layout is first made, and
+// again when the program moves it; on resize the bands that are not fixed grow in proportion and the
+// children follow their lines.
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -59,7 +60,13 @@ namespace C1.Win.C1Sizer
         public new AutoSizeEnum AutoSizeMode
         {
             get => _autoSize;
-            set { _autoSize = value; LayoutGrid(); }
+            set
+            {
+                // Children placed while the grid was off are bound where they stand.
+                if (value == AutoSizeEnum.Grid && _autoSize != AutoSizeEnum.Grid) _bound = false;
+                _autoSize = value;
+                LayoutGrid();
+            }
         }
 
         public string GridDefinition
@@ -185,7 +192,7 @@ namespace C1.Win.C1Sizer
             LayoutGrid();
         }
 
-        public void BeginInit() { _initializing = true; }
+        public void BeginInit() { _initializing = true; _bound = false; }
         public void EndInit() { _initializing = false; LayoutGrid(); }
     }
 }

@@ -84,8 +84,8 @@ namespace C1.Win.C1Ribbon
         internal void Attach(ToolStripItem v, bool large)
         {
             v.Tag = large;
-            Views.Add(v);
-            v.Disposed += (s, e) => Views.Remove((ToolStripItem)s);
+            lock (Views) Views.Add(v);
+            v.Disposed += (s, e) => { lock (Views) Views.Remove((ToolStripItem)s); };
             SyncView(v);
         }
 
@@ -105,9 +105,23 @@ namespace C1.Win.C1Ribbon
             v.Visible = _visible;
         }
 
+        /// <summary>Shows the element's state in its views, on the thread of their strips, as Windows Forms
+        /// wants (a search sets its status text from the thread that fills its grid): from another thread
+        /// the views are refreshed later on that one, so the caller never waits for it.</summary>
         protected void Refresh()
         {
-            foreach (var v in Views.ToArray()) SyncView(v);
+            ToolStripItem[] views;
+            lock (Views) views = Views.ToArray();
+            foreach (var v in views)
+            {
+                var strip = v.Owner;
+                if (strip != null && strip.IsHandleCreated && strip.InvokeRequired)
+                {
+                    strip.BeginInvoke((Action)Refresh);
+                    return;
+                }
+            }
+            foreach (var v in views) if (!v.IsDisposed) SyncView(v);
         }
     }
 

@@ -295,15 +295,15 @@ Partial Class frmAbout
         'dtpRights
         '
         Me.dtpRights.Controls.Add(Me.GroupBox2)
-        Me.dtpRights.Controls.Add(Me.Label5)
         Me.dtpRights.Controls.Add(Me.lblUserAccess)
-        Me.dtpRights.Controls.Add(Me.Label3)
         Me.dtpRights.Controls.Add(Me.lblAppAccess)
         resources.ApplyResources(Me.dtpRights, "dtpRights")
         Me.dtpRights.Name = "dtpRights"
         '
         'GroupBox2
         '
+        Me.GroupBox2.Controls.Add(Me.Label5)
+        Me.GroupBox2.Controls.Add(Me.Label3)
         resources.ApplyResources(Me.GroupBox2, "GroupBox2")
         Me.GroupBox2.Name = "GroupBox2"
         Me.GroupBox2.TabStop = False

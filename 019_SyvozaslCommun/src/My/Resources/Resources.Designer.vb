@@ -760,7 +760,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Prix de revente {0}.
+        '''  Looks up a localized string similar to Formatage du prix de revente{0}.
         '''</summary>
         Friend ReadOnly Property FormatingPrixDeRevente0() As String
             Get
@@ -769,7 +769,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Prix de revente {0} : {1}.
+        '''  Looks up a localized string similar to Formatage du prix de revente{0}{1}.
         '''</summary>
         Friend ReadOnly Property FormatingPrixDeRevente01() As String
             Get

@@ -466,11 +466,25 @@ namespace C1.Win.C1Input
                 {
                     try { v = Convert.ChangeType(v, DataType, CultureInfo.CurrentCulture); } catch (Exception) { }
                 }
-                bool changed = !Equals(v, _value);
                 _value = v;
                 Show();
-                if (changed) ValueChanged?.Invoke(this, EventArgs.Empty);
+                // Mono's EndCurrentEdit does not first take the bound controls' values into the row, as
+                // .NET's does: a value the program gives goes to the bound field at once.
+                foreach (Binding b in DataBindings)
+                    if (b.IsBinding && b.PropertyName == nameof(Value) && b.BindingManagerBase.Count > 0 && !SameAsField(b, v)) b.WriteValue();
+                // Raised for each value given, also an unchanged one: the program mirrors the label in
+                // other controls from here, and the binding gives the row's value again when the form shows.
+                ValueChanged?.Invoke(this, EventArgs.Empty);
             }
+        }
+
+        static bool SameAsField(Binding b, object v)
+        {
+            object row = b.BindingManagerBase.Current;
+            object field = TypeDescriptor.GetProperties(row).Find(b.BindingMemberInfo.BindingField, true)?.GetValue(row);
+            if (Equals(field, v) || field == null) return true;
+            if (field is DBNull || v is DBNull) return false;
+            try { return Equals(field, Convert.ChangeType(v, field.GetType(), CultureInfo.CurrentCulture)); } catch (Exception) { return false; }
         }
 
         void Show() => Text = ValueFormat.Format(_value, _customFormat.Length > 0 && _formatType == FormatTypeEnum.DefaultFormat ? FormatTypeEnum.CustomFormat : _formatType, _customFormat);

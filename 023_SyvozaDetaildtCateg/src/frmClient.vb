@@ -210,6 +210,14 @@ Public Class FrmClient
         _changingRetro = False
     End Sub
 
+    Private Sub UcModeRetrocession1_TypeRetroChanged(sender As System.Object, e As System.EventArgs) Handles UcModeRetrocession1.TypeRetroChanged
+        If _changingRetro Then Return
+        _changingRetro = True
+        lblTypeRetro.Value = CInt(UcModeRetrocession1.SelectedTypeRetro)
+        Me.BindingContext(dvClient).EndCurrentEdit()
+        _changingRetro = False
+    End Sub
+
     Private Sub lblModeRegl_ValueChanged(sender As System.Object, e As System.EventArgs) Handles lblModeRegl.ValueChanged
         If _changingModeRegl Then Return
         ' Each handler sets its flag before writing, so the echo event from the other side returns

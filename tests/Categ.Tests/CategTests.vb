@@ -300,6 +300,51 @@ Public Class CategTests
         Assert.Equal(Date.Today, mandat)
     End Sub
 
+    ''' <summary>
+    ''' Paramètres of a client: the payment terms and the resale type, kept in hidden labels bound to
+    ''' the row, show the stored values when the file opens; a change is saved by OK and shown again.
+    ''' </summary>
+    <Fact>
+    Public Sub ClientPaymentTermsAndResaleTypeAreShownSavedAndShownAgain()
+        Dim idMode As Integer = CInt(TestDb.Sql("INSERT INTO ModeReglClient (nom) VALUES ('TRAITE'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim id As Integer = TestDb.AddFournMag("A LA MODE", CInt(DestType.Client))
+        TestDb.Sql(String.Format("INSERT INTO Client (idFournMag, modeRegl, typeMandat) VALUES ({0}, '{1}|30|0', 0)", id, idMode))
+        ' The resale prices, turned on as at a start with the feature.
+        Dim options As cGlobalOptions = Syvoza.slCommun.defs.gGlobalOptions
+        Dim wasOn As Boolean = options.CanUsePR
+        If Syvoza.slCommun.defs.gPrixReventeMgr Is Nothing Then Syvoza.slCommun.defs.gPrixReventeMgr = New cPrixReventeMgr
+        options.CanUsePR = True
+        Syvoza.slCommun.defs.gPrixReventeMgr.LoadData()
+        Try
+            Dim shown As New List(Of String)
+            For Each change As Boolean In {True, False}
+                Using ui As New UiScript()
+                    ui.OnForm(Of FrmClient)(Sub(f)
+                                                Dim lst As ListBox = UiScript.Ctl(Of ListBox)(f, "lstClient")
+                                                lst.SelectedIndex = lst.FindStringExact("A LA MODE")
+                                                Dim retro As ComboBox = UiScript.Ctl(Of ComboBox)(f, "cbTypeRetro")
+                                                shown.Add(TextOf(f, "tbNbrJours") & " " & CInt(retro.SelectedValue))
+                                                If change Then
+                                                    TypeIn(f, "tbNbrJours", "60")
+                                                    retro.SelectedIndex = retro.Items.Count - 1
+                                                End If
+                                                UiScript.Click(f, "btOK")
+                                            End Sub)
+                    Using frm As New FrmClient
+                        frm.ShowDialog()
+                    End Using
+                    Assert.True(ui.Done)
+                End Using
+            Next
+
+            Assert.Equal(idMode & "|60|0", TestDb.Sql("SELECT modeRegl FROM Client WHERE idFournMag = " & id))
+            Assert.Equal(CInt(TypeRetro.PrixReventeExpediteur5), CInt(TestDb.Sql("SELECT codeRevente FROM FournMag WHERE id = " & id)))
+            Assert.Equal({"30 " & CInt(TypeRetro.PaDeLExpediteur), "60 " & CInt(TypeRetro.PrixReventeExpediteur5)}, shown)
+        Finally
+            options.CanUsePR = wasOn
+        End Try
+    End Sub
+
     ' ---- rules of the screens
 
     <Fact>

@@ -219,6 +219,8 @@ Public Class frmReassort
                                  New DateTime(UcDateRange1.StartDate.Year, UcDateRange1.StartDate.Month, UcDateRange1.StartDate.Day, dtTo.Value.Hour, dtTo.Value.Minute, 0))
         Else
             UcDateRange1.Store()
+            ' Drops the hours of an earlier search, so the period stored applies.
+            slCommun.SqlUtils.ExecSimpleProc("EmptyTimeFilter", "uId", gDBConfigMgr.userId)
         End If
         ' Puts the code column back at index 1 in case an earlier grouping by store moved it to 2.
         fgResult.Cols("code").Move(1)

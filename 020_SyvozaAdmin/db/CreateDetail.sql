@@ -1465,6 +1465,16 @@ BEGIN
 END
 GO
 
+-- Drops the time filter (SetTimeFilter): the period is FilterDate's again.
+CREATE PROCEDURE dbo.EmptyTimeFilter
+    @uId Int
+AS
+BEGIN
+    SET NOCOUNT ON
+    DELETE FROM dbo.FilterTime WHERE uId = @uId
+END
+GO
+
 -- filterType: 1 stores (those of magView when idPoste is given), 2 criteria, 4 customers,
 -- 5 stores and customers (FilterTableType).
 CREATE PROCEDURE dbo.FillFullFilter
@@ -5597,6 +5607,38 @@ SELECT s.idArt, s.idMag, CAST(s.quantite AS Int) AS qteStock,
 FROM dbo.StockMag s
 INNER JOIN dbo.Article a ON a.id = s.idArt
 INNER JOIN dbo.Model m ON m.id = a.idMod
+GO
+
+-- Restocking (001 frmReassort, DSCaisseArticlesVendus): the till's sales of the connected user's
+-- stores (FilterMag) per store and article, with the store's stock and the purchase value (PAT).
+-- The period is the time filter (FilterTime, whole minutes) when one is set, else FilterDate.
+-- Cancelled tickets are left out; idArt 0 is a line without article.
+CREATE VIEW dbo.CaisseArticlesVendus
+AS
+SELECT c.idMag, mg.raison_sociale AS nomMag, tl.idArticle AS idArt, SUM(tl.quantite) AS qte,
+       SUM(tl.quantite * tl.pAchat) AS PAT, a.idMod, m.nom AS Model, f.raison_sociale AS fourn,
+       cat.nom AS cat, sc.nom AS SCat, co.nom AS coul, ta.nom AS taille, lo.nom AS long, s.quantite AS qteStock
+FROM dbo.TicketLigne tl
+INNER JOIN dbo.Ticket t ON t.id = tl.idTicket
+INNER JOIN dbo.Caisse c ON c.id = t.idCaisse
+INNER JOIN dbo.FilterMag fm ON fm.id = c.idMag AND fm.uId = dbo.FidelUserId()
+INNER JOIN dbo.FournMag mg ON mg.id = c.idMag
+LEFT JOIN dbo.FilterDate fd ON fd.uId = fm.uId
+LEFT JOIN dbo.FilterTime ft ON ft.uId = fm.uId
+LEFT JOIN dbo.Article a ON a.id = tl.idArticle
+LEFT JOIN dbo.Model m ON m.id = a.idMod
+LEFT JOIN dbo.FournMag f ON f.id = m.idFourn
+LEFT JOIN dbo.SousCategorie sc ON sc.id = m.idSCat
+LEFT JOIN dbo.Categorie cat ON cat.id = sc.idCat
+LEFT JOIN dbo.couleur co ON co.id = a.idCoul
+LEFT JOIN dbo.Taille ta ON ta.id = a.idTail
+LEFT JOIN dbo.Taille lo ON lo.id = a.idLong
+LEFT JOIN dbo.StockMag s ON s.idArt = tl.idArticle AND s.idMag = c.idMag
+WHERE (ISNULL(t.optionTicket, 0) & 2) = 0
+  AND ((ft.uId IS NOT NULL AND t.heure >= ft.fromD AND t.heure < DATEADD(minute, 1, ft.toD))
+       OR (ft.uId IS NULL AND t.heure >= fd.fromD AND t.heure < fd.toD))
+GROUP BY c.idMag, mg.raison_sociale, tl.idArticle, a.idMod, m.nom, f.raison_sociale, cat.nom, sc.nom,
+         co.nom, ta.nom, lo.nom, s.quantite
 GO
 
 -- A sold line: the shop's stock goes down by the quantity; the sale goes into the statistics

@@ -179,6 +179,68 @@ Public Class DetailTests
             End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Restocking (cmd_CaisseReassort) of the chosen store on 01/03: its article sold 2 at 10:30 and
+    ''' 1 at 16:00 (4 left in stock, bought 15,00), a line without article, and sales left out (a
+    ''' cancelled ticket, the next day, the other store). From 10:00 to 12:00 only the 2; without
+    ''' the hours again, the whole day.
+    ''' </summary>
+    <Fact>
+    Public Sub Restocking_ListsTheTillSalesOfThePeriodWithTheirStock()
+        ' The workstation's options and the model image viewer, as frmDetail sets them at its start.
+        Syvoza.slCommun.defs.gAdminOptMgr = New cDetailAdminOptMgr(MyPoste.PosteId)
+        Syvoza.slBaseGrid.defs.gImageViewer = New Syvoza.slBaseGrid.cModelImageViewer()
+        WithNordChosen(
+            Sub(nord)
+                Dim sc As Integer = CInt(TestDb.Sql("INSERT INTO Categorie (nom) VALUES ('ROBES'); INSERT INTO SousCategorie (nom, idCat) VALUES ('LONGUES', SCOPE_IDENTITY()); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+                Dim fourn As Integer = TestDb.AddFournMag("FOURN REASSORT", 1)
+                Dim model As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Model (nom, idSCat, idFourn) VALUES ('ROBE R', {0}, {1}); SELECT CAST(SCOPE_IDENTITY() AS int)", sc, fourn)))
+                Dim art As Long = CLng(TestDb.Sql(String.Format("INSERT INTO couleur (nom) VALUES ('ROUGE'); INSERT INTO Article (idMod, idCoul) VALUES ({0}, SCOPE_IDENTITY()); SELECT CAST(SCOPE_IDENTITY() AS bigint)", model)))
+                TestDb.Sql(String.Format("INSERT INTO StockMag (idArt, idMag, quantite) VALUES ({0}, {1}, 4)", art, nord))
+                ' Store, ticket time, ticket option, then article and quantity of each line.
+                For Each t In {({nord, "2033-03-01 10:30", 0, art, 2, 0, 1}), ({nord, "2033-03-01 16:00", 0, art, 1}), ({nord, "2033-03-01 11:00", 2, art, 5}),
+                               ({nord, "2033-03-02 09:00", 0, art, 9}), ({shop, "2033-03-01 10:30", 0, art, 7})}
+                    Dim caisse As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Caisse (idMag, [date]) VALUES ({0}, '{1}'); SELECT CAST(SCOPE_IDENTITY() AS int)", t(0), Left(CStr(t(1)), 10))))
+                    Dim ticket As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Ticket (idCaisse, optionTicket, heure) VALUES ({0}, {1}, '{2}'); SELECT CAST(SCOPE_IDENTITY() AS int)", caisse, t(2), t(1))))
+                    For i As Integer = 3 To t.Length - 1 Step 2
+                        TestDb.Sql(String.Format("INSERT INTO TicketLigne (idTicket, idArticle, quantite, pAchat) VALUES ({0}, {1}, {2}, 15)", ticket, t(i), t(i + 1)))
+                    Next
+                Next
+                ' Category, quantity, stock and purchase value of each line listed.
+                Dim hours As String() = Nothing, day As String() = Nothing
+                ' A French shop's dates, as the period is stored (SetDateFilter takes them as text).
+                Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+                Try
+                    Using ui As New UiScript
+                        ui.OnForm(Of frmReassort)(Sub(f)
+                                                     Dim fg = UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgResult")
+                                                     Dim listed = Function() Enumerable.Range(fg.Rows.Fixed, fg.Rows.Count - fg.Rows.Fixed).Where(Function(r) fg(r, 5) IsNot Nothing) _
+                                                                      .Select(Function(r) String.Format("{0} {1:0} {2:0} {3:0}", fg(r, 5), fg(r, 12), fg(r, 13), fg(r, 15))).OrderBy(Function(x) x).ToArray()
+                                                     UiScript.Ctl(Of ucDateRange)(f, "UcDateRange1").InitValues(#3/1/2033#, #3/1/2033#)
+                                                     UiScript.Ctl(Of CheckBox)(f, "chkFilterTime").Checked = True
+                                                     UiScript.Ctl(Of DateTimePicker)(f, "dtFrom").Value = #3/1/2033 10:00:00 AM#
+                                                     UiScript.Ctl(Of DateTimePicker)(f, "dtTo").Value = #3/1/2033 12:00:00 PM#
+                                                     UiScript.Click(f, "btSearch")
+                                                     hours = listed()
+                                                     UiScript.Ctl(Of CheckBox)(f, "chkFilterTime").Checked = False
+                                                     UiScript.Click(f, "btSearch")
+                                                     day = listed()
+                                                     f.Close()
+                                                 End Sub)
+                        Using frm As New frmReassort
+                            frm.ShowDialog()
+                        End Using
+                        If ui.Failure IsNot Nothing Then Throw ui.Failure
+                    End Using
+                Finally
+                    Threading.Thread.CurrentThread.CurrentCulture = culture
+                End Try
+                Assert.Equal({"DIVERS 1  ", "ROBES 2 4 30"}, hours)
+                Assert.Equal({"DIVERS 1  ", "ROBES 3 4 45"}, day)
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub SellerEdit_WithoutName_IsRefused()
         Dim v As New ECaisse.Vendeur

@@ -414,7 +414,7 @@ CREATE TABLE dbo.[LivraisonRetour] (
     [type] TinyInt NOT NULL DEFAULT 0,
     idMag Int NOT NULL DEFAULT 0,
     idFourn Int NULL,
-    numero VarChar(10) NULL,
+    numero VarChar(20) NULL,
     dateLivr DateTime NOT NULL DEFAULT GETDATE(),
     remise Decimal(5,2) NULL,
     pointe TinyInt NULL,
@@ -4880,7 +4880,7 @@ LEFT OUTER JOIN dbo.FournMag mg ON mg.id = c.idMag
 LEFT OUTER JOIN dbo.FournMag f ON f.id = c.idFourn
 GO
 CREATE PROCEDURE dbo.AddBL
-    @type TinyInt, @idMag Int, @idFourn Int, @numero VarChar(10), @dateLivr DateTime, @pointe Bit, @idFact Int,
+    @type TinyInt, @idMag Int, @idFourn Int, @numero VarChar(20), @dateLivr DateTime, @pointe Bit, @idFact Int,
     @totAtypique Decimal(19,2), @remise Decimal(5,2), @comRetro Decimal(5,2), @obs VarChar(300), @id Int OUTPUT
 AS
 BEGIN
@@ -5074,7 +5074,7 @@ END
 GO
 -- Links a note to its invoice (idFact) and, when num is given, renumbers it.
 CREATE PROCEDURE dbo.UpdateBL
-    @idBL Int, @idFact Int, @num VarChar(10)
+    @idBL Int, @idFact Int, @num VarChar(20)
 AS
 BEGIN
     SET NOCOUNT ON

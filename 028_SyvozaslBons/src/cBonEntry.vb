@@ -97,7 +97,7 @@ Public Class cBonEntry
                 cpe.AddParam("type", CInt(TypeBL(typeDeBon)))
                 cpe.AddParam("idMag", idMag)
                 cpe.AddParam("idFourn", If(idFourn > 0, CObj(idFourn), DBNull.Value))
-                cpe.AddParam("numero", numero, 10, ParameterDirection.Input)
+                cpe.AddParam("numero", numero, 20, ParameterDirection.Input)
                 cpe.AddParam("dateLivr", dateBon)
                 cpe.AddParam("pointe", False)
                 cpe.AddParam("idFact", DBNull.Value)

@@ -54,7 +54,7 @@ Namespace ECaisse
         <Column(DbType:="TinyInt NOT NULL")> Public Property type As Byte
         <Column(DbType:="Int NOT NULL")> Public Property idMag As Integer
         <Column(DbType:="Int")> Public Property idFourn As Integer?
-        <Column(DbType:="VarChar(10)")> Public Property numero As String
+        <Column(DbType:="VarChar(20)")> Public Property numero As String
         <Column(DbType:="DateTime NOT NULL")> Public Property dateLivr As Date = Now
         <Column(DbType:="Decimal(5,2)")> Public Property remise As Decimal?
         <Column(DbType:="TinyInt")> Public Property pointe As Byte?

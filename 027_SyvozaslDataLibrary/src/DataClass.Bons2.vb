@@ -11,7 +11,7 @@ Partial Public Class DataClass
     Friend Function Bons2DataSetDef(name As String) As DataSetDef
         Select Case name
             Case "DSDetailFA"
-                Return DS(name, TV("EchFact", "SELECT id, idFact, dateEch, montant FROM EchFact", "EchFact", "id", "id"),
+                Return DS(name, TV("EchFact", "SELECT dateEch, montant, id, idFact FROM EchFact", "EchFact", "id", "id"),
                           TV("DetailFactureBL", "SELECT * FROM DetailFactureBL", Nothing, "idBL"))
             Case "DSDetailFA2"
                 Return DS(name, TV("DetailFactureModel", "SELECT * FROM DetailFactureModel", Nothing, "idFact,idMod,prixAchat"),
@@ -21,7 +21,7 @@ Partial Public Class DataClass
                           TV("DetailFactureModelCouleurBL", "SELECT * FROM DetailFactureModelCouleurBL", Nothing, "idFact,idLivr,idMod,nomCoul,prixAchat"))
             Case "DSDetailFALibre"
                 Return DS(name, TV("DetailFactureLibre", "SELECT * FROM DetailFactureLibre", Nothing, "id"),
-                          TV("EchFact", "SELECT id, idFact, dateEch, montant FROM EchFact", "EchFact", "id", "id"))
+                          TV("EchFact", "SELECT dateEch, montant, id, idFact FROM EchFact", "EchFact", "id", "id"))
             Case "DSFactBL"
                 Return DS(name, TV("ListBL", "SELECT * FROM ListBL", Nothing, "idLivr,txTVA"))
             Case "DSFactBLInterne"

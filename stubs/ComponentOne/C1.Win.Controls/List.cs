@@ -60,6 +60,8 @@ namespace C1.Win.C1List
         internal int Index;
         public string DataField { get; set; } = "";
         public string Caption { get; set; } = "";
+        /// <summary>The .NET format of the column's values (dates, amounts), as the PropBag gives it.</summary>
+        public string NumberFormat { get; set; } = "";
         public object CellValue(int row) => List?.GetItemText(row, Index);
         public string CellText(int row) => List?.GetItemText(row, Index);
     }
@@ -150,7 +152,7 @@ namespace C1.Win.C1List
         public PreviewInfo PreviewInfo { get; } = new PreviewInfo();
         public PrintInfo PrintInfo { get; } = new PrintInfo();
         string _propBag;
-        /// <summary>Column layout from the designer: &lt;Blob&gt;&lt;DataCols&gt;&lt;C1DataColumn Caption DataField/&gt;...&lt;/DataCols&gt;
+        /// <summary>Column layout from the designer: &lt;Blob&gt;&lt;DataCols&gt;&lt;C1DataColumn Caption DataField NumberFormat/&gt;...&lt;/DataCols&gt;
         /// &lt;Splits&gt;&lt;Split&gt;&lt;DisplayColumns&gt;&lt;C1DisplayColumn Width Visible/&gt;...; anything else in it is ignored.</summary>
         public string PropBag
         {
@@ -168,6 +170,7 @@ namespace C1.Win.C1List
                     var e = (System.Xml.XmlElement)cols[i];
                     Columns[i].Caption = e.GetAttribute("Caption");
                     Columns[i].DataField = e.GetAttribute("DataField");
+                    Columns[i].NumberFormat = e.GetAttribute("NumberFormat");
                     base.Columns[i].Text = i == 0 && _caption.Length > 0 ? _caption : Columns[i].Caption;
                 }
                 var disp = doc.SelectNodes("//Splits/Split/DisplayColumns/C1DisplayColumn");
@@ -219,18 +222,21 @@ namespace C1.Win.C1List
             for (int i = 0; i < props.Count; i++)
             {
                 Columns[i].DataField = props[i].Name;
-                Columns[i].Caption = props[i].DisplayName;
-                if (i > 0 || _caption.Length == 0) base.Columns[i].Text = props[i].DisplayName;
+                if (Columns[i].Caption.Length == 0 || _propBag == null) Columns[i].Caption = props[i].DisplayName;
+                if (i > 0 || _caption.Length == 0) base.Columns[i].Text = Columns[i].Caption;
             }
             if (!(ListBindingHelper.GetList(_dataSource) is IEnumerable list)) return;
             foreach (var row in list)
             {
-                var item = new ListViewItem(props.Count > 0 ? Convert.ToString(props[0].GetValue(row)) : "");
-                for (int i = 1; i < Columns.Count; i++) item.SubItems.Add(i < props.Count ? Convert.ToString(props[i].GetValue(row)) : "");
+                var item = new ListViewItem(props.Count > 0 ? CellText(props[0].GetValue(row), 0) : "");
+                for (int i = 1; i < Columns.Count; i++) item.SubItems.Add(i < props.Count ? CellText(props[i].GetValue(row), i) : "");
                 Items.Add(item);
                 ApplyRowStyle(item.Index);
             }
         }
+
+        string CellText(object value, int col) =>
+            value is IFormattable f && Columns[col].NumberFormat.Length > 0 ? f.ToString(Columns[col].NumberFormat, null) : Convert.ToString(value);
 
         public int SelectedIndex
         {

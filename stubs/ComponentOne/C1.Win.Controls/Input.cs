@@ -162,7 +162,8 @@ namespace C1.Win.C1Input
                 case FormatTypeEnum.Currency: return f?.ToString("C", null) ?? value.ToString();
                 case FormatTypeEnum.FixedPoint: return f?.ToString("F", null) ?? value.ToString();
                 case FormatTypeEnum.StandardNumber: case FormatTypeEnum.Numeric: return f?.ToString("N", null) ?? value.ToString();
-                case FormatTypeEnum.Percent: return f?.ToString("P", null) ?? value.ToString();
+                // Mono's fr-FR percent sign is U+066A: shown as "%", as under .NET.
+                case FormatTypeEnum.Percent: return f?.ToString("P", null).Replace(CultureInfo.CurrentCulture.NumberFormat.PercentSymbol, "%") ?? value.ToString();
                 case FormatTypeEnum.Scientific: return f?.ToString("E", null) ?? value.ToString();
                 case FormatTypeEnum.Integer: return f?.ToString("0", null) ?? value.ToString();
                 case FormatTypeEnum.Hexadecimal: return f?.ToString("X", null) ?? value.ToString();
@@ -199,7 +200,7 @@ namespace C1.Win.C1Input
                     return true;
                 }
                 bool percent = text.Contains("%") || format == FormatTypeEnum.Percent;
-                string num = text.Replace("%", "").Replace(culture.NumberFormat.CurrencySymbol, "").Replace("\u00a0", "").Replace("\u202f", "").Replace(" ", "").Trim();
+                string num = text.Replace("%", "").Replace(culture.NumberFormat.PercentSymbol, "").Replace(culture.NumberFormat.CurrencySymbol, "").Replace("\u00a0", "").Replace("\u202f", "").Replace(" ", "").Trim();
                 if (culture.NumberFormat.NumberDecimalSeparator == ",") num = num.Replace('.', ',');
                 decimal d = decimal.Parse(num, NumberStyles.Any, culture);
                 if (percent) d /= 100m;

@@ -20,13 +20,14 @@ Public Class frmFinSaisieFact
         _allowRemise = True
     End Sub
 
+    ''' <summary>montantHT: the amount before tax net of the discount; remise: the discount's rate (0.1 for 10 %).</summary>
     Public Overloads Function ShowDialog(ByVal num As String, ByVal type As TypeFact, ByVal montantHT As Double, ByVal remise As Double, ByVal dateFact As String, ByVal nbrPieces As Decimal) As DialogResult
         numFact = num
         typeFact = type
         montant = montantHT
         _dateFact = dateFact
         idFact = -1
-        lblHT.Value = montantHT
+        lblHT.Value = Math.Round(montantHT / (1 - remise), 2)
         tbPRemise.Value = remise
         tbPRemise.Enabled = _allowRemise
         tbPEscompte.Value = 0.0

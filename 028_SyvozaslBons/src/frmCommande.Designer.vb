@@ -133,6 +133,7 @@ Partial Class frmCommande
         Me.lblTRemise.Name = "lblTRemise"
         resources.ApplyResources(Me.tbRemise, "tbRemise")
         Me.tbRemise.Name = "tbRemise"
+        Me.tbRemise.FormatType = C1.Win.C1Input.FormatTypeEnum.Percent
         resources.ApplyResources(Me.lblTObs, "lblTObs")
         Me.lblTObs.Name = "lblTObs"
         resources.ApplyResources(Me.tbObs, "tbObs")

@@ -119,7 +119,7 @@ Public Class frmCommande
             qte += l.quantite : tot += l.quantite * l.prixAchat : totPV += l.quantite * l.prixVente
         Next
         Dim remise = CDec(If(tbRemise.Value Is Nothing OrElse IsDBNull(tbRemise.Value), 0D, tbRemise.Value))
-        tot = tot * (1 - remise / 100)
+        tot = tot * (1 - remise)
         lblQtt.Value = qte
         lblTotal.Value = tot
         lblTotalPAExp.Value = tot
@@ -154,7 +154,8 @@ Public Class frmCommande
         End If
         Dim numero = tbNum.Text.Trim
         If numero.Length = 0 Then numero = GetNumBon(idMag)
-        Dim remise = CDec(If(tbRemise.Value Is Nothing OrElse IsDBNull(tbRemise.Value), 0D, tbRemise.Value))
+        ' The note stores its discount in percent.
+        Dim remise = CDec(If(tbRemise.Value Is Nothing OrElse IsDBNull(tbRemise.Value), 0D, tbRemise.Value)) * 100
         gTxMgr.StartTransaction()
         Try
             IdBon = cBonEntry.Save(typeDeBon, idMag, idFourn, numero, CDate(dtpDate.Value), remise, tbObs.Text, lignes, False)

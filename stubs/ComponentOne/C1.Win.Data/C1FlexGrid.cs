@@ -361,7 +361,8 @@ namespace C1.Win.C1FlexGrid
                 string fmt = CellFormat(r, c);
                 if (fmt.Length > 0 && v is IFormattable f)
                 {
-                    try { return f.ToString(fmt, CultureInfo.CurrentCulture); } catch (FormatException) { }
+                    // Mono's fr-FR percent sign is U+066A: shown as "%", as under .NET.
+                    try { return f.ToString(fmt, CultureInfo.CurrentCulture).Replace(CultureInfo.CurrentCulture.NumberFormat.PercentSymbol, "%"); } catch (FormatException) { }
                 }
             }
             return System.Convert.ToString(v, CultureInfo.CurrentCulture);

@@ -69,7 +69,7 @@ Public Class cGridColDesc
         idrec = tInteger
         Number = tInteger
         Text = tString
-        Check = tCheck
+        Check = SelectColumn
         gcTInteger = tInteger
         gNumber = tInteger
         rowCount = tInteger

@@ -150,12 +150,16 @@ Public Module SqlUtils
     End Function
 
     ''' <summary>
-    ''' Adds the (id, text) rows of the query to the combo box items, after those already there.
+    ''' Binds the combo box to the (id, text) rows of the query, after the items added to it before
+    ''' (a list bound earlier is replaced), so that SelectedValue is the id of the row picked.
     ''' </summary>
     Public Sub FillComboBox(ByVal cb As ComboBox, ByVal sql As String)
-        For Each item As ListItem In GetListOfListItemFromDB(sql)
-            cb.Items.Add(item)
-        Next
+        Dim items As List(Of ListItem) = If(cb.DataSource Is Nothing, cb.Items.OfType(Of ListItem).ToList(), New List(Of ListItem))
+        items.AddRange(GetListOfListItemFromDB(sql))
+        cb.DataSource = Nothing
+        cb.DisplayMember = "Value"
+        cb.ValueMember = "ID"
+        cb.DataSource = items
     End Sub
 
     Public Sub FillListBox(ByVal lb As ListBox, ByVal sql As String)

@@ -90,8 +90,10 @@ Public Class ucMentionFacture
     Public Event MentionFactureChanged As EventHandler(Of EventArgs)
     Private Sub cbMention_SelectedValueChanged(sender As Object, e As EventArgs) Handles cbMention.SelectedValueChanged
         ' This runs for every selection change, including ones made by code, so the label is
-        ' updated before subscribers are notified.
-        lblMention.Text = db.MentionFacture.First(Function(m) m.id = cbMention.SelectedValue).mention
+        ' updated before subscribers are notified. The id is read first: an Object compared
+        ' inside the query has no translation to SQL.
+        Dim id As Integer = idMentionFacture
+        lblMention.Text = db.MentionFacture.First(Function(m) m.id = id).mention
         RaiseEvent MentionFactureChanged(sender, e)
     End Sub
 

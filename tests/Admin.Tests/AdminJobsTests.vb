@@ -138,6 +138,33 @@ Public Class AdminJobsTests
     End Sub
 
     <Fact>
+    Public Sub UpdateNotification_OkWithAWorkstationTicked_SetsItsRequiredVersionAndCloses()
+        EnsureSharedDatabase()
+        If CInt(Scalar("SELECT COUNT(*) FROM Poste")) < 2 Then
+            Using frm As New Syvoza.Admin.frmPostes
+                RunModal(frm, Function() frm.ShowDialog(), Sub() CallPrivate(frm, "SaveData"), "Si vous utilisez des images")
+            End Using
+        End If
+        Scalar("UPDATE Poste SET reqVersion = NULL")
+        Dim idPoste As Integer = CInt(Scalar("SELECT id FROM Poste WHERE description = 'DEMO_DETAIL'"))
+        Dim result As DialogResult
+        Using frm As New Syvoza.Admin.frmVersion
+            result = RunModal(frm, Function() frm.ShowDialog(),
+                              Sub()
+                                  Dim fg = CType(frm.Controls.Find("fgResult", True)(0), C1.Win.C1FlexGrid.C1FlexGrid)
+                                  For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+                                      If CInt(fg(r, Syvoza.Admin.frmVersion.coldef.id)) = idPoste Then fg(r, Syvoza.Admin.frmVersion.coldef.sel) = True
+                                  Next
+                                  CType(frm.Controls.Find("btOK", True)(0), Button).PerformClick()
+                              End Sub)
+        End Using
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Equal(New Syvoza.Admin.AssemblyInfo().ShortVersion, CStr(Scalar("SELECT reqVersion FROM Poste WHERE id = @p0", idPoste)))
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM Poste WHERE reqVersion IS NOT NULL AND id <> @p0", idPoste)))
+    End Sub
+
+    <Fact>
     Public Sub StoreSheet_WithResalePrices_KeepsTheResaleTypePicked()
         EnsureSharedDatabase()
         If CInt(Scalar("SELECT COUNT(*) FROM FournMag WHERE type = 2")) = 0 Then

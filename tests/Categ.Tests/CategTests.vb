@@ -161,6 +161,40 @@ Public Class CategTests
         Assert.Equal({"BLOUSONS", "GRILLE HAUTS", "GAMME ETE"}, shown.ToArray())
     End Sub
 
+    <Fact>
+    Public Sub NewCategoryGetsTheSubcategoriesOfTheCategoryPickedToCopy()
+        ' The list opens only when a grid and a range exist.
+        TestDb.Sql("IF NOT EXISTS (SELECT 1 FROM Grille WHERE id <> 0) INSERT INTO Grille (nom) VALUES ('GRILLE R')")
+        TestDb.Sql("IF NOT EXISTS (SELECT 1 FROM Gamme WHERE id <> 0) INSERT INTO Gamme (nom) VALUES ('GAMME R')")
+        TestDb.Sql("INSERT INTO Categorie (nom, IdTva) VALUES ('PULLS', 1)")
+        TestDb.Sql("INSERT INTO SousCategorie (nom, idCat) SELECT 'COL ROULE', id FROM Categorie WHERE nom = 'PULLS'")
+        Dim idGri As Integer = CInt(TestDb.Sql("SELECT MIN(id) FROM Grille WHERE id <> 0"))
+        Dim idGam As Integer = CInt(TestDb.Sql("SELECT MIN(id) FROM Gamme WHERE id <> 0"))
+
+        Using ui As New UiScript()
+            ui.OnForm(Of frmCatList)(Sub(f)
+                                         UiScript.Click(f, "btNew")
+                                         UiScript.Click(f, "btOK")
+                                     End Sub)
+            Answer(ui, "ROBES")
+            ui.OnForm(Of frmCatCopySCat)(Sub(f)
+                                             Dim cb As ComboBox = UiScript.Ctl(Of ComboBox)(f, "cbCategories")
+                                             cb.SelectedIndex = cb.FindStringExact("PULLS")
+                                             UiScript.Click(f, "btOK")
+                                         End Sub)
+            ui.OnForm(Of frmCat)(Sub(f)
+                                     UiScript.Ctl(Of CheckedListItemBox)(f, "cLstGri").CheckListItems(New List(Of Integer) From {idGri})
+                                     UiScript.Ctl(Of CheckedListItemBox)(f, "cLstGam").CheckListItems(New List(Of Integer) From {idGam})
+                                     UiScript.Click(f, "btOK")
+                                 End Sub)
+            Using frm As New frmCatList
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal("COL ROULE", TestDb.Sql("SELECT SousCategorie.nom FROM SousCategorie INNER JOIN Categorie ON Categorie.id = SousCategorie.idCat WHERE Categorie.nom = 'ROBES'"))
+    End Sub
+
     ' ---- a supplier (ribbon: Fournisseurs)
 
     <Fact>

@@ -282,6 +282,33 @@ Public Class CategTests
         Assert.Equal("ANGERS", TestDb.Sql("SELECT livrVille FROM Client WHERE idFournMag = " & id))
     End Sub
 
+    <Fact>
+    Public Sub InvoiceMentionPickedInTheClientFileShowsItsText()
+        TestDb.AddFournMag("BOUTIQUE SUD", CInt(DestType.Client))
+        ' Beside the "none" row (id 0) that the file adds to an empty table.
+        TestDb.Sql("IF NOT EXISTS (SELECT 1 FROM MentionFacture WHERE id = 0) BEGIN SET IDENTITY_INSERT MentionFacture ON; INSERT INTO MentionFacture (id, nom, mention) VALUES (0, '<Aucune>', ''); SET IDENTITY_INSERT MentionFacture OFF END")
+        TestDb.Sql("INSERT INTO MentionFacture (nom, mention) VALUES ('ESCOMPTE', 'Escompte 2 % a 10 jours')")
+        Dim shown As String = Nothing
+        Using ui As New UiScript()
+            ui.OnForm(Of FrmClient)(Sub(f)
+                                        Dim lst As ListBox = UiScript.Ctl(Of ListBox)(f, "lstClient")
+                                        lst.SelectedIndex = lst.FindStringExact("BOUTIQUE SUD")
+                                        Try
+                                            Dim cb As ComboBox = UiScript.Ctl(Of ComboBox)(f, "cbMention")
+                                            cb.SelectedIndex = cb.FindStringExact("ESCOMPTE")
+                                            shown = UiScript.Ctl(Of Label)(f, "lblMention").Text
+                                        Finally
+                                            UiScript.Click(f, "btCancel")
+                                        End Try
+                                    End Sub)
+            Using frm As New FrmClient
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal("Escompte 2 % a 10 jours", shown)
+    End Sub
+
     ''' <summary>
     ''' "Nouveau client": a client made by the client file's own new-client path, its fields typed in,
     ''' saved by OK, then read back from the database and by the file opened again.

@@ -66,15 +66,17 @@ Public Class ucMentionFacture
         mention = cTools.GetMultilineInput(My.Resources.ModificationDeLaMention & cbMention.Text, lblMention.Text)
         ' Cancel or unchanged text skips the database write.
         If mention Is Nothing OrElse mention = lblMention.Text Then Exit Sub
-        db.MentionFacture.First(Function(m) m.id = cbMention.SelectedValue).mention = mention
+        Dim id As Integer = idMentionFacture
+        db.MentionFacture.First(Function(m) m.id = id).mention = mention
         db.SubmitChanges()
         lblMention.Text = mention
     End Sub
     Private Sub DeleteMention()
         If idMentionFacture = 0 Then Exit Sub
         ' Deletion is allowed only while at most one FournMag row references this mention.
+        Dim id As Integer = idMentionFacture
         If (From f In db.FournMag Where f.idMentionFacture = idMentionFacture).Count <= 1 Then
-            db.MentionFacture.DeleteOnSubmit(db.MentionFacture.First(Function(m) m.id = cbMention.SelectedValue))
+            db.MentionFacture.DeleteOnSubmit(db.MentionFacture.First(Function(m) m.id = id))
             db.SubmitChanges()
             cbMention.SelectedValue = 0
         Else

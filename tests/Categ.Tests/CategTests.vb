@@ -161,6 +161,40 @@ Public Class CategTests
         Assert.Equal({"BLOUSONS", "GRILLE HAUTS", "GAMME ETE"}, shown.ToArray())
     End Sub
 
+    <Fact>
+    Public Sub NewCategoryGetsTheSubcategoriesOfTheCategoryPickedToCopy()
+        ' The list opens only when a grid and a range exist.
+        TestDb.Sql("IF NOT EXISTS (SELECT 1 FROM Grille WHERE id <> 0) INSERT INTO Grille (nom) VALUES ('GRILLE R')")
+        TestDb.Sql("IF NOT EXISTS (SELECT 1 FROM Gamme WHERE id <> 0) INSERT INTO Gamme (nom) VALUES ('GAMME R')")
+        TestDb.Sql("INSERT INTO Categorie (nom, IdTva) VALUES ('PULLS', 1)")
+        TestDb.Sql("INSERT INTO SousCategorie (nom, idCat) SELECT 'COL ROULE', id FROM Categorie WHERE nom = 'PULLS'")
+        Dim idGri As Integer = CInt(TestDb.Sql("SELECT MIN(id) FROM Grille WHERE id <> 0"))
+        Dim idGam As Integer = CInt(TestDb.Sql("SELECT MIN(id) FROM Gamme WHERE id <> 0"))
+
+        Using ui As New UiScript()
+            ui.OnForm(Of frmCatList)(Sub(f)
+                                         UiScript.Click(f, "btNew")
+                                         UiScript.Click(f, "btOK")
+                                     End Sub)
+            Answer(ui, "ROBES")
+            ui.OnForm(Of frmCatCopySCat)(Sub(f)
+                                             Dim cb As ComboBox = UiScript.Ctl(Of ComboBox)(f, "cbCategories")
+                                             cb.SelectedIndex = cb.FindStringExact("PULLS")
+                                             UiScript.Click(f, "btOK")
+                                         End Sub)
+            ui.OnForm(Of frmCat)(Sub(f)
+                                     UiScript.Ctl(Of CheckedListItemBox)(f, "cLstGri").CheckListItems(New List(Of Integer) From {idGri})
+                                     UiScript.Ctl(Of CheckedListItemBox)(f, "cLstGam").CheckListItems(New List(Of Integer) From {idGam})
+                                     UiScript.Click(f, "btOK")
+                                 End Sub)
+            Using frm As New frmCatList
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal("COL ROULE", TestDb.Sql("SELECT SousCategorie.nom FROM SousCategorie INNER JOIN Categorie ON Categorie.id = SousCategorie.idCat WHERE Categorie.nom = 'ROBES'"))
+    End Sub
+
     ' ---- a supplier (ribbon: Fournisseurs)
 
     <Fact>
@@ -246,6 +280,33 @@ Public Class CategTests
         End Using
         Assert.Equal("NANTES", livrVille)
         Assert.Equal("ANGERS", TestDb.Sql("SELECT livrVille FROM Client WHERE idFournMag = " & id))
+    End Sub
+
+    <Fact>
+    Public Sub InvoiceMentionPickedInTheClientFileShowsItsText()
+        TestDb.AddFournMag("BOUTIQUE SUD", CInt(DestType.Client))
+        ' Beside the "none" row (id 0) that the file adds to an empty table.
+        TestDb.Sql("IF NOT EXISTS (SELECT 1 FROM MentionFacture WHERE id = 0) BEGIN SET IDENTITY_INSERT MentionFacture ON; INSERT INTO MentionFacture (id, nom, mention) VALUES (0, '<Aucune>', ''); SET IDENTITY_INSERT MentionFacture OFF END")
+        TestDb.Sql("INSERT INTO MentionFacture (nom, mention) VALUES ('ESCOMPTE', 'Escompte 2 % a 10 jours')")
+        Dim shown As String = Nothing
+        Using ui As New UiScript()
+            ui.OnForm(Of FrmClient)(Sub(f)
+                                        Dim lst As ListBox = UiScript.Ctl(Of ListBox)(f, "lstClient")
+                                        lst.SelectedIndex = lst.FindStringExact("BOUTIQUE SUD")
+                                        Try
+                                            Dim cb As ComboBox = UiScript.Ctl(Of ComboBox)(f, "cbMention")
+                                            cb.SelectedIndex = cb.FindStringExact("ESCOMPTE")
+                                            shown = UiScript.Ctl(Of Label)(f, "lblMention").Text
+                                        Finally
+                                            UiScript.Click(f, "btCancel")
+                                        End Try
+                                    End Sub)
+            Using frm As New FrmClient
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal("Escompte 2 % a 10 jours", shown)
     End Sub
 
     ''' <summary>

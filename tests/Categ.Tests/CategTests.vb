@@ -284,7 +284,7 @@ Public Class CategTests
 
     <Fact>
     Public Sub InvoiceMentionPickedInTheClientFileShowsItsText()
-        TestDb.AddFournMag("BOUTIQUE SUD", CInt(DestType.Client))
+        Dim client = TestDb.AddFournMag("BOUTIQUE SUD", CInt(DestType.Client))
         ' Beside the "none" row (id 0) that the file adds to an empty table.
         TestDb.Sql("IF NOT EXISTS (SELECT 1 FROM MentionFacture WHERE id = 0) BEGIN SET IDENTITY_INSERT MentionFacture ON; INSERT INTO MentionFacture (id, nom, mention) VALUES (0, '<Aucune>', ''); SET IDENTITY_INSERT MentionFacture OFF END")
         TestDb.Sql("INSERT INTO MentionFacture (nom, mention) VALUES ('ESCOMPTE', 'Escompte 2 % a 10 jours')")
@@ -298,7 +298,7 @@ Public Class CategTests
                                             cb.SelectedIndex = cb.FindStringExact("ESCOMPTE")
                                             shown = UiScript.Ctl(Of Label)(f, "lblMention").Text
                                         Finally
-                                            UiScript.Click(f, "btCancel")
+                                            UiScript.Click(f, "btOK")
                                         End Try
                                     End Sub)
             Using frm As New FrmClient
@@ -307,6 +307,7 @@ Public Class CategTests
             Assert.True(ui.Done)
         End Using
         Assert.Equal("Escompte 2 % a 10 jours", shown)
+        Assert.Equal("ESCOMPTE", CStr(TestDb.Sql("SELECT m.nom FROM FournMag f INNER JOIN MentionFacture m ON m.id = f.idMentionFacture WHERE f.id = " & client)))
     End Sub
 
     ''' <summary>

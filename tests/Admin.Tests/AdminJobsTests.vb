@@ -72,6 +72,22 @@ Public Class AdminJobsTests
         Assert.Equal("Boutique Test", Syvoza.slCommun.cMiscOpt.GetOption(Syvoza.slCommun.cMiscOpt.MiscOpt.miscStr1))
     End Sub
     <Fact>
+    Public Sub Options_SingleVatRateTyped_IsSavedAsTheFirstRateKeepingTheIds()
+        EnsureSharedDatabase()
+        Using frm As New Syvoza.Admin.frmOptions
+            RunModal(frm, Function() frm.ShowDialog(),
+                     Sub()
+                         CType(frm.Controls.Find("rbTVAUnique", True)(0), RadioButton).Checked = True
+                         frm.Controls.Find("tbTxTva", True)(0).Text = "0,21"
+                         CType(frm.Controls.Find("btOK", True)(0), Button).PerformClick()
+                     End Sub)
+        End Using
+
+        Assert.Equal(21D, CDec(Scalar("SELECT tva FROM TVA WHERE id = 1")))
+        Assert.Equal(5, CInt(Scalar("SELECT COUNT(*) FROM TVA WHERE id BETWEEN 1 AND 5")))
+    End Sub
+
+    <Fact>
     Public Sub Options_ClosingDateSetByTheBackOffice_IsShown()
         EnsureSharedDatabase()
         Scalar("DELETE FROM Version WHERE nom = 'DateCloture'")

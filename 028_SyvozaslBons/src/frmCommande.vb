@@ -168,14 +168,24 @@ Public Class frmCommande
         LoadRowsBon()
         Select Case typeDeBon
             Case TypeBon.Facture, TypeBon.Avoir
-                If Not ProcessSaveFacture() Then Return False
+                If Not ProcessSaveFacture() Then Return DeleteBon()
             Case TypeBon.FactureClient, TypeBon.AvoirClient
-                If Not ProcessSaveFactureClient() Then Return False
+                If Not ProcessSaveFactureClient() Then Return DeleteBon()
         End Select
         If DSSaisieBon IsNot Nothing AndAlso DSSaisieBon.HasChanges Then DSSaisieBon.Update()
         WriteLog()
         If chkPrintBon.Checked Then PrintBon()
         Return True
+    End Function
+
+    ''' <summary>The invoice was cancelled at its closing dialog: the note is deleted with the stock it moved; False, the entry keeps its lines.</summary>
+    Private Function DeleteBon() As Boolean
+        Using cpe As New cProcExec("DeleteBL")
+            cpe.AddParam("idBL", IdBon)
+            cpe.AddParam("deleteStock", True)
+            cpe.Exec()
+        End Using
+        Return False
     End Function
 
     ''' <summary>rowsBon: the saved document, with its lines as child rows.</summary>

@@ -4891,11 +4891,11 @@ BEGIN
 END
 GO
 CREATE PROCEDURE dbo.AddLigneBL
-    @idLivr Int, @idArt BigInt, @quantite Decimal(19,2), @prixAchat Decimal(19,2), @prixVente Decimal(19,2)
+    @idLivr Int, @idArt BigInt, @quantite Decimal(19,2), @prixAchat Decimal(19,2), @prixVente Decimal(19,2), @prixAchatExp Decimal(19,2) = 0
 AS
 BEGIN
     SET NOCOUNT ON
-    INSERT INTO dbo.LigneLivr (idLivr, idArt, quantite, prixAchat, prixVente) VALUES (@idLivr, @idArt, @quantite, @prixAchat, @prixVente)
+    INSERT INTO dbo.LigneLivr (idLivr, idArt, quantite, prixAchat, prixVente, prixAchatExp) VALUES (@idLivr, @idArt, @quantite, @prixAchat, @prixVente, @prixAchatExp)
 END
 GO
 CREATE PROCEDURE dbo.SetBLTempo

@@ -14,6 +14,8 @@ Public Class cBonEntry
         Public quantite As Decimal
         Public prixAchat As Decimal
         Public prixVente As Decimal
+        ''' <summary>The sender's purchase price, which a transfer's pricing starts from (PrixRetro).</summary>
+        Public prixAchatExp As Decimal
     End Class
 
     ''' <summary>True when the TypeBon is an order (supplier, internal or client).</summary>
@@ -57,7 +59,7 @@ Public Class cBonEntry
             Dim idArt = cpe.LngParamValue("idArt")
             If idArt <= 0 Then Return Nothing
             Return New Ligne With {.idArt = idArt, .code = code, .designation = cpe.StrParamValue("designation"),
-                                   .prixAchat = CDec(cpe.DblParamValue("pa")), .prixVente = CDec(cpe.DblParamValue("pv"))}
+                                   .prixAchat = CDec(cpe.DblParamValue("pa")), .prixVente = CDec(cpe.DblParamValue("pv")), .prixAchatExp = CDec(cpe.DblParamValue("pa"))}
         End Using
     End Function
 
@@ -116,6 +118,8 @@ Public Class cBonEntry
                     cpe.AddParam("quantite", l.quantite)
                     cpe.AddParam("prixAchat", l.prixAchat)
                     cpe.AddParam("prixVente", l.prixVente)
+                    ' The sender's purchase price, where a store sends the goods.
+                    cpe.AddParam("prixAchatExp", If(IsSortie(typeDeBon), l.prixAchatExp, 0D))
                     cpe.Exec()
                 End Using
             Next
@@ -131,6 +135,28 @@ Public Class cBonEntry
         End If
         Return id
     End Function
+
+    ''' <summary>
+    ''' Purchase prices of a transfer's lines by the pricing picked (frmReassortRetro): the
+    ''' sender's purchase price, that price with a margin in percent, or the receiving store's
+    ''' average purchase price (the sender's where it has none).
+    ''' </summary>
+    Public Shared Sub PrixRetro(ByVal lignes As IEnumerable(Of Ligne), ByVal typeRetro As TypeRetro, ByVal marge As Double, ByVal idDest As Integer)
+        Using dc As New dcBonsDataContext(gDBConfigMgr.cxString)
+            For Each l In lignes
+                Dim idArt = l.idArt
+                Select Case typeRetro
+                    Case TypeRetro.AvecMarge
+                        l.prixAchat = Math.Round(l.prixAchatExp * CDec(1 + marge / 100), 2, MidpointRounding.AwayFromZero)
+                    Case TypeRetro.SansChangerPAMDestinataire
+                        Dim pam = (From s In dc.StockMags Where s.idArt = idArt AndAlso s.idMag = idDest Select s.prixAchatMoy).FirstOrDefault()
+                        l.prixAchat = If(pam <> 0, pam, l.prixAchatExp)
+                    Case Else
+                        l.prixAchat = l.prixAchatExp
+                End Select
+            Next
+        End Using
+    End Sub
 
     ''' <summary>Stock moves of a validated delivery note of this TypeBon.</summary>
     Public Shared Sub ApplyStock(ByVal typeDeBon As TypeBon, ByVal idBL As Integer)

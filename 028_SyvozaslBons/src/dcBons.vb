@@ -38,6 +38,12 @@ Partial Public Class dcBonsDataContext
         End Get
     End Property
 
+    Public ReadOnly Property StockMags As Table(Of EBons.StockMag)
+        Get
+            Return Me.GetTable(Of EBons.StockMag)()
+        End Get
+    End Property
+
 End Class
 
 ''' <summary>
@@ -117,6 +123,13 @@ Namespace EBons
         <Column(DbType:="VarChar(10)")> Public Property numero As String
         <Column(DbType:="DateTime NOT NULL")> Public Property dateCom As Date
         <Column(DbType:="TinyInt")> Public Property etat As Byte?
+    End Class
+
+    <Table(Name:="dbo.StockMag")>
+    Public Class StockMag
+        <Column(IsPrimaryKey:=True, DbType:="BigInt NOT NULL")> Public Property idArt As Long
+        <Column(IsPrimaryKey:=True, DbType:="Int NOT NULL")> Public Property idMag As Integer
+        <Column(DbType:="Decimal(19,2) NOT NULL")> Public Property prixAchatMoy As Decimal
     End Class
 
 End Namespace

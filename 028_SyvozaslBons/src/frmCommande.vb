@@ -193,6 +193,11 @@ Public Class frmCommande
 
     ''' <summary>Number of a new document when none is typed.</summary>
     Protected Overridable Function GetNumBon(ByVal idMag As Integer) As String
+        Return NumBon(typeDeBon, idMag)
+    End Function
+
+    ''' <summary>Next number of a new document of this TypeBon in the store idMag ("" for those numbered elsewhere).</summary>
+    Public Shared Function NumBon(ByVal typeDeBon As TypeBon, ByVal idMag As Integer) As String
         Select Case typeDeBon
             Case TypeBon.Commande : Return CStr(Syvoza.slCommun.Utils.CalculateNumBon(TypeNumerotationBon.Commande, idMag))
             Case TypeBon.CommandeRetro : Return CStr(Syvoza.slCommun.Utils.CalculateNumBon(TypeNumerotationBon.CommandeInterne, idMag))

@@ -97,10 +97,18 @@ Public Class frmSaisieCB
             SyvozaMessage.Show("Aucun article n'a été lu.", Me.Text)
             Return False
         End If
+        Dim idMag = CInt(cbMag.SelectedValue)
         Dim idFourn = If(cbFourn.Enabled AndAlso cbFourn.SelectedValue IsNot Nothing, CInt(cbFourn.SelectedValue), 0)
-        Dim numero As String = ""
-        IdBon = cBonEntry.Save(typeDeBon, CInt(cbMag.SelectedValue), idFourn, numero, CDate(dtpDate.Value),
-                               CDec(If(IsDBNull(tbRemise.Value), 0D, tbRemise.Value)), tbMotif.Text, lignes, Not cBonEntry.IsCommande(typeDeBon))
+        Dim remise = CDec(If(IsDBNull(tbRemise.Value), 0D, tbRemise.Value))
+        ' The pricing picked on the replenishment screens (frmReassortRetro), priced for the receiving store.
+        If InitialTypeRetro <> TypeRetro.NonDefini Then cBonEntry.PrixRetro(lignes, InitialTypeRetro, MargeRetro, idFourn)
+        ' An order is numbered and logged here, as the order entry does; a note when it is validated.
+        Dim numero As String = If(cBonEntry.IsCommande(typeDeBon), frmCommande.NumBon(typeDeBon, idMag), "")
+        IdBon = cBonEntry.Save(typeDeBon, idMag, idFourn, numero, CDate(dtpDate.Value), remise, tbMotif.Text, lignes, Not cBonEntry.IsCommande(typeDeBon))
+        If cBonEntry.IsCommande(typeDeBon) Then
+            Syvoza.slCommun.Utils.LogOperation(idMag, String.Format("Création {0} N°{1}", frmCommande.TitreBon(typeDeBon), numero), CDbl(lignes.Sum(Function(l) l.quantite * l.prixAchat) * (1 - remise / 100)),
+                                               lignes.Sum(Function(l) l.quantite), TypeOperation.BC, IdBon, False, False)
+        End If
         Return True
     End Function
 

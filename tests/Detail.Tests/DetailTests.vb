@@ -256,4 +256,77 @@ Public Class DetailTests
         Assert.Equal(DialogResult.Cancel, result)
         Assert.Equal("", v.nom)
     End Sub
+
+    ''' <summary>
+    ''' Réassort of MAGASIN NORD, which sold 2 of an article bought 12,50 on 2034-04-01, the test
+    ''' store sending: button pressed after the search, the pricing of frmReassortRetro (a margin in
+    ''' percent when given), the entry screen's OK, then what follows it (more). Returns the article.
+    ''' </summary>
+    Private Function Restock(nord As Integer, button As String, marge As Decimal?, Optional more As Action(Of UiScript) = Nothing) As Long
+        ' The workstation's name, which the log rows take, as frmDetail's start reads it.
+        MyPoste.posteInfo.m_posteName = "Détail"
+        Syvoza.slCommun.defs.gAdminOptMgr = New cDetailAdminOptMgr(MyPoste.PosteId)
+        Syvoza.slBaseGrid.defs.gImageViewer = New Syvoza.slBaseGrid.cModelImageViewer()
+        Dim model As Integer = CInt(TestDb.Sql("INSERT INTO Model (nom, PA, PV) VALUES ('ROBE RETRO', 12.5, 30); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim art As Long = CLng(TestDb.Sql(String.Format("INSERT INTO Article (idMod, dernierPA) VALUES ({0}, 12.5); SELECT CAST(SCOPE_IDENTITY() AS bigint)", model)))
+        TestDb.Sql(String.Format("INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy) VALUES ({0}, {1}, 10, 12.5)", art, shop))
+        Dim caisse As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Caisse (idMag, [date]) VALUES ({0}, '2034-04-01'); SELECT CAST(SCOPE_IDENTITY() AS int)", nord)))
+        Dim ticket As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Ticket (idCaisse, optionTicket, heure) VALUES ({0}, 0, '2034-04-01 10:30'); SELECT CAST(SCOPE_IDENTITY() AS int)", caisse)))
+        TestDb.Sql(String.Format("INSERT INTO TicketLigne (idTicket, idArticle, quantite, pAchat) VALUES ({0}, {1}, 2, 12.5)", ticket, art))
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+        Try
+            Using ui As New UiScript
+                ui.OnForm(Of frmReassort)(Sub(f)
+                                             UiScript.Ctl(Of ucDateRange)(f, "UcDateRange1").InitValues(#4/1/2034#, #4/1/2034#)
+                                             UiScript.Click(f, "btSearch")
+                                             UiScript.Click(f, button)
+                                             f.Close()
+                                         End Sub) _
+                  .OnForm(Of Syvoza.slBons.frmReassortRetro)(Sub(f)
+                                                                If marge.HasValue Then
+                                                                    UiScript.Ctl(Of RadioButton)(f, "rbMarge").Checked = True
+                                                                    UiScript.Ctl(Of C1.Win.C1Input.C1NumericEdit)(f, "tbMarge").Value = marge.Value
+                                                                End If
+                                                                UiScript.Click(f, "btOK")
+                                                            End Sub) _
+                  .OnForm(Of Syvoza.slBons.frmSaisieCB)(Sub(f)
+                                                           UiScript.Ctl(Of ComboBox)(f, "cbMag").SelectedValue = shop
+                                                           UiScript.Click(f, "btOK")
+                                                       End Sub)
+                If more IsNot Nothing Then more(ui)
+                Using frm As New frmReassort
+                    frm.ShowDialog()
+                End Using
+                If ui.Failure IsNot Nothing Then Throw ui.Failure
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Return art
+    End Function
+
+    ''' <summary>Réassort, "Créer une rétrocession" with a 15 % margin: the note is priced 12,50 x 1,15, the sender's price beside it.</summary>
+    <Fact>
+    Public Sub Restocking_TransferWithMargin_IsPricedWithIt()
+        WithNordChosen(
+            Sub(nord)
+                Dim art = Restock(nord, "btCreateRetro", 15D, Sub(ui) ui.OnForm(Of Syvoza.slBons.frmDetailBLInterne)(Sub(f) UiScript.Click(f, "btOK")))
+                Assert.Equal(14.38D, CDec(TestDb.Sql("SELECT prixAchat FROM LigneLivr WHERE idArt = " & art)))
+                Assert.Equal(12.5D, CDec(TestDb.Sql("SELECT prixAchatExp FROM LigneLivr WHERE idArt = " & art)))
+            End Sub)
+    End Sub
+
+    ''' <summary>Réassort, "Créer une commande interne": the order takes the sender's next internal order number and its log row.</summary>
+    <Fact>
+    Public Sub Restocking_InternalOrder_IsNumberedAndLogged()
+        WithNordChosen(
+            Sub(nord)
+                Dim art = Restock(nord, "btCreateCommandeInterne", Nothing)
+                Dim idCom = CInt(TestDb.Sql("SELECT idCom FROM LigneCommande WHERE idArt = " & art))
+                Dim numero = CInt(TestDb.Sql("SELECT numero FROM Commande WHERE id = " & idCom))
+                Assert.Equal(numero + 1, CInt(Syvoza.slCommun.Utils.CalculateNumBon(TypeNumerotationBon.CommandeInterne, shop)))
+                Assert.Equal(1, CInt(TestDb.Sql(String.Format("SELECT COUNT(*) FROM [Log] WHERE idInterne = {0} AND typeOp = {1} AND operation LIKE '%N°{2}'", idCom, CInt(TypeOperation.BC), numero))))
+            End Sub)
+    End Sub
 End Class

@@ -139,7 +139,7 @@ Public Class cBonEntry
     ''' <summary>
     ''' Purchase prices of a transfer's lines by the pricing picked (frmReassortRetro): the
     ''' sender's purchase price, that price with a margin in percent, or the receiving store's
-    ''' average purchase price (the sender's where it has none).
+    ''' average purchase price.
     ''' </summary>
     Public Shared Sub PrixRetro(ByVal lignes As IEnumerable(Of Ligne), ByVal typeRetro As TypeRetro, ByVal marge As Double, ByVal idDest As Integer)
         Using dc As New dcBonsDataContext(gDBConfigMgr.cxString)
@@ -149,8 +149,7 @@ Public Class cBonEntry
                     Case TypeRetro.AvecMarge
                         l.prixAchat = Math.Round(l.prixAchatExp * CDec(1 + marge / 100), 2, MidpointRounding.AwayFromZero)
                     Case TypeRetro.SansChangerPAMDestinataire
-                        Dim pam = (From s In dc.StockMags Where s.idArt = idArt AndAlso s.idMag = idDest Select s.prixAchatMoy).FirstOrDefault()
-                        l.prixAchat = If(pam <> 0, pam, l.prixAchatExp)
+                        l.prixAchat = (From s In dc.StockMags Where s.idArt = idArt AndAlso s.idMag = idDest Select s.prixAchatMoy).FirstOrDefault()
                     Case Else
                         l.prixAchat = l.prixAchatExp
                 End Select

@@ -4942,9 +4942,11 @@ BEGIN
 END
 GO
 -- Stock of a validated note: + for a delivery, - for an outgoing note; @destStock moves it into
--- the receiving store (idFourn) too; the order behind the note gets its delivered quantities
--- when the stock moves the note's own way (in for a supplier delivery, out for a transfer or a
--- client delivery) and gives them back when the move is undone.
+-- the receiving store (idFourn) too; @updatePA weights the average purchase price of the store
+-- the goods reach (the receiving store of a transfer) with the note's prices; the order behind
+-- the note gets its delivered quantities when the stock moves the note's own way (in for a
+-- supplier delivery, out for a transfer or a client delivery) and gives them back when the move
+-- is undone.
 CREATE PROCEDURE dbo.AddStockFromBL
     @idBL Int, @sortieStock Bit, @updatePA Bit, @updatePV Bit, @destStock Bit
 AS
@@ -4956,18 +4958,19 @@ BEGIN
     INSERT INTO dbo.StockMag (idArt, idMag, quantite)
     SELECT DISTINCT l.idArt, @idMag, 0 FROM dbo.LigneLivr l
     WHERE l.idLivr = @idBL AND NOT EXISTS (SELECT 1 FROM dbo.StockMag s WHERE s.idArt = l.idArt AND s.idMag = @idMag)
+    IF @destStock = 1 AND @idDest IS NOT NULL
+        INSERT INTO dbo.StockMag (idArt, idMag, quantite)
+        SELECT DISTINCT l.idArt, @idDest, 0 FROM dbo.LigneLivr l
+        WHERE l.idLivr = @idBL AND NOT EXISTS (SELECT 1 FROM dbo.StockMag s WHERE s.idArt = l.idArt AND s.idMag = @idDest)
     IF @updatePA = 1
         UPDATE dbo.StockMag SET prixAchatMoy = CASE WHEN quantite + (SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt) <= 0 THEN prixAchatMoy
             ELSE (quantite * prixAchatMoy + (SELECT SUM(l.quantite * l.prixAchat) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt))
                  / (quantite + (SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt)) END
-        WHERE idMag = @idMag AND idArt IN (SELECT idArt FROM dbo.LigneLivr WHERE idLivr = @idBL)
+        WHERE idMag = CASE WHEN @destStock = 1 THEN @idDest ELSE @idMag END AND idArt IN (SELECT idArt FROM dbo.LigneLivr WHERE idLivr = @idBL)
     UPDATE dbo.StockMag SET quantite = quantite + @sign * (SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt)
     WHERE idMag = @idMag AND idArt IN (SELECT idArt FROM dbo.LigneLivr WHERE idLivr = @idBL)
     IF @destStock = 1 AND @idDest IS NOT NULL
     BEGIN
-        INSERT INTO dbo.StockMag (idArt, idMag, quantite)
-        SELECT DISTINCT l.idArt, @idDest, 0 FROM dbo.LigneLivr l
-        WHERE l.idLivr = @idBL AND NOT EXISTS (SELECT 1 FROM dbo.StockMag s WHERE s.idArt = l.idArt AND s.idMag = @idDest)
         UPDATE dbo.StockMag SET quantite = quantite - @sign * (SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt)
         WHERE idMag = @idDest AND idArt IN (SELECT idArt FROM dbo.LigneLivr WHERE idLivr = @idBL)
     END

@@ -159,7 +159,7 @@ Public Class cBonEntry
 
     ''' <summary>Stock moves of a validated delivery note of this TypeBon.</summary>
     Public Shared Sub ApplyStock(ByVal typeDeBon As TypeBon, ByVal idBL As Integer)
-        cToolsBon.DoAddStockFromBL(idBL, IsSortie(typeDeBon), typeDeBon = TypeBon.Livraison, False, typeDeBon = TypeBon.Retro)
+        cToolsBon.DoAddStockFromBL(idBL, IsSortie(typeDeBon), typeDeBon = TypeBon.Livraison OrElse typeDeBon = TypeBon.Retro, False, typeDeBon = TypeBon.Retro)
     End Sub
 
 End Class

@@ -183,13 +183,17 @@ Public Class frmDetailBLInterne
         MyBase.InitializeDialog()
     End Sub
 
+    ''' <summary>False when the transfer is priced to leave the receiver's average purchase price as it is (TypeRetro.SansChangerPAMDestinataire).</summary>
+    Public Property UpdatePADest As Boolean = True
+
     Protected Overrides Function GetNumBon() As String
         Return CStr(Syvoza.slCommun.Utils.CalculateNumBon(TypeNumerotationBon.Retrocession, idSource))
     End Function
 
     Protected Overrides Sub UpdateStocks()
         MyBase.UpdateStocks()
-        cToolsBon.DoAddStockFromBL(IdBon, True, False, False, True)
+        ' The receiving store's average purchase price takes the note's prices, as a supplier delivery's store does.
+        cToolsBon.DoAddStockFromBL(IdBon, True, UpdatePADest, False, True)
     End Sub
 
 End Class

@@ -118,7 +118,7 @@ Public Class frmSaisieCB
         If cBonEntry.IsCommande(typeDeBon) Then
             frm = If(typeDeBon = TypeBon.CommandeRetro, New frmDetailBCInterne, New frmDetailBC)
         ElseIf typeDeBon = TypeBon.Retro Then
-            frm = New frmDetailBLInterne
+            frm = New frmDetailBLInterne With {.UpdatePADest = InitialTypeRetro <> TypeRetro.SansChangerPAMDestinataire}
         Else
             frm = New frmDetailBL
         End If

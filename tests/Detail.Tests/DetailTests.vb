@@ -258,9 +258,10 @@ Public Class DetailTests
     End Sub
 
     ''' <summary>
-    ''' Réassort of MAGASIN NORD, which sold 2 of an article bought 12,50 on 2034-04-01, the test
-    ''' store sending: button pressed after the search, the pricing of frmReassortRetro (a margin in
-    ''' percent when given), the entry screen's OK, then what follows it (more). Returns the article.
+    ''' Réassort of MAGASIN NORD, which holds 20 of an article bought 12,50 at an average price of
+    ''' 11,00 and sold 3 of it on 2034-04-01, the test store sending: button pressed after the search,
+    ''' the pricing of frmReassortRetro (a margin in percent when given), the entry screen's OK, then
+    ''' what follows it (more). Returns the article.
     ''' </summary>
     Private Function Restock(nord As Integer, button As String, marge As Decimal?, Optional more As Action(Of UiScript) = Nothing) As Long
         ' The workstation's name, which the log rows take, as frmDetail's start reads it.
@@ -270,9 +271,10 @@ Public Class DetailTests
         Dim model As Integer = CInt(TestDb.Sql("INSERT INTO Model (nom, PA, PV) VALUES ('ROBE RETRO', 12.5, 30); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         Dim art As Long = CLng(TestDb.Sql(String.Format("INSERT INTO Article (idMod, dernierPA) VALUES ({0}, 12.5); SELECT CAST(SCOPE_IDENTITY() AS bigint)", model)))
         TestDb.Sql(String.Format("INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy) VALUES ({0}, {1}, 10, 12.5)", art, shop))
+        TestDb.Sql(String.Format("INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy) VALUES ({0}, {1}, 20, 11)", art, nord))
         Dim caisse As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Caisse (idMag, [date]) VALUES ({0}, '2034-04-01'); SELECT CAST(SCOPE_IDENTITY() AS int)", nord)))
         Dim ticket As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Ticket (idCaisse, optionTicket, heure) VALUES ({0}, 0, '2034-04-01 10:30'); SELECT CAST(SCOPE_IDENTITY() AS int)", caisse)))
-        TestDb.Sql(String.Format("INSERT INTO TicketLigne (idTicket, idArticle, quantite, pAchat) VALUES ({0}, {1}, 2, 12.5)", ticket, art))
+        TestDb.Sql(String.Format("INSERT INTO TicketLigne (idTicket, idArticle, quantite, pAchat) VALUES ({0}, {1}, 3, 12.5)", ticket, art))
         Dim culture = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
         Try
@@ -314,6 +316,17 @@ Public Class DetailTests
                 Dim art = Restock(nord, "btCreateRetro", 15D, Sub(ui) ui.OnForm(Of Syvoza.slBons.frmDetailBLInterne)(Sub(f) UiScript.Click(f, "btOK")))
                 Assert.Equal(14.38D, CDec(TestDb.Sql("SELECT prixAchat FROM LigneLivr WHERE idArt = " & art)))
                 Assert.Equal(12.5D, CDec(TestDb.Sql("SELECT prixAchatExp FROM LigneLivr WHERE idArt = " & art)))
+            End Sub)
+    End Sub
+
+    ''' <summary>Réassort, "Créer une rétrocession" at the sender's price: NORD's average price is weighted with the 3 received, the sender's stays.</summary>
+    <Fact>
+    Public Sub Restocking_Transfer_WeightsTheReceiversAveragePrice()
+        WithNordChosen(
+            Sub(nord)
+                Dim art = Restock(nord, "btCreateRetro", Nothing, Sub(ui) ui.OnForm(Of Syvoza.slBons.frmDetailBLInterne)(Sub(f) UiScript.Click(f, "btOK")))
+                Assert.Equal(11.2D, CDec(TestDb.Sql(String.Format("SELECT prixAchatMoy FROM StockMag WHERE idArt = {0} AND idMag = {1}", art, nord))))
+                Assert.Equal(12.5D, CDec(TestDb.Sql(String.Format("SELECT prixAchatMoy FROM StockMag WHERE idArt = {0} AND idMag = {1}", art, shop))))
             End Sub)
     End Sub
 

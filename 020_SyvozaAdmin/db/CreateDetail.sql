@@ -4943,10 +4943,10 @@ END
 GO
 -- Stock of a validated note: + for a delivery, - for an outgoing note; @destStock moves it into
 -- the receiving store (idFourn) too; @updatePA weights the average purchase price of the store
--- the goods reach (the receiving store of a transfer) with the note's prices; the order behind
--- the note gets its delivered quantities when the stock moves the note's own way (in for a
--- supplier delivery, out for a transfer or a client delivery) and gives them back when the move
--- is undone.
+-- the goods reach (the receiving store of a transfer, none when that is the sender itself) with
+-- the note's prices; the order behind the note gets its delivered quantities when the stock
+-- moves the note's own way (in for a supplier delivery, out for a transfer or a client delivery)
+-- and gives them back when the move is undone.
 CREATE PROCEDURE dbo.AddStockFromBL
     @idBL Int, @sortieStock Bit, @updatePA Bit, @updatePV Bit, @destStock Bit
 AS
@@ -4962,7 +4962,7 @@ BEGIN
         INSERT INTO dbo.StockMag (idArt, idMag, quantite)
         SELECT DISTINCT l.idArt, @idDest, 0 FROM dbo.LigneLivr l
         WHERE l.idLivr = @idBL AND NOT EXISTS (SELECT 1 FROM dbo.StockMag s WHERE s.idArt = l.idArt AND s.idMag = @idDest)
-    IF @updatePA = 1
+    IF @updatePA = 1 AND (@destStock = 0 OR @idDest <> @idMag)
         UPDATE dbo.StockMag SET prixAchatMoy = CASE WHEN quantite + (SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt) <= 0 THEN prixAchatMoy
             ELSE (quantite * prixAchatMoy + (SELECT SUM(l.quantite * l.prixAchat) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt))
                  / (quantite + (SELECT SUM(l.quantite) FROM dbo.LigneLivr l WHERE l.idLivr = @idBL AND l.idArt = StockMag.idArt)) END

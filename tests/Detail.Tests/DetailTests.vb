@@ -259,11 +259,11 @@ Public Class DetailTests
 
     ''' <summary>
     ''' Réassort of MAGASIN NORD, which holds 20 of an article bought 12,50 at an average price of
-    ''' 11,00 and sold 3 of it on 2034-04-01, the test store sending: button pressed after the search,
-    ''' the pricing of frmReassortRetro (a margin in percent when given), the entry screen's OK, then
-    ''' what follows it (more). Returns the article.
+    ''' 11,00 and sold 3 of it on 2034-04-01, the test store sending (or sender): button pressed after
+    ''' the search, the pricing of frmReassortRetro (a margin in percent when given), the entry screen's
+    ''' OK, then what follows it (more). Returns the article.
     ''' </summary>
-    Private Function Restock(nord As Integer, button As String, marge As Decimal?, Optional more As Action(Of UiScript) = Nothing) As Long
+    Private Function Restock(nord As Integer, button As String, marge As Decimal?, Optional more As Action(Of UiScript) = Nothing, Optional sender As Integer = 0) As Long
         ' The workstation's name, which the log rows take, as frmDetail's start reads it.
         MyPoste.posteInfo.m_posteName = "Détail"
         Syvoza.slCommun.defs.gAdminOptMgr = New cDetailAdminOptMgr(MyPoste.PosteId)
@@ -293,7 +293,7 @@ Public Class DetailTests
                                                                 UiScript.Click(f, "btOK")
                                                             End Sub) _
                   .OnForm(Of Syvoza.slBons.frmSaisieCB)(Sub(f)
-                                                           UiScript.Ctl(Of ComboBox)(f, "cbMag").SelectedValue = shop
+                                                           UiScript.Ctl(Of ComboBox)(f, "cbMag").SelectedValue = If(sender = 0, shop, sender)
                                                            UiScript.Click(f, "btOK")
                                                        End Sub)
                 If more IsNot Nothing Then more(ui)
@@ -319,13 +319,19 @@ Public Class DetailTests
             End Sub)
     End Sub
 
-    ''' <summary>Réassort, "Créer une rétrocession" at the sender's price: NORD's average price is weighted with the 3 received, the sender's stays.</summary>
-    <Fact>
-    Public Sub Restocking_Transfer_WeightsTheReceiversAveragePrice()
+    ''' <summary>
+    ''' Réassort, "Créer une rétrocession" at the sender's price: NORD's average price is weighted with
+    ''' the 3 received, the sender's stays; sent by NORD itself, no stock moves and its average stays.
+    ''' </summary>
+    <Theory>
+    <InlineData(False, 11.2, 23)>
+    <InlineData(True, 11.0, 20)>
+    Public Sub Restocking_Transfer_WeightsTheReceiversAveragePrice(fromItself As Boolean, average As Double, stock As Integer)
         WithNordChosen(
             Sub(nord)
-                Dim art = Restock(nord, "btCreateRetro", Nothing, Sub(ui) ui.OnForm(Of Syvoza.slBons.frmDetailBLInterne)(Sub(f) UiScript.Click(f, "btOK")))
-                Assert.Equal(11.2D, CDec(TestDb.Sql(String.Format("SELECT prixAchatMoy FROM StockMag WHERE idArt = {0} AND idMag = {1}", art, nord))))
+                Dim art = Restock(nord, "btCreateRetro", Nothing, Sub(ui) ui.OnForm(Of Syvoza.slBons.frmDetailBLInterne)(Sub(f) UiScript.Click(f, "btOK")), If(fromItself, nord, 0))
+                Assert.Equal(CDec(average), CDec(TestDb.Sql(String.Format("SELECT prixAchatMoy FROM StockMag WHERE idArt = {0} AND idMag = {1}", art, nord))))
+                Assert.Equal(stock, CInt(TestDb.Sql(String.Format("SELECT quantite FROM StockMag WHERE idArt = {0} AND idMag = {1}", art, nord))))
                 Assert.Equal(12.5D, CDec(TestDb.Sql(String.Format("SELECT prixAchatMoy FROM StockMag WHERE idArt = {0} AND idMag = {1}", art, shop))))
             End Sub)
     End Sub

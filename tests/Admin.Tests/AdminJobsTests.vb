@@ -181,6 +181,34 @@ Public Class AdminJobsTests
     End Sub
 
     <Fact>
+    Public Sub DetailFilter_EveryBoxOfAWorkstationTicked_SavesOnlyTheStores()
+        EnsureSharedDatabase()
+        If CInt(Scalar("SELECT COUNT(*) FROM Poste")) < 2 Then
+            Using frm As New Syvoza.Admin.frmPostes
+                RunModal(frm, Function() frm.ShowDialog(), Sub() CallPrivate(frm, "SaveData"), "Si vous utilisez des images")
+            End Using
+        End If
+        Dim idPoste As Integer = CInt(Scalar("SELECT id FROM Poste WHERE description = 'DEMO_DETAIL'"))
+        Using frm As New Syvoza.Admin.frmDetailFilter
+            RunModal(frm, Function() frm.ShowDialog(),
+                     Sub()
+                         ' Every tick box shown beside the workstation's name is ticked.
+                         Dim fg = CType(frm.Controls.Find("fgResult", True)(0), C1.Win.C1FlexGrid.C1FlexGrid)
+                         For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+                             If CInt(fg(r, 1)) <> idPoste Then Continue For
+                             For c As Integer = 1 To fg.Cols.Count - 1
+                                 If fg.Cols(c).Visible Then fg(r, c) = True
+                             Next
+                         Next
+                         CType(frm.Controls.Find("btOK", True)(0), Button).PerformClick()
+                     End Sub)
+        End Using
+
+        Assert.Equal(CInt(Scalar("SELECT COUNT(*) FROM FournMag WHERE type = 2")), CInt(Scalar("SELECT COUNT(*) FROM magView WHERE idPoste = @p0", idPoste)))
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM magView WHERE idMag NOT IN (SELECT id FROM FournMag WHERE type = 2)")))
+    End Sub
+
+    <Fact>
     Public Sub StoreSheet_WithResalePrices_KeepsTheResaleTypePicked()
         EnsureSharedDatabase()
         If CInt(Scalar("SELECT COUNT(*) FROM FournMag WHERE type = 2")) = 0 Then

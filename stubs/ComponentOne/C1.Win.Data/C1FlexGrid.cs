@@ -842,7 +842,7 @@ namespace C1.Win.C1FlexGrid
             if (c == tree.Column && rows[r].isNode) w += (Math.Max(0, rows[r].level) + 1) * tree.Indent;
             if (r < rows.Fixed && c == sortCol && ShowSortPosition != ShowSortPositionEnum.None) w += 12;
             if (text.Length > 0)
-                w += text.Split('\n').Max(line => (int)Math.Ceiling(g.MeasureString(line, st.Font).Width));
+                w += text.Split('\n').Max(line => TextRenderer.MeasureText(g, line, st.Font).Width); // as DrawCell draws it, padding included
             return w;
         }
 

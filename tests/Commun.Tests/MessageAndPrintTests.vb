@@ -38,6 +38,43 @@ Public Class MessageAndPrintTests
     End Sub
 
     <Fact>
+    Public Sub NewMessageListsTheTickAndTheNameAndSendsToTheTickedPostes()
+        ' A message to several workstations: the list shows only the tick and the name, both in
+        ' view; the name takes no typing; two rows ticked with the space bar get one message each.
+        Dim a As Integer = NewPoste("Réserve A"), c As Integer = NewPoste("Réserve C")
+        NewPoste("Réserve B")
+        Syvoza.slBase.defs.MyPoste = New cPoste(NewPoste("Détail 3"))
+        Dim titles As String = "", width As Integer, free As Integer, nameTyped As Boolean
+        Using frm As New frmMessageCreate, noPrint As New MessageBoxAnswer(DialogResult.No)
+            AddHandler frm.Shown, Sub()
+                                      Dim fg = FormControls.Find(Of C1FlexGrid)(frm, "fgPostes")
+                                      Dim shown = fg.Cols.Where(Function(col) col.Visible).ToList()
+                                      titles = String.Join("|", shown.Select(Function(col) CStr(fg(0, col.Index))))
+                                      width = shown.Sum(Function(col) col.WidthDisplay)
+                                      free = fg.ClientSize.Width
+                                      Dim name As Integer = fg.Cols.IndexOf("description")
+                                      For r As Integer = 1 To fg.Rows.Count - 1
+                                          nameTyped = nameTyped OrElse fg.StartEditing(r, name)
+                                          If CStr(fg(r, name)) = "Réserve A" OrElse CStr(fg(r, name)) = "Réserve C" Then
+                                              fg.Select(r, fg.Cols.IndexOf("sel"))
+                                              fg.GetType.GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fg, {New KeyEventArgs(Keys.Space)})
+                                          End If
+                                      Next
+                                      FormControls.Find(Of TextBox)(frm, "tbTitle").Text = "Réserves"
+                                      FormControls.Find(Of TextBox)(frm, "tbMessage").Text = "Rangement vendredi"
+                                      FormControls.Find(Of Button)(frm, "btSend").PerformClick()
+                                  End Sub
+            frm.ShowDialog()
+            Assert.Equal(DialogResult.OK, frm.DialogResult)
+        End Using
+        Assert.Equal("Sélection|Poste", titles)
+        Assert.InRange(width, 1, free)
+        Assert.False(nameTyped, "the name takes typing")
+        Assert.Equal(2, CInt(TestDb.Sql("SELECT COUNT(*) FROM Message WHERE title = 'Réserves'")))
+        Assert.Equal(2, CInt(TestDb.Sql(String.Format("SELECT COUNT(*) FROM Message WHERE title = 'Réserves' AND idPosteDest IN ({0}, {1})", a, c))))
+    End Sub
+
+    <Fact>
     Public Sub MessageWithoutTextIsRefusedAndNotSent()
         Dim dest As Integer = NewPoste("Caisse 2")
         Syvoza.slBase.defs.MyPoste = New cPoste(NewPoste("Détail 2"))

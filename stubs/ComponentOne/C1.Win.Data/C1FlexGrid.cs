@@ -184,6 +184,7 @@ namespace C1.Win.C1FlexGrid
                             default: c.StyleNew.ParseString(kv.Key + ":" + kv.Value + ";"); break;
                         }
                     }
+                    c.layout = c.Name.Length > 0;
                 }
             }
         }
@@ -528,6 +529,8 @@ namespace C1.Win.C1FlexGrid
                 var props = BoundProperties();
                 var keep = cols.list.Take(cols.Fixed).ToList();
                 var old = cols.list.Skip(cols.Fixed).ToList();
+                // a named column of the layout keeps its place, bound to its field once the list has it
+                keep.AddRange(old.Where(o => o.layout));
                 foreach (PropertyDescriptor p in props)
                 {
                     if (typeof(IList).IsAssignableFrom(p.PropertyType) && p.PropertyType != typeof(byte[])) continue;
@@ -537,7 +540,7 @@ namespace C1.Win.C1FlexGrid
                     else old.Remove(c);
                     if (c.DataType == null) c.DataType = Underlying(p.PropertyType);
                     c.boundProp = p;
-                    keep.Add(c);
+                    if (!c.layout) keep.Add(c);
                 }
                 cols.SetList(keep);
             }

@@ -372,6 +372,7 @@ namespace C1.Win.C1FlexGrid
     {
         internal int width = -1;
         internal PropertyDescriptor boundProp;
+        internal bool layout;   // named by the grid's ColumnInfo
         internal string name = "";
         internal object caption;
         internal bool sortAscending = true;

@@ -68,9 +68,9 @@ Partial Public Class DataClass
             Case "DSVendeurs"
                 Return DS(name, TV("Vendeur", "SELECT * FROM Vendeur", "Vendeur", "id", "id"))
             Case "DSAdminOptions"
-                Return DS(name, TV("TVA", "SELECT tva, id FROM TVA", "TVA", "id"),
-                          TV("TypeRemise", "SELECT nom, visible, id FROM TypeRemise", "TypeRemise", "id"),
-                          TV("Devises", "SELECT id, nom, taux FROM Devises", "Devises", "id", "id"),
+                Return DS(name, TV("TVA", "SELECT id, tva FROM TVA", "TVA", "id"),
+                          TV("TypeRemise", "SELECT id, nom, visible FROM TypeRemise", "TypeRemise", "id"),
+                          TV("Devises", "SELECT nom, taux, id FROM Devises", "Devises", "id", "id"),
                           TV("OptPrixRevente", "SELECT id, utilise, formule FROM FormulePR", "FormulePR", "id"))
 
             ' --- Catégories, gammes, grilles

@@ -88,6 +88,46 @@ Public Class AdminJobsTests
     End Sub
 
     <Fact>
+    Public Sub Options_CurrencyNameAlreadyListed_IsAskedAgainAndNotAdded()
+        EnsureSharedDatabase()
+        Scalar("DELETE FROM Devises")
+        Scalar("INSERT INTO Devises (nom, taux) VALUES (@p0, @p1)", "Dollar US", 1.1D)
+        Dim refused As String = Nothing
+        Using frm As New Syvoza.Admin.frmOptions
+            RunModal(frm, Function() frm.ShowDialog(),
+                     Sub()
+                         ' The name is typed as the list shows it; should it pass, a rate is typed too.
+                         Dim answer As New Timer With {.Interval = 200}
+                         AddHandler answer.Tick, Sub()
+                                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).ToList()
+                                                         If TypeOf f Is Syvoza.slTools.frmEnterName AndAlso f.Controls.Find("lblError", True)(0).Text <> "" Then
+                                                             refused = f.Controls.Find("lblError", True)(0).Text
+                                                             CType(f.Controls.Find("btCancel", True)(0), Button).PerformClick()
+                                                         ElseIf TypeOf f Is Syvoza.slTools.frmEnterName Then
+                                                             f.Controls.Find("tbName", True)(0).Text = "Dollar US"
+                                                             CType(f.Controls.Find("btOK", True)(0), Button).PerformClick()
+                                                         ElseIf TypeOf f Is Syvoza.slTools.frmEnterNumber Then
+                                                             f.Controls.Find("tbNumber", True)(0).Text = "1,25"
+                                                             CType(f.Controls.Find("btOK", True)(0), Button).PerformClick()
+                                                         End If
+                                                     Next
+                                                 End Sub
+                         answer.Start()
+                         Try
+                             CType(frm.Controls.Find("dtOptions", True)(0), TabControl).SelectedTab = CType(frm.Controls.Find("dtpCaisses2", True)(0), TabPage)
+                             CType(frm.Controls.Find("btAddDevise", True)(0), Button).PerformClick()
+                         Finally
+                             answer.Dispose()
+                         End Try
+                         CType(frm.Controls.Find("btOK", True)(0), Button).PerformClick()
+                     End Sub)
+        End Using
+
+        Assert.Equal("Ce nom existe déjà", refused)
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM Devises WHERE nom = @p0", "Dollar US")))
+    End Sub
+
+    <Fact>
     Public Sub Options_ClosingDateSetByTheBackOffice_IsShown()
         EnsureSharedDatabase()
         Scalar("DELETE FROM Version WHERE nom = 'DateCloture'")

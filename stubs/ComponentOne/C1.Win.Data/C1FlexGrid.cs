@@ -38,6 +38,7 @@ namespace C1.Win.C1FlexGrid
         private bool redraw = true, initializing;
         private object dataSource;
         private IList boundList;
+        private List<Column> layoutAside = new List<Column>();
         private int sortCol = -1;
         private SortFlags sortOrder = SortFlags.Ascending;
         private Control editor;
@@ -527,7 +528,7 @@ namespace C1.Win.C1FlexGrid
             {
                 var props = BoundProperties();
                 var keep = cols.list.Take(cols.Fixed).ToList();
-                var old = cols.list.Skip(cols.Fixed).ToList();
+                var old = cols.list.Skip(cols.Fixed).Concat(layoutAside).ToList();
                 foreach (PropertyDescriptor p in props)
                 {
                     if (typeof(IList).IsAssignableFrom(p.PropertyType) && p.PropertyType != typeof(byte[])) continue;
@@ -539,6 +540,8 @@ namespace C1.Win.C1FlexGrid
                     c.boundProp = p;
                     keep.Add(c);
                 }
+                // A layout column whose field the list lacks yet waits for it: a data set adds its fields one by one.
+                layoutAside = old.Where(o => o.boundProp == null && o.Name.Length > 0).ToList();
                 cols.SetList(keep);
             }
             else

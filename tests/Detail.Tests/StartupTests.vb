@@ -83,6 +83,18 @@ Public Class StartupTests
                 CType(CType(styleMenu.Items(0), C1.Win.C1Ribbon.RibbonToggleGroup).Items("Office2007BlackStyleButton"), C1.Win.C1Ribbon.RibbonToggleButton).PerformClick()
                 Assert.Equal(C1.Win.C1Ribbon.VisualStyle.Office2007Black, ribbon.VisualStyle)
                 Assert.Equal(C1.Win.C1Ribbon.VisualStyle.Office2007Black, MyPoste.GlobalVisualStyle)
+                ' The info panel: five columns, none fixed; "Actualiser" fills it on its worker, and it is drawn.
+                Dim infos = UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "lstInfos")
+                Assert.Equal(5, infos.Cols.Count)
+                Assert.Equal(0, infos.Cols.Fixed)
+                Dim settle As Date = Now.AddSeconds(2)
+                While Now < settle : Application.DoEvents() : End While
+                Dim painted As Boolean = False
+                AddHandler infos.Paint, Sub() painted = True
+                UiScript.Ctl(Of Panel)(frm, "pnlDownRight").ContextMenuStrip.Items("cMnuRefreshInfos").PerformClick()
+                Dim limit As Date = Now.AddSeconds(10)
+                While Not painted AndAlso Now < limit : Application.DoEvents() : End While
+                Assert.True(painted)
             Finally
                 If frm IsNot Nothing Then
                     frm.Close()

@@ -234,8 +234,9 @@ namespace C1.Win.C1FlexGrid
         #region change notification
         internal void Changed()
         {
-            if (!redraw || initializing || !IsHandleCreated || InvokeRequired) return;
-            Invalidate();   // scroll bars are laid out when painting
+            if (!redraw || initializing || !IsHandleCreated) return;
+            // scroll bars are laid out when painting; a change made on another thread is drawn on the window's
+            if (InvokeRequired) BeginInvoke(new Action(Invalidate)); else Invalidate();
         }
 
         internal void RowsChanged()

@@ -840,9 +840,10 @@ namespace C1.Win.C1FlexGrid
             Image img = CellImage(r, c, out bool showText);
             if (img != null) { w += img.Width + 2; if (!showText) text = ""; }
             if (c == tree.Column && rows[r].isNode) w += (Math.Max(0, rows[r].level) + 1) * tree.Indent;
+            else if (c == tree.Column && r >= rows.Fixed && tree.Style != TreeStyleFlags.None) w += (Math.Max(0, NodeLevelOf(r) + 1) + 1) * tree.Indent; // indented under its node, as DrawCell draws it
             if (r < rows.Fixed && c == sortCol && ShowSortPosition != ShowSortPositionEnum.None) w += 12;
             if (text.Length > 0)
-                w += text.Split('\n').Max(line => TextRenderer.MeasureText(g, line, st.Font).Width); // as DrawCell draws it, padding included
+                w += text.Split('\n').Max(line => (int)Math.Ceiling(g.MeasureString(line, st.Font).Width)); // DrawCell draws it with no padding
             return w;
         }
 
@@ -1311,7 +1312,7 @@ namespace C1.Win.C1FlexGrid
             string text = GetDataDisplay(r, c);
             if (text.Length == 0) return;
             var align = r < rows.Fixed ? (st.TextAlign == TextAlignEnum.GeneralCenter && cols[c].TextAlignFixed != TextAlignEnum.LeftCenter ? cols[c].TextAlignFixed : st.TextAlign) : st.TextAlign;
-            var flags = TextFormatFlags.NoPrefix | TextFormatFlags.EndEllipsis | (st.WordWrap ? TextFormatFlags.WordBreak : TextFormatFlags.SingleLine);
+            var flags = TextFormatFlags.NoPrefix | TextFormatFlags.NoPadding | TextFormatFlags.EndEllipsis | (st.WordWrap ? TextFormatFlags.WordBreak : TextFormatFlags.SingleLine);
             flags |= HorizontalFlags(align, r >= rows.Fixed ? GetData(r, c) : null) | VerticalFlags(align);
             if (r < rows.Fixed && c == sortCol && ShowSortPosition != ShowSortPositionEnum.None && r == rows.Fixed - 1)
             {

@@ -193,16 +193,21 @@ Public Class AdminJobsTests
         Assert.True(Syvoza.Admin.defs.licenseMgr.IsDemo)
     End Sub
 
-    <Fact>
-    Public Sub UpdateNotification_OkWithAWorkstationTicked_SetsItsRequiredVersionAndCloses()
+    ' The demo workstations, made by Gestion des postes → OK as a new user does; the back office's id.
+    Private Function DemoDetailPoste() As Integer
         EnsureSharedDatabase()
         If CInt(Scalar("SELECT COUNT(*) FROM Poste")) < 2 Then
             Using frm As New Syvoza.Admin.frmPostes
                 RunModal(frm, Function() frm.ShowDialog(), Sub() CallPrivate(frm, "SaveData"), "Si vous utilisez des images")
             End Using
         End If
+        Return CInt(Scalar("SELECT id FROM Poste WHERE description = 'DEMO_DETAIL'"))
+    End Function
+
+    <Fact>
+    Public Sub UpdateNotification_OkWithAWorkstationTicked_SetsItsRequiredVersionAndCloses()
+        Dim idPoste As Integer = DemoDetailPoste()
         Scalar("UPDATE Poste SET reqVersion = NULL")
-        Dim idPoste As Integer = CInt(Scalar("SELECT id FROM Poste WHERE description = 'DEMO_DETAIL'"))
         Dim result As DialogResult
         Using frm As New Syvoza.Admin.frmVersion
             result = RunModal(frm, Function() frm.ShowDialog(),
@@ -222,13 +227,7 @@ Public Class AdminJobsTests
 
     <Fact>
     Public Sub DetailFilter_EveryBoxOfAWorkstationTicked_SavesOnlyTheStores()
-        EnsureSharedDatabase()
-        If CInt(Scalar("SELECT COUNT(*) FROM Poste")) < 2 Then
-            Using frm As New Syvoza.Admin.frmPostes
-                RunModal(frm, Function() frm.ShowDialog(), Sub() CallPrivate(frm, "SaveData"), "Si vous utilisez des images")
-            End Using
-        End If
-        Dim idPoste As Integer = CInt(Scalar("SELECT id FROM Poste WHERE description = 'DEMO_DETAIL'"))
+        Dim idPoste As Integer = DemoDetailPoste()
         Using frm As New Syvoza.Admin.frmDetailFilter
             RunModal(frm, Function() frm.ShowDialog(),
                      Sub()

@@ -69,6 +69,7 @@ Public Class frmOptionsExt
     End Function
 
     Private Sub ValidateForm()
+        If ucMaxRemise1.Visible AndAlso Not ValidateData() Then Exit Sub
 
         If Not gGlobalOptions.UseGlobalFidel(MyPoste.IdMag) Then
             ' Compared against the global formula and flag, so a local formula identical to the

@@ -422,6 +422,41 @@ Public Class CaisseTests
     End Sub
 
     <Fact>
+    Public Sub AdvancedOptionsRefuseASecondDiscountLimitBelowTheFirstAndSaveNothing()
+        StartTill()
+        Dim saved As String = Syvoza.slCommun.defs.gGlobalOptions.OptMaxRemise
+        ' The shop lets the workstations set their own limits, which "Options avancées" then shows.
+        Syvoza.slCommun.defs.gGlobalOptions.OptMaxRemise = "True|0,1|chef|True|0,3|patron"
+        MyPoste.OptMaxRemise = ""
+        If Not gAccessRights.PassTable.ContainsKey(AccessLevel.Administrateur) Then Syvoza.slCommun.Utils.LoadAccessRights()
+        Dim stillOpen As Boolean
+        Try
+            Using frm As New Syvoza.Caisse.frmOptionsExt(), script As New UiScript()
+                ' The dialog asks for a level that has the till's rights: the administrator's password.
+                script.OnForm(Of Syvoza.slTools.frmEnterName)(Sub(f)
+                                                                  UiScript.Type(f, "tbName", "Admin")
+                                                                  UiScript.Click(f, "btOK")
+                                                              End Sub)
+                script.OnForm(Of Syvoza.Caisse.frmOptionsExt)(Sub(f)
+                                                                  UiScript.Type(f, "tbMaxRemise", "0,25")
+                                                                  UiScript.Type(f, "tbMaxRemise2", "0,05")
+                                                                  UiScript.Click(f, "btOK")
+                                                              End Sub).OnMessage(DialogResult.OK, Sub()
+                                                                                                      stillOpen = frm.Visible
+                                                                                                      UiScript.Click(frm, "btCancel")
+                                                                                                  End Sub)
+                Assert.Equal(DialogResult.Cancel, frm.ShowDialog())
+                Assert.Contains("remise 2 doit être supérieur", script.Messages.Single)
+            End Using
+            Assert.True(stillOpen)
+            Assert.Equal("", MyPoste.OptMaxRemise)
+        Finally
+            Syvoza.slCommun.defs.gGlobalOptions.OptMaxRemise = saved
+            MyPoste.OptMaxRemise = ""
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheTicketsLinesAddUpToItsTotal()
         StartTill()
         Dim pull As String = AddArticle("PULL REMISE", 29.5D)

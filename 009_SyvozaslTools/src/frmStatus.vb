@@ -36,6 +36,11 @@ Public Class frmStatus
     ''' </summary>
     Public CenterParent As Boolean
 
+    ' The thread that made the window, and its message loop: a change made on another thread
+    ' before the window has its handle (a search that ends before Show) is run there too.
+    Private ReadOnly uiThread As Threading.Thread = Threading.Thread.CurrentThread
+    Private ReadOnly uiContext As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+
     Public Sub New()
         pbImage = New PictureBox With {.Name = "pbImage", .Location = New Point(12, 12), .Size = New Size(32, 32), .SizeMode = PictureBoxSizeMode.Zoom, .TabIndex = 0}
         lblMessage = New Label With {.Name = "lblMessage", .Text = "Opération en cours ...", .Location = New Point(52, 12), .Size = New Size(296, 32), .TextAlign = ContentAlignment.MiddleLeft, .TabIndex = 1}
@@ -73,8 +78,10 @@ Public Class frmStatus
                 Case StatusImageEnum.InProgress : img = My.Resources.Sync
                 Case Else : img = Nothing
             End Select
-            pbImage.Image = img
-            pbImage.Visible = img IsNot Nothing
+            RunOnUI(Sub()
+                        pbImage.Image = img
+                        pbImage.Visible = img IsNot Nothing
+                    End Sub)
         End Set
     End Property
 
@@ -171,6 +178,8 @@ Public Class frmStatus
     Private Sub RunOnUI(ByVal action As MethodInvoker)
         If Me.IsHandleCreated AndAlso Me.InvokeRequired Then
             Me.Invoke(action)
+        ElseIf Threading.Thread.CurrentThread IsNot uiThread AndAlso TypeOf uiContext Is WindowsFormsSynchronizationContext Then
+            uiContext.Send(Sub(state) action(), Nothing)
         Else
             action()
         End If

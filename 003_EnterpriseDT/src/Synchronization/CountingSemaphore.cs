@@ -125,18 +125,19 @@ namespace Synchronization
 					{
 						waiterCount++;
 
-						// Zero or a negative timeout waits with no limit, and waking is then taken
-						// as a granted permit.
+						// Zero or a negative timeout waits with no limit, until a permit is
+						// actually available on waking.
 						if (timeoutMs <= 0)
 						{
-							Monitor.Wait(syncRoot);
+							while (permits <= 0)
+								Monitor.Wait(syncRoot);
 							gotPermit = true;
 						}
 						else
 						{
 							// A false result means the timeout elapsed without a pulse, so no
 							// permit is taken and permits is left unchanged.
-							if (Monitor.Wait(syncRoot, timeoutMs))
+							if (Monitor.Wait(syncRoot, timeoutMs) && permits > 0)
 								gotPermit = true;
 						}
 

@@ -91,14 +91,17 @@ namespace Threading.Counting
 					try
 					{
 						waiters++;
-						// A timeout of zero or less waits without limit; it does not return at
-						// once.
+						// A timeout of zero or less waits without limit, until a permit is
+						// actually available on waking; it does not return at once.
 						if (timeout <= 0)
 						{
-							Monitor.Wait(syncLock);
+							while (count <= 0)
+							{
+								Monitor.Wait(syncLock);
+							}
 							flag = true;
 						}
-						else if (Monitor.Wait(syncLock, timeout))
+						else if (Monitor.Wait(syncLock, timeout) && count > 0)
 						{
 							flag = true;
 						}

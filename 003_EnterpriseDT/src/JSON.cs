@@ -1,11 +1,9 @@
 using System;
-using System.Runtime.CompilerServices;
 
 public class JsonFieldAttribute : Attribute
 {
     string name;
 
-    [method: MethodImpl(MethodImplOptions.NoInlining)]
     public JsonFieldAttribute(string name)
     {
         // The name is stored as given, including null or empty.
@@ -14,7 +12,6 @@ public class JsonFieldAttribute : Attribute
 
     public string Name
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         get { return name; }
     }
 }
@@ -33,7 +30,6 @@ public class JsonFormat
     bool isArrayMultiLine;
     bool isSpaceAfterPropertyName;
     bool isSpaceBetweenElements;
-    [method: MethodImpl(MethodImplOptions.NoInlining)]
     public JsonFormat(
         int indentSpaceCount, bool isObjectMultiLine, bool isArrayMultiLine,
         bool isSpaceAfterPropertyName, bool isSpaceBetweenElements)
@@ -49,45 +45,34 @@ public class JsonFormat
 
     public int IndentSpaceCount
     {
-        [method: MethodImpl(MethodImplOptions.NoInlining)]
         get { return indentSpaceCount; }
-        [method: MethodImpl(MethodImplOptions.NoInlining)]
         set { indentSpaceCount = value; }
     }
 
     public bool IsObjectMultiLine
     {
-        [method: MethodImpl(MethodImplOptions.NoInlining)]
         get { return isObjectMultiLine; }
-        [method: MethodImpl(MethodImplOptions.NoInlining)]
         set { isObjectMultiLine = value; }
     }
 
     public bool IsArrayMultiLine
     {
-        [method: MethodImpl(MethodImplOptions.NoInlining)]
         get { return isArrayMultiLine; }
-        [method: MethodImpl(MethodImplOptions.NoInlining)]
         set { isArrayMultiLine = value; }
     }
 
     public bool IsSpaceAfterPropertyName
     {
-        [method: MethodImpl(MethodImplOptions.NoInlining)]
         get { return isSpaceAfterPropertyName; }
-        [method: MethodImpl(MethodImplOptions.NoInlining)]
         set { isSpaceAfterPropertyName = value; }
     }
 
     public bool IsSpaceBetweenElements
     {
-        [method: MethodImpl(MethodImplOptions.NoInlining)]
         get { return isSpaceBetweenElements; }
-        [method: MethodImpl(MethodImplOptions.NoInlining)]
         set { isSpaceBetweenElements = value; }
     }
 
-    [method: MethodImpl(MethodImplOptions.NoInlining)]
     static JsonFormat()
     {
         // Default has every option off for compact output; Pretty indents two spaces and turns

@@ -1,4 +1,3 @@
-using System.Runtime.CompilerServices;
 namespace AttributeMessages;
 using ottTh9RFkPA3oCEiAhT;
 using MWmPCrKMe4L1C0D7WMG;
@@ -9,13 +8,11 @@ internal class AttributeMessage : SftpPacket
 {
        private uint attributes;
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal uint GetAttributes()
        {
                return attributes;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public AttributeMessage(int requestId, uint attributeFlags)
                : base(201)
        {
@@ -23,7 +20,6 @@ internal class AttributeMessage : SftpPacket
                attributes = attributeFlags;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal override byte[] hOms2vMPWp9()
        {
                PacketBuilder builder = new PacketBuilder();

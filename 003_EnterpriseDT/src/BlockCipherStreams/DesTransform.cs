@@ -2,25 +2,21 @@ namespace BlockCipherStreams {
     class  DesTransform : aTVJTwuWZUNDn6U0Tqq.R1yZCCuicIGVtlonelV{
         private qe4KPA7Va2Tv18CmrMw.DesCipher cipher;
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public DesTransform ( byte[]  key) 
 				{
 					cipher = new qe4KPA7Va2Tv18CmrMw.DesCipher () ; 
                     cipher.U6MOAaaKsv (key) ; 
 				}
-[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public DesTransform ( byte[]  key,byte[]  iv) 
 				{
 					cipher = new qe4KPA7Va2Tv18CmrMw.DesCipher () ; 
                     cipher.a4yOnXljPT (iv) ; 
                     cipher.U6MOAaaKsv (key) ; 
 				}
-	    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public void ProcessBlock ( byte[]  input,int  inputOffset,int  length,byte[] output,int  outputOffset) 
 				{
                     cipher.Q2GOhDgmXt (input,inputOffset,length,output,outputOffset) ; 
 				}
-      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public  void ProcessFinalBlock ( byte[]  input,int  inputOffset,int  length,byte[] output,int  outputOffset) 
 				{
 					cipher.BxyOSjG37q (input,inputOffset,length,output,outputOffset) ; 
@@ -28,7 +24,6 @@ public  void ProcessFinalBlock ( byte[]  input,int  inputOffset,int  length,byte
 				
 				public int BlockSize
 				{
-					[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         get {return  8 ; }
 				}
     }

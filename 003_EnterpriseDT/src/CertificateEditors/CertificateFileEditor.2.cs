@@ -6,12 +6,10 @@ using EnterpriseDT.Net.Ftp.Ssl;
 
 namespace CertificateEditors {
     class CertificateFileEditor:System.Drawing.Design.UITypeEditor{
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public override System.Drawing.Design.UITypeEditorEditStyle GetEditStyle ( System.ComponentModel.ITypeDescriptorContext  context)
 		{
 			return System.Drawing.Design.UITypeEditorEditStyle.Modal ; 
 		}
-	   [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public override object EditValue(System.ComponentModel.ITypeDescriptorContext context, IServiceProvider provider, object value)
 		{
 			SSLFTPCertificate certificate=ShowCertificateDialog(null,true);
@@ -22,7 +20,6 @@ public override object EditValue(System.ComponentModel.ITypeDescriptorContext co
 			return certificate;
 		}
 
-	    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public static SSLFTPCertificate ShowCertificateDialog(Form owner, bool option)
 		{		
 			OpenFileDialog dialog=new OpenFileDialog();

@@ -7,7 +7,6 @@ using System.IO;
 using System.Resources;
 using System.Windows.Forms;
 using jTwEcta82s83x9oocvb;
-using System.Runtime.CompilerServices;
 using xi4ERIW19yYZdQ0h19G;
 
 namespace CertificateManagement
@@ -18,7 +17,6 @@ namespace CertificateManagement
     /// </summary>
     internal class CertificateForm : Form
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public CertificateForm()
         {
             // The description tables must exist before the combo boxes get items, because setting
@@ -57,7 +55,6 @@ namespace CertificateManagement
             this.nameComboBox.SelectedIndex = 0;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         protected override void Dispose(bool disposing)
         {
             if (disposing && this.components != null)
@@ -67,7 +64,6 @@ namespace CertificateManagement
             base.Dispose(disposing);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void InitializeComponent()
         {
             this.components = new Container();
@@ -193,7 +189,6 @@ namespace CertificateManagement
             base.ResumeLayout(false);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void CertForm_Load(object sender, EventArgs e)
         {
             // Loads the list again once the form is shown, so it reflects the store at display
@@ -201,13 +196,11 @@ namespace CertificateManagement
             this.RefreshCertificates();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void RefreshCertificates()
         {
             this.LoadCertificates(null);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void LoadCertificates(ProFTPCertificate selected)
         {
             try
@@ -240,7 +233,6 @@ namespace CertificateManagement
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void importButton_Click(object sender, EventArgs e)
         {
             try
@@ -289,7 +281,6 @@ namespace CertificateManagement
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void removeButton_Click(object sender, EventArgs e)
         {
             try
@@ -329,7 +320,6 @@ namespace CertificateManagement
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void locationComboBox_SelectedIndexChanged(object sender, EventArgs e)
         {
             if (this.locationComboBox.SelectedItem != null)
@@ -341,7 +331,6 @@ namespace CertificateManagement
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void nameComboBox_SelectedIndexChanged(object sender, EventArgs e)
         {
             if (this.nameComboBox.SelectedItem != null)
@@ -351,13 +340,11 @@ namespace CertificateManagement
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void closeButton_Click(object sender, EventArgs e)
         {
             this.Close();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private ProFTPStoreLocation GetSelectedLocation()
         {
             // Assumes an item is selected; callers check SelectedItem first or run after both
@@ -365,7 +352,6 @@ namespace CertificateManagement
             return (ProFTPStoreLocation)((ComboItem)this.locationComboBox.SelectedItem).JtX3305bUZ();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private ProFTPStoreName GetSelectedStoreName()
         {
             return (ProFTPStoreName)((ComboItem)this.nameComboBox.SelectedItem).JtX3305bUZ();

@@ -11,13 +11,11 @@ namespace ChannelQueuing
     {
         internal ArrayList packets;
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal ChannelDataQueue()
         {
 			packets = new ArrayList();
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void Enqueue(ChannelDataPacket item)
         {
             ChannelDataQueue lockObj;
@@ -35,13 +33,11 @@ namespace ChannelQueuing
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void OnError(Exception ex, string name)
         {
             an8Zp59HXOq(name);
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void OnClosed()
         {
             hQaZpsND0Sv();
@@ -51,13 +47,11 @@ namespace ChannelQueuing
 		/// Reads the count without the lock, so the answer can be out of date by the time the
 		/// caller acts on it.
 		/// </summary>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public bool HasPackets()
         {
             return packets.Count > 0;
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public ChannelDataPacket Dequeue()
         {
             ChannelDataPacket item;

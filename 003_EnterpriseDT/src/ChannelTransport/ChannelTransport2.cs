@@ -18,7 +18,6 @@ internal class ChannelTransport2 : TransportBase, IStreamSink
 		ready = false;
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	public string GetSourceName()
 	{
 		return "TCP";
@@ -55,7 +54,6 @@ internal class ChannelTransport2 : TransportBase, IStreamSink
 		channel.SendBytes(data);
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	internal override bool HasPendingData()
 	{
 		return channel.GetConnection().IsDataAvailable();

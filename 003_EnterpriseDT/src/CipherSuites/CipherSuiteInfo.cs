@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 
 using EnterpriseDT.Mentalis.Security.Ssl;
 using EnterpriseDT.Mentalis.Security.Ssl.Shared;
@@ -23,7 +22,6 @@ namespace CipherSuites
         public HashType HashAlgorithm;
         public KeyExchangeAlgorithm KeyExchange;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public CipherSuiteInfo(SslAlgorithms algorithm, KeyExchangeAlgorithm keyExchange, Type cipherType, int keySize, int ivSize, int blockSize, Type macType, HashType hashAlgorithm, int digestSize, bool exportable)
         {
             KeyExchange = keyExchange;

@@ -35,21 +35,13 @@ namespace Crypto
 			this.crtCoefficient = crtCoefficient;
 		}
 
-		[System.Runtime.CompilerServices.SpecialName]
 		public BigNumber CrtCoefficient() { return this.crtCoefficient; }
-		[System.Runtime.CompilerServices.SpecialName]
 		public BigNumber Modulus() { return this.modulus; }
-		[System.Runtime.CompilerServices.SpecialName]
 		public BigNumber PrimeExponentP() { return this.primeExponentP; }
-		[System.Runtime.CompilerServices.SpecialName]
 		public BigNumber PrimeExponentQ() { return this.primeExponentQ; }
-		[System.Runtime.CompilerServices.SpecialName]
 		public BigNumber PrimeP() { return this.primeP; }
-		[System.Runtime.CompilerServices.SpecialName]
 		public BigNumber PrimeQ() { return this.primeQ; }
-		[System.Runtime.CompilerServices.SpecialName]
 		public BigNumber PrivateExponent() { return this.privateExponent; }
-		[System.Runtime.CompilerServices.SpecialName]
 		public BigNumber PublicExponent() { return this.publicExponent; }
 
 		/// <summary>

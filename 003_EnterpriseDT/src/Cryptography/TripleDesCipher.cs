@@ -10,7 +10,6 @@ namespace Cryptography
 		private DesCipher secondCipher;
 		private DesCipher thirdCipher;
 	
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public TripleDesCipher(byte[] key) 
 		{
 			firstCipher = new DesCipher();
@@ -24,7 +23,6 @@ namespace Cryptography
 		}
 		
 		//plaintextとciphertextは互いに重なっていても良いことにする
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void Encrypt(byte[] plaintext, int plaintextOffset, int length, byte[] ciphertext, int ciphertextOffset) 
 		{
 			var tmp = new byte[length];
@@ -35,7 +33,6 @@ namespace Cryptography
 			thirdCipher.xAMrohvuZ9e(tmp,0,tmp.Length,ciphertext, ciphertextOffset);
 		}
 		
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void Decrypt(byte[] input, int inputOffset, int length, byte[] output, int outputOffset) 
 		{
 			var tmp = new byte[length];

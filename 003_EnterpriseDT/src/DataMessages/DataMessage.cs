@@ -1,6 +1,5 @@
 namespace DataMessages;
 using System;
-using System.Runtime.CompilerServices;
 using System.Text;
 
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
@@ -19,26 +18,22 @@ internal class DataMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
 
        internal override string Name
        {
-               [MethodImpl(MethodImplOptions.NoInlining)]
                get
                {
                        return "SSH_FXP_DATA";
                }
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal byte[] GetData()
        {
                return data;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal int GetDataLength()
        {
                return dataLength;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public DataMessage(int requestId, byte[] buffer, int length)
                : base(103)
        {
@@ -47,7 +42,6 @@ internal class DataMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
                dataLength = length;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public DataMessage(SSHDataReader reader, int length)
                : base(103, length)
        {
@@ -57,7 +51,6 @@ internal class DataMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
                dataLength = data.Length;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal override byte[] hOms2vMPWp9()
        {
                // 13 bytes of header: 4 length, 1 type, 4 request id, 4 data length.
@@ -78,7 +71,6 @@ internal class DataMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
                return packet;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public override string ToString()
        {
                StringBuilder stringBuilder = new StringBuilder(base.ToString());

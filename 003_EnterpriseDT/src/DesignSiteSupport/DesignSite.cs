@@ -16,7 +16,6 @@ namespace DesignSiteSupport
         /// </summary>
         private class EmptyExtenderListService : IExtenderListService
         {
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public global::System.ComponentModel.IExtenderProvider[] GetExtenderProviders()
             {
                 return new global::System.ComponentModel.IExtenderProvider[0];
@@ -33,7 +32,6 @@ namespace DesignSiteSupport
 
         private string name;
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public DesignSite(global::System.ComponentModel.IComponent component, global::System.ComponentModel.IContainer container)
         {
             this.component = component;
@@ -44,7 +42,6 @@ namespace DesignSiteSupport
             extenderListService = new DesignSite.EmptyExtenderListService();
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         protected virtual global::System.ComponentModel.Design.IMenuCommandService NewMenuCommandService(global::System.ComponentModel.IComponent component)
         {
             return new global::MenuCommandService(component);
@@ -52,32 +49,26 @@ namespace DesignSiteSupport
 
         public global::System.ComponentModel.IComponent Component
         {
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             get { return component; }
         }
 
         public global::System.ComponentModel.IContainer Container
         {
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             get { return container; }
         }
 
         public bool DesignMode
         {
             // Always false, so a component sited here behaves as at run time, not in design mode.
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             get { return false; }
         }
 
         public string Name
         {
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             get { return name; }
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             set { name = value; }
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public object GetService(global::System.Type serviceType)
         {
             // A null type falls through to the null return instead of throwing.

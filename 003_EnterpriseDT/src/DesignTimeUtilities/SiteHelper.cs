@@ -4,7 +4,6 @@ namespace DesignTimeUtilities {
 
     class SiteHelper
     {
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public static void LinkComponentsInDesigner(System.ComponentModel.ISite site, EnterpriseDT.Net.Ftp.IFTPComponent component)
 		{
 			if (site == null || !site.DesignMode || site.Container == null) return;
@@ -12,7 +11,6 @@ public static void LinkComponentsInDesigner(System.ComponentModel.ISite site, En
 				if (o != component && o is EnterpriseDT.Net.Ftp.IFTPComponent) 
 					((EnterpriseDT.Net.Ftp.IFTPComponent)o).LinkComponent(component);
 		}
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public static System.ComponentModel.Component FindComponentOfType(System.ComponentModel.ISite site, Type type)
 		{
 			if (site == null || site.Container == null) return null;

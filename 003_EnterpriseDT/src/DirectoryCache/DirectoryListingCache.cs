@@ -2,7 +2,6 @@ using System;
 using System.Collections;
 using EnterpriseDT.Net.Ftp;
 using EnterpriseDT.Util;
-using System.Runtime.CompilerServices;
 
 namespace DirectoryCache
 {
@@ -34,7 +33,6 @@ namespace DirectoryCache
 		/// Subscribes to the connection's events at once; call Detach to stop updates, since the
 		/// connection keeps this object reachable through its handlers.
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public DirectoryListingCache( ExFTPConnection parent )
 		{
 			cache=new Hashtable();
@@ -47,7 +45,6 @@ namespace DirectoryCache
 			parent.DeletedDirectory+=new FTPDirectoryEventHandler(OnDeletedDirectory);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public FTPFile[] GetListing(String idx)
 		{
 			// Returns null for a directory never listed, which is distinct from an empty array for
@@ -59,7 +56,6 @@ namespace DirectoryCache
 			return (FTPFile[]) ((ArrayList) cache[idx]).ToArray(typeof(FTPFile));
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void OnDeletedDirectory( object source, FTPDirectoryEventArgs e )
 		{
 			if (e.Succeeded)
@@ -71,7 +67,6 @@ namespace DirectoryCache
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void OnRenamedFile( object source, FTPFileRenameEventArgs e )
 		{
 			if (e.Succeeded)
@@ -80,7 +75,6 @@ namespace DirectoryCache
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void OnUploaded( object source, FTPFileTransferEventArgs e )
 		{
 			if (e.Succeeded)
@@ -90,7 +84,6 @@ namespace DirectoryCache
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void OnCreatedDirectory(object source, FTPDirectoryEventArgs e )
 		{
 			if (e.Succeeded)
@@ -99,7 +92,6 @@ namespace DirectoryCache
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void OnDeleted( object source, FTPFileTransferEventArgs e )
 		{
 			if (e.Succeeded)
@@ -108,7 +100,6 @@ namespace DirectoryCache
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void OnDirectoryListed( 
 			object source, FTPDirectoryListEventArgs e )
 		{
@@ -119,7 +110,6 @@ namespace DirectoryCache
 					new ArrayList(e.FileInfos);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void Detach()
 		{
 			connection.CreatedDirectory-=new FTPDirectoryEventHandler(OnCreatedDirectory);
@@ -131,14 +121,12 @@ namespace DirectoryCache
 		}
 
 		/// <summary> Clear the file cache. </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void ClearCache() 
 		{
 			cache.Clear();
 		}
 
 		/// <summary> Remove all the files that starts with path </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void RemoveCachedTree(String path)
 		{
 			ArrayList list=new ArrayList();
@@ -157,7 +145,6 @@ namespace DirectoryCache
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void AddDirectory(String path, DateTime time)
 		{
 			// With nothing cached there is no listing to update, so the event is ignored.
@@ -178,7 +165,6 @@ namespace DirectoryCache
 			cache[absPath]=new ArrayList();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void UpdateFile(String path, long size, DateTime time)
 		{
 			if (cache.Count==0) return;
@@ -202,7 +188,6 @@ namespace DirectoryCache
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void RemoveFile(String path)
 		{
 			if (cache.Count==0) return;
@@ -221,7 +206,6 @@ namespace DirectoryCache
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void RenameFile(String oldPath, String newPath)
 		{
 			if (cache.Count==0) return;
@@ -274,7 +258,6 @@ namespace DirectoryCache
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private FTPFile FindFile(String fileName, ArrayList infos)
 		{
 			foreach(FTPFile file in infos)

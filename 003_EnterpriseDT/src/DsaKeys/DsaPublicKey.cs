@@ -29,7 +29,6 @@ namespace DsaKeys
 		/// <param name="g">G (generator) parameter</param>
 		/// <param name="q">Q (subgroup order) parameter</param>
 		/// <param name="y">Y (public) parameter</param>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal DsaPublicKey(BigInteger p, BigInteger g, BigInteger q, BigInteger y) 
 		{
 			this.Prime = p;
@@ -44,7 +43,6 @@ namespace DsaKeys
 		/// </summary>
 		/// <param name="o">The object to test for equality</param>
 		/// <returns>true if all parameters are identical, <c>false</c> otherwise</returns>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override bool Equals(Object o)
 		{
 			if (!(o is DsaPublicKey))
@@ -62,7 +60,6 @@ namespace DsaKeys
 		/// Return this public key as a string
 		/// </summary>
 		/// <returns>the public key string</returns>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override System.String ToString()
 		{
 			return Prime.ToString()+Generator.ToString()+SubgroupOrder.ToString()+PublicValue.ToString();
@@ -72,7 +69,6 @@ namespace DsaKeys
 		/// Compute hash of DsaPublicKey for the Hashtable
 		/// </summary>
 		/// <returns>The hash as an <c>int</c></returns>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override int GetHashCode()
 		{
 			// Keys that are equal under Equals have equal IntValue results for all four
@@ -89,39 +85,33 @@ namespace DsaKeys
 		/// </summary>
 		internal override PublicKeyAlgorithm Algorithm 
         {
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             get { return PublicKeyAlgorithm.DSA; }
 		}
 
 		/// <summary>
 		/// Get P (prime) parameter
 		/// </summary>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal BigInteger GetPrime() {return Prime;}
 
 		/// <summary>
 		/// Get Q (subgroup order) parameter
 		/// </summary>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal BigInteger GetSubgroupOrder() {return SubgroupOrder;}
 
 		/// <summary>
 		/// Get G (generator) parameter
 		/// </summary>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal BigInteger GetGenerator() {return Generator;}
 
 		/// <summary>
 		/// Get Y (public) parameter
 		/// </summary>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal BigInteger GetPublicValue() {return PublicValue;}
 
 		/// <summary>
 		/// Write the key parameters in the order P, Q, G, Y.
 		/// </summary>
 		/// <param name="h">the data writer</param>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal override void WriteKeyFields(IDataWriter h) 
 		{
 			// The write order is P, Q, G, Y, not the P, G, Q, Y order of the constructor. Changing
@@ -144,7 +134,6 @@ namespace DsaKeys
 		/// <exception cref="VerifyException">
 		/// thrown if verification won't be passed
 		/// </exception>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public void Verify(byte[] sig, byte[] message)
 		{
 			// Any length other than 40 bytes is rejected, longer blobs as well as shorter ones.

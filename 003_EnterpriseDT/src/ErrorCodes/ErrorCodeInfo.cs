@@ -1,5 +1,4 @@
 namespace ErrorCodes;
-using System.Runtime.CompilerServices;
 
 /// <summary>
 /// Pairs a numeric error code with its text for display.
@@ -11,7 +10,6 @@ internal class ErrorCodeInfo
        private string message;
 
        /// <summary> Constructor </summary>
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal ErrorCodeInfo(int code, string text)
        {
                errorCode = code;
@@ -19,7 +17,6 @@ internal class ErrorCodeInfo
        }
 
        /// <summary> Create a string representing the object</summary>
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public override string ToString()
        {
                // Example: text "No such file" and code 2 give "No such file [errorcode=2]".

@@ -1,6 +1,5 @@
 namespace ExtendedMessages;
 using System;
-using System.Runtime.CompilerServices;
 using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 /// <summary>
@@ -17,20 +16,17 @@ internal class ExtendedRequestMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMes
 
        internal override string Name
        {
-               [MethodImpl(MethodImplOptions.NoInlining)]
                get
                {
                        return "SSH_FXP_EXTENDED";
                }
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal string GetExtendedRequest()
        {
                return extendedRequest;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public ExtendedRequestMessage(int requestId, string request)
                : base(200)
        {
@@ -39,7 +35,6 @@ internal class ExtendedRequestMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMes
                extendedRequest = request;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public override string ToString()
        {
                StringBuilder stringBuilder = new StringBuilder(base.ToString());
@@ -47,7 +42,6 @@ internal class ExtendedRequestMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMes
                return stringBuilder.ToString();
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        static ExtendedRequestMessage()
        {
                EnterpriseDomain = "@enterprisedt.com";

@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 
 namespace FtpActiveDataChannels
 {
@@ -65,7 +64,6 @@ namespace FtpActiveDataChannels
 		}
 
         /// <summary> Obtains the client connection</summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private SslSocket GetClientSecureSocket()
         {
             // The accepted socket must implement ISecureSocketHolder, or this cast throws.
@@ -73,7 +71,6 @@ namespace FtpActiveDataChannels
         }
 		
 		/// <summary> Invoked process of awaiting client connection</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         internal override void AwaitConnection()
 		{	
 			// Already connected from previous call.
@@ -104,7 +101,6 @@ namespace FtpActiveDataChannels
 			}
 		}
 		/// <summary> Obtains the input-stream of the channel.</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         internal override System.IO.Stream GetDataStream()
 		{	
 			AwaitConnection();
@@ -127,7 +123,6 @@ namespace FtpActiveDataChannels
 			return acceptedSock.GetStream();
 		}
 		/// <summary> Closes the channel.</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         internal override void Close()
 		{
 			// Close reads the accepted socket, so calling it before a connection was accepted

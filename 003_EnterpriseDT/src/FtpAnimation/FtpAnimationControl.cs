@@ -41,7 +41,6 @@ namespace FtpAnimation
 		/// </summary>
 		private ArrayList pictures;
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal FtpAnimationControl()
 		{
 			pictures = new ArrayList();
@@ -54,7 +53,6 @@ namespace FtpAnimation
 			Reset();
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		protected override void Dispose(bool disposing)
 		{
 			if (disposing)
@@ -73,7 +71,6 @@ namespace FtpAnimation
 			base.Dispose(disposing);
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void InitializeComponent()
 		{
 			ResourceManager resourceManager = new ResourceManager(typeof(FtpAnimationControl));
@@ -143,12 +140,10 @@ namespace FtpAnimation
 		[Category("Behavior")]
 		public override ExFTPConnection Connection
 		{
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			get
 			{
 				return base.Connection;
 			}
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			set
 			{
 				// Setting the same connection again is ignored, so handlers are never added twice.
@@ -180,7 +175,6 @@ namespace FtpAnimation
 			}
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void AddEventHandlers(ExFTPConnection connection)
 		{
 			log.Debug("Adding event-handlers to {1}.{2} for connection {0}", connection.KoJhXUOibqg(), (base.ParentForm == null) ? "?" : base.ParentForm.Name, base.Name);
@@ -199,7 +193,6 @@ namespace FtpAnimation
 			connection.ParentControl = this;
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void RemoveEventHandlers()
 		{
 			log.Debug("Removing event-handlers from {1}.{2} for connection {0}", base.Connection.KoJhXUOibqg(), (base.ParentForm == null) ? "?" : base.ParentForm.Name, base.Name);
@@ -216,7 +209,6 @@ namespace FtpAnimation
 			base.Connection.Error -= OnError;
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnConnecting(object sender, FTPConnectionEventArgs e)
 		{
 			// Pictures shown by start events are set directly on the calling thread, while end
@@ -224,7 +216,6 @@ namespace FtpAnimation
 			ShowPicture(findPictureBox);
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnConnected(object sender, FTPConnectionEventArgs e)
 		{
 			// BeginInvoke throws when there is no window handle, so without a handle the reset is
@@ -235,13 +226,11 @@ namespace FtpAnimation
 			}
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnServerDirectoryChanging(object sender, FTPDirectoryEventArgs e)
 		{
 			ShowPicture(findPictureBox);
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnServerDirectoryChanged(object sender, FTPDirectoryEventArgs e)
 		{
 			if (IsHandleCreated)
@@ -250,13 +239,11 @@ namespace FtpAnimation
 			}
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnDownloading(object sender, FTPFileTransferEventArgs e)
 		{
 			ShowPicture(downloadPictureBox);
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnDownloaded(object sender, FTPFileTransferEventArgs e)
 		{
 			if (IsHandleCreated)
@@ -265,13 +252,11 @@ namespace FtpAnimation
 			}
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnUploading(object sender, FTPFileTransferEventArgs e)
 		{
 			ShowPicture(uploadPictureBox);
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnUploaded(object sender, FTPFileTransferEventArgs e)
 		{
 			if (IsHandleCreated)
@@ -280,13 +265,11 @@ namespace FtpAnimation
 			}
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnDeleting(object sender, FTPFileTransferEventArgs e)
 		{
 			ShowPicture(deletePictureBox);
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnDeleted(object sender, FTPFileTransferEventArgs e)
 		{
 			if (IsHandleCreated)
@@ -295,7 +278,6 @@ namespace FtpAnimation
 			}
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnError(object sender, FTPErrorEventArgs e)
 		{
 			// Errors end the animation as well, so the picture does not stay on after a failed
@@ -307,7 +289,6 @@ namespace FtpAnimation
 			}
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void ShowPicture(PictureBox picture)
 		{
 			foreach (PictureBox item in pictures)
@@ -318,13 +299,11 @@ namespace FtpAnimation
 			}
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void Reset()
 		{
 			ShowPicture(null);
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void FtpAnimationControl_Load(object sender, EventArgs e)
 		{
 			if (base.DesignMode)
@@ -335,7 +314,6 @@ namespace FtpAnimation
 			}
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public override void LinkComponent(IFTPComponent component)
 		{
 			// Links only to connections of this type; any other component is ignored.
@@ -345,7 +323,6 @@ namespace FtpAnimation
 			}
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		static FtpAnimationControl()
 		{
 			log = Logger.GetLogger("FTPAnimation");

@@ -1,10 +1,8 @@
 namespace FtpAuthCommands
 {
-    using System.Runtime.CompilerServices;
 
     internal class AuthCommand : EnterpriseDT.Net.Ftp.Script.ScriptCommand
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override EnterpriseDT.Net.Ftp.Script.CommandResult Execute(EnterpriseDT.Net.Ftp.Script.ScriptEngine scriptEngine, EnterpriseDT.Net.Ftp.ExFTPConnection connection, string cmdName, string cmdArguments)
         {
             // When this engine check fails, the command returns a result without touching the
@@ -24,7 +22,6 @@ namespace FtpAuthCommands
             return new EnterpriseDT.Net.Ftp.Script.CommandResult("auth successful", "Connection now secure");
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override string HelpMessage()
         {
             return "auth - Change from unencrypted 'plain' FTP into secure FTP. Supported options are ssl, tls, or tls-c. e.g. auth tls";

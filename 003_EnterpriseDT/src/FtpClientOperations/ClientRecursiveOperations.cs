@@ -1,7 +1,6 @@
 using System;
 using EnterpriseDT.Net.Ftp;
 using EnterpriseDT.Util.Debug;
-using System.Runtime.CompilerServices;
 
 namespace FtpClientOperations
 {
@@ -21,19 +20,16 @@ namespace FtpClientOperations
         /// The client is stored as given; every operation below forwards to it, so it must stay
         /// connected for the life of this object.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal ClientRecursiveOperations(IFileTransferClient client) : base()
         {
             this.client = client;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override String GetWorkingDirectory()
         {
             return client.Pwd();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override FTPFile[] ListDetails(String path)
         {
             // Each call is logged at debug level before it is forwarded, so the log shows the
@@ -42,7 +38,6 @@ namespace FtpClientOperations
             return client.DirDetails(path);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override String[] ListNames()
         {
             logger.Debug("ClientDir()");
@@ -55,13 +50,11 @@ namespace FtpClientOperations
         /// </summary>
         internal override FTPTransferType TransferType
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
                 return client.TransferType;
             }
 
-            [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
                 client.TransferType = value;
@@ -72,49 +65,42 @@ namespace FtpClientOperations
         /// Moves the client's own working directory, so recursive walks that change directory must
         /// come back up to leave the client where it started.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override void ChangeWorkingDirectoryUp()
         {
             logger.Debug("ChangeWorkingDirectoryUp()");
             client.CdUp();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override void ChangeWorkingDirectory(String path)
         {
             logger.Debug("ChangeWorkingDirectory(" + path + ")");
             client.ChDir(path);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override void DeleteFile(String path)
         {
             logger.Debug("DeleteFile(" + path + ")");
             client.Delete(path);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override void DeleteDirectory(String path)
         {
             logger.Debug("DeleteDirectory(" + path + ")");
             client.RmDir(path);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override void CreateDirectory(String path)
         {
             logger.Debug("CreateDirectory(" + path + ")");
             client.MkDir(path);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override void DownloadFile(String localPath, String remotePath)
         {
             logger.Debug("DownloadFile(" + localPath + "," + remotePath + ")");
             client.Get(localPath, remotePath);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override void UploadFile(String localPath, String remotePath)
         {
             logger.Debug("UploadFile(" + localPath + "," + remotePath + ")");

@@ -26,7 +26,6 @@ namespace FtpClientUi
         private FTPDirectoryEventHandler directoryChangedHandler;
         private FTPConnectionEventHandler closedHandler;
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public FtpRemoteFileList()
         {
 			// Synthetic ".." entry shown when the server listing has none and the directory is not
@@ -35,7 +34,6 @@ namespace FtpClientUi
             this.InitializeComponent();
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		protected override void Dispose(bool disposing)
         {
             if (disposing)
@@ -62,7 +60,6 @@ namespace FtpClientUi
             base.Dispose(disposing);
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void InitializeComponent()
         {
             System.Resources.ResourceManager resources = new System.Resources.ResourceManager(typeof(FtpRemoteFileList));
@@ -89,12 +86,10 @@ namespace FtpClientUi
         [EditorAttribute(typeof(ProFTPConnectionPropertyEditor), typeof(System.Drawing.Design.UITypeEditor))]
         public override EnterpriseDT.Net.Ftp.Pro.ProFTPConnection Connection
         {
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			get
             {
                 return base.Connection;
             }
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			set
             {
                 if (BVyfkXCgfe != value)
@@ -137,7 +132,6 @@ namespace FtpClientUi
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		protected override void OnSelectItem(ListViewItem item)
         {
             // With no connection, selecting an item does nothing.
@@ -167,7 +161,6 @@ namespace FtpClientUi
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		protected override bool OnNameChange(ListViewItem item, string newName)
         {                                                              
             if (BVyfkXCgfe.IsConnected)
@@ -180,7 +173,6 @@ namespace FtpClientUi
             return true;
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		protected override IDataObject GetDragData(ListViewItem[] items)
         {
             // create semicolon separated list of selected item's names
@@ -203,7 +195,6 @@ namespace FtpClientUi
             return new DataObject(DataFormats.Text, sb.ToString());
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		protected override void OnDeleteItem(ListViewItem item)
         {
             FTPFile file = (FTPFile)item.Tag;
@@ -211,7 +202,6 @@ namespace FtpClientUi
             BVyfkXCgfe.BeginDeleteFile(file.Name, new AsyncCallback(OnDeleteCompleted), item);
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		protected void OnDeleteCompleted(IAsyncResult ar)
         {
             if (BVyfkXCgfe.EndDeleteFile(ar))
@@ -221,31 +211,26 @@ namespace FtpClientUi
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnLoggedIn(object sender, FTPLogInEventArgs e)
         {
             RefreshFileList();
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnServerDirectoryChanged(object sender, FTPDirectoryEventArgs e)
         {
             RefreshFileList();
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnConnectionClosed(object sender, FTPConnectionEventArgs e)
         {
             RefreshFileList();
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnFileRenamed(object sender, FTPFileRenameEventArgs e)
         {
             RefreshFileList();
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void fileListView_DragDrop(object sender, DragEventArgs e)
         {
             // Only dropped files from the shell are handled; anything else is ignored.
@@ -269,7 +254,6 @@ namespace FtpClientUi
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void fileListView_DragEnter(object sender, DragEventArgs e)
         {
             if (e.Data.GetDataPresent(DataFormats.FileDrop))
@@ -282,7 +266,6 @@ namespace FtpClientUi
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public override void RefreshFileList()
         {
             if (BVyfkXCgfe.IsConnected)
@@ -304,7 +287,6 @@ namespace FtpClientUi
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void OnFileInfosReceived(IAsyncResult ar)
         {
             try
@@ -347,7 +329,6 @@ namespace FtpClientUi
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		protected void OnWorkingDirectoryReceived(IAsyncResult ar)
         {
             string wd = BVyfkXCgfe.EndGetWorkingDirectory(ar);
@@ -360,7 +341,6 @@ namespace FtpClientUi
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		protected override ListViewItem CreateListViewItem(FTPFile file)
         {
             ListViewItem item =  new ListViewItem();

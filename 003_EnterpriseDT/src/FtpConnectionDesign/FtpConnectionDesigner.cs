@@ -12,7 +12,6 @@ namespace FtpConnectionDesign
         private DesignerVerbs verbs;
         protected DesignerActionListCollection ActionListItems;
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override void Initialize(global::System.ComponentModel.IComponent component)
         {
             base.Initialize(component);
@@ -23,13 +22,11 @@ namespace FtpConnectionDesign
             ActionListItems.Add((global::System.ComponentModel.Design.DesignerActionList)new global::EnterpriseDT.Net.Ftp.Design.ExFTPConnectionActionList(component, this));
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal virtual DesignerVerbs NewVerbs(global::System.ComponentModel.IComponent component)
         {
             return new DesignerVerbs(component);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override void DoDefaultAction()
         {
             verbs.yVJhLUqBSp1();
@@ -37,13 +34,11 @@ namespace FtpConnectionDesign
 
         public override global::System.ComponentModel.Design.DesignerVerbCollection Verbs
         {
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             get { return verbs.f8ahL2ij0yJ(); }
         }
 
         public override global::System.ComponentModel.Design.DesignerActionListCollection ActionLists
         {
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             get { return ActionListItems; }
         }
     }

@@ -4,7 +4,6 @@ using System;
 using System.ComponentModel;
 using System.ComponentModel.Design;
 using System.Windows.Forms;
-using System.Runtime.CompilerServices;
 
 /// <summary>
 /// Provides the designer verbs of the FTP connection component.
@@ -25,7 +24,6 @@ internal class FtpConnectionDesigner
 
     public static CommandID CertificateCommand = new CommandID(CertificateGuid, 1);
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     internal FtpConnectionDesigner(IComponent component)
     {
         this.component = component;
@@ -37,8 +35,6 @@ internal class FtpConnectionDesigner
     /// <summary>
     /// Returns the collection of verbs for this designer
     /// </summary>
-    [MethodImpl(MethodImplOptions.NoInlining)]
-    [SpecialName]
     public DesignerVerbCollection Verbs()
     {
         return verbs;
@@ -47,13 +43,11 @@ internal class FtpConnectionDesigner
     /// <summary>
     /// Shows the certificate manager
     /// </summary>
-    [MethodImpl(MethodImplOptions.NoInlining)]
     private void OnCertificateManager(object sender, EventArgs e)
     {
         ShowCertificateManager();
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     private void ShowCertificateManager()
     {
         try
@@ -74,13 +68,11 @@ internal class FtpConnectionDesigner
     /// <summary>
     /// Tests the connection
     /// </summary>
-    [MethodImpl(MethodImplOptions.NoInlining)]
     private void OnTestConnection(object sender, EventArgs e)
     {
         TestConnection();
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     internal void TestConnection()
     {
         try

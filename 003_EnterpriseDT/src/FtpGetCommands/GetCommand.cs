@@ -3,11 +3,9 @@ namespace FtpGetCommands;
 using EnterpriseDT.Net.Ftp.Script;
 using EnterpriseDT.Net.Ftp;
 using System.IO;
-using System.Runtime.CompilerServices;
 
 internal class GetCommand : ScriptCommand
 {
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public override CommandResult Execute(ScriptEngine se, ExFTPConnection pc, string ic, string cm)
     {
         // The first name is the remote file; an optional second name is the local file.
@@ -25,7 +23,6 @@ internal class GetCommand : ScriptCommand
         return res;
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public override string HelpMessage()
     {
         return "get remotefile [localfile] - download a remotefile to the local host. The localfile parameter can be a filename or the full path of a local file. If it is a filename, the current local working directory is prepended.Note that the localfile parameter is optional - if not supplied, the downloaded file is saved in the current local working directory with the name of remotefile.The remotefile parameter can be a filename or a path. Not all servers support the use of a path - in this case navigate to the correct remote directory using cd.";

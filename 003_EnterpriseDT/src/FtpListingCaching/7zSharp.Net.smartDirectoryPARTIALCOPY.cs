@@ -32,7 +32,6 @@ namespace FtpListingCaching
             #endregion events
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public EnterpriseDT.Net.Ftp.FTPFile[] GetCachedListing(string directoryPath)
         {
             // Null means the directory was never listed or was dropped. A listed empty directory

@@ -3,7 +3,6 @@ namespace FtpProxyControl
 	using System;
 	using System.Net;
 	using System.Net.Sockets;
-	using System.Runtime.CompilerServices;
 	using System.Text;
 	
 	using EnterpriseDT.Net;
@@ -84,9 +83,7 @@ namespace FtpProxyControl
 		/// </summary>
 		internal bool ForceConnectModeExtensions
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
             get { return forceConnectModeExtensions; }
-			[MethodImpl(MethodImplOptions.NoInlining)]
             set { forceConnectModeExtensions = value; }
 		}
 
@@ -153,7 +150,6 @@ namespace FtpProxyControl
         /// <param name="tag">
         /// logtag for logging purposes
         /// </param>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         protected ProxyFtpControlSocket(EnterpriseDT.Util.Debug.ILogTag tag) : base(tag)
 		{
 		}
@@ -168,7 +164,6 @@ namespace FtpProxyControl
 		/// </param>
 		/// <throws>  UnknownHostException if could not resolve. </throws>
 		/// <throws>  IOException if could not connect or proxy error. </throws>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         internal override void ConnectToServer(EnterpriseDT.Net.BaseSocket socket, System.String host, int port)
 		{
 			
@@ -211,7 +206,6 @@ namespace FtpProxyControl
 		/// 
 		/// </returns>
 		/// <throws>  IOException if could not create </throws>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         internal override EnterpriseDT.Net.Ftp.FTPDataSocket CreateActiveDataSocket(int port)
 		{
             log.Debug("NewActiveDataSocket(" + port + ")");
@@ -225,7 +219,6 @@ namespace FtpProxyControl
 		
 		/// <summary> Sets the platform dependent PORT or EPRT.</summary>
 		/// <throws>  IOException if a communication problem occurs </throws>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         internal override void SendPortCommand(System.Net.IPEndPoint endPoint)
         {
             string newPort;
@@ -270,7 +263,6 @@ namespace FtpProxyControl
 		/// 
 		/// </returns>
 		/// <throws>  IOException if a communication problem occurs while sending the PASV or EPSV command. </throws>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         protected override EnterpriseDT.Net.Ftp.FTPDataSocket CreateDataSocketPASVInternal()
 		{
             // The same rule as for EPRT: EPSV is used only for IPv6 or when forced.
@@ -303,7 +295,6 @@ namespace FtpProxyControl
 		/// socket
 		/// </summary>
 		/// <throws>  IOException if a communication problem occurs while creating the lister. </throws>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         protected void BindActiveListener(int port, EnterpriseDT.Net.BaseSocket socket)
 		{
             try
@@ -367,7 +358,6 @@ namespace FtpProxyControl
 		}
 		
 		/// <summary> Platform dependent factory for creating a passive data socket.</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         internal override EnterpriseDT.Net.Ftp.FTPDataSocket CreatePassiveDataSocket(System.String address, int port)
 		{
 			
@@ -381,7 +371,6 @@ namespace FtpProxyControl
 		}
 		
 		/// <summary> Establishes a data connection.</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         protected void ConnectDataSocket(string address, int port, EnterpriseDT.Net.BaseSocket socket)
 		{
 			// Through a proxy, a PASV address may be internal to the server's network, so when

@@ -3,18 +3,15 @@ namespace FtpQuitCommands;
 using System;
 using EnterpriseDT.Net.Ftp.Script;
 using EnterpriseDT.Net.Ftp;
-using System.Runtime.CompilerServices;
 
 internal class QuitCommand : ScriptCommand
 {
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public QuitCommand()
     {
         // This command can also end a session that has no connection.
         this.MustBeConnected = false;
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public override CommandResult Execute(ScriptEngine se, ExFTPConnection pc, string ic, string cm)
     {
         // When connected, quit closes only the connection; a second quit exits the shell.
@@ -42,7 +39,6 @@ internal class QuitCommand : ScriptCommand
         }
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public override string HelpMessage()
     {
         return "quit (bye,close,exit) - close the current connection, or if unconnected quit the session.";

@@ -11,7 +11,6 @@ namespace FtpScriptCommands{
 		/// <summary>
 		/// Execute the command. 
 		/// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public override EnterpriseDT.Net.Ftp.Script.CommandResult Execute (EnterpriseDT.Net.Ftp.Script.ScriptEngine se, EnterpriseDT.Net.Ftp.ExFTPConnection con, 
 			string command, string args)
 		{
@@ -25,7 +24,6 @@ public override EnterpriseDT.Net.Ftp.Script.CommandResult Execute (EnterpriseDT.
 		/// Return the help message for this command.
 		/// </summary>
 		/// <returns> the string containing a description of how to use the command</returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public override string HelpMessage ()
 		{
 			return "mput - Upload multiple local files that match the wildcard in the current local " +

@@ -38,7 +38,7 @@ namespace FtpShell
 		/// -v              :  show version details
 		/// </summary>
 		[STAThread]
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public static void  Main(System.String[] args)
+		public static void  Main(System.String[] args)
 		{
 	            
             // add local app data directory where log will go
@@ -458,7 +458,7 @@ namespace FtpShell
 		/// <param name="engine">must be initialized</param>
 		/// <param name="reader">input stream to read commands from</param>
 		/// <param name="writer">output stream for responses</param>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public static void  RunInteractiveShell(ScriptEngine engine, System.IO.TextReader reader, System.IO.TextWriter writer)
+		public static void  RunInteractiveShell(ScriptEngine engine, System.IO.TextReader reader, System.IO.TextWriter writer)
 		{
 			// The loop ends on end of input or when a command result sets ForceShellExit.
 			while (true) 
@@ -511,7 +511,7 @@ namespace FtpShell
         /// </summary>
         /// <param name="script">script engine</param>
         /// <returns>client type</returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] private static System.String CurrentClientString(ScriptEngine script)
+        private static System.String CurrentClientString(ScriptEngine script)
         {
             // The prompt follows the engine's current protocol, so it changes as soon as the
             // protocol is changed.
@@ -527,7 +527,7 @@ namespace FtpShell
 		/// <summary>
 		/// Display help to the user
 		/// </summary>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] private static void  Help()
+		private static void  Help()
 		{
             string syntax = "[user@]host[:port] [-c configfile] [-f scriptfile] [-d] [-n] [-h] " +
 				"[-p password] [-l licenseowner] [-k licensekey] " +

@@ -2,7 +2,6 @@ using Ba2P4jWn4QDKIUSL1cy;
 using EnterpriseDT.Net.Ftp.Ssh;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Util.Debug;
-using System.Runtime.CompilerServices;
 using xOsdRfW64ys8cLCkTTA;
 
 namespace GuOxlvop2I2gAoWqSyE
@@ -13,18 +12,15 @@ namespace GuOxlvop2I2gAoWqSyE
     /// </summary>
     internal class CompressionFactory
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public CompressionFactory()
         {
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static CompressionFactory()
         {
             CompressionFactory.log = Logger.GetLogger("CompressionFactory");
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal static ICompressor CreateCompressor(CompressionAlgorithm algorithm, bool compress)
         {
             // None yields a null compressor, so callers must treat null as "pass packets through
@@ -54,7 +50,6 @@ namespace GuOxlvop2I2gAoWqSyE
             throw new SSHException("Unknown algorithm " + algorithm);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal static string GetAlgorithmName(CompressionAlgorithm algorithm)
         {
             if (algorithm == CompressionAlgorithm.None)
@@ -72,7 +67,6 @@ namespace GuOxlvop2I2gAoWqSyE
         /// Matching is exact and case-sensitive, so "ZLIB" or a name with spaces throws rather than
         /// falling back to none.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal static CompressionAlgorithm ParseAlgorithm(string name)
         {
             if (name == "none")

@@ -1,5 +1,4 @@
 using iY4U9xoThobppqwbses;
-using System.Runtime.CompilerServices;
 using System.Security.Cryptography;
 
 namespace H8iG8jomh7vXeO8TdK0
@@ -9,7 +8,6 @@ namespace H8iG8jomh7vXeO8TdK0
     /// </summary>
     internal class HmacSha512Digest : HmacBase
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public HmacSha512Digest(byte[] key)
         {
             this.cENu6sN0Uy = new HMACSHA512(key);
@@ -19,7 +17,6 @@ namespace H8iG8jomh7vXeO8TdK0
         /// SHA-512 output is 64 bytes; this matching BlockSize and KeyLength is coincidence, as the
         /// SHA-512 block is 128 bytes.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override int HashSize()
         {
             return 64;

@@ -1,5 +1,4 @@
 namespace HashWrapping;
-using System.Runtime.CompilerServices;
 using System.Security.Cryptography;
 
 /// <summary>
@@ -15,7 +14,6 @@ internal abstract class HashWrapper
                get;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public virtual byte[] ComputeHash(byte[] data)
        {
                // Resets before hashing so a half-finished incremental hash cannot leak into this
@@ -24,20 +22,17 @@ internal abstract class HashWrapper
                return hashAlgorithm.ComputeHash(data);
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public void Reset()
        {
                hashAlgorithm.Initialize();
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public void UpdateHash(byte[] data, int offset, int count)
        {
                // Output goes back into the input range, so the data is left unchanged.
                hashAlgorithm.TransformBlock(data, offset, count, data, offset);
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public virtual byte[] TransformFinalBlock(byte[] data, int offset, int count)
        {
                hashAlgorithm.TransformFinalBlock(data, offset, count);

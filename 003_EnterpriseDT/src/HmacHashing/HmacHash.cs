@@ -1,7 +1,6 @@
 namespace HmacHashing
 {
     using System;
-		using System.Runtime.CompilerServices;
 		using System.Security;
     using System.Security.Cryptography;
     using EnterpriseDT.Mentalis.Security.Ssl;
@@ -19,7 +18,6 @@ namespace HmacHashing
         /// Constructs a new HmacHash object.
         /// </summary>
         /// <param name="hash">The <see cref="HashType"/> value that indicates the hash algorithm to use.</param>
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         public HmacHash(HashType hash) : this(hash, null)
         {
         }
@@ -29,7 +27,6 @@ namespace HmacHashing
 	/// </summary>
 	/// <param name="hash">The <see cref="HashType"/> value that indicates the hash algorithm to use.</param>
 	/// <param name="key">The secret key.</param>
-	[MethodImplAttribute(MethodImplOptions.NoInlining)]
         public HmacHash(HashType hash, byte[] key) {
 					if (key == null) {
 						throw new ArgumentNullException();
@@ -54,7 +51,6 @@ namespace HmacHashing
 				/// <param name="hash">The <see cref="HashType"/> value that indicates the hash algorithm to use.</param>
 				/// <param name="prov">The hasher object to use.</param>
 				/// <param name="key">The secret key.</param>
-				[MethodImplAttribute(MethodImplOptions.NoInlining)]
 		public HmacHash(HashType hash, HashAlgorithm prov, byte[] key) {
 					if (key == null) {
 						throw new ArgumentNullException();
@@ -76,7 +72,6 @@ namespace HmacHashing
 		/// Initializes the hash algorithm by calling the Initialize method of the internal hasher algorithm. This method also reinitializes
 		/// the state of the HmacHash object.
 		/// </summary>
-		[MethodImplAttribute(MethodImplOptions.NoInlining)]
 		public override void Initialize() {
 			mHash.Initialize();
 			// Resetting State also lets Key be assigned again before the next computation.
@@ -90,7 +85,6 @@ namespace HmacHashing
 		/// <param name="rgb">The input for which to compute the hash code.</param>
 		/// <param name="ibStart">The offset into the byte array from which to begin using data.</param>
 		/// <param name="cbSize">The number of bytes in the byte array to use as data.</param>
-		[MethodImplAttribute(MethodImplOptions.NoInlining)]
 		protected override void HashCore(byte[] rgb, int ibStart, int cbSize) {
 			// TransformBlock copies the input to the output buffer, so passing rgb as both leaves
 			// the caller's data unchanged.
@@ -101,7 +95,6 @@ namespace HmacHashing
 		/// Finalizes the hash computation after the last data is processed by the cryptographic stream object.
 		/// </summary>
 		/// <returns>The computed hash code.</returns>
-		[MethodImplAttribute(MethodImplOptions.NoInlining)]
 		protected override byte[] HashFinal() {
 			byte[] hash;
 			int i;
@@ -134,7 +127,6 @@ namespace HmacHashing
 		/// </summary>
 		/// <value>The size of the resulting hash value, in bits.</value>
 		public override int HashSize {
-					[MethodImplAttribute(MethodImplOptions.NoInlining)]
 					get {
 						// This is 128 bits for MD5 and 160 for SHA1.
 						return mHash.HashSize;

@@ -1,5 +1,4 @@
 namespace HmacSha256Hashing;
-using System.Runtime.CompilerServices;
 using HashWrapping;
 using System.Security.Cryptography;
 
@@ -18,7 +17,6 @@ internal class HmacSha256Hasher : HashWrapper
        /// </summary>
        internal const int KeyLength = 32;
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public HmacSha256Hasher(byte[] key)
        {
                hashAlgorithm = new HMACSHA256(key);
@@ -26,7 +24,6 @@ internal class HmacSha256Hasher : HashWrapper
 
        public override int Size
        {
-               [MethodImpl(MethodImplOptions.NoInlining)]
                get
                {
                        return 32;

@@ -1,6 +1,5 @@
 using System.Security.Cryptography;
 using VygyiHpJ6GcKG81Q3VT;
-using System.Runtime.CompilerServices;
 
 namespace HmacSha512Support
 {
@@ -10,7 +9,6 @@ namespace HmacSha512Support
 
 		internal const int MacLength = 64;
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public HmacSha512(byte[] digestKey)
 		{
 			// HMACSHA512 accepts a key of any length.
@@ -22,7 +20,6 @@ namespace HmacSha512Support
 		/// </summary>
 		public override int Size
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			get
 			{
 				// Equals DigestLength and MacLength; the 64-byte MAC is sent untruncated.

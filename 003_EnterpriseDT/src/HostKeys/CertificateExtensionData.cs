@@ -21,7 +21,6 @@ namespace HostKeys
 		/// <summary>
 		/// Constructor
 		/// </summary>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public CertificateExtensionData(string host, bool isTrusted, byte[] keyBlob) 
 		{
 			// The array reference itself is stored, so later changes to keyBlob by the caller show

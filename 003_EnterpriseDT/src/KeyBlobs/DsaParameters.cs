@@ -15,31 +15,26 @@ namespace KeyBlobs
             publicValue = y;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public MpInteger GetGenerator()
         {
             return generator;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public MpInteger GetPrime()
         {
             return prime;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public MpInteger GetSubPrime()
         {
             return subPrime;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public MpInteger GetPrivateValue()
         {
             return privateValue;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public MpInteger GetPublicValue()
         {
             return publicValue;

@@ -9,13 +9,11 @@ namespace KeyFileEditors
 	[Obsolete("This component is no longer supported.")]
 	internal class KeyFileEditor : UITypeEditor
 	{
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public override UITypeEditorEditStyle GetEditStyle(ITypeDescriptorContext context)
 		{
 			return UITypeEditorEditStyle.Modal;
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public override object EditValue(ITypeDescriptorContext context, IServiceProvider provider, object value)
 		{
 			// Stays null when the instance is neither a secure connection nor a proxy;
@@ -33,7 +31,6 @@ namespace KeyFileEditors
 			return BrowseKeyFile(null, secureFTPConnection);
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public static string BrowseKeyFile(Form owner, EnterpriseDT.Net.Ftp.SecureFTPConnection connection)
 		{
 			OpenFileDialog openFileDialog = new OpenFileDialog();

@@ -1,6 +1,5 @@
 namespace OpenDirMessages;
 using System;
-using System.Runtime.CompilerServices;
 using System.Text;
 
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
@@ -18,20 +17,17 @@ internal class OpenDirMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
 
        internal override string Name
        {
-               [MethodImpl(MethodImplOptions.NoInlining)]
                get
                {
                        return "SSH_FXP_OPENDIR";
                }
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal string GetPath()
        {
                return path;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public OpenDirMessage(int requestId, string dirPath, global::System.Text.Encoding pathEncoding)
                : base(11)
        {
@@ -40,7 +36,6 @@ internal class OpenDirMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
                encoding = pathEncoding;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal OpenDirMessage(SSHDataReader reader, int length, global::System.Text.Encoding pathEncoding)
                : base(11, length)
        {
@@ -50,7 +45,6 @@ internal class OpenDirMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
                path = pathEncoding.GetString(reader.ReadString());
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal override byte[] hOms2vMPWp9()
        {
                PacketBuilder builder = new PacketBuilder();
@@ -66,7 +60,6 @@ internal class OpenDirMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
                return builder.v7Xmxarwh4u();
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public override string ToString()
        {
                StringBuilder stringBuilder = new StringBuilder(base.ToString());

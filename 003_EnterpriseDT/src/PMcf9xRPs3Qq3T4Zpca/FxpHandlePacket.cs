@@ -3,7 +3,6 @@ namespace PMcf9xRPs3Qq3T4Zpca
     using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
     using FsoO02s4iDQSOoHcdE;
     using System;
-    using System.Runtime.CompilerServices;
     using System.Text;
 
     internal class FxpHandlePacket : FxpPacket
@@ -15,21 +14,18 @@ namespace PMcf9xRPs3Qq3T4Zpca
 
         internal override string Name
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
                 return "SSH_FXP_HANDLE";
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal byte[] GetHandle()
         {
             // Returns the stored array itself, so callers share it with this packet.
             return this.handle;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public FxpHandlePacket(SSHDataReader aReader, int aId) : base(102, aId)
         {
             // Request id precedes the handle string on the wire, so this read order is fixed.
@@ -37,14 +33,12 @@ namespace PMcf9xRPs3Qq3T4Zpca
             this.handle = aReader.ReadString();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public FxpHandlePacket(int aId, byte[] aHandle) : base(102)
         {
             this.VdXbuDrct3(aId);
             this.handle = aHandle;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override byte[] BuildPayload()
         {
             DRvGX6yC1bxS7UPmvIA.PacketWriter packetWriter = new DRvGX6yC1bxS7UPmvIA.PacketWriter();
@@ -57,7 +51,6 @@ namespace PMcf9xRPs3Qq3T4Zpca
             return packetWriter.ZWbFbfRsQh();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override string ToString()
         {
             StringBuilder stringBuilder = new StringBuilder(base.ToString());

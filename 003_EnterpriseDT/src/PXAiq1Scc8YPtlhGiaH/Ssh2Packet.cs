@@ -5,7 +5,6 @@ namespace PXAiq1Scc8YPtlhGiaH {
     using SLPgNcufKi17HSWCdi9;
     using System;
     using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-    using System.Runtime.CompilerServices;
 
     internal class Ssh2Packet {
         private const int MaxPacketLength = 0x80000;
@@ -14,19 +13,14 @@ namespace PXAiq1Scc8YPtlhGiaH {
         private byte[] padding;
         private byte[] mac;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal byte[] GetPayload() {
             return this.payload;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal void SetPayload(byte[] value) {
             this.payload = value;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public void ComputeMac(MacAlgorithm m, int seqNum) {
             // MAC input is a 4-byte sequence number followed by the unencrypted packet: 4-byte
             // length plus packetLength bytes.
@@ -36,14 +30,12 @@ namespace PXAiq1Scc8YPtlhGiaH {
             this.mac = m.QiIyULQJLRE(macInput);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public void WriteTo(PacketStream OS, PacketCipher c) {
             byte[] encoded = this.Encode(c);
             OS.Write(encoded, 0, encoded.Length);
             OS.Flush();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public byte[] Encode(PacketCipher c) {
             // The 4-byte length field is not included in packetLength, so it is added here.
             int bodyLength = 4 + this.packetLength;
@@ -65,7 +57,6 @@ namespace PXAiq1Scc8YPtlhGiaH {
             return encoded;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public void WriteHeader(byte[] buf, int offset, bool includeMAC) {
             ByteUtil.fZRcyi5pjb(buf, offset, this.packetLength);
             buf[4 + offset] = (byte) this.padding.Length;
@@ -76,7 +67,6 @@ namespace PXAiq1Scc8YPtlhGiaH {
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Ssh2Packet CreateWithRandomPadding(byte[] plain, int bs, Random rnd) {
             Ssh2Packet packet = new Ssh2Packet();
             // The padding makes 4 + 1 + payload + padding a multiple of bs. For example, payload
@@ -94,7 +84,6 @@ namespace PXAiq1Scc8YPtlhGiaH {
             return packet;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Ssh2Packet FromPlainStream(byte[] plain, int offset) {
             Ssh2Packet packet = new Ssh2Packet();
             packet.packetLength = ByteUtil.ideciMV4XI(plain, offset);
@@ -118,7 +107,6 @@ namespace PXAiq1Scc8YPtlhGiaH {
             return packet;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Ssh2Packet FromDecryptedHead(byte[] readBuf, byte[] src, int start, PacketCipher c, int seqNum, MacAlgorithm m) {
             Ssh2Packet packet = new Ssh2Packet();
             packet.packetLength = ByteUtil.ideciMV4XI(readBuf, 0);

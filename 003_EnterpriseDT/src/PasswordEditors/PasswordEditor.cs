@@ -11,13 +11,11 @@ namespace PasswordEditors
     [Obsolete("This component is no longer supported.")]
     internal class PasswordEditor : UITypeEditor
     {
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override UITypeEditorEditStyle GetEditStyle(ITypeDescriptorContext context)
         {
             return UITypeEditorEditStyle.Modal;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override object EditValue(ITypeDescriptorContext context, IServiceProvider provider, object value)
         {
             try

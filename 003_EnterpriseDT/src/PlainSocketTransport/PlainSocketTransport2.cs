@@ -55,7 +55,6 @@ internal class PlainSocketTransport2 : TransportBase
 		socket.BeginReceive(receiveBuffer, 0, receiveBuffer.Length, SocketFlags.None, OnReceive, null);
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	internal override bool HasPendingData()
 	{
 		return socket.Available > 0;

@@ -14,7 +14,6 @@ internal class BlockedConnectionException : SSHException
 		serverResponse = response;
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	public string GetServerResponse()
 	{
 		return serverResponse;

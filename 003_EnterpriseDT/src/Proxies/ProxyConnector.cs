@@ -3,7 +3,6 @@ using EnterpriseDT.Util.Debug;
 using EnterpriseDT.Util.Socks;
 using System.IO;
 using System.Net;
-using System.Runtime.CompilerServices;
 using EnterpriseDT.Net.Proxy;
 using System;
 using EnterpriseDT.Net.Ftp;
@@ -44,25 +43,21 @@ namespace Proxies
 			}
 		}
 
-		[SpecialName]
 		public void ProxyEndPoint(IPEndPoint endPoint)
 		{
 			this.proxyEndPoint = endPoint;
 		}
 
-		[SpecialName]
 		public IPEndPoint ProxyEndPoint()
 		{
 			return this.proxyEndPoint;
 		}
 
-		[SpecialName]
 		public string ProxyAddress()
 		{
 			return this.proxyAddress;
 		}
 
-		[SpecialName]
 		public int ProxyPort()
 		{
 			return this.proxyPort;

@@ -22,7 +22,7 @@ namespace QuitCommands
 		/// Constructor. No connection is required to execute this
 		/// command, so that it can be used to exit the shell/script
 		/// </summary>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public QuitCommand()
+		public QuitCommand()
 		{
 			// Cleared so quit can run with no connection, which is how an unconnected shell or
 			// script ends.
@@ -37,7 +37,7 @@ namespace QuitCommands
 		/// <param name="command">the command name</param>
 		/// <param name="remainder">the remainder of the command statement</param> 
 		/// <returns>the result of the operation</returns>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public override CommandResult Execute(ScriptEngine engine, ExFTPConnection ftp, System.String command, System.String remainder)
+		public override CommandResult Execute(ScriptEngine engine, ExFTPConnection ftp, System.String command, System.String remainder)
 		{
 			// A connected session is only closed and the shell keeps running; only when no
 			// connection is open does quit set ForceShellExit, so a second quit is needed to leave
@@ -80,7 +80,7 @@ namespace QuitCommands
 		/// Help message for the user
 		/// </summary>
 		/// <returns>help text</returns> 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public override System.String HelpMessage()
+		public override System.String HelpMessage()
 		{
 			return "quit (bye,close,exit) - close the current connection, or if unconnected quit the session.";
 		}

@@ -37,7 +37,7 @@ namespace QuoteCommands
 		/// <param name="conn">the connection to run the command against</param> 
 		/// <param name="command">command name (not used)</param>
 		/// <param name="remainder">the remainder of the command</param> 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public override CommandResult Execute(ScriptEngine parent, ExFTPConnection conn, System.String command, System.String remainder)
+		public override CommandResult Execute(ScriptEngine parent, ExFTPConnection conn, System.String command, System.String remainder)
 		{
             // send command to server
             System.String msg = conn.InvokeFTPCommand(remainder, null).ReplyText;
@@ -50,7 +50,7 @@ namespace QuoteCommands
 		/// Help message for the user
 		/// </summary>
 		/// <returns>the help text</returns> 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public override System.String HelpMessage()
+		public override System.String HelpMessage()
 		{
 			return "quote - run the supplied command on the server.";
 		}		

@@ -38,7 +38,6 @@ namespace RealPathMessages
 			}
 		}
 
-		[System.Runtime.CompilerServices.SpecialName]
 		internal string GetOriginalPath()
 		{
 			return originalPath;

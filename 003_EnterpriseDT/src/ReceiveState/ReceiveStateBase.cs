@@ -36,25 +36,21 @@ internal abstract class ReceiveStateBase
 		ReceivedSignal.Set();
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	public WaitHandle GetWaitHandle()
 	{
 		return ReceivedSignal;
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	public ReceiverState GetState()
 	{
 		return State;
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	public string GetErrorMessage()
 	{
 		return ErrorMessage;
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	public Exception GetFailure()
 	{
 		return Failure;

@@ -1,6 +1,5 @@
 namespace RenameMessages;
 using System;
-using System.Runtime.CompilerServices;
 using System.Text;
 
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
@@ -19,26 +18,22 @@ internal class RenameMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
 
        internal override string Name
        {
-               [MethodImpl(MethodImplOptions.NoInlining)]
                get
                {
                        return "SSH_FXP_RENAME";
                }
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal string GetOldPath()
        {
                return oldPath;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal string GetNewPath()
        {
                return newPath;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public RenameMessage(int requestId, string fromPath, string toPath, global::System.Text.Encoding pathEncoding)
                : base(18)
        {
@@ -48,7 +43,6 @@ internal class RenameMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
                encoding = pathEncoding;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal RenameMessage(SSHDataReader reader, int length, global::System.Text.Encoding pathEncoding)
                : base(18, length)
        {
@@ -59,7 +53,6 @@ internal class RenameMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
                newPath = pathEncoding.GetString(reader.ReadString());
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal override byte[] hOms2vMPWp9()
        {
                PacketBuilder builder = new PacketBuilder();
@@ -76,7 +69,6 @@ internal class RenameMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
                return builder.v7Xmxarwh4u();
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public override string ToString()
        {
                StringBuilder stringBuilder = new StringBuilder(base.ToString());

@@ -14,7 +14,6 @@ namespace ScpChannelHandling
         private bool eof;
         private SshChannel channel;
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public ScpChannelReceiver(SshChannel session)
         {
 			channel = session;
@@ -29,13 +28,11 @@ namespace ScpChannelHandling
             dataSink = value;
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public string ProtocolName()
         {
             return "SCP";
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void OnData2(byte[] data, int offset, int length)
         {
             log.Debug("OnData(len=" + length + ")");
@@ -50,7 +47,6 @@ namespace ScpChannelHandling
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal bool IsEof()
         {
             // Locks this object, as MarkEof does, so the eof flag is read and written under the
@@ -73,7 +69,6 @@ namespace ScpChannelHandling
             return rVal;
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void OnChannelClosed()
         {
             log.Debug("Channel closed");
@@ -86,19 +81,16 @@ namespace ScpChannelHandling
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void OnChannelEof()
         {
             log.Debug("Channel EOF");
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void OnExtendedData(int code, byte[] data)
         {
             log.Debug("Extended data received");
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void MarkEof()
         {
             ScpChannelReceiver lockObj;
@@ -113,7 +105,6 @@ namespace ScpChannelHandling
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void OnChannelError(System.Exception ex, string msg)
         {
             log.Error("Received channel error: " + msg);
@@ -124,12 +115,10 @@ namespace ScpChannelHandling
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void OnChannelRequest(byte reqv, byte[] data, int off, int len)
         {
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         static ScpChannelReceiver()
         {
 			log = Logger.GetLogger("SCPChannelReceiver");

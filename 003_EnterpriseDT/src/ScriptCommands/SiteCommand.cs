@@ -2,10 +2,8 @@ namespace ScriptCommands {
     using EnterpriseDT.Net.Ftp;
     using EnterpriseDT.Net.Ftp.Script;
     using System;
-    using System.Runtime.CompilerServices;
 
     internal class SiteCommand : ScriptCommand {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override CommandResult Execute(ScriptEngine context, ExFTPConnection conn, string commandName, string line) {
             // SFTP has no SITE command, so a result is returned instead of sending anything to the
             // server.
@@ -20,7 +18,6 @@ namespace ScriptCommands {
             return new CommandResult(result, result);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override string HelpMessage() {
             return "site - execute a SITE command on the server.";
         }

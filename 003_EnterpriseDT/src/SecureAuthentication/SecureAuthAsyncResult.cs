@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 
 using EnterpriseDT.Mentalis.Security.Certificates;
 using AuthType = EnterpriseDT.Mentalis.Security.Certificates.AuthType;
@@ -26,7 +25,6 @@ namespace SecureAuthentication
         private Exception exception;
         private CertificateStatus certificateStatus;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public SecureAuthAsyncResult(Akk5sG1MxEXgwqsDvZf.FtpSession connection, string hostName, AuthType authType, VerificationFlags verificationFlags, AsyncCallback callback, object state)
         {
             this.connection = connection;
@@ -41,14 +39,13 @@ namespace SecureAuthentication
 
         public bool CompletedSynchronously => false;
 
-        public bool IsCompleted { [MethodImpl(MethodImplOptions.NoInlining)] get => completed; }
+        public bool IsCompleted { get => completed; }
         /// <summary>
         /// The event is created on first request, so no handle exists unless a caller asks to wait.
         /// </summary>
-        public WaitHandle AsyncWaitHandle { [MethodImpl(MethodImplOptions.NoInlining)] get { if (waitHandle == null) { waitHandle = new ManualResetEvent(false); } return waitHandle; } }
-        public object AsyncState { [MethodImpl(MethodImplOptions.NoInlining)] get => asyncState; }
+        public WaitHandle AsyncWaitHandle { get { if (waitHandle == null) { waitHandle = new ManualResetEvent(false); } return waitHandle; } }
+        public object AsyncState { get => asyncState; }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal void Complete(Exception exception, CertificateStatus status)
         {
             this.exception = exception;
@@ -62,27 +59,23 @@ namespace SecureAuthentication
             if (waitHandle != null) { waitHandle.Set(); }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public Akk5sG1MxEXgwqsDvZf.FtpSession GetConnection()
         {
             return connection;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public string GetHostName()
         {
             return hostName;
         }
 
-        public EnterpriseDT.Mentalis.Security.Certificates.AuthType Type { [MethodImpl(MethodImplOptions.NoInlining)] get => authType; }
+        public EnterpriseDT.Mentalis.Security.Certificates.AuthType Type { get => authType; }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public VerificationFlags GetVerificationFlags()
         {
             return verificationFlags;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public bool GetAccepted()
         {
             return accepted;
@@ -92,19 +85,16 @@ namespace SecureAuthentication
         /// The constructor sets this to false; it changes only when a caller records an accept
         /// decision here.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public void SetAccepted(bool value)
         {
             accepted = value;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public Exception GetException()
         {
             return exception;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public CertificateStatus GetCertificateStatus()
         {
             return certificateStatus;

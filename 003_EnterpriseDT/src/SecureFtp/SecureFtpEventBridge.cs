@@ -1,4 +1,3 @@
-using System.Runtime.CompilerServices;
 
 using GSIjd4YGFZ5jyhLqPh9;
 
@@ -17,13 +16,11 @@ namespace SecureFtp
     {
         private SecureFTPConnection secureConnection;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal SecureFtpEventBridge(SecureFTPConnection connection) : base(connection)
         {
             secureConnection = connection;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override void AttachEvents(EnterpriseDT.Net.Ftp.ExFTPConnection connection)
         {
             // The casts require a SecureFTPConnection; any other ExFTPConnection throws
@@ -34,7 +31,6 @@ namespace SecureFtp
             ((SecureFTPConnection)connection).ValidatingServer += OnValidatingServer;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override void DetachEvents(EnterpriseDT.Net.Ftp.ExFTPConnection connection)
         {
             // This mirrors AttachEvents, so the same three handlers come off.
@@ -44,7 +40,6 @@ namespace SecureFtp
             ((SecureFTPConnection)connection).ValidatingServer -= OnValidatingServer;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void OnValidatingServer(object sender, EnterpriseDT.Net.Ftp.ServerValidationEventArgs e)
         {
             // NFTd5dbXaQf sees the original sender and arguments first. The same arguments
@@ -53,14 +48,12 @@ namespace SecureFtp
             secureConnection.RaiseValidatingServer(e);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void OnSecuringConnection(object sender, SSLFTPSecureEventArgs e)
         {
             NFTd5dbXaQf(sender, e);
             secureConnection.RaiseSecuringConnection(e);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void OnSecuredConnection(object sender, SSLFTPSecureEventArgs e)
         {
             NFTd5dbXaQf(sender, e);

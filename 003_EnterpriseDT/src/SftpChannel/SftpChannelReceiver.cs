@@ -9,7 +9,6 @@ using System;
 using EnterpriseDT.Net.Ftp.Ssh;
 using EnterpriseDT.Util.Debug;
 using EpdVrJC2gQoRljBZbUK;
-using System.Runtime.CompilerServices;
 using rOnEb5sHbovlyUxBqyA;
 
 /// <summary>
@@ -43,15 +42,12 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7b
     /// dataHandler is built with this receiver, so data is routed back through ParseMessage and
     /// ProcessMessage.
     /// </summary>
-    [MethodImpl(MethodImplOptions.NoInlining)]
     internal SftpChannelReceiver(ChannelCallbacks lio)
     {
         this.dataHandler = new ChannelDataHandler(this);
         this.callbacks = lio;
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
-    [SpecialName]
     public string ProtocolName()
     {
         return "SFTP";
@@ -61,8 +57,6 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7b
     /// If all EOF's have been received this will return true. Otherwise false.
     /// </summary>
     /// <returns> True if all EOFs are received, false otherwise </returns>
-    [MethodImpl(MethodImplOptions.NoInlining)]
-    [SpecialName]
     internal bool EofReceived()
     {
         // Locks to match MarkEof, which may run on the receiving thread.
@@ -80,33 +74,28 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7b
     /// <value>The SFTP object.</value>
     internal SftpSession Session
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         set
         {
             session = value;
         }
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public SFTPMessage ParseMessage(byte[] buf)
     {
         // Parsing needs the session, so Session must be set before any data arrives.
         return yq6fCYbpHj4ksl7OO3.SftpMessageFactory.rhfGAG02DQ(buf, session.iKuxsQJJT3());
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public SFTPMessage ParseMessage(byte[] buf, int off, int len)
     {
         return yq6fCYbpHj4ksl7OO3.SftpMessageFactory.WxfGU62pYH(buf, off, len, session.iKuxsQJJT3());
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public void ProcessMessage(SFTPMessage msg)
     {
         callbacks.K9xAv7hQyew(msg);
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public override void OnError(System.Exception e, string reason)
     {
         // The base class handles the error first. The callbacks are told next, and the session is
@@ -120,7 +109,6 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7b
     /// <summary>
     /// Called to signal the end of this channel.   All other IO has been received
     /// </summary>
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public void OnChannelClosed()
     {
         log.Debug("Channel closed");
@@ -129,14 +117,12 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7b
         session.obKxPh1ODG().OBCUxMLnixQ("");
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public override void OnExitStatus(int p, string dr)
     {
         base.OnExitStatus(p, dr);
         callbacks.wt1AvyJMhKB(new ExitStatusEventArgs(p, dr));
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public void OnChannelEof()
     {
         // On EOF the whole session is closed, not just this channel.
@@ -147,19 +133,16 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7b
     /// <summary>
     /// Passes received channel data to the data handler
     /// </summary>
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public void OnData(byte[] data, int off, int length)
     {
         dataHandler.TrQ7SBDwv9(data, off, length);
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public void OnExtendedData(int pt, byte[] dt)
     {
         log.Debug("Extended data received");
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public void MarkEof()
     {
         lock (this)
@@ -169,7 +152,6 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7b
         }
     }
 
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public void OnChannelError(System.Exception cause, string error)
     {
         log.Error("Received channel error: " + error);
@@ -177,7 +159,6 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7b
     /// <summary>
     /// Unhandled message types are ignored without logging.
     /// </summary>
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public void OnUnhandledMessage(byte type, byte[] recepient_chanel, int windowSize, int packetSize)
     {
 

@@ -1,6 +1,5 @@
 namespace SftpFileWriting;
 using System;
-using System.Runtime.CompilerServices;
 using EnterpriseDT.Util.Debug;
 
 using System.Collections;
@@ -33,7 +32,6 @@ internal class SftpFileStreamWriter : Stream
 
        public override bool CanRead
        {
-               [MethodImpl(MethodImplOptions.NoInlining)]
                get
                {
                        return false;
@@ -42,7 +40,6 @@ internal class SftpFileStreamWriter : Stream
 
        public override bool CanSeek
        {
-               [MethodImpl(MethodImplOptions.NoInlining)]
                get
                {
                        return false;
@@ -51,7 +48,6 @@ internal class SftpFileStreamWriter : Stream
 
        public override bool CanWrite
        {
-               [MethodImpl(MethodImplOptions.NoInlining)]
                get
                {
                        return true;
@@ -64,7 +60,6 @@ internal class SftpFileStreamWriter : Stream
        /// </summary>
        public override long Length
        {
-               [MethodImpl(MethodImplOptions.NoInlining)]
                get
                {
                        return position;
@@ -73,12 +68,10 @@ internal class SftpFileStreamWriter : Stream
 
        public override long Position
        {
-               [MethodImpl(MethodImplOptions.NoInlining)]
                get
                {
                        return position;
                }
-               [MethodImpl(MethodImplOptions.NoInlining)]
                set
                {
                        // The offset sent with each write comes from this field, so moving it would
@@ -87,13 +80,11 @@ internal class SftpFileStreamWriter : Stream
                }
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        static SftpFileStreamWriter()
        {
                log = Logger.GetLogger("SFTPFileStreamWriter");
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public SftpFileStreamWriter(bool parallel, SftpFile sftpFile, bool append)
        {
                pendingRequests = new ArrayList();
@@ -121,31 +112,26 @@ internal class SftpFileStreamWriter : Stream
                }
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public override void Flush()
        {
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public override void SetLength(long value)
        {
                throw new System.NotSupportedException("SetLength not supported");
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public override int Read(byte[] buffer, int offset, int count)
        {
                // Always reports end of stream instead of throwing, even though CanRead is false.
                return 0;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public override long Seek(long offset, SeekOrigin origin)
        {
                throw new System.NotSupportedException("Seek not supported");
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public override void Write(byte[] buffer, int offset, int count)
        {
                int written = 0;
@@ -193,7 +179,6 @@ internal class SftpFileStreamWriter : Stream
        /// Keeps only ids the subsystem reports as not yet complete, replacing the list rather than
        /// editing it during the loop.
        /// </summary>
-       [MethodImpl(MethodImplOptions.NoInlining)]
        private void RemoveCompletedRequests()
        {
                ArrayList remaining = new ArrayList();
@@ -208,7 +193,6 @@ internal class SftpFileStreamWriter : Stream
                pendingRequests = remaining;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        private void WaitForPendingRequests()
        {
                for (int i = 0; i < pendingRequests.Count; i++)
@@ -227,7 +211,6 @@ internal class SftpFileStreamWriter : Stream
                }
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public override void WriteByte(byte value)
        {
                byte[] singleByte = new byte[1];
@@ -237,7 +220,6 @@ internal class SftpFileStreamWriter : Stream
                position++;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public override void Close()
        {
                try

@@ -6,7 +6,6 @@ using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using dUlOOAa4MBZYYhVQ7dA;
 using EnterpriseDT.Util.Debug;
 using aLT1U75FnteiGEcdGOJ;
-using System.Runtime.CompilerServices;
 
 namespace SftpMessages
 {
@@ -14,7 +13,6 @@ namespace SftpMessages
 	{
 		internal override string Name
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			get
 			{
 				return "SSH_FXP_SETSTAT";
@@ -27,21 +25,16 @@ namespace SftpMessages
 
 		private Encoding encoding;
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal string Path()
 		{
 			return path;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal SftpFileAttributes Attributes()
 		{
 			return attributes;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public SetStatRequest(int requestId, string path, SftpFileAttributes attributes, Encoding encoding)
 		 : base(SSH_FXP_SETSTAT)
 		{
@@ -51,7 +44,6 @@ namespace SftpMessages
 			this.encoding = encoding;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal SetStatRequest(SSHDataReader reader, int length, Encoding encoding)
 		 : base(SSH_FXP_SETSTAT, length)
 		{
@@ -64,7 +56,6 @@ namespace SftpMessages
 			attributes = new SftpFileAttributes(reader);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal override byte[] BuildPayload()
 		{
 			SftpPacketWriter writer = new SftpPacketWriter();
@@ -81,7 +72,6 @@ namespace SftpMessages
 			return writer.L3GyeghbTME();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override string ToString()
 		{
 			StringBuilder stringBuilder = new StringBuilder(base.ToString());

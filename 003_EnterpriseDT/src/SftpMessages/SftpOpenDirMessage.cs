@@ -2,7 +2,6 @@ using System;
 using EnterpriseDT.Net.Ftp.Ssh;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using PMyegJVGFG5lG0JIIH1;
-using System.Runtime.CompilerServices;
 
 namespace SftpMessages
 {
@@ -20,21 +19,18 @@ namespace SftpMessages
     
         internal override String Name
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
                 return "SSH_FXP_OPENDIR";
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal String GetPath() { return dirPath; }
 
         /// <summary>
         /// Builds an outgoing open-directory request; the base is given packet type 11 and the
         /// request id is stored for the payload.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public SftpOpenDirMessage(int requestId, String path, System.Text.Encoding encoding) 
             : base(11)
         {
@@ -47,7 +43,6 @@ namespace SftpMessages
         /// Parses an incoming request; the id must be read before the path string because that is
         /// their order on the wire.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal SftpOpenDirMessage(SSHDataReader reader, int len, System.Text.Encoding encoding)
             : base(11, len)
         {
@@ -56,7 +51,6 @@ namespace SftpMessages
             dirPath=encoding.GetString(reader.ReadString());
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override byte[] BuildPayload()
         {
             PacketWriter writer = new PacketWriter();
@@ -72,7 +66,6 @@ namespace SftpMessages
             return writer.XkC7X9LdLR();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override String ToString()
         {
             System.Text.StringBuilder builder=new System.Text.StringBuilder(base.ToString());

@@ -7,7 +7,6 @@ namespace SftpMessaging
     using System;
     using System.Collections;
     using System.Threading;
-		using System.Runtime.CompilerServices;
 		using System.Security;
 
     /// <summary>
@@ -43,13 +42,11 @@ namespace SftpMessaging
             CLOSED
         }
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         static IResponseReader()
         {
             log = Logger.GetLogger("SFTPMessageStore");
         }
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal IResponseReader(int timeout) {
             messageEvent = new AutoResetEvent(false);
             this.timeout = DefaultTimeout;
@@ -62,19 +59,16 @@ namespace SftpMessaging
         /// Gets the current state of the message store
         /// </summary>
         /// <returns></returns>
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal MessageStoreState GetState() {
             return state;
         }
 
         internal int Timeout
         {
-            [MethodImplAttribute(MethodImplOptions.NoInlining)]
             get
             {
                 return timeout;
             }
-            [MethodImplAttribute(MethodImplOptions.NoInlining)]
             set
             {
                 timeout = value;
@@ -82,7 +76,6 @@ namespace SftpMessaging
             }
         }
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal void AddMessage2(SFTPMessage msg) {
             lock (this)
             {
@@ -95,7 +88,6 @@ namespace SftpMessaging
             }
         }
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal void SetException(Exception e) {
             lock (this) {
                 // Only one exception is held. A later call replaces one that has not yet been
@@ -105,7 +97,6 @@ namespace SftpMessaging
             }
         }
 
-				[MethodImplAttribute(MethodImplOptions.NoInlining)]
 				internal void SetDisconnected(DisconnectInfo e) {
 					lock (this) {
 						// Only one disconnect is held. A later call replaces one that has not yet
@@ -115,7 +106,6 @@ namespace SftpMessaging
 					}
 				}
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal SFTPMessage TakeMessage(int id) {
             lock (this)
             {
@@ -134,7 +124,6 @@ namespace SftpMessaging
             return null;
         }
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal void CheckState() {
             if (storedException != null)
             {
@@ -159,7 +148,6 @@ namespace SftpMessaging
             }
         }
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal SFTPMessage WaitForMessage(int id) {
             DateTime startTime = DateTime.Now;
             try
@@ -207,7 +195,6 @@ namespace SftpMessaging
             }
         }
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal void Close() {
             lock (this)
             {

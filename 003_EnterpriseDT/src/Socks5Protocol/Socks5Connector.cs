@@ -5,7 +5,6 @@ namespace Socks5Protocol {
     using EnterpriseDT.Util.Socks;
     using System;
     using System.Net;
-    using System.Runtime.CompilerServices;
     using System.Text;
 
     internal class Socks5Connector : SocksUtil {
@@ -13,12 +12,10 @@ namespace Socks5Protocol {
         private static readonly Logger log;
         private Socks5Context context;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal Socks5Connector(Socks5Context socksContext) {
             this.context = socksContext;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override void SendConnectRequest(SocksCommand cmd, BaseSocket sock, IPAddress ip, int port) {
             bool isIPv4 = true;
             // Only IPv4 and IPv6 addresses can be encoded in a SOCKS5 request, so any other
@@ -59,7 +56,6 @@ namespace Socks5Protocol {
             sock.Send(request);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override void SendConnectRequest(SocksCommand cmd, BaseSocket sock, string address, int port) {
             // The name length is sent in a single byte below, so names of 256 characters or more
             // cannot be encoded.
@@ -95,7 +91,6 @@ namespace Socks5Protocol {
             sock.Send(request);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void PerformHandshake(BaseSocket sock) {
             // A handshake must offer at least one method; an empty list fails early and closes the
             // socket.
@@ -145,7 +140,6 @@ namespace Socks5Protocol {
             this.context.AuthMethods.rgoHuY7oBwD((Byte) selectedMethod).rxcyuh6Z1nH(sock);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override void ReadBindResponse(BaseSocket sock) {
             // The reply header holds version, status, reserved and address type. The address and
             // port follow and are read in separate steps.
@@ -260,7 +254,6 @@ namespace Socks5Protocol {
             log.Debug("Binding address is " + o5CtV45k1o + " " + rc);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static Socks5Connector() {
             log = Logger.GetLogger("Socks5Helper");
         }

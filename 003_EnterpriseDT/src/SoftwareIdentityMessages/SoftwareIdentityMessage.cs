@@ -6,13 +6,11 @@ namespace SoftwareIdentityMessages
 	{
 		private SoftwareIdentity identity;
 
-		[System.Runtime.CompilerServices.SpecialName]
 		internal SoftwareIdentity GetIdentity()
 		{
 			return identity;
 		}
 
-		[System.Runtime.CompilerServices.SpecialName]
 		internal void SetIdentity(SoftwareIdentity value)
 		{
 			identity = value;

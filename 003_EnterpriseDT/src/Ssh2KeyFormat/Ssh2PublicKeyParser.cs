@@ -5,7 +5,6 @@ namespace Ssh2KeyFormat {
     using QFTAIscQU1YGvVap3bG;
     using System;
     using System.IO;
-    using System.Runtime.CompilerServices;
     using System.Text;
 
     internal class Ssh2PublicKeyParser : IPublicKeyFormat {
@@ -13,7 +12,6 @@ namespace Ssh2KeyFormat {
         private const string EndMarker = "---- END SSH2 PUBLIC KEY ----";
         private static Logger log;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public bool IsPublicKeyData(byte[] data) {
             string text = Encoding.ASCII.GetString(data);
             if ((text.IndexOf("---- BEGIN SSH2 PUBLIC KEY ----") >= 0) && (text.IndexOf("---- END SSH2 PUBLIC KEY ----") >= 0)) {
@@ -22,7 +20,6 @@ namespace Ssh2KeyFormat {
             return false;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public byte[] ParseKey(byte[] pubkeyBlob) {
             StreamReader reader = new StreamReader(new MemoryStream(pubkeyBlob));
             try {
@@ -79,7 +76,6 @@ namespace Ssh2KeyFormat {
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static Ssh2PublicKeyParser() {
             log = Logger.GetLogger("SECSHPublicKeyFormat");
         }

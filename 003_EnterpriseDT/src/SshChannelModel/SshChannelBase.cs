@@ -13,25 +13,21 @@ internal abstract class SshChannelBase
 {
 	internal abstract bool IsClosed { get; }
 
-	[System.Runtime.CompilerServices.SpecialName]
 	internal int GetChannelId()
 	{
 		return ChannelId;
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	internal int GetRemoteChannelId()
 	{
 		return RemoteChannelId;
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	internal uint GetRemoteMaxPacket()
 	{
 		return RemoteMaxPacket;
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	internal uint GetLocalWindowSize()
 	{
 		// The local window size is read through the window object and not from the LocalWindowSize
@@ -39,7 +35,6 @@ internal abstract class SshChannelBase
 		return window.GetRemoteWindowSize();
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	internal int GetExitStatus()
 	{
 		return ExitStatus;

@@ -10,7 +10,6 @@ namespace SshCipherInterop
 		//-----------------------------
 		// ADAPTER TO NEW SSH API ENUMS
 		//-----------------------------
-		[System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
   internal static EnterpriseDT.Net.Ssh.SSHCipherAlgorithm
   ToSshCipher ( EnterpriseDT.Net.Ssh.Tallelio.SSHC.CipherAlgorithm[] oldAlgorithms
 )
@@ -48,7 +47,6 @@ namespace SshCipherInterop
 		/// by any caller preference. Blowfish comes before TripleDES here, while ToSshCipher tests
 		/// them the other way round.
 		/// </summary>
-		[System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
   internal static EnterpriseDT.Net.Ssh.Tallelio.SSHC.CipherAlgorithm[]
   ToCipherAlgorithms ( EnterpriseDT.Net.Ssh.SSHCipherAlgorithm algorithms
 )

@@ -46,7 +46,6 @@ internal abstract class SshDataWriter : Ssh.Writers.IBigIntegerWriter, IDisposab
 		return buffer.ToArray();
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	public long GetLength()
 	{
 		return buffer.Length;

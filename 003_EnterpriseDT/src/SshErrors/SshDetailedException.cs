@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 
 
 namespace SshErrors
@@ -13,13 +12,11 @@ namespace SshErrors
     {
         private String detail;
         
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public SshDetailedException(String message, String detail) : base(message)
         {
             this.detail=detail; 
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public String GetDetail() { return detail; }
     }
 }

@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 using System.Security.Cryptography;
 using System.Text;
 using System.Threading;
@@ -111,7 +110,6 @@ namespace SshKeyExchange
 
 		protected abstract void ReadKeyExchangeReply(Encoding encoding, SSH2DataReader reader);
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal AbstractKeyExchanger(SshSessionConfig config, KeyExchangeContext context, byte[] sessionId)
 		{
 			// This stays true until RequireAlgorithm finds a negotiated algorithm that is not
@@ -123,14 +121,11 @@ namespace SshKeyExchange
 			CurrentState = KeyExchangeState.Initial;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal KeyExchangeState GetState()
 		{
 			return CurrentState;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal void StartKeyExchange()
 		{
 			IsWaitingReply = false;
@@ -139,13 +134,11 @@ namespace SshKeyExchange
 			SendKexInit();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal void ResetState()
 		{
 			CurrentState = KeyExchangeState.Initial;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal void SendKexInit()
 		{
 			Log.Debug("Sending SSH_MSG_KEXINIT");
@@ -189,7 +182,6 @@ namespace SshKeyExchange
 			Log.Debug("Sent SSH_MSG_KEXINIT");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal void HandleKexInitReply(cTVRVRSXL556rokEZES packet)
 		{
 			Log.Debug("Processing SSH_MSG_KEXINIT reply");
@@ -220,7 +212,6 @@ namespace SshKeyExchange
 			Log.Debug("Processed SSH_MSG_KEXINIT reply");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected void HandleNewKeysReply(cTVRVRSXL556rokEZES packet)
 		{
 			Log.Debug("Processing SSH_MSG_NEWKEYS reply");
@@ -249,7 +240,6 @@ namespace SshKeyExchange
 			Log.Info("Negotiated new keys successfully");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected byte[] DeriveKey(BigInteger sharedSecret, byte[] exchangeHash, char letter, int length)
 		{
 			byte[] array = new byte[length];
@@ -288,7 +278,6 @@ namespace SshKeyExchange
 			throw new SSHException("necessary key length is too big");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected void RequireAlgorithm(string algorithmType, string serverList, string algorithm)
 		{
 			string[] array = serverList.Split(',');
@@ -306,7 +295,6 @@ namespace SshKeyExchange
 			throw new SSHException("Server does not support " + algorithm + " for " + algorithmType);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected string BuildKexAlgorithmList()
 		{
 			StringBuilder stringBuilder = new StringBuilder();
@@ -327,7 +315,6 @@ namespace SshKeyExchange
 			return stringBuilder.ToString();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected string BuildHostKeyAlgorithmList()
 		{
 			StringBuilder stringBuilder = new StringBuilder();
@@ -348,7 +335,6 @@ namespace SshKeyExchange
 			return stringBuilder.ToString();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected string BuildCipherList()
 		{
 			StringBuilder stringBuilder = new StringBuilder();
@@ -369,7 +355,6 @@ namespace SshKeyExchange
 			return stringBuilder.ToString();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected string BuildCompressionList()
 		{
 			StringBuilder stringBuilder = new StringBuilder();
@@ -390,7 +375,6 @@ namespace SshKeyExchange
 			return stringBuilder.ToString();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected string BuildMacList()
 		{
 			StringBuilder stringBuilder = new StringBuilder();
@@ -411,8 +395,6 @@ namespace SshKeyExchange
 			return stringBuilder.ToString();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		protected BigInteger GetDhPrime()
 		{
 			switch (ExchangeContext.H4wyLJVCoM())
@@ -430,7 +412,6 @@ namespace SshKeyExchange
 
 		protected static BigInteger DH_PRIME_GROUP1
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			get
 			{
 				// The prime is built on first use and kept in a static field shared by all
@@ -453,7 +434,6 @@ namespace SshKeyExchange
 
 		protected static BigInteger DH_PRIME_GROUP14
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			get
 			{
 				if (Group14PrimeCache == null)

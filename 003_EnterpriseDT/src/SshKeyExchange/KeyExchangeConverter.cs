@@ -5,7 +5,6 @@ using EnterpriseDT.Net.Ssh;
 
 namespace SshKeyExchange {
     class KeyExchangeConverter {
-[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 internal static  EnterpriseDT.Net.Ssh.SSHKeyExchangeMethod  ToSshKeyExchangeMethod(EnterpriseDT.Net.Ssh.Tallelio.SSHC.KeyExchangeMethod[] methods)
 		{
 			EnterpriseDT.Net.Ssh.SSHKeyExchangeMethod result = 0;
@@ -32,7 +31,6 @@ internal static  EnterpriseDT.Net.Ssh.SSHKeyExchangeMethod  ToSshKeyExchangeMeth
 		}
 
 					
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 internal static EnterpriseDT.Net.Ssh.Tallelio.SSHC.KeyExchangeMethod[] ToKeyExchangeMethods(EnterpriseDT.Net.Ssh.SSHKeyExchangeMethod methods)
 		{
 			System.Collections.ArrayList list = new System.Collections.ArrayList();

@@ -2,7 +2,6 @@ namespace SshKeyLoading
 {
     using EnterpriseDT.Net.Ssh.Tallelio.PKI;
     using System.IO;
-		using System.Runtime.CompilerServices;
 		using System.Security;
     using cUqugsDmtAuklUP6Spw;
 
@@ -13,7 +12,6 @@ namespace SshKeyLoading
     {
         private static EnterpriseDT.Util.Debug.Logger log;
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         static PrivateKeyLoader()
         {
             // Log entries appear under the name "PrivateKeyFactory", not the class name.
@@ -27,7 +25,6 @@ namespace SshKeyLoading
         /// <param name="passphrase">the password with which the keyfile contents are
         /// encrypted</param>
         /// <returns>the public/private keypair</returns>
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal KeyPair ParseKeyPair(byte[] bytes, string passphrase)
         {
             // An unrecognized format throws SFTPException here, before the passphrase is used.
@@ -42,7 +39,6 @@ namespace SshKeyLoading
         /// <param name="passphrase">the password with which the keyfile contents are
         /// encrypted</param>
         /// <returns>the public/private keypair</returns>
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal KeyPair LoadKeyPair(string keyfile, string passphrase)
         {
             FileStream inFile = null;
@@ -76,7 +72,6 @@ namespace SshKeyLoading
             }
         }
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         private KeyFormatParser GetKeyFormat(byte[] data) {
             // The first test that accepts the data wins, so the order of these checks matters.
             if (EnterpriseDT.Net.Ftp.Ssh.OpenSSHPrivateKeyFormat.IsFormatted(data)) {

@@ -15,7 +15,6 @@ namespace SshProtocolErrors
 			this.details = details;
 		}
 
-		[System.Runtime.CompilerServices.SpecialName]
 		public string GetDetails()
 		{
 			return details;

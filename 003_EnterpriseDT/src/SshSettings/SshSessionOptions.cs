@@ -37,145 +37,121 @@ namespace SshSettings
             this.keepAlive = 0;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public EnterpriseDT.Net.Ssh.Tallelio.SSHC.CipherAlgorithm[] GetCipherAlgorithms()
         {
             return cipherAlgorithms;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetCipherAlgorithms(EnterpriseDT.Net.Ssh.Tallelio.SSHC.CipherAlgorithm[] b)
         {
             cipherAlgorithms = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public EnterpriseDT.Net.Ssh.Tallelio.SSHC.PublicKeyAlgorithm[] GetPublicKeyAlgorithms()
         {
             return publicKeyAlgorithms;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetPublicKeyAlgorithms(EnterpriseDT.Net.Ssh.Tallelio.SSHC.PublicKeyAlgorithm[] b)
         {
             publicKeyAlgorithms = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public EnterpriseDT.Net.Ssh.Tallelio.SSHC.CompressionAlgorithm[] GetCompressionAlgorithms()
         {
             return compressionAlgorithms;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetCompressionAlgorithms(EnterpriseDT.Net.Ssh.Tallelio.SSHC.CompressionAlgorithm[] b)
         {
             compressionAlgorithms = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public EnterpriseDT.Net.Ssh.Tallelio.SSHC.MACAlgorithm[] GetMacAlgorithms()
         {
             return macAlgorithms;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetMacAlgorithms(EnterpriseDT.Net.Ssh.Tallelio.SSHC.MACAlgorithm[] b)
         {
             macAlgorithms = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public EnterpriseDT.Net.Ssh.AuthenticationType GetAuthenticationType()
         {
             return authenticationType;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetAuthenticationType(EnterpriseDT.Net.Ssh.AuthenticationType b)
         {
             authenticationType = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.String GetHost()
         {
             return host;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetHost(System.String b)
         {
             host = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.String GetUserName()
         {
             return userName;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetUserName(System.String b)
         {
             userName = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.String GetPassword()
         {
             return password;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetPassword(System.String b)
         {
             password = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.String GetPassphrase()
         {
             return passphrase;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetPassphrase(System.String b)
         {
             passphrase = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.Byte[] GetPrivateKey()
         {
             return privateKey;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetPrivateKey(System.Byte[] b)
         {
             privateKey = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public bs.SshIdentity GetIdentity()
         {
             return identity;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetIdentity(bs.SshIdentity b)
         {
             identity = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         internal System.Int32 GetKeepAlive()
         {
             return keepAlive;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         internal void SetKeepAlive(System.Int32 b)
         {
             if (b <= 0)
@@ -186,109 +162,91 @@ namespace SshSettings
             keepAlive = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.String GetTerminalType()
         {
             return terminalType;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetTerminalType(System.String b)
         {
             terminalType = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.Int32 GetTerminalWidth()
         {
             return terminalWidth;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetTerminalWidth(System.Int32 b)
         {
             terminalWidth = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.Int32 GetTerminalHeight()
         {
             return terminalHeight;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetTerminalHeight(System.Int32 b)
         {
             terminalHeight = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.Int32 GetTerminalWidthPixels()
         {
             return terminalWidthPixels;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetTerminalWidthPixels(System.Int32 b)
         {
             terminalWidthPixels = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.Int32 GetTerminalHeightPixels()
         {
             return terminalHeightPixels;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetTerminalHeightPixels(System.Int32 b)
         {
             terminalHeightPixels = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.Random GetRandom()
         {
             return random;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetRandom(System.Random b)
         {
             random = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.Boolean GetCompression()
         {
             return compression;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetCompression(System.Boolean b)
         {
             compression = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.Int32 GetWindowSize()
         {
             return windowSize;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetWindowSize(System.Int32 b)
         {
             windowSize = b;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public System.Int32 GetPacketSize()
         {
             return packetSize;
         }
 
-        [System.Runtime.CompilerServices.SpecialName]
         public void SetPacketSize(System.Int32 b)
         {
             packetSize = b;

@@ -17,7 +17,6 @@ namespace Ssl3Cryptography
         private SHA1 sha1;
         private int iteration;
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public Ssl3DeriveBytes(byte[] masterSecret, byte[] clientRandom, byte[] serverRandom, bool clientRandomFirst)
         {
 			if (masterSecret == null || clientRandom == null || serverRandom == null)
@@ -45,7 +44,6 @@ namespace Ssl3Cryptography
             this.Reset();
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		protected byte[] NextBlock()
         {
             // Iterations 1 to 26 give 26 blocks of 16 bytes, so the total is capped at 416 bytes;
@@ -70,7 +68,6 @@ namespace Ssl3Cryptography
             return saltChar;
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public override byte[] GetBytes(int bytesNumber)
         {
             if (disposed)
@@ -106,7 +103,6 @@ namespace Ssl3Cryptography
             return rVal;
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public override void Reset()
         {
             if (disposed)
@@ -116,7 +112,6 @@ namespace Ssl3Cryptography
             buffer = NextBlock();
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void Dispose()
         {
             // The flag makes repeat calls do nothing, including the call made by the finalizer
@@ -132,7 +127,6 @@ namespace Ssl3Cryptography
             }
         }
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		~Ssl3DeriveBytes()
         {
             Dispose();

@@ -1,7 +1,6 @@
 namespace SslFtpClient
 {
 	using System.IO;
-	using System.Runtime.CompilerServices;
 	using System.Net.Sockets;
 	using System.Text;
 
@@ -146,37 +145,31 @@ namespace SslFtpClient
 			return new SslFtpPassiveDataSocket((this.SecureDataChannel() ? this.sslSettings.Protocol : SecureProtocol.None), this.Connector, socket, this.compatibilityFlags);
 		}
 
-		[SpecialName]
 		public bool HandshakeComplete()
 		{
 			return handshakeComplete;
 		}
 
-		[SpecialName]
 		public void HandshakeComplete(bool value)
 		{
 			handshakeComplete = value;
 		}
 
-		[SpecialName]
 		public bool SecureDataChannel()
 		{
 			return secureDataChannel;
 		}
 
-		[SpecialName]
 		public void SecureDataChannel(bool value)
 		{
 			secureDataChannel = value;
 		}
 
-		[SpecialName]
 		private SslFtpSocket ControlSslSocket()
 		{
 			return (SslFtpSocket)controlSock;
 		}
 
-		[SpecialName]
 		public SSLFTPCertificate LocalCertificate()
 		{
 			return new SSLFTPCertificate(ControlSslSocket().SecureSocket.BWmBeSirvv());

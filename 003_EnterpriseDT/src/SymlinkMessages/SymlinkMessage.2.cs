@@ -1,6 +1,5 @@
 namespace SymlinkMessages;
 using System;
-using System.Runtime.CompilerServices;
 using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using MWmPCrKMe4L1C0D7WMG;
@@ -18,20 +17,17 @@ internal class SymlinkMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
 
        internal override string Name
        {
-               [MethodImpl(MethodImplOptions.NoInlining)]
                get
                {
                        return "SSH_FXP_SYMLINK";
                }
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal string GetLinkPath()
        {
                return linkPath;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal string GetTargetPath()
        {
                return targetPath;
@@ -40,7 +36,6 @@ internal class SymlinkMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
        /// <summary>
        /// Parameter order differs from the wire order, so callers must pass target first.
        /// </summary>
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public SymlinkMessage(int requestId, string target, string link, global::System.Text.Encoding pathEncoding)
                : base(20)
        {
@@ -50,7 +45,6 @@ internal class SymlinkMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
                encoding = pathEncoding;
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal SymlinkMessage(SSHDataReader reader, int length, global::System.Text.Encoding pathEncoding)
                : base(20, length)
        {
@@ -61,7 +55,6 @@ internal class SymlinkMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
                targetPath = pathEncoding.GetString(reader.ReadString());
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        internal override byte[] hOms2vMPWp9()
        {
                PacketBuilder builder = new PacketBuilder();
@@ -78,7 +71,6 @@ internal class SymlinkMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
                return builder.v7Xmxarwh4u();
        }
 
-       [MethodImpl(MethodImplOptions.NoInlining)]
        public override string ToString()
        {
                StringBuilder stringBuilder = new StringBuilder(base.ToString());

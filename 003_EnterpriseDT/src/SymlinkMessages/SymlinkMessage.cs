@@ -24,13 +24,11 @@ namespace SymlinkMessages
 			}
 		}
 
-		[System.Runtime.CompilerServices.SpecialName]
 		internal string GetLinkPath()
 		{
 			return linkPath;
 		}
 
-		[System.Runtime.CompilerServices.SpecialName]
 		internal string GetTargetPath()
 		{
 			return targetPath;

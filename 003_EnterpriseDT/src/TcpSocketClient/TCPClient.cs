@@ -12,21 +12,18 @@ namespace TcpSocketClient{
 		private bool isConnected;
 		private bool isDisposed = false;
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public TCPClient(ProxySettings proxySettings)
 		{
             socket = new ClientSocket(AddressFamily.InterNetwork,
 				SocketType.Stream, ProtocolType.Tcp,proxySettings);
 		}
 
-	    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public TCPClient(IPEndPoint localEndPoint, ProxySettings proxySettings) : this(proxySettings)
 		{
 			socket.Bind(localEndPoint);
 		}
 
 		
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public TCPClient(string hostname, int  port, ProxySettings proxySettings) : this(proxySettings)
 		{
 			if (hostname==null){
@@ -36,14 +33,12 @@ public TCPClient(string hostname, int  port, ProxySettings proxySettings) : this
 		}
 
 
-      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 internal TCPClient(ClientSocket acceptedSocket)
 		{
 			socket = acceptedSocket;
 			this.isConnected = true;
 		}
 						
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public virtual void Connect(IPEndPoint remoteEndPoint)
 		{
 			GetSocket().Connect(remoteEndPoint);
@@ -51,7 +46,6 @@ public virtual void Connect(IPEndPoint remoteEndPoint)
 		}
 			
 		
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public virtual void Connect(IPAddress address, int  port)
 		{
 			if (address==null){
@@ -61,7 +55,6 @@ public virtual void Connect(IPAddress address, int  port)
 		}
 			
 			
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public virtual void Connect(string hostname, int  port)
 		{
 			if (hostname == null)
@@ -74,7 +67,6 @@ public virtual void Connect(string hostname, int  port)
 		}
 			
 			
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public virtual SocketStream GetStream()
 		{
 			if (this.IsDisposed)
@@ -96,13 +88,11 @@ public virtual SocketStream GetStream()
 		}
 		
 		
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 public void Close2()
 		{
 			Dispose();
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 protected virtual void Dispose()
 		{
 			if (!IsDisposed)
@@ -128,58 +118,44 @@ protected virtual void Dispose()
 
 public System.Net.Sockets.LingerOption LingerState
 		{
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			get { return (System.Net.Sockets.LingerOption) GetSocket().mh2gRFge113(System.Net.Sockets.SocketOptionLevel.Socket, System.Net.Sockets.SocketOptionName.Linger); }
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			set { GetSocket().SetSocketOption(System.Net.Sockets.SocketOptionLevel.Socket, System.Net.Sockets.SocketOptionName.Linger, (object)value); }
 		}
 
 public bool DebugEnabled
 		{
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			get { return (int) GetSocket().mh2gRFge113(System.Net.Sockets.SocketOptionLevel.Tcp, System.Net.Sockets.SocketOptionName.Debug) != 0; }
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			set { GetSocket().SetSocketOption(System.Net.Sockets.SocketOptionLevel.Tcp, System.Net.Sockets.SocketOptionName.Debug, (value ? 1 : 0)); }
 		}
 
 public int ReceiveBufferSize
 		{
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			get { return (int) GetSocket().mh2gRFge113(System.Net.Sockets.SocketOptionLevel.Socket, System.Net.Sockets.SocketOptionName.ReceiveBuffer); }
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			set { GetSocket().SetSocketOption(System.Net.Sockets.SocketOptionLevel.Socket, System.Net.Sockets.SocketOptionName.ReceiveBuffer, value); }
 		}
 
 public int ReceiveTimeout
 		{
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			get { return (int) GetSocket().mh2gRFge113(System.Net.Sockets.SocketOptionLevel.Socket, System.Net.Sockets.SocketOptionName.ReceiveTimeout); }
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			set { GetSocket().SetSocketOption(System.Net.Sockets.SocketOptionLevel.Socket, System.Net.Sockets.SocketOptionName.ReceiveTimeout, value); }
 		}
 
 public int SendBufferSize
 		{
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			get { return (int) GetSocket().mh2gRFge113(System.Net.Sockets.SocketOptionLevel.Socket, System.Net.Sockets.SocketOptionName.SendBuffer); }
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			set { GetSocket().SetSocketOption(System.Net.Sockets.SocketOptionLevel.Socket, System.Net.Sockets.SocketOptionName.SendBuffer, value); }
 		}
 
 public int SendTimeout
 		{
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			get { return (int) GetSocket().mh2gRFge113(System.Net.Sockets.SocketOptionLevel.Socket, System.Net.Sockets.SocketOptionName.SendTimeout); }
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			set { GetSocket().SetSocketOption(System.Net.Sockets.SocketOptionLevel.Socket, System.Net.Sockets.SocketOptionName.SendTimeout, value); }
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 protected ClientSocket GetSocket(){
 		    return  socket;
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 protected void SetSocket(ClientSocket value){
 		    socket = value;
 		}
@@ -187,27 +163,21 @@ protected void SetSocket(ClientSocket value){
 
 protected bool IsConnected
 		{
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			get { return isConnected; }
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			set { isConnected = value; }
 		}
 
 
 protected bool IsDisposed
 		{
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			get { return this.isDisposed; }
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			set { this.isDisposed = value; }
 		}
 
 
 protected SocketStream NetworkStream
 		{
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			get { return this.stream; }
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			set { this.stream = value; }
 		}
     }

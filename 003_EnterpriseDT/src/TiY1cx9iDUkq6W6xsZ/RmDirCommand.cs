@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 
 namespace TiY1cx9iDUkq6W6xsZ
 {
@@ -9,7 +8,6 @@ namespace TiY1cx9iDUkq6W6xsZ
     /// </summary>
     internal class RmDirCommand : EnterpriseDT.Net.Ftp.Script.ScriptCommand
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override EnterpriseDT.Net.Ftp.Script.CommandResult Execute(EnterpriseDT.Net.Ftp.Script.ScriptEngine engine, 
             EnterpriseDT.Net.Ftp.ExFTPConnection connection,
             string command, string arguments)
@@ -22,7 +20,6 @@ namespace TiY1cx9iDUkq6W6xsZ
                 arguments + " removed");
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override String HelpMessage()
         {
             return "rmdir remotedir - delete the remotedir directory. It must be empty.";

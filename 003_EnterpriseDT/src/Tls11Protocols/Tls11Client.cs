@@ -1,6 +1,5 @@
 namespace Tls11Protocols
 {
-	using System.Runtime.CompilerServices;
 	using System.Security;
   using EnterpriseDT.Mentalis.Security.Ssl;
   using ATMAZ1OcpaalqlAkptO;
@@ -13,11 +12,9 @@ namespace Tls11Protocols
   /// Secure client that uses the TLS 1.1 protocol.
   /// </summary>
   internal class Tls11Client : SecureClientBase {
-    [MethodImplAttribute(MethodImplOptions.NoInlining)]
     public Tls11Client(ConnectionOptions baseStream, ConnectionState ownStream) : base(baseStream, ownStream) {
 		}
 		
-	[MethodImplAttribute(MethodImplOptions.NoInlining)]
     public Tls11Client(ConnectionSettings settings) : base(settings) {
 		}
 		
@@ -25,13 +22,11 @@ namespace Tls11Protocols
 		/// Retrieves the protocol used
 		/// </summary>
 		/// <returns>The secure protocol enumeration</returns>
-		[MethodImplAttribute(MethodImplOptions.NoInlining)]
 		public override SecureProtocol GetProtocol() {
 			// Reports the same protocol that GetVersion identifies.
 			return SecureProtocol.Tls11;
 		}
 		
-		[MethodImplAttribute(MethodImplOptions.NoInlining)]
 		public override SKvQWMOWo245RYRf6Ic.ProtocolVersion GetVersion() {
 			// TLS continues the SSL 3.x numbering, so TLS 1.1 is version 3.2 on the wire (TLS 1.0
 			// is 3.1).

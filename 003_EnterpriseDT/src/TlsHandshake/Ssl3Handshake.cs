@@ -2,32 +2,27 @@ using System;
 using EnterpriseDT.Mentalis.Security.Ssl;
 using EnterpriseDT.Mentalis.Security.Ssl.Shared;
 using EnterpriseDT.Mentalis.Security.Cryptography;
-using System.Runtime.CompilerServices;
 
 namespace TlsHandshake
 {
     internal class Ssl3Handshake : 
         jnwCFdSOFgEjEK59vK.HandshakeBase
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public Ssl3Handshake(idNnOoo1F93hx77yUAC.HandshakeContext context, J5NmQHAZclO7FJZ1xsr.SessionParameters parameters)
             : base(context, parameters)
         {
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public Ssl3Handshake(CVhMNaN4VKCKLUuUeG.ProtocolConfig config)
             : base(config)
         {
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override SecureProtocol GetProtocol()
         {
             return SecureProtocol.Ssl3;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         protected override byte[] GenerateMasterSecret(byte[] premasterSecret, byte[] clientRandom, byte[] serverRandom)
         {
             return hvoXE6WTSqJ9DHT2pPE.Ssl3KeyDerivation.oBcKAmqYJpR(premasterSecret, clientRandom, serverRandom);
@@ -37,7 +32,6 @@ namespace TlsHandshake
         /// Builds the client Finished body: a 16-byte MD5 result followed by a 20-byte SHA-1
         /// result, 36 bytes in all.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         protected override byte[] GetFinishedMessage()
         {
             l7eo1olJZWLOEO4nIM3.FinishedMessage message = new l7eo1olJZWLOEO4nIM3.FinishedMessage(
@@ -62,7 +56,6 @@ namespace TlsHandshake
             return message.oB5Kvd5pC4X();
         }
         
-        [MethodImpl(MethodImplOptions.NoInlining)]
         protected override void VerifyFinishedMessage(byte[] peerMessage)
         {
             // A Finished body must be exactly 36 bytes; any other length is rejected before
@@ -102,7 +95,6 @@ namespace TlsHandshake
             sha1.Clear();
         }
        
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override USl0POl4nWxcYG6LMUm.ProtocolVersion GetVersion()
         {
             // Major 3, minor 0 identifies SSL 3.0 on the wire.

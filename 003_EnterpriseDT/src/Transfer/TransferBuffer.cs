@@ -2,7 +2,6 @@ using System;
 using EnterpriseDT.Util.Debug;
 using System.Threading;
 using System.IO;
-using System.Runtime.CompilerServices;
 
 namespace Transfer
 {
@@ -17,7 +16,6 @@ namespace Transfer
 		/// </summary>
 		public enum Direction { Read, Write };
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public TransferBuffer( Direction dir, int timeout )
 		{
 			log = Logger.GetLogger( "TransferBuffer" );
@@ -30,19 +28,16 @@ namespace Transfer
 			this.timeout = timeout;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void WriteAll( byte[] data )
 		{
 			Write2( data, 0, data.Length );
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public int ReadSome( byte[] data )
 		{
 			return Read2( data, 0, data.Length );
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void Write2( byte[] data, int offset, int length )
 		{
 			// Empty writes are skipped, so they never signal dataAvailable.
@@ -58,7 +53,6 @@ namespace Transfer
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public int Read2( byte[] data, int offset, int length )
 		{
 			int available;
@@ -123,7 +117,6 @@ namespace Transfer
 			return length;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void Close2()
 		{
 			lock( this )
@@ -143,7 +136,6 @@ namespace Transfer
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public Exception GetError()
 		{
 			lock( this )
@@ -152,7 +144,6 @@ namespace Transfer
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void SetError( Exception e )
 		{
 			lock( this )
@@ -161,7 +152,6 @@ namespace Transfer
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public long GetBufferedLength()
 		{
 			lock( this )
@@ -172,10 +162,8 @@ namespace Transfer
 
 		public int Timeout
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			get { return timeout; }
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			set
 			{
 				timeout = value;

@@ -17,7 +17,6 @@ internal abstract class TransportBase
 
 	internal abstract void Close();
 
-	[System.Runtime.CompilerServices.SpecialName]
 	internal abstract bool HasPendingData();
 
 	protected TransportBase(IChannelSink handler, ILogTag logTag)

@@ -30,7 +30,6 @@ internal class ProtocolNegotiationHandler : ReceiveStateBase, IChannelSink, ICon
 		}
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	public string GetServerVersion()
 	{
 		lock (SyncRoot)
@@ -39,7 +38,6 @@ internal class ProtocolNegotiationHandler : ReceiveStateBase, IChannelSink, ICon
 		}
 	}
 
-	[System.Runtime.CompilerServices.SpecialName]
 	public string GetLineTerminator()
 	{
 		lock (SyncRoot)

@@ -1,7 +1,6 @@
 using System;
 using System.Text;
 using EnterpriseDT.Net.Ftp.Ssh;
-using System.Runtime.CompilerServices;
 
 namespace XFYX3vmywsmDc9PCal2
 {
@@ -10,7 +9,6 @@ namespace XFYX3vmywsmDc9PCal2
 	/// </summary>
 	internal class HostKeyConverter : Bn0AFkms8kdsAbSdXxa.XyARHRmiSgOEJ7l7VXy
 	{
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public bool IsSupportedKeyType( byte[] blob )
 		{
 			string str = Encoding.ASCII.GetString( blob );
@@ -21,14 +19,12 @@ namespace XFYX3vmywsmDc9PCal2
 			return false;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public byte[] ConvertFromBytes( byte[] blob )
 		{
 			string str = Encoding.ASCII.GetString( blob );
 			return ParseHostKeyString( str );
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public byte[] ParseHostKeyString( string text )
 		{
 			// Only the first two space-separated fields are used; a trailing comment field is

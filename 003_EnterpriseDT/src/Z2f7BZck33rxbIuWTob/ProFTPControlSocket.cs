@@ -242,37 +242,31 @@ namespace   Z2f7BZck33rxbIuWTob
       return new SecureConnectDataSocket(IsSslEstablished() ? m_securityOptions.SecureProtocol : Ssl.SecureProtocol.None, m_socks, s, m_compatFlags);
     }
 
-    [System.Runtime.CompilerServices.SpecialName]
     public bool GetHandshakeComplete()
     {
       return m_handshakeComplete;
     }
 
-    [System.Runtime.CompilerServices.SpecialName]
     public void SetHandshakeComplete(bool aValue)
     {
       m_handshakeComplete = aValue;
     }
     
-    [System.Runtime.CompilerServices.SpecialName]
     public bool IsSslEstablished()
     {
       return m_sslEstablished;
     }
     
-    [System.Runtime.CompilerServices.SpecialName]
     public void SetSslEstablished(bool aValue)
     {
       m_sslEstablished = aValue;
     }
         
-    [System.Runtime.CompilerServices.SpecialName]
     private SecureSocket GetSecureControlSocket()
     {
       return (SecureSocket)controlSock;
     }
 
-    [System.Runtime.CompilerServices.SpecialName]
     public ProFTPCertificate GetCertificate()
     {
       return new ProFTPCertificate(GetSecureControlSocket().GetSecureSocket().Certificate);

@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ftp.Ssh;
@@ -13,7 +12,6 @@ namespace uJ8MMMx7h8K39THhThe
 	{
 		internal override string Name
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			get { return "SSH_FXP_EXTENDED"; }
 		}
 
@@ -24,7 +22,6 @@ namespace uJ8MMMx7h8K39THhThe
 		/// Only the id and request name are kept here. The subclass encodes the name as UTF-8 when
 		/// building the payload.
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public SftpExtendedRequest(int id, string req) : base(SSH_FXP_EXTENDED) 
 		{
 			uRwNWeY3NG(id);
@@ -35,7 +32,6 @@ namespace uJ8MMMx7h8K39THhThe
 		/// Human-readable string
 		/// </summary>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override string ToString() 
 		{
 			StringBuilder builder = new StringBuilder(base.ToString());
@@ -48,7 +44,6 @@ namespace uJ8MMMx7h8K39THhThe
 		/// <summary>
 		/// Returns the name of the extended request
 		/// </summary>		
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal string GetExtendedRequest() {
 			return extendedRequest;
 		}

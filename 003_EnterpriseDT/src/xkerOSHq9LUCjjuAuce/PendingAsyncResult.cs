@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 
 using EnterpriseDT.Util.Debug;
 
@@ -24,7 +23,6 @@ namespace xkerOSHq9LUCjjuAuce
         private static long nextId;
         private long id;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal PendingAsyncResult(AsyncCallback callback, object state, object callerLock)
         {
             asyncState = state;
@@ -42,14 +40,12 @@ namespace xkerOSHq9LUCjjuAuce
             if (Logger.CurrentLevel.GetLevel() >= Level.DEBUG.GetLevel()) { log = Logger.GetLogger("AsyncResult"); }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public void CompleteWithStoredException()
         {
             // Completes with whatever SetException stored, or null if nothing was stored.
             NotifyCompleted(GetException());
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public void NotifyCompleted(Exception exception)
         {
             bool notify = false;
@@ -93,7 +89,6 @@ namespace xkerOSHq9LUCjjuAuce
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public bool WaitForCompletion(int timeout)
         {
             bool signalled;
@@ -119,7 +114,6 @@ namespace xkerOSHq9LUCjjuAuce
 
         public WaitHandle AsyncWaitHandle
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
                 WaitHandle handle;
@@ -134,13 +128,11 @@ namespace xkerOSHq9LUCjjuAuce
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public Exception GetException()
         {
             return asyncException;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public void SetException(Exception exception)
         {
             if (log != null) { log.Log(Level.ALL, "Setting AsyncException: {0}", new object[] { exception != null ? exception.Message : "null" }); }
@@ -151,7 +143,6 @@ namespace xkerOSHq9LUCjjuAuce
         public bool CompletedSynchronously => false;
         public object AsyncState => asyncState;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public long GetId()
         {
             return id;

@@ -1,7 +1,6 @@
 using System;
 using EnterpriseDT.Util.Debug;
 using System.Text;
-using System.Runtime.CompilerServices;
 
 namespace App.Sftp{
 	/// <summary>
@@ -41,7 +40,6 @@ namespace App.Sftp{
         /// Get the request type.
         /// </summary>
         /// <returns>The request type</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal byte Type()
         {
             return type;
@@ -56,7 +54,6 @@ namespace App.Sftp{
         {
             // Stays 0 for messages built with the type-only constructor unless a subclass
             // overrides Length.
-            [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
                 return length;
@@ -67,7 +64,6 @@ namespace App.Sftp{
         /// Get the request ID.
         /// </summary>
         /// <returns>The request Number</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal int RequestId()
         {
             // Stays 0 until SetRequestId is called, because no constructor sets it.
@@ -79,7 +75,6 @@ namespace App.Sftp{
         /// <summary>
         /// Set the request ID
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal void SetRequestId(int id)
         {
             requestId = id;
@@ -90,7 +85,6 @@ namespace App.Sftp{
         /// length integer, byte type, or any other headers are included.
         /// </summary>
         /// <returns>Byte array containing the payload</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal virtual byte[] ToByteArray2()
         {
             // Subclasses that send a payload must override this, because the base version always
@@ -102,7 +96,6 @@ namespace App.Sftp{
         /// Construct a message using the given message type. 
         /// </summary>
         /// <param name="messageType">the type of message, eg FileExists</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal SftpMessage(byte messageType){
 			type = messageType;
 		}
@@ -111,7 +104,6 @@ namespace App.Sftp{
         /// Used when the length is already known, such as a message read from the wire; the value
         /// excludes the 4-byte length field.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal SftpMessage(byte messageType, int messageLength){
             type = messageType;
             length = messageLength;
@@ -121,7 +113,6 @@ namespace App.Sftp{
         /// Log using the given message
         /// </summary>
         /// <param name="prefix"></param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal virtual void Log(string prefix)
         {
             // ALL is checked first and goes through the virtual ToString, so a subclass override
@@ -140,7 +131,6 @@ namespace App.Sftp{
         /// Retrieve string information for this message
         /// </summary>
         /// <returns>String of this messages type and ID</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override string ToString()
         {
             return BuildDescription();
@@ -150,7 +140,6 @@ namespace App.Sftp{
         /// Retrieve string information for this message
         /// </summary>
         /// <returns>String of this messages type and ID</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal string BuildDescription()
         {
             // Produces "Name=X,Type=n,RequestID=m"; Type is appended as a byte, so it prints as a

@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 
 namespace App.Ssh
 {
@@ -11,30 +10,25 @@ namespace App.Ssh
 
 		private bool closed;
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal SshConnectionReceiver()
 		{
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal bool IsConnectionClosed()
 		{
 			return closed;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal EnterpriseDT.Net.Ftp.Ssh.SSHAuthPrompt[] GetAuthPrompts()
 		{
 			return authPrompts;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal void SetAuthPrompts(EnterpriseDT.Net.Ftp.Ssh.SSHAuthPrompt[] prompts)
 		{
 			authPrompts = prompts;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void OnDebugMessage(bool alwaysDisplay, byte[] message)
 		{
 			// The payload is decoded as ASCII; bytes outside that range come out as '?' in the
@@ -42,13 +36,11 @@ namespace App.Ssh
 			log.Debug("SSH_MSG_DEBUG message received [" + System.Text.Encoding.ASCII.GetString(message) + "]");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void OnIgnoreMessage(byte[] data)
 		{
 			log.Debug("SSH_MSG_IGNORE message received");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public string[] GetPromptResponses(string[] prompts)
 		{
 			if (authPrompts == null)
@@ -76,13 +68,11 @@ namespace App.Ssh
 			return (string[])arrayList.ToArray(typeof(string));
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public virtual void OnError(System.Exception ex, string message)
 		{
 			log.Error(message, ex);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public virtual void OnConnectionClosed(int reasonCode, string description)
 		{
 			// The flag is set before logging, so IsConnectionClosed reports true even if building
@@ -91,13 +81,11 @@ namespace App.Ssh
 			log.Debug("Connection closed: " + description + " (code=" + reasonCode + ")");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void OnUnknownMessage(byte messageType, byte[] payload)
 		{
 			log.Debug("Unknown Message " + messageType);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public gsoqQLNzbmXTxpC7x4M.SshConnectionOptions CreateConnectionOptions(string host, int port, string proxyHost, int proxyPort)
 		{
 			return new gsoqQLNzbmXTxpC7x4M.SshConnectionOptions
@@ -109,12 +97,10 @@ namespace App.Ssh
 			};
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void OnSessionEvent(uSyqNLrrUBtwW7oFvWW.SshSessionArgs args, FyQGLVrlOFIkHC5eI1S.SshEventSource source)
 		{
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		static SshConnectionReceiver()
 		{
 			// Static loggers are created once per type, before any instance method can log.

@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 
 namespace Buffers.Copy
 {
@@ -15,21 +14,18 @@ namespace Buffers.Copy
 
 		private int length;
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal CopyBuffer(int capacity)
 		{
 			buffer = new byte[capacity];
 			Reset();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal void Reset()
 		{
 			readOffset = 0;
 			length = 0;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal void Append(byte[] source, int offset, int count)
 		{
 			// An oversized append is rejected whole; nothing is partly copied.
@@ -41,44 +37,32 @@ namespace Buffers.Copy
 			length += count;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal byte[] Data()
 		{
 			// Returns the internal array itself, so callers see later appends.
 			return buffer;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal int Length()
 		{
 			return length;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal void SetLength(int value)
 		{
 			length = value;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal int ReadOffset()
 		{
 			return readOffset;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal void SetReadOffset(int value)
 		{
 			readOffset = value;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal int FreeSpace()
 		{
 			return buffer.Length - readOffset - length;

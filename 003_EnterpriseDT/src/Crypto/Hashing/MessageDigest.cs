@@ -1,4 +1,3 @@
-using System.Runtime.CompilerServices;
 using System.Security.Cryptography;
 using nyP5inb6GiqLPOdXAoh;
 
@@ -6,14 +5,12 @@ namespace Crypto.Hashing
 {
 	internal abstract class MessageDigest : HashAlgorithm
 	{
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public MessageDigest()
 		{
 			// 128 bits, which is a 16-byte digest.
 			HashSizeValue = 128;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static MessageDigest CreateMd2()
 		{
 			return CreateByName("MD2");
@@ -23,7 +20,6 @@ namespace Crypto.Hashing
 		/// Matches "MD2" or the provider class name without regard to case. Any other name returns
 		/// null, and so does a null name, because the exception is swallowed.
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static MessageDigest CreateByName(string name)
 		{
 			try

@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 using System.Security.Cryptography;
 using fuOy9FBw4lVBZT1sCOk;
 using KRNsivb4QZKuTOpRL9G;
@@ -18,7 +17,6 @@ namespace Crypto.Native
 
 		private bool disposed;
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public NativeMd2Hash()
 		{
 			// The provider handle is taken once per instance. Initialize can run again to restart
@@ -28,7 +26,6 @@ namespace Crypto.Native
 			disposed = false;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override void Initialize()
 		{
 			if (disposed)
@@ -44,7 +41,6 @@ namespace Crypto.Native
 			NativeCryptoApi.eV89Iq1oYF(providerHandle, 32770, 0, 0, out hashHandle);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected override void HashCore(byte[] data, int offset, int count)
 		{
 			if (disposed)
@@ -61,7 +57,6 @@ namespace Crypto.Native
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected override byte[] HashFinal()
 		{
 			if (disposed)
@@ -79,7 +74,6 @@ namespace Crypto.Native
 			return hash;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected override void Dispose(bool disposing)
 		{
 			if (!disposed)
@@ -103,7 +97,6 @@ namespace Crypto.Native
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		~NativeMd2Hash()
 		{
 			Clear();

@@ -2,7 +2,6 @@ using System;
 using System.ComponentModel.Design.Serialization;
 using System.CodeDom;
 using EnterpriseDT.Net.Ftp;
-using System.Runtime.CompilerServices;
 
 namespace Ftp.Design
 {
@@ -12,7 +11,6 @@ namespace Ftp.Design
     /// </summary>
     internal class FtpConnectionSerializer : CodeDomSerializer
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override object Deserialize( IDesignerSerializationManager manager, object codeObject )
         {
             // Reading generated code back needs no special handling, so this defers wholly to the
@@ -21,7 +19,6 @@ namespace Ftp.Design
             return baseSerializer.Deserialize( manager, codeObject );
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override object Serialize( IDesignerSerializationManager manager, object value )
         {
             // first, call the base class to serialize the object by default
@@ -59,7 +56,6 @@ namespace Ftp.Design
 
             return codeObject;
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private void SerializeSocksSettings( ExFTPConnection conn, CodeStatementCollection statements, CodeExpression expr )
         {
             EnterpriseDT.Util.Socks.SocksContext s1ctx = conn.SocksProxySettings;
@@ -139,7 +135,6 @@ namespace Ftp.Design
                 }
             }
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         protected CodeExpression GetTargetExpression( IDesignerSerializationManager manager, object value )
         {
             return base.GetExpression( manager, value );

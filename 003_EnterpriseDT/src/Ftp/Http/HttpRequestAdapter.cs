@@ -4,7 +4,6 @@ namespace Ftp.Http {
 	using System.Net;
 	using System.Text;
 	using System.Collections.Specialized;
-	using System.Runtime.CompilerServices;
 	using DFfW1wCakBN161Rq83l;
 	using EnterpriseDT.Util.Debug;
 	using G3aRnOCmslI77jELuXA;
@@ -24,7 +23,6 @@ namespace Ftp.Http {
 		private Logger							log = null;
 		private HttpWebRequest					request = null;
 		
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public HttpRequestAdapter(String url, HttpMethod method, FTPTransferType type, NameValueCollection parms,
 			int connectTimeout, string userAgent, string username, string password, 
 			CookieCollection cookies, ProxySettings proxySettings) {
@@ -105,34 +103,28 @@ namespace Ftp.Http {
 			}
 		}
 	
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public Stream GetRequestStream() {
 			return request.GetRequestStream();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public string GetRequestUri() {
 			return request.RequestUri.AbsoluteUri;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void SetMethod(string method) {
 			request.Method = method;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void SetContentLength(long contentLength) {
 			request.ContentLength = contentLength;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void ResumeFrom(int startPos) {
 			// Asks for bytes from startPos to the end. For example, 1000 resumes at the 1001st
 			// byte. The int type limits offsets to under 2 GB.
 			request.AddRange(startPos);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public g3WcfTCQqof2hOweteR GetResponse() {
 			return new HttpResponse((HttpWebResponse)request.GetResponse());
 		}

@@ -1,5 +1,4 @@
 using iY4U9xoThobppqwbses;
-using System.Runtime.CompilerServices;
 using System.Security.Cryptography;
 
 namespace Hashing.Sha1
@@ -9,7 +8,6 @@ namespace Hashing.Sha1
     /// </summary>
     internal class HmacSha1Digest : HmacBase
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public HmacSha1Digest(byte[] key)
         {
             this.cENu6sN0Uy = new HMACSHA1(key);
@@ -18,7 +16,6 @@ namespace Hashing.Sha1
         /// <summary>
         /// Must agree with DigestBytes and DigestLength: SHA-1 output is 20 bytes.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override int HashSize()
         {
             return 20;

@@ -1,4 +1,3 @@
-using System.Runtime.CompilerServices;
 using w9ERwCVj2Zp2Fq9yYSb;
 
 namespace Native.Interop
@@ -21,7 +20,6 @@ namespace Native.Interop
 
 		public int ThirdCount;
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public NativeRecord(NativeRecordSource source)
 		{
 			FirstPointer = source.fbIedWfBeQ;

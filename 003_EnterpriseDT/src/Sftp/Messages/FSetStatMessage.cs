@@ -16,20 +16,17 @@ namespace Sftp.Messages
 		//SSH_FXP_FSETSTAT
 		internal override string Name => "SSH_FXP_FSETSTAT";
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal byte[] GetHandle() 
 		{
 			return handle;
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal SftpFileAttributes GetAttributes() 
 		{
 			return attributes;
 		}
 		
 		// create a message with its ID
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public FSetStatMessage(int requestId, byte[] handle, SftpFileAttributes attributes) : base(10) 
 		{
 		    rQZr5HoU39U(requestId);
@@ -38,7 +35,6 @@ namespace Sftp.Messages
 		}
 		
 		// message created as a result of parsing
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal FSetStatMessage(SSHDataReader reader, int length) : base(10, length) 
 		{			
 			// The reads must follow the wire order: request ID first, then the handle string, then
@@ -48,7 +44,6 @@ namespace Sftp.Messages
 			attributes = new SftpFileAttributes(reader);
 		}
 		
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal override byte[] Tlrlit7TdNv() 
 		{
 			PacketWriter writer = new PacketWriter();
@@ -67,7 +62,6 @@ namespace Sftp.Messages
 			return writer.lmQr4GmnPJG();
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public override string ToString() 
 		{
 			StringBuilder a = new StringBuilder(base.ToString());

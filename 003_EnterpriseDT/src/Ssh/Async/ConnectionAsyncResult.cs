@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 using gciRRNVSI4uHU13lj5x;
 using qgk5rXsgX9hEYwVuW68;
 
@@ -13,21 +12,16 @@ namespace Ssh.Async
 	{
 		private AsyncState state;
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal ConnectionAsyncResult(AsyncCallback callback, object userState, object owner)
 			: base(callback, userState, owner)
 		{
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		public AsyncState State()
 		{
 			return state;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		public void SetState(AsyncState value)
 		{
 			state = value;

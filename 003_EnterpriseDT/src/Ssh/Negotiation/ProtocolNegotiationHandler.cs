@@ -1,6 +1,5 @@
 using System;
 using System.IO;
-using System.Runtime.CompilerServices;
 using System.Text;
 using EnterpriseDT.Util.Debug;
 using bJvr1JVvvbrLAYmg7fs;
@@ -36,7 +35,6 @@ namespace Ssh.Negotiation
 
 		private bool negotiated;
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public ProtocolNegotiationHandler(SshConnection connection)
 		{
 			versionBuffer = new StringBuilder();
@@ -44,28 +42,21 @@ namespace Ssh.Negotiation
 			this.connection = connection;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal byte[] SurplusData()
 		{
 			return surplusData;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		public string ServerVersion()
 		{
 			return serverVersion;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		public string LineTerminator()
 		{
 			return lineTerminator;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void OnDataReceived(byte[] data, int offset, int length)
 		{
 			try
@@ -170,19 +161,16 @@ namespace Ssh.Negotiation
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void OnError(Exception error, string message)
 		{
 			V2IotIn5CA1(error);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void OnClosed()
 		{
 			KSPot4ZkRyc();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		static ProtocolNegotiationHandler()
 		{
 			log = Logger.GetLogger("ProtocolNegotiationHandler");

@@ -1,19 +1,15 @@
 namespace Ssh.Packets {
     using System;
-    using System.Runtime.CompilerServices;
     using System.Text;
 
     internal class ExecRequestPacket : Dbg26OwNIBqpE2p6qLS.PacketBase {
         internal static string DefaultPassword;
         private string arguments;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal string GetArguments() {
             return this.arguments;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal override byte[] Serialize() {
             // The leading value counts every byte after it: 9 fixed bytes, the type string, a
             // 4-byte argument length and the argument bytes. For example, type "exec" with
@@ -31,14 +27,12 @@ namespace Ssh.Packets {
             return writer.ZWbFbfRsQh();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public override string ToString() {
             StringBuilder builder = new StringBuilder(base.ToString());
             builder.Append(Environment.NewLine).Append("args=").Append(this.arguments);
             return builder.ToString();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static ExecRequestPacket() {
             DefaultPassword = "admin";
         }

@@ -1,6 +1,5 @@
 using System;
 using System.Net.Sockets;
-using System.Runtime.CompilerServices;
 using EnterpriseDT.Util.Debug;
 using Ssh.Transport;
 using tuxHpAACdiNFZuQYB7;
@@ -17,7 +16,6 @@ namespace Ssh.Sockets
 
 		private bool closed;
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal PlainSocketTransport(Socket socket, IProtocolSink sink, ILogTag logTag)
 			: base(sink, logTag)
 		{
@@ -31,13 +29,11 @@ namespace Ssh.Sockets
 			closed = false;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal override void Write(byte[] buffer, int offset, int count)
 		{
 			socket.Send(buffer, offset, count, SocketFlags.None);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal override void WriteByte(byte value)
 		{
 			byte[] single = new byte[1];
@@ -48,32 +44,26 @@ namespace Ssh.Sockets
 		/// <summary>
 		/// Writes go straight to Socket.Send, so nothing is held here to flush.
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal override void Flush()
 		{
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal override void Close()
 		{
 			socket.Close();
 			closed = true;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal void BeginReceiving()
 		{
 			socket.BeginReceive(receiveBuffer, 0, receiveBuffer.Length, SocketFlags.None, ReceiveCallback, null);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal override bool DataAvailable()
 		{
 			return socket.Available > 0;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void ReceiveCallback(IAsyncResult result)
 		{
 			// Callbacks run on pool threads, so the log tag is set for each callback and cleared
@@ -138,7 +128,6 @@ namespace Ssh.Sockets
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		static PlainSocketTransport()
 		{
 			log = Logger.GetLogger("PlainSocket");

@@ -1,4 +1,3 @@
-using System.Runtime.CompilerServices;
 using EnterpriseDT.Util.Debug;
 using tuxHpAACdiNFZuQYB7;
 
@@ -22,17 +21,14 @@ namespace Ssh.Transport
 
 		internal abstract void Close();
 
-		[SpecialName]
 		internal abstract bool DataAvailable();
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected TransportBase(IProtocolSink sink, ILogTag logTag)
 		{
 			this.sink = sink;
 			this.logTag = logTag;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void SetSink(IProtocolSink sink)
 		{
 			this.sink = sink;

@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 using System.Threading;
 
 namespace Threading.Counting
@@ -16,22 +15,17 @@ namespace Threading.Counting
 
 		private int waiters;
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal CountingSemaphore(int initialCount)
 		{
 			syncLock = new object();
 			count = initialCount;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal long Count()
 		{
 			return count;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal void SetCount(long value)
 		{
 			if (value < 0)
@@ -67,14 +61,11 @@ namespace Threading.Counting
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		[SpecialName]
 		internal int WaiterCount()
 		{
 			return waiters;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal bool TryAcquire(int timeout)
 		{
 			object x;
@@ -125,7 +116,6 @@ namespace Threading.Counting
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal void Release()
 		{
 			object x;

@@ -1,4 +1,3 @@
-using System.Runtime.CompilerServices;
 using EnterpriseDT.Net.Ftp;
 using EnterpriseDT.Net.Ftp.Script;
 
@@ -6,7 +5,6 @@ namespace App.Ftp.Recording
 {
 	internal class RecordCommentCommand : ScriptCommand
 	{
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public RecordCommentCommand() {
 			// No server is needed because this only writes to the local record file.
 			MustBeConnected = false;
@@ -16,10 +14,8 @@ namespace App.Ftp.Recording
 		/// </summary>
 		public override bool Recordable
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			get { return false; }
 		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override CommandResult Execute(ScriptEngine engine, ExFTPConnection ftp, string token, string args) {
 			string error = null;
 			// Write comment to record file if recording
@@ -32,7 +28,6 @@ namespace App.Ftp.Recording
 			else { error = "Commands are not being recorded - use 'record filename' to start"; }
 			return new CommandResult(error, error);
 		}
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override string HelpMessage() {
 			return "comment - add a comment line to the commands being recorded to file (if they are being recorded).";
 		}

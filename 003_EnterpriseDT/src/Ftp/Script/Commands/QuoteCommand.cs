@@ -1,13 +1,11 @@
 using EnterpriseDT.Net.Ftp;
 using EnterpriseDT.Net.Ftp.Script;
 using EnterpriseDT.Util;
-using System.Runtime.CompilerServices;
 
 namespace Ftp.Script.Commands
 {
 	internal class QuoteCommand : ScriptCommand
 	{
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override CommandResult Execute(ScriptEngine engine, ExFTPConnection ftp, string args, string inputLine)
 		{
 			// The whole input line is sent as the command, and the server's reply text is returned
@@ -16,7 +14,6 @@ namespace Ftp.Script.Commands
 			return new CommandResult(code, code);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override string HelpMessage()
 		{
 			return "quote - run the supplied command on the server.";

@@ -1,5 +1,4 @@
 using System.IO;
-using System.Runtime.CompilerServices;
 using EnterpriseDT.Net.Ftp;
 using EnterpriseDT.Net.Ftp.Script;
 
@@ -7,14 +6,12 @@ namespace Ftp.Script.Commands
 {
 	internal class RenameLocalFileCommand : ScriptCommand
 	{
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public RenameLocalFileCommand()
 		{
 			// Works on local files only, so no server connection is required.
 			MustBeConnected = false;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override CommandResult Execute(ScriptEngine engine, ExFTPConnection connection, string command, string args)
 		{
 			string[] array = FilenameSplitter(args);
@@ -43,7 +40,6 @@ namespace Ftp.Script.Commands
 			return new CommandResult("Successfully renamed local file " + text2 + " to local file " + text3, text2 + " renamed to " + text3);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override string HelpMessage()
 		{
 			return "lrename localfile1 localfile2 (lren) - Rename a local file from localfile1 to localfile2.  Note that both parameters can be paths.";

@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 using System.Text;
 using ssyjlejsGFJ6mHFXOEY;
 
@@ -17,7 +16,6 @@ namespace Ftp.Sftp.ExtendedArgs
 		/// Human-readable string
 		/// </summary>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override string ToString() 
 		{
 			StringBuilder builder = new StringBuilder(base.ToString());
@@ -29,12 +27,10 @@ namespace Ftp.Sftp.ExtendedArgs
 		/// Return the arguments
 		/// </summary>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal string GetArguments() {
 			return arguments;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal override byte[] GetPayload() 
 		{
 			SshPacketBuilder aos = new SshPacketBuilder();	// output stream

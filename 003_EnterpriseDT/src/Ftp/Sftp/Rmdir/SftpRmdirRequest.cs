@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 using System.Text;
 using ssyjlejsGFJ6mHFXOEY;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
@@ -14,7 +13,6 @@ namespace Ftp.Sftp.Rmdir
 	{
 		internal override string Name
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			get { return "SSH_FXP_RMDIR"; }
 		}
 
@@ -22,7 +20,6 @@ namespace Ftp.Sftp.Rmdir
 		string						remotePath;
 		Encoding					encoding;
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public SftpRmdirRequest(int id, string path, Encoding encoding) : base(SSH_FXP_RMDIR) 
 		{
 			// The request id is stored before the path.
@@ -31,7 +28,6 @@ namespace Ftp.Sftp.Rmdir
 			this.encoding = encoding;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal SftpRmdirRequest(SSHDataReader reader, int length, Encoding encoding) : base(SSH_FXP_RMDIR, length) 
 		{
 			// Fields are read in the order GetPayload writes them: id, then path.
@@ -45,7 +41,6 @@ namespace Ftp.Sftp.Rmdir
 		/// Serialize message into byte array for transmission
 		/// </summary>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal override byte[] GetPayload() 
 		{
 			SshPacketBuilder aos = new SshPacketBuilder();	// output stream
@@ -68,7 +63,6 @@ namespace Ftp.Sftp.Rmdir
 		/// Human-readable string
 		/// </summary>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override string ToString() 
 		{
 			StringBuilder builder = new StringBuilder(base.ToString());
@@ -79,7 +73,6 @@ namespace Ftp.Sftp.Rmdir
 		/// <summary>
 		/// Returns path
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal string GetPath() {
 			return remotePath;
 		}

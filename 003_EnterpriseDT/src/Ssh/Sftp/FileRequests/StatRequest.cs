@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 using System.Text;
 
 namespace Ssh.Sftp.FileRequests
@@ -14,7 +13,6 @@ namespace Ssh.Sftp.FileRequests
 		/// </summary>
 		private const byte SSH_FXP_STAT = 17;
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal string GetPath() 
 		{
 			return filePath;
@@ -22,11 +20,9 @@ namespace Ssh.Sftp.FileRequests
 
 		internal override string Name
 		{        
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			get{ return "SSH_FXP_STAT"; }
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal StatRequest( int id, string path, Encoding encoding ) : base( SSH_FXP_STAT )
 		{
 			kHEUXSeF5j( id );
@@ -34,7 +30,6 @@ namespace Ssh.Sftp.FileRequests
 			pathEncoding = encoding;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal StatRequest( EnterpriseDT.Net.Ssh.Tallelio.SSHC.SSHDataReader reader, int length, Encoding encoding )
 			: base( SSH_FXP_STAT, length )
 		{
@@ -45,7 +40,6 @@ namespace Ssh.Sftp.FileRequests
 			filePath = encoding.GetString( reader.ReadString() );
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal override byte[] BuildPayload()
 		{
 			FJ6wd5PpldFaNUdZgVv.P8HQmnP4IB9gnuCJDAY ms = new FJ6wd5PpldFaNUdZgVv.P8HQmnP4IB9gnuCJDAY();
@@ -59,7 +53,6 @@ namespace Ssh.Sftp.FileRequests
 			return ms.RWEOU5X0aV();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override string ToString()
 		{
 			StringBuilder text = new StringBuilder( base.ToString() );

@@ -1,6 +1,5 @@
 using System;
 using System.Text;
-using System.Runtime.CompilerServices;
 
 namespace Ssh.Sftp.PathRequests
 {
@@ -14,7 +13,6 @@ namespace Ssh.Sftp.PathRequests
 		/// </summary>
 		private const byte SSH_FXP_REALPATH = 16;
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public RealPathRequest( int id, string path, Encoding encoding ) : base( SSH_FXP_REALPATH )
         {
             // The request id lets the client match the server's reply to this request.
@@ -23,7 +21,6 @@ namespace Ssh.Sftp.PathRequests
             pathEncoding = encoding;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal RealPathRequest( EnterpriseDT.Net.Ssh.Tallelio.SSHC.SSHDataReader reader, int length, Encoding encoding )
             : base( SSH_FXP_REALPATH, length )
         {
@@ -36,17 +33,14 @@ namespace Ssh.Sftp.PathRequests
 
         internal override string Name
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
             get{ return "SSH_FXP_REALPATH"; }
         }
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal string OriginalPath()
 		{
 			return originalPath;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal override byte[] BuildPayload()
 		{
 			FJ6wd5PpldFaNUdZgVv.P8HQmnP4IB9gnuCJDAY ms = new FJ6wd5PpldFaNUdZgVv.P8HQmnP4IB9gnuCJDAY();
@@ -60,7 +54,6 @@ namespace Ssh.Sftp.PathRequests
 			return ms.RWEOU5X0aV();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public override string ToString()
         {
             StringBuilder text = new StringBuilder( base.ToString() );

@@ -20,13 +20,11 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 	/// <include file="FTPDocs.xml" path="//Class[@name='CertificatePropertyEditor']/CompletedBy/*" />
 	public class CertificatePropertyEditor : UITypeEditor
 	{
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override UITypeEditorEditStyle GetEditStyle (ITypeDescriptorContext context)
 		{
 			return UITypeEditorEditStyle.Modal;
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override object EditValue(ITypeDescriptorContext context, IServiceProvider provider, object value) 
 		{
 			// No parent form is given, and a private key is requested unless a PFX file is picked.
@@ -53,7 +51,6 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 		/// promptForPrivateKey is true then this may only be partially set (if the
 		/// user only selected a certificate). 
 		/// </returns>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static ProFTPCertificate PromptForCertificate(Form parent, bool promptForPrivateKey)
 		{
 			// prompt for certificate file

@@ -15,13 +15,11 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 	/// <include file="FTPDocs.xml" path="//Class[@name='ProFTPConnectionEditor']/CompletedBy/*" />
 	public class ProFTPConnectionEditor : UITypeEditor
 	{
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override UITypeEditorEditStyle GetEditStyle (ITypeDescriptorContext Context)
 		{
 			return UITypeEditorEditStyle.Modal;
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override object EditValue(ITypeDescriptorContext Context, IServiceProvider provider, object value) 
 		{
 			try
@@ -70,18 +68,15 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 		/// <summary>
 		/// Dummy constructor.
 		/// </summary>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public ProFTPConnectionDesigner()
 		{}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override void Initialize(IComponent component)
 		{
 			base.Initialize (component);
 			_adapter = new ConnectionDesignHelper(component);
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override void DoDefaultAction()
 		{
 			// The designer's default action, such as a double-click, opens the property sheet.
@@ -90,7 +85,6 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 
 		public override DesignerVerbCollection Verbs 
         {
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             get
 			{
 				return _adapter.GetVerbs();

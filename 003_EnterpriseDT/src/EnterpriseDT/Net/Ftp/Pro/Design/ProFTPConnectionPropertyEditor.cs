@@ -23,13 +23,11 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 		/// </summary>
 		private const string NONE = "(none)";
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override UITypeEditorEditStyle GetEditStyle (ITypeDescriptorContext Context)
 		{
 			return UITypeEditorEditStyle.DropDown;
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public void List_SelectedValueChanged (object sender, EventArgs e)
 		{
 			if (sender is ListBox)
@@ -43,7 +41,6 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 			}
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public Hashtable GetFTPConnections (object obj)
 		{
 			// The cast throws unless obj is the designer host. The result is keyed by site name,
@@ -62,7 +59,6 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 			return list;
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override object EditValue(ITypeDescriptorContext context, IServiceProvider provider, object Value)
 		{
 			try

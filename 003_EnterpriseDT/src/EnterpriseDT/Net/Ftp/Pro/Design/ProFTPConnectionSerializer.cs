@@ -20,7 +20,6 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 		/// <param name="manager">The serialization manager to use.</param>
 		/// <param name="codeDomObject">The CodeDomObject to deserialize.</param>
 		/// <returns>An object that can be used as a value.</returns>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override object Deserialize(IDesignerSerializationManager manager, object codeDomObject)
 		{
 			// The serializer is looked up for the base type, so the default base serialization
@@ -36,7 +35,6 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 		/// <param name="manager">The serialization manager to use.</param>
 		/// <param name="value">The object to serialize.</param>
 		/// <returns>A CodeDomObject indicating the serialized data.</returns>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override object Serialize(IDesignerSerializationManager manager, object value)
 		{
 			CodeDomSerializer baseSerializer = (CodeDomSerializer)
@@ -83,7 +81,6 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 		/// more useful exceptions (e.g. indicating file is in the
 		/// wrong format. All certificates must have an extension.
 		/// </summary>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private void AddClientCertInitCode(ProFTPConnection conn, 
 			CodeStatementCollection statements, 
 			CodeExpression targetExpression) 
@@ -144,7 +141,6 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 		/// Adds code to restore the SocksContext instance on the ProFTPConnection
 		/// component.
 		/// </summary>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private void AddSocksProxyInitCode(ProFTPConnection conn, 
 			CodeStatementCollection statements, 
 			CodeExpression targetExpr) 
@@ -235,7 +231,6 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 		/// <param name="manager">The serialization manager.</param>
 		/// <param name="codeDomObject">The object that is being serialized.</param>
 		/// <returns>A CodeExpression that can be used to reference the object.</returns>
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         protected CodeExpression GetTargetObject(IDesignerSerializationManager manager, object codeDomObject)
 		{
 			// Returns the expression already recorded for this object during serialization, such

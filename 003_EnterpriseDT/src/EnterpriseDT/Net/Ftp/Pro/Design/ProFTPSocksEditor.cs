@@ -16,13 +16,11 @@ namespace EnterpriseDT.Net.Ftp.Pro.Design
 	/// <include file="FTPDocs.xml" path="//Class[@name='ProFTPSocksEditor']/CompletedBy/*" />
 	public class ProFTPSocksEditor : UITypeEditor
 	{
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override UITypeEditorEditStyle GetEditStyle (ITypeDescriptorContext Context)
 		{
 			return UITypeEditorEditStyle.Modal;
 		}
 
-		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public override object EditValue(ITypeDescriptorContext Context, IServiceProvider provider, object value) 
 		{
 			// An existing SocksContext seeds the dialog. A null or other value opens an empty

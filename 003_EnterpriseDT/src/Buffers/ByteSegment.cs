@@ -1,6 +1,4 @@
-using Buffers2;
-
-namespace Buffers2
+namespace Buffers
 {
     internal class ByteSegment
     {

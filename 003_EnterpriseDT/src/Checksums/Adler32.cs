@@ -26,48 +26,48 @@ namespace Checksums
 				return 1L;
 			}
 
-			long num1 = 65535L & adler;
-			long num2 = (adler >> 16) & 65535L;
+			long sum1 = 65535L & adler;
+			long sum2 = (adler >> 16) & 65535L;
 
 			while (len > 0) 
 			{
 				// The sums are reduced modulo 65521, the largest prime below 2^16, once per block
 				// of at most 5552 bytes.
-				int num3 = len < NMax ? len : 5552;
-				len -= num3;
-				while (num3 >= 16) 
+				int blockLength = len < NMax ? len : NMax;
+				len -= blockLength;
+				while (blockLength >= 16) 
 				{
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
-					num1 += buf[index++]&0xFF; num2 += num1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
+					sum1 += buf[index++]&0xFF; sum2 += sum1;
 					
-					num3 -= 16;
+					blockLength -= 16;
 				}
-				if (num3 != 0) 
+				if (blockLength != 0) 
 				{
 					do
 					{
-						num1 += buf[index++]&0xFF; num2 += num1;
-					}while(--num3 != 0);
+						sum1 += buf[index++]&0xFF; sum2 += sum1;
+					}while(--blockLength != 0);
 				}
-				num1 %= 65521L;
-				num2 %= 65521L;
+				sum1 %= 65521L;
+				sum2 %= 65521L;
 			}
 			// The high 16 bits hold the second sum and the low 16 bits the first.
-			return (num2 << 16 | num1);
+			return (sum2 << 16 | sum1);
 		}
 	}
 }

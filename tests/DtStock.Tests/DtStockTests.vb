@@ -3,7 +3,7 @@ Imports Syvoza.Detail.dtStock
 
 ''' <summary>
 ''' The stock jobs of 018 dtStock, each opened as the back office's ribbon command opens it
-''' (Detail.MDI.vb: cmd_StockHistArt, frmDetail.5.vb cmd_StockSeuilImport, cmd_StockSeuilVerif)
+''' (Detail.MDI.vb: cmd_StockHistArt, frmDetail.Ribbon.vb cmd_StockSeuilImport, cmd_StockSeuilVerif)
 ''' and driven as a user would.
 ''' </summary>
 Public Class DtStockTests

@@ -4,7 +4,7 @@ Imports Syvoza.slCommun
 
 ''' <summary>
 ''' The distribution reports of the back office, each opened as its ribbon command opens it
-''' (frmDetail.5.vb cmd_StatVRepartition, Detail.MDI.vb cmd_StockRepart / cmd_StockComRepart /
+''' (frmDetail.Ribbon.vb cmd_StatVRepartition, Detail.MDI.vb cmd_StockRepart / cmd_StockComRepart /
 ''' cmd_StockComClientRepartProduit) and run as a user would, over rows inserted in a fresh
 ''' database.
 ''' </summary>

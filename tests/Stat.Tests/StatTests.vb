@@ -4,7 +4,8 @@ Imports Syvoza.slCommun
 
 ''' <summary>
 ''' The statistics and fiscal-closing screens of the back office, each opened as its ribbon command
-''' opens it (001 frmDetail.5.vb) and run as a user would, over sales inserted in a fresh database.
+''' opens it (001 frmDetail.Ribbon.vb) and run as a user would, over sales inserted in a fresh
+''' database.
 ''' </summary>
 Public Class StatTests
 

@@ -4,8 +4,8 @@ Imports Syvoza.slStVt
 
 ''' <summary>
 ''' The stock jobs of the back office, each opened as its ribbon command opens it (Detail.MDI.vb,
-''' frmDetail.5.vb) and driven as a user would: the stock search, an inventory prepared, counted,
-''' compared and applied to the stock, and the messages between workstations.
+''' frmDetail.Ribbon.vb) and driven as a user would: the stock search, an inventory prepared,
+''' counted, compared and applied to the stock, and the messages between workstations.
 ''' </summary>
 Public Class StockTests
 

@@ -3,7 +3,7 @@ namespace ActiveDataChannel
     using EnterpriseDT.Net;
     using EnterpriseDT.Net.Ftp;
     using EnterpriseDT.Util.Debug;
-    using KIrTk6HW7DXqrX7YBjr;
+    using ProxyConnectorModel;
     using System.IO;
     using System.Net.Sockets;
 

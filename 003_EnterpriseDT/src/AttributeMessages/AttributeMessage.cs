@@ -1,6 +1,6 @@
 namespace AttributeMessages;
-using ottTh9RFkPA3oCEiAhT;
-using MWmPCrKMe4L1C0D7WMG;
+using SftpPacketModel;
+using PacketBuilders;
 /// <summary>
 /// Message of type 201 carrying a request id and a 32-bit attribute flags value.
 /// </summary>
@@ -16,19 +16,19 @@ internal class AttributeMessage : SftpPacket
        public AttributeMessage(int requestId, uint attributeFlags)
                : base(201)
        {
-               IC9mTjKMXYt(requestId);
+               SetRequestId(requestId);
                attributes = attributeFlags;
        }
 
-       internal override byte[] hOms2vMPWp9()
+       internal override byte[] ToBytes()
        {
                PacketBuilder builder = new PacketBuilder();
                // Length field of 9 counts 1 type byte, 4 request id bytes and 4 flag bytes,
                // excluding itself.
-               builder.wqKmxoNY5GO(9);
-               builder.raZmxPSFUDl(CDMmTRVwb46());
-               builder.wqKmxoNY5GO(QoxmTxvuUyh());
-               builder.St3mx4FkQMF(attributes);
-               return builder.v7Xmxarwh4u();
+               builder.WriteInt32(9);
+               builder.WriteByte(MessageType());
+               builder.WriteInt32(GetRequestId());
+               builder.WriteUInt32(attributes);
+               return builder.GetBytes();
        }
 }

@@ -1,5 +1,5 @@
 using Ciphers;
-using hogI7y0Nh7AR6192lX0;
+using BlockCipherEngines;
 
 namespace BlockCipherAdapters
 {

@@ -349,12 +349,12 @@ namespace CertificateManagement
         {
             // Assumes an item is selected; callers check SelectedItem first or run after both
             // boxes have an initial selection.
-            return (ProFTPStoreLocation)((ComboItem)this.locationComboBox.SelectedItem).JtX3305bUZ();
+            return (ProFTPStoreLocation)((ComboItem)this.locationComboBox.SelectedItem).GetWrapped();
         }
 
         private ProFTPStoreName GetSelectedStoreName()
         {
-            return (ProFTPStoreName)((ComboItem)this.nameComboBox.SelectedItem).JtX3305bUZ();
+            return (ProFTPStoreName)((ComboItem)this.nameComboBox.SelectedItem).GetWrapped();
         }
 
         private ListView certListView;

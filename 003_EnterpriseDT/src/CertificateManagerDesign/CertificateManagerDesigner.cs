@@ -1,7 +1,7 @@
 using System;
 using System.Windows.Forms;
 using System.ComponentModel.Design;
-using a2QRH21sJYcVAWnGoYf;
+using ConnectionDesigners;
 
 namespace CertificateManagerDesign
 {
@@ -12,12 +12,12 @@ namespace CertificateManagerDesign
 		{
 			// Adds a designer verb that opens the certificate manager; its command ID is fixed by
 			// the static constructor.
-			WVx2wIHZyWb.Add(new DesignerVerb("Certificate Manager", new EventHandler(OnCertificateManager), CertificateManagerCommandId));
+			ConnectionVerbs.Add(new DesignerVerb("Certificate Manager", new EventHandler(OnCertificateManager), CertificateManagerCommandId));
 		}
 
 		protected override Form CreateConnectionEditor(EnterpriseDT.Net.Ftp.ExFTPConnection connection)
 		{
-			return new zSO4UIvkuYKXOgxN9Oa.ConnectionEditorForm((EnterpriseDT.Net.Ftp.SecureFTPConnection) connection);
+			return new ConnectionEditorForms.ConnectionEditorForm((EnterpriseDT.Net.Ftp.SecureFTPConnection) connection);
 		}
 
 		private void OnCertificateManager ( object sender , EventArgs e )

@@ -1,7 +1,7 @@
 namespace CertificateUI
 {
     using EnterpriseDT.Net.Ftp.Ssl;
-    using PasswordDialog = CcO9YXDE1ljlxKPDxtn.PasswordForm;
+    using PasswordDialog = PasswordDialogs.PasswordForm;
     using System;
     using System.ComponentModel;
     using System.Drawing.Design;

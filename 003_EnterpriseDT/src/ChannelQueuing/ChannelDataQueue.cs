@@ -25,7 +25,7 @@ namespace ChannelQueuing
                 packets.Add(item);
                 // After an Add the count is never zero, so the notify call always runs.
                 if (packets.Count > 0)
-                    MguZpMBy8KS();
+                    NotifyDataAvailable();
             }
             finally
             {
@@ -35,12 +35,12 @@ namespace ChannelQueuing
 
 		public void OnError(Exception ex, string name)
         {
-            an8Zp59HXOq(name);
+            NotifyError(name);
         }
 
 		public void OnClosed()
         {
-            hQaZpsND0Sv();
+            NotifyClosed();
         }
 
 		/// <summary>

@@ -23,7 +23,7 @@ internal class ChannelTransport2 : TransportBase, IStreamSink
 		return "TCP";
 	}
 
-	internal ffpNPVrtX82Av8nixN8.ChannelSession SSHChannel
+	internal ChannelSessions.ChannelSession SSHChannel
 	{
 		get
 		{
@@ -114,5 +114,5 @@ internal class ChannelTransport2 : TransportBase, IStreamSink
 
 	private bool ready;
 
-	private ffpNPVrtX82Av8nixN8.ChannelSession channel;
+	private ChannelSessions.ChannelSession channel;
 }

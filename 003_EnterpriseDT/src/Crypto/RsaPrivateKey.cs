@@ -51,45 +51,45 @@ namespace Crypto
 		public static RsaPrivateKey ReadPrivateKey( DerReader reader )
 		{
 			// SEQUENCE
-			reader.WGUbpd7Sc( 0x30 );
+			reader.ExpectByte( 0x30 );
 			reader.po();
 
 			// INTEGER, = 0
-			reader.WGUbpd7Sc( 0x2 );
+			reader.ExpectByte( 0x2 );
 			// The version field is read only to skip it, and its value is not checked.
-			reader.pn();
+			reader.ReadLengthPrefixedBytes();
 
 			// INTEGER, = modulus
-			reader.WGUbpd7Sc( 0x2 );
-			byte[] modulusBytes = reader.pn();
+			reader.ExpectByte( 0x2 );
+			byte[] modulusBytes = reader.ReadLengthPrefixedBytes();
 
 			// INTEGER, = publicExponent
-			reader.WGUbpd7Sc( 0x2 );
-			byte[] publicExponentBytes = reader.pn();
+			reader.ExpectByte( 0x2 );
+			byte[] publicExponentBytes = reader.ReadLengthPrefixedBytes();
 
 			// INTEGER, = privateExponent
-			reader.WGUbpd7Sc( 0x2 );
-			byte[] privateExponentBytes = reader.pn();
+			reader.ExpectByte( 0x2 );
+			byte[] privateExponentBytes = reader.ReadLengthPrefixedBytes();
 
 			// INTEGER, = prime1
-			reader.WGUbpd7Sc( 0x2 );
-			byte[] prime1Bytes = reader.pn();
+			reader.ExpectByte( 0x2 );
+			byte[] prime1Bytes = reader.ReadLengthPrefixedBytes();
 
 			// INTEGER, = prime2
-			reader.WGUbpd7Sc( 0x2 );
-			byte[] prime2Bytes = reader.pn();
+			reader.ExpectByte( 0x2 );
+			byte[] prime2Bytes = reader.ReadLengthPrefixedBytes();
 
 			// INTEGER, = exponent1
-			reader.WGUbpd7Sc( 0x2 );
-			byte[] exponent1Bytes = reader.pn();
+			reader.ExpectByte( 0x2 );
+			byte[] exponent1Bytes = reader.ReadLengthPrefixedBytes();
 
 			// INTEGER, = exponent2
-			reader.WGUbpd7Sc( 0x2 );
-			byte[] exponent2Bytes = reader.pn();
+			reader.ExpectByte( 0x2 );
+			byte[] exponent2Bytes = reader.ReadLengthPrefixedBytes();
 
 			// INTEGER, = coefficient
-			reader.WGUbpd7Sc( 0x2 );
-			byte[] coefficientBytes = reader.pn();
+			reader.ExpectByte( 0x2 );
+			byte[] coefficientBytes = reader.ReadLengthPrefixedBytes();
 
 			// Each INTEGER's content bytes go straight into BigNumber, so any leading zero byte
 			// that DER adds to keep a value positive reaches that constructor.

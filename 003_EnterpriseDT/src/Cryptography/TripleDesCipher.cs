@@ -17,9 +17,9 @@ namespace Cryptography
 			thirdCipher = new DesCipher();
 			// Each stage takes its own 8-byte slice of the key at offsets 0, 8 and 16, so the key
 			// must be at least 24 bytes long.
-			firstCipher.i6vrPjg0G75(key,0);
-			secondCipher.i6vrPjg0G75(key,8);
-			thirdCipher.i6vrPjg0G75(key,16);
+			firstCipher.SetKey(key,0);
+			secondCipher.SetKey(key,8);
+			thirdCipher.SetKey(key,16);
 		}
 		
 		//plaintextとciphertextは互いに重なっていても良いことにする
@@ -28,9 +28,9 @@ namespace Cryptography
 			var tmp = new byte[length];
 			// The middle stage writes into a separate buffer, so the stages never read and write
 			// the same bytes at once.
-			firstCipher.xAMrohvuZ9e(plaintext, plaintextOffset, length, ciphertext, ciphertextOffset);
-			secondCipher.jUGrorpKuyt(ciphertext, ciphertextOffset, tmp.Length, tmp, 0);
-			thirdCipher.xAMrohvuZ9e(tmp,0,tmp.Length,ciphertext, ciphertextOffset);
+			firstCipher.Encrypt(plaintext, plaintextOffset, length, ciphertext, ciphertextOffset);
+			secondCipher.Decrypt(ciphertext, ciphertextOffset, tmp.Length, tmp, 0);
+			thirdCipher.Encrypt(tmp,0,tmp.Length,ciphertext, ciphertextOffset);
 		}
 		
 		public void Decrypt(byte[] input, int inputOffset, int length, byte[] output, int outputOffset) 
@@ -38,9 +38,9 @@ namespace Cryptography
 			var tmp = new byte[length];
 			// Decryption runs the stages in reverse order, third to first, each doing the opposite
 			// of its encryption step.
-			thirdCipher.jUGrorpKuyt(input, inputOffset, length, output, outputOffset);
-			secondCipher.xAMrohvuZ9e(output, outputOffset, tmp.Length, tmp, 0);
-			firstCipher.jUGrorpKuyt(tmp, 0, tmp.Length, output, outputOffset);
+			thirdCipher.Decrypt(input, inputOffset, length, output, outputOffset);
+			secondCipher.Encrypt(output, outputOffset, tmp.Length, tmp, 0);
+			firstCipher.Decrypt(tmp, 0, tmp.Length, output, outputOffset);
 		}
 	
 		public int BlockSize =>

@@ -37,7 +37,7 @@ internal class DataMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
        public DataMessage(int requestId, byte[] buffer, int length)
                : base(103)
        {
-               IC9mTjKMXYt(requestId);
+               SetRequestId(requestId);
                data = buffer;
                dataLength = length;
        }
@@ -45,13 +45,13 @@ internal class DataMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
        public DataMessage(SSHDataReader reader, int length)
                : base(103, length)
        {
-               IC9mTjKMXYt(reader.ReadInt32());
+               SetRequestId(reader.ReadInt32());
                // Data read as a length-prefixed string, so its length is the whole array.
                data = reader.ReadString();
                dataLength = data.Length;
        }
 
-       internal override byte[] hOms2vMPWp9()
+       internal override byte[] ToBytes()
        {
                // 13 bytes of header: 4 length, 1 type, 4 request id, 4 data length.
                byte[] packet = new byte[HeaderLength + dataLength];
@@ -59,12 +59,12 @@ internal class DataMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
                // The length field excludes itself: 1 type + 4 id + 4 data length = 9, plus the
                // payload.
                int packetLength = 9 + dataLength;
-               aypincV4irp3VAZVcIh.ByteOrder.HC7mhqvtAOv(packet, offset, packetLength);
+               ByteOrdering.ByteOrder.WriteInt32(packet, offset, packetLength);
                offset += 4;
-               packet[offset++] = CDMmTRVwb46();
-               aypincV4irp3VAZVcIh.ByteOrder.HC7mhqvtAOv(packet, offset, QoxmTxvuUyh());
+               packet[offset++] = MessageType();
+               ByteOrdering.ByteOrder.WriteInt32(packet, offset, GetRequestId());
                offset += 4;
-               aypincV4irp3VAZVcIh.ByteOrder.HC7mhqvtAOv(packet, offset, dataLength);
+               ByteOrdering.ByteOrder.WriteInt32(packet, offset, dataLength);
                offset += 4;
                // Throws if the buffer holds fewer than dataLength bytes.
                global::System.Buffer.BlockCopy(data, 0, packet, offset, dataLength);

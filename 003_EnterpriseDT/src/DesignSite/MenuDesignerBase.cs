@@ -33,7 +33,7 @@ namespace DesignSite
 		/// </summary>
 		protected virtual IMenuCommandService NewMenuCommandService(IComponent component)
 		{
-			return new IpGEgdcnZ5yCnHxgnC.gMXB4nXRxbYxHyD3Of( component ) ;
+			return new MenuCommandServices.ComponentMenuCommandService( component ) ;
 		}
 
 

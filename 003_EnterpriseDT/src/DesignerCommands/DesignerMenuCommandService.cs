@@ -1,6 +1,6 @@
 using System.ComponentModel;
 using System.ComponentModel.Design;
-using w1m53r1BH3PrDAwkxHQ;
+using DesignerVerbSets;
 
 namespace DesignerCommands
 {
@@ -39,7 +39,7 @@ namespace DesignerCommands
             DesignerVerb v = null;
 			// The verb set is fixed at construction; the add and remove methods here leave it
 			// unchanged.
-			foreach(DesignerVerb verb in verbs.ttvOd1rGPk()) {
+			foreach(DesignerVerb verb in verbs.GetVerbs()) {
 				if (verb.CommandID == commandID) {
                     v = verb;
                     break;
@@ -52,7 +52,7 @@ namespace DesignerCommands
         public bool GlobalInvoke(CommandID commandID)
         {
             DesignerVerb v = null;
-            foreach (DesignerVerb verb in verbs.ttvOd1rGPk())
+            foreach (DesignerVerb verb in verbs.GetVerbs())
             {
                 if (verb.CommandID == commandID)
                 {
@@ -79,7 +79,7 @@ namespace DesignerCommands
 
         public DesignerVerbCollection Verbs
         {
-			get { return verbs.ttvOd1rGPk(); }
+			get { return verbs.GetVerbs(); }
 		}
 	}
 }

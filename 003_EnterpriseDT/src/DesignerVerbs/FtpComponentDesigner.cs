@@ -59,7 +59,7 @@ namespace DesignerVerbs {
 	    try {
 		// Any failure, including one while the dialog is shown, is reported in a message box
 		// instead of propagating into the designer.
-		Form form = new JQuOOI9zR9BgjbCTQXc.CertificateManagerDialog();
+		Form form = new CertificateManagerDialogs.CertificateManagerDialog();
 		form.ShowDialog();
 		form.Dispose();
 	    }

@@ -6,23 +6,23 @@ using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 
 namespace DsaCrypto
 {
-	internal class DsaKeyPair : ZNhuehPmpZpKNtxx6kx.PublicKeyBase, IYw5sCPDYL1UyVIYQkj.ISignatureProvider, VKxtXdP0gIRZIgDJWmE.IKeyVerifier
+	internal class DsaKeyPair : KeyPairModel.PublicKeyBase, SignatureProviders.ISignatureProvider, KeyVerifiers.IKeyVerifier
 	{
 		public const int KeySize = 1024;
 
-		UjpCMiPawIw8QrtG9Sk.DsaPublicKey publicKey;
+		DsaPublicKeys.DsaPublicKey publicKey;
 
-		f3cuAEgvxw9DIsFnuY0.BigNumber privateKey;
-		internal DsaKeyPair(f3cuAEgvxw9DIsFnuY0.BigNumber p,f3cuAEgvxw9DIsFnuY0.BigNumber g,f3cuAEgvxw9DIsFnuY0.BigNumber q,
-			f3cuAEgvxw9DIsFnuY0.BigNumber y,f3cuAEgvxw9DIsFnuY0.BigNumber x)
+		BigNumbers.BigNumber privateKey;
+		internal DsaKeyPair(BigNumbers.BigNumber p,BigNumbers.BigNumber g,BigNumbers.BigNumber q,
+			BigNumbers.BigNumber y,BigNumbers.BigNumber x)
 		{
-            publicKey = new UjpCMiPawIw8QrtG9Sk.DsaPublicKey(p, g, q, y);
+            publicKey = new DsaPublicKeys.DsaPublicKey(p, g, q, y);
             this.privateKey = x;
 		}
 		
 		internal override PublicKeyAlgorithm Algorithm{get{return EnterpriseDT.Net.Ssh.Tallelio.SSHC.PublicKeyAlgorithm.DSA;}}
 		internal override PublicKey PublicKey{get{return publicKey;}}
-		internal f3cuAEgvxw9DIsFnuY0.BigNumber GetSecret()
+		internal BigNumbers.BigNumber GetSecret()
 		{
 			return privateKey;
 		}
@@ -30,21 +30,21 @@ namespace DsaCrypto
 		public byte[] Sign(byte[] b)
 		{
 			// Signing works modulo q, so every random k must lie in [1, q).
-			f3cuAEgvxw9DIsFnuY0.BigNumber q = publicKey.ans;
-			f3cuAEgvxw9DIsFnuY0.BigNumber k;
-			f3cuAEgvxw9DIsFnuY0.BigNumber r;
-			f3cuAEgvxw9DIsFnuY0.BigNumber s;
+			BigNumbers.BigNumber q = publicKey.ans;
+			BigNumbers.BigNumber k;
+			BigNumbers.BigNumber r;
+			BigNumbers.BigNumber s;
 			do
 			{
 				k = RandomBelow(q);
-				r = publicKey.tBdaGq364.LViuvRYMX(k,publicKey.k8EvfbG4b)%q;
-				s = k.MfOOBvtLP(q)*(new f3cuAEgvxw9DIsFnuY0.BigNumber(b)+privateKey*r)%q;
-			}while(r.hIvvAno2K() == 0 || s.hIvvAno2K() == 0);
+				r = publicKey.Generator.ModPow(k,publicKey.Prime)%q;
+				s = k.ModInverse(q)*(new BigNumbers.BigNumber(b)+privateKey*r)%q;
+			}while(r.LongValue() == 0 || s.LongValue() == 0);
 			// Each half is b.Length bytes and r and s are right-aligned, so leading zero bytes are
 			// kept. With a 20-byte b this gives 40 bytes: r in 0..19 and s in 20..39.
 			byte[] buf = new byte[b.Length*2];
-			byte[] r_b = r.JnO3QkC4d();
-			byte[] s_b = s.JnO3QkC4d();
+			byte[] r_b = r.GetBytes();
+			byte[] s_b = s.GetBytes();
 			Array.Copy(r_b,0,buf,b.Length-r_b.Length,r_b.Length);
 			Array.Copy(s_b,0,buf,b.Length*2-s_b.Length,s_b.Length);
 			return buf;
@@ -52,36 +52,36 @@ namespace DsaCrypto
 
 		public void Verify(byte[] b,byte[] k)
 		{
-            publicKey.m4S0qY69s6(b, k);
+            publicKey.Verify(b, k);
 		}
 
 		internal static DsaKeyPair Generate(int i,Random rnd)
 		{
-			f3cuAEgvxw9DIsFnuY0.BigNumber one = new f3cuAEgvxw9DIsFnuY0.BigNumber(1);
+			BigNumbers.BigNumber one = new BigNumbers.BigNumber(1);
 			// The first element is the large modulus and the second is the 160-bit subgroup order.
-			f3cuAEgvxw9DIsFnuY0.BigNumber[] xy = GeneratePrimes((uint)i,160,rnd);
-			f3cuAEgvxw9DIsFnuY0.BigNumber x = xy[0];
-			f3cuAEgvxw9DIsFnuY0.BigNumber y = xy[1];
+			BigNumbers.BigNumber[] xy = GeneratePrimes((uint)i,160,rnd);
+			BigNumbers.BigNumber x = xy[0];
+			BigNumbers.BigNumber y = xy[1];
 			
-			f3cuAEgvxw9DIsFnuY0.BigNumber g = FindGenerator(y,x,rnd);
+			BigNumbers.BigNumber g = FindGenerator(y,x,rnd);
 			
-			f3cuAEgvxw9DIsFnuY0.BigNumber _x = RandomBelow(y);
+			BigNumbers.BigNumber _x = RandomBelow(y);
 
-			f3cuAEgvxw9DIsFnuY0.BigNumber _y = g.LViuvRYMX(_x,x);
+			BigNumbers.BigNumber _y = g.ModPow(_x,x);
 
 			// The argument order matches the constructor's (p, g, q, y, x).
 			return new DsaKeyPair(x,g,y,_y,_x);
 		}
 		
-		private static f3cuAEgvxw9DIsFnuY0.BigNumber RandomBelow(f3cuAEgvxw9DIsFnuY0.BigNumber bound)
+		private static BigNumbers.BigNumber RandomBelow(BigNumbers.BigNumber bound)
 		{
-			f3cuAEgvxw9DIsFnuY0.BigNumber one = new f3cuAEgvxw9DIsFnuY0.BigNumber(1);
-			int bits = (int)bound.abi();
+			BigNumbers.BigNumber one = new BigNumbers.BigNumber(1);
+			int bits = (int)bound.BitCount();
 			int len = (bits + 7) / 8;
 			// One extra leading zero byte keeps the number positive.
 			byte[] bytes = new byte[len + 1];
 			RandomNumberGenerator rng = RandomNumberGenerator.Create();
-			f3cuAEgvxw9DIsFnuY0.BigNumber v;
+			BigNumbers.BigNumber v;
 			do
 			{
 				byte[] tmp = new byte[len];
@@ -91,25 +91,25 @@ namespace DsaCrypto
 				// Clears the surplus high bits. For example, 161 bits needs 21 bytes, so 7 bits
 				// are cleared and the candidate stays below 2^161.
 				bytes[1] &= (byte)(0xFF >> (len * 8 - bits));
-				v = new f3cuAEgvxw9DIsFnuY0.BigNumber(bytes);
+				v = new BigNumbers.BigNumber(bytes);
 			}while(v < one || !(v < bound));
 			return v;
 		}
 
-		private static f3cuAEgvxw9DIsFnuY0.BigNumber[] GeneratePrimes(uint bitSize,int qBitSize,Random rnd)
+		private static BigNumbers.BigNumber[] GeneratePrimes(uint bitSize,int qBitSize,Random rnd)
 		{
-			f3cuAEgvxw9DIsFnuY0.BigNumber one = new f3cuAEgvxw9DIsFnuY0.BigNumber(1);
+			BigNumbers.BigNumber one = new BigNumbers.BigNumber(1);
 
-			f3cuAEgvxw9DIsFnuY0.BigNumber p,q,r;
+			BigNumbers.BigNumber p,q,r;
 			long[] rem, primes, rests;
 			ab.PrimeSieve eratos=new ab.PrimeSieve(16000);
 			uint primeNum = eratos.USj9n52vW()-1;
 			int i, j;
 			bool in_case;
-			f3cuAEgvxw9DIsFnuY0.BigNumber P = null;
-			f3cuAEgvxw9DIsFnuY0.BigNumber Q = null;
+			BigNumbers.BigNumber P = null;
+			BigNumbers.BigNumber Q = null;
 
-			Q = f3cuAEgvxw9DIsFnuY0.BigNumber.jv2tSZRVs(qBitSize, 20, rnd);
+			Q = BigNumbers.BigNumber.GenPseudoPrime(qBitSize, 20, rnd);
 
 			primes = new long[primeNum];
 			rem = new long[primeNum];
@@ -127,7 +127,7 @@ namespace DsaCrypto
 			{
 				// The residues are stored doubled because candidates step by 2Q, so each step adds
 				// 2Q mod prime.
-				rem[i] = (Q%new f3cuAEgvxw9DIsFnuY0.BigNumber(primes[i])).hIvvAno2K();
+				rem[i] = (Q%new BigNumbers.BigNumber(primes[i])).LongValue();
 
 				rem[i] = (2 * rem[i]) % primes[i];
 			}
@@ -135,19 +135,19 @@ namespace DsaCrypto
 			
 			while(true)
 			{
-				p = new f3cuAEgvxw9DIsFnuY0.BigNumber();
+				p = new BigNumbers.BigNumber();
 				p.BoWqZZZqD((int)bitSize,rnd);
-				p.NCYjBTGr2(bitSize-1);
+				p.SetBit(bitSize-1);
 				q = Q << 1;
 				r = p%q;
 				// Moves p down to a multiple of 2Q and then adds 1, so p - 1 is divisible by Q.
 				p -= r;
 				p += one;
-				if(p.abi() > bitSize - 1)
+				if(p.BitCount() > bitSize - 1)
 				{					
 					for(i=0;i<primeNum;i++)
 					{
-						rests[i] = (p%new f3cuAEgvxw9DIsFnuY0.BigNumber(primes[i])).hIvvAno2K();
+						rests[i] = (p%new BigNumbers.BigNumber(primes[i])).LongValue();
 					}
 					r = Q << 1;
 					
@@ -170,41 +170,41 @@ namespace DsaCrypto
 						}
 						if(in_case)
 						{
-							q = r*new f3cuAEgvxw9DIsFnuY0.BigNumber((long)i);
+							q = r*new BigNumbers.BigNumber((long)i);
 							P = p+q;
-							if(P.abi() <= bitSize && P.abj(20))break;
+							if(P.BitCount() <= bitSize && P.IsProbablePrime(20))break;
 						}
 					}
 					if(i<(1 << 24))break;
 				}
 			}
 
-			return new f3cuAEgvxw9DIsFnuY0.BigNumber[]{P,Q};	// {p, q}
+			return new BigNumbers.BigNumber[]{P,Q};	// {p, q}
 		}
 
-		private static f3cuAEgvxw9DIsFnuY0.BigNumber FindGenerator(f3cuAEgvxw9DIsFnuY0.BigNumber q, f3cuAEgvxw9DIsFnuY0.BigNumber p,Random rnd)
+		private static BigNumbers.BigNumber FindGenerator(BigNumbers.BigNumber q, BigNumbers.BigNumber p,Random rnd)
 		{
-			f3cuAEgvxw9DIsFnuY0.BigNumber one = new f3cuAEgvxw9DIsFnuY0.BigNumber(1);
-			f3cuAEgvxw9DIsFnuY0.BigNumber pm1 = p-new f3cuAEgvxw9DIsFnuY0.BigNumber(1);
-			f3cuAEgvxw9DIsFnuY0.BigNumber rem = pm1 % q;
+			BigNumbers.BigNumber one = new BigNumbers.BigNumber(1);
+			BigNumbers.BigNumber pm1 = p-new BigNumbers.BigNumber(1);
+			BigNumbers.BigNumber rem = pm1 % q;
 
 			// Returns null when q does not divide p - 1.
-			if(rem.hIvvAno2K() != 0)
+			if(rem.LongValue() != 0)
 				return null;
 
-			f3cuAEgvxw9DIsFnuY0.BigNumber e = pm1/q;
+			BigNumbers.BigNumber e = pm1/q;
 			
-			f3cuAEgvxw9DIsFnuY0.BigNumber g;
+			BigNumbers.BigNumber g;
 			do
 			{
-				g = new f3cuAEgvxw9DIsFnuY0.BigNumber();
-				g.BoWqZZZqD(p.abi(),rnd);
+				g = new BigNumbers.BigNumber();
+				g.BoWqZZZqD(p.BitCount(),rnd);
 				g %= p;
 				// Raising to (p-1)/q puts g in the subgroup of order q; the loop rejects 1.
-				g = g.LViuvRYMX(e,p);
+				g = g.ModPow(e,p);
 			}while(g == one);
 			
-			f3cuAEgvxw9DIsFnuY0.BigNumber check = g.LViuvRYMX(q,p);
+			BigNumbers.BigNumber check = g.ModPow(q,p);
 			if(check != one)
 				return null;
 			else

@@ -31,7 +31,7 @@ internal class ExtendedRequestMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMes
                : base(200)
        {
                // This type supplies no serialisation of its own, so the name is not written here.
-               IC9mTjKMXYt(requestId);
+               SetRequestId(requestId);
                extendedRequest = request;
        }
 

@@ -1,7 +1,7 @@
 using System;
 using System.Text;
-using BFY4aMXS044iRUGRnH7;
-using IPmMpbo2H7WRMxXjSg2;
+using PacketWriters;
+using SshPacketModel;
 namespace FileChecksum
 {
 	internal class CheckFileRequest : SshPacket
@@ -37,16 +37,16 @@ namespace FileChecksum
 			byte[] args = System.Text.Encoding.UTF8.GetBytes(Arguments());
 			// Same prefix as an exec request, plus 8 bytes for the 64-bit offset and 4 for the
 			// length. Example: name 3, args 10 gives 9+3+4+10+8+4 = 38.
-			writer.aRlaS05ZEx2(9 + name.Length + 4 + args.Length + 8 + 4);
-			writer.wy6aSEVgbA0(w7baBvJRrQq());
-			writer.aRlaS05ZEx2(UmxaBbgAV9i());
+			writer.WriteInt32(9 + name.Length + 4 + args.Length + 8 + 4);
+			writer.WriteByte(MessageType());
+			writer.WriteInt32(UmxaBbgAV9i());
 			writer.WriteAsString(name);
 			writer.WriteAsString(args);
 			// Offset is written as 8 bytes and length as 4, in that order after the strings; the
 			// prefix above assumes both.
-			writer.iv8aSqmZFRd(offset);
-			writer.aRlaS05ZEx2(length);
-			return writer.PD6aSn9iyEh();
+			writer.WriteInt64(offset);
+			writer.WriteInt32(length);
+			return writer.GetBytes();
 		}
 
 		public override string ToString()

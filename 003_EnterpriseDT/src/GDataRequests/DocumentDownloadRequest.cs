@@ -9,7 +9,7 @@ namespace GDataRequests
 	/// <summary>
 	/// Request used to download a Google document.
 	/// </summary>
-	internal class DocumentDownloadRequest : l8K66QwsigB2tChU5KS.FtpRequest
+	internal class DocumentDownloadRequest : FtpRequests.FtpRequest
 	{
 		/// <summary>
 		/// Interface for building service requests.
@@ -80,7 +80,7 @@ namespace GDataRequests
 		/// Obtains a response from the Google Docs server.
 		/// </summary>
 		/// <returns>The response.</returns>
-		public E1COyxwofAss0Sk6928.FtpResponse GetResponse()
+		public FtpResponses.FtpResponse GetResponse()
 		{
 			// The adapter wraps the request; no network call is made here.
 			return new GDataResponseAdapter(docsRequest);

@@ -60,26 +60,26 @@ namespace KeyStorage
 		/// </summary>
 		public static DsaKeyData ReadKey(DerReader reader){
 			// sequence
-			reader.WGUbpd7Sc(0x30);
+			reader.ExpectByte(0x30);
 			reader.po() ;
 			// version
-			reader.WGUbpd7Sc(0x02);
-			reader.pn();
+			reader.ExpectByte(0x02);
+			reader.ReadLengthPrefixedBytes();
 			// p
-			reader.WGUbpd7Sc(0x02);
-			byte[] p = reader.pn();
+			reader.ExpectByte(0x02);
+			byte[] p = reader.ReadLengthPrefixedBytes();
 			// q
-			reader.WGUbpd7Sc(0x02);
-			byte[] q = reader.pn();
+			reader.ExpectByte(0x02);
+			byte[] q = reader.ReadLengthPrefixedBytes();
 			// g
-			reader.WGUbpd7Sc(0x02);
-			byte[] g = reader.pn();
+			reader.ExpectByte(0x02);
+			byte[] g = reader.ReadLengthPrefixedBytes();
 			// y
-			reader.WGUbpd7Sc(0x02);
-			byte[] y = reader.pn();
+			reader.ExpectByte(0x02);
+			byte[] y = reader.ReadLengthPrefixedBytes();
 			// x
-			reader.WGUbpd7Sc(0x02);
-			byte[] x = reader.pn();
+			reader.ExpectByte(0x02);
+			byte[] x = reader.ReadLengthPrefixedBytes();
 
 
 			// The constructor takes x before y, the reverse of the order in which they are read,

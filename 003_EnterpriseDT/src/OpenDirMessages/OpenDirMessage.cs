@@ -3,7 +3,7 @@ using System;
 using System.Text;
 
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-using MWmPCrKMe4L1C0D7WMG;
+using PacketBuilders;
 
 /// <summary>
 /// SSH_FXP_OPENDIR request; the path is converted to bytes with the supplied encoding both when
@@ -31,7 +31,7 @@ internal class OpenDirMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
        public OpenDirMessage(int requestId, string dirPath, global::System.Text.Encoding pathEncoding)
                : base(11)
        {
-               IC9mTjKMXYt(requestId);
+               SetRequestId(requestId);
                path = dirPath;
                encoding = pathEncoding;
        }
@@ -39,25 +39,25 @@ internal class OpenDirMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
        internal OpenDirMessage(SSHDataReader reader, int length, global::System.Text.Encoding pathEncoding)
                : base(11, length)
        {
-               IC9mTjKMXYt(reader.ReadInt32());
+               SetRequestId(reader.ReadInt32());
                encoding = pathEncoding;
                // The same encoding must be used by the peer, or non-ASCII names arrive altered.
                path = pathEncoding.GetString(reader.ReadString());
        }
 
-       internal override byte[] hOms2vMPWp9()
+       internal override byte[] ToBytes()
        {
                PacketBuilder builder = new PacketBuilder();
                byte[] pathBytes = encoding.GetBytes(path);
                // 9 covers type, request id and the path's 4-byte length prefix; example: a 5-byte
                // path gives 14.
-               builder.wqKmxoNY5GO(9 + pathBytes.Length);
-               builder.raZmxPSFUDl(CDMmTRVwb46());
-               builder.wqKmxoNY5GO(QoxmTxvuUyh());
+               builder.WriteInt32(9 + pathBytes.Length);
+               builder.WriteByte(MessageType());
+               builder.WriteInt32(GetRequestId());
                // Writes the path with its 4-byte length prefix, matching the 4 counted in the 9
                // above.
                builder.WriteAsString(pathBytes);
-               return builder.v7Xmxarwh4u();
+               return builder.GetBytes();
        }
 
        public override string ToString()

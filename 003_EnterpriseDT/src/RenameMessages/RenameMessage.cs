@@ -3,7 +3,7 @@ using System;
 using System.Text;
 
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-using MWmPCrKMe4L1C0D7WMG;
+using PacketBuilders;
 
 /// <summary>
 /// SSH_FXP_RENAME request with old and new paths, encoded with the supplied encoding.
@@ -37,7 +37,7 @@ internal class RenameMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
        public RenameMessage(int requestId, string fromPath, string toPath, global::System.Text.Encoding pathEncoding)
                : base(18)
        {
-               IC9mTjKMXYt(requestId);
+               SetRequestId(requestId);
                oldPath = fromPath;
                newPath = toPath;
                encoding = pathEncoding;
@@ -46,27 +46,27 @@ internal class RenameMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
        internal RenameMessage(SSHDataReader reader, int length, global::System.Text.Encoding pathEncoding)
                : base(18, length)
        {
-               IC9mTjKMXYt(reader.ReadInt32());
+               SetRequestId(reader.ReadInt32());
                encoding = pathEncoding;
                // Old path is read before new path; the wire order must match serialisation.
                oldPath = pathEncoding.GetString(reader.ReadString());
                newPath = pathEncoding.GetString(reader.ReadString());
        }
 
-       internal override byte[] hOms2vMPWp9()
+       internal override byte[] ToBytes()
        {
                PacketBuilder builder = new PacketBuilder();
                byte[] oldPathBytes = encoding.GetBytes(oldPath);
                byte[] newPathBytes = encoding.GetBytes(newPath);
                // 9 covers type, request id and the first path's length prefix; the extra 4 is the
                // second path's prefix. Example: 3- and 4-byte paths give 20.
-               builder.wqKmxoNY5GO(9 + oldPathBytes.Length + 4 + newPathBytes.Length);
-               builder.raZmxPSFUDl(CDMmTRVwb46());
-               builder.wqKmxoNY5GO(QoxmTxvuUyh());
+               builder.WriteInt32(9 + oldPathBytes.Length + 4 + newPathBytes.Length);
+               builder.WriteByte(MessageType());
+               builder.WriteInt32(GetRequestId());
                // The order here must mirror the reading constructor: old path first, then new.
                builder.WriteAsString(oldPathBytes);
                builder.WriteAsString(newPathBytes);
-               return builder.v7Xmxarwh4u();
+               return builder.GetBytes();
        }
 
        public override string ToString()

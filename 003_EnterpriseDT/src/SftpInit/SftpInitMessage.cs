@@ -2,7 +2,7 @@ using System;
 using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ftp.Ssh;
-using BFY4aMXS044iRUGRnH7;
+using PacketWriters;
 namespace SftpInit
 {
 	/// <summary>
@@ -34,10 +34,10 @@ namespace SftpInit
 			PacketWriter writer = new PacketWriter();
 			// Length 5 covers the single type byte plus the 4-byte version, because there is no
 			// request id.
-			writer.aRlaS05ZEx2(5);
-			writer.wy6aSEVgbA0(1);
-			writer.aRlaS05ZEx2(protocolVersion);
-			return (writer.PD6aSn9iyEh());
+			writer.WriteInt32(5);
+			writer.WriteByte(1);
+			writer.WriteInt32(protocolVersion);
+			return (writer.GetBytes());
 		}
 
 		public SftpInitMessage(int version)

@@ -2,7 +2,7 @@ using System;
 using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ftp.Ssh;
-using BFY4aMXS044iRUGRnH7;
+using PacketWriters;
 namespace SftpLstat
 {
 	internal class SftpLstatMessage : SFTPMessage
@@ -45,11 +45,11 @@ namespace SftpLstat
 			byte[] path = System.Text.Encoding.UTF8.GetBytes(remotePath);
 			// 9 covers the type byte, 4-byte id and 4-byte string length. Example: a 10-byte UTF-8
 			// path gives a length of 19.
-			writer.aRlaS05ZEx2(9 + path.Length);
-			writer.wy6aSEVgbA0(w7baBvJRrQq());
-			writer.aRlaS05ZEx2(UmxaBbgAV9i());
+			writer.WriteInt32(9 + path.Length);
+			writer.WriteByte(MessageType());
+			writer.WriteInt32(UmxaBbgAV9i());
 			writer.WriteAsString(path);
-			return (writer.PD6aSn9iyEh());
+			return (writer.GetBytes());
 		}
 
 		public override string ToString()

@@ -2,7 +2,7 @@ using System;
 using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ftp.Ssh;
-using BFY4aMXS044iRUGRnH7;
+using PacketWriters;
 namespace SftpReadDir
 {
 	internal class SftpReadDirMessage : SFTPMessage
@@ -45,11 +45,11 @@ namespace SftpReadDir
 			PacketWriter writer = new PacketWriter();
 			// The handle is written as is, with no re-encoding; 9 plus its byte length. Example: a
 			// 4-byte handle gives 13.
-			writer.aRlaS05ZEx2(9 + handle.Length);
-			writer.wy6aSEVgbA0(w7baBvJRrQq());
-			writer.aRlaS05ZEx2(UmxaBbgAV9i());
+			writer.WriteInt32(9 + handle.Length);
+			writer.WriteByte(MessageType());
+			writer.WriteInt32(UmxaBbgAV9i());
 			writer.WriteAsString(handle);
-			return (writer.PD6aSn9iyEh());
+			return (writer.GetBytes());
 		}
 
 		public override string ToString()

@@ -2,7 +2,7 @@ using System;
 using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ftp.Ssh;
-using BFY4aMXS044iRUGRnH7;
+using PacketWriters;
 namespace SftpRealPath
 {
 	internal class SftpRealPathMessage : SFTPMessage
@@ -54,11 +54,11 @@ namespace SftpRealPath
 			byte[] path = pathEncoding.GetBytes(originalPath);
 			// Uses the encoded byte count, not the character count; these differ for multibyte
 			// characters.
-			writer.aRlaS05ZEx2(9 + path.Length);
-			writer.wy6aSEVgbA0(w7baBvJRrQq());
-			writer.aRlaS05ZEx2(UmxaBbgAV9i());
+			writer.WriteInt32(9 + path.Length);
+			writer.WriteByte(MessageType());
+			writer.WriteInt32(UmxaBbgAV9i());
 			writer.WriteAsString(path);
-			return (writer.PD6aSn9iyEh());
+			return (writer.GetBytes());
 		}
 
 		public override string ToString()

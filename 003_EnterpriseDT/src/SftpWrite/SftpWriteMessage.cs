@@ -2,7 +2,7 @@ using System;
 using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ftp.Ssh;
-using BFY4aMXS044iRUGRnH7;
+using PacketWriters;
 namespace SftpWrite
 {
 	internal class SftpWriteMessage : SFTPMessage
@@ -67,13 +67,13 @@ namespace SftpWrite
 			{
 				// Example: handle 4, data 1000 gives 9+4+8+4+1000 = 1025. The 8 is the 64-bit file
 				// offset.
-				writer.aRlaS05ZEx2(9 + handle.Length + 8 + 4 + data.Length);
-				writer.wy6aSEVgbA0(w7baBvJRrQq());
-				writer.aRlaS05ZEx2(UmxaBbgAV9i());
+				writer.WriteInt32(9 + handle.Length + 8 + 4 + data.Length);
+				writer.WriteByte(MessageType());
+				writer.WriteInt32(UmxaBbgAV9i());
 				writer.WriteAsString(handle);
-				writer.iv8aSqmZFRd(fileOffset);
+				writer.WriteInt64(fileOffset);
 				writer.WriteAsString(data);
-				return (writer.PD6aSn9iyEh());
+				return (writer.GetBytes());
 			}
 		}
 

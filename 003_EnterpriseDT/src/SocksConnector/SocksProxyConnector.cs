@@ -6,7 +6,7 @@ using EnterpriseDT.Net;
 using EnterpriseDT.Net.Proxy;
 using EnterpriseDT.Util.Socks;
 using EnterpriseDT.Util.Debug;
-using KIrTk6HW7DXqrX7YBjr;
+using ProxyConnectorModel;
 using kUx9b9tCMVvVg7okdAV;
 using Yyi2kyrp1kJVUfBDIaA;
 

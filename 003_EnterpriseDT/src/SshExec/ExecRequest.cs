@@ -1,7 +1,7 @@
 using System;
 using System.Text;
-using BFY4aMXS044iRUGRnH7;
-using IPmMpbo2H7WRMxXjSg2;
+using PacketWriters;
+using SshPacketModel;
 namespace SshExec
 {
 	internal class ExecRequest : SshPacket
@@ -23,12 +23,12 @@ namespace SshExec
 			// Length prefix counts 1 type byte, 4 id bytes and 4 length bytes (the 9), then the
 			// name, plus 4 length bytes and the arguments. Example: name 5 bytes, args 3 bytes
 			// gives 9+5+4+3 = 21.
-			writer.aRlaS05ZEx2(9 + name.Length + 4 + args.Length);
-			writer.wy6aSEVgbA0(w7baBvJRrQq());
-			writer.aRlaS05ZEx2(UmxaBbgAV9i());
+			writer.WriteInt32(9 + name.Length + 4 + args.Length);
+			writer.WriteByte(MessageType());
+			writer.WriteInt32(UmxaBbgAV9i());
 			writer.WriteAsString(name);
 			writer.WriteAsString(args);
-			return writer.PD6aSn9iyEh();
+			return writer.GetBytes();
 		}
 
 		public override string ToString()

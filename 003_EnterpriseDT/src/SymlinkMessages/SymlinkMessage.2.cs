@@ -2,7 +2,7 @@ namespace SymlinkMessages;
 using System;
 using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-using MWmPCrKMe4L1C0D7WMG;
+using PacketBuilders;
 /// <summary>
 /// SSH_FXP_SYMLINK request; the constructor takes the target before the link, but the wire carries
 /// the link first.
@@ -39,7 +39,7 @@ internal class SymlinkMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
        public SymlinkMessage(int requestId, string target, string link, global::System.Text.Encoding pathEncoding)
                : base(20)
        {
-               IC9mTjKMXYt(requestId);
+               SetRequestId(requestId);
                linkPath = link;
                targetPath = target;
                encoding = pathEncoding;
@@ -48,27 +48,27 @@ internal class SymlinkMessage : global::EnterpriseDT.Net.Ftp.Ssh.SFTPMessage
        internal SymlinkMessage(SSHDataReader reader, int length, global::System.Text.Encoding pathEncoding)
                : base(20, length)
        {
-               IC9mTjKMXYt(reader.ReadInt32());
+               SetRequestId(reader.ReadInt32());
                encoding = pathEncoding;
                // Reads link then target, the reverse of the constructor's parameter order.
                linkPath = pathEncoding.GetString(reader.ReadString());
                targetPath = pathEncoding.GetString(reader.ReadString());
        }
 
-       internal override byte[] hOms2vMPWp9()
+       internal override byte[] ToBytes()
        {
                PacketBuilder builder = new PacketBuilder();
                byte[] linkPathBytes = encoding.GetBytes(linkPath);
                byte[] targetPathBytes = encoding.GetBytes(targetPath);
                // 9 covers type, request id and the first string's prefix, plus 4 for the second
                // prefix. Example: 6- and 2-byte paths give 21.
-               builder.wqKmxoNY5GO(9 + linkPathBytes.Length + 4 + targetPathBytes.Length);
-               builder.raZmxPSFUDl(CDMmTRVwb46());
-               builder.wqKmxoNY5GO(QoxmTxvuUyh());
+               builder.WriteInt32(9 + linkPathBytes.Length + 4 + targetPathBytes.Length);
+               builder.WriteByte(MessageType());
+               builder.WriteInt32(GetRequestId());
                // Link path is written first to match the reading constructor.
                builder.WriteAsString(linkPathBytes);
                builder.WriteAsString(targetPathBytes);
-               return builder.v7Xmxarwh4u();
+               return builder.GetBytes();
        }
 
        public override string ToString()

@@ -2,7 +2,7 @@ using System;
 using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ftp.Ssh;
-using BFY4aMXS044iRUGRnH7;
+using PacketWriters;
 namespace d39Vl7obnReHeO3m1EP
 {
 	internal class SftpRenameMessage : SFTPMessage
@@ -58,12 +58,12 @@ namespace d39Vl7obnReHeO3m1EP
 			byte[] oldpath = pathEncoding.GetBytes(oldPath);
 			byte[] newpath = pathEncoding.GetBytes(newPath);
 			// Example: old path 6 bytes, new path 8 bytes gives 9+6+4+8 = 27.
-			writer.aRlaS05ZEx2(9 + oldpath.Length + 4 + newpath.Length);
-			writer.wy6aSEVgbA0(w7baBvJRrQq());
-			writer.aRlaS05ZEx2(UmxaBbgAV9i());
+			writer.WriteInt32(9 + oldpath.Length + 4 + newpath.Length);
+			writer.WriteByte(MessageType());
+			writer.WriteInt32(UmxaBbgAV9i());
 			writer.WriteAsString(oldpath);
 			writer.WriteAsString(newpath);
-			return (writer.PD6aSn9iyEh());
+			return (writer.GetBytes());
 		}
 
 		public override string ToString()

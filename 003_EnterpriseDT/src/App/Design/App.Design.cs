@@ -3,8 +3,8 @@ namespace App.Design {
     using System.ComponentModel;
     using System.ComponentModel.Design;
     using fbaWhdSM755vWfGcE1;
-    using bgTl6c73uDgsxjAXrR;
-    using LcefaDxPYIeFjQs6viO;
+    using VerbCollections;
+    using ComponentVerbs;
 
     /// <summary>
     /// Component designer that supplies its own designer verbs.
@@ -22,7 +22,7 @@ namespace App.Design {
         /// Initialise the verbs
         /// </summary>
         /// <param name="component">the associated component</param>
-        protected override bgTl6c73uDgsxjAXrR.DesignerVerbCollection NewVerbs(IComponent component) {
+        protected override VerbCollections.DesignerVerbCollection NewVerbs(IComponent component) {
             // The verb set comes entirely from ComponentVerb built for this component; nothing
             // else is added here.
             return new ComponentVerb (component);

@@ -67,7 +67,7 @@ namespace App.FtpPooling
         private int maxSlaves;
         private object poolLock;
         private ExFTPConnection master;
-        private eEeUekPYLcb1pd2xFXp.EventAggregator events;
+        private FtpEventAggregation.EventAggregator events;
         /// <summary>
         /// Guarded by poolLock; it is the only thing stopping Acquire, AcquireMaster and Release
         /// from handing the master to two callers at once.
@@ -296,7 +296,7 @@ namespace App.FtpPooling
 				else if(TotalConnectionCount() < maxSlaves)
 				{
 					retVal = (ExFTPConnection) master.Clone();
-					events.iAuWN4t2wXs(retVal);
+					events.Attach(retVal);
 					// The clone must not start a pool of its own, and it must not run its events
 					// on the GUI thread.
 					retVal.ConcurrentTransferSettings.Enabled = false;
@@ -448,7 +448,7 @@ namespace App.FtpPooling
 				// A retired connection stays counted in TotalConnectionCount and is never reused.
 				busyConnections.Remove(conn);
 				retiredConnections.Add(conn);
-				events.lDlWNu4cY1M(conn);
+				events.Detach(conn);
 				log.Log(Level.ALL, 
 					"Killed slave connection {0} - {1}", 
                     conn.HnP3UY6epf(),
@@ -494,7 +494,7 @@ namespace App.FtpPooling
 					try
 					{
 						conn.Close(abort, cause);
-						events.lDlWNu4cY1M(conn);
+						events.Detach(conn);
 					}
 					catch(Exception ex)
 					{

@@ -3,7 +3,7 @@ namespace App.Model {
     using System.Collections;
     using System.ComponentModel;
     using System.Runtime;
-    using xI5tfCx9NRLjSiSNeYx;
+    using ChildNodes;
 
     /// <summary>
     /// Named item with a display name, a visibility flag and child nodes

@@ -2,7 +2,7 @@ using System;
 
 namespace App.Ssh
 {
-	internal class SshConnectionReceiver : VTC7NpyOgtpMPT66gM.SshConnectionBase
+	internal class SshConnectionReceiver : SshConnections.SshConnectionBase
 	{
 		private static EnterpriseDT.Util.Debug.Logger log;
 
@@ -86,9 +86,9 @@ namespace App.Ssh
 			log.Debug("Unknown Message " + messageType);
 		}
 
-		public gsoqQLNzbmXTxpC7x4M.SshConnectionOptions CreateConnectionOptions(string host, int port, string proxyHost, int proxyPort)
+		public SshConnectionConfig.SshConnectionOptions CreateConnectionOptions(string host, int port, string proxyHost, int proxyPort)
 		{
-			return new gsoqQLNzbmXTxpC7x4M.SshConnectionOptions
+			return new SshConnectionConfig.SshConnectionOptions
 			{
 				HvMtDACv2d = false, 
 				jootn1b7SE = null, 
@@ -97,7 +97,7 @@ namespace App.Ssh
 			};
 		}
 
-		public void OnSessionEvent(uSyqNLrrUBtwW7oFvWW.SshSessionArgs args, FyQGLVrlOFIkHC5eI1S.SshEventSource source)
+		public void OnSessionEvent(SshSessionEvents.SshSessionArgs args, SshEventSources.SshEventSource source)
 		{
 		}
 

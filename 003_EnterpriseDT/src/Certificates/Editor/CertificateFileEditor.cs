@@ -50,13 +50,13 @@ namespace Certificates.Editor
 			string pfxPassword = null;
 			if (fileName.ToUpper().EndsWith(".PFX"))
 			{
-				BYR4JnLHmQWRH9Qfef.OJZTckI8Q2DhCuoy0t passwordDialog = new BYR4JnLHmQWRH9Qfef.OJZTckI8Q2DhCuoy0t();
+				PasswordEntry.PasswordEntryForm passwordDialog = new PasswordEntry.PasswordEntryForm();
 				passwordDialog.Text = "Please enter the password of the PFX File";
 				if (passwordDialog.ShowDialog(owner) != DialogResult.OK)
 				{
 					return null;
 				}
-				pfxPassword = passwordDialog.BbSPgaPyj();
+				pfxPassword = passwordDialog.GetPassword();
 				// A PFX carries its own private key, so the PVK step is skipped.
 				privateKeyNeeded = false;
 			}
@@ -96,13 +96,13 @@ namespace Certificates.Editor
 				{
 					return null;
 				}
-				BYR4JnLHmQWRH9Qfef.OJZTckI8Q2DhCuoy0t pvkPasswordDialog = new BYR4JnLHmQWRH9Qfef.OJZTckI8Q2DhCuoy0t();
+				PasswordEntry.PasswordEntryForm pvkPasswordDialog = new PasswordEntry.PasswordEntryForm();
 				pvkPasswordDialog.Text = "Please enter the password of the PVK File";
 				if (pvkPasswordDialog.ShowDialog(owner) != DialogResult.OK)
 				{
 					return null;
 				}
-				string pvkPass = pvkPasswordDialog.BbSPgaPyj();
+				string pvkPass = pvkPasswordDialog.GetPassword();
 				string pvkFile = openFileDialog.FileName;
 				try
 				{

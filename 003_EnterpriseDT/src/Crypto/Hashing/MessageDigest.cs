@@ -1,5 +1,5 @@
 using System.Security.Cryptography;
-using nyP5inb6GiqLPOdXAoh;
+using Md2Digests;
 
 namespace Crypto.Hashing
 {

@@ -21,7 +21,7 @@ namespace Crypto.Native
 		{
 			// The provider handle is taken once per instance. Initialize can run again to restart
 			// hashing.
-			providerHandle = CryptoProviderFactory.MxeEBpP8FZZ();
+			providerHandle = CryptoProviderFactory.GetProviderHandle();
 			Initialize();
 			disposed = false;
 		}
@@ -36,9 +36,9 @@ namespace Crypto.Native
 			// discards earlier input.
 			if (hashHandle != 0)
 			{
-				NativeCryptoApi.h4F9tkN1Bb(hashHandle);
+				NativeCryptoApi.DestroyHash(hashHandle);
 			}
-			NativeCryptoApi.eV89Iq1oYF(providerHandle, 32770, 0, 0, out hashHandle);
+			NativeCryptoApi.CreateHash(providerHandle, 32770, 0, 0, out hashHandle);
 		}
 
 		protected override void HashCore(byte[] data, int offset, int count)
@@ -51,7 +51,7 @@ namespace Crypto.Native
 			// at zero.
 			byte[] array = new byte[count];
 			Buffer.BlockCopy(data, offset, array, 0, count);
-			if (NativeCryptoApi.hDW91VA7Jt(hashHandle, array, array.Length, 0) == 0)
+			if (NativeCryptoApi.HashData(hashHandle, array, array.Length, 0) == 0)
 			{
 				throw new CryptographicException("The data could not be hashed.");
 			}
@@ -67,7 +67,7 @@ namespace Crypto.Native
 			// call.
 			byte[] hash = new byte[16];
 			int dataLength = hash.Length;
-			if (NativeCryptoApi.DJy9JYIFS2(hashHandle, 2, hash, ref dataLength, 0) == 0)
+			if (NativeCryptoApi.GetHashParam(hashHandle, 2, hash, ref dataLength, 0) == 0)
 			{
 				throw new CryptographicException("The hash value could not be read.");
 			}
@@ -80,7 +80,7 @@ namespace Crypto.Native
 			{
 				if (hashHandle != 0)
 				{
-					NativeCryptoApi.h4F9tkN1Bb(hashHandle);
+					NativeCryptoApi.DestroyHash(hashHandle);
 					// Zeroed after release so that a later Initialize does not release the handle
 					// again. The disposed flag makes repeat Dispose calls do nothing.
 					hashHandle = 0;

@@ -5,11 +5,11 @@ namespace Designer.Verbs
 	/// <summary>
 	/// Supplies designer verbs by wrapping the component in a ComponentVerb.
 	/// </summary>
-	internal class DesignerVerbProvider : IUlvagbFxw4QoAyYtE
+	internal class DesignerVerbProvider : DesignerVerbProviderBase
 	{
-		internal override bgTl6c73uDgsxjAXrR.DesignerVerbCollection NewVerbs(IComponent item)
+		internal override VerbCollections.DesignerVerbCollection NewVerbs(IComponent item)
 		{
-			return new LcefaDxPYIeFjQs6viO.ComponentVerb(item);
+			return new ComponentVerbs.ComponentVerb(item);
 		}
 	}
 }

@@ -24,11 +24,11 @@ namespace App.Descriptors.Compact
         /// <summary>
         /// Returns the value.
         /// </summary>
-        public k1cGUTjIz7ymgtwm5lAX.DescriptorResult Get()
+        public DescriptorResults.DescriptorResult Get()
         {
             // Argument order must match the CompactResult constructor; the uint and int values are
             // passed in the order they were received.
-            return new k1cGUTjIz7ymgtwm5lAX.DescriptorResult.CompactResult(flagValue, sizeValue, firstValue, secondValue, thirdValue, fourthValue, fifthValue);
+            return new DescriptorResults.DescriptorResult.CompactResult(flagValue, sizeValue, firstValue, secondValue, thirdValue, fourthValue, fifthValue);
         }
 
         private readonly bool flagValue;

@@ -25,10 +25,10 @@ namespace App.Descriptors.Extended
         /// <summary>
         /// Returns the value.
         /// </summary>
-        public k1cGUTjIz7ymgtwm5lAX.DescriptorResult Get()
+        public DescriptorResults.DescriptorResult Get()
         {
             // Builds a fresh ExtendedResult on every call from the fixed stored values.
-            return new k1cGUTjIz7ymgtwm5lAX.DescriptorResult.ExtendedResult(flagValue, sizeValue, firstValue, secondValue, thirdValue, fourthValue, fifthValue);
+            return new DescriptorResults.DescriptorResult.ExtendedResult(flagValue, sizeValue, firstValue, secondValue, thirdValue, fourthValue, fifthValue);
         }
 
         private readonly bool flagValue;

@@ -26,11 +26,11 @@ namespace App.Descriptors.Standard
         /// <summary>
         /// Returns the value.
         /// </summary>
-        public k1cGUTjIz7ymgtwm5lAX.DescriptorResult Get()
+        public DescriptorResults.DescriptorResult Get()
         {
             // Each call creates a new StandardResult, so callers never share one result instance
             // through this descriptor.
-            return new k1cGUTjIz7ymgtwm5lAX.DescriptorResult.StandardResult(flagValue, sizeValue, firstValue, secondValue, thirdValue, fourthValue, fifthValue);
+            return new DescriptorResults.DescriptorResult.StandardResult(flagValue, sizeValue, firstValue, secondValue, thirdValue, fourthValue, fifthValue);
         }
 
         private readonly bool flagValue;

@@ -14,7 +14,7 @@ namespace App.Ftp.ActiveData
 	/// <summary>
 	/// Secured data socket for active mode transfers.
 	/// </summary>
-	internal class ActiveDataSocket : J2oMAj2hJgbeh4iHRKw.DataSocketBase
+	internal class ActiveDataSocket : DataSocketModel.DataSocketBase
 	{
 
 		/// <summary>
@@ -76,7 +76,7 @@ namespace App.Ftp.ActiveData
 		/// <summary>
 		/// Convenience property for secure socket
 		/// </summary>
-		private oiqFMUdRM9eohkHm7Bd.SecureSocket Socket
+		private SslSockets.SecureSocket Socket
 		{
 			get
 			{
@@ -88,7 +88,7 @@ namespace App.Ftp.ActiveData
 		/// <summary>
 		/// Convenience property for access to SecureSocket
 		/// </summary>
-		private oiqFMUdRM9eohkHm7Bd.SecureSocket ActiveSocket
+		private SslSockets.SecureSocket ActiveSocket
 		{
 			get
 			{

@@ -3,7 +3,7 @@ using System.Drawing;
 using System.Collections;
 using System.Windows.Forms;
 using EnterpriseDT.Net.Ftp.Ssl;
-using PasswordDialog = CcO9YXDE1ljlxKPDxtn.PasswordForm;
+using PasswordDialog = PasswordDialogs.PasswordForm;
 
 namespace EnterpriseDT.Net.Ftp.Design {
 	[Obsolete("This component is no longer supported.")]

@@ -1,6 +1,6 @@
 // Missing core of 003, written from its caller (EnterpriseDT/Net/Ftp/Design/CertForm.cs): the combo
 // box item that wraps a value with its caption. (The password prompt it uses is
-// CcO9YXDE1ljlxKPDxtn.PasswordForm, under the name PasswordDialog.)
+// PasswordDialogs.PasswordForm, under the name PasswordDialog.)
 using System;
 
 namespace EnterpriseDT.Net.Ftp.Design

@@ -392,8 +392,8 @@ namespace EnterpriseDT.Net.Ftp.GData
 		{
 			// Size is the length of the export response, so it reflects the default export format
 			// rather than any stored size; the body is discarded unread.
-			l8K66QwsigB2tChU5KS.FtpRequest request = CreateRequest(remoteFile);
-			E1COyxwofAss0Sk6928.FtpResponse response = request.GetResponse();
+			FtpRequests.FtpRequest request = CreateRequest(remoteFile);
+			FtpResponses.FtpResponse response = request.GetResponse();
 			Stream responseStream = response.GetResponseStream();
 			responseStream.Close();
 			return response.ContentLength;
@@ -685,7 +685,7 @@ namespace EnterpriseDT.Net.Ftp.GData
 		/// </summary>
 		/// <param name="remoteFile">The remote file being transferred.</param>
 		/// <returns>A request instance.</returns>
-		internal override l8K66QwsigB2tChU5KS.FtpRequest CreateRequest(string remoteFile)
+		internal override FtpRequests.FtpRequest CreateRequest(string remoteFile)
 		{
 			return CreateRequest(null, remoteFile);
 		}
@@ -696,7 +696,7 @@ namespace EnterpriseDT.Net.Ftp.GData
 		/// <param name="localFile">The local file being transferred to/from.</param>
 		/// <param name="remoteFile">The remote file being transferred.</param>
 		/// <returns>A request instance.</returns>
-		internal override l8K66QwsigB2tChU5KS.FtpRequest CreateRequest(string localFile, string remoteFile)
+		internal override FtpRequests.FtpRequest CreateRequest(string localFile, string remoteFile)
 		{
 			CheckLicense();
 			DocumentEntry entry = FindEntry(remoteFile);

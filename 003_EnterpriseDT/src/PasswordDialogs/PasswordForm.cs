@@ -1,4 +1,4 @@
-namespace CcO9YXDE1ljlxKPDxtn {
+namespace PasswordDialogs {
     using System;
     using System.Drawing;
     using System.ComponentModel;
@@ -156,4 +156,4 @@ namespace CcO9YXDE1ljlxKPDxtn {
             }
         }
     } // end of PasswordForm
-} // end of CcO9YXDE1ljlxKPDxtn
+} // end of PasswordDialogs

@@ -46,15 +46,15 @@ namespace FtpClientUi
                 // disposal.
                 if (loggedInHandler != null)
                 {
-                    BVyfkXCgfe.LoggedIn -= loggedInHandler;
+                    connection.LoggedIn -= loggedInHandler;
                 }
                 if (directoryChangedHandler != null)
                 {
-                    BVyfkXCgfe.ServerDirectoryChanged -= directoryChangedHandler;
+                    connection.ServerDirectoryChanged -= directoryChangedHandler;
                 }
                 if (closedHandler != null)
                 {
-                    BVyfkXCgfe.Closed -= closedHandler;
+                    connection.Closed -= closedHandler;
                 }
             }
             base.Dispose(disposing);
@@ -71,10 +71,10 @@ namespace FtpClientUi
             // 
             // fileListView
             // 
-            v9dfI0GBIG.AllowDrop = true;
-            this.v9dfI0GBIG.Name = "fileListView";
-            this.v9dfI0GBIG.DragDrop += new System.Windows.Forms.DragEventHandler(this.fileListView_DragDrop);
-            this.v9dfI0GBIG.DragEnter += new System.Windows.Forms.DragEventHandler(this.fileListView_DragEnter);
+            fileListView.AllowDrop = true;
+            this.fileListView.Name = "fileListView";
+            this.fileListView.DragDrop += new System.Windows.Forms.DragEventHandler(this.fileListView_DragDrop);
+            this.fileListView.DragEnter += new System.Windows.Forms.DragEventHandler(this.fileListView_DragEnter);
             // 
             // FTPRemoteFileList
             // 
@@ -92,7 +92,7 @@ namespace FtpClientUi
             }
 			set
             {
-                if (BVyfkXCgfe != value)
+                if (connection != value)
                 {
                     // Handlers are attached only at run time with a non-null connection; in design
                     // mode or when cleared, only the base value is set.
@@ -101,15 +101,15 @@ namespace FtpClientUi
                         // Remove event handlers if a connection is currently bound
                         if (loggedInHandler != null)
                         {
-                            BVyfkXCgfe.LoggedIn -= loggedInHandler;
+                            connection.LoggedIn -= loggedInHandler;
                         }
                         if (directoryChangedHandler != null)
                         {
-                            BVyfkXCgfe.ServerDirectoryChanged -= directoryChangedHandler;
+                            connection.ServerDirectoryChanged -= directoryChangedHandler;
                         }
                         if (closedHandler != null)
                         {
-                            BVyfkXCgfe.Closed -= closedHandler;
+                            connection.Closed -= closedHandler;
                         }
                         
                         // set the new connection
@@ -120,9 +120,9 @@ namespace FtpClientUi
                         directoryChangedHandler = new FTPDirectoryEventHandler(OnServerDirectoryChanged);
                         closedHandler = new FTPConnectionEventHandler(OnConnectionClosed);
 
-                        BVyfkXCgfe.LoggedIn += loggedInHandler;
-                        BVyfkXCgfe.ServerDirectoryChanged += directoryChangedHandler;
-                        BVyfkXCgfe.Closed += closedHandler;
+                        connection.LoggedIn += loggedInHandler;
+                        connection.ServerDirectoryChanged += directoryChangedHandler;
+                        connection.Closed += closedHandler;
                     }
                     else
                     {
@@ -135,7 +135,7 @@ namespace FtpClientUi
 		protected override void OnSelectItem(ListViewItem item)
         {
             // With no connection, selecting an item does nothing.
-            if (!BVyfkXCgfe.IsConnected)
+            if (!connection.IsConnected)
             {
                 return;
             }
@@ -147,12 +147,12 @@ namespace FtpClientUi
                 FTPFile file = (FTPFile) item.Tag;
                 if (file.Dir)
                 {
-                    BVyfkXCgfe.BeginChangeWorkingDirectory(file.Name, null, null);
+                    connection.BeginChangeWorkingDirectory(file.Name, null, null);
                 }
                 else
                 {
                     // The file is saved under its bare name in the local working directory.
-                    BVyfkXCgfe.BeginDownloadFile(Path.GetFileName(file.Name), file.Name, null, null);
+                    connection.BeginDownloadFile(Path.GetFileName(file.Name), file.Name, null, null);
                 }
             }
             finally
@@ -163,10 +163,10 @@ namespace FtpClientUi
 
 		protected override bool OnNameChange(ListViewItem item, string newName)
         {                                                              
-            if (BVyfkXCgfe.IsConnected)
+            if (connection.IsConnected)
             {
                 FTPFile file = (FTPFile)item.Tag;
-                BVyfkXCgfe.BeginRenameFile(file.Name, newName, null, null);
+                connection.BeginRenameFile(file.Name, newName, null, null);
             }
             // The rename is only started here, so true is returned whether or not it later
             // succeeds and even when disconnected.
@@ -178,7 +178,7 @@ namespace FtpClientUi
             // create semicolon separated list of selected item's names
             StringBuilder sb = new StringBuilder();
             // Reads the list's current selection rather than the items argument.
-            foreach(ListViewItem item in v9dfI0GBIG.SelectedItems)
+            foreach(ListViewItem item in fileListView.SelectedItems)
             {
                 if (sb.Length > 0)
                 {
@@ -199,15 +199,15 @@ namespace FtpClientUi
         {
             FTPFile file = (FTPFile)item.Tag;
             // The list item travels as async state so the callback can remove that row.
-            BVyfkXCgfe.BeginDeleteFile(file.Name, new AsyncCallback(OnDeleteCompleted), item);
+            connection.BeginDeleteFile(file.Name, new AsyncCallback(OnDeleteCompleted), item);
         }
 
 		protected void OnDeleteCompleted(IAsyncResult ar)
         {
-            if (BVyfkXCgfe.EndDeleteFile(ar))
+            if (connection.EndDeleteFile(ar))
             {
                 // The row is removed only when the server reports success.
-                v9dfI0GBIG.Items.Remove((ListViewItem)ar.AsyncState);
+                fileListView.Items.Remove((ListViewItem)ar.AsyncState);
             }
         }
 
@@ -243,13 +243,13 @@ namespace FtpClientUi
                     // them.
                     if (path != null && File.Exists(path))
                     {
-                        BVyfkXCgfe.BeginUploadFile(path, Path.GetFileName(path), null, null);
+                        connection.BeginUploadFile(path, Path.GetFileName(path), null, null);
                     }
                 }
                 if (paths.Length > 0)
                 {
                     // update the file list display with a quick dir refresh
-                    BVyfkXCgfe.BeginChangeWorkingDirectory(".", null, null);
+                    connection.BeginChangeWorkingDirectory(".", null, null);
                 }
             }
         }
@@ -268,7 +268,7 @@ namespace FtpClientUi
 
 		public override void RefreshFileList()
         {
-            if (BVyfkXCgfe.IsConnected)
+            if (connection.IsConnected)
             {
                 // The control stays disabled until OnFileInfosReceived re-enables it in its
                 // finally block.
@@ -279,7 +279,7 @@ namespace FtpClientUi
                 {
                     // If starting the listing throws, the exception is swallowed and the control
                     // stays disabled with the wait cursor.
-                    BVyfkXCgfe.BeginGetFileInfos(new AsyncCallback(OnFileInfosReceived), this);       
+                    connection.BeginGetFileInfos(new AsyncCallback(OnFileInfosReceived), this);       
                 }
                 catch (Exception)
                 {
@@ -293,11 +293,11 @@ namespace FtpClientUi
             {
                 // The old rows are cleared before the listing is read, so a failed listing leaves
                 // the list empty.
-                v9dfI0GBIG.Items.Clear();
+                fileListView.Items.Clear();
 
                 bool hasLinkToParent = false;
 
-                FTPFile[] files = BVyfkXCgfe.EndGetFileInfos(ar);
+                FTPFile[] files = connection.EndGetFileInfos(ar);
                 foreach(FTPFile file in files)
                 {
                     if (file.Name == "..")
@@ -305,19 +305,19 @@ namespace FtpClientUi
                         hasLinkToParent = true; // no "cd .." required
                     }
                     ListViewItem item =  CreateListViewItem(file);
-                    v9dfI0GBIG.Items.Add(item);           
+                    fileListView.Items.Add(item);           
                 }
                 // The working directory is asked for only when no ".." came back, to decide
                 // whether to add one.
-                if (gSwfF7xAtK && !hasLinkToParent)
+                if (showParentDir && !hasLinkToParent)
                 {
-                    BVyfkXCgfe.BeginGetWorkingDirectory(new AsyncCallback(OnWorkingDirectoryReceived), null);
+                    connection.BeginGetWorkingDirectory(new AsyncCallback(OnWorkingDirectoryReceived), null);
                 }
 
                 // The sort happens before the ".." row can arrive, and the insert at index 0 comes
                 // after it.
-                v9dfI0GBIG.ListViewItemSorter = new ListItemSorter();
-                v9dfI0GBIG.Sort();
+                fileListView.ListViewItemSorter = new ListItemSorter();
+                fileListView.Sort();
             }
             catch (Exception)
             {
@@ -331,13 +331,13 @@ namespace FtpClientUi
 
 		protected void OnWorkingDirectoryReceived(IAsyncResult ar)
         {
-            string wd = BVyfkXCgfe.EndGetWorkingDirectory(ar);
+            string wd = connection.EndGetWorkingDirectory(ar);
             // An empty string or "/" counts as the root, and no parent entry is shown there.
             bool isAtRoot = (wd == "" || wd == "/");
             if (!isAtRoot)
             {
                 ListViewItem item = CreateListViewItem(parentDirEntry);
-                v9dfI0GBIG.Items.Insert(0, item);                    
+                fileListView.Items.Insert(0, item);                    
             }
         }
 
@@ -345,24 +345,24 @@ namespace FtpClientUi
         {
             ListViewItem item =  new ListViewItem();
 
-            if (CoNf6qOlUt)
+            if (showIcons)
             {
                 // Image index 0 is the folder icon and 1 the file icon, in the order of the image
                 // list.
                 item.ImageIndex = file.Dir ? 0 : 1;
             }
-            if (AyXfD6P79I)
+            if (showName)
             {
                 item.Text = file.Name;
             }
             // Sub-items are added only for the columns that are switched on, so column positions
             // move when one is off.
-            if (PrPfU5BbJ5)
+            if (showSize)
             {
                 // Directories show an empty size.
                 item.SubItems.Add(file.Dir? "": ByteSizeFormatter.Format(file.Size));
             }
-            if (RAqfRAbWa6)
+            if (showDate)
             {
                 item.SubItems.Add(file.LastModified.ToString("g"));
             }

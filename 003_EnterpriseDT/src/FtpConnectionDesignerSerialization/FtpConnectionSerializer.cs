@@ -38,14 +38,14 @@ namespace FtpConnectionDesignerSerialization
                     statements.Add(new CodeAssignStatement(propertiesExpression, new CodeObjectCreateExpression(typeof(FTPConnectionProperties), ctorArgs)));
 
                     FTPConnectionProperties properties = ((FTPConnectionEditor)value).Properties;
-                    foreach (PropertyCategory category in properties.CWTDcITR3C())
+                    foreach (PropertyCategory category in properties.GetCategories())
                     {
                         // A category is written when its own flag is set or when at least one of
                         // its items passes the same test used to pick items below.
                         bool needsOutput = category.o86Dxl3vaC();
                         if (!needsOutput)
                         {
-                            foreach (PropertyItem item in category.fD8DT2xF5k())
+                            foreach (PropertyItem item in category.GetItems())
                             {
                                 if (item.IErDHV7wgI())
                                 {
@@ -60,9 +60,9 @@ namespace FtpConnectionDesignerSerialization
                             // AddCategory is emitted before any AddProperty for that category, so
                             // the generated code registers the category before adding properties
                             // under its name.
-                            CodeExpression[] categoryArgs = new CodeExpression[] { new CodePrimitiveExpression(category.Name), new CodePrimitiveExpression(category.eOuDJSjK6Q()), new CodePrimitiveExpression(category.o86Dxl3vaC()) };
+                            CodeExpression[] categoryArgs = new CodeExpression[] { new CodePrimitiveExpression(category.Name), new CodePrimitiveExpression(category.GetDisplayName()), new CodePrimitiveExpression(category.o86Dxl3vaC()) };
                             statements.Add(new CodeMethodInvokeExpression(propertiesExpression, "AddCategory", categoryArgs));
-                            foreach (PropertyItem item in category.fD8DT2xF5k())
+                            foreach (PropertyItem item in category.GetItems())
                             {
                                 if (item.IErDHV7wgI())
                                 {

@@ -33,14 +33,14 @@ namespace FtpConnectionEditorSerializers
 					// The Properties object is recreated with false before anything is added, so
 					// the Add calls below start from that state.
 					statements.Add(new CodeAssignStatement(properties, new CodeObjectCreateExpression(typeof(FTPConnectionProperties), createArguments)));
-					foreach (ConnectionPropertyCategory category in ((FTPConnectionEditor)value).Properties.L9kSpQqplQ())
+					foreach (ConnectionPropertyCategory category in ((FTPConnectionEditor)value).Properties.GetCategories())
 					{
 						// A category is written if its own flag is set or if any of its items has
 						// its flag set.
 						bool include = category.RjFSeuKnPA();
 						if (!include)
 						{
-							foreach (ConnectionPropertyItem item in category.vv9SSGoqnn())
+							foreach (ConnectionPropertyItem item in category.GetItems())
 							{
 								if (item.Op73Yya5yj())
 								{
@@ -53,12 +53,12 @@ namespace FtpConnectionEditorSerializers
 						{
 							CodeExpression[] categoryArguments = new CodeExpression[3];
 							categoryArguments[0] = new CodePrimitiveExpression(category.Name);
-							categoryArguments[1] = new CodePrimitiveExpression(category.IyhScpOVqq());
+							categoryArguments[1] = new CodePrimitiveExpression(category.GetDisplayName());
 							// The flag is evaluated again here, not taken from include, so the
 							// category's own value is what gets written.
 							categoryArguments[2] = new CodePrimitiveExpression(category.RjFSeuKnPA());
 							statements.Add(new CodeMethodInvokeExpression(properties, "AddCategory", categoryArguments));
-							foreach (ConnectionPropertyItem property in category.vv9SSGoqnn())
+							foreach (ConnectionPropertyItem property in category.GetItems())
 							{
 								// Only flagged items are written; all others keep whatever the new
 								// Properties object gives them.

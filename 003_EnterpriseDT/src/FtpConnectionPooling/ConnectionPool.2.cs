@@ -3,7 +3,7 @@ using System.Collections;
 using EnterpriseDT.Net.Ftp;
 using EnterpriseDT.Util.Debug;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-using MuR7WwCgDONfd42L41v;
+using FtpEventHubs;
 
 namespace FtpConnectionPooling
 {
@@ -311,7 +311,7 @@ namespace FtpConnectionPooling
 					c = (ExFTPConnection) master.Clone();
 					// A clone must not start its own pool or use the GUI thread. It gets the
 					// master's licence values so it can run by itself.
-					eventHub.Nj9YKaBUcRN(c);
+					eventHub.Attach(c);
 					c.ConcurrentTransferSettings.Enabled = false;
 					c.UseGuiThreadIfAvailable = false;
 					c.LicenseOwner = master.LicenseOwner;
@@ -478,7 +478,7 @@ namespace FtpConnectionPooling
 				// Staying in the retired list, the connection still counts toward the total and
 				// toward IsRetiredFull.
 				retiredConnections.Add(connection);
-				eventHub.uK0YKM7dMOM(connection);
+				eventHub.Detach(connection);
 				log.Log(Level.ALL, 
 					"Killed slave connection {0} - {1}", connection.dTqxsh892Y(), TotalConnectionCount());
 			}
@@ -524,7 +524,7 @@ namespace FtpConnectionPooling
 						// A failure on one connection is logged and does not stop the others from
 						// closing.
 						c.Close(abort, ex);
-						eventHub.uK0YKM7dMOM(c);
+						eventHub.Detach(c);
 					} 
 					catch (Exception e) 
 					{

@@ -3,7 +3,7 @@ using System.Collections;
 using EnterpriseDT.Net.Ftp;
 using System.Windows.Forms;
 using EnterpriseDT.Util.Debug;
-using D7BVf2xHjLeLtUQD1B8;
+using FtpEventAggregation;
 
 namespace FtpConnectionPooling
 {
@@ -302,7 +302,7 @@ namespace FtpConnectionPooling
                     c = (ExFTPConnection)mainConnection.Clone();
 
                     // Registers the clone so its events reach listeners of the main connection.
-                    eventAggregator.nUXbi7Pmt1s(c);
+                    eventAggregator.Attach(c);
 
                     // A clone must not start its own pool or marshal events to the GUI thread,
                     // since it runs on a worker.
@@ -485,7 +485,7 @@ namespace FtpConnectionPooling
                     retiredConnections.Add(conn);
 
                     // Retired connections stop forwarding events but are not closed here.
-                    eventAggregator.rm4bipsSah5(conn);
+                    eventAggregator.Detach(conn);
 
                     log.Log(Level.ALL, "Killed slave connection {0} - {1}", conn.swnCgmIwH9(), TotalConnectionCount());
                 }
@@ -531,7 +531,7 @@ namespace FtpConnectionPooling
                     {
                         conn.Close(abruptClose, ex);
 
-                        eventAggregator.rm4bipsSah5(conn);
+                        eventAggregator.Detach(conn);
                     } catch (Exception ex2)
                     {
                         log.Error(ex2);

@@ -18,7 +18,7 @@ namespace FtpDataSockets
 	{
 		Logger log = Logger.GetLogger("ProFTPActiveDataSocket");
 
-		m.rqDtt9YSN7ekID4nSfa dataProtocol;
+		m.SecureProtocol dataProtocol;
 		EnterpriseDT.Net.Ftp.Pro.ProFTPClient.CompatibilityFlags compatibilityFlags;
 
 		bool trialMode = true;
@@ -27,12 +27,12 @@ namespace FtpDataSockets
 		/// <summary>
 		/// SOCKS proxy connector
 		/// </summary>
-		ao.vAX0sXvChbVVN6s6sde socksConnector;
+		ao.ProxyConnector socksConnector;
 		bool handshakeDone;
 
 
-		internal ProFtpActiveDataSocket(bool isTrial, m.rqDtt9YSN7ekID4nSfa secureProtocol, 
-			ao.vAX0sXvChbVVN6s6sde proxyConnector, BaseSocket sock, 
+		internal ProFtpActiveDataSocket(bool isTrial, m.SecureProtocol secureProtocol, 
+			ao.ProxyConnector proxyConnector, BaseSocket sock, 
 			EnterpriseDT.Net.Ftp.Pro.ProFTPClient.CompatibilityFlags compatFlags) : base(sock)
 		{
 			trialMode = isTrial;
@@ -66,7 +66,7 @@ namespace FtpDataSockets
 		{
 			get
 			{
-				return ((GCnq5tnaBqnPihKUqnh.iN06O6nsj4pvnqpOCUw) (object) this.vc).adg();
+				return ((SecureSocketWrappers.SecureBaseSocket) (object) this.vc).adg();
 			}
 		}
 
@@ -77,7 +77,7 @@ namespace FtpDataSockets
 		{
 			get
 			{
-				return ((GCnq5tnaBqnPihKUqnh.iN06O6nsj4pvnqpOCUw) (object) this.ts).adg();
+				return ((SecureSocketWrappers.SecureBaseSocket) (object) this.ts).adg();
 			}
 		}
 
@@ -121,7 +121,7 @@ namespace FtpDataSockets
 				AwaitConnection();
 				// The handshake runs at most once, on the first access to DataStream, and is
 				// skipped for uPybh9P7L.
-				if (dataProtocol != m.rqDtt9YSN7ekID4nSfa.uPybh9P7L && !handshakeDone)
+				if (dataProtocol != m.SecureProtocol.uPybh9P7L && !handshakeDone)
 				{
 					log.Debug("Beginning " + dataProtocol + " handshake on active " +
 						"data-channel");

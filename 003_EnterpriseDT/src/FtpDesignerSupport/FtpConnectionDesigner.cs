@@ -114,7 +114,7 @@ namespace FtpDesignerSupport
 		/// </summary>
 		protected virtual Form CreateConnectionForm(ExFTPConnection connection)
 		{
-			return new DbbR8DKS1DSNCkjiswM.ConnectionPropertiesForm(connection);
+			return new ConnectionPropertiesForms.ConnectionPropertiesForm(connection);
 		}
 
 		internal void TestConnection()

@@ -52,7 +52,7 @@ internal class FtpConnectionDesigner
     {
         try
         {
-            VjcKnKevLLDugx2Ldv6.fxhxOXe2e6bj9xbinNv dlg = new VjcKnKevLLDugx2Ldv6.fxhxOXe2e6bj9xbinNv();
+            CertificateManagerDialogs.CertificateManagerDialog dlg = new CertificateManagerDialogs.CertificateManagerDialog();
             dlg.ShowDialog();
             // Dispose is skipped if ShowDialog throws.
             dlg.Dispose();
@@ -86,7 +86,7 @@ internal class FtpConnectionDesigner
             pc.UseGuiThreadIfAvailable = true;
 
 
-            o4NjxFkyoloXZTeNFhC.ConnectionEventsDialog dlg = new o4NjxFkyoloXZTeNFhC.ConnectionEventsDialog(pc);
+            ConnectionEventsDialogs.ConnectionEventsDialog dlg = new ConnectionEventsDialogs.ConnectionEventsDialog(pc);
 
             dlg.ShowDialog();
             dlg.Dispose();

@@ -10,7 +10,7 @@ namespace FtpMenuDesigner
 	/// <summary>
 	/// Document designer that supplies its own menu command service.
 	/// </summary>
-	internal class ExFtpMenuDesigner : AX3PwlVKIaexekM389M.nbpoSDVcOug49Bw3cBX
+	internal class ExFtpMenuDesigner : DesignerHosts.ComponentDesignerHost
 	{
 		public ExFtpMenuDesigner(IComponent aComponent, IContainer aContainer) : base(aComponent, aContainer)
 		{
@@ -20,7 +20,7 @@ namespace FtpMenuDesigner
 		/// </summary>
 		override protected IMenuCommandService CreateMenuCommandService(IComponent component)
 		{
-			return new Ixn2RpBi52jnfBhbZCA.dZWLcQBn0WPAU45ZckT(component);
+			return new MenuCommandServices.ComponentMenuCommandService(component);
 		}
 	}
 }

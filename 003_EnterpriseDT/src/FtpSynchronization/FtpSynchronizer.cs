@@ -692,7 +692,7 @@ namespace FtpSynchronization
 				{
 					log.Debug("Skipping {0} since creation of parent directory failed", 
 						p.RelativePath);
-					syncTask.Results.mr0pCaG9mP(p, action, false, 
+					syncTask.Results.AddResult(p, action, false, 
 						(Exception)remoteFailures[remoteFailurePath]);
 					continue;
 				}
@@ -712,7 +712,7 @@ namespace FtpSynchronization
 							if (!p.LocalFile.Dir) 
 							{
 								File.Delete(p.LocalFile.Path);
-								syncTask.Results.mr0pCaG9mP(p, action, true, 
+								syncTask.Results.AddResult(p, action, true, 
 									null); // success
 								log.Debug("DeleteLocalFile {0} {1}", 
 									syncTask.LocalDirectory, p);
@@ -748,7 +748,7 @@ namespace FtpSynchronization
 				{
 					// Without StopOnError, a failure is recorded and the loop moves on to the next
 					// pair.
-					syncTask.Results.mr0pCaG9mP(p, action, false, e);
+					syncTask.Results.AddResult(p, action, false, e);
 					if (syncTask.Rules.StopOnError)
 					{
 						throw;
@@ -831,11 +831,11 @@ namespace FtpSynchronization
                 try
                 {
                     connection.EndDownloadFile(asyncResult);
-                    p.Task.Results.mr0pCaG9mP(p.FilePair, p.Action, true, null);
+                    p.Task.Results.AddResult(p.FilePair, p.Action, true, null);
                 }
                 catch (Exception e)
                 {
-                    p.Task.Results.mr0pCaG9mP(p.FilePair, p.Action, false, e);
+                    p.Task.Results.AddResult(p.FilePair, p.Action, false, e);
                     p.Task.Counter.RecordFailure(p.FilePair.RemoteFile.Path, e);
                     // Cancellation exceptions do not start a second cancellation round. Other
                     // failures stop the remaining transfers only under StopOnError.
@@ -894,11 +894,11 @@ namespace FtpSynchronization
                 {
                     log.Log(Level.ALL, "OnUploaded {0}", p.FilePair);
                     connection.EndUploadFile(asyncResult);
-                    p.Task.Results.mr0pCaG9mP(p.FilePair, p.Action, true, null);
+                    p.Task.Results.AddResult(p.FilePair, p.Action, true, null);
                 }
                 catch (Exception e)
                 {
-                    p.Task.Results.mr0pCaG9mP(p.FilePair, p.Action, false, e);
+                    p.Task.Results.AddResult(p.FilePair, p.Action, false, e);
                     p.Task.Counter.RecordFailure(p.FilePair.RelativePath, e);
                     if (!(e is FTPTaskCancelledException) &&
                         p.Task.Rules.StopOnError)
@@ -934,11 +934,11 @@ namespace FtpSynchronization
                 {
                     log.Log(Level.ALL, "OnDeleteFile {0}", p.FilePair);
                     connection.EndDeleteFile(asyncResult);
-                    p.Task.Results.mr0pCaG9mP(p.FilePair, p.Action, true, null);
+                    p.Task.Results.AddResult(p.FilePair, p.Action, true, null);
                 }
                 catch (Exception e)
                 {
-                    p.Task.Results.mr0pCaG9mP(p.FilePair, p.Action, false, e);
+                    p.Task.Results.AddResult(p.FilePair, p.Action, false, e);
                     p.Task.Counter.RecordFailure(p.FilePair.RelativePath, e);
                     if (!(e is FTPTaskCancelledException) &&
                         p.Task.Rules.StopOnError)
@@ -1099,14 +1099,14 @@ namespace FtpSynchronization
 			{
 				transferFile = rules.FilterCallback(file);
 			}
-			else if (rules.Kbkp83L5H7() == null)
+			else if (rules.GetFilterRegexes() == null)
 			{
 				transferFile = true;
 			}
 			else 
 			{
 				transferFile = false;
-				foreach (Regex nameRegex in rules.Kbkp83L5H7())
+				foreach (Regex nameRegex in rules.GetFilterRegexes())
 				{						
 					// A file passes if any single expression gives the wanted result. When
 					// IncludeFilesInFilter is true, a name passes if it matches any expression.

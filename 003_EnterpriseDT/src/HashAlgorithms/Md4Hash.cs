@@ -22,7 +22,7 @@ namespace HashAlgorithms
 			try
 			{
 				if (name.ToUpper() == "MD4" || name.ToLower() == "org.mentalis.security.cryptography.md4cryptoserviceprovider")
-					return new AVy6nMrGlP0ql6rP06C.VOR51jrQ0JbdsEMHJhs();
+					return new Md4Providers.Md4CryptoServiceProvider();
 			}
 			catch
 			{

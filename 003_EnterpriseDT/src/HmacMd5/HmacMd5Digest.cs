@@ -1,4 +1,4 @@
-using syhljQhXHZH3m7xXgH6;
+using HmacMd5Support;
 namespace HmacMd5
 {
 	/// <summary>
@@ -12,7 +12,7 @@ namespace HmacMd5
 
 		public HmacMd5Digest(byte[] key)
 		{
-			My9aVCAChbJ = new EnterpriseDT.Net.Ssh.Tallelio.Crypto.HMACMD5(key);
+			hashAlgorithm = new EnterpriseDT.Net.Ssh.Tallelio.Crypto.HMACMD5(key);
 		}
 
 		public override int Size

@@ -1,5 +1,5 @@
 using System.Security.Cryptography;
-using VygyiHpJ6GcKG81Q3VT;
+using KeyedHashSupport;
 
 namespace HmacSha512Support
 {
@@ -12,7 +12,7 @@ namespace HmacSha512Support
 		public HmacSha512(byte[] digestKey)
 		{
 			// HMACSHA512 accepts a key of any length.
-			this.TJkI6oX3Dt = new HMACSHA512(digestKey);
+			this.hashAlgorithm = new HMACSHA512(digestKey);
 		}
 
 		/// <summary>

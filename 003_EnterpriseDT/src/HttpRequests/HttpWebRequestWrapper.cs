@@ -8,7 +8,7 @@ using EnterpriseDT.Net.Ftp;
 using EnterpriseDT.Net.Proxy;
 using Ftp.Transfers;
 using EnterpriseDT.Util.Debug;
-using ApWuwmfhTGHZ2jwTo3C;
+using HttpCommon;
 
 namespace HttpRequests {
 
@@ -76,7 +76,7 @@ namespace HttpRequests {
 				// With no parameters no body is written and ContentLength is left unset.
 				if (postParams.Count > 0) {
 					// Get stream and write post params to it
-					string postData = HttpClient.GwCed2kB5p(postParams);
+					string postData = HttpClient.BuildQueryString(postParams);
 					log.Debug("POST: " + postParams.Count + " parameter(s)");
 					// ContentLength must be the UTF-8 byte count, not the string length, and must
 					// be set before the request stream is opened.

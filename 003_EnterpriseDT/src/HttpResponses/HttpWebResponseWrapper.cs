@@ -1,7 +1,7 @@
 using System;
 using System.Net;
 using System.IO;
-using ApWuwmfhTGHZ2jwTo3C;
+using HttpCommon;
 
 namespace HttpResponses {
 

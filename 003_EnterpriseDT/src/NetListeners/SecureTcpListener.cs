@@ -46,7 +46,7 @@ namespace NetListeners
 		/// end point.
 		/// </summary>
 		/// <param name="localEP">the <see cref="EndPoint"/> to bind the socket to</param>
-		public SecureTcpListener(IPEndPoint localEP):this(localEP, new sW6p3iYa6guhxUWAcYO.EdL8beYsGrvV1k13rYV(m.rqDtt9YSN7ekID4nSfa.uPybh9P7L, (bv.nOftwJHSrkZ6RtVyxx4)null, IZwSojYl0klfckZkIEj.rO6tPFYyFhNnT0vR6Bt.uPybh9P7L))
+		public SecureTcpListener(IPEndPoint localEP):this(localEP, new sW6p3iYa6guhxUWAcYO.EdL8beYsGrvV1k13rYV(m.SecureProtocol.uPybh9P7L, (bv.nOftwJHSrkZ6RtVyxx4)null, IZwSojYl0klfckZkIEj.rO6tPFYyFhNnT0vR6Bt.uPybh9P7L))
 		{
 		}
 

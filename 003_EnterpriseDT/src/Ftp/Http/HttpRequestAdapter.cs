@@ -88,7 +88,7 @@ namespace Ftp.Http {
 				if (parms.Count > 0) {
 					// With a POST, parms must be non-null. With no parameters, no body is written
 					// and the caller may write one through GetRequestStream.
-					string paramString = HttpClient.EIl7L21me4(parms);
+					string paramString = HttpClient.BuildQueryString(parms);
 					log.Debug("POST: " + paramString);
 
 					// ContentLength counts UTF-8 bytes, not characters. For example, "a=é" is 4
@@ -125,7 +125,7 @@ namespace Ftp.Http {
 			request.AddRange(startPos);
 		}
 
-		public g3WcfTCQqof2hOweteR GetResponse() {
+		public IHttpResponse GetResponse() {
 			return new HttpResponse((HttpWebResponse)request.GetResponse());
 		}
 	}

@@ -1,4 +1,4 @@
-using iY4U9xoThobppqwbses;
+using HmacDigestSupport;
 using System.Security.Cryptography;
 
 namespace Hashing.Sha1
@@ -10,7 +10,7 @@ namespace Hashing.Sha1
     {
         public HmacSha1Digest(byte[] key)
         {
-            this.cENu6sN0Uy = new HMACSHA1(key);
+            this.hashAlgorithm = new HMACSHA1(key);
         }
 
         /// <summary>

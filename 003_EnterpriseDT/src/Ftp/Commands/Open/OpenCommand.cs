@@ -76,8 +76,8 @@ namespace Ftp.Commands.Open
 				// 30000.
 				exFTPConnection.Timeout = scriptengine.Timeout * 1000;
 				exFTPConnection.ConnectMode = scriptengine.ConnectMode;
-				exFTPConnection.CommandSent += new FTPMessageHandler(scriptengine.k7rwwJlmn().TI6dQBM0M);
-				exFTPConnection.ReplyReceived += new FTPMessageHandler(scriptengine.k7rwwJlmn().G26HuNIV6);
+				exFTPConnection.CommandSent += new FTPMessageHandler(scriptengine.GetMessageListener().TI6dQBM0M);
+				exFTPConnection.ReplyReceived += new FTPMessageHandler(scriptengine.GetMessageListener().G26HuNIV6);
 				// The active port range is applied only when both bounds are positive.
 				if (scriptengine.ActiveLowPort > 0 && scriptengine.ActiveHighPort > 0)
 				{

@@ -4,7 +4,7 @@ namespace Ftp.Secure.Events
 	/// Forwards the secure connection's encryption and server-validation events to the owning
 	/// SecureFTPConnection that was passed to the constructor.
 	/// </summary>
-	internal class SecureFtpEventForwarder : D7BVf2xHjLeLtUQD1B8.FtpConnectionBase
+	internal class SecureFtpEventForwarder : FtpEventAggregation.FtpConnectionBase
 	{
 		private EnterpriseDT.Net.Ftp.SecureFTPConnection secureConnection = null;
 

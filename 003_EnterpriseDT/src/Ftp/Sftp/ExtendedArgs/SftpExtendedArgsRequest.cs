@@ -1,13 +1,13 @@
 using System;
 using System.Text;
-using ssyjlejsGFJ6mHFXOEY;
+using SftpPacketBuilding;
 
 namespace Ftp.Sftp.ExtendedArgs
 {
 	/// <summary>
 	/// A SFTP extended request with arguments
 	/// </summary>
-	internal class SftpExtendedArgsRequest : uJ8MMMx7h8K39THhThe.SftpExtendedRequest
+	internal class SftpExtendedArgsRequest : SftpExtendedRequests.SftpExtendedRequest
 	{
 		private string				arguments;
 		internal static string		DefaultUserName = "admin";
@@ -40,15 +40,15 @@ namespace Ftp.Sftp.ExtendedArgs
 
 			// Each string adds a 4-byte length prefix. For example, a 10-byte name and 3-byte args
 			// give 9 + 10 + 4 + 3 = 26.
-			aos.WxDfaZ7YCm(9 + name.Length + 4 + args.Length);	// length of integer + type + id + string lengths
-			aos.XOiXPtsGVi(AltN3mXbaY());// message type
-			aos.WxDfaZ7YCm(gB7NmUFDXn());				// request ID
+			aos.WriteInt32(9 + name.Length + 4 + args.Length);	// length of integer + type + id + string lengths
+			aos.WriteByte(GetMessageType());// message type
+			aos.WriteInt32(GetRequestId());				// request ID
 			// The name goes before the arguments, matching the order of the length sum.
-			aos.hjKfnTOFkh(name);	// extended message
-			aos.hjKfnTOFkh(args);	// arguments
+			aos.WriteString(name);	// extended message
+			aos.WriteString(args);	// arguments
 
 			// return the data
-			return aos.PlgXhRUUIM();
+			return aos.ToByteArray();
 		}
 	}
 }

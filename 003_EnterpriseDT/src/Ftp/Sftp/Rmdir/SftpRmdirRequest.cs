@@ -1,6 +1,6 @@
 using System;
 using System.Text;
-using ssyjlejsGFJ6mHFXOEY;
+using SftpPacketBuilding;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ftp.Ssh;
 
@@ -23,7 +23,7 @@ namespace Ftp.Sftp.Rmdir
 		public SftpRmdirRequest(int id, string path, Encoding encoding) : base(SSH_FXP_RMDIR) 
 		{
 			// The request id is stored before the path.
-			uRwNWeY3NG(id);
+			SetRequestId(id);
 			remotePath	= path;
 			this.encoding = encoding;
 		}
@@ -31,7 +31,7 @@ namespace Ftp.Sftp.Rmdir
 		internal SftpRmdirRequest(SSHDataReader reader, int length, Encoding encoding) : base(SSH_FXP_RMDIR, length) 
 		{
 			// Fields are read in the order GetPayload writes them: id, then path.
-			uRwNWeY3NG(reader.ReadInt32());
+			SetRequestId(reader.ReadInt32());
 			this.encoding = encoding;
 			// Must use the same encoding as the sender, or the path will decode differently.
 			remotePath	= encoding.GetString(reader.ReadString());
@@ -50,13 +50,13 @@ namespace Ftp.Sftp.Rmdir
 
 			// 9 is 1 type byte, a 4-byte id and a 4-byte string length. For example, a 10-byte
 			// path gives 19.
-			aos.WxDfaZ7YCm(9 + path.Length);			// length of integer + msg length
-			aos.XOiXPtsGVi(AltN3mXbaY());// message type
-			aos.WxDfaZ7YCm(gB7NmUFDXn());				// request ID
-			aos.hjKfnTOFkh(path);	// path
+			aos.WriteInt32(9 + path.Length);			// length of integer + msg length
+			aos.WriteByte(GetMessageType());// message type
+			aos.WriteInt32(GetRequestId());				// request ID
+			aos.WriteString(path);	// path
 
 			// return the data
-			return aos.PlgXhRUUIM();
+			return aos.ToByteArray();
 		}
 
 		/// <summary>

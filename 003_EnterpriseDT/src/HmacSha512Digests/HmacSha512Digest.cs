@@ -1,7 +1,7 @@
-using iY4U9xoThobppqwbses;
+using HmacDigestSupport;
 using System.Security.Cryptography;
 
-namespace H8iG8jomh7vXeO8TdK0
+namespace HmacSha512Digests
 {
     /// <summary>
     /// Keyed SHA-512 digest built on HMACSHA512 with the caller's key.
@@ -10,7 +10,7 @@ namespace H8iG8jomh7vXeO8TdK0
     {
         public HmacSha512Digest(byte[] key)
         {
-            this.cENu6sN0Uy = new HMACSHA512(key);
+            this.hashAlgorithm = new HMACSHA512(key);
         }
 
         /// <summary>

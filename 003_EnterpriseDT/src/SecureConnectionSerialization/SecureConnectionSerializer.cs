@@ -1,10 +1,10 @@
-namespace GPUDCk1u7eYYaV4k5bI {
+namespace SecureConnectionSerialization {
     using System;
     using System.CodeDom;
     using System.ComponentModel.Design.Serialization;
     using EnterpriseDT.Net.Ftp;
     using EnterpriseDT.Net.Ftp.Ssl;
-    using lcKcar1MsKyRvJMokuS;
+    using DesignerSerializerSupport;
 
     /// <summary>
     /// Secure FTP connection code serializer
@@ -167,4 +167,4 @@ namespace GPUDCk1u7eYYaV4k5bI {
             statements.Add(new CodeAssignStatement(property, createCert));
         }
     } // end of SecureConnectionSerializer
-} // end of GPUDCk1u7eYYaV4k5bI
+} // end of SecureConnectionSerialization

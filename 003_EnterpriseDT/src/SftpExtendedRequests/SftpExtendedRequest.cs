@@ -3,7 +3,7 @@ using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ftp.Ssh;
 
-namespace uJ8MMMx7h8K39THhThe
+namespace SftpExtendedRequests
 {
 	/// <summary>
 	/// A SFTP extended request
@@ -24,7 +24,7 @@ namespace uJ8MMMx7h8K39THhThe
 		/// </summary>
 		public SftpExtendedRequest(int id, string req) : base(SSH_FXP_EXTENDED) 
 		{
-			uRwNWeY3NG(id);
+			SetRequestId(id);
 			extendedRequest = req;
 		}
 

@@ -4,7 +4,7 @@ using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Util.Debug;
 using xOsdRfW64ys8cLCkTTA;
 
-namespace GuOxlvop2I2gAoWqSyE
+namespace SshCompressionFactory
 {
     /// <summary>
     /// Maps between the negotiated compression name, the CompressionAlgorithm value and a
@@ -37,11 +37,11 @@ namespace GuOxlvop2I2gAoWqSyE
                         // level 6, otherwise an inflater, whose level argument is passed as 0.
                         if (compress)
                         {
-                            compressor.cdsZbfm85rS(CompressionType.DEFLATER, 6);
+                            compressor.Init(CompressionType.DEFLATER, 6);
                         }
                         else
                         {
-                            compressor.cdsZbfm85rS(CompressionType.INFLATER, 0);
+                            compressor.Init(CompressionType.INFLATER, 0);
                         }
                         return compressor;
                     }

@@ -4,7 +4,7 @@ using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Util.Debug;
 
 
-namespace HPxIqtmz0hiaR0npxXc
+namespace SshConnections
 {
 	/// <summary>
 	/// Summary description for SSHConnection.
@@ -13,12 +13,12 @@ namespace HPxIqtmz0hiaR0npxXc
 	{
 		static Logger logger = Logger.GetLogger("SSHConnection");
 
-		internal LsnQkZ9WE4XBKKeSNyC.SshTransport Transport;
-		internal uBnN6J6decLkqQpoBWp.ConnectionListener Listener;
+		internal SshTransports.SshTransport Transport;
+		internal SshConnectionListeners.ConnectionListener Listener;
 		protected byte[] SessionId;
-		internal EcvirR7vr0f1xegYGek.zsvi2c7Cjv1afuLq7sj Crypto;
-		internal PjAvJx5obwvvcrhJKtu.X3fEZB54F5mZgqHERZM Packetizer;
-		protected FAdPvYWpf1UFe9xapTE.ConnectionParams Parameters;
+		internal SshConnectionCrypto.zsvi2c7Cjv1afuLq7sj Crypto;
+		internal SshPacketizers.SshPacketizer Packetizer;
+		protected SshConnectionParameters.ConnectionParams Parameters;
 		protected bool IsClosing;
 		protected bool AutoDisconnect;
 		protected string AuthenticatedUser;
@@ -26,23 +26,23 @@ namespace HPxIqtmz0hiaR0npxXc
 		protected System.Collections.ArrayList Channels;
 		protected int NextChannelId;
 
-		internal abstract r2U5VYWr5Wdt0WuYtQR.wuLcRGWgAVd1PMG0EuL GetTransportFactory();
+		internal abstract SshTransportFactories.TransportFactory GetTransportFactory();
 
-		internal abstract bNm8S66xED0jcape2ok.cZjBk66JSsbJKBZHuNM GetReaderFactory();
+		internal abstract SshReaderFactories.ReaderFactory GetReaderFactory();
 
-		internal abstract AuthenticationResult Connect(LsnQkZ9WE4XBKKeSNyC.SshTransport target);
+		internal abstract AuthenticationResult Connect(SshTransports.SshTransport target);
 
 		internal abstract void Disconnect(string msg);
 
-		internal abstract RvwYMsoQnBU3Lk0pUJW.yPOsHJoS68A8O9gQ06j OpenChannel(cNOqNq6WCZUbUlHMhd0.ChannelRequest request);
+		internal abstract SshChannelTypes.SshChannel OpenChannel(SshChannelRequests.ChannelRequest request);
 
-		internal abstract JoD3NmNysiQdd5AwKl3.tDE8PtNNNivT6HQ3ek5 OpenShell(cNOqNq6WCZUbUlHMhd0.ChannelRequest request);
+		internal abstract SshShellChannels.ShellChannel OpenShell(SshChannelRequests.ChannelRequest request);
 
-		internal abstract xk1wV409HCFdZPyRKXG.Kl7lhu06COtoauyOJyV OpenCommand(cNOqNq6WCZUbUlHMhd0.ChannelRequest request, string command);
+		internal abstract SshCommandChannels.CommandChannel OpenCommand(SshChannelRequests.ChannelRequest request, string command);
 
-		internal abstract Tfp4Sj5uOCQLICRdhS8.kIvgye5P84l0610KTe2 OpenSubsystem(cNOqNq6WCZUbUlHMhd0.ChannelRequest request, string subsystem);
+		internal abstract SshSubsystemChannels.SubsystemChannel OpenSubsystem(SshChannelRequests.ChannelRequest request, string subsystem);
 
-		internal abstract RvwYMsoQnBU3Lk0pUJW.yPOsHJoS68A8O9gQ06j RequestPortForward(cNOqNq6WCZUbUlHMhd0.ChannelRequest request,
+		internal abstract SshChannelTypes.SshChannel RequestPortForward(SshChannelRequests.ChannelRequest request,
 			string remoteHost, int remotePort, string originatorHost, int originatorPort);
 
 		internal abstract void RequestTunnel(string host, int port);
@@ -55,11 +55,11 @@ namespace HPxIqtmz0hiaR0npxXc
 
 		protected object SyncRoot = new object();
 
-		protected SSHConnection(FAdPvYWpf1UFe9xapTE.ConnectionParams Parameters, uBnN6J6decLkqQpoBWp.ConnectionListener Listener)
+		protected SSHConnection(SshConnectionParameters.ConnectionParams Parameters, SshConnectionListeners.ConnectionListener Listener)
 		{
 			// The parameters are cloned so later changes by the caller do not affect this
 			// connection; Timeout below reads and writes the clone only.
-			this.Parameters = (FAdPvYWpf1UFe9xapTE.ConnectionParams)Parameters.Clone();
+			this.Parameters = (SshConnectionParameters.ConnectionParams)Parameters.Clone();
 			this.Listener = Listener;
 			Channels = new System.Collections.ArrayList(16);
 			AutoDisconnect = true;
@@ -71,7 +71,7 @@ namespace HPxIqtmz0hiaR0npxXc
 		internal bool IsAlive() {
 			if(this.IsClosing)
 				return false;
-			return Transport.DvGYhfw9uGL();
+			return Transport.IsConnected();
 		}
 
 		internal string GetAuthenticatedUser() {
@@ -94,7 +94,7 @@ namespace HPxIqtmz0hiaR0npxXc
 			}
 		}
 
-		internal FAdPvYWpf1UFe9xapTE.ConnectionParams GetConnectionParams() {
+		internal SshConnectionParameters.ConnectionParams GetConnectionParams() {
 			return this.Parameters;
 		}
 
@@ -102,7 +102,7 @@ namespace HPxIqtmz0hiaR0npxXc
 			return this.AuthenticationState;
 		}
 
-		internal uBnN6J6decLkqQpoBWp.ConnectionListener GetListener() {
+		internal SshConnectionListeners.ConnectionListener GetListener() {
 			return this.Listener;
 		}
 
@@ -130,7 +130,7 @@ namespace HPxIqtmz0hiaR0npxXc
 			return null;
 		}
 
-		protected ChannelEntry RegisterNewChannel(COBt50aBXvvD1HfPQTx.ChannelHandler client, cNOqNq6WCZUbUlHMhd0.ChannelRequest request) {
+		protected ChannelEntry RegisterNewChannel(SshChannelHandlers.ChannelHandler client, SshChannelRequests.ChannelRequest request) {
 			// Ids come from a counter that only grows, so a freed slot is reused but its old id is
 			// not.
 			lock(this) {
@@ -151,7 +151,7 @@ namespace HPxIqtmz0hiaR0npxXc
 			}
 		}
 	    
-		internal void SetChannelHandler(int localNum, COBt50aBXvvD1HfPQTx.ChannelHandler client) {
+		internal void SetChannelHandler(int localNum, SshChannelHandlers.ChannelHandler client) {
 			GetChannelInformation(localNum).Handler = client;
 		}
 	    
@@ -197,8 +197,8 @@ namespace HPxIqtmz0hiaR0npxXc
 		/// <param name="underlying_socket">Socket to use for the connection</param>
 		/// <param name="logTag">Tag to identify the logged connection</param>
 		/// <returns>The established connection</returns>
-		internal static SSHConnection Connect(FAdPvYWpf1UFe9xapTE.ConnectionParams Parameters,
-			uBnN6J6decLkqQpoBWp.ConnectionListener Listener, System.Net.Sockets.Socket underlying_socket,
+		internal static SSHConnection Connect(SshConnectionParameters.ConnectionParams Parameters,
+			SshConnectionListeners.ConnectionListener Listener, System.Net.Sockets.Socket underlying_socket,
 			ILogTag logTag)
 		{
 			// A password is demanded only for password authentication; other authentication types
@@ -207,18 +207,18 @@ namespace HPxIqtmz0hiaR0npxXc
 				throw new System.InvalidOperationException("UserName property is not set");
 
 			if(Parameters.Password == null &&
-				Parameters.t0hWioPrm2() == EnterpriseDT.Net.Ssh.AuthenticationType.Password)
+				Parameters.GetAuthenticationType() == EnterpriseDT.Net.Ssh.AuthenticationType.Password)
 				throw new System.InvalidOperationException("Password property is not set");
 
 			logger.Debug("Beginning protocol negotiation");
-			JAriSpoW0ZJrrAM4EUB.De9W3Lo72yQByfPdflm conn = new JAriSpoW0ZJrrAM4EUB.De9W3Lo72yQByfPdflm(Parameters, Listener,
-				d1xqN99Dd8goUWS0Tqv.R92bZT9bPkYaUK5nAdR.aLJ9jqRJkl());
+			Ssh2Connections.Ssh2Connection conn = new Ssh2Connections.Ssh2Connection(Parameters, Listener,
+				SshVersioning.SshClientVersion.aLJ9jqRJkl());
 
 			// The transport is built with the connection's cloned timeout, not the caller's
 			// parameters object.
-			LqcbF39IOviBrv300uE.a1TK5799DYXVAr5Mpoc tp = new LqcbF39IOviBrv300uE.a1TK5799DYXVAr5Mpoc(underlying_socket, conn.GetReaderFactory(),
+			SocketTransports.SocketTransport tp = new SocketTransports.SocketTransport(underlying_socket, conn.GetReaderFactory(),
 				conn.Timeout, logTag);
-			tp.kcZ9hcAfvA();
+			tp.Start();
 		
 			return Establish(conn, Parameters, Listener, tp); 
 		}
@@ -227,13 +227,13 @@ namespace HPxIqtmz0hiaR0npxXc
 		/// Order matters: the client identification goes out first, then the server's line is
 		/// awaited, and only then does the SSH exchange in Connect begin.
 		/// </summary>
-		private static SSHConnection Establish(JAriSpoW0ZJrrAM4EUB.De9W3Lo72yQByfPdflm conn, FAdPvYWpf1UFe9xapTE.ConnectionParams Parameters,
-			uBnN6J6decLkqQpoBWp.ConnectionListener Listener, LsnQkZ9WE4XBKKeSNyC.SshTransport transport) 
+		private static SSHConnection Establish(Ssh2Connections.Ssh2Connection conn, SshConnectionParameters.ConnectionParams Parameters,
+			SshConnectionListeners.ConnectionListener Listener, SshTransports.SshTransport transport) 
 		{
 			SendIdentificationString(transport, Parameters);
 
 			// receive server's identification string
-			if(!conn.SSH2PacketBuilder.lxpU0PnR38().jSB6eGv76s(Parameters.Timeout)) {
+			if(!conn.SSH2PacketBuilder.lxpU0PnR38().WaitForCompletion(Parameters.Timeout)) {
 				string errorMsg = "Protocol negotiation timeout";
 				logger.Error(errorMsg);
 				throw new SSHException(errorMsg);
@@ -241,14 +241,14 @@ namespace HPxIqtmz0hiaR0npxXc
 
 			// A nonzero status fails the handshake; a stored exception is rethrown in preference
 			// to a message-only SSHException.
-			if(conn.SSH2PacketBuilder.lxpU0PnR38().jIr6jXe6aq() != 0) {
-				if(conn.SSH2PacketBuilder.lxpU0PnR38().gJO6QH8C4a() != null)
-					throw conn.SSH2PacketBuilder.lxpU0PnR38().gJO6QH8C4a();
-				throw new SSHException(conn.SSH2PacketBuilder.lxpU0PnR38().hGc65C2H6f()); 
+			if(conn.SSH2PacketBuilder.lxpU0PnR38().GetStatus() != 0) {
+				if(conn.SSH2PacketBuilder.lxpU0PnR38().GetException() != null)
+					throw conn.SSH2PacketBuilder.lxpU0PnR38().GetException();
+				throw new SSHException(conn.SSH2PacketBuilder.lxpU0PnR38().GetErrorMessage()); 
 			}
 
-			string ServerVersion = conn.SSH2PacketBuilder.lxpU0PnR38().weO93L98Fy(); 
-			conn.cEQom4Xse3(ServerVersion);
+			string ServerVersion = conn.SSH2PacketBuilder.lxpU0PnR38().GetServerVersion(); 
+			conn.SetServerVersion(ServerVersion);
 			logger.Debug("Server version=" + ServerVersion);
 
 			// The transport is closed before throwing so a failed login does not leave the socket
@@ -265,8 +265,8 @@ namespace HPxIqtmz0hiaR0npxXc
 		/// <summary>
 		/// send client version string
 		/// </summary>
-		private static void SendIdentificationString(LsnQkZ9WE4XBKKeSNyC.SshTransport input, FAdPvYWpf1UFe9xapTE.ConnectionParams Parameters) {
-			String LocalVersion = d1xqN99Dd8goUWS0Tqv.R92bZT9bPkYaUK5nAdR.aLJ9jqRJkl();
+		private static void SendIdentificationString(SshTransports.SshTransport input, SshConnectionParameters.ConnectionParams Parameters) {
+			String LocalVersion = SshVersioning.SshClientVersion.aLJ9jqRJkl();
 			logger.Debug("Sending client version=" + LocalVersion); 
 			// The identification line ends with CR LF and is sent as ASCII, as the SSH version
 			// exchange requires.
@@ -278,8 +278,8 @@ namespace HPxIqtmz0hiaR0npxXc
 		protected class ChannelEntry
 		{
 			internal int Id;
-			internal cNOqNq6WCZUbUlHMhd0.ChannelRequest Request;
-			internal COBt50aBXvvD1HfPQTx.ChannelHandler Handler;
+			internal SshChannelRequests.ChannelRequest Request;
+			internal SshChannelHandlers.ChannelHandler Handler;
 		}
 	}
 }

@@ -39,7 +39,7 @@ namespace FileChecksum
 			// length. Example: name 3, args 10 gives 9+3+4+10+8+4 = 38.
 			writer.WriteInt32(9 + name.Length + 4 + args.Length + 8 + 4);
 			writer.WriteByte(MessageType());
-			writer.WriteInt32(UmxaBbgAV9i());
+			writer.WriteInt32(RequestId());
 			writer.WriteAsString(name);
 			writer.WriteAsString(args);
 			// Offset is written as 8 bytes and length as 4, in that order after the strings; the

@@ -53,7 +53,7 @@ namespace RealPathMessages
 			// request id and the 4-byte path prefix, so ASCII "abc" gives 12.
 			buffer.zWPXs82oNav(9 + array.Length);
 			buffer.FqoXss7PmAd(ydSXrUvTuWl());
-			buffer.zWPXs82oNav(Wp9XruYvvXO());
+			buffer.zWPXs82oNav(RequestId());
 			buffer.lNNXV77Kwi0(array);
 			return buffer.pcfXsFeF1dr();
 		}

@@ -10,28 +10,28 @@ namespace ScpChannel {
 	/// the buffer that has been set, recording whether the operation
 	/// completed cleanly.
 	/// </summary>
-	internal class ScpChannelReceiver : xuOa5pWWMd4pC386eLw.OuL2hxW3v1oaFCn8PTm {
+	internal class ScpChannelReceiver : ChannelReceivers.IChannelReceiver {
 	
 		private static EnterpriseDT.Util.Debug.Logger log;
 		/// <summary>
 		/// Null until a buffer is assigned, and reset to null once the channel closes.
 		/// </summary>
-		private m7fisKYBYrly9w27ax3.ys6D23Yl7aCpFf8GWWG sink = null;
+		private ScpBuffers.ScpDataBuffer sink = null;
 
 		/// <summary>
 		/// Only set by MarkEof; closing the channel alone never marks success.
 		/// </summary>
 		private bool eofReached = false;
 
-		private TWbpsNPIKyuLS5CXWb.WuSsrZCktFOSwWs2Tx session;
-		public ScpChannelReceiver(TWbpsNPIKyuLS5CXWb.WuSsrZCktFOSwWs2Tx session) {
+		private ScpSessions.ScpSession session;
+		public ScpChannelReceiver(ScpSessions.ScpSession session) {
 			this.session = session;
 		}
 
 		/// <summary>
 		/// The buffer that received data is written to
 		/// </summary>
-		internal m7fisKYBYrly9w27ax3.ys6D23Yl7aCpFf8GWWG Sink {
+		internal ScpBuffers.ScpDataBuffer Sink {
 			get {
 				return sink;
 			}
@@ -61,7 +61,7 @@ namespace ScpChannel {
 			log.Debug("OnData(len=" + msglen + ")");
 			if (sink != null) {
 				// Data arriving after close, or before a buffer is set, is dropped with a warning.
-				sink.kA3BMYuTGm(data, offset, msglen);
+				sink.Write(data, offset, msglen);
 			} else {
                 log.Warn("Null buffer!");
 			}
@@ -77,7 +77,7 @@ namespace ScpChannel {
 				lock(this) {
 					// A closed session is reported as an exception even when the flag was set, so
 					// callers cannot mistake a dropped connection for completion.
-					if (session.gRgcggDBl()) {
+					if (session.IsClosed()) {
 						throw new SFTPException("Connection closed unexpectedly");
 					}
 					return eofReached;
@@ -96,7 +96,7 @@ namespace ScpChannel {
 			if (sink != null) {
 				// The end signal must reach the buffer before the reference is cleared, or a
 				// reader waiting on it would never be released.
-				sink.IqIBuKOwVB();
+				sink.SignalEnd();
 
 				// so that no other OnData events etc are
 				// sent any consumer of this data

@@ -15,7 +15,7 @@ namespace SecureAuthentication
     {
         private bool completed;
         private object asyncState;
-        private Akk5sG1MxEXgwqsDvZf.FtpSession connection;
+        private SecureFtpSessions.FtpSession connection;
         private string hostName;
         private AuthType authType;
         private VerificationFlags verificationFlags;
@@ -25,7 +25,7 @@ namespace SecureAuthentication
         private Exception exception;
         private CertificateStatus certificateStatus;
 
-        public SecureAuthAsyncResult(Akk5sG1MxEXgwqsDvZf.FtpSession connection, string hostName, AuthType authType, VerificationFlags verificationFlags, AsyncCallback callback, object state)
+        public SecureAuthAsyncResult(SecureFtpSessions.FtpSession connection, string hostName, AuthType authType, VerificationFlags verificationFlags, AsyncCallback callback, object state)
         {
             this.connection = connection;
             this.hostName = hostName;
@@ -59,7 +59,7 @@ namespace SecureAuthentication
             if (waitHandle != null) { waitHandle.Set(); }
         }
 
-        public Akk5sG1MxEXgwqsDvZf.FtpSession GetConnection()
+        public SecureFtpSessions.FtpSession GetConnection()
         {
             return connection;
         }

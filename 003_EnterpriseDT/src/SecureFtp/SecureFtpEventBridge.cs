@@ -1,5 +1,5 @@
 
-using GSIjd4YGFZ5jyhLqPh9;
+using FtpEventBridging;
 
 using EnterpriseDT.Net.Ftp.Ssl;
 using EnterpriseDT.Util.Debug;
@@ -42,21 +42,21 @@ namespace SecureFtp
 
         private void OnValidatingServer(object sender, EnterpriseDT.Net.Ftp.ServerValidationEventArgs e)
         {
-            // NFTd5dbXaQf sees the original sender and arguments first. The same arguments
+            // SetConnectionInstanceNumber sees the original sender and arguments first. The same arguments
             // instance is then passed on to the outer handlers.
-            NFTd5dbXaQf(sender, e);
+            SetConnectionInstanceNumber(sender, e);
             secureConnection.RaiseValidatingServer(e);
         }
 
         private void OnSecuringConnection(object sender, SSLFTPSecureEventArgs e)
         {
-            NFTd5dbXaQf(sender, e);
+            SetConnectionInstanceNumber(sender, e);
             secureConnection.RaiseSecuringConnection(e);
         }
 
         private void OnSecuredConnection(object sender, SSLFTPSecureEventArgs e)
         {
-            NFTd5dbXaQf(sender, e);
+            SetConnectionInstanceNumber(sender, e);
             secureConnection.RaiseSecuredConnection(e);
         }
     }

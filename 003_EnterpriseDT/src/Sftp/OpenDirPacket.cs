@@ -29,7 +29,7 @@ namespace Sftp
 			// In SFTP the length counts the 1-byte type, 4-byte request id and 4-byte path length
 			// prefix, hence 9; a path "/tmp" gives 13.
 			writer.o40WMBPDs( 9 + pathBytes.Length );
-			writer.k1HoBbv0y( AV4nTsaAc() );
+			writer.k1HoBbv0y( MessageType() );
 			writer.o40WMBPDs( UQuUYSHsV() );
 			writer.GMkky4XsF( pathBytes );
 			return writer.ix();

@@ -14,7 +14,7 @@ using rOnEb5sHbovlyUxBqyA;
 /// <summary>
 /// A wrapper for incoming SFTP messages to the client.
 /// </summary>
-internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7bagw3X
+internal class SftpChannelReceiver : ChannelBase, IChannelEvents, ISftpMessageProcessor
 {
     /// <summary>
     /// The logger. </summary>
@@ -63,7 +63,7 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7b
         lock (this)
         {
             // A closed channel is reported as an exception rather than as "no EOF yet".
-            if (MR9nhpjND()) throw new SFTPException("Channel closed unexpectedly");
+            if (IsClosed()) throw new SFTPException("Channel closed unexpectedly");
             return eofReceived;
         }
     }
@@ -83,17 +83,17 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7b
     public SFTPMessage ParseMessage(byte[] buf)
     {
         // Parsing needs the session, so Session must be set before any data arrives.
-        return yq6fCYbpHj4ksl7OO3.SftpMessageFactory.rhfGAG02DQ(buf, session.iKuxsQJJT3());
+        return SftpMessageParsing.SftpMessageFactory.Create(buf, session.iKuxsQJJT3());
     }
 
     public SFTPMessage ParseMessage(byte[] buf, int off, int len)
     {
-        return yq6fCYbpHj4ksl7OO3.SftpMessageFactory.WxfGU62pYH(buf, off, len, session.iKuxsQJJT3());
+        return SftpMessageParsing.SftpMessageFactory.Create(buf, off, len, session.iKuxsQJJT3());
     }
 
     public void ProcessMessage(SFTPMessage msg)
     {
-        callbacks.K9xAv7hQyew(msg);
+        callbacks.OnMessageReceived(msg);
     }
 
     public override void OnError(System.Exception e, string reason)
@@ -101,9 +101,9 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7b
         // The base class handles the error first. The callbacks are told next, and the session is
         // cleaned up last.
         base.OnError(e, reason);
-        callbacks.L1AAv04GUyV(e);
+        callbacks.OnError(e);
         // cleanup resources
-        session.InDLZwY7dy();
+        session.Cleanup();
     }
 
     /// <summary>
@@ -113,14 +113,14 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7b
     {
         log.Debug("Channel closed");
         // Session cleanup happens before the session is notified with an empty string.
-        session.InDLZwY7dy();
+        session.Cleanup();
         session.obKxPh1ODG().OBCUxMLnixQ("");
     }
 
     public override void OnExitStatus(int p, string dr)
     {
         base.OnExitStatus(p, dr);
-        callbacks.wt1AvyJMhKB(new ExitStatusEventArgs(p, dr));
+        callbacks.OnExitStatus(new ExitStatusEventArgs(p, dr));
     }
 
     public void OnChannelEof()
@@ -135,7 +135,7 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, lOIRArgfxiSQ7b
     /// </summary>
     public void OnData(byte[] data, int off, int length)
     {
-        dataHandler.TrQ7SBDwv9(data, off, length);
+        dataHandler.HandleData(data, off, length);
     }
 
     public void OnExtendedData(int pt, byte[] dt)

@@ -165,7 +165,7 @@ namespace SftpClient
 			SftpInit.SftpInitMessage initMsg = new SftpInit.SftpInitMessage(ClientVersion);
 			_sendMessage(initMsg);
 			// then wait for VERSION response
-			SFTPMessage response = responseReader.GnuaBFLo164(initMsg.UmxaBbgAV9i());
+			SFTPMessage response = responseReader.GnuaBFLo164(initMsg.RequestId());
 			response.Log(ReplyPrefix);
 			
 			checkNull(response);
@@ -198,7 +198,7 @@ namespace SftpClient
 		{
 			// The channel is closed first, and then the response reader is shut down.
 			base.Close();
-			responseReader.YgjaBtJSS1c();
+			responseReader.Shutdown();
 		}
 
 		/// <summary>
@@ -208,8 +208,8 @@ namespace SftpClient
 		{
 			// Unlike Close, this skips base.Close and shuts the underlying object and the reader
 			// directly.
-			E2Ya23LkKWi.Close();
-			responseReader.YgjaBtJSS1c();
+			Connection.Close();
+			responseReader.Shutdown();
 		}
 
 		#endregion
@@ -236,7 +236,7 @@ namespace SftpClient
 				// make sure we got a valid handle
 				if(!openHandles.Contains(dir.nKtadgVkeuY()))
 				{
-					string reason1 = "Failed to open directory: " + dir.CrbadG8vBeF();
+					string reason1 = "Failed to open directory: " + dir.GetPath();
 					log.Error("ListChildren: "+ reason1);
 					throw new IOException(reason1);
 				}
@@ -262,13 +262,13 @@ namespace SftpClient
 			if (response.GetType().Equals(typeof(NameListResponse)))
 			{
 				NameListResponse nameResponse = response as NameListResponse;
-				RemoteFile[] files = nameResponse.tuvaJzbJ2Eu();
+				RemoteFile[] files = nameResponse.GetFiles();
 
 				for(int i=0; i<files.Length; i++)
 				{
 					// The child path is the parent path joined with "/" and the entry name. For
 					// example, "/home" and "a.txt" become "/home/a.txt".
-					RemoteFile attrs = new RemoteFile(dir.CrbadG8vBeF() + "/" + files[i].Name, files[i].HZZadDHCdyp(), files[i].uZqadYTiKYq(), this);
+					RemoteFile attrs = new RemoteFile(dir.GetPath() + "/" + files[i].Name, files[i].HZZadDHCdyp(), files[i].uZqadYTiKYq(), this);
 					children.Add(attrs);
 				}
 				count = nameResponse.Length;
@@ -347,7 +347,7 @@ namespace SftpClient
 			string absPath = null;
 			if (response.GetType().Equals(typeof(NameListResponse)))
 			{
-				RemoteFile[] dirs = (response as NameListResponse).tuvaJzbJ2Eu();
+				RemoteFile[] dirs = (response as NameListResponse).GetFiles();
 				// When the server returns zero names or more than one, the requested path is
 				// returned unchanged instead of failing.
 				if (dirs.Length != 1)
@@ -356,7 +356,7 @@ namespace SftpClient
 					log.Warn("GetAbsolutePath: "+ reason);
 					return path;
 				}
-				absPath = dirs[0].CrbadG8vBeF();
+				absPath = dirs[0].GetPath();
 				
 			}
 			else if (response.GetType().Equals(typeof(EnterpriseDT.Net.Ftp.Ssh.SshFxpStatus)))
@@ -465,11 +465,11 @@ namespace SftpClient
 		/// <param name="dir">The directory object to open.</param>
 		internal void OpenDirectoryForListing(RemoteFile dir)
 		{
-			log.Debug("Opening directory " + dir.CrbadG8vBeF());
+			log.Debug("Opening directory " + dir.GetPath());
 			
 			// Send the OPENDIR request
 			int reqId = NextRequestId();
-			EnterpriseDT.Net.Ftp.Ssh.SFTPMessage msg = new OpenDirectoryRequest(reqId, dir.CrbadG8vBeF(), FileNameEncoding);
+			EnterpriseDT.Net.Ftp.Ssh.SFTPMessage msg = new OpenDirectoryRequest(reqId, dir.GetPath(), FileNameEncoding);
 			_sendMessage(msg); 
 			// Get the Handle or StatusResponse
 			byte[] handle = GetHandleResponse(reqId); 
@@ -554,7 +554,7 @@ namespace SftpClient
 
 			_sendMessage(m);
 
-			return m.UmxaBbgAV9i();
+			return m.RequestId();
 		}
 
 		/// <summary>
@@ -778,7 +778,7 @@ namespace SftpClient
 		{
 			// Send the SYMLINK request
 			int reqId = NextRequestId();
-			d39Vl7obnReHeO3m1EP.V3RLmmoRUjioxVjn1gA msg = new d39Vl7obnReHeO3m1EP.V3RLmmoRUjioxVjn1gA(reqId, pathSource, pathDest, FileNameEncoding);
+			SftpPathPairMessages.SftpSymlinkMessage msg = new SftpPathPairMessages.SftpSymlinkMessage(reqId, pathSource, pathDest, FileNameEncoding);
 			_sendMessage(msg); 
 			VerifyRequestOK(reqId);	
 		}
@@ -969,7 +969,7 @@ namespace SftpClient
 			// if no handle is open, read attributes by path, else by handle
 			if (!openHandles.Contains(handle.nKtadgVkeuY()))
 			{
-				msg = new StatRequest(reqId, handle.CrbadG8vBeF(), FileNameEncoding);
+				msg = new StatRequest(reqId, handle.GetPath(), FileNameEncoding);
 			}
 			else
 			{
@@ -993,7 +993,7 @@ namespace SftpClient
 			else if (response.GetType().Equals(typeof(EnterpriseDT.Net.Ftp.Ssh.SshFxpStatus)))
 			{
 				EnterpriseDT.Net.Ftp.Ssh.SshFxpStatus status = (response as EnterpriseDT.Net.Ftp.Ssh.SshFxpStatus);
-				string reason = status.SnqaeLvdvCH() + " : " + handle.CrbadG8vBeF();
+				string reason = status.SnqaeLvdvCH() + " : " + handle.GetPath();
 				log.Warn("GetAttributes: " + reason);
 				throw new EnterpriseDT.Net.Ftp.Ssh.SFTPException(reason,status.McgaehOSuEo());
 			}
@@ -1047,12 +1047,12 @@ namespace SftpClient
 			// should be a NAME response
 			if(response.GetType().Equals(typeof(NameListResponse)))
 			{
-				RemoteFile[] resp = (response as NameListResponse).tuvaJzbJ2Eu();
+				RemoteFile[] resp = (response as NameListResponse).GetFiles();
 				// A READLINK reply must hold exactly one name; any other count throws here, unlike
 				// REALPATH, which falls back to the input path.
 				if(resp.Length != 1)
 					throw new IOException("Server responded to SSH_FXP_REALLINK with too many files!");
-				return resp[0].CrbadG8vBeF();
+				return resp[0].GetPath();
 			}
 			else if(response.GetType().Equals(typeof(EnterpriseDT.Net.Ftp.Ssh.SshFxpStatus)))
 			{
@@ -1131,7 +1131,7 @@ namespace SftpClient
 		{
 			msg.Log(SendPrefix);
 
-			U7pS0DGwVpn(msg.Encode());
+			SendData(msg.Encode());
 		}
 
 		/// <summary>
@@ -1155,7 +1155,7 @@ namespace SftpClient
 				memSSH.Write(_frame, 0, _frame.Length);
 			}
 
-			U7pS0DGwVpn(memSSH.ToArray());
+			SendData(memSSH.ToArray());
 		}
 
 		/// <summary>

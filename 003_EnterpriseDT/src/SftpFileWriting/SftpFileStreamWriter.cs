@@ -5,7 +5,7 @@ using EnterpriseDT.Util.Debug;
 using System.Collections;
 using System.IO;
 using EnterpriseDT.Net.Ftp.Ssh;
-using E9dKUpcxnkN0pftJaGs;
+using SftpRemoteFiles;
 
 
 /// <summary>
@@ -95,11 +95,11 @@ internal class SftpFileStreamWriter : Stream
                log.Debug("Parallel mode = " + parallel);
                // Both checks run before the file is stored, so a failed check leaves no half-built
                // stream.
-               if (sftpFile.kknm6ZFOphn() == null)
+               if (sftpFile.GetHandle() == null)
                {
                        throw new global::System.IO.IOException("The file does not have a valid handle!");
                }
-               if (sftpFile.g8Vm6UIFLte() == null)
+               if (sftpFile.GetSubsystem() == null)
                {
                        throw new global::System.IO.IOException("The file is not attached to an SFTP subsystem!");
                }
@@ -108,7 +108,7 @@ internal class SftpFileStreamWriter : Stream
                {
                        // Appending starts at the remote size read when the stream is created; data
                        // written by others afterwards is not taken into account.
-                       position = sftpFile.zd0m6wUjI70().Size;
+                       position = sftpFile.GetAttributes().Size;
                }
        }
 
@@ -136,10 +136,10 @@ internal class SftpFileStreamWriter : Stream
        {
                int written = 0;
                // The smaller of this limit and the current window caps each chunk.
-               uint maxPacketSize = (uint)file.g8Vm6UIFLte().QVwmyMDxcg2();
+               uint maxPacketSize = (uint)file.GetSubsystem().MaxPacketSize();
                while (written < count)
                {
-                       int available = (int)((file.g8Vm6UIFLte().tWTmyeKhCol() < maxPacketSize) ? file.g8Vm6UIFLte().tWTmyeKhCol() : maxPacketSize);
+                       int available = (int)((file.GetSubsystem().RemoteWindowSize() < maxPacketSize) ? file.GetSubsystem().RemoteWindowSize() : maxPacketSize);
                        
                        // Leaves 30 bytes for the request header, so a window or packet limit of 30
                        // or less yields no payload.
@@ -148,7 +148,7 @@ internal class SftpFileStreamWriter : Stream
                        {
                                // Waits for 30 bytes of room before retrying; the loop spins here
                                // until space appears.
-                               file.g8Vm6UIFLte().L1tmyr5innK(30);
+                               file.GetSubsystem().WaitForWindowSpace(30);
                                continue;
                        }
                        // Example: window 32798, packet limit 32798, 100000 bytes left gives a
@@ -156,7 +156,7 @@ internal class SftpFileStreamWriter : Stream
                        int chunk = (available < count - written) ? available : (count - written);
                        if (parallelMode)
                        {
-                               int requestId = file.g8Vm6UIFLte().WrLmEtC0K0E(file.kknm6ZFOphn(), position, buffer, offset + written, chunk);
+                               int requestId = file.GetSubsystem().BeginWriteFile(file.GetHandle(), position, buffer, offset + written, chunk);
                                // Pruning before adding keeps the list limited to requests still
                                // outstanding.
                                RemoveCompletedRequests();
@@ -164,7 +164,7 @@ internal class SftpFileStreamWriter : Stream
                        }
                        else
                        {
-                               file.g8Vm6UIFLte().Km5mEreQQNJ(file.kknm6ZFOphn(), position, buffer, offset + written, chunk);
+                               file.GetSubsystem().WriteFile(file.GetHandle(), position, buffer, offset + written, chunk);
                        }
                        // Position and count advance only after the request is issued, so a throw
                        // leaves them at the last sent chunk.
@@ -185,7 +185,7 @@ internal class SftpFileStreamWriter : Stream
                for (int i = 0; i < pendingRequests.Count; i++)
                {
                        int requestId = (int)pendingRequests[i];
-                       if (!file.g8Vm6UIFLte().WyamEnOxMcC(requestId))
+                       if (!file.GetSubsystem().IsRequestOk(requestId))
                        {
                                remaining.Add(requestId);
                        }
@@ -200,7 +200,7 @@ internal class SftpFileStreamWriter : Stream
                        int requestId = (int)pendingRequests[i];
                        try
                        {
-                               file.g8Vm6UIFLte().Tp4mEccYYCN(requestId);
+                               file.GetSubsystem().VerifyRequestOK(requestId);
                        }
                        catch (SFTPException exp)
                        {
@@ -216,7 +216,7 @@ internal class SftpFileStreamWriter : Stream
                byte[] singleByte = new byte[1];
                singleByte[0] = value;
                // Sends one unchunked synchronous write regardless of parallel mode.
-               file.g8Vm6UIFLte().Km5mEreQQNJ(file.kknm6ZFOphn(), position, singleByte, 0, 1);
+               file.GetSubsystem().WriteFile(file.GetHandle(), position, singleByte, 0, 1);
                position++;
        }
 

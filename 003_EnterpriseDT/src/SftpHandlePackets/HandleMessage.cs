@@ -1,8 +1,8 @@
 using System;
 using EnterpriseDT.Net.Ftp.Ssh;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-using f4nU8h03aVKauojtSHE;
-using QJXW3v0ztVUnlukXZko;
+using SftpMessageWriting;
+using HexFormatting;
 namespace SftpHandlePackets
 {
 	/// <summary>

@@ -1,7 +1,7 @@
 using System;
 using EnterpriseDT.Net.Ftp.Ssh;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-using f4nU8h03aVKauojtSHE;
+using SftpMessageWriting;
 namespace SftpInitPackets
 {
 	/// <summary>

@@ -1,5 +1,5 @@
-using bwLh1qgZcujSvb3tchJ;
-using chmF3ZnRNefgtsbhYKA;
+using SftpRequestWriting;
+using SftpRequests;
 using SftpProtocol;
 
 using System.Text;
@@ -30,9 +30,9 @@ namespace SftpLinkRequests
             byte[] path = Encoding.UTF8.GetBytes(this.linkPath);
             // The length field counts the type byte (1), the request id (4) and the path length
             // prefix (4), which makes 9, plus the UTF-8 path bytes.
-            b.iG2xTnCw8(9 + path.Length);
-			b.WaO1TsDWT(this.Sd0kkZPEW());
-			b.iG2xTnCw8(this.Y4qDVUU2J());
+            b.WriteInt32(9 + path.Length);
+			b.WriteByte(this.Sd0kkZPEW());
+			b.WriteInt32(this.Y4qDVUU2J());
             b.B2p5YfjjO(path);
 			// Every packet starts with its length, then the type, the id and the path.
 			return b.nw();

@@ -28,14 +28,14 @@ namespace SftpLstat
 		internal SftpLstatMessage(int requestId, string path)
 			: base(7)
 		{
-			XkXaBSrU8bC(requestId);
+			SetRequestId(requestId);
 			remotePath = path;
 		}
 
 		internal SftpLstatMessage(SSHDataReader reader, int msglen)
 			: base(7, msglen)
 		{
-			XkXaBSrU8bC(reader.ReadInt32());
+			SetRequestId(reader.ReadInt32());
 			remotePath = System.Text.Encoding.UTF8.GetString(reader.ReadString());
 		}
 
@@ -47,7 +47,7 @@ namespace SftpLstat
 			// path gives a length of 19.
 			writer.WriteInt32(9 + path.Length);
 			writer.WriteByte(MessageType());
-			writer.WriteInt32(UmxaBbgAV9i());
+			writer.WriteInt32(RequestId());
 			writer.WriteAsString(path);
 			return (writer.GetBytes());
 		}

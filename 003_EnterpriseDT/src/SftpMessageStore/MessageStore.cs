@@ -30,7 +30,7 @@ namespace SftpMessageStore
 		private Hashtable messages = new Hashtable();
 		private Exception storedException;
 		private int timeout = 120000;
-		private OPnxO5XrNqQlD6xoEct7.DisconnectReason disconnectReason;
+		private SshDisconnectReasons.DisconnectReason disconnectReason;
 
 		internal MessageStoreState State
 		{
@@ -66,8 +66,8 @@ namespace SftpMessageStore
 			{
 				// Hashtable.Add throws ArgumentException if a message with the same key is still
 				// stored.
-				messages.Add(message.Wp9XruYvvXO(), message);
-				log.Debug("AddMessage(" + message.Wp9XruYvvXO() + ") - added to store");
+				messages.Add(message.RequestId(), message);
+				log.Debug("AddMessage(" + message.RequestId() + ") - added to store");
 				messageEvent.Set();
 			}
 		}
@@ -81,7 +81,7 @@ namespace SftpMessageStore
 			}
 		}
 
-		internal void SetDisconnected(OPnxO5XrNqQlD6xoEct7.DisconnectReason reason)
+		internal void SetDisconnected(SshDisconnectReasons.DisconnectReason reason)
 		{
 			lock (this)
 			{

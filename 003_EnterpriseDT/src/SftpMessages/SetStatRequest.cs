@@ -65,7 +65,7 @@ namespace SftpMessages
 			// 9 is the type byte, the 4-byte request id and the 4-byte path-length prefix.
 			// Example: a 2-byte path with 4 attribute bytes gives 15.
 			writer.DcyyeOAlSyn(9 + pathBytes.Length + attributeBytes.Length);
-			writer.VG2yeql6Ah1(cjOmYka1it());
+			writer.VG2yeql6Ah1(MessageType());
 			writer.DcyyeOAlSyn(OZumoNK9LI());
 			writer.ckyyeIamAjf(pathBytes);
 			writer.mTSyebLyTXj(attributeBytes);

@@ -1,6 +1,6 @@
-using chmF3ZnRNefgtsbhYKA;
+using SftpRequests;
 
-using fy5cMB6qneTTSgGcENC;
+using SftpPacketReading;
 using EnterpriseDT.Net.Ftp;
 using yhia0fga66QedTmX26h;
 using KupEuyJRSyhV9eFonoK;
@@ -31,7 +31,7 @@ namespace SftpMessages
 			{
 				case SftpConstants.MsgVersion	: p = new SftpVersionMessage(r,s);break;
 				case SftpConstants.MsgName	: p = new SftpNameMessage(r,s);break;
-				case SftpConstants.MsgStatus	: p = new S6Uo9KJhK29HcyhEIl7(r,s);break;
+				case SftpConstants.MsgStatus	: p = new SftpStatusMessage(r,s);break;
 				case SftpConstants.MsgAttrs	: p = new SftpAttrsMessage(r,s);break;
 				case SftpConstants.MsgData	: p = new SftpDataMessage(r,s);break;
 				case SftpConstants.MsgHandle: p = new SftpHandleMessage(r,s);break;

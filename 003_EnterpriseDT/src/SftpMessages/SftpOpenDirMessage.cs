@@ -1,7 +1,7 @@
 using System;
 using EnterpriseDT.Net.Ftp.Ssh;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-using PMyegJVGFG5lG0JIIH1;
+using SftpPayloadWriting;
 
 namespace SftpMessages
 {
@@ -59,11 +59,11 @@ namespace SftpMessages
             byte[] arr=textEncoding.GetBytes(dirPath);
             // Length field counts everything after itself: 1 type byte, 4 id bytes, 4
             // string-length bytes, then the path bytes. A 5-byte path gives 9 + 5 = 14.
-            writer.UoX7Sq3ThB(9+arr.Length) /*length*/;
-            writer.DqG7pWFGCf(tKDdO1KnpK());
-            writer.UoX7Sq3ThB(JFqdYyPsjY());
+            writer.WriteInt32(9+arr.Length) /*length*/;
+            writer.WriteByte(MessageType());
+            writer.WriteInt32(JFqdYyPsjY());
             writer.FYlAKhr5gn(arr);
-            return writer.XkC7X9LdLR();
+            return writer.ToByteArray();
         }
 
         public override String ToString()

@@ -3,7 +3,7 @@ namespace SftpMessaging
     using EnterpriseDT.Net.Ftp.Ssh;
     using EnterpriseDT.Util;
     using EnterpriseDT.Util.Debug;
-    using mdd8DHJiTxfAW08cuQ1;
+    using SshDisconnection;
     using System;
     using System.Collections;
     using System.Threading;
@@ -81,8 +81,8 @@ namespace SftpMessaging
             {
                 // Hashtable.Add throws ArgumentException if a message with the same id is still
                 // waiting to be taken.
-                messages.Add(msg.UmxaBbgAV9i(), msg);
-                log.Debug("AddMessage(" + msg.UmxaBbgAV9i() + ") - added to store");
+                messages.Add(msg.RequestId(), msg);
+                log.Debug("AddMessage(" + msg.RequestId() + ") - added to store");
 
                 messageEvent.Set();
             }

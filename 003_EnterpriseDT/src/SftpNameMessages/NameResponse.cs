@@ -1,7 +1,7 @@
 using System;
 using EnterpriseDT.Net.Ftp.Ssh;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-using tF1qdHAmLnH8v3XgeVy;
+using SftpAttributes;
 using XArgswtet2noi2X1NJV;
 
 namespace SftpNameMessages
@@ -9,10 +9,10 @@ namespace SftpNameMessages
 
 	class NameResponse : SFTPMessage
 	{
-		public NameResponse(int reqid, BIuXRlAslps9dAH54Zt.FileEntry[] files, System.Text.Encoding m) : base(SSH_FXP_NAME)
+		public NameResponse(int reqid, SftpFileEntries.FileEntry[] files, System.Text.Encoding m) : base(SSH_FXP_NAME)
 		{
 			InitializationGuard.IU9LmnfiOo1DT();
-			svHILH0k49i(reqid);			
+			SetRequestId(reqid);			
 			entries = files;	
 			encoding = m;		
 		}		
@@ -20,46 +20,46 @@ namespace SftpNameMessages
 		public NameResponse(int reqid, string file, System.Text.Encoding m) : base(SSH_FXP_NAME)
 		{
 			InitializationGuard.IU9LmnfiOo1DT();
-			svHILH0k49i(reqid);					
-			entries = new BIuXRlAslps9dAH54Zt.FileEntry[1];
-			entries[0] = new BIuXRlAslps9dAH54Zt.FileEntry(file, new FileAttributes(), null);		
+			SetRequestId(reqid);					
+			entries = new SftpFileEntries.FileEntry[1];
+			entries[0] = new SftpFileEntries.FileEntry(file, new FileAttributes(), null);		
 			encoding = m;
 		}
 
 		internal override byte[] Serialize()
 		{
 			byte[] array = SerializeEntries();
-			oMRT8GLEMYlaE6wDUgu.PacketWriter writer = new oMRT8GLEMYlaE6wDUgu.PacketWriter();
+			SftpPacketWriting.PacketWriter writer = new SftpPacketWriting.PacketWriter();
 			// The 5 covers the type byte and a four-byte field. The entry block has no prefix
 			// because it starts with its own count. One entry "a", "b" with 12 attribute bytes
 			// makes a block of 4 + 5 + 5 + 12 = 26.
-			writer.X4jIHn66PSn(5 + array.Length);
-			writer.Al2IHg14gQq(104);
-			writer.X4jIHn66PSn(AOBILUr3Fb8());
-			writer.y6IIH2b6EEP(array);
-			return writer.r7MIHZkTaAt();
+			writer.WriteInt32(5 + array.Length);
+			writer.Write(104);
+			writer.WriteInt32(RequestId());
+			writer.WriteBytes(array);
+			return writer.ToByteArray();
 		}
 
 		private byte[] SerializeEntries()
 		{
-			oMRT8GLEMYlaE6wDUgu.PacketWriter writer = new oMRT8GLEMYlaE6wDUgu.PacketWriter();
-			writer.X4jIHn66PSn(entries.Length);
-			foreach (BIuXRlAslps9dAH54Zt.FileEntry entry in entries)
+			SftpPacketWriting.PacketWriter writer = new SftpPacketWriting.PacketWriter();
+			writer.WriteInt32(entries.Length);
+			foreach (SftpFileEntries.FileEntry entry in entries)
 			{
-				byte[] bytes = encoding.GetBytes(entry.afQISM7U6VU());
-				byte[] bytes2 = encoding.GetBytes(entry.ptFISWjpHAd());
+				byte[] bytes = encoding.GetBytes(entry.GetFileName());
+				byte[] bytes2 = encoding.GetBytes(entry.GetLongName());
 				writer.WriteAsString(bytes);
 				writer.WriteAsString(bytes2);
-				writer.y6IIH2b6EEP(entry.YqpIS5vMj08().YVBISsweIyJ());
+				writer.WriteBytes(entry.GetAttributes().ToByteArray());
 			}			
-			return writer.r7MIHZkTaAt();
+			return writer.ToByteArray();
 		}
 
 		internal NameResponse(SSHDataReader r, int l, System.Text.Encoding m) : base(SSH_FXP_NAME, l)
 		{			
 			InitializationGuard.IU9LmnfiOo1DT();			
 			encoding = m;
-			svHILH0k49i(r.ReadInt32());
+			SetRequestId(r.ReadInt32());
 			int num = r.ReadInt32();
 			// A negative count is rejected outright rather than clamped.
 			if (num < 0)
@@ -74,8 +74,8 @@ namespace SftpNameMessages
 				num = (int)r.Available;
 			}
 
-			entries = new BIuXRlAslps9dAH54Zt.FileEntry[num];
-			log.Debug("SSH_FXP_NAME: requestID={0}, {1} files", AOBILUr3Fb8(), num);				
+			entries = new SftpFileEntries.FileEntry[num];
+			log.Debug("SSH_FXP_NAME: requestID={0}, {1} files", RequestId(), num);				
 			for (int i = 0; i < num; i++)
 			{
 				// Reading stops once the input runs out, and any slots not reached stay null.
@@ -89,7 +89,7 @@ namespace SftpNameMessages
 				
 				// fileContext is never set while the constructor runs, so entries parsed here are
 				// given null.
-				entries[i] = new BIuXRlAslps9dAH54Zt.FileEntry(text, text2, new FileAttributes(r), fileContext);
+				entries[i] = new SftpFileEntries.FileEntry(text, text2, new FileAttributes(r), fileContext);
 			}			
 		}		
 
@@ -111,23 +111,23 @@ namespace SftpNameMessages
 			return(s.ToString());
 		}
 		
-		public BIuXRlAslps9dAH54Zt.FileEntry[] GetEntries()
+		public SftpFileEntries.FileEntry[] GetEntries()
 		{
 			return entries;
 		}
 		
-		internal D9nXWlABlTSxvUjk8DT.FileContext GetFileContext()
+		internal SftpFileContexts.FileContext GetFileContext()
 		{
 			return fileContext;
 		}
 
-		internal void SetFileContext(D9nXWlABlTSxvUjk8DT.FileContext v)
+		internal void SetFileContext(SftpFileContexts.FileContext v)
 		{
 			fileContext = v;
 		}
 
-		D9nXWlABlTSxvUjk8DT.FileContext fileContext;
-		BIuXRlAslps9dAH54Zt.FileEntry[] entries;
+		SftpFileContexts.FileContext fileContext;
+		SftpFileEntries.FileEntry[] entries;
 		System.Text.Encoding encoding;		
 	}
 }

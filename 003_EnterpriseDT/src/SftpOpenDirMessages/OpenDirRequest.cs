@@ -12,7 +12,7 @@ namespace SftpOpenDirMessages
 		public OpenDirRequest(int reqid, string path, System.Text.Encoding m) : base(SSH_FXP_OPENDIR)
 		{
 			InitializationGuard.IU9LmnfiOo1DT();
-			svHILH0k49i(reqid);
+			SetRequestId(reqid);
 			directoryPath = path;
 			encoding = m;
 		}
@@ -20,7 +20,7 @@ namespace SftpOpenDirMessages
 		internal OpenDirRequest(SSHDataReader r, int l, System.Text.Encoding m) : base(SSH_FXP_OPENDIR, l)
 		{
 			InitializationGuard.IU9LmnfiOo1DT();
-			svHILH0k49i(r.ReadInt32());
+			SetRequestId(r.ReadInt32());
 			encoding = m;			
 			// The path is decoded with the encoding passed in, which must match the one it was
 			// written with.
@@ -29,15 +29,15 @@ namespace SftpOpenDirMessages
 		
 		internal override byte[] Serialize()
 		{	
-			oMRT8GLEMYlaE6wDUgu.PacketWriter writer = new oMRT8GLEMYlaE6wDUgu.PacketWriter();			
+			SftpPacketWriting.PacketWriter writer = new SftpPacketWriting.PacketWriter();			
 			byte[] bytes = encoding.GetBytes(directoryPath);
 			// The 9 covers the type byte, a four-byte field and the path's length prefix, using
 			// the encoded byte length. "/tmp" in UTF-8 gives 9 + 4 = 13.
-			writer.X4jIHn66PSn(9 + bytes.Length);
-			writer.Al2IHg14gQq(hLfILGmMtnB());
-			writer.X4jIHn66PSn(AOBILUr3Fb8());
+			writer.WriteInt32(9 + bytes.Length);
+			writer.Write(MessageType());
+			writer.WriteInt32(RequestId());
 			writer.WriteAsString(bytes);
-			return writer.r7MIHZkTaAt();
+			return writer.ToByteArray();
 			
 		}
 		

@@ -2,8 +2,8 @@ using EnterpriseDT.Net.Ftp.Ssh;
 using System;
 using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-using E5oTto2HcVQTxnPaGoP;
-using vmXqoxXe0P0xIoIVVOh;
+using SftpPacketBuilding;
+using SftpAttributeTypes;
 
 namespace SftpOpenMessages
 {

@@ -29,14 +29,14 @@ namespace SftpReadDir
 		public SftpReadDirMessage(int requestId, byte[] directoryHandle)
 			: base(12)
 		{
-			XkXaBSrU8bC(requestId);
+			SetRequestId(requestId);
 			handle = directoryHandle;
 		}
 
 		public SftpReadDirMessage(SSHDataReader reader, int msglen)
 			: base(12, msglen)
 		{
-			XkXaBSrU8bC(reader.ReadInt32());
+			SetRequestId(reader.ReadInt32());
 			handle = reader.ReadString();
 		}
 
@@ -47,7 +47,7 @@ namespace SftpReadDir
 			// 4-byte handle gives 13.
 			writer.WriteInt32(9 + handle.Length);
 			writer.WriteByte(MessageType());
-			writer.WriteInt32(UmxaBbgAV9i());
+			writer.WriteInt32(RequestId());
 			writer.WriteAsString(handle);
 			return (writer.GetBytes());
 		}

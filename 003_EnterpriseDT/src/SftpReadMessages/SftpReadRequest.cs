@@ -2,7 +2,7 @@ using System.Text;
 using System;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ftp.Ssh;
-using oMRT8GLEMYlaE6wDUgu;
+using SftpPacketWriting;
 using C8glErtAWUkTlshx1ib;
 namespace SftpReadMessages
 {

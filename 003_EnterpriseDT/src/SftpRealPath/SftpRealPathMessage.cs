@@ -18,7 +18,7 @@ namespace SftpRealPath
 		public SftpRealPathMessage(int requestId, string path, Encoding encoding)
 			: base(16)
 		{
-			XkXaBSrU8bC(requestId);
+			SetRequestId(requestId);
 			originalPath = path;
 			pathEncoding = encoding;
 		}
@@ -30,7 +30,7 @@ namespace SftpRealPath
 		internal SftpRealPathMessage(SSHDataReader reader, int msglen, Encoding encoding)
 			: base(16, msglen)
 		{
-			XkXaBSrU8bC(reader.ReadInt32());
+			SetRequestId(reader.ReadInt32());
 			pathEncoding = encoding;
 			originalPath = encoding.GetString(reader.ReadString());
 		}
@@ -56,7 +56,7 @@ namespace SftpRealPath
 			// characters.
 			writer.WriteInt32(9 + path.Length);
 			writer.WriteByte(MessageType());
-			writer.WriteInt32(UmxaBbgAV9i());
+			writer.WriteInt32(RequestId());
 			writer.WriteAsString(path);
 			return (writer.GetBytes());
 		}

@@ -1,6 +1,6 @@
-using bwLh1qgZcujSvb3tchJ;
-using chmF3ZnRNefgtsbhYKA;
-using fy5cMB6qneTTSgGcENC;
+using SftpRequestWriting;
+using SftpRequests;
+using SftpPacketReading;
 using SftpProtocol;
 
 using System.Text;
@@ -47,9 +47,9 @@ namespace SftpRemoveRequests
             byte[] filename = Encoding.UTF8.GetBytes(this.fileName);
             // 9 covers the type byte, the 4-byte id and the 4-byte string length, plus the UTF-8
             // name bytes.
-            b.iG2xTnCw8(9 + filename.Length);
-			b.WaO1TsDWT(this.Sd0kkZPEW());
-			b.iG2xTnCw8(this.Y4qDVUU2J());
+            b.WriteInt32(9 + filename.Length);
+			b.WriteByte(this.Sd0kkZPEW());
+			b.WriteInt32(this.Y4qDVUU2J());
             b.B2p5YfjjO(filename);
 			return b.nw();
 		}

@@ -2,7 +2,7 @@ using System;
 
 using EnterpriseDT.Net.Ftp.Ssh;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-using tF1qdHAmLnH8v3XgeVy;
+using SftpAttributes;
 using XArgswtet2noi2X1NJV;
 
 namespace SftpSetStatMessages
@@ -13,7 +13,7 @@ namespace SftpSetStatMessages
 		public SetStatRequest(int reqid, byte[] handle, FileAttributes attrs) : base(SSH_FXP_FSETSTAT)
 		{
 			InitializationGuard.IU9LmnfiOo1DT();
-			svHILH0k49i(reqid);
+			SetRequestId(reqid);
 			fileHandle = handle;
 			fileAttributes = attrs;
 		}
@@ -24,24 +24,24 @@ namespace SftpSetStatMessages
 		internal SetStatRequest(SSHDataReader r, int l) : base(SSH_FXP_FSETSTAT, l)
 		{
 			InitializationGuard.IU9LmnfiOo1DT();		
-			svHILH0k49i(r.ReadInt32());
+			SetRequestId(r.ReadInt32());
 			fileHandle = r.ReadString();	
 			fileAttributes = new FileAttributes(r);						
 		}
 
 		internal override byte[] Serialize()
 		{
-			oMRT8GLEMYlaE6wDUgu.PacketWriter writer = new oMRT8GLEMYlaE6wDUgu.PacketWriter();			
-			byte[] array = fileAttributes.YVBISsweIyJ();
+			SftpPacketWriting.PacketWriter writer = new SftpPacketWriting.PacketWriter();			
+			byte[] array = fileAttributes.ToByteArray();
 			// The 9 covers the type byte, a four-byte field and the handle's length prefix. The
 			// attribute bytes follow with no prefix. A 4-byte handle and 12 attribute bytes give 9
 			// + 4 + 12 = 25.
-			writer.X4jIHn66PSn(9 + fileHandle.Length + array.Length);
-			writer.Al2IHg14gQq(hLfILGmMtnB());
-			writer.X4jIHn66PSn(AOBILUr3Fb8());			
+			writer.WriteInt32(9 + fileHandle.Length + array.Length);
+			writer.Write(MessageType());
+			writer.WriteInt32(RequestId());			
 			writer.WriteAsString(fileHandle);		
-			writer.y6IIH2b6EEP(array);	
-			return writer.r7MIHZkTaAt();			
+			writer.WriteBytes(array);	
+			return writer.ToByteArray();			
 		}
 
 		internal override string Name

@@ -3,7 +3,7 @@ using System;
 using System.Collections.Specialized;
 using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-using E5oTto2HcVQTxnPaGoP;
+using SftpPacketBuilding;
 
 namespace SftpVersionMessages
 {

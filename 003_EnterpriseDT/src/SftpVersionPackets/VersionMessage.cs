@@ -2,7 +2,7 @@ using System;
 using System.Collections.Specialized;
 using EnterpriseDT.Net.Ftp.Ssh;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-using f4nU8h03aVKauojtSHE;
+using SftpMessageWriting;
 
 namespace SftpVersionPackets
 {

@@ -43,7 +43,7 @@ namespace SftpWrite
 		public SftpWriteMessage(int requestId, byte[] fileHandle, long position, byte[] buffer, int offset, int count)
 			: base(6)
 		{
-			XkXaBSrU8bC(requestId);
+			SetRequestId(requestId);
 			handle = fileHandle;
 			fileOffset = position;
 			data = new byte[count];
@@ -53,7 +53,7 @@ namespace SftpWrite
 		internal SftpWriteMessage(SSHDataReader reader, int msglen)
 			: base(6, msglen)
 		{
-			XkXaBSrU8bC(reader.ReadInt32());
+			SetRequestId(reader.ReadInt32());
 			handle = reader.ReadString();
 			fileOffset = reader.ReadInt64();
 			data = reader.ReadString();
@@ -69,7 +69,7 @@ namespace SftpWrite
 				// offset.
 				writer.WriteInt32(9 + handle.Length + 8 + 4 + data.Length);
 				writer.WriteByte(MessageType());
-				writer.WriteInt32(UmxaBbgAV9i());
+				writer.WriteInt32(RequestId());
 				writer.WriteAsString(handle);
 				writer.WriteInt64(fileOffset);
 				writer.WriteAsString(data);

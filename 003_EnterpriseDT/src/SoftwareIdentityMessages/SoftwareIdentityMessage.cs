@@ -26,7 +26,7 @@ namespace SoftwareIdentityMessages
 		{
 			// Encoding is left to the identity object, so a null identity makes this throw
 			// NullReferenceException.
-			return GetIdentity().CbwXnoPsuwF(null, ydSXrUvTuWl(), Wp9XruYvvXO());
+			return GetIdentity().CbwXnoPsuwF(null, ydSXrUvTuWl(), RequestId());
 		}
 	}
 }

@@ -25,7 +25,7 @@ namespace SshExec
 			// gives 9+5+4+3 = 21.
 			writer.WriteInt32(9 + name.Length + 4 + args.Length);
 			writer.WriteByte(MessageType());
-			writer.WriteInt32(UmxaBbgAV9i());
+			writer.WriteInt32(RequestId());
 			writer.WriteAsString(name);
 			writer.WriteAsString(args);
 			return writer.GetBytes();

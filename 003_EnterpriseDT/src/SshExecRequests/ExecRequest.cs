@@ -15,18 +15,18 @@ namespace SshExecRequests
 
         internal override byte[] Serialize()
         {
-            oMRT8GLEMYlaE6wDUgu.PacketWriter writer = new oMRT8GLEMYlaE6wDUgu.PacketWriter();
+            SftpPacketWriting.PacketWriter writer = new SftpPacketWriting.PacketWriter();
             byte[] array = System.Text.Encoding.UTF8.GetBytes(NOUIDJ80bTu());
             byte[] array2 = System.Text.Encoding.UTF8.GetBytes(arguments);
             // The count uses encoded byte lengths, not character counts: one type byte, a
             // four-byte field and a four-byte prefix per string. With a 3-byte first string and
             // "ls -l" it is 9 + 3 + 4 + 5 = 21.
-            writer.X4jIHn66PSn(9 + array.Length + 4 + array2.Length);
-            writer.Al2IHg14gQq(hLfILGmMtnB());
-            writer.X4jIHn66PSn(AOBILUr3Fb8());
+            writer.WriteInt32(9 + array.Length + 4 + array2.Length);
+            writer.Write(MessageType());
+            writer.WriteInt32(RequestId());
             writer.WriteAsString(array);
             writer.WriteAsString(array2);
-            return writer.r7MIHZkTaAt();
+            return writer.ToByteArray();
         }
 
         public override string ToString()

@@ -66,7 +66,7 @@ namespace SymlinkMessages
 			// target's prefix. Link "a" and target "bc" give 16.
 			buffer.zWPXs82oNav(9 + array.Length + 4 + array2.Length);
 			buffer.FqoXss7PmAd(ydSXrUvTuWl());
-			buffer.zWPXs82oNav(Wp9XruYvvXO());
+			buffer.zWPXs82oNav(RequestId());
 			buffer.lNNXV77Kwi0(array);
 			buffer.lNNXV77Kwi0(array2);
 			return buffer.pcfXsFeF1dr();

@@ -3,10 +3,10 @@ using System.Text;
 using EnterpriseDT.Net.Ftp.Ssh;
 using EnterpriseDT.Util;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
-using E5oTto2HcVQTxnPaGoP;
+using SftpPacketBuilding;
 using YiahlAXFwU1RDgXoQBZ;
 using sqj1rnwn50jLkn2YJua;
-using vmXqoxXe0P0xIoIVVOh;
+using SftpAttributeTypes;
 
 namespace TfhcTTGUlNTkOWBsbye
 {

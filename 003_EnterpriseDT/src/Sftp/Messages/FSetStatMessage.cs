@@ -29,7 +29,7 @@ namespace Sftp.Messages
 		// create a message with its ID
         public FSetStatMessage(int requestId, byte[] handle, SftpFileAttributes attributes) : base(10) 
 		{
-		    rQZr5HoU39U(requestId);
+		    SetRequestId(requestId);
 			this.handle = handle;
 			this.attributes = attributes;
 		}
@@ -39,27 +39,27 @@ namespace Sftp.Messages
 		{			
 			// The reads must follow the wire order: request ID first, then the handle string, then
 			// the attributes that take the rest of the message.
-			rQZr5HoU39U(reader.ReadInt32());
+			SetRequestId(reader.ReadInt32());
 			handle = reader.ReadString();
 			attributes = new SftpFileAttributes(reader);
 		}
 		
-		internal override byte[] Tlrlit7TdNv() 
+		internal override byte[] Encode() 
 		{
 			PacketWriter writer = new PacketWriter();
-			var attr = attributes.LH6r7hCOeRk();
+			var attr = attributes.ToByteArray();
 			// The length prefix counts everything after itself: 9 bytes of fixed fields, then the
 			// handle and the attributes. For example, a 4-byte handle and 20 bytes of attributes
 			// give 33.
-			writer.Xv3r4sEawAs(9 + handle.Length + attr.Length);
+			writer.WriteInt32(9 + handle.Length + attr.Length);
 			// Fields are written in a fixed wire order: type, request ID, handle, attributes.
 			// Changing the order or the sizes means the 9 in the length prefix must change too.
-			writer.c2Cr41SxLSX(
-                o3Rr5pbua4a());
-			writer.Xv3r4sEawAs(unKr5KgxQs1());
+			writer.WriteByte(
+                MessageType());
+			writer.WriteInt32(RequestId());
 			writer.WriteAsString(handle);
-			writer.rEbr4Wn9F5d(attr);
-			return writer.lmQr4GmnPJG();
+			writer.WriteBytes(attr);
+			return writer.ToByteArray();
 		}
 
 		public override string ToString() 
@@ -67,7 +67,7 @@ namespace Sftp.Messages
 			StringBuilder a = new StringBuilder(base.ToString());
             // The handle is shown through the byte formatter rather than appended raw, because it
             // is binary data.
-            a.Append(Environment.NewLine).Append("handle=").Append(HoOlLmwO6hgkVFEg0JZ.ByteFormatter.Dd6run6N5cO(handle));
+            a.Append(Environment.NewLine).Append("handle=").Append(ByteFormatting.ByteFormatter.Dd6run6N5cO(handle));
 			a.Append(Environment.NewLine).Append("attributes=").Append(attributes.ToString());
 			return a.ToString();
 		}

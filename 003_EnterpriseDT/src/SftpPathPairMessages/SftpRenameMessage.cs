@@ -3,7 +3,7 @@ using System.Text;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ftp.Ssh;
 using PacketWriters;
-namespace d39Vl7obnReHeO3m1EP
+namespace SftpPathPairMessages
 {
 	internal class SftpRenameMessage : SFTPMessage
 	{
@@ -37,7 +37,7 @@ namespace d39Vl7obnReHeO3m1EP
 		public SftpRenameMessage(int requestId, string fromPath, string toPath, Encoding encoding)
 			: base(18)
 		{
-			XkXaBSrU8bC(requestId);
+			SetRequestId(requestId);
 			oldPath = fromPath;
 			newPath = toPath;
 			pathEncoding = encoding;
@@ -46,7 +46,7 @@ namespace d39Vl7obnReHeO3m1EP
 		internal SftpRenameMessage(SSHDataReader reader, int msglen, Encoding encoding)
 			: base(18, msglen)
 		{
-			XkXaBSrU8bC(reader.ReadInt32());
+			SetRequestId(reader.ReadInt32());
 			pathEncoding = encoding;
 			oldPath = encoding.GetString(reader.ReadString());
 			newPath = encoding.GetString(reader.ReadString());
@@ -60,7 +60,7 @@ namespace d39Vl7obnReHeO3m1EP
 			// Example: old path 6 bytes, new path 8 bytes gives 9+6+4+8 = 27.
 			writer.WriteInt32(9 + oldpath.Length + 4 + newpath.Length);
 			writer.WriteByte(MessageType());
-			writer.WriteInt32(UmxaBbgAV9i());
+			writer.WriteInt32(RequestId());
 			writer.WriteAsString(oldpath);
 			writer.WriteAsString(newpath);
 			return (writer.GetBytes());

@@ -6,14 +6,14 @@ using EnterpriseDT.Mentalis.Security.Cryptography;
 namespace TlsHandshake
 {
     internal class Ssl3Handshake : 
-        jnwCFdSOFgEjEK59vK.HandshakeBase
+        TlsHandshakeCore.HandshakeBase
     {
-        public Ssl3Handshake(idNnOoo1F93hx77yUAC.HandshakeContext context, J5NmQHAZclO7FJZ1xsr.SessionParameters parameters)
+        public Ssl3Handshake(TlsHandshakeContexts.HandshakeContext context, TlsSessionParameters.SessionParameters parameters)
             : base(context, parameters)
         {
         }
 
-        public Ssl3Handshake(CVhMNaN4VKCKLUuUeG.ProtocolConfig config)
+        public Ssl3Handshake(TlsProtocolConfig.ProtocolConfig config)
             : base(config)
         {
         }
@@ -25,7 +25,7 @@ namespace TlsHandshake
 
         protected override byte[] GenerateMasterSecret(byte[] premasterSecret, byte[] clientRandom, byte[] serverRandom)
         {
-            return hvoXE6WTSqJ9DHT2pPE.Ssl3KeyDerivation.oBcKAmqYJpR(premasterSecret, clientRandom, serverRandom);
+            return SslKeyDerivation.Ssl3KeyDerivation.ComputeMasterSecret(premasterSecret, clientRandom, serverRandom);
         }
 
         /// <summary>
@@ -34,12 +34,12 @@ namespace TlsHandshake
         /// </summary>
         protected override byte[] GetFinishedMessage()
         {
-            l7eo1olJZWLOEO4nIM3.FinishedMessage message = new l7eo1olJZWLOEO4nIM3.FinishedMessage(
+            TlsHandshakeMessages.FinishedMessage message = new TlsHandshakeMessages.FinishedMessage(
                 HandshakeType.Finished, new byte[36] );
-            XGT3M4AgXwblIB2YOLS.DigestComputer md5 = new XGT3M4AgXwblIB2YOLS.DigestComputer(
-                HashType.MD5, zMD24Oj5mu, q6W2f1Vb2x ); 
-            XGT3M4AgXwblIB2YOLS.DigestComputer sha1 = new XGT3M4AgXwblIB2YOLS.DigestComputer( 
-                HashType.SHA1, XPt2VpdgWh, q6W2f1Vb2x ); 
+            SslHandshakeDigests.DigestComputer md5 = new SslHandshakeDigests.DigestComputer(
+                HashType.MD5, localMD5Hash, masterSecret ); 
+            SslHandshakeDigests.DigestComputer sha1 = new SslHandshakeDigests.DigestComputer( 
+                HashType.SHA1, localSHA1Hash, masterSecret ); 
             
             // The sender label is hashed last, after the handshake messages already fed into each
             // digest; the client side uses 'CLNT', the server side 'SRVR'.
@@ -49,11 +49,11 @@ namespace TlsHandshake
                 new byte[4]{67, 76, 78, 84}, 0, 4 ); // 'CLNT'
             // MD5 fills bytes 0 to 15 and SHA-1 fills bytes 16 to 35; the offsets must match the
             // order the peer checks.
-            Buffer.BlockCopy( md5.Hash, 0, message.L6mKv22QAPv, 0, 16 );
-            Buffer.BlockCopy( sha1.Hash, 0, message.L6mKv22QAPv, 16, 20 );
+            Buffer.BlockCopy( md5.Hash, 0, message.Body, 0, 16 );
+            Buffer.BlockCopy( sha1.Hash, 0, message.Body, 16, 20 );
             md5.Clear();
             sha1.Clear();
-            return message.oB5Kvd5pC4X();
+            return message.ToBytes();
         }
         
         protected override void VerifyFinishedMessage(byte[] peerMessage)
@@ -67,10 +67,10 @@ namespace TlsHandshake
             }
             
             byte[] hash = new byte[36];
-            XGT3M4AgXwblIB2YOLS.DigestComputer md5 = new XGT3M4AgXwblIB2YOLS.DigestComputer(
-                HashType.MD5, zMV2R6NWiv, q6W2f1Vb2x ); 
-            XGT3M4AgXwblIB2YOLS.DigestComputer sha1 = new XGT3M4AgXwblIB2YOLS.DigestComputer( 
-                HashType.SHA1, fgl2gIRqgO, q6W2f1Vb2x ); 
+            SslHandshakeDigests.DigestComputer md5 = new SslHandshakeDigests.DigestComputer(
+                HashType.MD5, remoteMD5Hash, masterSecret ); 
+            SslHandshakeDigests.DigestComputer sha1 = new SslHandshakeDigests.DigestComputer( 
+                HashType.SHA1, remoteSHA1Hash, masterSecret ); 
 
             md5.TransformFinalBlock(
                 new byte[4]{83, 82, 86, 82}, 0, 4 ); // 'SRVR'
@@ -95,10 +95,10 @@ namespace TlsHandshake
             sha1.Clear();
         }
        
-        public override USl0POl4nWxcYG6LMUm.ProtocolVersion GetVersion()
+        public override TlsProtocolVersions.ProtocolVersion GetVersion()
         {
             // Major 3, minor 0 identifies SSL 3.0 on the wire.
-            return new USl0POl4nWxcYG6LMUm.ProtocolVersion(3, 0);
+            return new TlsProtocolVersions.ProtocolVersion(3, 0);
         }
     }
 }

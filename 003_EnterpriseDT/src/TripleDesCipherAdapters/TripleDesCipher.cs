@@ -1,5 +1,5 @@
 using fAc4woXPr9b2SsXR5rig;
-using vIcn9OXQLlbC3E31iHO3;
+using TripleDesEngines;
 
 namespace TripleDesCipherAdapters
 {
@@ -11,25 +11,25 @@ namespace TripleDesCipherAdapters
 		public TripleDesCipher(byte[] key)
 		{
 			engine = new TripleDesEngine();
-			engine.TiqXQ31SXUE(key);
+			engine.SetKey(key);
 		}
 
 		public TripleDesCipher(byte[] key, byte[] iv)
 		{
 			engine = new TripleDesEngine();
 			// The IV goes to the engine before the key. The one-argument constructor sets no IV.
-			engine.rWOXQm5UrjB(iv);
-			engine.TiqXQ31SXUE(key);
+			engine.SetIV(iv);
+			engine.SetKey(key);
 		}
 
 		public void Encrypt(byte[] input, int inputOffset, int length, byte[] output, int outputOffset)
 		{
-			engine.mo5XQ5vIR2K(input, inputOffset, length, output, outputOffset);
+			engine.Encrypt(input, inputOffset, length, output, outputOffset);
 		}
 
 		public void Decrypt(byte[] input, int inputOffset, int length, byte[] output, int outputOffset)
 		{
-			engine.KZsXQquuRS5(input, inputOffset, length, output, outputOffset);
+			engine.Decrypt(input, inputOffset, length, output, outputOffset);
 		}
 
 		/// <summary>

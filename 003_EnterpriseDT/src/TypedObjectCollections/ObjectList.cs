@@ -1,6 +1,6 @@
 using System;
 using System.Collections;
-using hD6N8ZTtMm9mtQAEXy2;
+using CollectionItems;
 
 namespace TypedObjectCollections
 {

@@ -102,7 +102,7 @@ internal class ProtocolNegotiationHandler : ReceiveStateBase, IChannelSink, ICon
 						LineTerminator = (line.ToString().EndsWith("\r") ? "\r\n" : "\n");
 						ServerVersion = line.TrimEnd('\n', '\r');
 						log.Info("Server version = '" + ServerVersion + "'");
-						uStVoyx29Oa8009gDde.VersionRegistry.RegisterServerVersion(ServerVersion);
+						SshVersionTracking.VersionRegistry.RegisterServerVersion(ServerVersion);
 					}
 					else
 					{

@@ -3,7 +3,7 @@ namespace App.Crypto.Hmac {
     using System.Runtime;
     using System.Security;
     using System.Security.Cryptography;
-    using cGpNjNFasDjUY7SGXfM;
+    using HashAlgorithmTypes;
 
     /// <summary>
     /// Keyed MAC built on MD5 or SHA-1 with padding.

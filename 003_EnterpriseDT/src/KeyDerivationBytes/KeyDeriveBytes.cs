@@ -2,7 +2,7 @@ using System;
 using System.Security.Cryptography;
 using System.Text;
 
-namespace jIxo9yYKMcUaxregiLJ
+namespace KeyDerivationBytes
 {
 	/// <summary>
 	/// This class derives a Key from a hash value. 
@@ -13,7 +13,7 @@ namespace jIxo9yYKMcUaxregiLJ
 	{
 		#region Private Members
 
-		private ApNYVvxnSZGHx5AGu7I.PbkdfEngine engine=null;
+		private PbkdfDerivation.PbkdfEngine engine=null;
 		private bool disposed=false;
 
 		#endregion
@@ -70,7 +70,7 @@ namespace jIxo9yYKMcUaxregiLJ
 			Buffer.BlockCopy(authenticationTag, 0, both, salt.Length, authenticationTag.Length);
 			
 			// Initiate new HMAC object
-			engine = new ApNYVvxnSZGHx5AGu7I.PbkdfEngine(new SHA256Managed(), key, both); //SHA256 as default hash
+			engine = new PbkdfDerivation.PbkdfEngine(new SHA256Managed(), key, both); //SHA256 as default hash
 		}
 		
 		/// <summary>

@@ -1,4 +1,4 @@
-namespace VnSt0RPapMuRIQHGAML {
+namespace SftpRealPathRequests {
     using System;
     using KyjRgKRhUXWCIOQuvRd;
     using UYyOU5q7uCaFPxVL8RT;

@@ -1,9 +1,9 @@
 using System;
 using System.Collections;
 using System.Reflection;
-using VlQQ90viq3EmsXLkTwC;
+using ScriptNodes;
 
-namespace rdb1vnvj4M66GJxNRMK {
+namespace ScriptNodeGroups {
   /// <summary>Wrapper around a name, containing the set of
   /// ScriptNode objects associated with it.</summary>
   [DefaultMember("Item")]

@@ -1,7 +1,7 @@
 using System;
 using System.Security.Cryptography;
 using Microsoft.Win32.SafeHandles;
-namespace WxaDBql4haAhOvrB1pK
+namespace Ssl3MacHashing
 {
 	/// <summary>
 	/// The result is hash(key, 0x5c pad, hash(key, 0x36 pad, data)). The key is prepended as is,
@@ -24,12 +24,12 @@ namespace WxaDBql4haAhOvrB1pK
 
 		#region Constructor
 
-		public HMAC(cGpNjNFasDjUY7SGXfM.HashAlgorithmType hash) : this(hash, null)
+		public HMAC(HashAlgorithmTypes.HashAlgorithmType hash) : this(hash, null)
 		{
 
 		}
 
-		public HMAC(cGpNjNFasDjUY7SGXfM.HashAlgorithmType hash, byte[] rgbKey)
+		public HMAC(HashAlgorithmTypes.HashAlgorithmType hash, byte[] rgbKey)
 		{
             
 			// A null key is rejected. The key is cloned, so later changes to the caller's array do
@@ -38,7 +38,7 @@ namespace WxaDBql4haAhOvrB1pK
 				throw new ArgumentNullException();
 
 			// Create the hash algorithm
-			if(hash == cGpNjNFasDjUY7SGXfM.HashAlgorithmType.MD5)
+			if(hash == HashAlgorithmTypes.HashAlgorithmType.MD5)
 			{
 #pragma warning disable 618
 				hashAlgorithm = new System.Security.Cryptography.MD5CryptoServiceProvider();

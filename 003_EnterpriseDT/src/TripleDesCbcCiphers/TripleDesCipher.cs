@@ -1,6 +1,6 @@
 using MJH5PMhWTOScm0gCobH;
 using Qb0oU7h5uSPm0sUAp8e;
-namespace ySuMvkhEYKOuiB0UQOs
+namespace TripleDesCbcCiphers
 {
 	//
 	//	3DES CBC Mode
@@ -21,22 +21,22 @@ namespace ySuMvkhEYKOuiB0UQOs
 			thirdDes = new DesEngine();
 			// The key must hold at least 24 bytes; each stage takes 8 bytes at offsets 0, 8 and
 			// 16.
-			firstDes.OBKavrUOSSC(key, 0);
-			secondDes.OBKavrUOSSC(key, 8);
-			thirdDes.OBKavrUOSSC(key, 16);
+			firstDes.SetKey(key, 0);
+			secondDes.SetKey(key, 8);
+			thirdDes.SetKey(key, 16);
 		}
 
 		public TripleDesCipher(byte[] key, byte[] staticarea)
 		{
 			firstDes = new DesEngine();
-			firstDes.QvQav1m3bU0(staticarea);
+			firstDes.SetIV(staticarea);
 			secondDes = new DesEngine();
-			secondDes.QvQav1m3bU0(staticarea);
+			secondDes.SetIV(staticarea);
 			thirdDes = new DesEngine();
-			thirdDes.QvQav1m3bU0(staticarea);
-			firstDes.OBKavrUOSSC(key, 0);
-			secondDes.OBKavrUOSSC(key, 8);
-			thirdDes.OBKavrUOSSC(key, 16);
+			thirdDes.SetIV(staticarea);
+			firstDes.SetKey(key, 0);
+			secondDes.SetKey(key, 8);
+			thirdDes.SetKey(key, 16);
 		}
 
 		/// <summary>
@@ -50,14 +50,14 @@ namespace ySuMvkhEYKOuiB0UQOs
 			{
 				// Encrypt, decrypt, encrypt with the three stages; when all three key parts are
 				// equal this reduces to single DES.
-				firstDes.gUlavIkurjo(src, s_off + i, 8, dest, d_off + i);
-				secondDes.QGKavxkyZsP(dest, d_off + i, 8, tmp, 0);
-				thirdDes.gUlavIkurjo(tmp, 0, 8, dest, d_off + i);
+				firstDes.EncryptBlock(src, s_off + i, 8, dest, d_off + i);
+				secondDes.DecryptBlock(dest, d_off + i, 8, tmp, 0);
+				thirdDes.EncryptBlock(tmp, 0, 8, dest, d_off + i);
 				// Each stage is given the new ciphertext block so that it chains into the next
 				// block.
-				firstDes.W48av9JaEj6(dest, d_off + i);
-				secondDes.W48av9JaEj6(dest, d_off + i);
-				thirdDes.W48av9JaEj6(dest, d_off + i);
+				firstDes.UpdateIV(dest, d_off + i);
+				secondDes.UpdateIV(dest, d_off + i);
+				thirdDes.UpdateIV(dest, d_off + i);
 			}
 		}
 
@@ -67,14 +67,14 @@ namespace ySuMvkhEYKOuiB0UQOs
 			for (int i = 0; i < s_len; i += 8)
 			{
 				// Runs the stages in reverse order and the inverse direction of Encrypt.
-				thirdDes.QGKavxkyZsP(src, s_off + i, 8, dest, d_off + i);
-				secondDes.gUlavIkurjo(dest, d_off + i, 8, tmp, 0);
-				firstDes.QGKavxkyZsP(tmp, 0, 8, dest, d_off + i);
+				thirdDes.DecryptBlock(src, s_off + i, 8, dest, d_off + i);
+				secondDes.EncryptBlock(dest, d_off + i, 8, tmp, 0);
+				firstDes.DecryptBlock(tmp, 0, 8, dest, d_off + i);
 				// Chaining uses the source ciphertext, so src and dest must not overlap when they
 				// are the same block.
-				thirdDes.W48av9JaEj6(src, s_off + i);
-				secondDes.W48av9JaEj6(src, s_off + i);
-				firstDes.W48av9JaEj6(src, s_off + i);
+				thirdDes.UpdateIV(src, s_off + i);
+				secondDes.UpdateIV(src, s_off + i);
+				firstDes.UpdateIV(src, s_off + i);
 			}
 		}
 

@@ -6,7 +6,7 @@ using EnterpriseDT.Net.Ftp;
 using EnterpriseDT.Net.Ftp.Design;
 
 
-namespace vCTGPgVgGnEPCQ8gKdg
+namespace ExFtpConnectionDesigners
 {
 	/// <summary>
 	/// Designer for the ExFTPConnection.
@@ -14,7 +14,7 @@ namespace vCTGPgVgGnEPCQ8gKdg
 	internal class ExFTPConnectionDesigner : ComponentDesigner
 
 	{
-		private GF840qEnFwNGBYAYtiE.NDQlJpE2Ry4uDOnjMJF designerVerbs;
+		private ExFtpDesignerVerbs.ExFTPConnectionVerbs designerVerbs;
 		protected DesignerActionListCollection ActionListCollection;
 
 		/// <summary>
@@ -36,9 +36,9 @@ namespace vCTGPgVgGnEPCQ8gKdg
 		/// <summary>
 		/// Virtual so a derived designer can supply different verbs.
 		/// </summary>
-		internal virtual GF840qEnFwNGBYAYtiE.NDQlJpE2Ry4uDOnjMJF NewVerbs(IComponent component)
+		internal virtual ExFtpDesignerVerbs.ExFTPConnectionVerbs NewVerbs(IComponent component)
 		{
-			return new GF840qEnFwNGBYAYtiE.NDQlJpE2Ry4uDOnjMJF(component);
+			return new ExFtpDesignerVerbs.ExFTPConnectionVerbs(component);
 		}
 
 		/// <summary>
@@ -48,7 +48,7 @@ namespace vCTGPgVgGnEPCQ8gKdg
 		/// </summary>
 		public override void DoDefaultAction()
 		{
-			this.designerVerbs.hejEDFk5Te();
+			this.designerVerbs.DoDefaultAction();
 		}
 
 		/// <summary>
@@ -59,7 +59,7 @@ namespace vCTGPgVgGnEPCQ8gKdg
 
 		public override DesignerVerbCollection Verbs
 		{
-			get { return designerVerbs.xGSEjV25fy(); }
+			get { return designerVerbs.GetVerbs(); }
 		}
 
 		/// <summary>

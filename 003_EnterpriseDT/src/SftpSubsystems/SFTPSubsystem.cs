@@ -1,4 +1,4 @@
-namespace s2LkkK5NAwawk8sdvVq {
+namespace SftpSubsystems {
     using System;
     using System.Text;
     using System.IO;
@@ -40,7 +40,7 @@ namespace s2LkkK5NAwawk8sdvVq {
     using xBRes2Ic81VdObigmR5;
     using a7KyUNJYtSn58SZiZTM;
     using iQ5h7ONehtSsc1Mf8TH;
-    using FileAttributes = IQCrlsRDYvokW9q0P0F.FileAttributes;
+    using FileAttributes = SftpAttributes.FileAttributes;
     
     internal class SFTPSubsystem : SubsystemChannel {
         // sftp constants

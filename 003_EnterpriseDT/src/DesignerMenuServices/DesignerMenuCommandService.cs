@@ -1,7 +1,7 @@
 using System.ComponentModel;
 using System.ComponentModel.Design;
 
-namespace lfpu93nPh0P5kAcUN0N
+namespace DesignerMenuServices
 {
 	/// <summary>
 	/// The add, remove and show members do nothing. Commands and verbs come only from the table
@@ -9,12 +9,12 @@ namespace lfpu93nPh0P5kAcUN0N
 	/// </summary>
 	internal class DesignerMenuCommandService : IMenuCommandService
 	{
-		private AAEfmQnrrFhkqRXkFvD.MenuCommandTable commandTable;
+		private DesignerMenuCommands.MenuCommandTable commandTable;
 
 
 		internal DesignerMenuCommandService(IComponent component)
 		{
-			commandTable = new AAEfmQnrrFhkqRXkFvD.MenuCommandTable(component);
+			commandTable = new DesignerMenuCommands.MenuCommandTable(component);
 		}
 
 		public void AddCommand(MenuCommand command)
@@ -35,7 +35,7 @@ namespace lfpu93nPh0P5kAcUN0N
 		/// </summary>
 		public MenuCommand FindCommand(CommandID commandID)
 		{
-			if (commandID.Guid == AAEfmQnrrFhkqRXkFvD.MenuCommandTable.L50Gcbsnw || commandID.Guid == AAEfmQnrrFhkqRXkFvD.MenuCommandTable.A7Upm7HyV)
+			if (commandID.Guid == DesignerMenuCommands.MenuCommandTable.L50Gcbsnw || commandID.Guid == DesignerMenuCommands.MenuCommandTable.A7Upm7HyV)
 				return commandTable.ls()[commandID.ID];
 			return null;
 		}
@@ -45,7 +45,7 @@ namespace lfpu93nPh0P5kAcUN0N
 		/// </summary>
 		public bool GlobalInvoke(CommandID commandID)
 		{
-			if (commandID.Guid == AAEfmQnrrFhkqRXkFvD.MenuCommandTable.L50Gcbsnw || commandID.Guid == AAEfmQnrrFhkqRXkFvD.MenuCommandTable.A7Upm7HyV)
+			if (commandID.Guid == DesignerMenuCommands.MenuCommandTable.L50Gcbsnw || commandID.Guid == DesignerMenuCommands.MenuCommandTable.A7Upm7HyV)
 			{
 				commandTable.ls()[commandID.ID].Invoke();
 				return true;

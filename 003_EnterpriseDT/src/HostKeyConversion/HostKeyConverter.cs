@@ -2,12 +2,12 @@ using System;
 using System.Text;
 using EnterpriseDT.Net.Ftp.Ssh;
 
-namespace XFYX3vmywsmDc9PCal2
+namespace HostKeyConversion
 {
 	/// <summary>
 	/// Reads SSH host keys given as text in the form "type base64body".
 	/// </summary>
-	internal class HostKeyConverter : Bn0AFkms8kdsAbSdXxa.XyARHRmiSgOEJ7l7VXy
+	internal class HostKeyConverter : KeyBlobConverters.IHostKeyConverter
 	{
 		public bool IsSupportedKeyType( byte[] blob )
 		{
@@ -36,8 +36,8 @@ namespace XFYX3vmywsmDc9PCal2
 
 			try
 			{
-				Seqf8OmBDRNJKmVBuoP.sraDnbmo2JEbQM6ETk3.IGmOFGcFld( type );
-                byte[] keyBlob = UM997lhebnsgr7argAS.Sl2s2dhcyB0AsHbukEX.vk0pwmbjqg( Encoding.ASCII.GetBytes( body ) );
+				SshKeyAlgorithmParsing.PublicKeyAlgorithmHelper.ParseAlgorithm( type );
+                byte[] keyBlob = Base64Encoding.Base64Codec.Decode( Encoding.ASCII.GetBytes( body ) );
                 return keyBlob;
 			}
 			catch( EnterpriseDT.Net.Ssh.Tallelio.SSHC.SSHException )

@@ -4,7 +4,7 @@ using EnterpriseDT.Util.Debug;
 
 using System.Threading;
 
-namespace xkerOSHq9LUCjjuAuce
+namespace PendingAsyncResults
 {
     /// <summary>
     /// Tracks completion of one asynchronous operation. The callback runs at most once, while the

@@ -5,7 +5,7 @@ using ComponentModel = System.ComponentModel;
 
 using EnterpriseDT.Net.Ftp.Ssl;
 
-namespace uva56PDa9BCOhwfWPJe
+namespace SslFtpCertificateEditors
 {
 	
 	/// <summary> 

@@ -19,7 +19,7 @@ using ListenDataSockets;
 using ConnectDataSockets;
 using Ssl = EnterpriseDT.Mentalis.Security.Ssl;
 
-namespace   Z2f7BZck33rxbIuWTob
+namespace   ProFtpControlSockets
 {
 
   /// <summary>

@@ -1,7 +1,7 @@
 using System;
 using System.Security.Cryptography;
 
-namespace idc595Idmygash8gNhG
+namespace Ssl3PseudoRandom
 {
 	/// <summary>
 	/// SSL3 v3 pseudo-random function.
@@ -10,7 +10,7 @@ namespace idc595Idmygash8gNhG
 	/// See section 6.3 of the SSL 3 specification
 	/// at http://wp.netscape.com/eng/ssl3.
 	/// </remarks>
-	internal class	kSQCHkIskMBSEuoVSgx : System.Security.Cryptography.DeriveBytes, System.IDisposable
+	internal class	Ssl3Prf : System.Security.Cryptography.DeriveBytes, System.IDisposable
 	{
 		private byte[]					secret;
 		private byte[]					buffer;	// buffer for already generated data
@@ -21,13 +21,13 @@ namespace idc595Idmygash8gNhG
 		private int						iteration;	// index of the next block to generate
 
 		/// <summary>
-		/// Initializes a new instance of the <see cref="kSQCHkIskMBSEuoVSgx"/> class.
+		/// Initializes a new instance of the <see cref="Ssl3Prf"/> class.
 		/// </summary>
 		/// <param name="secret">The secret used to generate the key.</param>
 		/// <param name="clientRandom">The client random bytes used to generate the key.</param>
 		/// <param name="serverRandom">The server random bytes used to generate the key.</param>
 		/// <param name="clientFirst">Whether the client random bytes come first in the seed.</param>
-		public			kSQCHkIskMBSEuoVSgx(byte[] secret, byte[] clientRandom, byte[] serverRandom, bool clientFirst)
+		public			Ssl3Prf(byte[] secret, byte[] clientRandom, byte[] serverRandom, bool clientFirst)
 		{
 			if ( secret == null || clientRandom == null || serverRandom == null )
 			{
@@ -157,9 +157,9 @@ namespace idc595Idmygash8gNhG
 		}
 
 		/// <summary>
-		/// Finalizes an instance of the <see cref="kSQCHkIskMBSEuoVSgx"/> class.
+		/// Finalizes an instance of the <see cref="Ssl3Prf"/> class.
 		/// </summary>
-		~	kSQCHkIskMBSEuoVSgx()
+		~	Ssl3Prf()
 		{
 			this.Dispose();
 		}

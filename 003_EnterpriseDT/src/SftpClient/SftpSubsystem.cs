@@ -34,7 +34,7 @@ namespace SftpClient
 		/// The boundary for FileNameEncoding: servers below this version get the configurable
 		/// encoding, and this version and above get UTF-8.
 		/// </summary>
-		const int LastNonUtf8Version = 4; // first spec version to use utf8-encoding for file names
+		const int FirstUtf8Version = 4; // first spec version to use utf8-encoding for file names
 		#endregion
 
 		#region Static fields
@@ -104,7 +104,7 @@ namespace SftpClient
         {
             get
             {
-                if (serverVersion < LastNonUtf8Version)
+                if (serverVersion < FirstUtf8Version)
                     return encoding;
                 else
                     return Encoding.UTF8;

@@ -3,7 +3,7 @@ using System.Text;
 using ax;
 using System.Security.Cryptography;
 using k24Iv25VTQokEE0L103;
-using kjxQkmP19BcwlfhEiWD;
+using SftpPacketCore;
 
 namespace Sftp
 {

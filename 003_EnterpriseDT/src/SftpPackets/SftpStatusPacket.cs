@@ -5,7 +5,7 @@ namespace SftpPackets
 	/// code, then optional strings for the message, the language tag and any extras. Codes 0 to 30
 	/// are the SFTP status numbers.
 	/// </summary>
-	internal class SftpStatusPacket : kjxQkmP19BcwlfhEiWD.SftpPacket
+	internal class SftpStatusPacket : SftpPacketCore.SftpPacket
 	{
 		public const int Ok = 0;
 		public const int Eof = 1;
@@ -43,12 +43,12 @@ namespace SftpPackets
 		private string language;
 		private System.Collections.Specialized.StringCollection extraStrings = new System.Collections.Specialized.StringCollection();
 
-		internal SftpStatusPacket(OiFAYJ3lYnjerpQedQx.SftpReader reader, int length):base((byte) kB0NHMAGPuSyLG56ONe.GG1ntWEWpT0poixTIDa.SSH_FXP_STATUS, length)
+		internal SftpStatusPacket(SftpReading.SftpReader reader, int length):base((byte) SftpProtocolConstants.SftpPacketType.SSH_FXP_STATUS, length)
 		{
 			ags(reader.aju()) ;
 			errorCode = reader.aju();
 
-			kjxQkmP19BcwlfhEiWD.SftpPacket.L2mQeVXFc.Debug("ErrorCode|Status=" + errorCode) ;
+			SftpPacketCore.SftpPacket.log.Debug("ErrorCode|Status=" + errorCode) ;
 
 			// Each optional string needs at least 4 bytes left for its SFTP length prefix. A reply
 			// carrying only the code stops here and leaves the message and language null.

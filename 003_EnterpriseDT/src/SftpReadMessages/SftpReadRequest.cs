@@ -3,7 +3,7 @@ using System;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ftp.Ssh;
 using SftpPacketWriting;
-using C8glErtAWUkTlshx1ib;
+using ByteFormatting;
 namespace SftpReadMessages
 {
 	/// <summary>

@@ -7,9 +7,9 @@ namespace SftpResults
 	/// </summary>
 	internal struct SftpOutcome 
 	{
-		public yU76as2S44ExX84PvHl.SftpStatusCode Status;
+		public SftpStatusCodes.SftpStatusCode Status;
 		public byte[] Message;
-		public SftpOutcome(yU76as2S44ExX84PvHl.SftpStatusCode status,byte[] message)
+		public SftpOutcome(SftpStatusCodes.SftpStatusCode status,byte[] message)
 		{
 			Status = status;
 			Message = message;

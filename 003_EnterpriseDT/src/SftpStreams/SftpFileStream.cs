@@ -1,4 +1,4 @@
-using Kk4QTFnsF21seB6HQJn;
+using SftpFiles;
 
 using System;
 using System.IO;
@@ -19,7 +19,7 @@ namespace SftpStreams
         /// <summary>
 		/// The file to be used for the stream.
 		/// </summary>
-		private Kk4QTFnsF21seB6HQJn.SftpFile file;
+		private SftpFiles.SftpFile file;
 		/// <summary>
 		/// Used to store the position in the stream.
 		/// </summary>
@@ -28,7 +28,7 @@ namespace SftpStreams
 		/// <summary>
 		/// Creates a stream object using the specified file handle.
 		/// </summary>
-		public SftpFileStream(Kk4QTFnsF21seB6HQJn.SftpFile file, bool append)
+		public SftpFileStream(SftpFiles.SftpFile file, bool append)
 		{
 			// Both the handle and the subsystem are checked up front because every Write goes
 			// through them.
@@ -39,7 +39,7 @@ namespace SftpStreams
 			{
 				// In append mode writing starts at the size reported for the file; otherwise it
 				// starts at offset 0.
-				this.position = file.tWfK3cCYb().U3o3tWbNp();
+				this.position = file.tWfK3cCYb().GetSize();
 			}
 		}
 

@@ -60,7 +60,7 @@ namespace SftpVersionMessages
             SftpPacketFactory.PayloadWriter writer = new SftpPacketFactory.PayloadWriter(); 
 
             writer.gbUTiCy67K(5);
-            writer.EdHTB5QlbR(SSH_FXP_VERSION);
+            writer.WriteByte(SSH_FXP_VERSION);
             writer.gbUTiCy67K(version);
 
             return writer.LIWTIGMVBM();

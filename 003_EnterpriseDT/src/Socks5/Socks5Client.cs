@@ -5,7 +5,7 @@ using System.Net.Sockets;
 using EnterpriseDT.Net;
 using EnterpriseDT.Util;
 using EnterpriseDT.Util.Debug;
-using hWs5fnkOHfIp3GskMRZ;
+using Socks5Support;
 using EnterpriseDT.Util.Socks;
 
 namespace Socks5{
@@ -96,7 +96,7 @@ namespace Socks5{
       int n = 0;
       foreach (Socks5AuthMethod authMethod in context.AuthMethods){
         log.Debug(authMethod.ToString());
-        socksReq[2 + n] = authMethod.qX0pfOg6kSm();
+        socksReq[2 + n] = authMethod.GetCode();
         ++n;
       }
       log.Debug("Sending SOCKS5 handshake request:");

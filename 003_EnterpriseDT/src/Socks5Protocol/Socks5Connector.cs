@@ -80,7 +80,7 @@ namespace Socks5Protocol {
             request[2] = 0;
             request[3] = 3;
             request[4] = (Byte) address.Length;
-            Byte[] addressBytes = SocksUtil.ndXtdPo1v5(address);
+            Byte[] addressBytes = SocksUtil.StringToBytes(address);
             Array.Copy(addressBytes, 0, request, 5, addressBytes.Length);
             // The port position is counted from the character count, so it assumes the converted
             // name has one byte per character.
@@ -134,10 +134,10 @@ namespace Socks5Protocol {
                 sock.Close();
                 throw new SocksException("Error: Invalid authentication method selected by SOCKS5 server.", new Object[0]);
             }
-            log.Debug("Selected authentication method = " + this.context.AuthMethods.rgoHuY7oBwD((Byte) selectedMethod));
+            log.Debug("Selected authentication method = " + this.context.AuthMethods.GetByCode((Byte) selectedMethod));
             // The chosen method runs its own sub-negotiation on this socket before the connect
             // request is sent.
-            this.context.AuthMethods.rgoHuY7oBwD((Byte) selectedMethod).rxcyuh6Z1nH(sock);
+            this.context.AuthMethods.GetByCode((Byte) selectedMethod).rxcyuh6Z1nH(sock);
         }
 
         internal override void ReadBindResponse(BaseSocket sock) {

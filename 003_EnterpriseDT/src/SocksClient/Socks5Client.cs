@@ -7,7 +7,7 @@ using System.Net.Sockets;
 using EnterpriseDT.Net;
 using EnterpriseDT.Util.Debug;
 using EnterpriseDT.Util.Socks;
-using kUx9b9tCMVvVg7okdAV;
+using SocksProtocols;
 
 namespace SocksClient
 {

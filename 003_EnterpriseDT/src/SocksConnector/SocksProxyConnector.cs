@@ -7,7 +7,7 @@ using EnterpriseDT.Net.Proxy;
 using EnterpriseDT.Util.Socks;
 using EnterpriseDT.Util.Debug;
 using ProxyConnectorModel;
-using kUx9b9tCMVvVg7okdAV;
+using SocksProtocols;
 using Yyi2kyrp1kJVUfBDIaA;
 
 

@@ -2,7 +2,7 @@ using EnterpriseDT.Net.Ftp.Ssh;
 
 namespace SoftwareIdentityMessages
 {
-	internal class SoftwareIdentityMessage : iKqUdwX5Rn7sQ8WyA15U.IWireMessage
+	internal class SoftwareIdentityMessage : WireMessages.IWireMessage
 	{
 		private SoftwareIdentity identity;
 

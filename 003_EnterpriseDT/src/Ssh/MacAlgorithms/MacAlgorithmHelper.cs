@@ -7,16 +7,16 @@ namespace Ssh.MacAlgorithms
 	/// </summary>
 	internal class MacAlgorithmHelper
 	{
-		public static ajlvS3jzVlIaY5l9XOU.KeyedHashBase CreateMac(MACAlgorithm algorithm, byte[] key)
+		public static KeyedHashing.KeyedHashBase CreateMac(MACAlgorithm algorithm, byte[] key)
 		{
 			switch (algorithm)
 			{
 			case MACAlgorithm.HMACSHA1:
-				return new f2pn63qPCRaL5VCt3si.IswIRkqRSrhoLt3MJOM(key);
+				return new Sha1Hashing.HmacSha1Hash(key);
 			case MACAlgorithm.HMACMD5:
 				return new Md5Hashing.HmacMd5Hash(key);
 			default:
-				throw new R1cH80qKVdeCWlqS40E.SshProtocolException("unknown algorithm" + algorithm);
+				throw new SshExceptions.SshProtocolException("unknown algorithm" + algorithm);
 			}
 		}
 		/// <summary>
@@ -28,7 +28,7 @@ namespace Ssh.MacAlgorithms
 			{
 				MACAlgorithm.HMACSHA1 => 20, 
 				MACAlgorithm.HMACMD5 => 16, 
-				_ => throw new R1cH80qKVdeCWlqS40E.SshProtocolException("unknown algorithm" + algorithm), 
+				_ => throw new SshExceptions.SshProtocolException("unknown algorithm" + algorithm), 
 			};
 		}
 		internal static string GetAlgorithmName(MACAlgorithm algorithm)
@@ -37,7 +37,7 @@ namespace Ssh.MacAlgorithms
 			{
 				MACAlgorithm.HMACSHA1 => "hmac-sha1", 
 				MACAlgorithm.HMACMD5 => "hmac-md5", 
-				_ => throw new R1cH80qKVdeCWlqS40E.SshProtocolException("unknown algorithm" + algorithm), 
+				_ => throw new SshExceptions.SshProtocolException("unknown algorithm" + algorithm), 
 			};
 		}
 		/// <summary>
@@ -53,7 +53,7 @@ namespace Ssh.MacAlgorithms
 			{
 				return MACAlgorithm.HMACMD5;
 			}
-			throw new R1cH80qKVdeCWlqS40E.SshProtocolException("Unknown algorithm " + text);
+			throw new SshExceptions.SshProtocolException("Unknown algorithm " + text);
 		}
 	}
 }

@@ -6,7 +6,7 @@ using bJvr1JVvvbrLAYmg7fs;
 using CnM6VI88OlcojPo3DvZ;
 using gwigorNkXvckmVgQJJ;
 using hZ5BiAs86n3HL1reAsc;
-using tuxHpAACdiNFZuQYB7;
+using ProtocolSinks;
 using amQm1LEYdmIcY7LiGy;
 
 namespace Ssh.Negotiation
@@ -106,7 +106,7 @@ namespace Ssh.Negotiation
 						lineTerminator = (versionLine.EndsWith("\r") ? "\r\n" : "\n");
 						serverVersion = versionLine.TrimEnd('\n', '\r');
 						log.Info("Server version = '" + serverVersion + "'");
-						ServerVersionTracker.IoFql7ALkq(serverVersion);
+						ServerVersionTracker.SetServerVersion(serverVersion);
 						mrKotS10lQm();
 					}
 					else
@@ -168,7 +168,7 @@ namespace Ssh.Negotiation
 
 		public void OnClosed()
 		{
-			KSPot4ZkRyc();
+			NotifyClosed();
 		}
 
 		static ProtocolNegotiationHandler()

@@ -2,7 +2,7 @@ namespace Ssh.Packets {
     using System;
     using System.Text;
 
-    internal class ExecRequestPacket : Dbg26OwNIBqpE2p6qLS.PacketBase {
+    internal class ExecRequestPacket : SshPacketCore.PacketBase {
         internal static string DefaultPassword;
         private string arguments;
 

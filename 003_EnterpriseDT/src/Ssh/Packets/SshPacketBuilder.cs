@@ -21,9 +21,9 @@ namespace Ssh.Packets
 		/// Counts every received packet, plain ones included, and carries on across SetAlgorithms.
 		/// </summary>
 		private int sequence;
-		private hPROROj6Qq6uuHaMGNe.BlockCipherBase cipher;
-		private ajlvS3jzVlIaY5l9XOU.KeyedHashBase mac;
-		private ItQ2JHRufNZwSaa0pFY.PqVnm6Rt3rbbHnQGf6Q compressor;
+		private SshBlockCiphers.BlockCipherBase cipher;
+		private KeyedHashing.KeyedHashBase mac;
+		private SshCompression.PacketCompressor compressor;
 		private ManualResetEvent receiveEvent;
 		public SshPacketBuilder(Events.INotificationSink handler)
 		{
@@ -56,12 +56,12 @@ namespace Ssh.Packets
 				receiveEvent.Reset();
 			}
 		}
-		public void SetAlgorithms(hPROROj6Qq6uuHaMGNe.BlockCipherBase enc, ajlvS3jzVlIaY5l9XOU.KeyedHashBase mac)
+		public void SetAlgorithms(SshBlockCiphers.BlockCipherBase enc, KeyedHashing.KeyedHashBase mac)
 		{
 			cipher = enc;
 			this.mac = mac;
 		}
-		public void SetCompressor(ItQ2JHRufNZwSaa0pFY.PqVnm6Rt3rbbHnQGf6Q comp)
+		public void SetCompressor(SshCompression.PacketCompressor comp)
 		{
 			compressor = comp;
 		}
@@ -115,7 +115,7 @@ namespace Ssh.Packets
 				{
 					return null;
 				}
-				int length = uvNl8OqhTaJo1dcwqfq.MuipZiqyLdU6LBIsg9r.DecodeInt32(buffer, readOffset);
+				int length = SshUtilities.SshUtil.DecodeInt32(buffer, readOffset);
 				// Needs 4 length bytes plus length more. The long arithmetic keeps a large length
 				// from overflowing int.
 				if (length < 0 || (long)writeOffset - readOffset < 4L + length)
@@ -142,7 +142,7 @@ namespace Ssh.Packets
 					readOffset += encryptedBlock.Length;
 					cipher.eg3V24coau(encryptedBlock, 0, encryptedBlock.Length, firstBlock, 0);
 				}
-				int packetLength = uvNl8OqhTaJo1dcwqfq.MuipZiqyLdU6LBIsg9r.DecodeInt32(firstBlock, 0);
+				int packetLength = SshUtilities.SshUtil.DecodeInt32(firstBlock, 0);
 				// The whole packet, 4 plus length, must cover at least the first block already
 				// consumed.
 				if (packetLength < 0 || 4L + packetLength < firstBlock.Length)

@@ -2,7 +2,7 @@ using System;
 using System.Net.Sockets;
 using EnterpriseDT.Util.Debug;
 using Ssh.Transport;
-using tuxHpAACdiNFZuQYB7;
+using ProtocolSinks;
 
 namespace Ssh.Sockets
 {

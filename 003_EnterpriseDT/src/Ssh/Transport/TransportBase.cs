@@ -1,5 +1,5 @@
 using EnterpriseDT.Util.Debug;
-using tuxHpAACdiNFZuQYB7;
+using ProtocolSinks;
 
 namespace Ssh.Transport
 {

@@ -1,7 +1,7 @@
 namespace App.Ssh.Crypto {
     using System.Security.Cryptography;
     using bx;
-    using hPROROj6Qq6uuHaMGNe;
+    using SshBlockCiphers;
 
     /// <summary>
     /// Implements Triple DES (EDE) with three keys.

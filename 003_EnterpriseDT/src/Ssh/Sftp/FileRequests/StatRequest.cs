@@ -6,7 +6,7 @@ namespace Ssh.Sftp.FileRequests
 	/// <summary>
 	/// [Protocol] SSH_FXP_STAT
 	/// </summary>
-	internal class StatRequest : dskxMs58o74vfJOHSP.ce
+	internal class StatRequest : SftpMessageBase.ce
 	{
 		/// <summary>
 		/// Packet type code for SSH_FXP_STAT.
@@ -42,12 +42,12 @@ namespace Ssh.Sftp.FileRequests
 
 		internal override byte[] BuildPayload()
 		{
-			FJ6wd5PpldFaNUdZgVv.P8HQmnP4IB9gnuCJDAY ms = new FJ6wd5PpldFaNUdZgVv.P8HQmnP4IB9gnuCJDAY();
+			SshPayloadWriting.SshPayloadWriter ms = new SshPayloadWriting.SshPayloadWriter();
 			byte[] path = pathEncoding.GetBytes( filePath );
 			// The length counts the type byte, the request id and the 4-byte path length prefix: 1
 			// + 4 + 4 = 9, plus the path bytes.
 			ms.Y9sO4CwiFM( 9 + path.Length );
-			ms.ZejO6X0uLs( WfhUCiitpu() );
+			ms.WriteByte( WfhUCiitpu() );
 			ms.Y9sO4CwiFM( hx() );
 			ms.HuxO3vc1tj( path );
 			return ms.RWEOU5X0aV();

@@ -6,7 +6,7 @@ namespace Ssh.Sftp.PathRequests
     /// <summary>
     /// [Protocol] SSH_FXP_REALPATH
     /// </summary>
-	internal class RealPathRequest : dskxMs58o74vfJOHSP.ce
+	internal class RealPathRequest : SftpMessageBase.ce
     {
 		/// <summary>
 		/// Packet type code for SSH_FXP_REALPATH.
@@ -43,12 +43,12 @@ namespace Ssh.Sftp.PathRequests
 
 		internal override byte[] BuildPayload()
 		{
-			FJ6wd5PpldFaNUdZgVv.P8HQmnP4IB9gnuCJDAY ms = new FJ6wd5PpldFaNUdZgVv.P8HQmnP4IB9gnuCJDAY();
+			SshPayloadWriting.SshPayloadWriter ms = new SshPayloadWriting.SshPayloadWriter();
 			byte[] original = pathEncoding.GetBytes( originalPath );
 			// The length counts the type byte (1), the request id (4) and the path length prefix
 			// (4) before the path bytes, so 9 plus the path size; a 5-byte path gives 14.
 			ms.Y9sO4CwiFM( 9 + original.Length );
-			ms.ZejO6X0uLs( WfhUCiitpu() );
+			ms.WriteByte( WfhUCiitpu() );
 			ms.Y9sO4CwiFM( hx() );
 			ms.HuxO3vc1tj( original );
 			return ms.RWEOU5X0aV();

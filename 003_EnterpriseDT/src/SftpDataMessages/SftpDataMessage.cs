@@ -1,21 +1,21 @@
 using System;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 
-namespace J3aCOXXJ9si3gbwLO4L
+namespace SftpDataMessages
 {
-	internal class jFokjNXSDNTQJVB1kFc : dskxMs58o74vfJOHSP.ce
+	internal class SftpDataMessage : SftpMessageBase.ce
 	{
 
 		private			byte[] data;
 
-		public			jFokjNXSDNTQJVB1kFc(int requestId, byte[] data)
+		public			SftpDataMessage(int requestId, byte[] data)
 			: base( (byte)103 )
 		{
 			this.kHEUXSeF5j(requestId);
 			this.data = data;
 		}
 
-		public			jFokjNXSDNTQJVB1kFc(SSHDataReader reader, int length)
+		public			SftpDataMessage(SSHDataReader reader, int length)
 			: base( (byte)103, length )
 		{
 			this.kHEUXSeF5j(reader.ReadInt32());
@@ -24,14 +24,14 @@ namespace J3aCOXXJ9si3gbwLO4L
 
 		#region AbstractMessage members
 
-		internal override byte[]	uKvNBs5vklk()
+		internal override byte[]	BuildPayload()
 		{
-			FJ6wd5PpldFaNUdZgVv.P8HQmnP4IB9gnuCJDAY writer = new FJ6wd5PpldFaNUdZgVv.P8HQmnP4IB9gnuCJDAY(
+			SshPayloadWriting.SshPayloadWriter writer = new SshPayloadWriting.SshPayloadWriter(
 				this.data.Length + 50
 				);
 			
 			writer.Y9sO4CwiFM((int)(9 + this.data.Length));
-			writer.ZejO6X0uLs(this.WfhUCiitpu());
+			writer.WriteByte(this.WfhUCiitpu());
 			writer.Y9sO4CwiFM(this.hx());
 			writer.HuxO3vc1tj(this.data);
 			return writer.RWEOU5X0aV();

@@ -1,6 +1,6 @@
 using System.Net.Sockets;
 
-namespace JwJeBYXXE0pDgsrfgRS
+namespace SftpReceivers
 {
 	/// <summary>
 	/// Base class for receivers. All the methods in this class are invoked in the 
@@ -10,12 +10,12 @@ namespace JwJeBYXXE0pDgsrfgRS
 	{
 		private static EnterpriseDT.Util.Debug.Logger	log;
 		
-		private  g.t62F6wUpNh7LY70lFtH buffer;
+		private  g.ByteQueue buffer;
 		private  int nextMessageLength;
 
-		internal abstract dskxMs58o74vfJOHSP.ce DfhNqrrmrjM(byte[] data);
+		internal abstract SftpMessageBase.ce DfhNqrrmrjM(byte[] data);
 
-		internal abstract void ProcessMessage(dskxMs58o74vfJOHSP.ce message);
+		internal abstract void ProcessMessage(SftpMessageBase.ce message);
 
 		public			void mCcNSWNObWE(byte[] data, int offset, int length)
 		{
@@ -41,14 +41,14 @@ namespace JwJeBYXXE0pDgsrfgRS
 				}
 				byte[] messageBytes = new byte[nextMessageLength];
 				buffer.GmhtihHJrg4( messageBytes );
-				dskxMs58o74vfJOHSP.ce message = DfhNqrrmrjM( messageBytes );
+				SftpMessageBase.ce message = DfhNqrrmrjM( messageBytes );
 				ProcessMessage( message );
 				nextMessageLength = -1;
 			}
 		}
 		protected			jvVDZDXpdBhrlrQfrVA()
 		{
-			this.buffer = new g.t62F6wUpNh7LY70lFtH();
+			this.buffer = new g.ByteQueue();
 			this.nextMessageLength = -1;
 		}
 

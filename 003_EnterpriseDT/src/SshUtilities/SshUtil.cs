@@ -1,11 +1,11 @@
-namespace uvNl8OqhTaJo1dcwqfq {
+namespace SshUtilities {
     using System;
     using System.Net.Sockets;
     using System.IO;
     using System.Reflection;
     using System.Security.Cryptography;
     using EnterpriseDT.Util.Debug;
-    using R1cH80qKVdeCWlqS40E;
+    using SshExceptions;
 
     /// <summary>
     /// Utility methods

@@ -261,7 +261,7 @@ internal class ProxyControlSocket : EnterpriseDT.Net.Ftp.FTPControlSocket
         logDebug.Debug($"NewPassiveDataSocket({host},{port})");
         EnterpriseDT.Net.BaseSocket dataSocket = new EnterpriseDT.Net.StandardSocket(System.Net.Sockets.AddressFamily.InterNetwork, System.Net.Sockets.SocketType.Stream, System.Net.Sockets.ProtocolType.Tcp, this.logTag);
         this.ConnectPassiveSocket(host, port, dataSocket);
-        return new zEJbS6HVKTy7ejJyW01.PassiveDataSocket(this.Connector, dataSocket);
+        return new ProxyPassiveSockets.PassiveDataSocket(this.Connector, dataSocket);
     }
 
 

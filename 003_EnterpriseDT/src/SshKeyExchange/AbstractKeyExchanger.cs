@@ -12,7 +12,7 @@ using lOG7j2um3x5jsMlVGBw;
 using lo687Vu4LPafabcpcZd;
 using ovIqeku1IKVZ2n545G4;
 using P7fNfvkzTItUNwwtAP0;
-using PXAiq1Scc8YPtlhGiaH;
+using Ssh2Packets;
 using SLPgNcufKi17HSWCdi9;
 using yG8di4hNsZVm8GDtaBr;
 using yRuAo0uKCXLSREhQvXW;

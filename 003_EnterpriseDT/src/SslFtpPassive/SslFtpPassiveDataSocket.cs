@@ -14,7 +14,7 @@ namespace SslFtpPassive
 	/// <summary>
 	/// Passive data channel that runs its TLS handshake lazily on first use of the stream.
 	/// </summary>
-	internal class SslFtpPassiveDataSocket : zEJbS6HVKTy7ejJyW01.Sql14FH9AygIvnAfDRs
+	internal class SslFtpPassiveDataSocket : ProxyPassiveSockets.PassiveDataSocket
 	{
 		internal SslFtpPassiveDataSocket(SecureProtocol protocol, ProxyConnector connector, EnterpriseDT.Net.BaseSocket socket, SecureFTPCompatibilityFlags compatibilityFlags) : base(connector, socket)
 		{

@@ -1,4 +1,4 @@
-namespace PMcf9xRPs3Qq3T4Zpca
+namespace FxpHandlePackets
 {
     using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
     using FsoO02s4iDQSOoHcdE;

@@ -1,6 +1,6 @@
 using System;
 
-namespace TiY1cx9iDUkq6W6xsZ
+namespace RmDirScriptCommands
 {
     /// <summary>
     /// Script command that removes one remote directory; the arguments string is passed unchanged

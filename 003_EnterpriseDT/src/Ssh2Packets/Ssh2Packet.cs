@@ -1,4 +1,4 @@
-namespace PXAiq1Scc8YPtlhGiaH {
+namespace Ssh2Packets {
     using bh;
     using cd;
     using lo687Vu4LPafabcpcZd;

@@ -1,4 +1,4 @@
-namespace TOVeJ0PGRKhHYV4fBTy {
+namespace SftpRemoveFileRequests {
     using System;
     using System.Text;
     using KyjRgKRhUXWCIOQuvRd;

@@ -9,12 +9,12 @@ using EnterpriseDT.Net.Ftp;
 using EnterpriseDT.Net.Ftp.Pro;
 using EnterpriseDT.Util;
 
-namespace KpqX21pAKKam6XSwiWd
+namespace TransferStatusBars
 {
 	/// <summary>
 	/// Status bar showing the progress of FTP transfers.
 	/// </summary>
-	internal class ed : UserControl
+	internal class TransferStatusBar : UserControl
 	{
 		private string             notConnectedText = "FTP Connection property not set"; // text displayed when no ProFTPConnection has been set
 		private System.Windows.Forms.Label      transferLabel;
@@ -27,7 +27,7 @@ namespace KpqX21pAKKam6XSwiWd
 		private string             completedText       = " downloaded successfully.";
 		private ButtonState			 stopButtonState;
 
-		public			ed()
+		public			TransferStatusBar()
 		{
 			InitializeComponent();
 			

@@ -4,7 +4,7 @@ using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ftp.Ssh;
 using SftpPacketWriting;
 
-namespace Pm6jh3w59yBsVe0D5Nu
+namespace SftpSymlinkMessages
 {
     /// <summary>
     /// Creates a symbolic link; type 20. Both paths are encoded with the connection's encoding.

@@ -1,4 +1,4 @@
-namespace zEJbS6HVKTy7ejJyW01;
+namespace ProxyPassiveSockets;
 
 
 /// <summary>

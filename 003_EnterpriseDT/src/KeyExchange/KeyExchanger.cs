@@ -17,7 +17,7 @@ using System.Text;
 using System.Threading;
 using SshPackets;
 using Ssh.Compression;
-using JNvSkLic2KEiXDes2dX;
+using SshOptions;
 using cCXLdJa6RU3XZN0eNvR;
 using eZswKbGfNwrGCccgAPF;
 using gS0HpZWHM6j4mba9cu1;

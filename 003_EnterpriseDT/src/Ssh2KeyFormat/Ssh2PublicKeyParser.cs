@@ -68,7 +68,7 @@ namespace Ssh2KeyFormat {
                 }
                 while (!line.EndsWith("---- END SSH2 PUBLIC KEY ----"));
                 // The joined text is decoded from base64 into the raw key blob.
-                return Base64Codec.I2FpNqNyJr(Encoding.ASCII.GetBytes(keyData));
+                return Base64Codec.Decode(Encoding.ASCII.GetBytes(keyData));
             }
             finally {
                 // The reader is closed on every path, including the format errors above.

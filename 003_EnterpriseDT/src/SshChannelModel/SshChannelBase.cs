@@ -205,13 +205,13 @@ internal abstract class SshChannelBase
 	/// </summary>
 	protected uint LocalWindowSize = 131072u;
 
-	protected JNvSkLic2KEiXDes2dX.ChannelOptions Options;
+	protected SshOptions.ChannelOptions Options;
 
 	protected bool CloseSent;
 
 	protected bool EofSent;
 
-	protected SshChannelBase(int channelId, JNvSkLic2KEiXDes2dX.ChannelOptions options)
+	protected SshChannelBase(int channelId, SshOptions.ChannelOptions options)
 	{
 		ChannelId = channelId;
 		Options = options;

@@ -3,7 +3,7 @@ using XArgswtet2noi2X1NJV;
 
 namespace SshExecRequests
 {
-    internal class ExecRequest : ud59aLwIo94DsjPvurD.BinaryMessage
+    internal class ExecRequest : BinaryMessages.BinaryMessage
     {
         internal static string DefaultUser;
         string arguments;

@@ -182,7 +182,7 @@ namespace SshKeyExchange
 			Log.Debug("Sent SSH_MSG_KEXINIT");
 		}
 
-		internal void HandleKexInitReply(cTVRVRSXL556rokEZES packet)
+		internal void HandleKexInitReply(Ssh2Packet packet)
 		{
 			Log.Debug("Processing SSH_MSG_KEXINIT reply");
 			// The raw payload is kept for the exchange hash, so it must not be altered.
@@ -212,7 +212,7 @@ namespace SshKeyExchange
 			Log.Debug("Processed SSH_MSG_KEXINIT reply");
 		}
 
-		protected void HandleNewKeysReply(cTVRVRSXL556rokEZES packet)
+		protected void HandleNewKeysReply(Ssh2Packet packet)
 		{
 			Log.Debug("Processing SSH_MSG_NEWKEYS reply");
 			try
@@ -298,15 +298,15 @@ namespace SshKeyExchange
 		protected string BuildKexAlgorithmList()
 		{
 			StringBuilder stringBuilder = new StringBuilder();
-			if (Config.Gv3HMrnQdtD().Length == 0)
+			if (Config.GetKeyExchangeMethods().Length == 0)
 			{
 				throw new SSHException("Key exchange method is not set");
 			}
-			stringBuilder.Append(AlgorithmNames.DumFHLJlKA(Config.Gv3HMrnQdtD()[0]));
-			for (int i = 1; i < Config.Gv3HMrnQdtD().Length; i++)
+			stringBuilder.Append(AlgorithmNames.DumFHLJlKA(Config.GetKeyExchangeMethods()[0]));
+			for (int i = 1; i < Config.GetKeyExchangeMethods().Length; i++)
 			{
 				stringBuilder.Append(',');
-				stringBuilder.Append(AlgorithmNames.DumFHLJlKA(Config.Gv3HMrnQdtD()[i]));
+				stringBuilder.Append(AlgorithmNames.DumFHLJlKA(Config.GetKeyExchangeMethods()[i]));
 			}
 			if (Log.DebugEnabled)
 			{
@@ -358,15 +358,15 @@ namespace SshKeyExchange
 		protected string BuildCompressionList()
 		{
 			StringBuilder stringBuilder = new StringBuilder();
-			if (Config.JZqHMsj8tWf().Length == 0)
+			if (Config.GetCompressionAlgorithms().Length == 0)
 			{
 				throw new SSHException("CompressionAlgorithm is not set");
 			}
-			stringBuilder.Append(CompressionNameMapper.LFA6sgUJA1(Config.JZqHMsj8tWf()[0]));
-			for (int i = 1; i < Config.JZqHMsj8tWf().Length; i++)
+			stringBuilder.Append(CompressionNameMapper.LFA6sgUJA1(Config.GetCompressionAlgorithms()[0]));
+			for (int i = 1; i < Config.GetCompressionAlgorithms().Length; i++)
 			{
 				stringBuilder.Append(',');
-				stringBuilder.Append(CompressionNameMapper.LFA6sgUJA1(Config.JZqHMsj8tWf()[i]));
+				stringBuilder.Append(CompressionNameMapper.LFA6sgUJA1(Config.GetCompressionAlgorithms()[i]));
 			}
 			if (Log.DebugEnabled)
 			{
@@ -382,11 +382,11 @@ namespace SshKeyExchange
 			{
 				throw new SSHException("MACAlgorithm is not set");
 			}
-			stringBuilder.Append(MacNameMapper.Xks6gmIqYJ(Config.OMJHMSebXC5()[0]));
+			stringBuilder.Append(MacNameMapper.GetAlgorithmName(Config.OMJHMSebXC5()[0]));
 			for (int i = 1; i < Config.OMJHMSebXC5().Length; i++)
 			{
 				stringBuilder.Append(',');
-				stringBuilder.Append(MacNameMapper.Xks6gmIqYJ(Config.OMJHMSebXC5()[i]));
+				stringBuilder.Append(MacNameMapper.GetAlgorithmName(Config.OMJHMSebXC5()[i]));
 			}
 			if (Log.DebugEnabled)
 			{

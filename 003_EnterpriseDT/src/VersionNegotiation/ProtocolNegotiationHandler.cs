@@ -46,7 +46,7 @@ internal class ProtocolNegotiationHandler : ReceiveStateBase, IChannelSink, ICon
 		}
 	}
 
-	public ProtocolNegotiationHandler(JNvSkLic2KEiXDes2dX.ChannelOptions options)
+	public ProtocolNegotiationHandler(SshOptions.ChannelOptions options)
 	{
 		ConnectionOptions = options;
 	}
@@ -178,7 +178,7 @@ internal class ProtocolNegotiationHandler : ReceiveStateBase, IChannelSink, ICon
 
 	protected string ServerVersion;
 
-	protected JNvSkLic2KEiXDes2dX.ChannelOptions ConnectionOptions;
+	protected SshOptions.ChannelOptions ConnectionOptions;
 
 	protected string LineTerminator;
 

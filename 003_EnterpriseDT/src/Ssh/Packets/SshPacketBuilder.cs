@@ -165,7 +165,7 @@ namespace Ssh.Packets
 				// log.
 				int compressedLength = packet.mw().Length;
 				byte[] payload = compressor.aci(packet.mw());
-				packet.jkW9MJtKr(payload);
+				packet.SetPayload(payload);
 				if (log.DebugEnabled)
 				{
 					StringBuilder stringBuilder = new StringBuilder("Decompressed payload (");

@@ -55,7 +55,7 @@ namespace SftpReadDir
 		public override string ToString()
 		{
 			StringBuilder sb = new StringBuilder(base.ToString());
-			sb.Append(Environment.NewLine).Append("handle=").Append(HexFormatting.HexFormatter.iutaTGCLkLu(handle));
+			sb.Append(Environment.NewLine).Append("handle=").Append(HexFormatting.HexFormatter.BytesToHex(handle));
 			return (sb.ToString());
 		}
 	}

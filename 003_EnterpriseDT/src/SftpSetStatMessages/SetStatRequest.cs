@@ -56,7 +56,7 @@ namespace SftpSetStatMessages
 		{
 			System.Text.StringBuilder s = new System.Text.StringBuilder(base.ToString());
 			// The handle is raw bytes, so it is formatted rather than appended as text.
-			s.Append(Environment.NewLine).Append("handle=").Append(ByteFormatting.BytesFormatter.aZUIFMepScp(fileHandle));
+			s.Append(Environment.NewLine).Append("handle=").Append(ByteFormatting.BytesFormatter.Format(fileHandle));
 			s.Append(Environment.NewLine).Append("attributes=").Append(fileAttributes.ToString());
 			return(s.ToString());
 		}

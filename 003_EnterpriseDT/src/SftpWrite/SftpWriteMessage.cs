@@ -80,7 +80,7 @@ namespace SftpWrite
 		public override string ToString()
 		{
 			StringBuilder sb = new StringBuilder(base.ToString());
-			sb.Append(Environment.NewLine).Append("handle=").Append(HexFormatting.HexFormatter.iutaTGCLkLu(handle));
+			sb.Append(Environment.NewLine).Append("handle=").Append(HexFormatting.HexFormatter.BytesToHex(handle));
 			sb.Append(",offset=").Append(fileOffset).Append(",datalen=").Append(data.Length);
 			return (sb.ToString());
 		}

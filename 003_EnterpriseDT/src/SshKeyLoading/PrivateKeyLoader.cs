@@ -3,7 +3,7 @@ namespace SshKeyLoading
     using EnterpriseDT.Net.Ssh.Tallelio.PKI;
     using System.IO;
 		using System.Security;
-    using cUqugsDmtAuklUP6Spw;
+    using KeyFormatParsers;
 
     /// <summary>
     /// A factory for creating key pairs from keyfiles.
@@ -77,11 +77,11 @@ namespace SshKeyLoading
             if (EnterpriseDT.Net.Ftp.Ssh.OpenSSHPrivateKeyFormat.IsFormatted(data)) {
                 return new EnterpriseDT.Net.Ftp.Ssh.OpenSSHPrivateKeyFormat();
             }
-            if (l2C9dTJm77HorG75FpJ.SshComKeyFormat.KZeaPAtFZEl(data)) {
-                return new l2C9dTJm77HorG75FpJ.SshComKeyFormat();
+            if (SshComKeys.SshComKeyFormat.KZeaPAtFZEl(data)) {
+                return new SshComKeys.SshComKeyFormat();
             }
-            if (wBTgEXJotafasQ5uSgq.PuttyKeyFormat.LO4aGQRxATq(data)) {
-                return new wBTgEXJotafasQ5uSgq.PuttyKeyFormat();
+            if (PuttyKeys.PuttyKeyFormat.IsFormatted(data)) {
+                return new PuttyKeys.PuttyKeyFormat();
             }
             // The failure is logged before it is thrown.
             string description = "Failed to recognize key format.  Supported formats are OpenSSH, SSH.com and PuTTY.";

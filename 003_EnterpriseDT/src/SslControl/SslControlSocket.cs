@@ -7,7 +7,7 @@ namespace SslControl
 	/// <summary>
 	/// FTPS control connection for SSL
 	/// </summary>
-	class SslControlSocket:KXRokjj89U2oxTbAW6Q.FtpControlSocket
+	class SslControlSocket:FtpControlSockets.FtpControlSocket
 	{
         /// <summary>
         /// FTPS implicit port
@@ -36,7 +36,7 @@ namespace SslControl
 		/// </summary>
         private bool implicitMode;
 
-        private thYa4fQjeu6KXxkn8EI.SecureSocketSettings clientContext;
+        private SecureSocketOptions.SecureSocketSettings clientContext;
 
 		/// <summary>
 		/// Compatibility flags governing non-standard behaviour.
@@ -47,7 +47,7 @@ namespace SslControl
             bool implicitMode,
             EnterpriseDT.Util.Socks.SocksContext connContext,
 			EnterpriseDT.Net.Proxy.ProxySettings proxySettings,
-            thYa4fQjeu6KXxkn8EI.SecureSocketSettings 
+            SecureSocketOptions.SecureSocketSettings 
                 clientContext,
 			System.String host, int port, int localPort, 
             EnterpriseDT.Net.Ftp.SecureFTPCompatibilityFlags compatibilityFlags, 
@@ -69,11 +69,11 @@ namespace SslControl
 			// The control socket starts with no secure protocol; in implicit mode it is upgraded
 			// in OnControlConnected, otherwise only once a handshake is started.
 			establishConnection(
-                new YO8wO7NNcUI3XGWgqyd.SecureBaseSocket(
+                new SslSockets.SecureBaseSocket(
                     System.Net.Sockets.AddressFamily.InterNetwork,
                     System.Net.Sockets.SocketType.Stream,
                     System.Net.Sockets.ProtocolType.Tcp,
-                    new thYa4fQjeu6KXxkn8EI.SecureSocketSettings(
+                    new SecureSocketOptions.SecureSocketSettings(
                         EnterpriseDT.Mentalis.Security.Ssl.SecureProtocol.None),
                     tag),
                 connContext, proxySettings, host, port, localPort, 
@@ -128,7 +128,7 @@ namespace SslControl
                 if (log.DebugEnabled)
                     log.Debug("Beginning "
                         + clientContext.Protocol + " handshake.");
-                ((YO8wO7NNcUI3XGWgqyd.SecureBaseSocket)socket).SecureSocket.zjuAQELOSxb(
+                ((SslSockets.SecureBaseSocket)socket).SecureSocket.zjuAQELOSxb(
                     clientContext);
 				if (log.DebugEnabled)
                     log.Debug(clientContext.Protocol + " handshake complete.");
@@ -157,7 +157,7 @@ namespace SslControl
 		/// </summary>
 		internal void ApplyShutdownWait()
 		{
-			((YO8wO7NNcUI3XGWgqyd.SecureBaseSocket)controlSock).SecureSocket.hAZAQWNWW7i(
+			((SslSockets.SecureBaseSocket)controlSock).SecureSocket.hAZAQWNWW7i(
 				waitOnShutdownSSL);
 		}
 
@@ -169,7 +169,7 @@ namespace SslControl
 			//
 			// reset the protocol
 			//
-			((YO8wO7NNcUI3XGWgqyd.SecureBaseSocket)controlSock).SecureSocket.vZUAQmTESiu(
+			((SslSockets.SecureBaseSocket)controlSock).SecureSocket.vZUAQmTESiu(
                 EnterpriseDT.Mentalis.Security.Ssl.SecureProtocol.None);
 			// Only the handshake flag is cleared; DataProtected keeps its value.
 			secure = false;
@@ -190,9 +190,9 @@ namespace SslControl
             // for active mode) but we do it here for consistency 
             // with passive mode
 			var context = 
-                (thYa4fQjeu6KXxkn8EI.SecureSocketSettings)clientContext.Clone();
+                (SecureSocketOptions.SecureSocketSettings)clientContext.Clone();
 			context.Protocol = EnterpriseDT.Mentalis.Security.Ssl.SecureProtocol.None;
-			EnterpriseDT.Net.BaseSocket socket = new YO8wO7NNcUI3XGWgqyd.SecureBaseSocket(
+			EnterpriseDT.Net.BaseSocket socket = new SslSockets.SecureBaseSocket(
                 System.Net.Sockets.AddressFamily.InterNetwork, System.Net.Sockets.SocketType.Stream,
 				System.Net.Sockets.ProtocolType.Tcp, context, logTag);
 			listenOnActiveDataPort(port, socket);		
@@ -213,13 +213,13 @@ namespace SslControl
 			// data socket needs to have seperate 
 			// client context
 			var context = 
-                (thYa4fQjeu6KXxkn8EI.SecureSocketSettings)clientContext.Clone();
+                (SecureSocketOptions.SecureSocketSettings)clientContext.Clone();
 			context.Protocol = EnterpriseDT.Mentalis.Security.Ssl.SecureProtocol.None;
-			EnterpriseDT.Net.BaseSocket socket = new YO8wO7NNcUI3XGWgqyd.SecureBaseSocket(
+			EnterpriseDT.Net.BaseSocket socket = new SslSockets.SecureBaseSocket(
                     System.Net.Sockets.AddressFamily.InterNetwork, System.Net.Sockets.SocketType.Stream, 
 					System.Net.Sockets.ProtocolType.Tcp, context, logTag);
 			connectToPassiveDataPort(host, port, socket);		
-			return new S7wLuDN3yF0YX6b0osC.SecurePassiveDataSocket(DataProtected 
+			return new SecurePassiveSockets.SecurePassiveDataSocket(DataProtected 
                 ? clientContext.Protocol : EnterpriseDT.Mentalis.Security.Ssl.SecureProtocol.None, 
                 remoteHost, socket, compatibilityFlags);
 		}
@@ -260,11 +260,11 @@ namespace SslControl
         /// Get the underlying socket casted to the 
         /// expected secure socket type
         /// </summary>
-        private YO8wO7NNcUI3XGWgqyd.SecureBaseSocket SecureControlSocket
+        private SslSockets.SecureBaseSocket SecureControlSocket
         {
             get
             {
-                return (YO8wO7NNcUI3XGWgqyd.SecureBaseSocket)controlSock;
+                return (SslSockets.SecureBaseSocket)controlSock;
             }
         }
 

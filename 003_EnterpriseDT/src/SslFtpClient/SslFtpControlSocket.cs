@@ -13,7 +13,7 @@ namespace SslFtpClient
 	using EnterpriseDT.Util.Socks;
 	using EnterpriseDT.Mentalis.Security.Ssl;
 	using EnterpriseDT.Mentalis.Security.Ssl.Shared;
-	using FOO0uY6Cr76lLqZJQ2F;
+	using SslConfiguration;
 	using wNTB7JX6cjBTyrvVIafk;
 	using ivug1yBVbwZhGvm0fBB;
 	using SslFtpPassive;
@@ -53,9 +53,9 @@ namespace SslFtpClient
 			ConfigureSocket(new SslFtpSocket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp, new SslSettings(SecureProtocol.None), compatibilityFlags, logTag), socksContext, proxySettings, remoteHost, remotePort, timeout, encoding);
 		}
 
-		internal override void sAybiQ8G2fL(BaseSocket socket, string host, int port)
+		internal override void ConnectSocket(BaseSocket socket, string host, int port)
 		{
-			base.sAybiQ8G2fL(socket, host, port);
+			base.ConnectSocket(socket, host, port);
 			// Implicit TLS applies only to the control port; connections to other ports through
 			// this path stay plain.
 			if (port == controlPort && implicitSsl)

@@ -2,7 +2,7 @@ using EnterpriseDT.Mentalis.Security.Ssl;
 using EnterpriseDT.Net.Ftp;
 using EnterpriseDT.Net.Ftp.Ssl;
 using EnterpriseDT.Util.Debug;
-using eK2MAaBDn8dofD2nINy;
+using SslSocketLayer;
 using SslFtpSockets;
 using System;
 using System.IO;

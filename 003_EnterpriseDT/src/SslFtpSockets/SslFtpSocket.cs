@@ -1,4 +1,4 @@
-using eK2MAaBDn8dofD2nINy;
+using SslSocketLayer;
 using EnterpriseDT.Util.Debug;
 using ivug1yBVbwZhGvm0fBB;
 using System;
@@ -14,7 +14,7 @@ namespace SslFtpSockets
 	/// </summary>
 	internal class SslFtpSocket : EnterpriseDT.Net.BaseSocket
 	{
-		public SslFtpSocket(AddressFamily addressFamily, SocketType socketType, ProtocolType protocolType, FOO0uY6Cr76lLqZJQ2F.SslSettings sslSettings, EnterpriseDT.Net.Ftp.SecureFTPCompatibilityFlags compatibilityFlags, ILogTag logTag) : base(addressFamily, socketType, protocolType, logTag)
+		public SslFtpSocket(AddressFamily addressFamily, SocketType socketType, ProtocolType protocolType, SslConfiguration.SslSettings sslSettings, EnterpriseDT.Net.Ftp.SecureFTPCompatibilityFlags compatibilityFlags, ILogTag logTag) : base(addressFamily, socketType, protocolType, logTag)
 		{
 			this.sslSettings = sslSettings;
 			this.compatibilityFlags = compatibilityFlags;
@@ -255,7 +255,7 @@ namespace SslFtpSockets
 
 		protected SslSocket innerSocket;
 
-		protected FOO0uY6Cr76lLqZJQ2F.SslSettings sslSettings;
+		protected SslConfiguration.SslSettings sslSettings;
 
 		protected EnterpriseDT.Net.Ftp.SecureFTPCompatibilityFlags compatibilityFlags;
 

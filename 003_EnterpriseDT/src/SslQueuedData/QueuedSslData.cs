@@ -8,7 +8,7 @@ namespace SslQueuedData
 	/// A simple container class containing the necessary information about
 	/// the data that is currently being transmitted by the SSL layer.
 	/// </summary>
-	internal class QueuedSslData : NoReRDxkfxOCiI4xJL5.HFW4Tnx500YkPru0G9X
+	internal class QueuedSslData : SslDataQueue.QueuedDataBase
 	{
 		/// <summary>
 		/// Constructs a new QueuedSslData instance.
@@ -22,15 +22,15 @@ namespace SslQueuedData
 		{
             // The buffer is held, not copied, so the caller must not reuse it until the queued
             // data is sent.
-            tbV5C3L5h5p = data;
-			M395CGXvSr3 = start;
-			NHT5Cm94bfZ = length;
+            buffer = data;
+			startIndex = start;
+			totalLength = length;
 			// Starts at zero and the remaining count starts at the full length, so nothing is
 			// counted as sent yet.
-			gwi5CW8olm3 = 0;
-			nKt5CAULpq4 = type;
-			sS95Cq7SFfB = length;
-			C8C5Cxr1npn = asyncState;
+			bytesSent = 0;
+			dataType = type;
+			bytesRemaining = length;
+			userState = asyncState;
 		}
 	}
 }

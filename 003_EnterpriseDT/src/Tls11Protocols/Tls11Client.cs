@@ -6,7 +6,7 @@ namespace Tls11Protocols
   using e6FdIYO33erISuSj0yI;
   using LPO8BfDA0OfJrYhEMni;
   using MDAYwVOAaRtKmM4KpKY;
-  using SKvQWMOWo245RYRf6Ic;
+  using TlsProtocolVersions;
 
   /// <summary>
   /// Secure client that uses the TLS 1.1 protocol.
@@ -27,10 +27,10 @@ namespace Tls11Protocols
 			return SecureProtocol.Tls11;
 		}
 		
-		public override SKvQWMOWo245RYRf6Ic.ProtocolVersion GetVersion() {
+		public override TlsProtocolVersions.ProtocolVersion GetVersion() {
 			// TLS continues the SSL 3.x numbering, so TLS 1.1 is version 3.2 on the wire (TLS 1.0
 			// is 3.1).
-			return new SKvQWMOWo245RYRf6Ic.ProtocolVersion(3, 2);
+			return new TlsProtocolVersions.ProtocolVersion(3, 2);
 		}
 	}
 

@@ -62,7 +62,7 @@ namespace FtpDataSockets
 		/// <summary>
 		/// Gets the raw socket underlying the listening socket.
 		/// </summary>
-		private ROX5nAYMF0somOui6dE.RawSocket ListenerRawSocket
+		private RawSockets.RawSocket ListenerRawSocket
 		{
 			get
 			{
@@ -73,7 +73,7 @@ namespace FtpDataSockets
 		/// <summary>
 		/// Gets the raw socket underlying the data socket.
 		/// </summary>
-		private ROX5nAYMF0somOui6dE.RawSocket DataRawSocket
+		private RawSockets.RawSocket DataRawSocket
 		{
 			get
 			{

@@ -41,12 +41,12 @@ namespace FxpHandlePackets
 
         internal override byte[] BuildPayload()
         {
-            DRvGX6yC1bxS7UPmvIA.PacketWriter packetWriter = new DRvGX6yC1bxS7UPmvIA.PacketWriter();
+            PacketWriters.PacketWriter packetWriter = new PacketWriters.PacketWriter();
             // Length counts type byte (1), request id (4), handle length prefix (4) and handle
             // bytes; a 4-byte handle gives 13.
             packetWriter.Lh8Ff0A8Ut(9 + this.handle.Length);
             packetWriter.BnuFM3TWJu(102);
-            packetWriter.Lh8Ff0A8Ut(this.KkYb5Obmku());
+            packetWriter.Lh8Ff0A8Ut(this.GetRequestId());
             packetWriter.EKEFAb5EHw(this.handle);
             return packetWriter.ZWbFbfRsQh();
         }

@@ -133,7 +133,7 @@ internal abstract class KeyExchanger {
     }
 
     internal PublicKeyAlgorithm HostKeyAlgorithm() {
-        return Config.xFUam8LIwW();
+        return Config.GetHostKeyAlgorithm();
     }
 
     internal Status State() { return CurrentStatus; }
@@ -212,11 +212,11 @@ internal abstract class KeyExchanger {
         Log.Debug("Sent SSH_MSG_KEXINIT");
     }
 
-    internal void HandleKexInitReply(rf61CgRAuRxkGcj9kKE.IncomingPacket m) {
+    internal void HandleKexInitReply(SshIncomingPackets.IncomingPacket m) {
         Log.Debug("Processing SSH_MSG_KEXINIT reply");
         // The raw server payload is kept before any parsing, so subclasses get the exact bytes as
         // received.
-        ServerKexPayload = m.pVNRmT6Td7();
+        ServerKexPayload = m.GetPayload();
         var data = new SSH2DataReader(ServerKexPayload);
 
         // Reads 17 bytes: the message-type byte plus the 16-byte cookie the peer sends, matching
@@ -253,10 +253,10 @@ internal abstract class KeyExchanger {
         Log.Debug("Processed SSH_MSG_KEXINIT reply");
     }
 
-    protected void HandleNewKeysReply(rf61CgRAuRxkGcj9kKE.IncomingPacket m) {
+    protected void HandleNewKeysReply(SshIncomingPackets.IncomingPacket m) {
         Log.Debug("Processing SSH_MSG_NEWKEYS reply");
         try {
-            byte[] data = m.pVNRmT6Td7();
+            byte[] data = m.GetPayload();
             if (data[0] != (byte)PacketType.SSH_MSG_NEWKEYS) {
                 throw new SSHException(
                     string.Format("Expecting SSH_MSG_NEWKEYS but got {0}",
@@ -561,13 +561,13 @@ internal abstract class KeyExchanger {
     protected virtual string BuildMacList() {
         StringBuilder b = new StringBuilder();
 
-        if (Session.LaW5EBkLef().Length == 0) {
+        if (Session.MacAlgorithms().Length == 0) {
             throw new SSHException("MACAlgorithm is not set");
         }
-        b.Append(MacNameMapper.w1kiUUf6iJ(Session.LaW5EBkLef()[0]));
-        for (int i = 1; i < Session.LaW5EBkLef().Length; i++) {
+        b.Append(MacNameMapper.w1kiUUf6iJ(Session.MacAlgorithms()[0]));
+        for (int i = 1; i < Session.MacAlgorithms().Length; i++) {
             b.Append(',');
-            b.Append(MacNameMapper.w1kiUUf6iJ(Session.LaW5EBkLef()[i]));
+            b.Append(MacNameMapper.w1kiUUf6iJ(Session.MacAlgorithms()[i]));
         }
 
         if (Log.DebugEnabled) {

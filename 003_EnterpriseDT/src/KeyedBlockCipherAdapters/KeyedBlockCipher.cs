@@ -1,5 +1,5 @@
-using AtX2LhXskeY6NmZefo8S;
-using fAc4woXPr9b2SsXR5rig;
+using CipherEngines;
+using CipherTransforms;
 
 namespace KeyedBlockCipherAdapters
 {
@@ -15,8 +15,8 @@ namespace KeyedBlockCipherAdapters
 		public KeyedBlockCipher(byte[] key, byte[] iv)
 		{
 			engine = new CipherEngine();
-			engine.gwUXsoH5krm(iv);
-			engine.JPiXsVTiwgv(key);
+			engine.SetIV(iv);
+			engine.SetKey(key);
 		}
 
 		public void Encrypt(byte[] input, int inputOffset, int length, byte[] output, int outputOffset)
@@ -36,7 +36,7 @@ namespace KeyedBlockCipherAdapters
 		{
 			get
 			{
-				return engine.B7OXsluq9we();
+				return engine.GetBlockSize();
 			}
 		}
 	}

@@ -1,5 +1,5 @@
-using AtX2LhXskeY6NmZefo8S;
-using fAc4woXPr9b2SsXR5rig;
+using CipherEngines;
+using CipherTransforms;
 
 namespace KeyedCipherAdapters
 {
@@ -15,25 +15,25 @@ namespace KeyedCipherAdapters
 		public KeyedCipher(byte[] key, byte[] iv)
 		{
 			engine = new CipherEngine();
-			engine.gwUXsoH5krm(iv);
-			engine.JPiXsVTiwgv(key);
+			engine.SetIV(iv);
+			engine.SetKey(key);
 		}
 
 		public void Encrypt(byte[] input, int inputOffset, int length, byte[] output, int outputOffset)
 		{
-			engine.TFbXs0CCgNW(input, inputOffset, length, output, outputOffset);
+			engine.Encrypt(input, inputOffset, length, output, outputOffset);
 		}
 
 		public void Decrypt(byte[] input, int inputOffset, int length, byte[] output, int outputOffset)
 		{
-			engine.xPyXsJe9Oy9(input, inputOffset, length, output, outputOffset);
+			engine.Decrypt(input, inputOffset, length, output, outputOffset);
 		}
 
 		public int BlockSize
 		{
 			get
 			{
-				return engine.B7OXsluq9we();
+				return engine.GetBlockSize();
 			}
 		}
 	}

@@ -9,7 +9,7 @@ namespace Localization
 	/// </summary>
 	internal class Resources
 	{
-		private static Gu5QPT31pEeRIhhKe4J.Abf7ON3jNIqhvDb5rVL store;
+		private static ResourceManagers.StringResourceManager store;
 
 		/// <summary>
 		/// Returns the value of the specified string resource.
@@ -18,12 +18,12 @@ namespace Localization
 		{
 			if( store == null )
 				EnsureResourceStore() ;
-			return store.ady( key ) ;
+			return store.GetString( key ) ;
 		}
 		public static void EnsureResourceStore(){
 			// Loads the "strings" resources of this assembly. Calling it again replaces the cached
 			// store.
-			store = new Gu5QPT31pEeRIhhKe4J.Abf7ON3jNIqhvDb5rVL("strings", typeof(Resources).Assembly) ;
+			store = new ResourceManagers.StringResourceManager("strings", typeof(Resources).Assembly) ;
 		}
 	}
 }

@@ -13,11 +13,11 @@ namespace MenuCommands {
 	/// Overridable factory for the verb provider, called from the constructor before any subclass
 	/// constructor body runs.
 	/// </summary>
-	protected virtual NQEdvT5hldZRPnrHY5.VerbProvider NewVerbs(System.ComponentModel.IComponent component) {
-	    return new NQEdvT5hldZRPnrHY5.VerbProvider(component);
+	protected virtual VerbProviders.VerbProvider NewVerbs(System.ComponentModel.IComponent component) {
+	    return new VerbProviders.VerbProvider(component);
 	}
 
-	private NQEdvT5hldZRPnrHY5.VerbProvider verbProvider;
+	private VerbProviders.VerbProvider verbProvider;
 
 	internal DesignerMenuCommandService(System.ComponentModel.IComponent component) {
 	    this.verbProvider = NewVerbs(component);
@@ -42,7 +42,7 @@ namespace MenuCommands {
 	public MenuCommand FindCommand(CommandID cidTest) {
 	    DesignerVerb verb = null;
 
-	    foreach (DesignerVerb menuVerb in verbProvider.aki()) {
+	    foreach (DesignerVerb menuVerb in verbProvider.GetVerbs()) {
 		if ((CommandID) menuVerb.CommandID == cidTest) {
 		    verb = menuVerb;
 		    break;
@@ -58,7 +58,7 @@ namespace MenuCommands {
 	public bool GlobalInvoke(CommandID cidTest) {
 	    DesignerVerb verb = null;
 
-	    foreach (DesignerVerb menuVerb in verbProvider.aki()) {
+	    foreach (DesignerVerb menuVerb in verbProvider.GetVerbs()) {
 		if ((CommandID) menuVerb.CommandID == cidTest) {
 		    verb = menuVerb;
 		    break;
@@ -78,7 +78,7 @@ namespace MenuCommands {
 
 	public DesignerVerbCollection Verbs {
 	    get {
-		return verbProvider.aki();
+		return verbProvider.GetVerbs();
 	    }
 	}
 

@@ -1,6 +1,6 @@
 using System;
 
-using I5qVmiae3Zbiqb8w4u6;
+using NatHelpers;
 
 using Org.BouncyCastle.Security;
 
@@ -97,7 +97,7 @@ namespace ModularArithmetic
 				// Four bytes per 32-bit word.
 				byte[] rndBytes = new byte[len << 2];
 				random.NextBytes(rndBytes);
-				sKt9VrpkFd9GwS3RG3v.ByteToWordConverter.s7Mr6HEFnSE(rndBytes, 0, s);
+				ByteWordConverters.ByteToWordConverter.s7Mr6HEFnSE(rndBytes, 0, s);
 
 				s[len - 1] &= m_msw;
 			}

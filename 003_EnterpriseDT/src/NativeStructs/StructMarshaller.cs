@@ -1,7 +1,7 @@
 namespace NativeStructs {
     using System;
     using EnterpriseDT.Net.Ftp;
-    using MuqGPTdzstj2ii100WE;
+    using WinApiDataTypes;
     using EnterpriseDT.Util.Debug;
 
     /// <summary>

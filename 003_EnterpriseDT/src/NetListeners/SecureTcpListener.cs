@@ -13,8 +13,8 @@ namespace NetListeners
 	internal class SecureTcpListener
 	{
 		EndPoint localEndPoint;
-		ROX5nAYMF0somOui6dE.RawSocket listenerSocket;
-		sW6p3iYa6guhxUWAcYO.EdL8beYsGrvV1k13rYV options;
+		RawSockets.RawSocket listenerSocket;
+		SocketSecurity.SecurityOptions options;
 
 		/// <summary>
 		/// Binds to all IPv4 interfaces on the given port.
@@ -23,7 +23,7 @@ namespace NetListeners
 		{
 		}
 
-		public SecureTcpListener(int port, sW6p3iYa6guhxUWAcYO.EdL8beYsGrvV1k13rYV options):this(IPAddress.Any, port, options)
+		public SecureTcpListener(int port, SocketSecurity.SecurityOptions options):this(IPAddress.Any, port, options)
 		{
 		}
 
@@ -37,7 +37,7 @@ namespace NetListeners
 		{
 		}
 
-		public SecureTcpListener(IPAddress localaddr, int port, sW6p3iYa6guhxUWAcYO.EdL8beYsGrvV1k13rYV options):this(new IPEndPoint(localaddr, port), options)
+		public SecureTcpListener(IPAddress localaddr, int port, SocketSecurity.SecurityOptions options):this(new IPEndPoint(localaddr, port), options)
 		{
 		}
 
@@ -46,7 +46,7 @@ namespace NetListeners
 		/// end point.
 		/// </summary>
 		/// <param name="localEP">the <see cref="EndPoint"/> to bind the socket to</param>
-		public SecureTcpListener(IPEndPoint localEP):this(localEP, new sW6p3iYa6guhxUWAcYO.EdL8beYsGrvV1k13rYV(m.SecureProtocol.uPybh9P7L, (bv.nOftwJHSrkZ6RtVyxx4)null, IZwSojYl0klfckZkIEj.rO6tPFYyFhNnT0vR6Bt.uPybh9P7L))
+		public SecureTcpListener(IPEndPoint localEP):this(localEP, new SocketSecurity.SecurityOptions(m.SecureProtocol.uPybh9P7L, (bv.nOftwJHSrkZ6RtVyxx4)null, IZwSojYl0klfckZkIEj.rO6tPFYyFhNnT0vR6Bt.uPybh9P7L))
 		{
 		}
 
@@ -54,7 +54,7 @@ namespace NetListeners
 		/// A null localEP throws at once. Options are not checked here and are handed to the socket
 		/// in Start.
 		/// </summary>
-		public SecureTcpListener(IPEndPoint localEP, sW6p3iYa6guhxUWAcYO.EdL8beYsGrvV1k13rYV options)
+		public SecureTcpListener(IPEndPoint localEP, SocketSecurity.SecurityOptions options)
 		{
 			if (localEP == null)
 				throw new ArgumentNullException();
@@ -68,7 +68,7 @@ namespace NetListeners
 		/// listening socket.
 		/// </summary>
 		/// <param name="listener">the listening socket</param>
-		protected SecureTcpListener(ROX5nAYMF0somOui6dE.RawSocket listener, sW6p3iYa6guhxUWAcYO.EdL8beYsGrvV1k13rYV options)
+		protected SecureTcpListener(RawSockets.RawSocket listener, SocketSecurity.SecurityOptions options)
 		{
 			if (listener == null)
 				throw new ArgumentNullException();
@@ -105,12 +105,12 @@ namespace NetListeners
 		/// <summary>
 		/// Gets the socket which is used to listen (may be null).
 		/// </summary>
-		protected ROX5nAYMF0somOui6dE.RawSocket GetSocket()
+		protected RawSockets.RawSocket GetSocket()
 		{
 			return listenerSocket;
 		}
 
-		protected sW6p3iYa6guhxUWAcYO.EdL8beYsGrvV1k13rYV GetOptions()
+		protected SocketSecurity.SecurityOptions GetOptions()
 		{
 			return options;
 		}
@@ -119,28 +119,28 @@ namespace NetListeners
 		/// Synchronously accepts an incoming connection.
 		/// Throws an <see cref="InvalidOperationException"/> if the listener has not been started.
 		/// </summary>
-		public virtual ROX5nAYMF0somOui6dE.RawSocket AcceptSocket()
+		public virtual RawSockets.RawSocket AcceptSocket()
 		{
 			// Blocks until a connection arrives and throws if Start has not run or Stop has been
 			// called.
 			if (GetSocket() == null)
 				throw new System.InvalidOperationException();
 		
-			return (ROX5nAYMF0somOui6dE.RawSocket)GetSocket().Accept();
+			return (RawSockets.RawSocket)GetSocket().Accept();
 		}
 
 		/// <summary>
 		/// Synchronously accepts an incoming connection and wraps it as a client.
 		/// Throws an <see cref="InvalidOperationException"/> if the listener has not been started.
 		/// </summary>
-		public virtual jAUVorYG7RMC0QtSRwA.H8DNH4YQ2sdAlM1vnLp AcceptClient()
+		public virtual SecureTcpClients.SecureTcpClient AcceptClient()
 		{
 			// This check comes before the wrapper is constructed, so no client object is built for
 			// a stopped listener.
 			if (GetSocket() == null)
 				throw new System.InvalidOperationException();
 
-			return new jAUVorYG7RMC0QtSRwA.H8DNH4YQ2sdAlM1vnLp(AcceptSocket());
+			return new SecureTcpClients.SecureTcpClient(AcceptSocket());
 		}
 
 		/// <summary>
@@ -167,7 +167,7 @@ namespace NetListeners
 			EndPoint localPt = GetLocalEndPoint();
 
 			// The socket is always IPv4 TCP, so the end point must be an IPv4 address.
-			listenerSocket = new ROX5nAYMF0somOui6dE.RawSocket(AddressFamily.InterNetwork, SocketType.Stream, System.Net.Sockets.ProtocolType.Tcp
+			listenerSocket = new RawSockets.RawSocket(AddressFamily.InterNetwork, SocketType.Stream, System.Net.Sockets.ProtocolType.Tcp
 				, GetOptions());
 
 			GetSocket().Bind(localPt);

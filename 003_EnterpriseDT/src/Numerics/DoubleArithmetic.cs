@@ -109,7 +109,7 @@ namespace Numerics
 			return left.Value < right.Value;
 		}
 
-		internal ulong CosineScaledToUInt64(Measurements.Measurement value, Measurements.Measurement factor)
+		internal ulong NegativeExpScaledToUInt64(Measurements.Measurement value, Measurements.Measurement factor)
 		{
 			// Horner evaluation of an alternating series whose coefficients are close to 1/n!,
 			// starting with 1 - x + x²/2 - …

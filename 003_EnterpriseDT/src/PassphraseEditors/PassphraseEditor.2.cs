@@ -17,15 +17,15 @@ namespace PassphraseEditors
 		{
 			try
 			{
-				aAcnQ01NTM2ZBpcVjmo.PasswordPromptForm form = new aAcnQ01NTM2ZBpcVjmo.PasswordPromptForm();
+				PasswordPrompts.PasswordPromptForm form = new PasswordPrompts.PasswordPromptForm();
 				// The passphrase can be read from the connection itself or through a
 				// ConnectionHost wrapping one; any other instance leaves the prompt empty.
 				if (context.Instance	is EnterpriseDT.Net.Ftp.SecureFTPConnection)
 					form.Password = ((EnterpriseDT.Net.Ftp.SecureFTPConnection)context.Instance).ClientPrivateKeyPassphrase;
-				else if (context.Instance is ShDfjvvlEFME1DcJd6n.ConnectionHost)
-					form.Password = ((EnterpriseDT.Net.Ftp.SecureFTPConnection)((ShDfjvvlEFME1DcJd6n.ConnectionHost)context.Instance).IYi2h7kdsW4()).ClientPrivateKeyPassphrase;
+				else if (context.Instance is ConnectionHosts.ConnectionHost)
+					form.Password = ((EnterpriseDT.Net.Ftp.SecureFTPConnection)((ConnectionHosts.ConnectionHost)context.Instance).GetConnection()).ClientPrivateKeyPassphrase;
 				form.Text = "Client Key File Passphrase";
-				form.nQ32wLhHvnT().Text = "Passphrase";
+				form.GetPasswordLabel().Text = "Passphrase";
 				// On cancel or on an exception the original value is returned, so the property
 				// stays unchanged.
 				if (form.ShowDialog() == System.Windows.Forms.DialogResult.OK)

@@ -29,11 +29,11 @@ namespace PassphraseEditors
 				{
 					if (context.Instance is ConnectionWrapper)
 					{
-						dialog.Password = ((SecureFTPConnection)((ConnectionWrapper)context.Instance).w9sSNRuHOa()).ClientPrivateKeyPassphrase;
+						dialog.Password = ((SecureFTPConnection)((ConnectionWrapper)context.Instance).GetConnection()).ClientPrivateKeyPassphrase;
 					}
 				}
 				dialog.Text = "Client Key File Passphrase";
-				dialog.dRRtF5DKdf().Text = "Passphrase";
+				dialog.GetPasswordLabel().Text = "Passphrase";
 				// Only OK replaces the value. Cancel, or any exception, which is shown as a
 				// message, returns the original.
 				if (dialog.ShowDialog() == DialogResult.OK)

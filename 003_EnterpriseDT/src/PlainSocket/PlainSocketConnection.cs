@@ -3,7 +3,7 @@ using System.Net.Sockets;
 using System.Threading;
 using System.Timers;
 using EnterpriseDT.Util.Debug;
-using j1EGGo0rabFLqpwbpc8;
+using TransportStreams;
 using tCdtXY0v53goUVoeWPY;
 namespace PlainSocket {
 	/// <summary>

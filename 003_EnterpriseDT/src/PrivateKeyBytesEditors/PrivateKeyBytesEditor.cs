@@ -23,7 +23,7 @@ namespace PrivateKeyBytesEditors
 			{
 				if (context.Instance is ConnectionWrapper)
 				{
-					connection = (SecureFTPConnection)((ConnectionWrapper)context.Instance).w9sSNRuHOa();
+					connection = (SecureFTPConnection)((ConnectionWrapper)context.Instance).GetConnection();
 				}
 			}
 			// The base browse also prompts for the passphrase and stores it on the connection.

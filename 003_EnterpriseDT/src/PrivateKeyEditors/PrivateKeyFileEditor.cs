@@ -28,7 +28,7 @@ namespace PrivateKeyEditors
 				// SecureFTPConnection the cast throws.
 				if (context.Instance is ConnectionWrapper)
 				{
-					connection = (SecureFTPConnection)((ConnectionWrapper)context.Instance).w9sSNRuHOa();
+					connection = (SecureFTPConnection)((ConnectionWrapper)context.Instance).GetConnection();
 				}
 			}
 			// The incoming value is ignored. The dialog starts from the connection's current key
@@ -58,7 +58,7 @@ namespace PrivateKeyEditors
 				passphraseDialog.Password = connection.ClientPrivateKeyPassphrase;
 			}
 			passphraseDialog.Text = "Client Key File Passphrase";
-			passphraseDialog.dRRtF5DKdf().Text = "Passphrase";
+			passphraseDialog.GetPasswordLabel().Text = "Passphrase";
 			// The passphrase is written straight to the connection as a side effect. Only the file
 			// name goes back as the edited value.
 			if (passphraseDialog.ShowDialog() == DialogResult.OK && connection != null)

@@ -5,7 +5,7 @@ using ProtocolNegotiation;
 using System.Text;
 using NQtIuX0DD4jT4IpucvJ;
 using FhWEdP0X89gI0l7fPje;
-using j1EGGo0rabFLqpwbpc8;
+using TransportStreams;
 using fANgBZ0JL3qk4U9kD9d;
 using HAIhWHrkStr7ir3v2tO;
 using System.IO;
@@ -136,7 +136,7 @@ namespace ProtocolNegotiation {
 							log.Info("Server version = '"+ServerVersion+"'");
 							
 							// Register the server version.
-							VersionRegistry.wnZAy2D0VWk(ServerVersion);
+							VersionRegistry.RegisterServerVersion(ServerVersion);
 						} else {
 							// Hitting exactly 255 characters without a newline means the line can
 							// never complete within the limit.
@@ -182,7 +182,7 @@ namespace ProtocolNegotiation {
 					// Reached only after the version line was read, or on later calls; early
 					// returns above leave this false.
 					negotiationComplete = true;
-					this.QgPcIamlj4O();
+					this.NotifyNegotiationComplete();
 										
 				} catch ( Exception e ) {
 					// Errors are not rethrown; they go to OnError so the receiving thread keeps
@@ -200,7 +200,7 @@ namespace ProtocolNegotiation {
 		/// <param name="msg">The detail message.</param>
 		public void OnError(Exception e, string msg) {
 			lock( SyncLock ) {
-				lgvcI1t6jSs(e);
+				NotifyError(e);
 			}
 		}
 
@@ -209,7 +209,7 @@ namespace ProtocolNegotiation {
 		/// </summary>
 		public void OnClosed() {
 			lock( SyncLock ) {
-				E45cILCV4iJ();
+				NotifyClosed();
 			}
 		}
 	}

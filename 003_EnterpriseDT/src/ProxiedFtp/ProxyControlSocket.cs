@@ -75,7 +75,7 @@ internal class ProxyControlSocket : EnterpriseDT.Net.Ftp.FTPControlSocket
 
                 // The proxy host is resolved once here, so later connections reuse this address
                 // even if the name starts resolving elsewhere.
-                this.ProxyEndPoint = new System.Net.IPEndPoint(LGBirQwpywML5E3te92.HostResolver.ResolveHost(proxy.ProxyAddress), proxy.ProxyPort);
+                this.ProxyEndPoint = new System.Net.IPEndPoint(HostResolution.HostResolver.ResolveHost(proxy.ProxyAddress), proxy.ProxyPort);
 
                 this.Connector.ProxyEndPoint(this.ProxyEndPoint);
             }
@@ -102,7 +102,7 @@ internal class ProxyControlSocket : EnterpriseDT.Net.Ftp.FTPControlSocket
         {
             // remoteAddr is only set on direct connections, and the EPSV path later builds the
             // data host from it.
-            this.remoteAddr = LGBirQwpywML5E3te92.HostResolver.ResolveHost(host);
+            this.remoteAddr = HostResolution.HostResolver.ResolveHost(host);
             if (logDebug.DebugEnabled)
                 logDebug.Debug("Connecting directly to ftp-server " + host + ":" + port);
             socket.Connect(new System.Net.IPEndPoint(this.remoteAddr, port), this.timeout);
@@ -132,7 +132,7 @@ internal class ProxyControlSocket : EnterpriseDT.Net.Ftp.FTPControlSocket
         logDebug.Debug("NewActiveDataSocket(" + port + ")");
         EnterpriseDT.Net.BaseSocket dataSocket = new EnterpriseDT.Net.StandardSocket(System.Net.Sockets.AddressFamily.InterNetwork, System.Net.Sockets.SocketType.Stream, System.Net.Sockets.ProtocolType.Tcp, this.logTag);
         this.BindActiveListener(port, dataSocket);
-        return new aa2JefxncjENCea42qi.ActiveDataSocket(this.Connector, dataSocket);
+        return new ProxyActiveSockets.ActiveDataSocket(this.Connector, dataSocket);
     }
 
 

@@ -13,7 +13,7 @@ namespace ProxyConnectors {
         /// </summary>
         /// <param name="settings">FTP proxy settings</param>
         /// <returns>Proxy object</returns>
-        internal static y65Fm4dsHbgQK3neejP.ProxyHandler CreateProxy
+        internal static ProxyHandlers.ProxyHandler CreateProxy
             (ProxySettings settings) {
 
             // sanity checks
@@ -29,13 +29,13 @@ namespace ProxyConnectors {
             // Http gets the HTTP handler and NoProxy is an error. Every other proxy type,
             // including any added later, gets a SOCKS handler.
             if (settings.ProxyType == ProxyType.Http) {
-                return new K0paxadVoUlx7AXIphR.HttpProxyConnection(settings);
+                return new HttpProxies.HttpProxyConnection(settings);
             }
             else if (settings.ProxyType == ProxyType.NoProxy) {
                 throw new FTPException("No proxy requested.");
             }
             else { // assume socks
-                return new qJtnV1VNf9OrDkVZm9l.SocksProxyConnection(settings);
+                return new SocksProxies.SocksProxyConnection(settings);
             }
         }
 
@@ -44,7 +44,7 @@ namespace ProxyConnectors {
         /// </summary>
         /// <param name="cxt">SOCKS settings</param>
         /// <returns>Proxy object</returns>
-        internal static y65Fm4dsHbgQK3neejP.ProxyHandler CreateSocksProxy
+        internal static ProxyHandlers.ProxyHandler CreateSocksProxy
             (SocksContext cxt) {
 
             // sanity checks
@@ -57,7 +57,7 @@ namespace ProxyConnectors {
             }
 
             // No proxy type is consulted here; the result is always a SOCKS handler.
-            return new qJtnV1VNf9OrDkVZm9l.SocksProxyConnection(cxt);
+            return new SocksProxies.SocksProxyConnection(cxt);
         }
     }
 }

@@ -446,7 +446,7 @@ namespace ProxySettingsUI
 
 				try
 				{
-					psc.ProxyAddress = Yyi2kyrp1kJVUfBDIaA.DnsResolver.whS2D5p7VHy(addressTextBox.Text);
+					psc.ProxyAddress = DnsResolvers.DnsResolver.ResolveAddress(addressTextBox.Text);
 				}
 				catch (Exception)
 				{

@@ -18,14 +18,14 @@ namespace RealPathMessages
 
 		public RealPathMessage(int requestId, string path, Encoding encoding) : base(16)
 		{
-			CuXXr2q5Fs0(requestId);
+			SetRequestId(requestId);
 			originalPath = path;
 			this.encoding = encoding;
 		}
 
 		internal RealPathMessage(SSHDataReader reader, int length, Encoding encoding) : base(16, length)
 		{
-			CuXXr2q5Fs0(reader.ReadInt32());
+			SetRequestId(reader.ReadInt32());
 			this.encoding = encoding;
 			originalPath = encoding.GetString(reader.ReadString());
 		}
@@ -45,17 +45,17 @@ namespace RealPathMessages
 
 		internal override byte[] ToBytes()
 		{
-			FdeFLpXs95hrYWg8kieZ.KeyBlobBuilder buffer;
-			buffer = new FdeFLpXs95hrYWg8kieZ.KeyBlobBuilder();
+			KeyBlobBuilders.KeyBlobBuilder buffer;
+			buffer = new KeyBlobBuilders.KeyBlobBuilder();
 			byte[] array;
 			array = encoding.GetBytes(originalPath);
 			// This counts encoded bytes, not characters. The 9 is the type byte, the 4-byte
 			// request id and the 4-byte path prefix, so ASCII "abc" gives 12.
-			buffer.zWPXs82oNav(9 + array.Length);
-			buffer.FqoXss7PmAd(ydSXrUvTuWl());
-			buffer.zWPXs82oNav(RequestId());
+			buffer.WriteInt32(9 + array.Length);
+			buffer.WriteByte(GetMessageType());
+			buffer.WriteInt32(RequestId());
 			buffer.lNNXV77Kwi0(array);
-			return buffer.pcfXsFeF1dr();
+			return buffer.ToByteArray();
 		}
 
 		public override string ToString()

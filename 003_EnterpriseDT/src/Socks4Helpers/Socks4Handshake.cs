@@ -29,7 +29,7 @@ namespace Socks4Helpers {
                 } else {
                     // Plain SOCKS4 carries only an IPv4 address, so the name is resolved locally
                     // first.
-                    BHHb0BENSI6(command, socket, LGBirQwpywML5E3te92.HostResolver.dN9w1u7yFe(host), port);
+                    BHHb0BENSI6(command, socket, HostResolution.HostResolver.dN9w1u7yFe(host), port);
                 }
             }
         }

@@ -8,7 +8,7 @@ using EnterpriseDT.Util.Socks;
 using EnterpriseDT.Util.Debug;
 using ProxyConnectorModel;
 using SocksProtocols;
-using Yyi2kyrp1kJVUfBDIaA;
+using DnsResolvers;
 
 
 namespace SocksConnector

@@ -18,7 +18,7 @@ namespace SoftwareIdentityMessages
 
 		public SoftwareIdentityMessage(int requestId, SoftwareIdentity identity) : base(201)
 		{
-			CuXXr2q5Fs0(requestId);
+			SetRequestId(requestId);
 			SetIdentity(identity);
 		}
 
@@ -26,7 +26,7 @@ namespace SoftwareIdentityMessages
 		{
 			// Encoding is left to the identity object, so a null identity makes this throw
 			// NullReferenceException.
-			return GetIdentity().CbwXnoPsuwF(null, ydSXrUvTuWl(), RequestId());
+			return GetIdentity().CbwXnoPsuwF(null, GetMessageType(), RequestId());
 		}
 	}
 }

@@ -49,7 +49,7 @@ namespace Ssh2Packets {
             // Encryption covers only the length and body and runs in place. The MAC is copied
             // afterwards, so it is sent unencrypted.
             if (c != null) {
-                c.l7syUXgaDnD(encoded, 0, bodyLength, encoded, 0);
+                c.Encrypt(encoded, 0, bodyLength, encoded, 0);
             }
             if (this.mac != null) {
                 Buffer.BlockCopy(this.mac, 0, encoded, bodyLength, this.mac.Length);
@@ -113,7 +113,7 @@ namespace Ssh2Packets {
             if ((packet.packetLength <= 0) || (packet.packetLength >= 0x80000)) {
                 throw new SSHException(string.Format("FromDecryptedHead: packet size {0} is invalid", packet.packetLength));
             }
-            DRvGX6yC1bxS7UPmvIA.PacketWriter writer = new DRvGX6yC1bxS7UPmvIA.PacketWriter();
+            PacketWriters.PacketWriter writer = new PacketWriters.PacketWriter();
             writer.Lh8Ff0A8Ut(seqNum);
             writer.no(readBuf);
             // The first cipher block is already decrypted and holds the 4-byte length. Only the
@@ -121,7 +121,7 @@ namespace Ssh2Packets {
             // 16 more bytes are decrypted.
             if (packet.packetLength > (c.BlockSize - 4)) {
                 byte[] remainder = new byte[packet.packetLength - (c.BlockSize - 4)];
-                c.v6ByU2SQbA2(src, start, remainder.Length, remainder, 0);
+                c.Decrypt(src, start, remainder.Length, remainder, 0);
                 start += remainder.Length;
                 writer.no(remainder);
             }

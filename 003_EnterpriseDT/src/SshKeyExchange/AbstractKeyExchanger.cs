@@ -6,7 +6,7 @@ using EnterpriseDT.Net.Ssh.Tallelio.SSHC;
 using EnterpriseDT.Net.Ssh.Tallelio.SSHCV2;
 using EnterpriseDT.Util;
 using EnterpriseDT.Util.Debug;
-using DRvGX6yC1bxS7UPmvIA;
+using PacketWriters;
 using L2u65Cyf4GE6CKMp0Ln;
 using lOG7j2um3x5jsMlVGBw;
 using lo687Vu4LPafabcpcZd;

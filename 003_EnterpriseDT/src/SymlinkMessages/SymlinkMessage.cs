@@ -40,7 +40,7 @@ namespace SymlinkMessages
 		/// </summary>
 		public SymlinkMessage(int requestId, string targetPath, string linkPath, Encoding encoding) : base(20)
 		{
-			CuXXr2q5Fs0(requestId);
+			SetRequestId(requestId);
 			this.linkPath = linkPath;
 			this.targetPath = targetPath;
 			this.encoding = encoding;
@@ -48,7 +48,7 @@ namespace SymlinkMessages
 
 		internal SymlinkMessage(SSHDataReader reader, int length, Encoding encoding) : base(20, length)
 		{
-			CuXXr2q5Fs0(reader.ReadInt32());
+			SetRequestId(reader.ReadInt32());
 			this.encoding = encoding;
 			linkPath = encoding.GetString(reader.ReadString());
 			targetPath = encoding.GetString(reader.ReadString());
@@ -56,20 +56,20 @@ namespace SymlinkMessages
 
 		internal override byte[] ToBytes()
 		{
-			FdeFLpXs95hrYWg8kieZ.KeyBlobBuilder buffer;
-			buffer = new FdeFLpXs95hrYWg8kieZ.KeyBlobBuilder();
+			KeyBlobBuilders.KeyBlobBuilder buffer;
+			buffer = new KeyBlobBuilders.KeyBlobBuilder();
 			byte[] array;
 			array = encoding.GetBytes(linkPath);
 			byte[] array2;
 			array2 = encoding.GetBytes(targetPath);
 			// The 9 covers the type byte, the request id and the link's prefix, and the 4 is the
 			// target's prefix. Link "a" and target "bc" give 16.
-			buffer.zWPXs82oNav(9 + array.Length + 4 + array2.Length);
-			buffer.FqoXss7PmAd(ydSXrUvTuWl());
-			buffer.zWPXs82oNav(RequestId());
+			buffer.WriteInt32(9 + array.Length + 4 + array2.Length);
+			buffer.WriteByte(GetMessageType());
+			buffer.WriteInt32(RequestId());
 			buffer.lNNXV77Kwi0(array);
 			buffer.lNNXV77Kwi0(array2);
-			return buffer.pcfXsFeF1dr();
+			return buffer.ToByteArray();
 		}
 
 		public override string ToString()

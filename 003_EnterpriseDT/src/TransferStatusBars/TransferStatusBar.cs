@@ -264,7 +264,7 @@ namespace TransferStatusBars
 
 		private	void			FTPStatusBar_Load(Object sender, EventArgs e)
 		{
-			this.Visible = this.DesignMode || this.TZXlH7FmuR;
+			this.Visible = this.DesignMode || this.AlwaysShow;
 		}
 
 		#endregion Control Events
@@ -275,7 +275,7 @@ namespace TransferStatusBars
 		/// </summary>
 		[Category("FTP")]
 		[Editor(typeof(EnterpriseDT.Net.Ftp.Pro.Design.ProFTPConnectionPropertyEditor), typeof(System.Drawing.Design.UITypeEditor) )]
-		public ProFTPConnection sbolOT1Ttc
+		public ProFTPConnection Connection
 		{
 			get
 			{
@@ -323,7 +323,7 @@ namespace TransferStatusBars
 		#region Public behavior
 		[Category("Behavior")]
 		[Description("Controls whether or not the status-bar will be shown when no transfers are taking place.")]
-		public bool TZXlH7FmuR
+		public bool AlwaysShow
 		{
 			get { return this.alwaysShow; }
 			set { this.alwaysShow = value; }
@@ -337,7 +337,7 @@ namespace TransferStatusBars
 		/// </summary>
 		[Category("Appearance")]
 		[Description("Text shown next to file name when the download has been completed.")]
-		public string A3RlYmKmM2
+		public string CompletedText
 		{
 			get{ return completedText;}
 			set{ completedText = value; }

@@ -1,4 +1,4 @@
-using fAc4woXPr9b2SsXR5rig;
+using CipherTransforms;
 using TripleDesEngines;
 
 namespace TripleDesCipherAdapters

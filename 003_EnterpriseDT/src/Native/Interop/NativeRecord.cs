@@ -1,4 +1,4 @@
-using w9ERwCVj2Zp2Fq9yYSb;
+using NativeRecordSources;
 
 namespace Native.Interop
 {
@@ -22,12 +22,12 @@ namespace Native.Interop
 
 		public NativeRecord(NativeRecordSource source)
 		{
-			FirstPointer = source.fbIedWfBeQ;
-			FirstCount = source.Lsret78bco;
-			SecondPointer = source.YJ2eTpklMI;
-			SecondCount = source.pMde1qR8AU;
-			ThirdPointer = source.tbBeoPmjkH;
-			ThirdCount = source.EsIeJMAGsb;
+			FirstPointer = source.FirstPointer;
+			FirstCount = source.FirstCount;
+			SecondPointer = source.SecondPointer;
+			SecondCount = source.SecondCount;
+			ThirdPointer = source.ThirdPointer;
+			ThirdCount = source.ThirdCount;
 		}
 	}
 }

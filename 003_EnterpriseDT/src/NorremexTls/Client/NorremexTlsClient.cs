@@ -69,7 +69,7 @@ namespace NorremexTls.Client {
 
         public override void Init(TlsClientContext context) {            
             base.Init(context);
-            authentication.tYosK5tkQt(context);
+            authentication.SetClientContext(context);
         }
 
         /// <summary>
@@ -125,7 +125,7 @@ namespace NorremexTls.Client {
                     return null;
 
                 string hostname = serverContext.rSBmodtDAJ();
-                var sessionData = serverContext.j6fmf3vrTe().afFhJIh50t().EYth7dYmI3(hostname);
+                var sessionData = serverContext.j6fmf3vrTe().afFhJIh50t().GetSessionByHost(hostname);
 
                 // No cached entry, no session or a non-resumable session all mean nothing is
                 // offered.
@@ -157,8 +157,8 @@ namespace NorremexTls.Client {
                 long ticketReceivedTimeMs = s.TicketReceivedTimeMs;
 
                 log.Debug("Offering TLS 1.3 resumption PSK for " + hostname);
-                Mu6KwCjF52haxUmKgTeF.lqN2TvjFigWeame5ohTn resumptionPsk
-                    = new Mu6KwCjF52haxUmKgTeF.lqN2TvjFigWeame5ohTn(pskIdentity, masterSecret, cipherSuite, ticketAgeAdd, ticketReceivedTimeMs);
+                TlsResumption.ResumptionPsk resumptionPsk
+                    = new TlsResumption.ResumptionPsk(pskIdentity, masterSecret, cipherSuite, ticketAgeAdd, ticketReceivedTimeMs);
 
                 return new List<TlsPskExternal>() { resumptionPsk }; 
             } catch (Exception e) {
@@ -202,7 +202,7 @@ namespace NorremexTls.Client {
 
             if ((serverContext.j6fmf3vrTe().iMxhbM92aT() & SecurityFlags.DisableSessionResumption) == 0) {
                 string hostName = serverContext.rSBmodtDAJ();
-                SessionStorage.CachedSession sessionData = serverContext.j6fmf3vrTe().afFhJIh50t().EYth7dYmI3(hostName);
+                SessionStorage.CachedSession sessionData = serverContext.j6fmf3vrTe().afFhJIh50t().GetSessionByHost(hostName);
                 if (sessionData != null) {
                     log.Debug("Resuming TLS session for hostname: {0}", hostName);
                     return sessionData.htisX4BTR1();

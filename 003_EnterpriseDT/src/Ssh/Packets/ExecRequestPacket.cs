@@ -16,12 +16,12 @@ namespace Ssh.Packets {
             // arguments "ls" gives 9 + 4 + 4 + 2 = 19.
             Byte[] typeBytes = Encoding.UTF8.GetBytes(this.aij());
             Byte[] argumentBytes = Encoding.UTF8.GetBytes(this.arguments);
-            DRvGX6yC1bxS7UPmvIA.PacketWriter writer = new DRvGX6yC1bxS7UPmvIA.PacketWriter();
+            PacketWriters.PacketWriter writer = new PacketWriters.PacketWriter();
             // This length must be kept in step with the fields written below; adding or dropping a
             // field means changing this sum too.
             writer.Lh8Ff0A8Ut(((9 + typeBytes.Length) + 4) + argumentBytes.Length);
             writer.BnuFM3TWJu(this.jd());
-            writer.Lh8Ff0A8Ut(this.KkYb5Obmku());
+            writer.Lh8Ff0A8Ut(this.GetRequestId());
             writer.EKEFAb5EHw(typeBytes);
             writer.EKEFAb5EHw(argumentBytes);
             return writer.ZWbFbfRsQh();

@@ -19,7 +19,7 @@ namespace App.Crypto.Hmac {
         /// <param name="hash">hash algorithm</param>
         public HmacHashAlgorithm(
                     HashAlgorithmType hash) : 
-                        this(hash, null) {
+                        this(hash, new byte[0]) {
         }
 
         /// <summary>

@@ -264,13 +264,16 @@ namespace App.FtpPooling
 		/// </summary>
 		internal bool HasTransferringSlave()
 		{
-			// Walks busyConnections without taking poolLock.
-			foreach (ExFTPConnection conn in busyConnections)
+			// Walks busyConnections under poolLock.
+			lock(poolLock)
 			{
-                if (!IsMaster(conn) && conn.IsTransferring)
-					return true;
+				foreach (ExFTPConnection conn in busyConnections)
+				{
+	                if (!IsMaster(conn) && conn.IsTransferring)
+						return true;
+				}
+				return false;
 			}
-			return false;
 		}
 			
 		/// <summary>

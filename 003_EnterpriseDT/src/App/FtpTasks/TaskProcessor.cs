@@ -345,6 +345,7 @@ namespace App.FtpTasks
 						else
 						{
 							HandleTaskError(task, e);
+							CompleteTask(task, target);
 						}
 
 						// if disaster, reset task queue

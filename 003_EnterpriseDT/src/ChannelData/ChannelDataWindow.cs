@@ -99,10 +99,16 @@ namespace ChannelData
 							throw new SFTPException(message);
 						}	
 					}	
+					if (this.stopped) 
+					{
+						String msg = "ChannelDataWindow is stopped";
+						log.Log(Level.WARN, msg);
+						throw new SFTPException(msg, this.stopException);
+					}	
 				}
 		
-				// After the loop, space is at least count unless stopped, so a stop during the
-				// wait still subtracts and can wrap the unsigned value below zero.
+				// After the loop, space is at least count, because a stop during the
+				// wait throws above.
 				windowSpace -= (uint)count;
 				log.Debug("Remote window size decreased to " 
 					+ windowSpace.ToString());

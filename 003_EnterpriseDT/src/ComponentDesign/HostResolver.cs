@@ -4,9 +4,9 @@ namespace ComponentDesign{using System.Collections;using System.Drawing.Design;u
 internal class ComponentSelectorEditor:UITypeEditor{private static TreeNode initialNode;
 public override UITypeEditorEditStyle GetEditStyle(ITypeDescriptorContext context){return UITypeEditorEditStyle.DropDown;}
 private void OnAfterSelect(object sender,TreeViewEventArgs e){if(sender is TreeView){
-// The drop-down closes only when the user picks a node other than the one preselected on opening.
+// The drop-down closes only when the user picks a component or "(none)" node other than the one preselected on opening.
 // This lets the initial selection stand without dismissing the list at once.
-TreeView tree=(TreeView)sender;if(tree.SelectedNode!=initialNode)((IWindowsFormsEditorService)tree.Tag).CloseDropDown();}}
+TreeView tree=(TreeView)sender;if(tree.SelectedNode!=initialNode&&tree.SelectedNode!=null&&tree.SelectedNode.Nodes.Count==0)((IWindowsFormsEditorService)tree.Tag).CloseDropDown();}}
 public Hashtable GetClickableComponentsByType(object host){ComponentCollection components=((System.ComponentModel.Design.IDesignerHost)host).Container.Components;
 Hashtable result=new Hashtable();foreach(object component in components){System.Reflection.EventInfo clickEvent=component.GetType().GetEvent("Click");
 // Only components whose Click event uses the plain EventHandler signature are listed. They are
@@ -27,7 +27,7 @@ if(component is Control&&((Control)component).Text!=null&&((Control)component).T
 groupNode.Nodes.Add(node);if(value==component)tree.SelectedNode=node;}tree.Nodes.Add(groupNode);}initialNode=tree.SelectedNode;tree.ExpandAll();tree.AfterSelect+=new TreeViewEventHandler(OnAfterSelect);
 tree.Height=200;editorService=(IWindowsFormsEditorService)provider.GetService(typeof(IWindowsFormsEditorService));tree.Tag=editorService;
 // If nothing is selected, the incoming value is returned unchanged.
-editorService.DropDownControl(tree);if(tree.SelectedNode!=null)if(tree.SelectedNode.Tag==null)value=null;else value=tree.SelectedNode.Tag;}
+editorService.DropDownControl(tree);if(tree.SelectedNode!=null&&tree.SelectedNode.Nodes.Count==0)if(tree.SelectedNode.Tag==null)value=null;else value=tree.SelectedNode.Tag;}
 catch(Exception ex){System.Windows.Forms.MessageBox.Show(ex.Message);}return value;}}}
 namespace PasswordDesign {
 using System.Drawing.Design;using System.Windows.Forms;using System.ComponentModel.Design;

@@ -167,7 +167,7 @@ namespace Contracts
         /// </summary>
         string ResolveBindAddress(string proxyHost)
         {
-            if (null != proxyHost)
+            if (null != proxyHost && proxyHost != IPAddress.Any.ToString())
             {
                 return proxyHost;
             }

@@ -105,10 +105,13 @@ namespace Counters
 			// place.
 			WaitableCounter clone = a;
 
-			long count = clone.Count;
-			// Read and write are two separate lock acquisitions, so concurrent decrements can lose
-			// an update; decrementing below zero throws ArgumentOutOfRangeException.
-			clone.Count = count - 1;
+			lock (clone.syncRoot)
+			{
+				long count = clone.Count;
+				// Read and write happen under one lock, so concurrent decrements do not lose
+				// an update; decrementing below zero throws ArgumentOutOfRangeException.
+				clone.Count = count - 1;
+			}
 			return a;
 		}
 

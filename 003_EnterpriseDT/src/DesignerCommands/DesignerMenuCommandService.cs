@@ -40,7 +40,7 @@ namespace DesignerCommands
 			// The verb set is fixed at construction; the add and remove methods here leave it
 			// unchanged.
 			foreach(DesignerVerb verb in verbs.GetVerbs()) {
-				if (verb.CommandID == commandID) {
+				if (object.Equals(verb.CommandID, commandID)) {
                     v = verb;
                     break;
                 }

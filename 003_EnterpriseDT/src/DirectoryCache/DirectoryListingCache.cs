@@ -62,7 +62,8 @@ namespace DirectoryCache
 			{
 				// Drops the listings of the deleted directory and everything beneath it, then
 				// removes its entry from the parent listing.
-				RemoveCachedTree(e.OldDirectoryPath);
+				RemoveCachedTree(PathUtil.GetAbsolutePath(
+					connection.ServerDirectory, e.OldDirectoryPath));
 				RemoveFile(e.OldDirectoryPath);
 			}
 		}

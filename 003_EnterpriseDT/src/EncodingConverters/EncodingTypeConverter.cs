@@ -55,7 +55,7 @@ namespace EncodingConverters
             {
                 return "";
             }
-            return ((Encoding) value).EncodingName;
+            return ((Encoding) value).WebName;
         }
     }
 }

@@ -1235,10 +1235,11 @@ namespace EnterpriseDT.Net.Ftp
 			{
 				lock(cancelSync)
 				{
-					// No shown code clears this flag once Cancel has set it, so every later check
-					// throws until the flag is cleared elsewhere.
+					// The flag is cleared as the cancellation is raised, so a later operation on
+					// this object starts without a pending cancel.
 					if(cancel)
 					{
+						cancel = false;
 						throw new FTPTransferCancelledException
 							("Synchronize operation cancelled.", 0);
 					}

@@ -280,6 +280,13 @@ namespace EnterpriseDT.Net.Ftp.Forms {
 				}
 			} catch (Exception ex) {
 	            LOG.Error(ex);
+	            RunGUI((FTPControl.Runner) delegate {
+	                if (DirectoryChanged != null) {
+	                    DirectoryChanged(this, new FTPDirectoryEventArgs(
+	                        clientDirectory, clientDirectory, DateTime.MinValue, ex));
+	                }
+	                EnableControl(true, true);
+	            });
 			}
 		}
 

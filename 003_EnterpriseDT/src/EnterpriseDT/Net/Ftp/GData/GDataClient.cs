@@ -417,7 +417,7 @@ namespace EnterpriseDT.Net.Ftp.GData
 			base.CancelTransfer();
 			// remoteTransferFile is the token passed to InsertAsync, so this targets the current
 			// upload.
-			GetDocsService().CancelAsync(remoteTransferFile);
+			uploader.CancelAsync(remoteTransferFile);
 		}
 
 		/// <summary>

@@ -831,11 +831,10 @@ namespace EnterpriseDT.Net.Ftp.Http
                 {
                     throw new FTPException(localPath + " is readonly - cannot write");
                 }
-                // An existing file is checked for read-only and opened for overwrite before the
-                // response is requested. A read-only file therefore raises before anything is read
-                // from the server.
-                streamWriter = defaultEncoding == null ?
-                        new StreamWriter(localPath) : new StreamWriter(localPath, false, defaultEncoding);
+                // An existing file is checked for read-only and test-opened for writing, without
+                // truncation, before the response is requested. A read-only file therefore raises
+                // before anything is read from the server.
+                new FileStream(localPath, FileMode.Open, FileAccess.Write).Close();
             }
 
             System.SystemException ex = null;
@@ -1157,9 +1156,10 @@ namespace EnterpriseDT.Net.Ftp.Http
                     resumeMarker = 0;
                 }
                 log.Debug("Local file exists. ResumeMarker=" + resumeMarker.ToString());
-                // For an existing file the output is opened before the response is requested, so a
-                // file that cannot be opened fails here without reading anything from the server.
-                stream = new BufferedStream(new FileStream(localPath, act));
+                // For an existing file a test open, without truncation, is made before the response
+                // is requested, so a file that cannot be opened fails here without reading anything
+                // from the server.
+                new FileStream(localPath, FileMode.Open, FileAccess.Write).Close();
             }
             // A range is requested only when resuming with a positive offset. AddRange takes an
             // int here, so the long marker is cast down, and the offset must not exceed
@@ -1753,8 +1753,10 @@ namespace EnterpriseDT.Net.Ftp.Http
             {
                 response = request.GetResponse();
                 UpdateResponseState(response);
-                // As with binary uploads, only 201 Created counts as success.
-                if (response.GetStatusCode() != System.Net.HttpStatusCode.Created)
+                // As with binary uploads, 201 Created, 200 OK and 204 No Content count as success.
+                if (response.GetStatusCode() != System.Net.HttpStatusCode.Created &&
+                    response.GetStatusCode() != System.Net.HttpStatusCode.OK &&
+                    response.GetStatusCode() != System.Net.HttpStatusCode.NoContent)
                 {
                     throw new FTPException("Failed to upload file '" + remoteName + "': " + response.GetStatusDescription());
                 }
@@ -1911,9 +1913,10 @@ namespace EnterpriseDT.Net.Ftp.Http
             {
                 response = request.GetResponse();
                 UpdateResponseState(response);
-                // Only 201 Created counts as a successful upload, so a server that answers 200 or
-                // 204 to PUT makes this throw.
-                if (response.GetStatusCode() != System.Net.HttpStatusCode.Created)
+                // 201 Created, 200 OK and 204 No Content count as a successful upload.
+                if (response.GetStatusCode() != System.Net.HttpStatusCode.Created &&
+                    response.GetStatusCode() != System.Net.HttpStatusCode.OK &&
+                    response.GetStatusCode() != System.Net.HttpStatusCode.NoContent)
                 {
                     throw new FTPException("Failed to upload file '" + remoteFile + "': " + response.GetStatusDescription());
                 }
@@ -1949,6 +1952,10 @@ namespace EnterpriseDT.Net.Ftp.Http
                 if (pos > 0)
                 {
                     currentDirectory = currentDirectory.Substring(0, pos);
+                }
+                else if (pos == 0)
+                {
+                    currentDirectory = "/";
                 }
             }
         }
@@ -2038,8 +2045,9 @@ namespace EnterpriseDT.Net.Ftp.Http
             }
 
             transferType = oldType;
-            // The page is decoded with DataEncoding, whatever charset the server declares.
-            string strResults = this.defaultEncoding.GetString(results, 0, results.Length);
+            // The page is decoded with DataEncoding (UTF-8 when it is null), whatever charset the
+            // server declares.
+            string strResults = (this.defaultEncoding ?? Encoding.UTF8).GetString(results, 0, results.Length);
             // Returns the href values exactly as written in the page, in document order, with
             // duplicates kept. The pattern uses IgnoreCase without Singleline, so '.' does not
             // cross line breaks. An anchor split over several lines, or one with an unquoted href,
@@ -2069,7 +2077,7 @@ namespace EnterpriseDT.Net.Ftp.Http
             transferType = FTPTransferType.BINARY;
             byte[] results = Get(Path.Combine(currentDirectory, dirname));
             transferType = oldType;
-            string strResults = defaultEncoding.GetString(results, 0, results.Length);
+            string strResults = (defaultEncoding ?? Encoding.UTF8).GetString(results, 0, results.Length);
             MatchCollection matches = a_href_pattern.Matches(strResults);
             var list = new FTPFile[matches.Count];
             int i = 0;

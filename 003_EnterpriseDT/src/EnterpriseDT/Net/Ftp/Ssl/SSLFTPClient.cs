@@ -132,10 +132,10 @@ namespace EnterpriseDT.Net.Ftp.Ssl
             get { return base.RemoteHost; }
             set
             {
-                // The host fills the common name only while it is unset, so an explicit
-                // ServerCommonName takes priority. Setting RemoteHost to "a" and then "b" leaves
-                // the common name as "a".
-                if (sslSettings.GetCommonName() == null)
+                // The host fills the common name while it is unset or still equals the previous
+                // host, so an explicit ServerCommonName takes priority. Setting RemoteHost to "a"
+                // and then "b" makes the common name "b".
+                if (sslSettings.GetCommonName() == null || sslSettings.GetCommonName() == base.RemoteHost)
                 {
                     sslSettings.SetCommonName(
                         value);

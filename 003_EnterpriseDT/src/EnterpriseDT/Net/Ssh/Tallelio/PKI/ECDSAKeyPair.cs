@@ -193,7 +193,9 @@ namespace EnterpriseDT.Net.Ssh.Tallelio.PKI
     public byte[] Sign(byte[] data)
     {
       // use the appropriate signer algorithm: SHA256withECDSA, etc
-      var signer = SignerUtilities.GetSigner(AlgorithmNames.KeyAlgorithm2WireFormat(KeyAlgorithm));
+      var signer = SignerUtilities.GetSigner(
+        KeyAlgorithm == PublicKeyAlgorithm.ECDSAsha2Nistp521 ? "SHA512withECDSA" :
+        KeyAlgorithm == PublicKeyAlgorithm.ECDSAsha2Nistp384 ? "SHA384withECDSA" : "SHA256withECDSA");
 
       // convert the private key to a ECPrivateKeyParameters object
       var privDSAParam = new ECPrivateKeyParameters(privateKey, publicKey.getParameters().Parameters);

@@ -393,7 +393,7 @@ namespace EnterpriseDT.Util
 			if (results.Length >= 2 || this.button2Text != null)
 			{
 				this.button2.Text = ((this.button2Text == null) ? results[1].ToString() : this.button2Text);
-				this.button2.Tag = results[1];
+				this.button2.Tag = (results.Length >= 2) ? results[1] : DialogResult.None;
 				if (this.defaultButton == MessageBoxDefaultButton.Button2)
 				{
 					base.AcceptButton = this.button2;
@@ -406,7 +406,7 @@ namespace EnterpriseDT.Util
 			if (results.Length >= 3 || this.button3Text != null)
 			{
 				this.button3.Text = ((this.button3Text == null) ? results[2].ToString() : this.button3Text);
-				this.button3.Tag = results[2];
+				this.button3.Tag = (results.Length >= 3) ? results[2] : DialogResult.None;
 				if (this.defaultButton == MessageBoxDefaultButton.Button3)
 				{
 					base.AcceptButton = this.button3;

@@ -125,9 +125,9 @@ namespace FtpActiveDataChannels
 		/// <summary> Closes the channel.</summary>
         internal override void Close()
 		{
-			// Close reads the accepted socket, so calling it before a connection was accepted
-			// fails on the cast or on null.
-			if (GetClientSecureSocket().Connected)
+			// Close reads the accepted socket, which stays null until a connection was accepted,
+			// so that case is treated as an unconnected channel.
+			if (acceptedSock != null && GetClientSecureSocket().Connected)
 			{	
 				log.Debug("Closing active data-channel.");
 				
@@ -161,6 +161,12 @@ namespace FtpActiveDataChannels
 			else
 			{	
 				log.Debug("Attempt to close unconnected active data-channel.");
+			}
+			
+			// In direct mode the listening socket is separate from the accepted one.
+			if (sock != acceptedSock)
+			{
+				sock.Close();
 			}
 		}
 	}

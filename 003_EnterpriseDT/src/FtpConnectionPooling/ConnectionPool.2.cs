@@ -275,12 +275,15 @@ namespace FtpConnectionPooling
 		/// </summary>
 		internal bool IsAnySlaveTransferring()
 		{
-			foreach (ExFTPConnection c in activeConnections) 
+			lock (poolLock) 
 			{
-				if (IsMaster(c) == false && c.IsTransferring)
-					return true;
+				foreach (ExFTPConnection c in activeConnections) 
+				{
+					if (IsMaster(c) == false && c.IsTransferring)
+						return true;
+				}
+				return false;
 			}
-			return false;
 		}
 
 		/// <summary>

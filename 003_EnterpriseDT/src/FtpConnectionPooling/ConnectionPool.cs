@@ -265,16 +265,19 @@ namespace FtpConnectionPooling
         /// </summary>
         internal bool HasActiveTransfers()
         {
-            // Not locked, so the result can be stale if the lists change while it runs.
-            foreach (ExFTPConnection conn in busyConnections)
+            // Locked so the lists cannot change while it runs.
+            lock (syncLock)
             {
-                if (!IsMasterConnection(conn) && conn.IsTransferring)
+                foreach (ExFTPConnection conn in busyConnections)
                 {
-                    return true;
+                    if (!IsMasterConnection(conn) && conn.IsTransferring)
+                    {
+                        return true;
+                    }
                 }
-            }
 
-            return false;
+                return false;
+            }
         }
 
         /// <summary>

@@ -137,7 +137,7 @@ namespace FtpDataSockets
 		internal override void Close()
 		{
 			// Closing an unconnected data socket is only logged, and nothing is shut down.
-			if (DataRawSocket.Connected)
+			if (ts != null && DataRawSocket.Connected)
 			{
 				log.Debug("Closing active data-channel.");
 

@@ -104,7 +104,7 @@ namespace FtpDirectoryCache
 			{
 				// Listings of the directory and of everything under it go first, then the
 				// directory's own entry in its parent listing.
-				RemoveListingsUnder(e.OldDirectoryPath);
+				RemoveListingsUnder(PathUtil.GetAbsolutePath(this.conn.ServerDirectory, e.OldDirectoryPath));
 				RemoveFileRecord(e.OldDirectoryPath);
 			}		
 		}

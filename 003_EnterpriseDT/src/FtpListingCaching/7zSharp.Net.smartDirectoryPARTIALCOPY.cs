@@ -53,7 +53,7 @@ namespace FtpListingCaching
             {
                 // Drops the cached listings for the deleted directory and the paths under it, then
                 // removes its entry from the parent listing.
-                RemoveCachedPathsUnder(e.OldDirectoryPath);
+                RemoveCachedPathsUnder(EnterpriseDT.Util.PathUtil.GetAbsolutePath(this.connection.ServerDirectory, e.OldDirectoryPath));
                 RemoveCachedFile(e.OldDirectoryPath);
             }
         }
@@ -256,7 +256,8 @@ namespace FtpListingCaching
             }
             if (fileInfo != null)
             {
-                fileInfo.Path = oldPath;
+                fileInfo.Name = fileName2;
+                fileInfo.Path = newPath;
                 arrayList2.Add(fileInfo);
                 return;
             }

@@ -72,8 +72,10 @@ namespace FtpProxyControl
 		internal ProxyFtpControlSocket(EnterpriseDT.Util.Socks.SocksContext socksContext, EnterpriseDT.Net.Proxy.ProxySettings proxySettings, System.String host, int controlPort, int connectTimeout, System.Text.Encoding encoding, EnterpriseDT.Util.Debug.ILogTag tag)
 			: base(tag)
 		{
-			// The control socket is always created as IPv4 TCP.
-			BaseSocket socket = new StandardSocket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp, tag);
+			// The control socket is TCP; on a direct connection it takes the address family of
+			// the server, otherwise it is IPv4.
+			AddressFamily family = (socksContext == null && (proxySettings == null || proxySettings.ProxyType == ProxyType.NoProxy)) ? AddressUtilities.Resolve(host).AddressFamily : AddressFamily.InterNetwork;
+			BaseSocket socket = new StandardSocket(family, SocketType.Stream, ProtocolType.Tcp, tag);
 
             this.InitializeProxy(socket, socksContext, proxySettings, host, controlPort, connectTimeout, encoding);
 		}
@@ -210,7 +212,7 @@ namespace FtpProxyControl
 		{
             log.Debug("NewActiveDataSocket(" + port + ")");
             
-            BaseSocket dataSock = new StandardSocket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp, logTag);
+            BaseSocket dataSock = new StandardSocket(controlSock.AddressFamily, SocketType.Stream, ProtocolType.Tcp, logTag);
             
 			this.BindActiveListener(port, dataSock);
 			
@@ -285,8 +287,8 @@ namespace FtpProxyControl
             string portStr = replyText.Substring(start, end - start).Trim();
             int port = Int32.Parse(portStr);
             // EPSV gives only a port, so the data connection goes to the address the control
-            // connection was made to.
-            string ip = remoteAddr.ToString();
+            // connection was made to (the remote host name when going through a proxy).
+            string ip = proxyConnector == null ? remoteAddr.ToString() : remoteHost;
             return CreatePassiveDataSocket(ip, port);
 		}		
 		
@@ -308,7 +310,7 @@ namespace FtpProxyControl
                     }
                     // Binding to any local address; the address advertised in PORT is the control
                     // connection's local address, paired with the port the listener actually got.
-                    System.Net.IPEndPoint tmpBindAddr = new System.Net.IPEndPoint(IPAddress.Any, port);
+                    System.Net.IPEndPoint tmpBindAddr = new System.Net.IPEndPoint(controlSock.AddressFamily == AddressFamily.InterNetworkV6 ? IPAddress.IPv6Any : IPAddress.Any, port);
                     log.Debug("NewActiveDataSocket(" + tmpBindAddr + ")");
                     socket.Bind(tmpBindAddr);
                     // The backlog is 5.
@@ -363,7 +365,7 @@ namespace FtpProxyControl
 			
             log.Debug("NewPassiveDataSocket(" + address + "," + port + ")");
 
-            BaseSocket dataSock = new StandardSocket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp, logTag);
+            BaseSocket dataSock = new StandardSocket(controlSock.AddressFamily, SocketType.Stream, ProtocolType.Tcp, logTag);
 
 			this.ConnectDataSocket(address, port, dataSock);
 			

@@ -27,9 +27,9 @@ namespace FtpScriptCommands {
             if (!Path.IsPathRooted(localPath))
                 localPath = Path.Combine(engine.LocalDir, localPath);
 
-            // Without a second argument, the remote name is the local argument as typed, not the
-            // resolved path.
-            string remoteName = res[0];
+            // Without a second argument, the remote name is the file name part of the local
+            // argument, not the resolved path.
+            string remoteName = Path.GetFileName(res[0]);
             if (res.Length > 1)
                 remoteName = res[1];
 

@@ -241,6 +241,10 @@ namespace FtpTaskProcessing
                         {
                             this.connectionPool.RetireConnection(connection);
                         }
+                        else
+                        {
+                            this.connectionPool.ReleaseConnection(connection);
+                        }
                         // Requeues the failed task only where it can still run: pool connections
                         // remain connected and AutoRequeue is on, or none remain and fallback to
                         // the main connection is on. Otherwise the error is recorded on the task.

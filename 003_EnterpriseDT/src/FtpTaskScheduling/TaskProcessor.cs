@@ -322,6 +322,7 @@ namespace FtpTaskScheduling
 								if (connMgr != null)
 								{
 									connMgr.Release(exFtp);
+									connMgr = null;
 								}
 								// Release the lock so that other methods may run
 								System.Threading.Monitor.Exit(exFtp);
@@ -362,6 +363,7 @@ namespace FtpTaskScheduling
 						{
 							// Otherwise, store the exception for the caller
 							FailTask(task, ex);
+							CompleteTask(task, connection);
 						}
 						// Purge the task queue if the main connection is closed or is the only one
 						if ((!exFtp.IsConnected) || (pool.IsSingleConnection() && !pool.FallBackToMainConnection))

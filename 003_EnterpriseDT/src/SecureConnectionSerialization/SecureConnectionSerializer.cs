@@ -101,6 +101,10 @@ namespace SecureConnectionSerialization {
                 };
             }
 
+            // An unrecognised file type produces no certificate code
+            if (createMethodName == null)
+                return;
+
             // Create code for new SSLFTPCertificate
             CodeTypeReferenceExpression typereference = new CodeTypeReferenceExpression(typeof(SSLFTPCertificate));
             CodeMethodInvokeExpression createCert = new CodeMethodInvokeExpression(typereference,
@@ -153,6 +157,10 @@ namespace SecureConnectionSerialization {
                     new CodePrimitiveExpression(cert.CertFile)
                 };
             }
+
+            // An unrecognised file type produces no certificate code
+            if (createMethodName == null)
+                return;
 
             // Create code for new SSLFTPCertificate
             CodeTypeReferenceExpression typereference = new CodeTypeReferenceExpression(typeof(SSLFTPCertificate));

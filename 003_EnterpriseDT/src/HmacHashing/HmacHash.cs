@@ -18,8 +18,16 @@ namespace HmacHashing
         /// Constructs a new HmacHash object.
         /// </summary>
         /// <param name="hash">The <see cref="HashType"/> value that indicates the hash algorithm to use.</param>
-        public HmacHash(HashType hash) : this(hash, null)
+        public HmacHash(HashType hash) : this(hash, CreateRandomKey(hash))
         {
+        }
+
+        // Random key sized to the digest: 16 bytes for MD5 and 20 for SHA1.
+        private static byte[] CreateRandomKey(HashType hash)
+        {
+            byte[] key = new byte[hash == HashType.MD5 ? 16 : 20];
+            new RNGCryptoServiceProvider().GetBytes(key);
+            return key;
         }
 		
 	/// <summary>

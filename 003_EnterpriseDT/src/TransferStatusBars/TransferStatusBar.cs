@@ -141,13 +141,13 @@ namespace TransferStatusBars
 		// upload ended
 		private void		OnUploaded(object sender, FTPFileTransferEventArgs e)
 		{
-			UpdateTransfer(null, -1, e.FileSize);
+			UpdateTransfer(null, e.FileSize, e.FileSize);
 		}
 
 		// download ended
 		private	void			OnDownloaded(Object sender, FTPFileTransferEventArgs e)
 		{
-			UpdateTransfer(null, -1, e.FileSize);
+			UpdateTransfer(null, e.FileSize, e.FileSize);
 		}
 
 		private delegate void		TransferUpdateHandler(string remoteFileName, long fileSize, long bytesTransferred);

@@ -170,10 +170,19 @@ namespace NetListeners
 			listenerSocket = new RawSockets.RawSocket(AddressFamily.InterNetwork, SocketType.Stream, System.Net.Sockets.ProtocolType.Tcp
 				, GetOptions());
 
-			GetSocket().Bind(localPt);
+			try
+			{
+				GetSocket().Bind(localPt);
 
-			// Set the backlog to MaxConnections 
-			GetSocket().Listen(0x7fffffff);
+				// Set the backlog to MaxConnections 
+				GetSocket().Listen(0x7fffffff);
+			}
+			catch
+			{
+				GetSocket().Close();
+				listenerSocket = null;
+				throw;
+			}
 		}
 
 

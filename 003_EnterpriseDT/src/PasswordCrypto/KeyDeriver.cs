@@ -1,3 +1,4 @@
+using System;
 using System.Security.Cryptography;
 using System.Text;
 
@@ -18,7 +19,7 @@ namespace PasswordCrypto
             var key = new Rfc2898DeriveBytes(password, salt, Iterations)
                 .GetBytes(KeyLength);
 
-            return Encoding.UTF8.GetString(key);
+            return Convert.ToBase64String(key);
         }
     }
 }

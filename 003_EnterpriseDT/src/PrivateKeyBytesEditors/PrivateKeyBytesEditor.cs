@@ -28,8 +28,8 @@ namespace PrivateKeyBytesEditors
 			}
 			// The base browse also prompts for the passphrase and stores it on the connection.
 			string fileName = BrowseForPrivateKey(null, connection);
-			// Any cancel, missing file or read error yields null, so the previous bytes are
-			// cleared rather than kept.
+			// Any cancel, missing file or read error returns the incoming value, so the previous
+			// bytes are kept.
 			if (!string.IsNullOrEmpty(fileName) && File.Exists(fileName))
 			{
 				try
@@ -41,7 +41,7 @@ namespace PrivateKeyBytesEditors
 					MessageBox.Show("Failed to open file " + fileName, "Failed to open key file", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 				}
 			}
-			return null;
+			return value;
 		}
 	}
 }

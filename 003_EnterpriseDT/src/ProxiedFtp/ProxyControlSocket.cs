@@ -180,7 +180,7 @@ internal class ProxyControlSocket : EnterpriseDT.Net.Ftp.FTPControlSocket
             // A reply without both delimiters makes the indices invalid, and Substring or
             // int.Parse throws.
             int port = int.Parse(replyText.Substring(length, endIndex - length).Trim());
-            string host = this.remoteAddr.ToString();
+            string host = this.remoteAddr?.ToString() ?? this.remoteHost;
             return this.CreatePassiveDataSocket(host, port);
         }
         else

@@ -55,9 +55,9 @@ namespace ProxySettingsUI
 
 			this.addressTextBox.Text	= context.ProxyAddress != null ? context.ProxyAddress.ToString() : "";
 			this.portTextBox.Text	= context.ProxyPort.ToString();
-			// PublicProxyAddress is not null-checked like ProxyAddress, so a context with no
-			// public address throws here.
-			this.internetAddressTextBox.Text	= context.PublicProxyAddress.ToString();
+			// PublicProxyAddress is optional, so a context with no public address leaves
+			// the box empty.
+			this.internetAddressTextBox.Text	= context.PublicProxyAddress != null ? context.PublicProxyAddress.ToString() : "";
 
 			if (context is EnterpriseDT.Util.Socks.Socks4Context)
 			{

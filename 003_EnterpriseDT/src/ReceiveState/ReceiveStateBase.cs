@@ -13,27 +13,27 @@ internal abstract class ReceiveStateBase
 	public virtual void SetClosed()
 	{
 		State = ReceiverState.Closed;
-		ReceivedSignal.Set();
+		RaiseSignal();
 	}
 
 	public virtual void SetError(string message)
 	{
 		ErrorMessage = message;
 		State = ReceiverState.Error;
-		ReceivedSignal.Set();
+		RaiseSignal();
 	}
 
 	public virtual void SetError(Exception error)
 	{
 		Failure = error;
 		State = ReceiverState.Error;
-		ReceivedSignal.Set();
+		RaiseSignal();
 	}
 
 	public virtual void SetReady()
 	{
 		State = ReceiverState.Ready;
-		ReceivedSignal.Set();
+		RaiseSignal();
 	}
 
 	public WaitHandle GetWaitHandle()
@@ -57,23 +57,50 @@ internal abstract class ReceiveStateBase
 	}
 
 	/// <summary>
-	/// The event is manual-reset, so it is cleared after each wait to re-arm it. A Set that lands
-	/// between the wait and the Reset is lost.
+	/// The event is manual-reset, so it is cleared after each wait, once no signal is pending, to
+	/// re-arm it.
 	/// </summary>
 	public void WaitForSignal()
 	{
 		ReceivedSignal.WaitOne();
-		ReceivedSignal.Reset();
+		ConsumeSignal();
 	}
 
 	/// <summary>
-	/// Returns false on timeout. The event is reset in either case.
+	/// Returns false on timeout. A received signal is consumed.
 	/// </summary>
 	public bool WaitWithTimeout(int timeout)
 	{
 		bool signalled = ReceivedSignal.WaitOne(timeout, exitContext: false);
-		ReceivedSignal.Reset();
+		if (signalled)
+		{
+			ConsumeSignal();
+		}
 		return signalled;
+	}
+
+	private void RaiseSignal()
+	{
+		lock (signalLock)
+		{
+			pendingSignals++;
+			ReceivedSignal.Set();
+		}
+	}
+
+	private void ConsumeSignal()
+	{
+		lock (signalLock)
+		{
+			if (pendingSignals > 0)
+			{
+				pendingSignals--;
+			}
+			if (pendingSignals == 0)
+			{
+				ReceivedSignal.Reset();
+			}
+		}
 	}
 
 	protected ReceiveStateBase()
@@ -82,6 +109,10 @@ internal abstract class ReceiveStateBase
 	}
 
 	protected ManualResetEvent ReceivedSignal;
+
+	private readonly object signalLock = new object();
+
+	private int pendingSignals;
 
 	protected ReceiverState State;
 

@@ -59,7 +59,7 @@ namespace ReflectionUtilities
 
             public bool ContainsKey(TKey key)
             {
-                return cache.ContainsKey(key);
+                return cache != null && cache.ContainsKey(key);
             }
 
             public ICollection<TKey> Keys

@@ -125,8 +125,8 @@ internal class SftpChannelReceiver : ChannelBase, IChannelEvents, ISftpMessagePr
 
     public void OnChannelEof()
     {
-        // On EOF the whole session is closed, not just this channel.
-        session.Close();
+        // On EOF the flag is recorded; the session stays open.
+        MarkEof();
         log.Debug("Channel EOF");
     }
 

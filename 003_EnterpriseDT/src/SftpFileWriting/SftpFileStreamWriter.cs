@@ -224,11 +224,12 @@ internal class SftpFileStreamWriter : Stream
        {
                try
                {
-                       // In parallel mode completed ids are only pruned here; in serial mode the
-                       // list is empty, since serial writes add no ids.
+                       // In parallel mode completed ids are pruned and the rest awaited here; in
+                       // serial mode the list is empty, since serial writes add no ids.
                        if (parallelMode)
                        {
                                RemoveCompletedRequests();
+                               WaitForPendingRequests();
                        }
                        else
                        {

@@ -21,8 +21,8 @@ namespace SignalCounting
         }
 
         /// <summary>
-        /// Reads without taking the lock, so a read-modify-write through the operators can lose an
-        /// update when two threads change the count together.
+        /// Reads without taking the lock; the operators hold the lock around their read-modify-write
+        /// so concurrent changes are not lost.
         /// </summary>
         public long GetCount()
         {
@@ -47,9 +47,8 @@ namespace SignalCounting
                     this._readerCount = value;
                     if (this._readerCount == 0L)
                     {
-                        // Pulse wakes only one thread in WaitUntilZero; any other waiters keep
-                        // waiting until their timeout.
-                        Monitor.Pulse(this._lock);
+                        // PulseAll wakes every thread waiting in WaitUntilZero.
+                        Monitor.PulseAll(this._lock);
                     }
                 }
                 finally
@@ -82,7 +81,10 @@ namespace SignalCounting
         /// </summary>
         public static SignalCounter operator --(SignalCounter a)
         {
-            a.SetCount(a.GetCount() - 1L);
+            lock (a._lock)
+            {
+                a.SetCount(a.GetCount() - 1L);
+            }
             return a;
         }
 
@@ -92,19 +94,28 @@ namespace SignalCounting
         /// </summary>
         public static SignalCounter operator +(SignalCounter a, int b)
         {
-            a.SetCount(a.GetCount() + ((long) b));
+            lock (a._lock)
+            {
+                a.SetCount(a.GetCount() + ((long) b));
+            }
             return a;
         }
 
         public static SignalCounter operator ++(SignalCounter a)
         {
-            a.SetCount(a.GetCount() + 1L);
+            lock (a._lock)
+            {
+                a.SetCount(a.GetCount() + 1L);
+            }
             return a;
         }
 
         public static SignalCounter operator -(SignalCounter a, int b)
         {
-            a.SetCount(a.GetCount() - ((long) b));
+            lock (a._lock)
+            {
+                a.SetCount(a.GetCount() - ((long) b));
+            }
             return a;
         }
     }

@@ -86,8 +86,8 @@ namespace SocksClient
             Array.Copy(addrBytes, 0, toProxy, 4, addrLen);
             // The two port bytes follow the address; the order of these two calls fixes their byte
             // order on the wire.
-            toProxy[4 + addrLen] = SocksProtocol.LowByte(port);
-            toProxy[4 + addrLen + 1] = SocksProtocol.HighByte(port);
+            toProxy[4 + addrLen] = SocksProtocol.HighByte(port);
+            toProxy[4 + addrLen + 1] = SocksProtocol.LowByte(port);
 
             LOG.Debug("Sending request:");
             SocksProtocol.LogBytes(LOG, "  ", toProxy);
@@ -132,8 +132,8 @@ namespace SocksClient
             // to line up with the port offset.
             byte[] hostBytes = SocksProtocol.GetAsciiBytes(host);
             Array.Copy(hostBytes, 0, toProxy, 5, hostBytes.Length);
-            toProxy[5 + host.Length] = SocksProtocol.LowByte(port);
-            toProxy[5 + host.Length + 1] = SocksProtocol.HighByte(port);
+            toProxy[5 + host.Length] = SocksProtocol.HighByte(port);
+            toProxy[5 + host.Length + 1] = SocksProtocol.LowByte(port);
 
             LOG.Debug("Sending request:");
             SocksProtocol.LogBytes(LOG, "  ", toProxy);

@@ -74,8 +74,11 @@ namespace Ssh.Negotiation
 						versionBuffer.Append((char)current);
 					}
 					// The byte read when the loop ended was consumed but not yet stored, so it is
-					// stored here.
-					versionBuffer.Append((char)current);
+					// stored here unless the input ran out.
+					if (current != -1)
+					{
+						versionBuffer.Append((char)current);
+					}
 					// The LF ends the loop without being appended, so current == 10 afterwards
 					// means a whole line was read.
 					while ((current = input.ReadByte()) != 10 && versionBuffer.Length < maxVersionLength && current != -1)
@@ -91,6 +94,11 @@ namespace Ssh.Negotiation
 						throw new ProtocolException("Connection actively blocked by server", versionBuffer.ToString());
 					}
 					int prefixIndex = versionBuffer.ToString().IndexOf(versionPrefix);
+					if (prefixIndex < 0 && current == -1 && versionBuffer.Length < maxVersionLength)
+					{
+						log.Debug("Waiting for rest of version line");
+						return;
+					}
 					if (prefixIndex < 0)
 					{
 						log.Error("Not an SSH server. Read: '" + versionBuffer.ToString() + "'");

@@ -30,9 +30,8 @@ internal abstract class SshChannelBase
 
 	internal uint GetLocalWindowSize()
 	{
-		// The local window size is read through the window object and not from the LocalWindowSize
-		// field.
-		return window.GetRemoteWindowSize();
+		// The local window size is read from the LocalWindowSize field.
+		return LocalWindowSize;
 	}
 
 	internal int GetExitStatus()

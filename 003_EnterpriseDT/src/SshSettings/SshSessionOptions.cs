@@ -6,7 +6,7 @@ namespace SshSettings
     {
         public SshSessionOptions()
         {
-            this.random = new System.Random();
+            this.random = new CryptoRandom();
             this.authenticationType = EnterpriseDT.Net.Ssh.AuthenticationType.Password;
             this.terminalType = "vt100";
             this.terminalWidth = 80;
@@ -301,5 +301,53 @@ namespace SshSettings
         private System.Int32 windowSize;
         private System.Int32 packetSize;
         private System.Int32 keepAlive = -1;
+
+        private sealed class CryptoRandom : System.Random
+        {
+            private readonly System.Security.Cryptography.RandomNumberGenerator rng = System.Security.Cryptography.RandomNumberGenerator.Create();
+
+            private ulong NextUInt64()
+            {
+                byte[] buf = new byte[8];
+                lock (rng) rng.GetBytes(buf);
+                return BitConverter.ToUInt64(buf, 0);
+            }
+
+            protected override double Sample()
+            {
+                return (NextUInt64() >> 11) * (1.0 / (1UL << 53));
+            }
+
+            public override double NextDouble()
+            {
+                return Sample();
+            }
+
+            public override int Next()
+            {
+                return Next(0, int.MaxValue);
+            }
+
+            public override int Next(int maxValue)
+            {
+                return Next(0, maxValue);
+            }
+
+            public override int Next(int minValue, int maxValue)
+            {
+                if (minValue > maxValue) throw new ArgumentOutOfRangeException("minValue");
+                ulong range = (ulong)((long)maxValue - minValue);
+                if (range == 0) return minValue;
+                ulong limit = ulong.MaxValue - (ulong.MaxValue % range);
+                ulong v;
+                do { v = NextUInt64(); } while (v >= limit);
+                return (int)(minValue + (long)(v % range));
+            }
+
+            public override void NextBytes(byte[] buffer)
+            {
+                lock (rng) rng.GetBytes(buffer);
+            }
+        }
     }
 }

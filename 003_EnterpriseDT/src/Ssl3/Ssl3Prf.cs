@@ -104,11 +104,11 @@ namespace Ssl3
             if (!disposed)
             {
                 disposed = true;
-                md5.Clear();
-                sha1.Clear();
-                system.Array.Clear(secret, 0, secret.Length);
-                system.Array.Clear(pending, 0, pending.Length);
-                system.Array.Clear(seed, 0, seed.Length);
+                if (md5 != null) md5.Clear();
+                if (sha1 != null) sha1.Clear();
+                if (secret != null) system.Array.Clear(secret, 0, secret.Length);
+                if (pending != null) system.Array.Clear(pending, 0, pending.Length);
+                if (seed != null) system.Array.Clear(seed, 0, seed.Length);
             }
         }
 

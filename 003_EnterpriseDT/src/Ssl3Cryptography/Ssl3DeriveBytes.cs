@@ -119,11 +119,16 @@ namespace Ssl3Cryptography
             if (!disposed)
             {
                 disposed = true;
-                md5.Clear();
-                sha1.Clear();
-                Array.Clear(secret, 0, secret.Length);
-                Array.Clear(buffer, 0, buffer.Length);
-                Array.Clear(seed, 0, seed.Length);
+                if (md5 != null)
+                    md5.Clear();
+                if (sha1 != null)
+                    sha1.Clear();
+                if (secret != null)
+                    Array.Clear(secret, 0, secret.Length);
+                if (buffer != null)
+                    Array.Clear(buffer, 0, buffer.Length);
+                if (seed != null)
+                    Array.Clear(seed, 0, seed.Length);
             }
         }
 

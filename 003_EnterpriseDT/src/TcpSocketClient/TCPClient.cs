@@ -62,7 +62,7 @@ public virtual void Connect(string hostname, int  port)
 				throw new ArgumentNullException();
 			}
             IPHostEntry hostEntry = Dns.GetHostEntry(hostname);
-            IPAddress address=hostEntry.AddressList[0];
+            IPAddress address=Array.Find(hostEntry.AddressList, a => a.AddressFamily == AddressFamily.InterNetwork) ?? hostEntry.AddressList[0];
 			Connect(address,port);
 		}
 			
@@ -124,8 +124,8 @@ public System.Net.Sockets.LingerOption LingerState
 
 public bool DebugEnabled
 		{
-			get { return (int) GetSocket().mh2gRFge113(System.Net.Sockets.SocketOptionLevel.Tcp, System.Net.Sockets.SocketOptionName.Debug) != 0; }
-			set { GetSocket().SetSocketOption(System.Net.Sockets.SocketOptionLevel.Tcp, System.Net.Sockets.SocketOptionName.Debug, (value ? 1 : 0)); }
+			get { return (int) GetSocket().mh2gRFge113(System.Net.Sockets.SocketOptionLevel.Socket, System.Net.Sockets.SocketOptionName.Debug) != 0; }
+			set { GetSocket().SetSocketOption(System.Net.Sockets.SocketOptionLevel.Socket, System.Net.Sockets.SocketOptionName.Debug, (value ? 1 : 0)); }
 		}
 
 public int ReceiveBufferSize

@@ -84,7 +84,7 @@ namespace TlsHandshake
             {
                 if ( hash[i] != peerMessage[i] )
                 {
-                    throw new SslException(AlertDescription.HandshakeFailiure,
+                    throw new SslException(AlertDescription.HandshakeFailure,
                         "The computed hash verification does not correspond " +
                         "with the one of the client."); 
                 }

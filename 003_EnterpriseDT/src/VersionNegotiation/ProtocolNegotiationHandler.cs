@@ -90,6 +90,11 @@ internal class ProtocolNegotiationHandler : ReceiveStateBase, IChannelSink, ICon
 					int prefixIndex = versionLine.ToString().IndexOf(VersionPrefix);
 					if (prefixIndex < 0)
 					{
+						if (versionLine.Length >= MaxVersionLength)
+						{
+							log.Error("Failed to find version prefix. Read: '" + versionLine.ToString() + "'");
+							throw new ProtocolErrors.BlockedConnectionException("Missing version prefix", versionLine.ToString());
+						}
 						log.Debug("Waiting for rest of version line. Read: '" + versionLine.ToString() + "'");
 						return;
 					}

@@ -179,7 +179,8 @@ namespace Ssl3MacHashing
         /// </summary>
         ~HMAC()
         {
-            hashAlgorithm.Clear();
+            if (hashAlgorithm != null)
+                hashAlgorithm.Clear();
         }
 
         #endregion

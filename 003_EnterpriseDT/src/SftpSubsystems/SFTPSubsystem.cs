@@ -133,18 +133,18 @@ namespace SftpSubsystems {
             
             // Get reply and log it
             SftpMessage pkt = this.ioFactory.GetReply(init.RequestId());
+            CheckReply(pkt);
             pkt.Log(REPLY);
 
             // Negotiate SFTP version
-            CheckReply(pkt);
             
             // The exact type is compared, so a subclass of VersionResponse is treated as
             // unexpected. The same exact-type comparison is used for every reply check in this
             // class.
             if(pkt.GetType().Equals(typeof(VersionResponse))) {
-                // The server's reported version is stored as-is even if it is above the version
+                // The session runs at the lower of the server's reported version and the version
                 // offered by the client. The Encoding property keys off this value.
-                sftpVersion = ((VersionResponse)pkt).Version;
+                sftpVersion = Math.Min(((VersionResponse)pkt).Version, CLIENT_VERSION);
                 log.Info("Server SFTP version: {0}", sftpVersion);
             } else {
                 string msg = "SFTP subsystem failed to initialize";
@@ -211,8 +211,8 @@ namespace SftpSubsystems {
         
             // Get reply and log it
             SftpMessage pkt = this.ioFactory.GetReply(reqId);
-            pkt.Log(REPLY);
             CheckReply(pkt);
+            pkt.Log(REPLY);
 
             int result = 0;
             if(pkt.GetType().Equals(typeof(NamesResponse))) {
@@ -266,8 +266,8 @@ namespace SftpSubsystems {
 
             // Get reply and log it
             SftpMessage pkt = this.ioFactory.GetReply(requestId);
-            pkt.Log(REPLY);
             CheckReply(pkt);
+            pkt.Log(REPLY);
             
             string ret = null;
             if(pkt.GetType().Equals(typeof(NamesResponse))) {
@@ -364,8 +364,8 @@ namespace SftpSubsystems {
 
             // Get reply and log it
             SftpMessage pkt = this.ioFactory.GetReply(reqId);
-            pkt.Log(REPLY);
             CheckReply(pkt);
+            pkt.Log(REPLY);
 
             RemoteFile dirHandle = null;
             if(pkt.GetType().Equals(typeof(AttributesResponse))) {
@@ -462,8 +462,8 @@ namespace SftpSubsystems {
         
             // Get reply and log it
             SftpMessage pkt = this.ioFactory.GetReply(reqId);
-            pkt.Log(REPLY);
             CheckReply(pkt);
+            pkt.Log(REPLY);
 
             // Stays -1 when the server answers with EOF, so -1 means end of file. A 0 can only
             // come back from an empty data reply.
@@ -681,8 +681,8 @@ namespace SftpSubsystems {
             
             // Get reply and log it
             SftpMessage pkt = this.ioFactory.GetReply(reqId);
-            pkt.Log(REPLY);
             CheckReply(pkt);
+            pkt.Log(REPLY);
 
             string ret = null;
             // Only a string reply yields text. A status reply throws even when the status is OK.
@@ -718,8 +718,8 @@ namespace SftpSubsystems {
 
             // Get reply and log it
             SftpMessage pkt = this.ioFactory.GetReply(reqId);
-            pkt.Log(REPLY);
             CheckReply(pkt);
+            pkt.Log(REPLY);
 
             FileAttributes attributes = null;
             if(pkt.GetType().Equals(typeof(AttributesResponse))) {
@@ -756,8 +756,8 @@ namespace SftpSubsystems {
 
             // Get reply and log it
             SftpMessage pkt = this.ioFactory.GetReply(reqId);
-            pkt.Log(REPLY);
             CheckReply(pkt);
+            pkt.Log(REPLY);
 
             FileAttributes attributes = null;
             if(pkt.GetType().Equals(typeof(AttributesResponse))) {
@@ -805,8 +805,8 @@ namespace SftpSubsystems {
 
             // Get reply and log it
             SftpMessage pkt = this.ioFactory.GetReply(reqId);
-            pkt.Log(REPLY);
             CheckReply(pkt);
+            pkt.Log(REPLY);
 
             if(pkt.GetType().Equals(typeof(NamesResponse))) {
                 RemoteFile[] response = ((NamesResponse)pkt).GetPaths();
@@ -845,7 +845,7 @@ namespace SftpSubsystems {
         private byte[] GetHandleResponse(int aRequestId) {
             // Get reply and log it
             SftpMessage pkt = this.ioFactory.GetReply(aRequestId);
-            pkt.Log(REPLY);
+            if(pkt != null) pkt.Log(REPLY);
             
             if(pkt == null) {
                 string message = "Unexpected null server response";
@@ -929,7 +929,7 @@ namespace SftpSubsystems {
                     
             // Get reply and log it
             SftpMessage pkt = this.ioFactory.GetReply(aRequestId);
-            pkt.Log(REPLY);
+            if(pkt != null) pkt.Log(REPLY);
             
             // Only a status reply is acceptable. Any status other than OK throws with the server's
             // code attached, so callers can inspect it.

@@ -171,7 +171,7 @@ namespace SshUtilities {
         /// <summary>
         /// Reads from the stream until the requested number
         /// of bytes have been read. Blocks until this has occurred
-        /// (or until the stream closes).
+        /// (throws EndOfStreamException if the stream closes first).
         /// </summary>
         /// <param name="input">the stream</param>
         /// <param name="buf">the buffer to read in to</param>
@@ -180,11 +180,14 @@ namespace SshUtilities {
         public static void ReadFully(Stream input, byte[] buf, int off, int len) {
             // check that there is the right amount present
             do {
-                // If the stream ends early the loop stops without error, and the rest of buf is
-                // left as it was. ReadInt32 then decodes zeros from its fresh buffer.
+                // If the stream ends before len bytes have been read, EndOfStreamException is
+                // thrown rather than returning a partly filled buffer.
                 int charsRead = input.Read(buf, off, len);
-                if (charsRead <= 0)
+                if (charsRead <= 0) {
+                    if (len > 0)
+                        throw new EndOfStreamException("Stream closed before all data was read");
                     break;
+                }
                 len -= charsRead;
                 off += charsRead;
             } while (len > 0);

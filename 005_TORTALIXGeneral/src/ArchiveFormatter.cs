@@ -152,9 +152,9 @@ namespace TORTALIX.General {
 
       while (true) {
         ReadVariable(Archive, out Name, out Value, PassThrough);
-        // The name is lowered before comparing but the terminator is not, so a terminator holding
-        // capitals never matches and reading goes on to the end of stream exception.
-        if (Name.ToLower() == Terminator) { return ret; }
+        // The name and the terminator are both lowered before comparing, so the terminator
+        // matches regardless of case.
+        if (Terminator != null && Name.ToLower() == Terminator.ToLower()) { return ret; }
         // Pairs are kept in order and duplicates are kept, so callers decide how repeated names
         // are merged.
         ret.Add(new KeyValuePair<string, string>(Name, Value));

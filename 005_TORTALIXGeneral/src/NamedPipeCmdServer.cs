@@ -112,10 +112,12 @@ namespace TORTALIX.General {
       // callback from using a closed pipe.
       if (!IsOpen) { return; }
 
+      bool loWaiting = false;
+      try {
       _Server.EndWaitForConnection(result);
 
-      // A client that disconnects mid message makes this throw inside the callback, and no further
-      // wait is begun.
+      // A client that disconnects mid message makes this throw inside the callback; the catch
+      // below drops that client and waits again.
       List<KeyValuePair<string, string>> temp = ArchiveFormatter.ReadVariableList(_Server);
 
       string loCommand = null;
@@ -172,6 +174,7 @@ namespace TORTALIX.General {
         _Server.Disconnect();
         // The next connection may now arrive while this handler is still running.
         _Server.BeginWaitForConnection(WaitForConnectionAsyncCallback, null);
+        loWaiting = true;
 
       } //if
 
@@ -207,6 +210,7 @@ namespace TORTALIX.General {
       ArchiveFormatter.WriteVariableList(_Server, e.ReturnParameters);
 
       // The reply must be fully written before disconnecting, or the client's read fails.
+      _Server.WaitForPipeDrain();
       _Server.Disconnect();
 
       if (e.EndServer) {
@@ -216,6 +220,15 @@ namespace TORTALIX.General {
         // time.
         _Server.BeginWaitForConnection(WaitForConnectionAsyncCallback, null);
       } //if-else
+      } catch (Exception) {
+        // A failed exchange drops that client and listening resumes, unless the server is closed
+        // or a wait is already pending.
+        if (!IsOpen || loWaiting) { return; }
+        try {
+          if (_Server.IsConnected) { _Server.Disconnect(); }
+          _Server.BeginWaitForConnection(WaitForConnectionAsyncCallback, null);
+        } catch (Exception) { }
+      } //try-catch
 
     } //WaitForConnectionAsyncCallback
 

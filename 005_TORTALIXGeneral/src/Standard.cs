@@ -79,8 +79,8 @@ namespace TORTALIX.General {
       if (ObjectType == typeof(int)) { return DataTypeFormatting.Int; }
       if (ObjectType == typeof(short)) { return DataTypeFormatting.Int; }
       if (ObjectType == typeof(long)) { return DataTypeFormatting.Int; }
-      // double is mapped to Int here, while float maps to Decimal.
-      if (ObjectType == typeof(double)) { return DataTypeFormatting.Int; } 
+      // double is mapped to Decimal here, like float.
+      if (ObjectType == typeof(double)) { return DataTypeFormatting.Decimal; } 
 
       if (ObjectType == typeof(float)) { return DataTypeFormatting.Decimal; } 
       if (ObjectType == typeof(decimal)) { return DataTypeFormatting.Decimal; } 

@@ -804,9 +804,9 @@ namespace TORTALIX.General
             }
             else
             {
-                // Convert.ToDecimal uses the current culture; the buffer always uses '.', which
-                // may not be the culture's decimal separator.
-                decimal Numerator = Convert.ToDecimal(Buffer.ToString());
+                // Convert.ToDecimal is given the invariant culture, because the buffer always
+                // uses '.' as the decimal separator.
+                decimal Numerator = Convert.ToDecimal(Buffer.ToString(), CultureInfo.InvariantCulture);
                 // Dividing by one with 28 decimal places removes trailing zeros
                 decimal Denominator = 1.0000000000000000000000000000m;
                 Result = Numerator / Denominator;
@@ -843,6 +843,7 @@ namespace TORTALIX.General
 
             int[] TimeComponents = new int[3];
             int CurrentIndex = 0;
+            int FractionDigits = 0;
 
             // Default resolves to the application-wide entry format before parsing, because the
             // switch below has no case for Default.
@@ -853,7 +854,10 @@ namespace TORTALIX.General
                 // Digits accumulate into the current component, and any other character except ':'
                 // or '.' is skipped. Because of this, "1h 30" reads as 130.
                 if (char.IsNumber(Char))
+                {
                     TimeComponents[CurrentIndex] = TimeComponents[CurrentIndex] * 10 + Convert.ToInt32(Char.ToString());
+                    if (CurrentIndex == 1) FractionDigits++;
+                }
                 else if (Char == ':' || Char == '.')
                 {
                     // With PointIndicatesDays, the first '.' before any ':' closes off a day
@@ -893,8 +897,8 @@ namespace TORTALIX.General
                     {
                         // Units are rebuilt as "whole.fraction" from the digit groups. For
                         // example, "1.5" with UnitSize 6 gives 1.5 × 6 = 9 minutes. Leading zeros
-                        // in the fraction are lost, so "1.05" is read the same as "1.5".
-                        decimal Units = decimal.Parse(TimeComponents[0] + "." + TimeComponents[1]);
+                        // in the fraction are restored from the number of fraction digits entered.
+                        decimal Units = decimal.Parse(TimeComponents[0] + "." + TimeComponents[1].ToString().PadLeft(FractionDigits, '0'), CultureInfo.InvariantCulture);
                         // Fractional minutes are rounded to even, so 2.5 becomes 2 and 3.5 becomes
                         // 4.
                         Result = new TimeSpan(0, (int)Math.Round(Units * UnitSize, 0, MidpointRounding.ToEven), 0);
@@ -1175,11 +1179,11 @@ namespace TORTALIX.General
 
             // Strip out trailing 0s from right of decimal point
             // Example: 8,000.00 becomes 8,000
-            if (Result.Contains("."))
+            if (Result.Contains(NumberFormatInfo.CurrentInfo.NumberDecimalSeparator))
             {
                 if (TrimTrailingZeros)
                 {
-                    Result = Result.TrimEnd('0').TrimEnd('.');
+                    Result = Result.TrimEnd('0').TrimEnd(NumberFormatInfo.CurrentInfo.NumberDecimalSeparator.ToCharArray());
                 }
             }
 
@@ -1377,10 +1381,10 @@ namespace TORTALIX.General
         {
             if (IgnoreCase)
             {
-                // Lowering both strings also applies to a regular-expression pattern, so escapes
-                // such as \D or \W would become \d or \w when IgnoreCase is true.
+                // A regular-expression pattern is not lowered, so escapes such as \D or \W keep
+                // their meaning; RegexOptions.IgnoreCase is used instead.
                 Text = Text.ToLower();
-                SearchText = SearchText.ToLower();
+                if (!UseRegularExpressions) SearchText = SearchText.ToLower();
             }
 
             if (!UseRegularExpressions)
@@ -1392,7 +1396,7 @@ namespace TORTALIX.General
                 // SearchText is used as a regex pattern without escaping, so characters such as
                 // '.' or '(' carry their regex meaning, and an invalid pattern throws
                 // ArgumentException.
-                Match MatchObj = Regex.Match(Text, SearchText);
+                Match MatchObj = Regex.Match(Text, SearchText, IgnoreCase ? RegexOptions.IgnoreCase : RegexOptions.None);
                 if (MatchObj == null || !MatchObj.Success)
                     return -1;
                 else

@@ -108,8 +108,8 @@ Partial Public Class frmDetail
 	''' </summary>
 	Private Sub backupBackgroundWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles backupBackgroundWorker.RunWorkerCompleted
 
-		If e.Result Is Nothing Then
-			'no backup problem : all OK 
+		If e.Error IsNot Nothing OrElse e.Result Is Nothing Then
+			'no backup problem, or the check could not run : no warning
 		Else
 			' No message is shown on development machines. The splash screen is hidden before a
 			' modal message is shown.

@@ -34,7 +34,9 @@ Public Class frmBarCode
 			Using qrCodeData = qrGenerator.CreateQrCode(guid, ECC_Type, False, False)
 				Using qrCode As New QRCoder.QRCode(qrCodeData)
 					' 20 pixels per module. The background image is zoomed to fit the 220x220 box.
+					Dim oldImage As Image = pictureBoxQRCode.BackgroundImage
 					pictureBoxQRCode.BackgroundImage = qrCode.GetGraphic(20)
+					If oldImage IsNot Nothing Then oldImage.Dispose()
 					pictureBoxQRCode.Size = New Size(pictureBoxQRCode.Width, pictureBoxQRCode.Height)
 					pictureBoxQRCode.SizeMode = PictureBoxSizeMode.CenterImage
 					pictureBoxQRCode.SizeMode = PictureBoxSizeMode.StretchImage

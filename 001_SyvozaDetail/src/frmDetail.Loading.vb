@@ -503,7 +503,8 @@ Partial Public Class frmDetail
     End Sub
 
     Private Sub CanUseSyvozaStats()
-        cmd_Tools_SyvozaStatsQRCode.Visible = gAccessRights.HasAccess(UserAccess.SyvozaStats) AndAlso cSyvozaConnector.HasAccessSyvozaStats()
+        Dim canUse As Boolean = gAccessRights.HasAccess(UserAccess.SyvozaStats) AndAlso cSyvozaConnector.HasAccessSyvozaStats()
+        Me.BeginInvoke(New MethodInvoker(Sub() cmd_Tools_SyvozaStatsQRCode.Visible = canUse))
     End Sub
 #End Region
 
@@ -522,7 +523,7 @@ Partial Public Class frmDetail
             Else
                 ' The bar is cleared only when a saved layout exists, so that layout replaces the
                 ' designer items.
-                RibbonQat1.Items.ClearAndDisposeItems()
+                RibbonQat1.Items.Clear()
                 Dim qatElems() As String
                 qatElems = QATConfig.Split(";"c)
                 Dim i As Integer

@@ -142,9 +142,9 @@ Partial Public Class frmDetail
     Private WithEvents workerTraces As System.ComponentModel.BackgroundWorker = New System.ComponentModel.BackgroundWorker
     Private Sub LoadPanelOptions()
         panelOptions = ConfigurationManager.Read("PanelConfig")
-        ' In VB, comparing a string to Nothing is also true for "". So an empty saved info list
-        ' counts as missing configuration, and both top panels are reset to None and saved.
-        If panelOptions.m_InfoList = Nothing Then
+        ' An empty saved info list is a valid choice. Only a missing one counts as missing
+        ' configuration, and then both top panels are reset to None and saved.
+        If panelOptions.m_InfoList Is Nothing Then
             'Panel par défaut
             panelOptions.m_InfoList = ""
             panelOptions.m_PanelLeft = SupportedQueries.None
@@ -377,7 +377,8 @@ Partial Public Class frmDetail
         End If
     End Sub
     Private Sub workerInfo_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles workerInfo.DoWork
-        ProcessInfoPanel()
+        ' The grid and the info list belong to the UI thread, so the panel is filled there.
+        Me.Invoke(New MethodInvoker(AddressOf ProcessInfoPanel))
     End Sub
     Private Sub ProcessInfoPanel()
         lstInfos.BeginUpdate()

@@ -214,12 +214,12 @@ Public Class frmFidelRecherche
         DSFidelRech.Clear()
         DSFidelRech.Fill(tableNames)
 
+        EndDatabaseSearch()
+
         'remplissage fiche
         FillGrid = 0
         ' No rows: the function returns 0 and the loop is never entered.
         If currentDV.Count = 0 Then Exit Function
-
-        EndDatabaseSearch()
 
         ' The progress value is a fraction from 0 up to below 1; row 50 of 200 gives 0.25.
         For idx As Integer = 0 To currentDV.Count - 1
@@ -400,11 +400,13 @@ Public Class frmFidelRecherche
         ' The status form is created before Try so the Finally block can hide it, including after
         ' an Exit Sub inside Try.
         Dim d As New frmStatus()
+        Dim frm As frmSMSModelList = Nothing
+        Dim fmsg As frmExtendedMessage = Nothing
         Try
-            Dim frm As New frmSMSModelList
+            frm = New frmSMSModelList
             If frm.ShowDialog(True) <> Windows.Forms.DialogResult.OK Then Exit Sub
 
-            Dim fmsg As New frmExtendedMessage() With {.Title = "Envoi de SMS"}
+            fmsg = New frmExtendedMessage() With {.Title = "Envoi de SMS"}
 
             Using sUtil As New cSMS
                 sUtil.StartSMSBatch(frm.Result, cFidel)
@@ -480,6 +482,9 @@ Public Class frmFidelRecherche
             Throw New cTools.SyvozaException("Erreur d'envoi des SMS", t)
         Finally
             d.Hide()
+            d.Dispose()
+            frm?.Dispose()
+            fmsg?.Dispose()
         End Try
 
 
@@ -635,8 +640,12 @@ Public Class frmFidelRecherche
         If chkAnniv.Checked Then
             ' Both bounds are inclusive on the month * 100 + day value; 1 March to 31 March keeps
             ' rows from 301 to 331.
-            e.Filter.Add(New C1.Data.FilterCondition(DSFidelRech, currentDV.TableViewName, "moisNaiss >= " & anniversaireDu))
-            e.Filter.Add(New C1.Data.FilterCondition(DSFidelRech, currentDV.TableViewName, "moisNaiss <= " & anniversaireAu))
+            If anniversaireDu <= anniversaireAu Then
+                e.Filter.Add(New C1.Data.FilterCondition(DSFidelRech, currentDV.TableViewName, "moisNaiss >= " & anniversaireDu))
+                e.Filter.Add(New C1.Data.FilterCondition(DSFidelRech, currentDV.TableViewName, "moisNaiss <= " & anniversaireAu))
+            Else
+                e.Filter.Add(New C1.Data.FilterCondition(DSFidelRech, currentDV.TableViewName, "moisNaiss >= " & anniversaireDu & " or moisNaiss <= " & anniversaireAu))
+            End If
         End If
 
         Select Case cbEmail.SelectedIndex

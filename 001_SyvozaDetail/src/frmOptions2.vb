@@ -200,8 +200,8 @@ Public Class frmOptions2
 		End If
 
 		If Me.dtOptions.TabPages.Contains(tpApps) Then
-			' An empty or missing folder blocks the save, and the dialog stays open.
-			If IO.Directory.Exists(tbImageDir.Text) = False Then
+			' When the image folder is local, an empty or missing folder blocks the save, and the dialog stays open.
+			If Not gGlobalOptions.ImagesOnAzure AndAlso slBase.defs.MyPoste.IsDistant = False AndAlso IO.Directory.Exists(tbImageDir.Text) = False Then
 				SyvozaMessage.Show(String.Format(My.Resources.TxtFormatLeRepertoireDeStockageDesImages0EstIntrouvableVeuillez, tbImageDir.Text), _
 				My.Resources.TitleErreurDAcces, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Warning)
 				Me.DialogResult = System.Windows.Forms.DialogResult.None

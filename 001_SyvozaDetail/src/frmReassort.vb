@@ -229,6 +229,7 @@ Public Class frmReassort
         DSArticlesVendus.Fill()
         ' No rows: returns 0 without adding grid rows.
         If dvArticlesVendus.Count = 0 Then
+            EndDatabaseSearch()
             Return 0
         End If
 

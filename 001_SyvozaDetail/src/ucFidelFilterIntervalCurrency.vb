@@ -6,9 +6,9 @@ Public Class ucFidelFilterIntervalCurrency
     Private _max As Decimal = 0
 
     Public Overrides Function GetFilter() As String
-        ' Bounds are whole after EnterValues. For example, Total with 10 and 50 gives Total >=
+        ' Bounds keep their cents after EnterValues. For example, Total with 10 and 50 gives Total >=
         ' CONVERT(DECIMAL(19,2), 10) AND Total <= CONVERT(DECIMAL(19,2), 50).
-        Return String.Format("{0} >= CONVERT(DECIMAL(19,2), {1}) AND {0} <= CONVERT(DECIMAL(19,2), {2})", SQLFieldName, _min, _max)
+        Return String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0} >= CONVERT(DECIMAL(19,2), {1}) AND {0} <= CONVERT(DECIMAL(19,2), {2})", SQLFieldName, _min, _max)
     End Function
 
     Protected Overrides Function EnterValues() As Boolean
@@ -26,9 +26,9 @@ Public Class ucFidelFilterIntervalCurrency
                         Return False
                     End If
                 End If
-                ' CInt rounds halves to even, so 12.50 gives 12 and 13.50 gives 14.
-                _min = CInt(frm.De)
-                _max = CInt(frm.A)
+                ' The bounds are kept with their cents, so 12.50 stays 12.50.
+                _min = CDec(frm.De)
+                _max = CDec(frm.A)
                 chkItem.Text = String.Format("{0} entre {1:c} et {2:c}", DisplayText, _min, _max)
                 Return True
             End If

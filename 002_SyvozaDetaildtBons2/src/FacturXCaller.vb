@@ -70,8 +70,9 @@ Public Module FacturXCaller
             End Using
 
             ' Standard output is drained and discarded.
+            Dim errorsTask = process.StandardError.ReadToEndAsync()
             Call process.StandardOutput.ReadToEnd()
-            errors = process.StandardError.ReadToEnd()
+            errors = errorsTask.Result
             Call process.WaitForExit()
 
             ' Any non-zero exit code becomes an exception carrying the stderr text.

@@ -105,7 +105,7 @@ Public Class FrmRechBlFact
             Using cp = New cProcExec("AddFact")
                 cp.AddParam("type", If(typeBL = TypeBonLivraison.BLSortieEntrepot, TypeFact.Facture, TypeFact.Avoir))
                 cp.AddParam("numero", "")
-                cp.AddParam("date", Now.AddDays(-1).ToShortDateString)
+                cp.AddParam("date", Now.ToShortDateString)
                 cp.AddParam("montant", 0D)
                 cp.AddParam("montantht", SumHT)
                 cp.AddParam("ech", 0)

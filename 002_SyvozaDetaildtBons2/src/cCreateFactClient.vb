@@ -39,6 +39,7 @@ Public Class cCreateFactClient
                     Throw ex
                 Finally
                     frm2.Hide()
+                    frm2.Dispose()
                     ' This runs in Finally, so the count of invoices already created is shown
                     ' even if a later client fails.
                     If nb Then
@@ -46,6 +47,7 @@ Public Class cCreateFactClient
                            "Création de factures automatiques")
                     End If
                 End Try
+                Return nb
             End If
         End Using
     End Function

@@ -19,7 +19,7 @@ Public Class cStatClient
     Public Shared Sub AddStatFact(ByVal idFact As Integer)
         Dim fa As FactureAvoir
         Dim lineStat As StatClient
-        Dim db As New dcClientDataContext(defs.gDBConfigMgr.cxString)
+        Dim db As dcClientDataContext
         ' With an open transaction, this uses the shared connection and enlists, so the statistics
         ' commit or roll back with the caller's work.
         If defs.gTxMgr.CurrentTransaction IsNot Nothing Then
@@ -29,22 +29,25 @@ Public Class cStatClient
             db = New dcClientDataContext(defs.gDBConfigMgr.cxString)
         End If
 
-        fa = (From f In db.FactureAvoirs Where f.id = idFact).First()
-        ' Documents with no delivery or return are skipped. The customer comes from the first
-        ' one's idFourn.
-        If (fa.LivraisonRetours.Count <> 0) Then
+        Try
+            fa = (From f In db.FactureAvoirs Where f.id = idFact).First()
+            ' Documents with no delivery or return are skipped. The customer comes from the first
+            ' one's idFourn.
+            If (fa.LivraisonRetours.Count <> 0) Then
 
-            ' There is one row per customer and date.
-            lineStat = (From s In db.StatClients Where s.idClient = CInt(fa.LivraisonRetours.First().idFourn) And s.date = fa.dateFact).FirstOrDefault
+                ' There is one row per customer and date.
+                lineStat = (From s In db.StatClients Where s.idClient = CInt(fa.LivraisonRetours.First().idFourn) And s.date = fa.dateFact).FirstOrDefault
 
-            If lineStat Is Nothing Then
-                lineStat = New StatClient With {.idClient = fa.LivraisonRetours.First().idFourn, .date = fa.dateFact}
-                db.StatClients.InsertOnSubmit(lineStat)
+                If lineStat Is Nothing Then
+                    lineStat = New StatClient With {.idClient = fa.LivraisonRetours.First().idFourn, .date = fa.dateFact}
+                    db.StatClients.InsertOnSubmit(lineStat)
+                End If
+                UpdateLineStat(True, db, lineStat, fa)
+                db.SubmitChanges()
             End If
-            UpdateLineStat(True, db, lineStat, fa)
-            db.SubmitChanges()
-        End If
-        db.Dispose()
+        Finally
+            db.Dispose()
+        End Try
     End Sub
 
     Public Shared Sub DeleteStatFact(ByVal idFact As Integer)
@@ -60,7 +63,9 @@ Public Class cStatClient
 
 
         fa = (From f In db.FactureAvoirs Where f.id = idFact).First()
-        lineStat = (From s In db.StatClients Where s.idClient = CInt(fa.LivraisonRetours.First().idFourn) And s.date = fa.dateFact).FirstOrDefault
+        If fa.LivraisonRetours.Count <> 0 Then
+            lineStat = (From s In db.StatClients Where s.idClient = CInt(fa.LivraisonRetours.First().idFourn) And s.date = fa.dateFact).FirstOrDefault
+        End If
         ' If no row exists, nothing is removed.
         If lineStat IsNot Nothing Then
             UpdateLineStat(False, db, lineStat, fa)

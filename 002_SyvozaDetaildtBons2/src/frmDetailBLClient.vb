@@ -229,6 +229,9 @@ Sortie:
         ' The stored discount is a percentage, while the prompt works on a fraction, e.g. 15 is
         ' shown as 0.15 and multiplied back to 15 below.
         Dim newRemise As Double = CDbl(Me.tbRemise.Value) / 100
+        Dim oldRemise As Object = Me.tbRemise.Value
+        Dim oldCoef As Double = Me.coefRemiseMarge
+        Dim oldCoefChanged As Boolean = coefChanged
 
         If cTools.EnterPercent(My.Resources.TxtEntrezLaNouvelleRemise, newRemise) Then
             newRemise = newRemise * 100
@@ -244,6 +247,9 @@ Sortie:
 
                 Catch ex As Exception
                     gTxMgr.RollbackTransaction()
+                    Me.tbRemise.Value = oldRemise
+                    Me.coefRemiseMarge = oldCoef
+                    coefChanged = oldCoefChanged
                     Throw New cTools.SyvozaException(My.Resources.ErrorErreurDeMiseAJourDuBonDeLivraison, ex)
                 End Try
             End If
@@ -251,6 +257,9 @@ Sortie:
     End Sub
     Private Sub ChangeMarge()
         Dim newMarge As Double = CDbl(Me.tbMarge.Value)
+        Dim oldMarge As Object = Me.tbMarge.Value
+        Dim oldCoef As Double = Me.coefRemiseMarge
+        Dim oldCoefChanged As Boolean = coefChanged
 
         If cTools.EnterDoubleNumber(My.Resources.TxtEntrezLaNouvelleMarge, newMarge) Then
             If newMarge <> CDbl(Me.tbMarge.Value) Then
@@ -265,6 +274,9 @@ Sortie:
 
                 Catch ex As Exception
                     gTxMgr.RollbackTransaction()
+                    Me.tbMarge.Value = oldMarge
+                    Me.coefRemiseMarge = oldCoef
+                    coefChanged = oldCoefChanged
                     Throw New cTools.SyvozaException(My.Resources.ErrorErreurDeMiseAJourDuBonDeLivraison, ex)
                 End Try
             End If
@@ -340,9 +352,9 @@ Sortie:
     Private Sub RefreshTransporteur()
         Using zoneSel As New frmSelectZone
             If zoneSel.ShowDialog(idZoneTransport) = DialogResult.OK Then
-                ' The choice is written to the note only when it differs from the client's default
-                ' zone. That default is only loaded when the note had no zone of its own.
-                If Not Nullable.Equals(zoneSel.SelectedZone, idZoneTransportClient) Then
+                ' The choice is written to the note only when it differs from the zone currently
+                ' in use, which may be the client's default when the note had no zone of its own.
+                If Not Nullable.Equals(zoneSel.SelectedZone, idZoneTransport) Then
                     idZoneTransport = zoneSel.SelectedZone
 
                     Using dc As New slBons.dcBonsDataContext(gDBConfigMgr.cxString)

@@ -323,7 +323,7 @@ Public Class FrmDetailFa
                         dvBon(0).Item("ech") = True
                         SetEchGridVisibility()
                     Catch ex As Exception
-
+                        slTools.SyvozaMessage.Show("La création de l'échéance a échoué." & vbNewLine & ex.Message, "Échéance non créée", "Création facture")
                     End Try
                 End If
             End If
@@ -667,6 +667,10 @@ Public Class FrmDetailFa
         Dim dr As C1DataRow
         Dim idMod As Integer
         Dim obs As String
+        If dvDetFactModBL.Count = 0 Then
+            _currentDv = dvDetFactModBL
+            DSDetailFA2.Fill(_currentDv.TableViewName)
+        End If
         For i = 0 To dvDetFactModBL.Count - 1
             dr = dvDetFactModBL.Item(i)
             idMod = dr.Item("idMod")
@@ -703,6 +707,9 @@ Public Class FrmDetailFa
         fgDetail.Cols(ColDefBonDetail.NumBL).Visible = Not chkCumulModel.Checked
 
         Dim i As Integer
+        For i = fgDetail.MergedRanges.Count - 1 To 1 Step -1
+            fgDetail.MergedRanges.RemoveAt(i)
+        Next
         Dim dr As C1DataRow
         Dim drow As Row
         Dim tRange As CellRange
@@ -1286,8 +1293,8 @@ Public Class FrmDetailFa
 
     Protected Overrides Sub EndProcessPrintGrid()
         If skipGridPrint Then
-            fgCumulModel.Cols(ColDefModel.Fourn).Visible = True
-            fgDetail.Cols(ColDefBonDetail.NomFourn).Visible = True
+            fgCumulModel.Cols(ColDefModel.Fourn).Visible = modeDeBon <> ModeBon.Acte
+            fgDetail.Cols(ColDefBonDetail.NomFourn).Visible = modeDeBon <> ModeBon.Acte
         End If
         If gGlobalOptions.GCHideMontantHTBL Then
             For i As Integer = 1 To fgCumulModel.Rows.Count - 1
@@ -1427,7 +1434,7 @@ Public Class FrmDetailFa
                 cp.AddGrid(fgCumulModel, CGridPrinter.PrintGridPosition.Center)
             End If
         End If
-        If _printPoids Then
+        If _printPoids AndAlso Not _isAtypique Then
             ' Total weight from the grand total row, in grams. For example, 2500 prints as 2.50 Kg
             ' and 800 as 800 g, with separators in the current culture.
             Dim p As Double = fgCumulModel.Item(fgCumulModel.Rows.Count - 1, ColDefModel.Poids)
@@ -1518,12 +1525,14 @@ Public Class FrmDetailFa
         ' first fill is done by FillGrid.
         If Visible Then
             FillModelGrid()
+            RefreshTVA()
         End If
     End Sub
 
     Private Sub chkShowColors_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkShowColors.CheckedChanged
         If Visible Then
             FillModelGrid()
+            RefreshTVA()
             Me.fgCumulModel.Cols(ColDefModel.Couleur).Visible = chkShowColors.Checked
         End If
     End Sub

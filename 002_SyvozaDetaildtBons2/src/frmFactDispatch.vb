@@ -174,48 +174,49 @@ Public Class frmFactDispatch
         While dvEch.Count <> 0
             dvEch.Delete(0)
         End While
-        ' Lines are saved in order and saving stops at the first zero amount, so any line after a
-        ' zero one is dropped. A zero first line leaves the view empty.
+        ' Lines are saved in order and any line with a zero amount is skipped. When every line is
+        ' zero the view is left empty.
+        Dim rowEch As C1DataRow
         If CDbl(tbEch1.Value) <> 0 Then
-            Dim rowEch As C1DataRow = dvEch.AddNew
+            rowEch = dvEch.AddNew
             rowEch.Item("montant") = tbEch1.Value
             ' The date is stored as a short date string, so the time is dropped and the format
             ' follows the current culture.
             rowEch.Item("dateEch") = CDate(dtp1.Value).ToShortDateString
             rowEch.Item("idFact") = idFact
             rowEch.EndEdit()
+        End If
 
-            If CDbl(tbEch2.Value) <> 0 Then
-                rowEch = dvEch.AddNew
-                rowEch.Item("montant") = tbEch2.Value
-                rowEch.Item("dateEch") = CDate(dtp2.Value).ToShortDateString
-                rowEch.Item("idFact") = idFact
-                rowEch.EndEdit()
+        If CDbl(tbEch2.Value) <> 0 Then
+            rowEch = dvEch.AddNew
+            rowEch.Item("montant") = tbEch2.Value
+            rowEch.Item("dateEch") = CDate(dtp2.Value).ToShortDateString
+            rowEch.Item("idFact") = idFact
+            rowEch.EndEdit()
+        End If
 
-                If CDbl(tbEch3.Value) <> 0 Then
-                    rowEch = dvEch.AddNew
-                    rowEch.Item("montant") = tbEch3.Value
-                    rowEch.Item("dateEch") = CDate(dtp3.Value).ToShortDateString
-                    rowEch.Item("idFact") = idFact
-                    rowEch.EndEdit()
+        If CDbl(tbEch3.Value) <> 0 Then
+            rowEch = dvEch.AddNew
+            rowEch.Item("montant") = tbEch3.Value
+            rowEch.Item("dateEch") = CDate(dtp3.Value).ToShortDateString
+            rowEch.Item("idFact") = idFact
+            rowEch.EndEdit()
+        End If
 
-                    If CDbl(tbEch4.Value) <> 0 Then
-                        rowEch = dvEch.AddNew
-                        rowEch.Item("montant") = tbEch4.Value
-                        rowEch.Item("dateEch") = CDate(dtp4.Value).ToShortDateString
-                        rowEch.Item("idFact") = idFact
-                        rowEch.EndEdit()
+        If CDbl(tbEch4.Value) <> 0 Then
+            rowEch = dvEch.AddNew
+            rowEch.Item("montant") = tbEch4.Value
+            rowEch.Item("dateEch") = CDate(dtp4.Value).ToShortDateString
+            rowEch.Item("idFact") = idFact
+            rowEch.EndEdit()
+        End If
 
-                        If CDbl(tbEch5.Value) <> 0 Then
-                            rowEch = dvEch.AddNew
-                            rowEch.Item("montant") = tbEch5.Value
-                            rowEch.Item("dateEch") = CDate(dtp5.Value).ToShortDateString
-                            rowEch.Item("idFact") = idFact
-                            rowEch.EndEdit()
-                        End If
-                    End If
-                End If
-            End If
+        If CDbl(tbEch5.Value) <> 0 Then
+            rowEch = dvEch.AddNew
+            rowEch.Item("montant") = tbEch5.Value
+            rowEch.Item("dateEch") = CDate(dtp5.Value).ToShortDateString
+            rowEch.Item("idFact") = idFact
+            rowEch.EndEdit()
         End If
     End Sub
 

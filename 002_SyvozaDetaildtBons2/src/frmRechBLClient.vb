@@ -358,10 +358,10 @@ Public Class frmRechBLClient
         For i = firstDataRow To lastDataRow
             If CBool(fgResult(i, 0)) Then
                 If Not remiseInit Then
-                    firstRemise = CInt(fgResult(i, colDef.remise))
+                    firstRemise = CDec(fgResult(i, colDef.remise))
                     remiseInit = True
                 Else
-                    If firstRemise <> CInt(fgResult(i, colDef.remise)) Then
+                    If firstRemise <> CDec(fgResult(i, colDef.remise)) Then
                         SyvozaMessage.Show("On ne peut fusionner que des bons ayant la même remise.", "Fusion de bons")
                         Exit Sub
                     End If

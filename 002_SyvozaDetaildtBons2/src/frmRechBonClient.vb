@@ -164,12 +164,12 @@ Public Class frmRechBonClient
 								  "Confirmation d'effacement",
 								  SyvozaMessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.No Then
 
-                ' Only No stops here. Yes and Cancel both carry on with the deletion.
+                ' Only Yes carries on with the deletion. No and Cancel both stop here.
                 If deleteStock AndAlso cBaseEntrepotMgr.IsInUse Then
                     If SyvozaMessage.Show("Aucun mouvement d'entrepot ne sera créé!",
                                           msg,
                                           "Confirmation d'effacement",
-                                          SyvozaMessageBoxButtons.YesNoCancel, MessageBoxIcon.Error) = DialogResult.No Then
+                                          SyvozaMessageBoxButtons.YesNoCancel, MessageBoxIcon.Error) <> DialogResult.Yes Then
                         Exit Sub
                     End If
                 End If
@@ -333,6 +333,8 @@ Public Class frmRechBonClient
         Finally
             'On masque la fenetre d'attente
             status.Hide()
+            status.Dispose()
+            frm.Dispose()
 
             'On efface les pdf temporaires
             For Each sTmp As String In tmpFiles.Values

@@ -159,6 +159,7 @@ Partial Public Class frmRechFA
         DSRechFA.Fill(myQuery)
 
         If dvFact.Count = 0 Then
+            EndDatabaseSearch()
             Return 0
         Else
 

@@ -191,9 +191,9 @@ Public Class frmRechFAClient
 
         DSRechFactureClient.Fill()
 
-        If dvFactureClient.Count + dvFactureClientLibre.Count = 0 Then Return 0
-
         EndDatabaseSearch()
+
+        If dvFactureClient.Count + dvFactureClientLibre.Count = 0 Then Return 0
 
         FilldvGrid(dvFactureClient)
         FilldvGrid(dvFactureClientLibre)
@@ -334,13 +334,13 @@ Public Class frmRechFAClient
             ' This left-joins payments to their invoice allocations, giving each payment with its
             ' allocated total, or 0 when it has none. One tuple is produced per allocation, and
             ' Distinct collapses them. Example: a payment of 300 allocated 100 and 50 yields
-            ' (client, 300, 150).
+            ' (payment id, client, 300, 150).
             Dim pays = (From r In dc.Reglement
                         Group Join f In dc.Regl_Facts
                         On r.id Equals f.idRegl
                         Into reglFact = Group
                         From f In reglFact.DefaultIfEmpty()
-                        Select idClient = r.idClient, montant = r.montant, paid = If(f Is Nothing, 0, reglFact.Sum(Function(x) x.montant))).Distinct
+                        Select idRegl = r.id, idClient = r.idClient, montant = r.montant, paid = If(f Is Nothing, 0, reglFact.Sum(Function(x) x.montant))).Distinct
 
             ' Payments are restricted to the selected clients only when not all clients are
             ' selected.

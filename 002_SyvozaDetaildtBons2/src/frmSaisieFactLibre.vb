@@ -82,7 +82,7 @@ Public Class frmSaisieFactLibre
     Private Sub ComputeTotal()
         fgSaisie.Subtotal(C1.Win.C1FlexGrid.AggregateEnum.Sum, -1, -1, coldef.qtt, "Total")
         fgSaisie.Subtotal(C1.Win.C1FlexGrid.AggregateEnum.Sum, -1, -1, coldef.PT, "Total")
-        If CInt(fgSaisie(1, coldef.qtt)) <> 0 Then
+        If CDec(fgSaisie(1, coldef.qtt)) <> 0 Then
             fgSaisie(1, coldef.PVU) = CDbl(fgSaisie(1, coldef.PT)) / Convert.ToDouble(CDec(fgSaisie(1, coldef.qtt)))
         Else
             fgSaisie(1, coldef.PVU) = 0
@@ -192,6 +192,7 @@ Public Class frmSaisieFactLibre
     ''' Setting None keeps the dialog open when validation or saving fails.
     ''' </summary>
     Private Sub btOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btOk.Click
+        Me.DialogResult = Windows.Forms.DialogResult.None
         If Not ValidateBon() Then
             Me.DialogResult = Windows.Forms.DialogResult.None
         End If

@@ -335,6 +335,8 @@ Public Class cImportCaisse
                         ' Any failure of AddCaisse is reported as an already existing register.
                         DoAddWarning("La caisse existe déjà pour ce magasin à cette date" & currentFileName, warningLevelEnum.Basic)
                         If importMgr.stopOnFatalError Then Exit While
+                        If importMgr.stopNow Then Exit While
+                        Continue While
                     End Try
 
                     spAddTicket.ChangeParamValue("idCaisse", idCaisse)
@@ -529,6 +531,9 @@ Public Class cImportCaisse
                                         End If
                                     Case 5 ' bon d'achat
                                         ' non importé
+                                        Continue For
+                                    Case Else
+                                        Continue For
 
                                 End Select
                                 spAddTicketReglement.Exec()

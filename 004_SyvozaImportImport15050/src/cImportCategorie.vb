@@ -108,7 +108,7 @@ Public Class cImportCategorie
         cc = ""
         st1 = ConvertString(categ.coul)
         For i = 1 To lnbcoul
-          st = GetRecord(categ.coul, i, 11, False)
+          st = GetRecord(st1, i, 11, False)
 
           If ImpObj.defs.importMgr.checkDataOnDisplay Then
             NormalizeString(st)

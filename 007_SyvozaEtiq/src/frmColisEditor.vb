@@ -58,11 +58,11 @@ Public Class frmColisEditor
         '-----------------------------------------------------------------
         ' affiches les commandes lorsque l'on clique sur la flèche droite
         '-----------------------------------------------------------------
-        Dim r As Rectangle = Me.cmdLinkFidelMenu.Bounds
+        Dim r As Rectangle = Me.cmdLinkColisMenu.Bounds
         Dim mouse As New System.Windows.Forms.MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, r.Right - 2, r.Top + 2, 0)
 
         Dim args() As Object = {mouse}
-        ' Fakes a left press 2 pixels inside the top-right corner of cmdLinkFidelMenu's bounds and
+        ' Fakes a left press 2 pixels inside the top-right corner of cmdLinkColisMenu's bounds and
         ' passes it to the toolbar's non-public OnMouseDown, so the dropdown opens as if its arrow
         ' were clicked. For example, bounds (100, 0, 40, 24) give the point (138, 2). Renaming
         ' that member breaks this only at run time.

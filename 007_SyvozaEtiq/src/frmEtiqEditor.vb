@@ -322,6 +322,9 @@ Public Class frmEtiqEditor
             ' currentEtiq and the menu are updated only after Initialize succeeds.
             currentEtiq = etiq
             UpdateMenu()
+        Else
+            frmEt.Dispose()
+            frmEt = Nothing
         End If
 
     End Sub

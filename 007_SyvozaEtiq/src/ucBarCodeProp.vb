@@ -1,4 +1,5 @@
 Imports System.Collections
+Imports System.Globalization
 Imports Syvoza.slTools
 Imports Syvoza.slEtiq
 Imports IDAutomation.Windows.Forms.LinearBarCode
@@ -68,8 +69,8 @@ Public Class ucBarCodeProp
             ' Quarter turns to degrees so the value matches a list ID, e.g. 3 gives 270.
             cbOrientation.SelectedValue = .RotationAngle * 90
             chkDisplayCode.Checked = .ShowText
-            cbBarWidth.SelectedValue = .XDimensionCM
-            cbBarHeight.SelectedValue = .BarHeightCM
+            cbBarWidth.SelectedValue = Val(.XDimensionCM).ToString("0.0000", CultureInfo.InvariantCulture)
+            cbBarHeight.SelectedValue = Val(.BarHeightCM).ToString("0.000", CultureInfo.InvariantCulture)
             cbSymbology.SelectedValue = CInt(.SymbologyID)
 
             ' Resets sample data and the check character to suit the loaded symbology so the

@@ -88,7 +88,7 @@ Public Class ucPageLayout
         chkUsePrinter.Checked = etiqPage.usePrinter
 
         If chkUsePrinter.Checked AndAlso etiqPage.printerName.Length <> 0 Then
-            cbPrinterList.SelectedItem = etiqPage.printerName
+            cbPrinterList.SelectedIndex = cbPrinterList.Items.IndexOf(etiqPage.printerName)
         Else
             cbPrinterList.SelectedItem = Nothing
         End If

@@ -337,8 +337,8 @@ Public Class cSQLServerMgr
             End Try
         Else
             rc = SQLRetCodeEnum.databaseDoesNotExists
+            tr.TraceFunctionExit(rc)
         End If
-        tr.TraceFunctionExit(rc)
         Return rc
     End Function
 

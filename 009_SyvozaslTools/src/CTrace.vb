@@ -92,8 +92,8 @@ Public Class CTrace
     End Sub
     ' ----------------------------------------------------
     Public Overrides Sub TraceVar(ByVal varName As String, ByVal objValue As Object, Optional ByVal level As TraceLevel = System.Diagnostics.TraceLevel.Verbose)
-        ' CStr turns Nothing into an empty string and throws for objects it cannot convert.
-        Trace.WriteLineIf((traceLevel.Level >= level), varName & "=" & CStr(objValue))
+        ' Convert.ToString turns Nothing into an empty string and uses ToString for other objects.
+        Trace.WriteLineIf((traceLevel.Level >= level), varName & "=" & Convert.ToString(objValue))
         Trace.Flush()
     End Sub
 
@@ -170,8 +170,8 @@ Public Class CTrace
     Public Overrides Sub TraceFunctionExit(ByVal retValue As String)
         If traceFlow.Enabled Then
             TraceVar("Return Value", retValue)
-            TraceFunctionExit()
         End If
+        TraceFunctionExit()
     End Sub
 
     ' ----------------------------------------------------
@@ -179,8 +179,8 @@ Public Class CTrace
         If traceFlow.Enabled Then
             ' The boolean is passed as text, so the string overload is used.
             TraceVar("Return ", retValue.ToString)
-            TraceFunctionExit()
         End If
+        TraceFunctionExit()
     End Sub
 
     ' ----------------------------------------------------

@@ -21,6 +21,7 @@ Public Class cFileConverter
 
     Dim output1 As StringBuilder            ' sortie principale, toujours présente
     Dim output2 As StringBuilder            ' sortie facultative
+    Dim transformFailed As Boolean          ' vrai si la lecture de l'entrée s'est arrêtée sur une erreur
 
     Public itemList As New Dictionary(Of String, cItemDesc)
 
@@ -55,15 +56,19 @@ Public Class cFileConverter
         output1 = New StringBuilder()
         StartTransform("StoreToFile1", format)
         ' The file is overwritten, not appended, and uses the system's default ANSI code page.
-        My.Computer.FileSystem.WriteAllText(fileName, output1.ToString(), False, System.Text.Encoding.Default)
+        If Not transformFailed Then
+            My.Computer.FileSystem.WriteAllText(fileName, output1.ToString(), False, System.Text.Encoding.Default)
+        End If
     End Sub
 
     Public Sub ProcessOutput(ByVal fileName1 As String, ByVal format1 As String(), ByVal fileName2 As String, ByVal format2 As String())
         output1 = New StringBuilder()
         output2 = New StringBuilder()
         StartTransform("StoreToFile2", format1, format2)
-        My.Computer.FileSystem.WriteAllText(fileName1, output1.ToString(), False, System.Text.Encoding.Default)
-        My.Computer.FileSystem.WriteAllText(fileName2, output2.ToString(), False, System.Text.Encoding.Default)
+        If Not transformFailed Then
+            My.Computer.FileSystem.WriteAllText(fileName1, output1.ToString(), False, System.Text.Encoding.Default)
+            My.Computer.FileSystem.WriteAllText(fileName2, output2.ToString(), False, System.Text.Encoding.Default)
+        End If
     End Sub
 
     Public Sub StoreToFile1(ByVal format As String())
@@ -82,10 +87,13 @@ Public Class cFileConverter
             line &= itemList.Item(f).value & ";"
         Next
 
-        ' Every trailing separator is removed, including those of empty last fields. For example,
-        ' values "A", "" and "" give "A;;;", which becomes "A". The output always uses ";",
+        ' Only the final separator is removed, so empty last fields keep their columns. For example,
+        ' values "A", "" and "" give "A;;;", which becomes "A;;". The output always uses ";",
         ' whatever separatorChar holds.
-        Return line.TrimEnd(";"c)
+        If line.Length > 0 Then
+            line = line.Substring(0, line.Length - 1)
+        End If
+        Return line
     End Function
 
     ' Stocke plusieurs items dans un dictionnaire 
@@ -167,6 +175,7 @@ Public Class cFileConverter
         Dim itemDesc As cItemDesc
 
         Dim MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(inputFile)
+        transformFailed = True
 
         Try
 
@@ -198,8 +207,8 @@ Public Class cFileConverter
                     currentFields = MyReader.ReadFields()
                 Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                     MessageBox.Show(String.Format(My.Resources.ErreurDeFormatDansLeFichier0Ligne12, inputFile, currentLine, ex.Message), "Erreur", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    ' Exit Sub still runs the Finally below. ProcessOutput then writes whatever
-                    ' lines were gathered before the bad one.
+                    ' Exit Sub still runs the Finally below. ProcessOutput then writes no
+                    ' output file.
                     Exit Sub
                 End Try
 
@@ -234,6 +243,7 @@ Public Class cFileConverter
                 ' args picks the overload.
                 CallByName(Me, lineStorageFunction, CallType.Method, args)
             End While
+            transformFailed = False
         Finally
             If Not MyReader Is Nothing Then
                 MyReader.Dispose()

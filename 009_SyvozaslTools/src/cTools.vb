@@ -138,12 +138,12 @@ Public NotInheritable Class cTools
     Public Shared Function FirstDayOfWeekDate(ByVal initialDate As Date) As Date
         Dim ws As Integer
         ws = Weekday(initialDate, FirstDayOfWeek.Monday)
-        Return initialDate.AddDays(-ws)
+        Return initialDate.AddDays(1 - ws)
     End Function
 
     'retourne le dernier jour de la semaine
     Public Shared Function LastDayOfWeekDate(ByVal initialDate As Date) As Date
-        Return FirstDayOfWeekDate(initialDate).AddDays(7)
+        Return FirstDayOfWeekDate(initialDate).AddDays(6)
     End Function
 
     'permet d'obtenir une réponse textuelle de l'utilisateur
@@ -323,9 +323,9 @@ Public NotInheritable Class cTools
 
     'Permet de passer un array de bytes provenant de la BDD en image
     Public Shared Function ByteArrayToImage(ByVal byteArrayIn As Byte()) As Drawing.Image
-        Using oStream As New MemoryStream(byteArrayIn)
-            Return Drawing.Image.FromStream(oStream)
-        End Using
+        ' le flux doit rester ouvert pendant toute la durée de vie de l'image
+        Dim oStream As New MemoryStream(byteArrayIn)
+        Return Drawing.Image.FromStream(oStream)
 
     End Function
     'retourne 1 si la valeur est positive ou null
@@ -425,8 +425,21 @@ Public NotInheritable Class cTools
 
     'convertit une image bitmap image en icon
     Public Shared Function GetIcon(ByVal img As System.Drawing.Bitmap) As System.Drawing.Icon
-        Return System.Drawing.Icon.FromHandle(img.GetHicon)
+        Dim hIcon As IntPtr = img.GetHicon
+        Try
+            Using ico As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+                Return CType(ico.Clone(), System.Drawing.Icon)
+            End Using
+        Finally
+            Try
+                DestroyIcon(hIcon)
+            Catch ex As TypeLoadException
+                ' user32's DestroyIcon is missing under Mono on Linux (EntryPointNotFound/DllNotFound).
+            End Try
+        End Try
     End Function
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
     Public Shared Function HasFrameworkInstalled(ByVal requestedVersion As defs.FWVersion) As Boolean
         Select Case requestedVersion
@@ -470,11 +483,12 @@ Public NotInheritable Class cTools
     Public Shared Function GetIPAddress() As String
         Try
             Dim ipAdd As String
-            Dim Client As New WebClient
             Dim Rawdata As String
             Dim ips As MatchCollection
 
-            Rawdata = Client.DownloadString("http://checkip.dyndns.org/")
+            Using Client As New WebClient
+                Rawdata = Client.DownloadString("http://checkip.dyndns.org/")
+            End Using
 
             ips = (New Regex("\d{1,3}\.\d{1,3}\.\d{1,3}\.\d{1,3}").Matches(Rawdata))
             ipAdd = ips.Item(0).ToString

@@ -154,7 +154,7 @@ Public Property ShortDesc() As String
       End If
 
       If Me.FileSelectionType = TypeRecherche.Ouvrir _
-         AndAlso Not My.Computer.FileSystem.FileExists(Me.FileName) Then
+         AndAlso Me.FileName.Length <> 0 AndAlso Not My.Computer.FileSystem.FileExists(Me.FileName) Then
          MessageBox.Show(My.Resources.VousDevezEntrerUnNomDeFichierExistantPourLeChamp & Me.ShortDesc, My.Resources.TxtErreurDeSaisie)
          Return False
       End If
@@ -170,7 +170,7 @@ Public Property ShortDesc() As String
       End If
 
       If Me.FileSelectionType = TypeRecherche.Sauver AndAlso _
-         askForOverride AndAlso My.Computer.FileSystem.DirectoryExists(Me.FileName) Then
+         askForOverride AndAlso My.Computer.FileSystem.FileExists(Me.FileName) Then
          ' This resource is a format string whose {0} takes ShortDesc.
          If MessageBox.Show(String.Format(My.Resources.LeFichierDeDestinationPourLeChamp0ExisteDéjàVoulezVousLeRemplacer, Me.ShortDesc), _
              My.Resources.ÉcrasementDeFichier, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then

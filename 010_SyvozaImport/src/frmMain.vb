@@ -114,6 +114,7 @@ Public Class frmMain
                     Exit Do
                 End If
             Loop While LibWrap.FindNextFile(handle, ffd)
+            FindClose(handle)
         End If
 
         ' on va sélectionner la version du programme
@@ -188,6 +189,8 @@ Public Class frmMain
     End Function
 
 
+    Private Declare Auto Function FindClose Lib "Kernel32.dll" (ByVal handle As IntPtr) As Boolean
+
     Public Class LibWrap
         ''' <summary>
         ''' FindData is a class, so the native call receives a reference to it. The In and Out
@@ -217,7 +220,7 @@ Public Class frmMain
         Public nFileSizeLow As Integer = 0
         Public dwReserved0 As Integer = 0
         Public dwReserved1 As Integer = 0
-        <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=256)> _
+        <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=260)> _
         Public fileName As String = Nothing
         <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, sizeConst:=14)> _
         Public alternateFileName As String = Nothing

@@ -338,6 +338,7 @@ Partial Public Class frmArticleRecherche
                     SyvozaMessage.Show(My.Resources.ErrorCetteOptionNEstDisponibleQueLorsqueTousLesMagasinsSont, My.Resources.TitleMasquageDeReferences)
                     cbFilterQtt.SelectedValue = FiltreQttEnum.All
                 Else
+                    Me.tbQttValue.Visible = False
                     Me.chkDisplayStockZero.Visible = False
                 End If
             Case Else

@@ -210,7 +210,7 @@ Partial Public Class frmArticleRecherche
                         .Item(37) = idMod
                         .Item(38) = dr.Item("idCoul")
                         .Item(39) = dr.Item("idTail")
-                        .Item(39) = dr.Item("idLong")
+                        .Item(40) = dr.Item("idLong")
                 End Select
                 'si pour la vente en solde, on affiche déjà les modeles
                 If Me.fgResult.Cols(14).Visible Then

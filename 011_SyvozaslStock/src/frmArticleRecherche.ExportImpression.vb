@@ -106,7 +106,7 @@ Partial Public Class frmArticleRecherche
                                         If [lib] Is Nothing Then
                                             [lib] = """"""
                                         Else
-                                            [lib] = """" & [lib] & """"
+                                            [lib] = """" & [lib].Replace("""", """""") & """"
                                         End If
                                         modLib.Add(modId, [lib])
 
@@ -117,7 +117,7 @@ Partial Public Class frmArticleRecherche
                                         If ref Is Nothing Then
                                             ref = """"""
                                         Else
-                                            ref = """" & ref & """"
+                                            ref = """" & ref.Replace("""", """""") & """"
                                         End If
                                         modRef.Add(modId, ref)
 
@@ -210,6 +210,7 @@ Partial Public Class frmArticleRecherche
         ' Parameters are declared once with zero values for the current cumul mode, then only
         ' their values change per row.
         With New cProcExec("PrintModEtiq")
+            Try
             Select Case Me.CurrentCumul
                 Case CumulEnum.none
                     .AddParam("idArt", 0L)
@@ -244,8 +245,11 @@ Partial Public Class frmArticleRecherche
             Cursor.Current = Cursors.Default
 
             SyvozaMessage.Show(String.Format(My.Resources.TxtFormatEtiquettesOntEteAjouteesALaListeDesEtiquettesAImprimer, cnt), My.Resources.TitleImpressionEtiquettes, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Information)
-            ' The With block does not dispose the command, so it is disposed here.
-            .Dispose()
+            Finally
+                Cursor.Current = Cursors.Default
+                ' The With block does not dispose the command, so it is disposed here.
+                .Dispose()
+            End Try
         End With
     End Sub
 
@@ -368,10 +372,11 @@ Partial Public Class frmArticleRecherche
                         ' load is skipped silently.
                         If File.Exists(imgFile) Then
                             Try
-                                Dim image = New Bitmap(imgFile)
+                                Using image = New Bitmap(imgFile)
 
                                 'IMG_COL
                                 Me.fgResult.SetCellImage(i, 5, cTools.ResizeImage(image, nh, nh, True))
+                                End Using
                             Catch ex As Exception
 
                             End Try

@@ -343,7 +343,11 @@ Partial Public Class frmArticleRecherche
                             ' Otherwise it is the quantity-weighted average, e.g. 10 x 3 and 12 x
                             ' 1 give 42 / 4 = 10.5.
                             If CDec(gridRow.Item(15)) = 0D Then
-                                gridRow.Item(ptrCur) = totalHT / nbMag
+                                If nbMag = 0 Then
+                                    gridRow.Item(ptrCur) = 0
+                                Else
+                                    gridRow.Item(ptrCur) = totalHT / nbMag
+                                End If
                             Else
                                 gridRow.Item(ptrCur) = total / CDec(gridRow.Item(15))
 

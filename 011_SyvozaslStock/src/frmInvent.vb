@@ -145,6 +145,7 @@ Public Class frmInvent
             Return MyBase.ShowDialog()
         Else
             CompareStock()
+            Return Me.DialogResult
         End If
     End Function
 
@@ -784,7 +785,7 @@ Public Class frmInvent
             Using pr As New cProcExec("InventForceStock")
                 pr.AddParam("idMag", idMag)
                 pr.AddParam("idArt", 0L)
-                pr.AddParam("ecart", 0L)
+                pr.AddParam("ecart", 0D)
                 pr.AddParam("idLog", idLog)
 
                 For i As Integer = 1 To Me.fgSaisie.Rows.Count - 2
@@ -820,13 +821,19 @@ Public Class frmInvent
 
             If Not String.IsNullOrEmpty(gGlobalOptions.mailInventInstantane) Then
                 ' The temporary name gets a .csv extension so the attachment opens as a CSV file.
-                Dim csvFile As String = My.Computer.FileSystem.GetTempFileName().Replace(".tmp", ".csv")
+                Dim tmpFile As String = My.Computer.FileSystem.GetTempFileName()
+                Dim csvFile As String = tmpFile.Replace(".tmp", ".csv")
+                My.Computer.FileSystem.DeleteFile(tmpFile)
                 My.Computer.FileSystem.WriteAllText(csvFile, sbCsv.ToString, False)
 
-                cMailSend.SendMail(gGlobalOptions.mailInventInstantane,
-                    String.Format("Inventaire instantané {0}", slBase.defs.MyPoste.MagName),
-                    String.Format("Inventaire instantané {0} références.{1}Ecart: {2}", Me.fgSaisie.Rows.Count - 2, vbCrLf, ecartTotal),
-                    csvFile, "", False)
+                Try
+                    cMailSend.SendMail(gGlobalOptions.mailInventInstantane,
+                        String.Format("Inventaire instantané {0}", slBase.defs.MyPoste.MagName),
+                        String.Format("Inventaire instantané {0} références.{1}Ecart: {2}", Me.fgSaisie.Rows.Count - 2, vbCrLf, ecartTotal),
+                        csvFile, "", False)
+                Finally
+                    My.Computer.FileSystem.DeleteFile(csvFile)
+                End Try
             End If
 
             SyvozaMessage.Show(My.Resources.TxtLeStockAEteMisAJourAvecSucces, My.Resources.TitleMiseAJourDuStockApresInventaire, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -557,9 +557,11 @@ Public Class frmInventComp
 
         ' The log entry, every per-article stock update and the operation log run in one
         ' transaction, and each InventUpdateStock call carries the idLog created first.
+        Dim txOpen As Boolean = False
         Try
             '-- Démarrer la transaction
             slConnect.defs.gTxMgr.StartTransaction()
+            txOpen = True
 
             Using pex As New cProcExec("InventLogCreate")
 
@@ -607,6 +609,7 @@ Public Class frmInventComp
 
             '-- Valider la transaction
             gTxMgr.CommitTransaction()
+            txOpen = False
 
             ' Disabling the button keeps the same gaps from being applied a second time from this
             ' result.
@@ -621,6 +624,9 @@ Public Class frmInventComp
             End If
 
         Catch ex As Exception
+            If txOpen Then
+                gTxMgr.RollbackTransaction()
+            End If
             Throw New cTools.SyvozaException(My.Resources.ErrorErreurDeMiseAJourDuStock, ex)
 
         End Try
@@ -656,11 +662,13 @@ Public Class frmInventComp
             Dim renderTable As C1.C1Preview.RenderTable = cp.PrepareTableCols("", 5)
             cp.AddTableColText(renderTable, CGridPrinter.PrintStyleEnum.Normal, New String() {"", "", "", "", ""})
             cp.AddTableColText(renderTable, CGridPrinter.PrintStyleEnum.Normal, New String() {"Totaux", "Théorique", "Inventaire", "Différence", "Ratio"})
-            cp.AddTableColText(renderTable, CGridPrinter.PrintStyleEnum.Normal, New String() {"Prix Achat:",
+            If slCommun.Utils.CanViewPA Then
+                cp.AddTableColText(renderTable, CGridPrinter.PrintStyleEnum.Normal, New String() {"Prix Achat:",
                                               fgResult.GetDataDisplay(totalRow, 17),
                                               fgResult.GetDataDisplay(totalRow, 18),
                                               fgResult.GetDataDisplay(totalRow, 19),
                                                fgResult.GetDataDisplay(totalRow, 20)})
+            End If
             cp.AddTableColText(renderTable, CGridPrinter.PrintStyleEnum.Normal, New String() {"Quantité:",
                                     totalFgRow(13).ToString,
                                               totalFgRow(14).ToString,
@@ -725,6 +733,11 @@ Public Class frmInventComp
             For i As Integer = colDef.fourn To colDef.pv
                 fgResult.Cols(i).Visible = True
             Next
+            fgResult.Cols(My.Resources.ButtonEAN).Visible = slBase.defs.MyPoste.ShowEAN
+            fgResult.Cols(My.Resources.ButtonFournisseur).Visible = slCommun.Utils.CanShowFourn
+            fgResult.Cols(colDef.criteres).Visible = cmd_ShowCritCol.Pressed
+            fgResult.Cols(colDef.pam).Visible = slCommun.Utils.CanViewPA
+            fgResult.Cols(colDef.pa).Visible = slCommun.Utils.CanViewPA
             fgResult.Tree.Style = TreeStyleFlags.CompleteLeaf
 
         Else

@@ -505,7 +505,7 @@ Partial Public Class frmModeleRech
 
         Me.cp.AddText(String.Format(My.Resources.TxtFormatModeles0, Me.tbModel.Text))
 
-        If Me.chkDisplayStockZero.Visible Then
+        If Me.chkDisplayStockZero.Checked Then
             Me.cp.AddText(My.Resources.TxtIncluLesStocksA0)
         End If
     End Sub

@@ -208,11 +208,12 @@ Partial Public Class frmModifPrix
         End If
         ' The confirmation is asked only when the change covers every line shown.
         If Not chkOnlySelected.Visible OrElse Not chkOnlySelected.Checked Then
-            If SyvozaMessage.Show(String.Format(My.Resources.TxtFormatModificationDe0Lignes, cnt), My.Resources.TxtLaModificationEnCoursSAppliqueraATousLesArticlesAffiches, My.Resources.TxtCetteOperationEstIrreversible & vbCrLf & vbCrLf & My.Resources.TxtConfirmezVousLOperation, If(PriceToChange = slStock.PriceToChange.PrixVente, My.Resources.TitleModificationPrixDeVente, My.Resources.TitleModificationPrixDeVenteSolde), SyvozaMessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then
+            If SyvozaMessage.Show(String.Format(My.Resources.TxtFormatModificationDe0Lignes, cnt), My.Resources.TxtLaModificationEnCoursSAppliqueraATousLesArticlesAffiches, My.Resources.TxtCetteOperationEstIrreversible & vbCrLf & vbCrLf & My.Resources.TxtConfirmezVousLOperation, If(PriceToChange = slStock.PriceToChange.PrixVente, My.Resources.TitleModificationPrixDeVente, If(PriceToChange = slStock.PriceToChange.PrixVenteSolde, My.Resources.TitleModificationPrixDeVenteSolde, My.Resources.TitleModificationDesPrix)), SyvozaMessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then
                 Me.DialogResult = Windows.Forms.DialogResult.None
                 Return
             End If
-        ElseIf rbPAM.Checked AndAlso rbPAMPAM.Checked AndAlso tbPAMPercent.Value Is DBNull.Value Then
+        End If
+        If rbPAM.Checked AndAlso rbPAMPAM.Checked AndAlso tbPAMPercent.Value Is DBNull.Value Then
             SyvozaMessage.Show(My.Resources.ErrorVousDevezEntrerUneValeurDeRemise, My.Resources.TitleModificationDesPrix, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
         End If

@@ -177,7 +177,7 @@ Public Class frmStockConsult
         End If
 
         ' Only colour, size and length are read back; the nested dialog keeps this form's idMod.
-        Dim pe As New cProcExec("GetModFromArt")
+        Using pe As New cProcExec("GetModFromArt")
         pe.AddParam("idArt", e.IdArt)
         pe.AddParam("idMod", 0, ParameterDirection.Output)
         pe.AddParam("idCoul", 0, ParameterDirection.Output)
@@ -193,6 +193,7 @@ Public Class frmStockConsult
             If frm.ShowDialog(True) = DialogResult.OK AndAlso ModeVente Then
                 If frm.SelectedArtCode <> 0 Then UseSelectedCode(frm.SelectedArtCode)
             End If
+        End Using
         End Using
     End Sub
 

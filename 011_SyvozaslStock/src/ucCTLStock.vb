@@ -522,7 +522,7 @@ Public Class ucCTLStock
 
         oldstock = CType(gridData(ListIndex, row - 2, col - 2), gridElemStock)
 
-        oldstock.qtt = CInt(fgDetail.Item(row, col))
+        oldstock.qtt = CDec(fgDetail.Item(row, col))
 
     End Sub
 

@@ -92,7 +92,12 @@ Public Class ucDetStockArt
         Try
             ' Markup rate is PV divided by PM, e.g. PV 30 and PM 20 give 1.5. An empty field
             ' (DBNull) makes the cast throw, so the rate is cleared instead.
-            Me.lblTxMarque.Value = CDbl(Me.tbPV.Value) / CDbl(Me.tbPM.Value)
+            Dim pm = CDbl(Me.tbPM.Value)
+            If pm = 0 Then
+                Me.lblTxMarque.Value = Nothing
+            Else
+                Me.lblTxMarque.Value = CDbl(Me.tbPV.Value) / pm
+            End If
         Catch ex As Exception
             Me.lblTxMarque.Value = Nothing
         End Try

@@ -28,7 +28,7 @@ Namespace My
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(System.Configuration.SpecialSetting.ConnectionString),
-         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=203.0.113.10;Initial Catalog=Detail;User ID=sa;Pwd=<password>")>
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=203.0.113.10;Initial Catalog=Detail;Integrated Security=True")>
         Public ReadOnly Property DetailConnectionString1() As String
             Get
                 Return CType(Me("DetailConnectionString1"), String)

@@ -142,7 +142,7 @@ Public Class frmRepartBase
                 lblFiltrage.Text = My.Resources.Resources.LblFournisseur
                 cbFourn.Select()
 
-            Case typeEtat.commandeCat, typeEtat.sCat, typeEtat.fourn, typeEtat.groupe, typeEtat.coul, typeEtat.taille, typeEtat.modelCat, typeEtat.commandeCoul
+            Case typeEtat.commandeCat, typeEtat.fourn, typeEtat.groupe, typeEtat.coul, typeEtat.taille, typeEtat.modelCat, typeEtat.commandeCoul
                 btBornes.Visible = False
                 cbFourn.Visible = False
                 cbCategorie.Visible = True

@@ -39,12 +39,25 @@ Public Class frmRepartBornes
     Private Sub btValid_Click(sender As Object, e As EventArgs) Handles btValid.Click
         ' Each range's upper limit is the next box's lower limit, e.g. boxes 0 and 10 save range 1
         ' as 0 to 10.
-        UpdateBorne(1, CInt(TextBox1.Text), CInt(TextBox2.Text))
-        UpdateBorne(2, CInt(TextBox2.Text), CInt(TextBox3.Text))
-        UpdateBorne(3, CInt(TextBox3.Text), CInt(TextBox4.Text))
-        UpdateBorne(4, CInt(TextBox4.Text), CInt(TextBox5.Text))
-        UpdateBorne(5, CInt(TextBox5.Text), CInt(TextBox6.Text))
-        UpdateBorne(6, CInt(TextBox6.Text), CInt(100000))
+        Dim v1, v2, v3, v4, v5, v6 As Integer
+        Try
+            v1 = CInt(TextBox1.Text)
+            v2 = CInt(TextBox2.Text)
+            v3 = CInt(TextBox3.Text)
+            v4 = CInt(TextBox4.Text)
+            v5 = CInt(TextBox5.Text)
+            v6 = CInt(TextBox6.Text)
+        Catch ex As InvalidCastException
+            Exit Sub
+        Catch ex As OverflowException
+            Exit Sub
+        End Try
+        UpdateBorne(1, v1, v2)
+        UpdateBorne(2, v2, v3)
+        UpdateBorne(3, v3, v4)
+        UpdateBorne(4, v4, v5)
+        UpdateBorne(5, v5, v6)
+        UpdateBorne(6, v6, CInt(10000000))
     End Sub
 
     ''' <summary>

@@ -43,8 +43,8 @@ Public Class frmRepartBornesHoraires
 
 #Region "Methods : Interface Privée : EventHandler"
     Private Sub btValid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btValid.Click
-        ' No band is written unless all six entries pass the integer check.
-        If (cTools.IsInteger(Me.TextBox1.Text) AndAlso cTools.IsInteger(Me.TextBox2.Text) AndAlso cTools.IsInteger(Me.TextBox3.Text) AndAlso cTools.IsInteger(Me.TextBox4.Text) AndAlso cTools.IsInteger(Me.TextBox5.Text) AndAlso cTools.IsInteger(Me.TextBox6.Text)) Then
+        ' No band is written unless all six entries are integers in ascending order between 0 and 24.
+        If (cTools.IsInteger(Me.TextBox1.Text) AndAlso cTools.IsInteger(Me.TextBox2.Text) AndAlso cTools.IsInteger(Me.TextBox3.Text) AndAlso cTools.IsInteger(Me.TextBox4.Text) AndAlso cTools.IsInteger(Me.TextBox5.Text) AndAlso cTools.IsInteger(Me.TextBox6.Text) AndAlso CInt(Me.TextBox1.Text) >= 0 AndAlso CInt(Me.TextBox1.Text) <= CInt(Me.TextBox2.Text) AndAlso CInt(Me.TextBox2.Text) <= CInt(Me.TextBox3.Text) AndAlso CInt(Me.TextBox3.Text) <= CInt(Me.TextBox4.Text) AndAlso CInt(Me.TextBox4.Text) <= CInt(Me.TextBox5.Text) AndAlso CInt(Me.TextBox5.Text) <= CInt(Me.TextBox6.Text) AndAlso CInt(Me.TextBox6.Text) <= 24) Then
             ' Each band ends where the next one starts, so only the six start hours are entered.
             ' For example, entries 0, 10, 12, 14, 16, 18 give bands 0–10, 10–12 and so on up to
             ' 18–24.

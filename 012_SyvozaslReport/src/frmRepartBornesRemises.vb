@@ -40,14 +40,27 @@ Public Class frmRepartBornesRemises
 
     Private Sub btValid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btValid.Click
         ' Each bracket's upper bound is the next box's lower bound, so brackets stay contiguous
-        ' (e.g. 5 and 10 give bracket 2 = 5–10). Every call commits on its own, so non-numeric
-        ' text in a later box throws after earlier brackets are already saved.
-        UpdateBorne(1, CInt(TextBox1.Text), CInt(TextBox2.Text))
-        UpdateBorne(2, CInt(TextBox2.Text), CInt(TextBox3.Text))
-        UpdateBorne(3, CInt(TextBox3.Text), CInt(TextBox4.Text))
-        UpdateBorne(4, CInt(TextBox4.Text), CInt(TextBox5.Text))
-        UpdateBorne(5, CInt(TextBox5.Text), CInt(TextBox6.Text))
-        UpdateBorne(6, CInt(TextBox6.Text), 100000)
+        ' (e.g. 5 and 10 give bracket 2 = 5–10). Every call commits on its own, so all boxes
+        ' are converted before any bracket is saved.
+        Dim v1, v2, v3, v4, v5, v6 As Integer
+        Try
+            v1 = CInt(TextBox1.Text)
+            v2 = CInt(TextBox2.Text)
+            v3 = CInt(TextBox3.Text)
+            v4 = CInt(TextBox4.Text)
+            v5 = CInt(TextBox5.Text)
+            v6 = CInt(TextBox6.Text)
+        Catch ex As InvalidCastException
+            Exit Sub
+        Catch ex As OverflowException
+            Exit Sub
+        End Try
+        UpdateBorne(1, v1, v2)
+        UpdateBorne(2, v2, v3)
+        UpdateBorne(3, v3, v4)
+        UpdateBorne(4, v4, v5)
+        UpdateBorne(5, v5, v6)
+        UpdateBorne(6, v6, 100000)
     End Sub
 
     Private Sub UpdateBorne(ByVal index As Integer, ByVal valeurMin As Integer, ByVal valeurMax As Integer)

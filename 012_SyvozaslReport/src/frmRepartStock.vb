@@ -351,9 +351,11 @@ Public Class frmRepartStock
     ''' </summary>
     Private Sub CalculTotauxCommande()
         Dim Total As Double = CDbl(fgResult(totalRow, 4))
-        For i As Integer = firstDataRow To lastDataRow
-            fgResult(i, 12) = CDbl(fgResult(i, 4)) / Total
-        Next
+        If Total <> 0 Then
+            For i As Integer = firstDataRow To lastDataRow
+                fgResult(i, 12) = CDbl(fgResult(i, 4)) / Total
+            Next
+        End If
     End Sub
 
     Protected Overrides Function GetStartTitle() As String

@@ -211,7 +211,7 @@ Partial Public Class Caisse
 				Me.OndateChanging(value)
 				Me.SendPropertyChanging
 				Me._date = value
-				Me.SendPropertyChanged("[date]")
+				Me.SendPropertyChanged("date")
 				Me.OndateChanged
 			End If
 		End Set

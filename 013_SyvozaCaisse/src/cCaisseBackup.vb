@@ -231,10 +231,10 @@ Public Class cCaisseBackup
             ' ok is False they were not loaded in this call.
             If ok Then
                 artListArray.Clear()
-                artListArray = Nothing
                 artEANListArray.Clear()
-                artEANListArray = Nothing
             End If
+            artListArray = Nothing
+            artEANListArray = Nothing
             stocksListArray.Clear()
             stocksListArray = Nothing
             articlesDs.Clear()
@@ -262,6 +262,10 @@ Public Class cCaisseBackup
             If Not My.Computer.FileSystem.FileExists(artEANSaveFile) Then
                 SyvozaMessage.Show(My.Resources.ErrorFichierDeSynchronisationIntrouvable & artEANSaveFile, My.Resources.ErrorLApplicationDoitEtreLanceeEnModeConnecteAuMoinsUneFois, My.Resources.TitleErreurDeLancement, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
                 Application.Exit()
+                artEANListArray = New Hashtable
+                stocksListArray = New Hashtable
+                tr.TraceFunctionExit()
+                Exit Sub
             End If
             artEANListArray = New Hashtable
             Dim stream1 As FileStream = New FileStream(artEANSaveFile, FileMode.Open, FileAccess.Read)
@@ -274,6 +278,10 @@ Public Class cCaisseBackup
             If Not My.Computer.FileSystem.FileExists(artSaveFile) Then
                 SyvozaMessage.Show(My.Resources.ErrorFichierDeSynchronisationIntrouvable & artSaveFile, My.Resources.ErrorLApplicationDoitEtreLanceeEnModeConnecteAuMoinsUneFois, My.Resources.TitleErreurDeLancement, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
                 Application.Exit()
+                artListArray = New Hashtable
+                stocksListArray = New Hashtable
+                tr.TraceFunctionExit()
+                Exit Sub
             End If
             artListArray = New Hashtable
             Dim stream1 As FileStream = New FileStream(artSaveFile, FileMode.Open, FileAccess.Read)
@@ -286,6 +294,9 @@ Public Class cCaisseBackup
         If Not My.Computer.FileSystem.FileExists(stocksSaveFile) Then
             SyvozaMessage.Show(My.Resources.ErrorFichierDeSynchronisationIntrouvable & stocksSaveFile, My.Resources.ErrorLApplicationDoitEtreLanceeEnModeConnecteAuMoinsUneFois, My.Resources.TitleErreurDeLancement, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
             Application.Exit()
+            stocksListArray = New Hashtable
+            tr.TraceFunctionExit()
+            Exit Sub
         End If
         stocksListArray = New Hashtable
         Dim stream As FileStream = New FileStream(stocksSaveFile, FileMode.Open, FileAccess.Read)

@@ -83,7 +83,7 @@ Public Class frmAcompte
 
             ' Vérification de l'unicité du code barre
             If CheckCodeB() Then
-                If CStr(tbCodeBarre.Value).Length = 0 Then
+                If tbCodeBarre.Value Is DBNull.Value OrElse CStr(tbCodeBarre.Value).Length = 0 Then
                     lblDesc.Visible = False
                     tTip.SetToolTip(lblDesc, "")
                 Else

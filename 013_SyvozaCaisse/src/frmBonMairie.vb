@@ -32,9 +32,8 @@ Public Class frmBonMairie
 
   Private Sub ValidateForm()
     Dim c As Control
-    For Each c In Controls
-      ' Only direct children of the form are scanned. Fields placed inside GroupBox2 are not
-      ' reached by this loop.
+    For Each c In Controls.Cast(Of Control)().Concat(GroupBox2.Controls.Cast(Of Control)())
+      ' Direct children of the form are scanned, then the fields placed inside GroupBox2.
       If c.Name.StartsWith("tb") AndAlso c.Text.Trim.Length = 0 Then
         SyvozaMessage.Show(My.Resources.ErrorTousLesChampsSontObligatoires, My.Resources.TitleErreurDeSaisie)
         c.Select()

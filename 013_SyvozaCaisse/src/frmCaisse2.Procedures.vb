@@ -90,6 +90,7 @@ Partial Public Class frmCaisse2
                     fCaisseZoom.ShowDialog(idCaisse, True)
             End Select
         End Using
+        slBase.defs.gAccessRights.ChangeLevel(oldLevel)
     End Sub
 
     Private Sub QuickRecap(ByVal previous As Boolean)

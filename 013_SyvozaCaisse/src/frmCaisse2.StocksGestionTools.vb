@@ -135,14 +135,15 @@ Partial Public Class frmCaisse2
     End Sub
 
     Private Sub mnuOptVendeurs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOptVendeurs.Click
-        Dim frm As New frmVendeurs
-        ' The time clock list is refilled only when the salespeople dialog was confirmed and the
-        ' time clock is in use.
-        If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            If gVendeurMgr.UsePointeuse Then
-                FillListePointeuse()
+        Using frm As New frmVendeurs
+            ' The time clock list is refilled only when the salespeople dialog was confirmed and the
+            ' time clock is in use.
+            If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                If gVendeurMgr.UsePointeuse Then
+                    FillListePointeuse()
+                End If
             End If
-        End If
+        End Using
     End Sub
 
     ''' <summary>
@@ -294,12 +295,19 @@ Partial Public Class frmCaisse2
     ''' check below sees the thread's result.
     ''' </summary>
     Private Sub cxTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cxTimer.Tick
-        Dim t As New Threading.Thread(AddressOf CheckConnectionThread)
-        t.Start()
-        While t.IsAlive
-            System.Windows.Forms.Application.DoEvents()
-            System.Threading.Thread.Sleep(10)
-        End While
+        Static checking As Boolean
+        If checking Then Exit Sub
+        checking = True
+        Try
+            Dim t As New Threading.Thread(AddressOf CheckConnectionThread)
+            t.Start()
+            While t.IsAlive
+                System.Windows.Forms.Application.DoEvents()
+                System.Threading.Thread.Sleep(10)
+            End While
+        Finally
+            checking = False
+        End Try
         ' cxTimer is switched off only by CheckConnectionThread when the central server answers,
         ' so rebootTimer starts only once the connection has come back.
         If Not cxTimer.Enabled Then
@@ -314,11 +322,15 @@ Partial Public Class frmCaisse2
     Private Sub CheckConnectionThread()
         Dim res As slTools.defs.ConnectionStatus = slConnect.defs.gTxMgr.CheckSQLConnection()
         If res = slTools.defs.ConnectionStatus.Cnx Then
-            cxTimer.Enabled = False
-            SyvozaMessage.Show(My.Resources.TxtVotreConnexionAuCentralSembleEtreMaintenantActive, My.Resources.TxtRelancezLApplicationDesQuePossibleAfinDeTravaillerEnModeConnecte, My.Resources.TxtReactivationDeLaConnexion, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Asterisk)
-            MyBase.DisplayStatusText(My.Resources.TxtRedemarrezLApplicationPourVousConnecterAuCentral)
-            sbpConnection.ToolTip = My.Resources.TxtRedemarrezLApplicationPourVousConnecterAuCentral
+            Me.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf ConnectionRestored))
         End If
+    End Sub
+
+    Private Sub ConnectionRestored()
+        cxTimer.Enabled = False
+        SyvozaMessage.Show(My.Resources.TxtVotreConnexionAuCentralSembleEtreMaintenantActive, My.Resources.TxtRelancezLApplicationDesQuePossibleAfinDeTravaillerEnModeConnecte, My.Resources.TxtReactivationDeLaConnexion, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+        MyBase.DisplayStatusText(My.Resources.TxtRedemarrezLApplicationPourVousConnecterAuCentral)
+        sbpConnection.ToolTip = My.Resources.TxtRedemarrezLApplicationPourVousConnecterAuCentral
     End Sub
 
     Private Sub frmCaisse_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown

@@ -11,7 +11,7 @@ Public Class frmMairie
 
         ' --- Champs obligatoires, qu'ils soient visibles ou non
         Dim obligatoires As New List(Of Control)(
-             {tbAdresse, tbCodePostal, tbContactMairie, tbTelOne, _
+             {tbNom, tbAdresse, tbCodePostal, tbContactMairie, tbTelOne, _
               tbVille})
 
         For Each c As Control In obligatoires

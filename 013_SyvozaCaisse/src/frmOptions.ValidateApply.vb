@@ -109,7 +109,7 @@ Partial Public Class frmOptions
                 passageMgr.PassageDirectory = ucPassageDirectory.FileName
                 passageMgr.PassageFileFormat = CType(cbFormatCompteur.SelectedValue, cCaissePassageMgr.passageFileType)
                 passageMgr.PassageFTPAddress = tbFTPAdresse.Text
-                passageMgr.PassageFTPPort = CInt(tbFTPPort.Text)
+                If cTools.IsInteger(tbFTPPort.Text) Then passageMgr.PassageFTPPort = CInt(tbFTPPort.Text)
                 passageMgr.PassageFTPUser = tbFTPUser.Text
                 passageMgr.PassageFTPPassword = tbFTPPassword.Text
                 passageMgr.PassageFTPDirectory = tbFTPDirectory.Text
@@ -170,6 +170,7 @@ Partial Public Class frmOptions
             gTxMgr.Disconnect()
             Application.Exit()
             Me.DialogResult = Windows.Forms.DialogResult.Abort
+            Exit Sub
 
         End Try
 

@@ -95,7 +95,7 @@ Public Class frmListener
     End Sub
 
     Private Sub mniCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mniCopy.Click
-        My.Computer.Clipboard.SetText(rtbTrace.Text, TextDataFormat.Text)
+        If rtbTrace.Text.Length > 0 Then My.Computer.Clipboard.SetText(rtbTrace.Text, TextDataFormat.Text)
     End Sub
 
     Private Sub mniSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mniSelectAll.Click

@@ -276,8 +276,11 @@ Public Class frmTraceActivation
             .flush = chkAutoFlush.Checked
             .devException = chkDisplayExc.Checked
             .traceFlow = chkTraceFlow.Checked
-            ' An empty or non-numeric level makes CInt throw, and nothing here catches it.
-            .level = CInt(txtLevel.Text)
+            ' An empty or non-numeric level makes CInt throw; the previous level is then kept.
+            Try
+                .level = CInt(txtLevel.Text)
+            Catch ex As InvalidCastException
+            End Try
         End With
 
     End Sub

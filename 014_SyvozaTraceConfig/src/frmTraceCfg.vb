@@ -130,7 +130,7 @@ Public Class frmTraceCfg
         moduleName = lstMod.SelectedText
         ' Relies on projectModuleList being the list that RefreshModuleList set for the selected
         ' project.
-        If projectModuleList.Contains(moduleName) Then
+        If Not projectModuleList Is Nothing AndAlso projectModuleList.Contains(moduleName) Then
             ' A double-click toggles between 0 and 4, so any other non-zero level loaded from the
             ' file is turned off.
             If CInt(lstMod.GetItemText(lstMod.SelectedIndex, 1)) = 0 Then
@@ -216,9 +216,9 @@ Public Class frmTraceCfg
                     projectModuleList(CStr(projectModuleList.GetKey(key))) = 0
                 Next
             Next
+            SaveTraceConfig()
+            Me.Close()
         End If
-        SaveTraceConfig()
-        Me.Close()
     End Sub
 
     Private Sub frmTraceCfg_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown

@@ -37,7 +37,7 @@ Public Class cBonAchatMgr
                                        b.dateDebut <= Now.Date And
                                        b.dateCreation < Now.Date And
                                        b.isUtilise = False And
-                                       (b.montantMin >= montant Or b.montantMin = 0))
+                                       (b.montantMin <= montant Or b.montantMin = 0))
     End Using
 
     Return res

@@ -167,8 +167,8 @@ Public Class cSMS
                 If (gGlobalOptions.FidelSkipRemise AndAlso isResteActuel) AndAlso Not pTmp.isRemiseBon Then
                     totMontant += pTmp.pVendu
                     totNbr += pTmp.quantite
-                    ' Keeps the date of the first qualifying line the query returns.
-                    If minDate = Nothing Then
+                    ' Keeps the earliest date of the qualifying lines.
+                    If minDate = Nothing OrElse pTmp.dateAchat < minDate Then
                         minDate = pTmp.dateAchat
                     End If
                 End If
@@ -304,9 +304,9 @@ Public Class cSMS
         ' Kept in step with lstMessages: one entry per accepted message.
         lstBatchEnvoi.Add(New SMSBatchFidel With {.IdFidel = data.NumCarte})
 
-        ' Segment estimate for one message: CRLF counts as one character, then length \ 160 + 1,
+        ' Segment estimate for one message: CRLF counts as one character, then (length - 1) \ 160 + 1,
         ' so 200 characters give 2 and 330 give 3.
-        _realMessageCount += (valueTmp.Item2.Replace(vbCrLf, vbCr).Length \ _maxSMSChars) + 1
+        _realMessageCount += ((valueTmp.Item2.Replace(vbCrLf, vbCr).Length - 1) \ _maxSMSChars) + 1
 
         Return Nothing
     End Function

@@ -106,9 +106,9 @@ Public Class frmBonAchatAuto
                         End While
                     End Using
                 Catch ex As Exception
-                    ' A read error stops parsing, but the articles gathered so far still go
-                    ' through the checks and inserts below.
+                    ' A read error stops the import, and nothing gathered so far is saved.
                     SyvozaMessage.Show(String.Format("Exception ligne {0}", lineNum), ex.ToString, "Import bons auto")
+                    Exit Sub
                 End Try
 
                 'check for existing offer in the same time range for one of the itms in the list

@@ -455,7 +455,7 @@ Public Class frmClient
 
             If fidels.Count > 0 Then
                 Dim idcsv As String = String.Join(", ", fidels)
-                SyvozaMessage.Show(My.Resources.LeNuméroDeMobileEstDéjàUtiliséeParLesCartesLstCartes, My.Resources.TxtCarteDeFidelite, , MessageBoxIcon.Error)
+                SyvozaMessage.Show(My.Resources.LeNuméroDeMobileEstDéjàUtiliséeParLesCartesLstCartes, idcsv, My.Resources.TxtCarteDeFidelite, , MessageBoxIcon.Error)
                 Me.DialogResult = Windows.Forms.DialogResult.None
                 Exit Sub
             End If
@@ -537,6 +537,10 @@ Public Class frmClient
                 SyvozaMessage.Show(My.Resources.ErrorCeClientExisteDejaDansLaBaseLaCarteNePeutPasEtreCreee, My.Resources.TxtCarteDeFidelite, , MessageBoxIcon.Error)
             Else
                 SyvozaMessage.Show(String.Format(My.Resources.ErrorErreurDeCreationDuClient0, ex.Message), My.Resources.TxtCarteDeFidelite, , MessageBoxIcon.Error)
+            End If
+            If idClientCree Then
+                tbAdresse.Text = ""
+                tbAdresse.ValidateText()
             End If
             Me.DialogResult = Windows.Forms.DialogResult.None
             Exit Sub
@@ -699,7 +703,7 @@ Public Class frmClient
 
         pbMobileValidation.Visible = False
 
-        err.SetError(tbEmail, "")
+        err.SetError(tbTelMobile, "")
         Cursor.Current = Cursors.WaitCursor
         Select Case MobileValidationHandler(tbTelMobile.Text, msg, status)
             Case ebMailValidationResult.Ok

@@ -46,7 +46,7 @@ Public Class frmMergeFidel
         Using dc As New dcFidelDataContext(gDBConfigMgr.cxString)
             ' Duplicates are found by comparing each row with the next one, so this sort must keep
             ' cards with the same surname and first name next to each other.
-            Dim clts = From f In dc.CarteFidel Order By f.nom, f.prenom, f.id Select New With {f.id, f.nom, f.prenom, f.cp}
+            Dim clts = From f In dc.CarteFidel Order By f.nom, f.prenom, f.cp, f.id Select New With {f.id, f.nom, f.prenom, f.cp}
             ' With an empty filter every card is listed.
             If (tbFilter.Text.Length > 0) Then
                 clts = (From dt In clts Where dt.nom.StartsWith(tbFilter.Text))
@@ -81,18 +81,20 @@ Public Class frmMergeFidel
         If rbShowAll.Checked = False Then
             ChangeDuplicateState()
         Else
-            fgFidel.Select(1, 1)
-            fgFidel2.Select(1, 1)
-            Call SelectFidelRow(1)
-            Call SelectFidel2Row(1)
+            If fgFidel.Rows.Count > 1 Then
+                fgFidel.Select(1, 1)
+                fgFidel2.Select(1, 1)
+                Call SelectFidelRow(1)
+                Call SelectFidel2Row(1)
+            End If
         End If
 
     End Sub
 
     Private Sub ChangeDuplicateState()
-        ' Rows.Count includes the header row, so this needs at least three cards; with fewer, row
+        ' Rows.Count includes the header row, so this needs at least one card; with none, row
         ' visibility is left as it is.
-        If fgFidel.Rows.Count >= 4 Then
+        If fgFidel.Rows.Count >= 2 Then
             fgFidel.Redraw = False
             fgFidel2.Redraw = False
 
@@ -194,6 +196,7 @@ Public Class frmMergeFidel
     End Sub
 
     Private Sub Merge()
+        If fgFidel.RowSel < 1 OrElse fgFidel2.RowSel < 1 Then Exit Sub
         Dim id1 As Integer = CInt(fgFidel(fgFidel.RowSel, 0)) 'Client qui disparait
         Dim id2 As Integer = CInt(fgFidel2(fgFidel2.RowSel, 0)) 'Client qui reste
 
@@ -250,6 +253,8 @@ Public Class frmMergeFidel
 
                 ' The kept card is saved first. Tickets and details are then moved from id1 to id2
                 ' before id1 is deleted, so no row still points to the deleted card.
+                dc.Connection.Open()
+                dc.Transaction = dc.Connection.BeginTransaction()
                 dc.SubmitChanges()
 
                 'mise à jour des tickets
@@ -258,6 +263,7 @@ Public Class frmMergeFidel
                 dc.ExecuteCommand("update cartefideldetail set idcarteFidel = {0} where idcarteFidel = {1}", id2, id1)
                 'suppression des anciens clients fidèle
                 dc.ExecuteCommand("delete from cartefidel where id = {0}", id1)
+                dc.Transaction.Commit()
 
             End Using
 

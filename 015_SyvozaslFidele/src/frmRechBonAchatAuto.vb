@@ -128,8 +128,10 @@ Public Class frmRechBonAchatAuto
             Using frm As New slTools.frmList
                 frm.CancelButtonLabel = My.Resources.ToutEffacer
                 ' The cancel button is relabelled as delete-all, so a Cancel result from this list
-                ' deletes every matched record.
-                If frm.ShowDialog(My.Resources.ListeDesArticlesConcernés, ress) = DialogResult.Cancel Then
+                ' deletes every matched record once the deletion is confirmed.
+                If frm.ShowDialog(My.Resources.ListeDesArticlesConcernés, ress) = DialogResult.Cancel _
+                   AndAlso slTools.SyvozaMessage.Show("Supprimer la règle et tous ses articles ?", My.Resources.ToutEffacer,
+                                                      slTools.SyvozaMessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                     'si annulation alors supression des articles liés (normalement correspondant à la règle!)
                     ctx.BonAchatAutomatique.DeleteAllOnSubmit(rules)
                     ctx.SubmitChanges()

@@ -410,9 +410,9 @@ Public Class frmRechBonAchatFidel
                     Case slCommun.defs.RenduBonAchat.Demande
                         If slTools.SyvozaMessage.Show(My.Resources.LeMontantDeLaVenteEstInférieurAuMontantDuBon, My.Resources.SiVousConfirmezLeSoldeDuBonDAchatSeraPerdu, My.Resources.ConfirmezVous, _
                                                              My.Resources.BonDAchat, slTools.SyvozaMessageBoxButtons.YesNoCancel, MessageBoxIcon.Warning) = vbYes Then
-                            ' Confirming closes with No rather than OK, after the cashier accepted
+                            ' Confirming closes with OK, after the cashier accepted
                             ' that the remaining balance is lost.
-                            DialogResult = Windows.Forms.DialogResult.No
+                            DialogResult = Windows.Forms.DialogResult.OK
                         Else
                             DialogResult = Windows.Forms.DialogResult.None
                             Exit Sub

@@ -93,12 +93,12 @@ Public Class frmSMSBatchList
                              com.esendex.sdk.core.MessageStatus.Delivered,
                              com.esendex.sdk.core.MessageStatus.Submitted,
                              com.esendex.sdk.core.MessageStatus.Submitting,
+                             com.esendex.sdk.core.MessageStatus.Pending,
                              com.esendex.sdk.core.MessageStatus.Unknown
                             nbrWaiting += 1
                         Case com.esendex.sdk.core.MessageStatus.Read
                             nbrSent += 1
-                        Case com.esendex.sdk.core.MessageStatus.Expired,
-                             com.esendex.sdk.core.MessageStatus.Pending
+                        Case com.esendex.sdk.core.MessageStatus.Expired
                             nbrFailed += 1
                         Case com.esendex.sdk.core.MessageStatus.Failed
                             ' Only failure codes 13 and 16 are counted. A missing reason, or any

@@ -122,8 +122,8 @@ Public Class frmSMSModelEdit
         Dim nbrcars As Integer = tmp.Length
         lblNbrCars.Text = nbrcars.ToString
         ' Integer division gives one message per started block of 160, e.g. 170 characters give
-        ' 170 \ 160 + 1 = 2.
-        lblNbrSMS.Text = String.Format("({0} SMS)", nbrcars \ 160 + 1)
+        ' (170 - 1) \ 160 + 1 = 2.
+        lblNbrSMS.Text = String.Format("({0} SMS)", (nbrcars - 1) \ 160 + 1)
 
     End Sub
 End Class

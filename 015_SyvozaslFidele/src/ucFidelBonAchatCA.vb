@@ -82,7 +82,7 @@ Public Class ucFidelBonAchatCA
             ' The amount still to spend is shown only once some spending is counted. Example:
             ' threshold 500 and 320 counted prints 180.
             If Not totalCourant = 0 And Not DateDepassee(Now.Date) Then
-                s = String.Format(My.Resources.IlVousReste0CÀRéaliserAvantLe1DPourBénéficierDUnBonDAchatDe2CValable3Jours, CDbl(Me.tbFidMontant.Value) - totalCourant, Me.DateMaxRemiseFidelite, Me.tbMontantBon.Value, Me.tbFidJoursValidite.Value)
+                s = String.Format(My.Resources.IlVousReste0CÀRéaliserAvantLe1DPourBénéficierDUnBonDAchatDe2CValable3Jours, CDbl(Me.tbFidMontant.Value) - If(Me.montantRemise > 0, Me.soldeApresRemise, totalCourant), Me.DateMaxRemiseFidelite, Me.tbMontantBon.Value, Me.tbFidJoursValidite.Value)
             Else
                 s = String.Format(My.Resources._0CDAchats1CBonDAchat, Me.tbFidMontant.Value, Me.tbMontantBon.Value)
             End If

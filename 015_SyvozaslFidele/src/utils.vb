@@ -88,10 +88,13 @@ Public Class utils
     Public Shared Sub AddFidelPrint(ByVal idFidel As Integer, ByVal opt As EtiqPrintOpt)
         Dim proc As New cProcExec("AddFidelPrint")
 
-        proc.AddParam("id", idFidel)
-        proc.AddParam("opt", opt)
-        proc.Exec()
-        proc.Dispose()
+        Try
+            proc.AddParam("id", idFidel)
+            proc.AddParam("opt", opt)
+            proc.Exec()
+        Finally
+            proc.Dispose()
+        End Try
     End Sub
 
 End Class

@@ -103,11 +103,13 @@ Public Class frmBaseGrid
     <ComponentModel.Browsable(False)> _
     Public Property OutputFile() As String
         Get
-            ' The name is fixed at first read. GetTempFileName creates a temporary file and ".pdf"
-            ' is appended to its name, so the PDF path is unique but is a different file from the
-            ' one created.
+            ' The name is fixed at first read. GetTempFileName creates a temporary file, which is
+            ' deleted at once, and ".pdf" is appended to its name, so the PDF path is unique but
+            ' is a different file from the one created.
             If _outputFile Is Nothing Then
-                _outputFile = My.Computer.FileSystem.GetTempFileName() & ".pdf"
+                Dim tempName As String = My.Computer.FileSystem.GetTempFileName()
+                My.Computer.FileSystem.DeleteFile(tempName)
+                _outputFile = tempName & ".pdf"
             End If
             Return _outputFile
         End Get
@@ -607,6 +609,9 @@ Public Class frmBaseGrid
 
     Protected Iterator Function CheckedRowsId() As IEnumerable(Of Integer)
         Dim nRow As Integer
+        If dataRows = 0 Then
+            Return
+        End If
         For nRow = Me.firstDataRow To Me.lastDataRow
             If CBool(Me.fgResult.Item(nRow, selectionCol)) Then
                 Yield nRow
@@ -615,6 +620,9 @@ Public Class frmBaseGrid
     End Function
 
     Protected Iterator Function CheckedRows() As IEnumerable(Of C1.Win.C1FlexGrid.Row)
+        If dataRows = 0 Then
+            Return
+        End If
         For r As Integer = Me.firstDataRow To Me.lastDataRow
             If CBool(Me.fgResult.Item(r, selectionCol)) Then
                 Yield Me.fgResult.Rows(r)
@@ -623,6 +631,9 @@ Public Class frmBaseGrid
     End Function
 
     Protected Iterator Function GridRows() As IEnumerable(Of C1.Win.C1FlexGrid.Row)
+        If dataRows = 0 Then
+            Return
+        End If
         For i As Integer = Me.firstDataRow To Me.lastDataRow
             Yield Me.fgResult.Rows(i)
         Next
@@ -1462,6 +1473,7 @@ Public Class frmBaseGrid
                 End If
             End If
         Catch ex As Exception
+            Call New slTools.cTools.GlobalExceptionHandler().OnThreadException(New System.Threading.ThreadExceptionEventArgs(ex))
         End Try
     End Sub
 
@@ -1589,6 +1601,7 @@ Public Class frmBaseGrid
     Private Sub cmd_SendDetailMail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_SendDetailMail.Click
         Me.printingDetail = True
         Me.EmailGrid()
+        Me.printingDetail = False
     End Sub
 
     Private Sub cmd_SavePdf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_SavePdf.Click
@@ -1598,6 +1611,7 @@ Public Class frmBaseGrid
     Private Sub cmd_SavePdfDetail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_SavePdfDetail.Click
         Me.printingDetail = True
         SavePdfGrid()
+        Me.printingDetail = False
     End Sub
 
     Private Sub cmd_Cust1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_Cust1.Click

@@ -269,6 +269,10 @@ Public Class cProcExec
         If Not gTxMgr.IsCurrentConnectionStillOpened(myCon) Then
           tr.TraceMsg("La connexion a été fermée: reconnexion et reexecution", TraceLevel.Verbose)
           Try
+            If myCon IsNot gTxMgr.cx Then
+              myCon.Close()
+              myCon.Dispose()
+            End If
             myCon = New SqlClient.SqlConnection(gDBConfigMgr.cxString)
             myCon.Open()
             sqlComm.Connection = myCon

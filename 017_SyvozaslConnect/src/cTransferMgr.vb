@@ -121,7 +121,9 @@ Public Class cTransferMgr
                 frmTransfer = New frmFileTransfer(AzureStorageURL)
             End If
             StartTransfer(True)
-            imageFileTransferTimer.Start()
+            If slBase.defs.MyPoste.IsDistant Then
+                imageFileTransferTimer.Start()
+            End If
         End If
     End Sub
 
@@ -224,6 +226,8 @@ Public Class cTransferMgr
         ' The caller is blocked until the download thread ends. With Background set, events keep
         ' being processed every 10 ms. Without it, the UI does not respond until the download
         ' completes.
+        m_TransferFailed = False
+        m_transferCanceled = False
         downloadThread = New Thread(AddressOf Me.ProcessDownload)
         downloadThread.Start()
 

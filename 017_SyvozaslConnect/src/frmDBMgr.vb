@@ -67,6 +67,7 @@ Public Class frmDBMgr
                 tbAlternateServerName.Text = gDBConfigMgr.AlternateServer
             End If
         Else
+            tbAlternateServerName.Text = gDBConfigMgr.AlternateServer
             tbAlternateServerName.Visible = False
             lblServerAlt.Visible = False
         End If

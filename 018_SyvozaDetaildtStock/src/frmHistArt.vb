@@ -300,7 +300,7 @@ Public Class frmHistArt
                     Try
                         RaiseEvent ShowBonClient(Me, New ShowBonClientEventArgs(typeOp, idBon))
                     Catch ex As Exception
-
+                        SyvozaMessage.Show(ex.Message, "Historique")
                     End Try
             End Select
         End If

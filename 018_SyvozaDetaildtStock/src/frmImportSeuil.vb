@@ -53,12 +53,14 @@ Public Class frmImportSeuil
                     ' Each line runs as its own command, so an error stops the import but keeps
                     ' the rows already updated.
                     If line.Length <> 2 Then
+                        frm.Hide()
                         SyvozaMessage.Show(String.Format("Erreur ligne {0}: ne contient pas deux valeurs", lineNr), "Erreur d'import")
                         Exit Sub
                     End If
                     Try
                         o2db.ExecuteCommand(SQLstr, line(1), line(0))
                     Catch ex As Exception
+                        frm.Hide()
                         SyvozaMessage.Show(String.Format("Erreur ligne {0}: {1}", lineNr, ex), "Erreur d'import")
                         Exit Sub
                     End Try

@@ -129,7 +129,7 @@ Public Class frmSeuilConsult
                 End If
                 ' A non-zero idLong in the first row switches the detail panel to colour-only
                 ' fixing and sets isCTL.
-                If CInt(dvZoomSeuil(0).Item("idLong")) <> 0 Then
+                If dvZoomSeuil.Count > 0 AndAlso CInt(dvZoomSeuil(0).Item("idLong")) <> 0 Then
                     isCTL = True
                     UcDetSeuilArt1.FixeCoul()
                 Else
@@ -316,21 +316,21 @@ Public Class frmSeuilConsult
         ' CheckedChanged also fires when a button is unchecked. Before the form is shown, the
         ' redraw is skipped and the display mode is applied later through the combo selection.
         If Visible Then
-            UcCTLSeuil1.ChangeDisplayMode(currentDisplayMode, True)
+            OnDisplayModeChange()
         End If
     End Sub
 
     Private Sub rbLevel2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbLevel2.CheckedChanged
         UcCTLSeuil1.Level = 2
         If Visible Then
-            UcCTLSeuil1.ChangeDisplayMode(currentDisplayMode, True)
+            OnDisplayModeChange()
         End If
     End Sub
 
     Private Sub rbLevel3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbLevel3.CheckedChanged
         UcCTLSeuil1.Level = 3
         If Visible Then
-            UcCTLSeuil1.ChangeDisplayMode(currentDisplayMode, True)
+            OnDisplayModeChange()
         End If
     End Sub
 

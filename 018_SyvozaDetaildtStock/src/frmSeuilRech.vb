@@ -153,6 +153,7 @@ Public Class frmSeuilRech
 		Me.DSRechSeuil2.Clear()
 		Me.DSRechSeuil2.Fill(New String() {Me.dvRechSeuil2.TableViewName})
 		If Me.dvRechSeuil2.Count = 0 Then
+			Me.EndDatabaseSearch()
 			Return 0
 		End If
 		nbRows = Me.dvRechSeuil2.Count
@@ -211,8 +212,8 @@ Public Class frmSeuilRech
 		' above has copied the main rows into the grid.
 		Me.DSRechSeuil2.Clear()
 		Me.DSRechSeuil2.Fill(New String() {Me.dvRechSeuilCom2.TableViewName})
-		If Me.dvRechSeuilCom2.Count = 0 Then Exit Sub
 		Me.EndDatabaseSearch()
+		If Me.dvRechSeuilCom2.Count = 0 Then Exit Sub
 		Me.lstCommande.Clear()
 		Dim key As String
 		For i = 0 To Me.dvRechSeuilCom2.Count() - 1
@@ -383,6 +384,8 @@ Public Class frmSeuilRech
                     ComputeTotal()
                     gMagSelector.RestoreMagSelection()
                     Me.GroupArticles()
+                Else
+                    gMagSelector.RestoreMagSelection()
                 End If
             End Using
         Else
@@ -440,9 +443,9 @@ Public Class frmSeuilRech
             Try
                 Using sr As New StreamWriter(tmpFile, False)
                     For i = firstRow To lastRow
-                        If hasChecked = -1 OrElse Me.fgResult.Item(i, hasChecked) Then
+                        If (hasChecked = -1 OrElse Me.fgResult.Item(i, hasChecked)) AndAlso CInt(Me.fgResult.Item(i, colDef.ecart)) < 0 Then
                             ' The exported quantity is the negated gap, so a gap of -3 becomes 3.
-                            ' Rows with a positive gap would export a negative quantity.
+                            ' Rows with a gap of 0 or more are not written.
                             str = o.FormatLine(CLng(Me.fgResult.Item(i, colDef.idArt)), -CInt(Me.fgResult.Item(i, colDef.ecart)))
                             sr.WriteLine(str)
                             count += 1
@@ -467,7 +470,10 @@ Public Class frmSeuilRech
 		End If
 		' génère le bon de commande
 		fName = My.Computer.FileSystem.GetTempFileName
-		Me.MyExportToPHL(Me.firstDataRow, Me.lastDataRow, fName)
+		If Me.MyExportToPHL(Me.firstDataRow, Me.lastDataRow, fName) = 0 Then
+			My.Computer.FileSystem.DeleteFile(fName)
+			Exit Sub
+		End If
 		Using frm3 As New frmSaisieCB
 			frm3.IdDest = Me.UcProdFilter1.idFourn
 			frm3.IdMag = gMagSelector.SelectedElemId

@@ -434,6 +434,7 @@ Private myColList As New List(Of slCommun.cGridColDesc) From {
 
         ' No rows: the grid stays empty and the count 0 is returned.
         If currentDV.Count = 0 Then
+            Me.EndDatabaseSearch()
             Return 0
         End If
 
@@ -634,6 +635,9 @@ Private myColList As New List(Of slCommun.cGridColDesc) From {
                     ' SetModeBon uncalled.
                     Dim destExp As DestType = CType(CInt(Me.fgResult(currentRow, RealIndex(colDef.type))), DestType)
 
+                    If Me.ucStockCom IsNot Nothing Then
+                        Me.ucStockCom.Dispose()
+                    End If
                     ucStockCom = New ucCTLStockCom
                     Me.ucStockCom.SetPrintMode(Me.printOptions)
 
@@ -694,7 +698,7 @@ Private myColList As New List(Of slCommun.cGridColDesc) From {
                 Dim numBC As String = CStr(Me.fgResult(r, Me.RealIndex(colDef.numero)))
 
                 ' imposer une limite par les stocks restants
-                Dim limiteSup As Decimal = Decimal.MaxValue
+                Dim limiteSup As Decimal = Decimal.MinValue
 
                 ' With a typed order number, every row of the same article and the same number
                 ' forms the group. This covers the same order number across stores. Without a
@@ -705,9 +709,9 @@ Private myColList As New List(Of slCommun.cGridColDesc) From {
                         If CLng(Me.fgResult(iRow, Me.RealIndex(colDef.idArt))) = idArt AndAlso CStr(Me.fgResult(iRow, Me.RealIndex(colDef.numero))) = numBC Then
                             lignes.Add(iRow)
                             ' qteCom - qteRest is the quantity already received, for example
-                            ' 10 - 4 = 6. The smallest of these over the group is passed to
+                            ' 10 - 4 = 6. The largest of these over the group is passed to
                             ' the input dialog as the limit.
-                            limiteSup = Math.Min(limiteSup, CDec(Me.fgResult(iRow, colDef.qteCom)) - CDec(Me.fgResult(iRow, colDef.qteRest)))
+                            limiteSup = Math.Max(limiteSup, CDec(Me.fgResult(iRow, colDef.qteCom)) - CDec(Me.fgResult(iRow, colDef.qteRest)))
                         End If
                     Next
                 Else ' double clic (sur bon vide)=> sélectionne le groupe de lignes VIDES correspondant au même magasin dans toute la grille
@@ -725,7 +729,7 @@ Private myColList As New List(Of slCommun.cGridColDesc) From {
 
                             listMag.Add(CInt(Me.fgResult(iRow, colDef.idMag)))
                             lignes.Add(iRow)
-                            limiteSup = Math.Min(limiteSup, CDec(Me.fgResult(iRow, colDef.qteCom)) - CDec(Me.fgResult(iRow, colDef.qteRest)))
+                            limiteSup = Math.Max(limiteSup, CDec(Me.fgResult(iRow, colDef.qteCom)) - CDec(Me.fgResult(iRow, colDef.qteRest)))
                         End If
                     Next
                 End If
@@ -827,6 +831,8 @@ Private myColList As New List(Of slCommun.cGridColDesc) From {
                     ' relance de la recherche
                     Me.ProcessStartSearch()
                 End If
+            Else
+                MyBase.DoubleClickGrid(r, c)
             End If
         Else
             MyBase.DoubleClickGrid(r, c)

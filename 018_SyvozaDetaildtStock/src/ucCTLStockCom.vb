@@ -177,7 +177,7 @@ Public Class ucCTLStockCom
         ' This filter is built on the current TableViewName, so the view must be chosen before
         ' Fill is called.
         e.Filter.Add(New C1.Data.FilterCondition(Me.DSDetailLigneBon, dvDetailLigneBon.TableViewName, "[idMod] = " & idMod))
-        If Me.typeDeBon = TypeBon.bonRetourVenteModifCTL OrElse Me.typeDeBon = TypeBon.bonRetourVenteModifCTL Then
+        If Me.typeDeBon = TypeBon.bonRetourVenteModifCTL OrElse Me.typeDeBon = TypeBon.devis Then
             e.Filter.Add(New C1.Data.FilterCondition(Me.DSDetailLigneBon, dvDetailLigneBon.TableViewName, "idExp = " & gIdDepot))
         End If
     End Sub

@@ -77,7 +77,7 @@ Public Class EpsonFiscalPrinter
         Dim cmd As String
 
         If ZClosure Then
-            cmd = "<printZReport operator="" timeout="" />"
+            cmd = "<printZReport operator=""1"" timeout=""10000"" />"
         Else
             cmd = "<displayText operator=""1"" data=""Printing report "" /><printZReport operator=""1"" />"
         End If

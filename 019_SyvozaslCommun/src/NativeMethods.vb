@@ -22,7 +22,10 @@ Friend NotInheritable Class NativeMethods
     ''' A handle from OpenPrinter must be released with ClosePrinter.
     ''' </summary>
     <DllImport("winspool.Drv", EntryPoint:="OpenPrinterW", SetLastError:=True, ExactSpelling:=True, CharSet:=CharSet.Unicode, CallingConvention:=CallingConvention.StdCall)> _
+    Private Shared Function OpenPrinterNative(ByVal src As String, ByRef hPrinter As IntPtr, ByVal pd As IntPtr) As Boolean
+    End Function
     Friend Shared Function OpenPrinter(ByVal src As String, ByRef hPrinter As IntPtr, ByVal pd As Int64) As Boolean
+        Return OpenPrinterNative(src, hPrinter, New IntPtr(pd))
     End Function
     <DllImport("winspool.Drv", EntryPoint:="ClosePrinter", SetLastError:=True, ExactSpelling:=True, CharSet:=CharSet.Unicode, CallingConvention:=CallingConvention.StdCall)> _
     Friend Shared Function ClosePrinter(ByVal hPrinter As IntPtr) As Boolean

@@ -47,7 +47,7 @@ Public Class cMailSend
         If (destination.Contains(";")) Then
           Dim tabDestinataires As String() = destination.Split(";"c)
           For Each Destinataire As String In tabDestinataires
-            mail.To.Add(Destinataire.Trim())
+            If (Destinataire.Trim().Length <> 0) Then mail.To.Add(Destinataire.Trim())
           Next
         Else
           mail.To.Add(destination)
@@ -217,7 +217,11 @@ Public Class frmMail
     ' This lets the status text repaint before Send blocks the UI thread.
     Application.DoEvents()
     Dim E As Exception
-    E = cMailSend.SendMail(Me.textTo.Text.Trim, Me.textSubject.Text.Trim, Me.textMsg.Text, Me.attachementFile, "")
+    Try
+      E = cMailSend.SendMail(Me.textTo.Text.Trim, Me.textSubject.Text.Trim, Me.textMsg.Text, Me.attachementFile, "")
+    Catch ex As Exception
+      E = ex
+    End Try
 
     If (E Is Nothing) Then
       Me.Close()
@@ -290,15 +294,16 @@ Public Class frmMail
     If Me.attachementFile IsNot Nothing AndAlso Me.attachementFile.Length Then
       Try
         My.Computer.FileSystem.DeleteFile(Me.attachementFile)
-        If Not Me.dvMail Is Nothing Then
-          DSMail.Clear()
-          Me.dvMail.Dispose()
-          Me.DSMail.Dispose()
-        End If
       Catch ex As Exception
 
       End Try
 
+    End If
+
+    If Not Me.dvMail Is Nothing Then
+      DSMail.Clear()
+      Me.dvMail.Dispose()
+      Me.DSMail.Dispose()
     End If
   End Sub
 

@@ -572,10 +572,10 @@ Public NotInheritable Class Utils
                         End If
                         Return Math.Floor(val) + 0.5
                     Case SensArrondi.Bas
-                        ' Cents are truncated, so a fraction under one cent (12.004) returns val
-                        ' unrounded. 12.49 gives 12 and 12.60 gives 12.5.
+                        ' Cents are truncated, so a fraction under one cent (12.004) goes down to
+                        ' the unit. 12.49 gives 12 and 12.60 gives 12.5.
                         Dim dec = Math.Floor((val Mod 1) * 100)
-                        If dec = 0 Then Return val
+                        If dec = 0 Then Return Math.Floor(val)
                         If dec < 50 Then Return Math.Floor(val)
                         Return Math.Floor(val) + 0.5
                     Case SensArrondi.Haut
@@ -639,6 +639,7 @@ Public NotInheritable Class Utils
                         End If
                     Case SensArrondi.Haut
                         ' 21 has ceiling 1, which is at most 5, so it gives 25. 26 gives 30.
+                        If val Mod 10 = 0 Then Return val
                         If Math.Ceiling(val Mod 10) <= 5 Then
                             Return Math.Floor(val / 10) * 10 + 5
                         Else
@@ -996,17 +997,17 @@ Public NotInheritable Class Utils
                     Using cpr As New cTicketPrinter
                         If Not cpr.IsOpen() Then
                             cTicketPrinter.DisplayPrinterError()
-                            ' Returning here skips SubmitChanges. Messages already printed in this
-                            ' loop stay flagged in the database and are printed again next time.
-                            Return
+                            ' Leaving the loop here still saves the messages already printed in
+                            ' this loop.
+                            Exit For
                         End If
 
                         If Utils.UseFiscalPrinter Then
                             cpr.SetFiscalTicketMode(EpsonFiscalTicketMode.NonFiscal, False)
                         End If
 
-                        ' Printer errors are swallowed, and the message is still marked as printed
-                        ' below.
+                        ' On a printer error the message stays pending and is not marked as
+                        ' printed.
                         Try
                             cpr.PrintLn(My.Resources.Message, TicketLineMode.EMPHASIZED Or TicketLineMode.CENTER)
                             cpr.LineFeed()
@@ -1019,6 +1020,7 @@ Public NotInheritable Class Utils
                             cpr.PrintLn(msg.message)
                             cpr.EndTicket()
                         Catch ex As Exception
+                            Continue For
                         End Try
                     End Using
                     msg.mustPrint = False

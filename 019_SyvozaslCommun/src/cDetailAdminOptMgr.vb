@@ -40,7 +40,7 @@ Public Class cDetailAdminOptMgr
     End Sub
 
     Public Overrides Sub SetOptions(ByVal opt As Integer)
-        _rights.Add(_currentPoste, opt)
+        _rights(_currentPoste) = opt
     End Sub
 
     Public Overrides Function HasRight(ByVal right As slBase.PosteAccess) As Boolean

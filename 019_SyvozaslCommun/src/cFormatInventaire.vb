@@ -35,9 +35,10 @@ Public Class cFormatInventaire
     End Property
     '   Fonctions
     Public Sub Initialize(ByVal strInventaire As String)
-        ' The description must split into exactly seven fields or an exception is raised;
-        ' non-numeric positions, widths or format type throw from the conversions.
-        Dim tabDesc As String() = strInventaire.Split(New Char() {"|"c})
+        ' The description must split into seven fields or an exception is raised; the last
+        ' field, the separator, may itself be a pipe. Non-numeric positions, widths or format
+        ' type throw from the conversions.
+        Dim tabDesc As String() = strInventaire.Split(New Char() {"|"c}, 7)
 
         If tabDesc.Length = 7 Then
             formatInvent = CType(CByte(tabDesc(5)), formatType)

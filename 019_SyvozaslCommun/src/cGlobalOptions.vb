@@ -769,10 +769,10 @@ Public Class cGlobalOptions
             If Not String.IsNullOrEmpty(gGlobalOptions.FidelExcludedMags) Then
                 ' The list is ';'-separated shop ids. For example, "3;7" excludes shops 3 and
                 ' 7.
-                Dim splitted() As String = gGlobalOptions.FidelExcludedMags.Split(";")
+                Dim splitted() As String = gGlobalOptions.FidelExcludedMags.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
                 For Each mid As String In splitted
-                    ' Each entry must be a whole number. An empty entry, as from a trailing
-                    ' ';', makes CInt throw.
+                    ' Each entry must be a whole number. Empty entries, as from a trailing
+                    ' ';', are skipped.
                     If idMag = CInt(mid) Then
                         Return False
                     End If
@@ -880,11 +880,11 @@ Public Class cGlobalOptions
             End If
             ' The name is stored even when the file is missing.
             dbFile.Nom = LogoFileName
-            ' With no name or no file on this machine, the stored image is cleared rather than
-            ' kept.
-            If String.IsNullOrEmpty(LogoFileName) OrElse Not File.Exists(LogoFileName) Then
+            ' With no name, the stored image is cleared. With no file on this machine, the
+            ' stored image is kept.
+            If String.IsNullOrEmpty(LogoFileName) Then
                 dbFile.Image = Nothing
-            Else
+            ElseIf File.Exists(LogoFileName) Then
                 ' The file is read at save time, so later changes to it are not stored until
                 ' the next Save.
                 dbFile.Image = File.ReadAllBytes(LogoFileName)

@@ -20,7 +20,7 @@ namespace EncodingConverters
         public override object ConvertFrom(ITypeDescriptorContext context, CultureInfo culture, object value)
         {
             // Both conversion directions share one body: a string becomes an Encoding and an
-            // Encoding becomes its display name.
+            // Encoding becomes its web name.
             if (value is string)
             {
                 // A null or empty name falls back to ASCII rather than letting GetEncoding throw.
@@ -36,9 +36,7 @@ namespace EncodingConverters
             {
                 return "";
             }
-            // EncodingName is the human-readable display name, so it may not round-trip through
-            // GetEncoding.
-            return ((Encoding) value).EncodingName;
+            return ((Encoding) value).WebName;
         }
 
         public override object ConvertTo(ITypeDescriptorContext context, CultureInfo culture, object value, Type destinationType)

@@ -54,7 +54,7 @@ namespace DesignerCommands
             DesignerVerb v = null;
             foreach (DesignerVerb verb in verbs.GetVerbs())
             {
-                if (verb.CommandID == commandID)
+                if (object.Equals(verb.CommandID, commandID))
                 {
                     v = verb;
                     break;

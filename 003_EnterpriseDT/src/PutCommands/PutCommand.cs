@@ -17,9 +17,8 @@ namespace PutCommands
 			{
 				path = System.IO.Path.Combine(engine.LocalDir, path);
 			}
-			// The remote name uses the token as typed, so a relative local path is sent unchanged
-			// as the remote path.
-			string text = array[0];
+			// Without a second token the remote name is the file name part of the local token.
+			string text = System.IO.Path.GetFileName(array[0]);
 			if (array.Length > 1)
 			{
 				text = array[1];

@@ -133,4 +133,22 @@ Public Class ScriptEngineTests
             Directory.Delete(dir, True)
         End Try
     End Sub
+
+    Private Class UploadRecorder
+        Inherits ExFTPConnection
+        Public RemoteFile As String
+        Public Overrides Sub UploadFile(localPath As String, remoteFile As String, append As Boolean)
+            Me.RemoteFile = remoteFile
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub Put_WithFullLocalPathOnly_UploadsUnderTheFileName()
+        Dim dir = Path.Combine(Path.GetTempPath(), "ftpput")
+        Using ftp As New UploadRecorder()
+            Dim put As New PutCommands.PutCommand()
+            put.Execute(New ScriptEngine(), ftp, "put", Path.Combine(dir, "report.txt"))
+            Assert.Equal("report.txt", ftp.RemoteFile)
+        End Using
+    End Sub
 End Class

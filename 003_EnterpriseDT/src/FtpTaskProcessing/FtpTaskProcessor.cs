@@ -255,6 +255,7 @@ namespace FtpTaskProcessing
                         else
                         {
                             this.ReportError(task, exception2);
+                            this.CompleteTask(task, connection);
                         }
                         // Queued tasks can no longer run once the main connection is down, or once
                         // all slots are retired with no fallback, so they all fail with this

@@ -225,10 +225,11 @@ namespace FtpDirectoryCache
             // of that folder supplies it.
             if (newParentFolderListing != null) 
             {
-                // The old record object is reused, keeping its size and times, with only its path
-                // changed.
+                // The old record object is reused, keeping its size and times, with its name and
+                // path changed.
                 if (oldParentFile != null) 
                 {
+                    oldParentFile.Name = newFileName;
                     oldParentFile.Path = absNewFilePath;	
                     newParentFolderListing.Add(oldParentFile);
                 } 

@@ -168,6 +168,12 @@ namespace FtpDataSockets
 			{
 				log.Debug("Attempt to close unconnected active data-channel.");
 			}
+
+			// In direct mode the listening socket is separate from the data socket.
+			if (vc != ts)
+			{
+				vc.Close();
+			}
 		}
 	}
 }

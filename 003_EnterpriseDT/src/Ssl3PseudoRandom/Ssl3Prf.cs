@@ -148,11 +148,11 @@ namespace Ssl3PseudoRandom
 			if ( !this.disposed )
 			{
 				this.disposed = true;
-				this.md5.Clear();
-				this.sha1.Clear();
-				System.Array.Clear( this.secret, 0, this.secret.Length );
-				System.Array.Clear( this.buffer, 0, this.buffer.Length );
-				System.Array.Clear( this.randomSeed, 0, this.randomSeed.Length );
+				if ( this.md5 != null ) this.md5.Clear();
+				if ( this.sha1 != null ) this.sha1.Clear();
+				if ( this.secret != null ) System.Array.Clear( this.secret, 0, this.secret.Length );
+				if ( this.buffer != null ) System.Array.Clear( this.buffer, 0, this.buffer.Length );
+				if ( this.randomSeed != null ) System.Array.Clear( this.randomSeed, 0, this.randomSeed.Length );
 			}
 		}
 

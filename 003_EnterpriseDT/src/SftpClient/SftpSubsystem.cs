@@ -95,10 +95,10 @@ namespace SftpClient
         #region Properties
 
         /// <summary>
-        /// File names use the encoding set through SetEncoding only while the server version is
-        /// below 4; from version 4 on they are always UTF-8. For example, a version 3 server gets
-        /// the configured encoding and a version 6 server gets UTF-8, whatever SetEncoding was
-        /// given.
+        /// File names use the encoding set through SetEncoding only while the negotiated version is
+        /// below 4; from version 4 on they are always UTF-8. The session runs at the lower of the
+        /// server's version and ClientVersion, so a version 6 server also gets the configured
+        /// encoding.
         /// </summary>
         internal Encoding FileNameEncoding
         {
@@ -166,16 +166,17 @@ namespace SftpClient
 			_sendMessage(initMsg);
 			// then wait for VERSION response
 			SFTPMessage response = responseReader.GnuaBFLo164(initMsg.RequestId());
-			response.Log(ReplyPrefix);
-			
 			checkNull(response);
+			
+			response.Log(ReplyPrefix);
 			// Type checks here and below compare exact runtime types, so a subclass of the
 			// expected reply type does not match and falls into the error branch.
 			if(response.GetType().Equals(typeof(VersionResponse)))
 			{
 				// serverVersion stays 0 until this assignment runs, and FileNameEncoding reads it.
-				// Names encoded before the version is known use the configured encoding.
-				serverVersion = (response as VersionResponse).Version;
+				// Names encoded before the version is known use the configured encoding. The
+				// session runs at the lower of the server's version and the one offered.
+				serverVersion = Math.Min((response as VersionResponse).Version, ClientVersion);
 				log.Debug("Server SFTP version: {0}", serverVersion);
 			}
 			else
@@ -251,9 +252,9 @@ namespace SftpClient
 			// Get the first NAME response
 			SFTPMessage response = responseReader.GnuaBFLo164(reqId);
 
-			response.Log(ReplyPrefix);
-
 			checkNull(response);
+
+			response.Log(ReplyPrefix);
 
 			int count = 0;
 			// count is the number of names in this reply. Callers repeat the request until -1 is
@@ -340,9 +341,9 @@ namespace SftpClient
 			// Expect NAME from server
 			SFTPMessage response = responseReader.GnuaBFLo164(reqId);
             
-			response.Log(ReplyPrefix);
-
 			checkNull(response);
+
+			response.Log(ReplyPrefix);
 			
 			string absPath = null;
 			if (response.GetType().Equals(typeof(NameListResponse)))
@@ -429,9 +430,9 @@ namespace SftpClient
 			// Expect an ATTRS from the server
 			SFTPMessage response = responseReader.GnuaBFLo164(reqId);
 
-			response.Log(ReplyPrefix);
-
 			checkNull(response);
+
+			response.Log(ReplyPrefix);
 
 			RemoteFile file = null;
 			// If the STAT fails, the directory handle stays recorded in openHandles and is not
@@ -577,9 +578,9 @@ namespace SftpClient
 		{
 			SFTPMessage response = responseReader.GnuaBFLo164(reqId);
             
-			response.Log(ReplyPrefix);
-
 			checkNull(response);
+
+			response.Log(ReplyPrefix);
             
 			// Stays -1 when the server answers with an EOF status; any other status code throws.
 			int count = -1;
@@ -930,9 +931,9 @@ namespace SftpClient
 			// Verify the response
 			SFTPMessage response = responseReader.GnuaBFLo164(reqId);
 
-			response.Log(ReplyPrefix);
-
 			checkNull(response);
+
+			response.Log(ReplyPrefix);
 			
 			FileAttributes file = null;
 			if (response.GetType().Equals(typeof(AttributesResponse)))
@@ -981,9 +982,9 @@ namespace SftpClient
 			// Verify the response
 			SFTPMessage response = responseReader.GnuaBFLo164(reqId);
 
-			response.Log(ReplyPrefix);
-
 			checkNull(response);
+
+			response.Log(ReplyPrefix);
 			
 			FileAttributes file = null;
 			if (response.GetType().Equals(typeof(AttributesResponse)))
@@ -1040,9 +1041,9 @@ namespace SftpClient
 			// Verify the response
 			SFTPMessage response = responseReader.GnuaBFLo164(reqId);
 
-			response.Log(ReplyPrefix);
-
 			checkNull(response);
+
+			response.Log(ReplyPrefix);
 			
 			// should be a NAME response
 			if(response.GetType().Equals(typeof(NameListResponse)))

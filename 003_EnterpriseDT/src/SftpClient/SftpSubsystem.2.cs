@@ -75,9 +75,9 @@ internal class SftpSubsystem : SshChannel {
     	SendMessage(initMsg);
     	SftpMessage reply = 
 	    session.GetReply(initMsg.GetRequestId());
-    	reply.Log(REPLY_PREFIX);
-    
     	VerifyResponseNotNull(reply);
+    
+    	reply.Log(REPLY_PREFIX);
     
     	if (reply.GetType().Equals(
 		typeof(
@@ -154,9 +154,9 @@ VersionResponse)reply).GetVersion();
     
     	SftpMessage reply = 
 	    session.GetReply(req_id);
-    	reply.Log(REPLY_PREFIX);
-    
     	VerifyResponseNotNull(reply);
+    
+    	reply.Log(REPLY_PREFIX);
     
     	int nmatch = 0;
     	if (reply.GetType().Equals(
@@ -222,9 +222,9 @@ VersionResponse)reply).GetVersion();
     
     	SftpMessage reply = 
 	    session.GetReply(req_id);
-    	reply.Log(REPLY_PREFIX);
-    
     	VerifyResponseNotNull(reply);
+    
+    	reply.Log(REPLY_PREFIX);
     
     	string canon_path = null;
     
@@ -325,9 +325,9 @@ VersionResponse)reply).GetVersion();
     	// RECEIVE SSH_FXP_ATTRS or SSH_FXP_STATUS
     	SftpMessage attr_repl = 
 	    session.GetReply(req_id);
-    	attr_repl.Log(REPLY_PREFIX);
-    
     	VerifyResponseNotNull(attr_repl);
+    
+    	attr_repl.Log(REPLY_PREFIX);
     
     	RemoteFile attr = null;
     
@@ -437,9 +437,9 @@ AttributesResponse) attr_repl)
     
     	SftpMessage reply = 
 	    session.GetReply(req_id);
-    	reply.Log(REPLY_PREFIX);
-    
     	VerifyResponseNotNull(reply);
+    
+    	reply.Log(REPLY_PREFIX);
     
     	int nread = 0;
     
@@ -614,9 +614,9 @@ AttributesResponse) attr_repl)
     
     	SftpMessage reply = 
 	    session.GetReply(req_id);
-    	reply.Log(REPLY_PREFIX);
-    
     	VerifyResponseNotNull(reply);
+    
+    	reply.Log(REPLY_PREFIX);
     
     	string reply_string = null;
     
@@ -657,9 +657,9 @@ SiteResponse) reply).GetData().ReadString();
     	// RECEIVE SSH_FXP_ATTRS or SSH_FXP_STATUS
     	SftpMessage attr_reply = 
 	    session.GetReply(req_id);
-    	attr_reply.Log(REPLY_PREFIX);
-    
     	VerifyResponseNotNull(attr_reply);
+    
+    	attr_reply.Log(REPLY_PREFIX);
     
     	FileAttributes metadata = null;
     
@@ -706,9 +706,9 @@ LStatRequest(req_id, attr.GetHandle());
     	// RECEIVE SSH_FXP_ATTRS or SSH_FXP_STATUS
     	SftpMessage attr_reply = 
 	    session.GetReply(req_id);
-    	attr_reply.Log(REPLY_PREFIX);
-    
     	VerifyResponseNotNull(attr_reply);
+    
+    	attr_reply.Log(REPLY_PREFIX);
     
     	FileAttributes metadata = null;
     
@@ -759,9 +759,9 @@ AttributesResponse) attr_reply).GetAttributes();
     
     	SftpMessage reply = 
 	    session.GetReply(req_id);
-    	reply.Log(REPLY_PREFIX);
-    
     	VerifyResponseNotNull(reply);
+    
+    	reply.Log(REPLY_PREFIX);
     
     	if (reply.GetType().Equals(
 		typeof(NameListResponse))) {

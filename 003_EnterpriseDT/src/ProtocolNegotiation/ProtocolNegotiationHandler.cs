@@ -115,6 +115,10 @@ namespace ProtocolNegotiation {
 						// No prefix yet in this chunk: keep the partial buffer and wait for the
 						// next ReceiveData call.
 						if ( pos < 0 ) {
+							if (versionBuffer.Length >= maxVersionLength) {
+								log.Error("Failed to find version prefix. Read: '" + versionBuffer.ToString() + "'");
+								throw new ProtocolException("Missing version prefix", versionBuffer.ToString());
+							}
 							log.Debug("Waiting for rest of version line. Read: '" + versionBuffer.ToString() + "'");
 							return;
 						}

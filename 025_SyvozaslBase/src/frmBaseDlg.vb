@@ -78,7 +78,7 @@ Public Class frmBaseDlg
 	''' </summary>
 	Protected Sub SetIcon(ByVal img As Bitmap)
 		hasIcon = True
-		Icon = System.Drawing.Icon.FromHandle(img.GetHicon())
+		Icon = Syvoza.slTools.cTools.GetIcon(img)
 	End Sub
 
 	''' <summary>
@@ -95,7 +95,7 @@ Public Class frmBaseDlg
 		End If
 
 		If Not hasIcon Then
-			Icon = System.Drawing.Icon.FromHandle(My.Resources.Syvoza_corners_16.GetHicon())
+			Icon = Syvoza.slTools.cTools.GetIcon(My.Resources.Syvoza_corners_16)
 		End If
 
 		' Replaces the designer title with the dialog caption, read at show time.

@@ -138,4 +138,18 @@ Public Class ImportTests
         Assert.Contains(warnings, Function(w) w.StartsWith("Magasin non trouvé dans la base"))
     End Sub
 
+    <Fact>
+    Public Sub GiftVoucherPaymentIsNotImported()
+        ' PAUL's ticket (the second 1659-byte record) is paid by gift voucher: the type byte of its
+        ' payment (payments at byte 1523, type at byte 11 of the payment) is 5
+        Dim till As String = Path.Combine(dir, "sc0124.15")
+        Dim data As Byte() = File.ReadAllBytes(till)
+        data(1659 + 1523 + 11) = 5
+        File.WriteAllBytes(till, data)
+        defs.caisseClass.Import()
+        Assert.Empty(exceptions)
+        Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM Ticket")))
+        Assert.Equal("44.90", SqlList("SELECT montant FROM TicketReglement ORDER BY id"))
+    End Sub
+
 End Class

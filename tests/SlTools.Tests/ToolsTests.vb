@@ -80,4 +80,11 @@ Public Class ToolsTests
         Assert.Equal("", cTools.PrepareSQLLikeSearch("nom", cTools.SearchMode.Contains, "  "))
     End Sub
 
+    <Fact>
+    Public Sub WeekRunsFromMondayToSunday()
+        ' Wednesday 17 January 2024
+        Assert.Equal(#1/15/2024#, cTools.FirstDayOfWeekDate(#1/17/2024#))
+        Assert.Equal(#1/21/2024#, cTools.LastDayOfWeekDate(#1/17/2024#))
+    End Sub
+
 End Class

@@ -286,6 +286,27 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub SavedPriceBandsStillCountADearSaleInTheLastBand()
+        Dim piano = AddModel("PIANO", 100000D, 200000D)
+        AddSale(TestDb.ShopA, piano, "20190612 10:00", 1, 200000)
+        Dim found As Dictionary(Of String, Double()) = Nothing
+        Using ui As New UiScript
+            ui.OnForm(Of frmRepartStat)(Sub(f)
+                                            UiScript.Ctl(Of ComboBox)(f, "cbEtat").SelectedValue = 4 ' Prix de vente
+                                            UiScript.Click(f, "btBornes") ' the bands as they stand, validated
+                                            Search(f, 4, , #6/12/2019#, #6/12/2019#)
+                                            found = Rows(UiScript.Ctl(Of C1FlexGrid)(f, "fgResult"), 2, 4)
+                                            f.Close()
+                                        End Sub) _
+              .OnForm(Of frmRepartBornes)(Sub(b) UiScript.Click(b, "btValid"))
+            Using frm As New frmRepartStat
+                frm.ShowDialog(defs.TypeStatEnum.STAT_VENTE)
+            End Using
+        End Using
+        Assert.Equal({1.0, 200000.0}, found("50 <= P < 10000000"))
+    End Sub
+
+    <Fact>
     Public Sub StoreBreakdownWithoutACategoryIsRefused()
         Dim messages As List(Of String) = Nothing
         Dim noResult As Boolean

@@ -277,6 +277,32 @@ Public Class FideleTests
         Assert.Equal(before + 1, CInt(TestDb.Sql("SELECT COUNT(*) FROM BonAchat")))
     End Sub
 
+    ' ---- automatic voucher rules (back office: Bons d'achat automatiques)
+
+    <Fact>
+    Public Sub ClosingTheArticleListOfARuleDeletesTheRuleOnlyOnceConfirmed()
+        TestDb.Sql(String.Format("INSERT INTO BonAchatAutomatique (idArt, idMag, offreDebut, offreFin, pourcentage, validiteDebut, validiteFin, label) VALUES (1, {0}, '{1:yyyy-MM-dd}', '{2:yyyy-MM-dd}', 15, '{1:yyyy-MM-dd}', '{2:yyyy-MM-dd}', 'Printemps')",
+                                 shop, Now.Date, Now.Date.AddDays(30)))
+        Using frm As New frmRechBonAchatAuto, ui As New UiScript()
+            ui.OnForm(Of frmRechBonAchatAuto)(Sub(f)
+                                                  UiScript.Click(f, "btSearch")
+                                                  Dim fg = UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgResult")
+                                                  Dim until As Date = Date.Now.AddSeconds(20)
+                                                  While fg.Rows.Count <= fg.Rows.Fixed AndAlso Date.Now < until
+                                                      Application.DoEvents()
+                                                      Threading.Thread.Sleep(50)
+                                                  End While
+                                                  fg.Select(fg.Rows.Fixed, 1)
+                                                  fg.GetType.GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fg, {New KeyEventArgs(Keys.Enter)})
+                                              End Sub) _
+              .OnForm(Of Syvoza.slTools.frmList)(Sub(f) f.DialogResult = DialogResult.Cancel) _
+              .OnMessage(DialogResult.No, Sub() frm.Close())
+            frm.ShowDialog()
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM BonAchatAutomatique WHERE label = 'Printemps'")))
+    End Sub
+
     ' ---- SMS campaign (the SMS account code comes from the maker's server, out of reach)
 
     <Fact>

@@ -65,6 +65,23 @@ Public Class TraceConfigTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptyLevelKeepsTheProgramsLevelAndTheSwitchIsStillWritten()
+        Dim config As String = Path.Combine(dir, "detail.exe.config")
+        TracedProgram.WriteConfig(config, "0", 4)
+        Directory.SetCurrentDirectory(dir)
+
+        Using f As New frmTraceActivation
+            f.Show()
+            TracedProgram.Ctl(Of CheckBox)(f, "chkActive").Checked = True
+            TracedProgram.Ctl(Of TextBox)(f, "txtLevel").Text = ""
+            TracedProgram.Ctl(Of Button)(f, "btOK").PerformClick()
+        End Using
+
+        Assert.Equal("-1", Switch(config, "enable"))
+        Assert.Equal("4", Switch(config, "traceLevel"))
+    End Sub
+
+    <Fact>
     Public Sub ImportSettingsGoToEveryImportVariantFound()
         For Each name As String In {"import.exe.config", "Import_150_50.exe.config"}
             TracedProgram.WriteConfig(Path.Combine(dir, name), "0", 4)

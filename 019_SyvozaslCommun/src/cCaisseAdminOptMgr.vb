@@ -28,7 +28,7 @@ Public Class cCaisseAdminOptMgr
     End Sub
 
     Public Overrides Sub SetOptions(ByVal opt As Integer)
-        _rights.Add(_idMag, opt)
+        _rights(_idMag) = opt
     End Sub
 
     Public Overrides Function HasRight(ByVal right As slBase.PosteAccess) As Boolean

@@ -159,12 +159,12 @@ Public Class frmInventStock
 
         Me.BeginDatabaseSearch()
         Me.DSInventStock.Fill()
+        Me.EndDatabaseSearch()
 
         If Me.dvInventRechStock.Count = 0 Then
             Return 0
         End If
 
-        Me.EndDatabaseSearch()
 
         For i As Integer = 0 To Me.dvInventRechStock.Count - 1
             ' Progress runs from 0 to just under 1, e.g. row 50 of 200 gives 0.25.

@@ -119,11 +119,11 @@ Public Class frmEtiqList
 
         DSEtiqPrint.Clear()
         DSEtiqPrint.Fill()
+        EndDatabaseSearch()
 
         If dvEtiqPrintList.Count() = 0 Then
             Return 0
         End If
-        EndDatabaseSearch()
 
         Dim i As Integer
         Dim rData As C1.Data.C1DataRow

@@ -94,9 +94,9 @@ Partial Public Class frmColisList
         BeginDatabaseSearch()
         DSColisPrint.Clear()
         DSColisPrint.Fill()
+        EndDatabaseSearch()
         If dvColisPrintList.Count = 0 Then Return 0
 
-        EndDatabaseSearch()
         For i = 0 To dvColisPrintList.Count - 1
             ' VB "/" gives a Double fraction, e.g. row 50 of 200 gives 0.25.
             StepProgressBar(i / dvColisPrintList.Count)

@@ -490,4 +490,46 @@ Public Class DtStockTests
         ' Threshold 5 less stock 1.
         Assert.Equal(4D, CDec(TestDb.Sql("SELECT quantite FROM LigneLivr WHERE idLivr = " & CStr(idBL))))
     End Sub
+
+    ''' <summary>
+    ''' Threshold check counting the quantities on order: of two articles under threshold 4 with stock 1,
+    ''' the one with 5 on order is covered (gap 2), so the supplier order holds only the other one.
+    ''' </summary>
+    <Fact>
+    Public Sub SupplierOrderFromTheCheckLeavesOutTheArticleAlreadyCoveredByItsOrders()
+        Dim fourn As Integer = TestDb.AddFournMag("FOURN COUVERT", 1)
+        Dim ids = AddModel("BLOUSON", fourn, 1D, 1D)
+        TestDb.Sql(String.Format("UPDATE StockMag SET alarm1 = 4 WHERE idMag = {0} AND idArt IN ({1}, {2})", TestDb.ShopA, ids(0), ids(1)))
+        Dim idOld As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Commande (idMag, idFourn, numero, dateCom, tempo) VALUES ({0}, {1}, 'BC9', '2026-03-02', 0); SELECT CAST(SCOPE_IDENTITY() AS int)", TestDb.ShopA, fourn)))
+        TestDb.Sql(String.Format("INSERT INTO LigneCommande (idCom, idArt, quantite, qttLivree, prixAchat, prixVente) VALUES ({0}, {1}, 5, 0, 10, 25)", idOld, ids(1)))
+        Syvoza.slCommun.defs.gMagSelector.MonoSelection = TestDb.ShopA
+
+        Using ui As New UiScript
+            ui.OnForm(Of frmSeuilSelectLevel)(
+                Sub(f)
+                    UiScript.Ctl(Of RadioButton)(f, "rbNiveau1").Checked = True
+                    UiScript.Click(f, "btOK")
+                End Sub).OnForm(Of frmSeuilRech)(
+                Sub(f)
+                    ProdFilter(f).idFourn = fourn
+                    UiScript.Ctl(Of CheckBox)(f, "chkStockCom").Checked = True
+                    UiScript.Click(f, "btSearch")
+                    UiScript.Click(f, "btCommandeFournisseur")
+                    f.Close()
+                End Sub).OnForm(Of Syvoza.slBons.frmSaisieCB)(
+                Sub(f)
+                    UiScript.Ctl(Of ComboBox)(f, "cbFourn").SelectedValue = fourn
+                    UiScript.Click(f, "btOK")
+                End Sub)
+            Using frm As New frmSeuilRech
+                frm.ShowDialog()
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+
+        Dim idCom As Object = TestDb.Sql(String.Format("SELECT MAX(id) FROM Commande WHERE idMag = {0} AND id <> {1} AND idFourn = {2}", TestDb.ShopA, idOld, fourn))
+        Assert.IsNotType(Of DBNull)(idCom)
+        Assert.Equal(3D, CDec(TestDb.Sql("SELECT quantite FROM LigneCommande WHERE idCom = " & CStr(idCom) & " AND idArt = " & ids(0))))
+        Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM LigneCommande WHERE idCom = " & CStr(idCom) & " AND idArt = " & ids(1))))
+    End Sub
 End Class

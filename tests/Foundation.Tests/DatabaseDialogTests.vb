@@ -57,4 +57,27 @@ Public Class DatabaseDialogTests
         Assert.Equal("Boutique", reloaded.database)
     End Sub
 
+    ''' <summary>The dialog opened without the alternate server field keeps the stored alternate server on OK.</summary>
+    <Fact>
+    Public Sub DatabaseDialogWithoutAlternateServerKeepsTheStoredOne()
+        Dim mgr As cDBOptMgr = defs.gDBConfigMgr
+        mgr.server = "127.0.0.1,1433"
+        mgr.database = "Detail"
+        mgr.AzureDB = False
+        mgr.AlternateServer = "10.0.0.2"
+
+        Dim result As DialogResult
+        Using dlg As New frmDBMgr
+            Dim safety As New Timer With {.Interval = 15000}
+            AddHandler safety.Tick, Sub() dlg.Close()
+            AddHandler dlg.Shown, Sub() CType(dlg.Controls.Find("btOK", True)(0), Button).PerformClick()
+            safety.Start()
+            result = dlg.ShowDialog()
+            safety.Stop()
+        End Using
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Equal("10.0.0.2", mgr.AlternateServer)
+    End Sub
+
 End Class

@@ -53,7 +53,7 @@ Public Class cStatClient
     Public Shared Sub DeleteStatFact(ByVal idFact As Integer)
         Dim fa As FactureAvoir
         Dim lineStat As StatClient
-        Dim db As New dcClientDataContext(defs.gDBConfigMgr.cxString)
+        Dim db As dcClientDataContext
         If defs.gTxMgr.CurrentTransaction IsNot Nothing Then
             db = New dcClientDataContext(defs.gTxMgr.cx)
             db.Transaction = defs.gTxMgr.CurrentTransaction

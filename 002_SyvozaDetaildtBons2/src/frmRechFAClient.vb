@@ -906,6 +906,7 @@ Public Class frmRechFAClient
             ' This runs on cancel (Exit Sub), on error and on success, so the temporary PDFs are
             ' always deleted.
             msg.Hide()
+            msg.Dispose()
             For Each fi As String In lstPdf.Values
                 If System.IO.File.Exists(fi) Then System.IO.File.Delete(fi)
             Next

@@ -89,9 +89,9 @@ Public Class frmRechBLFactInterne
         Next
 
         Dim creaFact As New cCreateFactInterne(idMag, idDest, listLivr)
-        ' The document is dated the day before today. The screen closes only when creation
-        ' succeeds and Display returns True.
-        If creaFact.Create(typeBonfinal, Now.AddDays(-1), False, 0) Then
+        ' The document is dated today. The screen closes only when creation succeeds and Display
+        ' returns True.
+        If creaFact.Create(typeBonfinal, Now, False, 0) Then
             If creaFact.Display() Then Me.Close()
         End If
 

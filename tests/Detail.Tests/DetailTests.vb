@@ -348,4 +348,34 @@ Public Class DetailTests
                 Assert.Equal(1, CInt(TestDb.Sql(String.Format("SELECT COUNT(*) FROM [Log] WHERE idInterne = {0} AND typeOp = {1} AND operation LIKE '%N°{2}'", idCom, CInt(TypeOperation.BC), numero))))
             End Sub)
     End Sub
+    ''' <summary>Loyalty search with birthdays from 15/12 to 15/01: the cards born on 20 December and 10 January.</summary>
+    <Fact>
+    Public Sub FidelSearch_BirthdaysOverTheNewYear_AreListed()
+        For Each c In {"NOEL|1220", "JANVIER|110", "JUIN|615"}
+            TestDb.Sql(String.Format("INSERT INTO CarteFidel (idMag, nom, prenom, adr, cp, dateCreation, moisNaiss) VALUES ({0}, '{1}', 'Anne', '1 rue Haute', '75001', GETDATE(), {2})", shop, c.Split("|"c)(0), c.Split("|"c)(1)))
+        Next
+        Dim listed As New List(Of String)
+        Using ui As New UiScript
+            ui.OnForm(Of frmFidelRecherche)(Sub(f)
+                                                UiScript.Ctl(Of CheckBox)(f, "chkAnniv").Checked = True
+                                                UiScript.Click(f, "btSearch")
+                                                Dim fg = UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgResult")
+                                                listed.AddRange(Enumerable.Range(1, fg.Rows.Count - 1).Select(Function(r) CStr(fg(r, frmFidelRecherche.colDef.nom))))
+                                                f.Close()
+                                            End Sub) _
+              .OnForm(Of frmEnterDates)(Sub(f)
+                                           f.StartDate = New Date(2026, 12, 15)
+                                           f.EndDate = New Date(2026, 1, 15)
+                                           UiScript.Click(f, "btOK")
+                                       End Sub)
+            Using frm As New frmFidelRecherche
+                frm.ShowDialog()
+            End Using
+            If ui.Failure IsNot Nothing Then Throw ui.Failure
+        End Using
+        Assert.Contains("NOEL", listed)
+        Assert.Contains("JANVIER", listed)
+        Assert.DoesNotContain("JUIN", listed)
+    End Sub
+
 End Class

@@ -273,12 +273,12 @@ Public Class frmInventComp
         BeginDatabaseSearch()
 
         DSInventComp.Fill()
+        EndDatabaseSearch()
 
         If dvInventRechArt.Count = 0 Then
             Return 0
         End If
 
-        EndDatabaseSearch()
 
         For i As Integer = 0 To dvInventRechArt.Count - 1
             StepProgressBar(i / dvInventRechArt.Count)

@@ -292,13 +292,13 @@ Partial Public Class frmModeleRech
         'Termine le compte à rebours temporel
         tr.TraceTime("Fin recherche.")
 
+        'Termine la recherche dans la base
+        Me.EndDatabaseSearch()
+
         If Me.dvRechStock.Count = 0 Then
             tr.TraceFunctionExit("0")
             Return 0
         End If
-
-        'Termine la recherche dans la base
-        Me.EndDatabaseSearch()
 
         Dim idx As Integer
         Dim row As C1DataRow

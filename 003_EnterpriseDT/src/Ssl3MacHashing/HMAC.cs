@@ -24,7 +24,7 @@ namespace Ssl3MacHashing
 
 		#region Constructor
 
-		public HMAC(HashAlgorithmTypes.HashAlgorithmType hash) : this(hash, null)
+		public HMAC(HashAlgorithmTypes.HashAlgorithmType hash) : this(hash, new byte[0])
 		{
 
 		}

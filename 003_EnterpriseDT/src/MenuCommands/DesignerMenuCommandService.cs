@@ -43,7 +43,7 @@ namespace MenuCommands {
 	    DesignerVerb verb = null;
 
 	    foreach (DesignerVerb menuVerb in verbProvider.GetVerbs()) {
-		if ((CommandID) menuVerb.CommandID == cidTest) {
+		if (object.Equals(menuVerb.CommandID, cidTest)) {
 		    verb = menuVerb;
 		    break;
 		}
@@ -59,7 +59,7 @@ namespace MenuCommands {
 	    DesignerVerb verb = null;
 
 	    foreach (DesignerVerb menuVerb in verbProvider.GetVerbs()) {
-		if ((CommandID) menuVerb.CommandID == cidTest) {
+		if (object.Equals(menuVerb.CommandID, cidTest)) {
 		    verb = menuVerb;
 		    break;
 		}

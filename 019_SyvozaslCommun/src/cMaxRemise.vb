@@ -63,14 +63,13 @@ Public Class cMaxRemise
     Public Sub New(strMaxRemise As String)
         ' Six fields split by "|": use, limit, password, shop change, limit 2, password 2.
         ' Dots become commas for French parsing, so "0.2" and "0,2" both read 0.2. This
-        ' applies to the passwords too.
-        strMaxRemise = strMaxRemise.Replace(".", ",")
+        ' applies to the limits only, not to the passwords.
         Dim parts() As String = strMaxRemise.Split("|"c)
         Me.UseMaxRemise = CType(parts(0), Boolean)
-        Me.MaxRemise = Double.Parse(parts(1), FrenchCulture)
+        Me.MaxRemise = Double.Parse(parts(1).Replace(".", ","), FrenchCulture)
         Me.Password = parts(2)
         Me.AllowMagChange = CType(parts(3), Boolean)
-        Me.MaxRemise2 = Double.Parse(parts(4), FrenchCulture)
+        Me.MaxRemise2 = Double.Parse(parts(4).Replace(".", ","), FrenchCulture)
         Me.Password2 = parts(5)
         ' Starts at the lower limit. With 0.1 and 0.3, up to 0.1 passes without a password.
         currentMaxRemise = Math.Min(MaxRemise, MaxRemise2)

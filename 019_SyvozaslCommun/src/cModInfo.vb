@@ -145,7 +145,7 @@ Public Class cModInfo
                       & "FROM Article INNER JOIN " _
                       & "couleur ON Article.idCoul = couleur.id INNER JOIN " _
                       & "Model ON Article.idMod = Model.id " _
-                      & "WHERE   Model.id=" & CStr(gModInfo.Model) _
+                      & "WHERE   Model.id=" & CStr(Model) _
                       & " ORDER BY dbo.couleur.nom")
             Dim list As New cStringSeparator(", ")
             For Each st As String In lst

@@ -96,7 +96,7 @@ Public Class cPoste
 
   Private Sub workerGC_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles localWorker.DoWork
     ' est ce qu'on est le premier poste de caisse à lancer syvoza aujourd'hui ?
-    If posteInfo.m_lastExec Is Nothing OrElse Now.Subtract(posteInfo.m_lastExec.Value).CompareTo(New System.TimeSpan(1, 0, 0, 0)) > 0 Then
+    If posteInfo.m_lastExec Is Nothing OrElse posteInfo.m_lastExec.Value.Date < Now.Date Then
       ' oui.
       posteInfo.m_lastExec = Now
       Using ctx As New dcCommunDataContext(gDBConfigMgr.cxString)

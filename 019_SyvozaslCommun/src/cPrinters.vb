@@ -19,7 +19,6 @@ Public Class cEtiqPrinter
     Private Width As Double
     Private Height As Double
 
-    Private _wRatio, _hRatio As Integer
     ''' <summary>
     ''' Constructeur de la classe cEtiqPrinter
     ''' </summary>
@@ -77,9 +76,6 @@ Public Class cEtiqPrinter
         Me.pasVert = pasVert
         Me.Width = Width
         Me.Height = Height
-        ' Calcul du _wRatio et du _hRatio
-        _wRatio = CInt(Width / pasHoriz * 100)
-        _hRatio = CInt(Height / pasVert * 100)
     End Sub
 
     ''' <summary>
@@ -106,8 +102,8 @@ Public Class cEtiqPrinter
             ' The gap between labels, e.g. pasVert 40 and Height 36 leave 4 mm below each label.
             .CellStyle.Spacing.Bottom = pasVert - Height
             .CellStyle.Spacing.Right = pasHoriz - Width
-            ' Columns and rows are sized to the pitch, and the label area takes its percentage of
-            ' that cell.
+            ' Columns and rows are sized to the pitch, and the label area keeps the label size
+            ' inside that cell.
             For i As Integer = 0 To nbCols - 1
                 .Cols(i).Width = pasHoriz
             Next
@@ -129,8 +125,8 @@ Public Class cEtiqPrinter
     ''' <returns>le renderArea de l'étiquette</returns>
     Public Function AddEtiq(ByVal etiqTable As RenderTable, ByVal row As Integer, ByVal col As Integer, ByVal panel As Panel) As RenderArea
         Dim ra As New RenderArea
-        ra.Width = New Unit(_wRatio & "%" & "parent")
-        ra.Height = New Unit(_hRatio & "%" & "parent")
+        ra.Width = Width
+        ra.Height = Height
         ra.X = 0
         ra.Y = 0
         ra.Style.GridLines.All = LineDef.Empty

@@ -48,7 +48,13 @@ Public Class cPrixReventeMgr
         Save()
       End If
     Catch ex As Exception
-      tr.TraceMsg(cTools.GetFullExceptionText(ex), TraceLevel.Verbose)
+      tr.TraceMsg(cTools.GetFullExceptionText(ex), TraceLevel.Error)
+      For j As Integer = 1 To 5
+        If formuleList(j) Is Nothing Then
+          formuleList(j) = New cFormuleRevente
+          formuleList(j).SetValues(False, "")
+        End If
+      Next
     End Try
     tr.TraceFunctionExit()
   End Sub

@@ -54,11 +54,10 @@ Public Class cTVA
 
     Public Function HasMultipleTVA() As Boolean
         Dim idx As Integer = 0
-        ' Only the leading non-zero amounts are counted, so amounts 5, 0, 3 give 1 and return
-        ' False.
+        ' Every non-zero amount is counted, so amounts 5, 0, 3 give 2 and return
+        ' True.
         For Each value In tableTVA.Values
-            If value = 0 Then Exit For
-            idx += 1
+            If value <> 0 Then idx += 1
         Next
 
         Return idx > 1

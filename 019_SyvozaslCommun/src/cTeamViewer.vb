@@ -31,8 +31,9 @@ Public Class cTeamViewer
 
   Public Shared Function DownloadTeamViewer() As Boolean
     Try
-      Dim webClient As New Net.WebClient()
-      webClient.DownloadFile(cTools.TeamViewerDownloadURL & "TeamViewer.exe", TeamViewerFileName)
+      Using webClient As New Net.WebClient()
+        webClient.DownloadFile(cTools.TeamViewerDownloadURL & "TeamViewer.exe", TeamViewerFileName)
+      End Using
     Catch ex1 As OperationCanceledException
       If My.Computer.FileSystem.FileExists(TeamViewerFileName) = True Then _
         My.Computer.FileSystem.DeleteFile(TeamViewerFileName)

@@ -570,11 +570,11 @@ Public Class cTicketOptMgr
     End Property
     ''' <summary>
     ''' True only when cheque printing is on and both the payee and the city are non-empty. AndAlso
-    ''' stops at the first false, so the lengths are checked only when printing is on.
+    ''' stops at the first false, so the fields are checked only when printing is on.
     ''' </summary>
     Public ReadOnly Property CanPrintChq() As Boolean
         Get
-            Return PrintCheque AndAlso OrdreCheque.Length <> 0 AndAlso VilleCheque.Length <> 0
+            Return PrintCheque AndAlso Not String.IsNullOrEmpty(OrdreCheque) AndAlso Not String.IsNullOrEmpty(VilleCheque)
         End Get
     End Property
     Public Property OpenDrawerPass() As String

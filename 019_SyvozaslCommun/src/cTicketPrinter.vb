@@ -16,6 +16,7 @@ Public Class cTicketPrinter
     Private disposed As Boolean
     Private moRS232 As Ports.SerialPort
     Private printOutputFile As String
+    Private openFailed As Boolean
 
     Private _epsonFiscalTicket As BaseEpsonFiscalTicket
     Private _fiscalTicketMode As EpsonFiscalTicketMode
@@ -126,6 +127,7 @@ Public Class cTicketPrinter
             End If
 
         Catch ex As Exception
+            openFailed = True
             tr.TraceMsg(cTools.GetFullExceptionText(ex), TraceLevel.Verbose)
         End Try
         tr.TraceFunctionExit()
@@ -177,10 +179,13 @@ Public Class cTicketPrinter
     ''' </summary>
     Public ReadOnly Property IsOpen() As Boolean
         Get
+            If openFailed Then
+                Return False
+            End If
             If UseFiscalPrinter() Then
                 Dim ip As New EpsonFiscalPrinter(gTicketOptMgr.FiscalPrinterUrl)
                 Try
-                    ip.GetPrinterStatus()
+                    Task.Run(Function() ip.GetPrinterStatus()).GetAwaiter().GetResult()
                 Catch ex As Exception
                     Return False
                 End Try
@@ -293,11 +298,12 @@ Public Class cTicketPrinter
         Print(charGS & "VB" & ControlChars.NullChar)
         ' Imprimante fiscale
         If UseFiscalPrinter() Then
-            epsonFiscalReceipt.AddEnd()
-            Dim xml As String = epsonFiscalReceipt.GetXmlString()
+            _epsonFiscalTicket.AddEnd()
+            Dim xml As String = _epsonFiscalTicket.GetXmlString()
             Dim ip As New EpsonFiscalPrinter(gTicketOptMgr.FiscalPrinterUrl)
             Try
-                ip.SendFiscalReceiptAsync(xml)
+                ' Waited for on a pool thread: the UI thread's context would deadlock the await.
+                Task.Run(Function() ip.SendFiscalReceiptAsync(xml)).GetAwaiter().GetResult()
             Catch ex As Exception
                 SyvozaMessage.Show(My.Resources.ErreurDImpressionSurImprimanteFiscale,
                                    ex.Message,

@@ -178,13 +178,14 @@ Public Class cUpdateMgr
         tr.TraceFunctionEntry()
         Try
             If IsBuildUpdate And Not gDBConfigMgr.AzureDB Then
+                Dim unzipper As New C1.C1Zip.C1ZipFile
                 Try
-                    Dim unzipper As New C1.C1Zip.C1ZipFile
                     unzipper.Open(destinationFileName)
 
                     If unzipper.Entries("slUpdate.exe") Is Nothing Then
                         SyvozaMessage.Show(My.Resources.ImpossibleDeTrouverSlUpdateExeDansLeFichierDeMiseÀJour, My.Resources.SyvozaMiseÀJour, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
                         unzipper.Close()
+                        Return False
                     Else
                         unzipper.Entries.Extract("slUpdate.exe", Application.StartupPath & "\slupdate.exe")
                         unzipper.Close()
@@ -193,6 +194,7 @@ Public Class cUpdateMgr
                 Catch ex As Exception
                     tr.TraceMsg("Erreur de mise à jour:" & vbCrLf & cTools.GetFullExceptionText(ex))
                     SyvozaMessage.Show(My.Resources.ErreurDeMiseÀJour, cTools.GetFullExceptionText(ex), My.Resources.SyvozaMiseÀJour, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
+                    unzipper.Close()
                     Return False
                 End Try
                 Environment.Exit(1)

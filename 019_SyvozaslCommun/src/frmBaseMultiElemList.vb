@@ -182,9 +182,11 @@ Public Class frmBaseMultiElemList
             dtx.SubmitChanges()
         End Using
         InitPreselection()
-        _skipSelectionEvent = False
-        ' Runs PreselectItem, which unchecks everything and disables Delete.
         cbPreselect.SelectedIndex = 0
+        _skipSelectionEvent = False
+        ' The rebind already left the combo at index 0, so no change event runs PreselectItem:
+        ' it is called here to uncheck everything and disable Delete.
+        PreselectItem()
     End Sub
 
     Protected Overrides Sub ListSelectionChanged(checkAdded As Boolean)

@@ -52,11 +52,18 @@ Public Class frmCombo
     End Get
   End Property
 
+  Private mExtendedWidth As Boolean
   Public WriteOnly Property ExtendedWidth() As Boolean
     Set(ByVal Value As Boolean)
-      ' Any assignment, True or False, triples the current width, so each further assignment
-      ' triples it again.
-      Me.Width = Me.Width * 3
+      ' True triples the width once; False brings it back to the normal width.
+      If Value <> mExtendedWidth Then
+        If Value Then
+          Me.Width = Me.Width * 3
+        Else
+          Me.Width = Me.Width \ 3
+        End If
+        mExtendedWidth = Value
+      End If
     End Set
   End Property
 

@@ -50,10 +50,11 @@ Public Class frmMailOptions
             stat.Show(My.Resources.TestDEnvoiEnCours)
             Dim ex As Exception = cMailSend.SendMail(sTo, My.Resources.TestDEnvoiSyvoza, My.Resources.MessageDeTestDesParamètresDEnvoiDeMails, Nothing, "", False)
             stat.Hide()
+            stat.Dispose()
             If ex Is Nothing Then
                 SyvozaMessage.Show(My.Resources.LEnvoiDuMailÀRéussiVeuillezVérifierQueVousLAvezBienReçu, My.Resources.Succès)
             Else
-                SyvozaMessage.Show(My.Resources.EchecDeLEnvoiDuMail, ex.ToString, "ESyvoza.slCommun.My.Resources.Chec")
+                SyvozaMessage.Show(My.Resources.EchecDeLEnvoiDuMail, ex.ToString, My.Resources.EchecDeLEnvoiDuMail)
             End If
         End If
     End Sub

@@ -26,6 +26,8 @@ Public Class frmMailSel
                     ' address book.
                     If ExceptionContains(ex, "IX_MailDest") Then
                         SyvozaMessage.Show(My.Resources.TxtCeNomExisteDéjàDansLeCarnetDAdresse, My.Resources.TxtErreurDeSaisie)
+                    Else
+                        SyvozaMessage.Show(ex.Message, Me.Text)
                     End If
                 End Try
             End If

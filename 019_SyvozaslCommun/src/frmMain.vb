@@ -280,8 +280,9 @@ Public Class frmMain
             Dim webInfoFile As String = Application.StartupPath + "\latest.txt"
             Dim applicationVersion As String = String.Format("{0}.{1}.{2}", My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Build)
 
-            Dim wc As New Net.WebClient
-            wc.DownloadFile(cTools.Detail2DownloadURL(applicationVersion) + "latest.txt", webInfoFile)
+            Using wc As New Net.WebClient
+                wc.DownloadFile(cTools.Detail2DownloadURL(applicationVersion) + "latest.txt", webInfoFile)
+            End Using
 
             Dim latestVersion As String = My.Computer.FileSystem.ReadAllText(webInfoFile).Trim
 
@@ -613,7 +614,9 @@ Public Class frmMain
             ' Si une version MAJ existe on la supprime et on renomme la nouvelle
             For Each ExtModuleFileNew As String In My.Computer.FileSystem.GetFiles(Application.StartupPath, FileIO.SearchOption.SearchTopLevelOnly, "*.new")
                 tr.TraceMsg("Mise à jour trouvée " + ExtModuleFileNew)
-                My.Computer.FileSystem.DeleteFile(IO.Path.ChangeExtension(ExtModuleFileNew, ".dll"))
+                If My.Computer.FileSystem.FileExists(IO.Path.ChangeExtension(ExtModuleFileNew, ".dll")) Then
+                    My.Computer.FileSystem.DeleteFile(IO.Path.ChangeExtension(ExtModuleFileNew, ".dll"))
+                End If
                 My.Computer.FileSystem.RenameFile(ExtModuleFileNew, IO.Path.GetFileNameWithoutExtension(ExtModuleFileNew) + ".dll")
             Next
 
@@ -775,8 +778,9 @@ Public Class frmMain
         Dim newFileName As String = String.Format("{0}\{1}.new", Application.StartupPath, moduleName)
 
         Try
-            Dim wc As New Net.WebClient()
-            wc.DownloadFile(strUrl, newFileName)
+            Using wc As New Net.WebClient()
+                wc.DownloadFile(strUrl, newFileName)
+            End Using
 
             If My.Computer.FileSystem.FileExists(newFileName) Then
                 If My.Computer.FileSystem.GetFileInfo(newFileName).Length = 0 Then
@@ -806,8 +810,9 @@ Public Class frmMain
                 End If
                 Dim strUrl As String = String.Format("{0}/{1}/{2}", cTools.SyvozaInfoURL, ExtModDirectory, associatedFile.sourceFile)
                 destFileName = String.Format("{0}\{1}", Application.StartupPath, associatedFile.destFile)
-                Dim wc As New Net.WebClient()
-                wc.DownloadFile(strUrl, destFileName)
+                Using wc As New Net.WebClient()
+                    wc.DownloadFile(strUrl, destFileName)
+                End Using
             Next
         Catch ex As Exception
             LogExtModuleError(ex, "Erreur de mise à jour")

@@ -24,7 +24,7 @@ Public Class frmMessageCreate
         Me.pnlPostes.Visible = False
         ' Narrowing by the panel width keeps the hidden panel from leaving an empty strip.
         Me.Width -= Me.pnlPostes.Width
-        MyBase.ShowDialog()
+        Return MyBase.ShowDialog()
     End Function
 
     ''' <summary>
@@ -40,7 +40,7 @@ Public Class frmMessageCreate
         tbTitle.Text = title
         tbMessage.Text = message
 
-        MyBase.ShowDialog()
+        Return MyBase.ShowDialog()
     End Function
 
     Private Sub frmMessageCreate_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

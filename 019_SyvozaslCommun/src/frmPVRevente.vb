@@ -153,7 +153,7 @@ Public Class frmPVRevente
             Me.gbPrix.Text = My.Resources.TxtPourcentage
             Me.tbPrice.FormatType = C1.Win.C1Input.FormatTypeEnum.Percent
             ' The reference list is only usable for the plus and minus modes.
-            Me.cbPVR.Enabled = Me.PR() <> 0
+            Me.cbPVR.Enabled = Me.rbPlusPVR.Checked Or Me.rbMoinsPVR.Checked
         End If
         Me.UcArrondi1.Enabled = Not Me.rbFixe.Checked
     End Sub

@@ -8,6 +8,9 @@ Public Class frmTestAfficheur
 
 
     Private Sub btInit_Click(sender As Object, e As EventArgs) Handles btInit.Click
+        If Not aff Is Nothing Then
+            aff.Dispose()
+        End If
         aff = New cAfficheur()
 
         If Not aff.IsOpen Then

@@ -125,7 +125,7 @@ Public Class ucBaseElemSel
             Dim selId As Integer = Me.gElemSelector.InitMonoSelection
             If selId >= 0 Then
                 Me.cbElem.SelectedValue = selId
-            Else
+            ElseIf Me.cbElem.Items.Count > 0 Then
                 Me.cbElem.SelectedIndex = 0
                 Me.gElemSelector.MonoSelection = CInt(Me.cbElem.SelectedValue)  ' champ id
             End If

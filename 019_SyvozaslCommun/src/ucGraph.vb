@@ -168,7 +168,7 @@ Public Class ucGraph
             End If
         End If
 
-        Me.SetAxisMin(yp, serieNumber, 1)
+        Me.SetAxisMin(yp, serieNumber, groupNumber)
     End Sub
 
     ''' <summary>
@@ -381,6 +381,7 @@ Public Class ucGraph
                     'Sauvegarde des données cachées
                     If y1pTitle = Nothing Then
                         y1pTitle = field
+                        If ds.Count > y1pData.Length Then ReDim Preserve y1pData(ds.Count - 1)
                         For i = 0 To ds.Count - 1
                             y1pData(i) = pd.GetValue(ds(i)).ToString
                         Next
@@ -388,6 +389,7 @@ Public Class ucGraph
                     End If
                     If y2pTitle = Nothing Then
                         y2pTitle = field
+                        If ds.Count > y2pData.Length Then ReDim Preserve y2pData(ds.Count - 1)
                         For i = 0 To ds.Count - 1
                             y2pData(i) = pd.GetValue(ds(i)).ToString
                         Next
@@ -395,6 +397,7 @@ Public Class ucGraph
                     End If
                     If y3pTitle = Nothing Then
                         y3pTitle = field
+                        If ds.Count > y3pData.Length Then ReDim Preserve y3pData(ds.Count - 1)
                         For i = 0 To ds.Count - 1
                             y3pData(i) = pd.GetValue(ds(i)).ToString
                         Next

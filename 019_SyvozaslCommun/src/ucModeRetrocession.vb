@@ -129,6 +129,7 @@ Public Class ucModeRetrocession
                 End With
             ' None leaves the list empty.
             Case ModeUtilisationRetro.None
+                tr.TraceFunctionExit()
                 Exit Sub
         End Select
         tr.TraceFunctionExit()

@@ -87,8 +87,10 @@ Namespace My
 
             End Try
 
-            ' fr and DefaultOS leave the UI culture as the OS set it.
+            ' DefaultOS leaves the UI culture as the OS set it.
             Select Case gInterfaceLanguage
+                Case InterfaceLanguage.fr
+                    System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("fr")
                 Case InterfaceLanguage.en
                     System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en")
                 Case InterfaceLanguage.de

@@ -495,7 +495,7 @@ Public Class frmAdmin2
             If SyvozaMessage.Show(My.Resources.TxtATTENTION, _
                     String.Format(My.Resources.TxtFormatCetteProcedureVaDETRUIRELaBaseDeDonneesExistante0Avant, gDBConfigMgr.database), _
                     My.Resources.TxtConfirmezVousLOperation, "Attention", SyvozaMessageBoxButtons.YesNoCancel, _
-                MessageBoxIcon.Question) = DialogResult.No Then
+                MessageBoxIcon.Question) <> DialogResult.Yes Then
                 Return False
             End If
         End If

@@ -185,11 +185,13 @@ Public Class frmDBUpdate
                 tfp.TrimWhiteSpace = True
 
                 Using db As New dcAdminDataContext(gDBConfigMgr.cxString)
+                    db.Connection.Open()
+                    db.Transaction = db.Connection.BeginTransaction()
                     'Effacer les codes postaux actuels: Cela permet de repartir d'une base propre et
                     'limite de facto les risques de doublons
                     frmStatus.Show("Effacement des anciens codes postaux, veuillez patienter ...")
-                    ' The delete is committed on its own, before any row is read. If reading or
-                    ' inserting fails afterwards, the table is left empty.
+                    ' The delete is submitted before any row is read, within a transaction that is
+                    ' committed only once all rows are inserted.
                     db.CodePostals.DeleteAllOnSubmit(From cp In db.CodePostals Select cp)
                     db.SubmitChanges()
                     'Ajouter/mettre à jour les code postaux
@@ -204,6 +206,7 @@ Public Class frmDBUpdate
                     End While
                     ' All rows are inserted in a single SubmitChanges.
                     db.SubmitChanges()
+                    db.Transaction.Commit()
                 End Using
             End Using
         Catch ex As Exception
@@ -216,6 +219,7 @@ Public Class frmDBUpdate
             End If
         End Try
         frmStatus.Hide()
+        frmStatus.Dispose()
 
     End Sub
 

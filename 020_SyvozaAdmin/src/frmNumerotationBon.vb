@@ -108,17 +108,17 @@ Public Class frmNumerotationBon
                                 Where l.idMag = idMag And f.type = CInt(TypeFact.Avoir) _
                                 Select f.numero).ToList
 
-                    ' This exception is also caught below, giving 0.
+                    ' This exception is also caught below, and lowering is then refused.
                     Case Else
                         Throw New cTools.SyvozaException("Type de numérotation de bon non supporté: " & typeBon)
                 End Select
 
-                ' Numbers are strings; non-numeric ones are skipped. If none remain, Max throws,
-                ' the Catch swallows it and the function returns 0, so any value is accepted.
-                Return rows.Where(Function(f) cTools.IsInteger(f)).Max(Function(f) CInt(f))
+                ' Numbers are strings; non-numeric ones are skipped. If none remain, the function
+                ' returns 0, so any value is accepted.
+                Return rows.Where(Function(f) cTools.IsInteger(f)).Select(Function(f) CInt(f)).DefaultIfEmpty(0).Max()
             End Using
         Catch ex As Exception
-
+            Return Integer.MaxValue
         End Try
     End Function
 End Class

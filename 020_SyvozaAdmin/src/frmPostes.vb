@@ -404,6 +404,10 @@ Partial Public Class frmPostes
                 idx = dvMag.Find(fgResult.Item(fgResult.Row, coldef.idMag))
                 dvMag(idx).Item("raison_sociale") = res
                 dvMag(idx).EndEdit()
+                If lstAddedMag.Contains(oldName) Then
+                    lstAddedMag.Add(res, lstAddedMag(oldName))
+                    lstAddedMag.Remove(oldName)
+                End If
 
                 For i = 1 To fgResult.Rows.Count - 1
                     If CStr(fgResult.Item(i, coldef.nomMag)) = oldName Then
@@ -441,7 +445,7 @@ Partial Public Class frmPostes
             ' For example, database "StoreMain" and poste "Lyon_1" give "MainLyon_1". The database
             ' name must be at least 4 characters long.
             userName = gDBConfigMgr.database.Substring(gDBConfigMgr.database.Length - 4) & userName
-            azureServerMgr.AddDBUser(userName, TransactionMgr.BuildPassword(userName, gDBConfigMgr.AzureDB), def.userTypeEnum.Simple)
+            AddDBUser = azureServerMgr.AddDBUser(userName, TransactionMgr.BuildPassword(userName, gDBConfigMgr.AzureDB), def.userTypeEnum.Simple)
         Else
             AddDBUser = serverMgr.AddDBUser(userName, TransactionMgr.BuildPassword(userName, gDBConfigMgr.AzureDB), gDBConfigMgr.database, def.userTypeEnum.Simple)
         End If
@@ -452,7 +456,7 @@ Partial Public Class frmPostes
             ' The same prefix as in AddDBUser is applied, so the name matches the user that was
             ' created.
             userName = gDBConfigMgr.database.Substring(gDBConfigMgr.database.Length - 4) & userName
-            azureServerMgr.DeleteDBUser(userName)
+            DeleteDBUser = azureServerMgr.DeleteDBUser(userName)
         Else
             DeleteDBUser = serverMgr.DeleteDBUser(gDBConfigMgr.database, userName)
         End If
@@ -569,7 +573,18 @@ Partial Public Class frmPostes
         If dvPoste.Count <> 0 Then options = CInt(dvPoste(0).Item("options"))
 
         ' For example, store "Lyon" with 2 caisses gives "Lyon_3".
-        newname = nomMag & "_" & CStr(dvPoste.Count + 1)
+        Dim n As Integer = dvPoste.Count + 1
+        newname = nomMag & "_" & CStr(n)
+        Dim k As Integer = 0
+        While k < dvPoste.Count
+            If CStr(dvPoste(k).Item("description")) = newname Then
+                n += 1
+                newname = nomMag & "_" & CStr(n)
+                k = 0
+            Else
+                k += 1
+            End If
+        End While
         row = dvPoste.AddNew
         row.Item("description") = newname
         row.Item("assigned") = False

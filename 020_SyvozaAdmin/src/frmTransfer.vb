@@ -14,6 +14,7 @@ Partial Public Class frmTransfer
         Me.SetIcon(My.Resources.pict_16)
 
         RefreshImageList()
+        If Me.IsDisposed Then Return DialogResult.Cancel
 
         ' On Azure every station without idMag is listed; locally only remote ones are, and the
         ' cloud upload button is hidden.
@@ -60,7 +61,7 @@ Partial Public Class frmTransfer
         End If
 
         'tri sur les extensions
-        Dim ListExt As New List(Of String) From {".jpg", ".bmp", ".jpeg", ".gif", ".png"}
+        Dim ListExt As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {".jpg", ".bmp", ".jpeg", ".gif", ".png"}
         Dim MyDir = New DirectoryInfo(Syvoza.Admin.defs.adminOpt.imageDirectory)
         Dim myFiles As List(Of FileInfo)
 
@@ -68,8 +69,8 @@ Partial Public Class frmTransfer
 
             ' A file is kept if either its last-write or its creation time falls in the range. The
             ' upper bound is EndDate plus one day, so an EndDate of the 10th admits files up to
-            ' the same time on the 11th. The extension match is case-sensitive, so ".JPG" files
-            ' are left out.
+            ' the same time on the 11th. The extension match ignores case, so ".JPG" files
+            ' are included.
             myFiles = MyDir.GetFiles().Where(
                         Function(x) ((x.LastWriteTime >= Me.ucDR.StartDate And x.LastWriteTime <= Me.ucDR.EndDate.AddDays(1)) Or (x.CreationTime >= Me.ucDR.StartDate And x.CreationTime <= Me.ucDR.EndDate.AddDays(1))) And
                                 ListExt.Contains(x.Extension)).ToList
@@ -99,17 +100,19 @@ Partial Public Class frmTransfer
         lAzureInterface = AzureLoader.LoadAzureAssembly
         Dim listImages As New List(Of String)
         Dim s As New frmStatus
+        Try
+            s.Show("Transfert en cours ...")
 
-        s.Show("Transfert en cours ...")
+            For Each item As String In Me.lstImages.CheckedItems
+                ' Upload paths are the image folder joined with each checked file name.
+                listImages.Add(adminOpt.imageDirectory & "\" & item)
+            Next
 
-        For Each item As String In Me.lstImages.CheckedItems
-            ' Upload paths are the image folder joined with each checked file name.
-            listImages.Add(adminOpt.imageDirectory & "\" & item)
-        Next
-
-        lAzureInterface.UploadFiles(gCompanyCode, listImages)
-
-        s.Hide()
+            lAzureInterface.UploadFiles(gCompanyCode, listImages)
+        Finally
+            s.Hide()
+            s.Dispose()
+        End Try
 
     End Sub
 

@@ -44,7 +44,7 @@ Public NotInheritable Class Utils
     ''' Built-in print styles, in the same format as the display set but with light backgrounds for
     ''' paper. It has no TotalHRetro entry, unlike the display set.
     ''' </summary>
-    Private Const OPT_DEFAULT_STYLE_PRINT As String = "Normal{Font:Microsoft Sans Serif, 9pt;BackColor:White;ForeColor:Black;Border:Flat,1,Control,Vertical;}    " &
+    Private Const OPT_DEFAULT_STYLE_PRINT As String = "Normal{Font:Microsoft Sans Serif, 9pt;BackColor:White;ForeColor:Black;Border:Flat,1,Control,Vertical;}" & vbTab &
                                                       "NormalZero{ForeColor:SlateBlue;}" & vbTab &
                                                       "NormalNonZero{ForeColor:Black;}" & vbTab &
                                                       "Fixed{Font:Microsoft Sans Serif, 9pt, style=Bold;BackColor:LightGray;ForeColor:Blue;Border:Flat,1,ControlDark,Both;}" & vbTab &

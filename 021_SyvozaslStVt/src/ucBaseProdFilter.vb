@@ -4,6 +4,7 @@ Public Class ucBaseProdFilter
     Protected critArray As New List(Of Integer)
     Protected critOr As Boolean
     Protected supportZeroBarCode As Boolean
+    Private barCodeAllowed As Boolean
     Public Event FilterChanged As EventHandler
     Public Event FindArt As EventHandler
     <ComponentModel.Browsable(True), _
@@ -11,11 +12,11 @@ Public Class ucBaseProdFilter
     ComponentModel.Description("Autorisation d'entrée d'un code barre.")> _
     Public Property AllowBarCode As Boolean
         Get
-            ' Control.Visible reads false while any parent is hidden, so the getter can differ
-            ' from the last value set.
-            Return tbCodeBarre.Visible
+            ' Returns the last value set, since Control.Visible reads false while any parent is hidden.
+            Return barCodeAllowed
         End Get
         Set(value As Boolean)
+            barCodeAllowed = value
             tbCodeBarre.Visible = value
             lblCodeBarre.Visible = value
         End Set
@@ -173,6 +174,7 @@ Public Class ucBaseProdFilter
     Public Sub New()
         ' Cet appel est requis par le concepteur.
         InitializeComponent()
+        barCodeAllowed = tbCodeBarre.Visible
 
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
 

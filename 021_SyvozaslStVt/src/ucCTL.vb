@@ -389,6 +389,7 @@ Public Class ucCTL
         If detail Then
             treeMode = True
         Else
+            treeMode = False
             pbExpand.Visible = False
             pbShorten.Visible = False
         End If
@@ -699,6 +700,7 @@ Public Class ucCTL
                         End If
                     Next
                     RecalculateTotalRow(fgDetail.Row)
+                    RecalculateGrandTotal()
                 Else
                     ProcessCellChange(fgDetail.Row, fgDetail.Col)
                     RecalculateTotal(fgDetail.Row, fgDetail.Col)

@@ -466,6 +466,7 @@ Public Class ucProdFilter
   Private Sub DSModFilter_BeforeFill(ByVal sender As Object, ByVal e As C1.Data.FillEventArgs) Handles DSModFilter.BeforeFill
     If onlyVisibleMod Then
       e.Filter.Add(New C1.Data.FilterCondition(DSModFilter, dvModCrit.TableViewName, "visible=1"))
+      e.Filter.Add(New C1.Data.FilterCondition(DSModFilter, dvModCrit.TableViewName, "id<>0"))
     Else
       e.Filter.Add(New C1.Data.FilterCondition(DSModFilter, dvModCrit.TableViewName, "id<>0"))
     End If

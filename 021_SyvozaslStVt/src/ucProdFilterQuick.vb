@@ -495,7 +495,7 @@ Public Class ucProdFilterQuick
         Finally
             ' The list is dropped after every attempt, so the next opening rereads the criteria
             ' from the database.
-            lstCrit.Clear()
+            If lstCrit IsNot Nothing Then lstCrit.Clear()
             lstCrit = Nothing
         End Try
 

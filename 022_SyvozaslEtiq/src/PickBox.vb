@@ -200,8 +200,14 @@ Public Class PickBox
                 End Select
 
                 ' Only the top-left corner is held inside the parent here.
-                nl = If(nl < 0, 0, nl)
-                nt = If(nt < 0, 0, nt)
+                If nl < 0 Then
+                    nw += nl
+                    nl = 0
+                End If
+                If nt < 0 Then
+                    nh += nt
+                    nt = 0
+                End If
 
                 m_control.SetBounds(nl, nt, nw, nh)
                 ' HasChanges stays True until CancelChanges is called.

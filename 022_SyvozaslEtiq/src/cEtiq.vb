@@ -302,7 +302,7 @@ Public Class cEtiq
         Dim ctrlToDelete As cEtiqControl = (From c As cEtiqControl In Me.controlList Where c.CtrlName = ctrlName).FirstOrDefault
 
         'Supprime le contrôle de la liste des contrôles
-        Me.controlList.Remove(ctrlToDelete)
+        Return Me.controlList.Remove(ctrlToDelete)
 
     End Function
 
@@ -673,7 +673,9 @@ Public Class cEtiqFileFormatPrint
 
                 Catch ex As Exception
                     tr.TraceMsg(cTools.GetFullExceptionText(ex), TraceLevel.Verbose)
+                    tr.TraceFunctionExit(False)
                     SyvozaMessage.Show(String.Format(My.Resources.ErrorErreurDImpressionSurLePort10VerifiezQueLImprimanteEst, vbCrLf, slBase.defs.MyPoste.ProductEtiqFileFormatPort, ex.Message), My.Resources.TitleErreurDImpression, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Return False
 
                 End Try
             End If

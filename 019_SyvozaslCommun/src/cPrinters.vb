@@ -209,8 +209,9 @@ Public Class cEtiqPrinter
     End Sub
 
     Private Shared Sub AddImage(ByVal ra As RenderArea, ByVal pb As PictureBox)
-        ' Conversion en RenderImage
-        Dim ri As New RenderImage(pb.Image)
+        ' Conversion en RenderImage, from a copy: the document is drawn later, and the picture
+        ' box's image is disposed when the next label is loaded.
+        Dim ri As New RenderImage(If(pb.Image Is Nothing, Nothing, New Bitmap(pb.Image)))
         ' Coordonnées
         ri.X = PixToMM(pb.Left)
         ri.Y = PixToMM(pb.Top)

@@ -22,6 +22,7 @@ Public Class cEtiqDBImage
     Public Overloads Sub RefreshData(ByVal row As C1.Data.C1DataRow)
         ' Column 30 holds a file name relative to the workstation image directory. A null value or
         ' a missing file clears the image.
+        Dim oldImage As System.Drawing.Image = WindowsControl.Image
         If row.Item(30) IsNot DBNull.Value Then
             Dim ImageFile As String = slBase.defs.MyPoste.ImageDirectory & "\" & CStr(row.Item(30))
             If File.Exists(ImageFile) Then
@@ -32,6 +33,7 @@ Public Class cEtiqDBImage
         Else
             WindowsControl.Image = Nothing
         End If
+        If oldImage IsNot Nothing AndAlso oldImage IsNot WindowsControl.Image Then oldImage.Dispose()
         ' The border is always turned on when data is loaded, whatever hasBorder says.
         WindowsControl.BorderStyle = BorderStyle.FixedSingle
     End Sub

@@ -200,6 +200,7 @@ Public Class cEtiqPageManager
                         If CStr(dvEtiqFormat.Item(i).Item("nom")) = etiq.pageName Then
                             etiqPageList.Remove(id)
                             etiqPageList.Add(CInt(dvEtiqFormat.Item(i).Item("id")), etiq)
+                            etiq.LoadData(dvEtiqFormat.Item(i))
                             save = True
                             Exit For
                         End If

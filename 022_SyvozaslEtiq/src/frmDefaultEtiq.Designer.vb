@@ -5,8 +5,8 @@ Partial Class frmDefaultEtiq
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        If disposing AndAlso components IsNot Nothing Then
-            components.Dispose()
+        If disposing Then
+            If components IsNot Nothing Then components.Dispose()
             If Not etiqMgr Is Nothing Then
                 etiqMgr.Dispose()
             End If

@@ -603,13 +603,15 @@ Public Class ucEtiq
                             Else
                                 ' Propriété PrintEtiqGroupByMag : changement de page à chaque nouveau magasin
                                 If lastMag <> CStr(dv.Item(etiqIndex).Item(2)) AndAlso MyPoste.PrintEtiqGroupByMag Then
-                                    ' On a shop change both the column and row loops are left, so
-                                    ' the rest of the page stays empty and the new shop starts at
-                                    ' the top-left cell of the next page. copyNb is not
-                                    ' decremented on this path.
+                                    ' On a shop change, unless nothing has been placed on this page
+                                    ' yet, both the column and row loops are left, so the rest of
+                                    ' the page stays empty and the new shop starts at the top-left
+                                    ' cell of the next page. copyNb is not decremented on this path.
                                     lastMag = CStr(dv.Item(etiqIndex).Item(2))
-                                    skipMag = True
-                                    Exit For
+                                    If row <> startRow OrElse col <> startCol Then
+                                        skipMag = True
+                                        Exit For
+                                    End If
                                 End If
                             End If
                         End If

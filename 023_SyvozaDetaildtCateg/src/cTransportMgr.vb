@@ -22,8 +22,7 @@ Public Module Transport
         Public Sub New()
             LoadData()
             ' Seeds the shared zone counter from the highest zone id already stored.
-            ' maxTarifZone throws if a loaded grid has no zones.
-            If IsEmpty Then maxIdZone = 0 Else maxIdZone = lstTarif.Max(Function(t) t.maxTarifZone)
+            If IsEmpty Then maxIdZone = 0 Else maxIdZone = lstTarif.Max(Function(t) If(t.Zones.Count = 0, 0, t.maxTarifZone))
         End Sub
 
         ''' <summary>
@@ -301,10 +300,11 @@ Public Module Transport
 
         Public Function DeleteZone(indexZone As Integer) As TransportError
             Using dc As New dcTransportDataContext(gDBConfigMgr.cxString)
-                ' The check covers every zone of this grid, not only the one at indexZone.
+                ' The check covers only the zone at indexZone.
                 ' Zone and price row are removed at the same index to stay aligned, and
                 ' nothing is stored until SaveTarif.
-                If (From cl As Client In dc.Clients Where ZonesId.Contains(cl.idZone) Select cl).Count <> 0 Then
+                Dim zoneIds As New List(Of Integer) From {Zones(indexZone).id}
+                If (From cl As Client In dc.Clients Where zoneIds.Contains(cl.idZone) Select cl).Count <> 0 Then
                     Return TransportError.CannotDeleteZone
                 End If
             End Using

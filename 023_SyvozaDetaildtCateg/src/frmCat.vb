@@ -170,7 +170,7 @@ Partial Public Class frmCat
                 If nbRef = 0 Then
                     ' Stored as the negated id so SaveSCat sees a value below -1 and deletes the
                     ' row.
-                    _hashModifSCat.Add(lstScat.Text, -idScat)
+                    _hashModifSCat(lstScat.Text) = -idScat
                     lstScat.Items.RemoveAt(lstScat.SelectedIndex)
                 Else
                     SyvozaMessage.Show(String.Format("Cette sous catégorie est liée à {0} modèles.", nbRef), _
@@ -209,7 +209,7 @@ Partial Public Class frmCat
                 End If
 
                 'On sauvegarde la modification
-                If idScat = -1 Then
+                If idScat = -1 OrElse _hashModifSCat.ContainsKey(lstScat.Text) Then
                     _hashModifSCat.Remove(lstScat.Text)
                 End If
                 ' For a saved subcategory, the entry holds its positive id, which SaveSCat turns

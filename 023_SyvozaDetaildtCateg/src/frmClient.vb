@@ -162,6 +162,7 @@ Public Class FrmClient
             _changingMention = False
             If gGlobalOptions.UseTransporteur Then _changingTransport = False
             _changingTva = False
+            _changingTypeMandat = False
 
             Me.lstClient.SelectedValue = nr.Item("id")
             btRename.Enabled = True

@@ -43,6 +43,7 @@ Public Class frmCrit
 #Region " Delete button event "
     Private Sub btDelete_Click(ByVal sender As System.Object, _
                                ByVal e As System.EventArgs) Handles btDelete.Click
+        If (IsNothing(lstCrit.SelectedValue)) Then Exit Sub
         Dim idCrit As Integer = CInt(lstCrit.SelectedValue)
         Dim nb As Integer = (From m As Mod_Crit _
                              In db.Mod_Crits() _

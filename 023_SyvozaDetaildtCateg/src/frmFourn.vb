@@ -297,7 +297,7 @@ Public Class FrmFourn
             Case Keys.F3
                 AddFourn()
             Case Keys.F4
-                RenameFourn()
+                If btRename.Enabled Then RenameFourn()
             Case Keys.F5
                 dTabFourn.SelectedTab = tpFourn
             Case Keys.F6

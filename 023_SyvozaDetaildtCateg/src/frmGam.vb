@@ -43,6 +43,7 @@ Public Class frmGam
             SyvozaMessage.Show(My.Resources.ErrorUneGammeDoitAvoirAuMoinsUneCouleur, My.Resources.TitleGestionDesGammes)
             Return False
         End If
+        Dim idInitial As Integer = _idGam
         Try
             ' Creating the range and every link change share one transaction, and any failure
             ' rolls all of them back.
@@ -64,6 +65,7 @@ Public Class frmGam
                     If err = Nothing Then Continue For
                     SyvozaMessage.Show(My.Resources.ErrorUneErreurSEstProduiteDurantLEffacementDeLaCouleurDans, _
                         err, My.Resources.TitleGestionDesGammes, , MessageBoxIcon.Error)
+                    _idGam = idInitial
                     gTxMgr.RollbackTransaction()
                     Return False
                 End If
@@ -74,6 +76,7 @@ Public Class frmGam
                 If Not err = Nothing Then
                     SyvozaMessage.Show(My.Resources.ErrorUneErreurSEstProduiteDurantLAjoutDeLaCouleurDansLaGamme, _
                         err, My.Resources.TitleGestionDesGammes, , MessageBoxIcon.Error)
+                    _idGam = idInitial
                     gTxMgr.RollbackTransaction()
                     Return False
                 End If
@@ -83,6 +86,7 @@ Public Class frmGam
         Catch ex As Exception
             SyvozaMessage.Show(My.Resources.ErrorUneErreurSEstProduiteDurantLeStockageDeLaGamme, ex.Message, _
                 My.Resources.TitleGestionDesGammes, , MessageBoxIcon.Error)
+            _idGam = idInitial
             gTxMgr.RollbackTransaction()
             Return False
         End Try

@@ -31,12 +31,15 @@ Public Class ucClientModeRegl
         End Get
         Set(ByVal value As String)
             If IsNothing(value) Then value = ""
+            _modeReglStr = Nothing
             Dim ar() As String = value.Split("|"c)
             ' Anything but three parts with an id resets to the default mode and zero days.
             If ar.Length <> 3 OrElse ar(0).Length = 0 Then
                 cbModeRegl.SelectedValue = defaultMode
                 tbNbrJours.Value = 0
                 tbNumJour.Value = 0
+                _nbr = 0
+                _num = 0
             Else
                 If cbModeRegl.Items.Count > 0 Then
                     cbModeRegl.SelectedValue = CInt(ar(0))

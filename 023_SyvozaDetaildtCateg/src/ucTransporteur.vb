@@ -11,6 +11,7 @@ Public Class ucTransporteur
       cbGrille.DataSource = Nothing
       cbZone.DataSource = Nothing
     Else
+      cbZone.DataSource = Nothing
       cbGrille.DisplayMember = "nom"
       cbGrille.ValueMember = "id"
       cbGrille.DataSource = defs.gTransportManager.GetTarifsTransporteur(CType(cbTransporteur.SelectedValue, Integer))

@@ -26,6 +26,8 @@ Public Class frmDalroNex
 	Private WithEvents bck As CBackup
 	Private WithEvents pub As cPublish
 
+	Private adminErrorIcon As System.Drawing.Icon = My.Resources.AdminError
+
 	Dim backupFullItem As BackupListItem
 	Dim backupIncItem As BackupListItem
 	Dim backupTransferItem As BackupListItem
@@ -54,7 +56,7 @@ Public Class frmDalroNex
 	Private Sub InitDialog()
 		Dim dbname As String = ""
 		Dim assembly As New AssemblyInfo
-		' The log writers and server handlers below update controls directly, without Invoke. This
+		' Some log writers update controls directly, without Invoke. This
 		' turns off the check that throws InvalidOperationException when a control is used from a
 		' thread other than its creator.
 		System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
@@ -437,9 +439,22 @@ Public Class frmDalroNex
 	''' dropped.
 	''' </summary>
 	Private Sub transferLogWriter_OnWrite(ByVal buffer() As Char, ByVal index As Integer, ByVal count As Integer) Handles transferLogWriter.OnWrite
+		Dim text As String = New String(buffer, index, count)
+		Try
+			If txtTransferOutput.InvokeRequired Then
+				txtTransferOutput.BeginInvoke(New Action(Of String)(AddressOf AppendTransferOutput), text)
+			Else
+				AppendTransferOutput(text)
+			End If
+		Catch ex As ObjectDisposedException
+		Catch ex As InvalidOperationException
+		End Try
+	End Sub
+
+	Private Sub AppendTransferOutput(ByVal text As String)
 		Try
 			txtTransferOutput.SelectionStart = txtTransferOutput.TextLength
-			txtTransferOutput.SelectedText = New String(buffer, index, count)
+			txtTransferOutput.SelectedText = text
 			txtTransferOutput.ScrollToCaret()
 		Catch ex As ObjectDisposedException
 		End Try
@@ -476,6 +491,7 @@ Public Class frmDalroNex
 	''' to zero in StartUpdate.
 	''' </summary>
 	Private Sub Server_ClientConnected(ByVal sender As Object, ByVal e As ClientEventArgs) Handles server.ClientConnected
+		If OnUiThread(New EventHandler(Of ClientEventArgs)(AddressOf Server_ClientConnected), sender, e) Then Exit Sub
 		If Not updating Then
 			Dim pageArr(Me.lstTransfer.Columns.Count) As String
 			Dim item As TransferListItem = New TransferListItem
@@ -490,6 +506,7 @@ Public Class frmDalroNex
 	End Sub
 
 	Private Sub Server_ClientDisconnected(ByVal sender As Object, ByVal e As ClientEventArgs) Handles server.ClientDisconnected
+		If OnUiThread(New EventHandler(Of ClientEventArgs)(AddressOf Server_ClientDisconnected), sender, e) Then Exit Sub
 		' Clients that connected during an update have no entry, so item is Nothing and nothing is
 		' removed.
 		Dim item As TransferListItem = DirectCast(clients.Item(e.HttpClient), TransferListItem)
@@ -512,6 +529,7 @@ Public Class frmDalroNex
 	End Sub
 
 	Private Sub Response_SendingResponse(ByVal sender As Object, ByVal e As ResponseEventArgs)
+		If OnUiThread(New EventHandler(Of ResponseEventArgs)(AddressOf Response_SendingResponse), sender, e) Then Exit Sub
 		Dim item As TransferListItem = DirectCast(clients.Item(e.HttpClient), TransferListItem)
 		If Not (item Is Nothing) Then
 			SyncLock (Me.lstTransfer)
@@ -528,6 +546,19 @@ Public Class frmDalroNex
 
 	Private Sub Response_SentResponse(ByVal sender As Object, ByVal e As ResponseEventArgs)
 	End Sub
+
+	''' <summary>
+	''' The server raises its events on its own threads: the handler is queued to the form's thread,
+	''' which owns the list; True when it was queued (or the form is gone).
+	''' </summary>
+	Private Function OnUiThread(ByVal handler As [Delegate], ByVal sender As Object, ByVal e As EventArgs) As Boolean
+		If Not Me.InvokeRequired Then Return False
+		Try
+			Me.BeginInvoke(handler, sender, e)
+		Catch ex As InvalidOperationException
+		End Try
+		Return True
+	End Function
 
 	''' <summary>
 	''' Copies each response's BytesSent into its row once per second. Any exception ends this tick
@@ -640,7 +671,7 @@ Public Class frmDalroNex
 
 		Select Case status
 			Case CBackup.BackupStatusEnum.BackupFailed
-				notifyIcon.Icon = My.Resources.AdminError
+				notifyIcon.Icon = adminErrorIcon
 				If Not item Is Nothing Then
 					item.LastRun = Now.ToShortDateString & " " & Now.ToShortTimeString
 					item.Result = My.Resources.TxtEchec
@@ -676,7 +707,7 @@ Public Class frmDalroNex
 				End If
 			Case CBackup.BackupStatusEnum.BackupLocal
 				' A local-only success still sets the error icon.
-				notifyIcon.Icon = My.Resources.AdminError
+				notifyIcon.Icon = adminErrorIcon
 				If Not item Is Nothing Then
 					item.LastRun = Now.ToShortDateString & " " & Now.ToShortTimeString
 					item.Result = "Succès (local)"
@@ -697,7 +728,7 @@ Public Class frmDalroNex
 				End If
 
 			Case CBackup.BackupStatusEnum.TransferFailed
-				notifyIcon.Icon = My.Resources.AdminError
+				notifyIcon.Icon = adminErrorIcon
 				If Not item Is Nothing Then
 					item.LastRun = Now.ToShortDateString & " " & Now.ToShortTimeString
 					item.Result = My.Resources.TxtEchec
@@ -717,7 +748,7 @@ Public Class frmDalroNex
 				End If
 
 			Case CBackup.BackupStatusEnum.NoBackup
-				If Not notifyIcon.Icon.Equals(My.Resources.AdminError) Then
+				If Not notifyIcon.Icon Is adminErrorIcon Then
 					notifyIcon.Icon = My.Resources.Admin
 				End If
 
@@ -756,7 +787,10 @@ Public Class frmDalroNex
 
 			' An empty cfg.lastZipFile means no zip was produced, so the archive copies are
 			' skipped.
-			If cfg.lastZipFile.Length = 0 Then Exit Sub
+			If cfg.lastZipFile.Length = 0 Then
+				isArchiving = False
+				Exit Sub
+			End If
 
 			Me.backupTransferItem.Result = "Compress OK"
 			WriteLog(defs.LogTypeEnum.backup, "Compression terminé.")

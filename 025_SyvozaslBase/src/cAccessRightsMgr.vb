@@ -204,6 +204,7 @@ Public Class cAccessRightsMgr
         If HasAccess(UserAccess.GestionCaisse) Then res.AppendLine(My.Resources.TxtDroitsDeGestionCompleteDesCaisses)
         If HasAccess(UserAccess.VisuCaissesNonCloturees) Then res.AppendLine(My.Resources.TxtDroitsDeVisualisationDesCaissesNonCloturees)
         If HasAccess(UserAccess.AnnulationVente) Then res.AppendLine(My.Resources.TxtDroitsDAnnulationDeRepriseEtDeModificationDeVente)
+        If HasAccess(UserAccess.ModificationAjoutVente) Then res.AppendLine("Modification et ajout de vente")
         If HasAccess(UserAccess.ImpressionCaisse) Then res.AppendLine(My.Resources.TxtDroitsDImpressionDesCaisses)
         If HasAccess(UserAccess.VentesDiff) Then res.AppendLine(My.Resources.TxtDroitsDeSaisieEtDEditionDesVentesDifferees)
         If HasAccess(UserAccess.VisuPAMMag) Then res.AppendLine(My.Resources.TxtDroitsDeVisualisationDesPAMDuMagasin)

@@ -608,6 +608,7 @@ Public MustInherit Class cBasePoste
         End Get
         Set(ByVal value As Boolean)
             posteOpt.opt.m_AssistanceSaisieModeles = value
+            posteOpt.Save()
         End Set
     End Property
 

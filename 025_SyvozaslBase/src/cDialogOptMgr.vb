@@ -15,7 +15,7 @@ Public Class cDialogOptMgr
         Public ReadOnly Property OtherOptions As New Hashtable
     End Class
     Private dlgs As Hashtable = New Hashtable()
-    Private isW8 As Boolean = (System.Environment.OSVersion.Version.Major >= 6) And (System.Environment.OSVersion.Version.Minor >= 2)
+    Private isW8 As Boolean = (System.Environment.OSVersion.Version.Major > 6) OrElse ((System.Environment.OSVersion.Version.Major = 6) AndAlso (System.Environment.OSVersion.Version.Minor >= 2))
     Public Sub LoadOptions()
         Dim lstOptions As New Hashtable
         lstOptions = ConfigurationManager.Read("DialogOptions")
@@ -77,7 +77,7 @@ Public Class cDialogOptMgr
     End Sub
     Public Sub GetOption(dlg As Control, chkB As CheckBox, defaultValue As Boolean)
         If chkB IsNot Nothing Then _
-           chkB.Checked = GetOption(dlg, chkB.Name, defaultValue.ToString)
+           chkB.Checked = If(dlg Is Nothing, defaultValue, CBool(GetOption(dlg, chkB.Name, defaultValue.ToString)))
     End Sub
     '==================================================================================
     '== OBJ / LST

@@ -15,6 +15,28 @@ Public Class AdminJobsTests
     End Sub
 
     <Fact>
+    Public Sub CreateDatabase_ExistingOneAndCancelAnswered_IsKept()
+        Dim name As String = "AdminKeep" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        CreateDatabaseThroughAdmin(name)
+        Scalar("INSERT INTO Devises (nom, taux) VALUES (@p0, @p1)", "Franc suisse", 1.05D)
+        ' "Annuler" is clicked on the warning that the existing database will be destroyed.
+        Dim answer As New Timer With {.Interval = 200}
+        AddHandler answer.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Name = "frmSyvozaMessage").ToList()
+                                        CType(f.Controls.Find("btCancel", True)(0), Button).PerformClick()
+                                    Next
+                                End Sub
+        answer.Start()
+        Try
+            CreateDatabaseThroughAdmin(name)
+        Finally
+            answer.Dispose()
+        End Try
+
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM Devises WHERE nom = @p0", "Franc suisse")))
+    End Sub
+
+    <Fact>
     Public Sub Postes_DemoStoreAndStation_AreSavedWithTheirLogins()
         EnsureSharedDatabase()
         Using frm As New Syvoza.Admin.frmPostes

@@ -81,6 +81,44 @@ Public Class AdminJobsTests
     End Sub
 
     <Fact>
+    Public Sub Postes_NewStoreRenamedBeforeOk_GetsItsStock()
+        ' No store yet: the demo store is added unsaved, then renamed before OK.
+        EnsureSharedDatabase(fresh:=True)
+        Try
+            Using frm As New Syvoza.Admin.frmPostes
+                RunModal(frm, Function() frm.ShowDialog(),
+                         Sub()
+                             Dim answer As New Timer With {.Interval = 200}
+                             AddHandler answer.Tick, Sub()
+                                                         For Each f As Form In Application.OpenForms.OfType(Of Syvoza.slTools.frmEnterName)().ToList()
+                                                             f.Controls.Find("tbName", True)(0).Text = "BOUTIQUE"
+                                                             CType(f.Controls.Find("btOK", True)(0), Button).PerformClick()
+                                                         Next
+                                                     End Sub
+                             answer.Start()
+                             Try
+                                 Dim fg = CType(frm.Controls.Find("fgResult", True)(0), C1.Win.C1FlexGrid.C1FlexGrid)
+                                 For r As Integer = fg.Rows.Fixed To fg.Rows.Count - 1
+                                     If CStr(fg(r, Syvoza.Admin.frmPostes.coldef.nomMag)) = "DEMO_CAISSE" Then fg.Row = r
+                                 Next
+                                 CType(frm.Controls.Find("btRename2", True)(0), Button).PerformClick()
+                             Finally
+                                 answer.Dispose()
+                             End Try
+                             CallPrivate(frm, "SaveData")
+                         End Sub,
+                         "Si vous utilisez des images")
+            End Using
+
+            Dim idMag As Integer = CInt(Scalar("SELECT id FROM FournMag WHERE raison_sociale = 'BOUTIQUE' AND type = 2"))
+            Assert.Equal(CInt(Scalar("SELECT COUNT(*) FROM Article")), CInt(Scalar("SELECT COUNT(*) FROM StockMag WHERE idMag = @p0", idMag)))
+        Finally
+            ' The later tests expect the demo store: they get a database without a store again.
+            EnsureSharedDatabase(fresh:=True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Options_Saved_AreReadBackFromTheDatabase()
         EnsureSharedDatabase()
         Using frm As New Syvoza.Admin.frmOptions

@@ -37,6 +37,31 @@ Public Class SelectionAndSqlTests
     End Sub
 
     <Fact>
+    Public Sub DeletedPreselectionLeavesNoStoreTickedAndDeleteOff()
+        Dim nice As Integer = TestDb.AddFournMag("Nice " & Guid.NewGuid.ToString("N").Substring(0, 6), 2)
+        Dim nom As String = "Sud " & Guid.NewGuid.ToString("N").Substring(0, 6)
+        TestDb.Sql(String.Format("INSERT INTO magSel (nom) VALUES ('{0}'); INSERT INTO magSel_Mag (idMag, idSel) VALUES ({1}, SCOPE_IDENTITY())", nom, nice))
+        Dim tickedBefore, tickedAfter As Integer, deleteAfter As Boolean = True
+        Using frm As New frmMultiMagList, yes As New MessageBoxAnswer(DialogResult.Yes)
+            AddHandler frm.Shown, Sub()
+                                      Dim lst = FormControls.Find(Of CheckedListBox)(frm, "lstItems")
+                                      Dim btDelete = FormControls.Find(Of Button)(frm, "btDelete")
+                                      FormControls.Find(Of ComboBox)(frm, "cbPreselect").Text = nom
+                                      tickedBefore = lst.CheckedItems.Count
+                                      btDelete.PerformClick()
+                                      tickedAfter = lst.CheckedItems.Count
+                                      deleteAfter = btDelete.Enabled
+                                      frm.Close()
+                                  End Sub
+            frm.ShowDialog()
+        End Using
+        Assert.Equal(1, tickedBefore)
+        Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM magSel WHERE nom = '" & nom & "'")))
+        Assert.Equal(0, tickedAfter)
+        Assert.False(deleteAfter)
+    End Sub
+
+    <Fact>
     Public Sub ProcedureOutputValueIsReturned()
         Dim idMod As Integer = CInt(TestDb.Sql("INSERT INTO Model (nom) VALUES ('Pull'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         For Each crit As String In {"Laine", "Coton"}

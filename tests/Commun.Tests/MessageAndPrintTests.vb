@@ -92,6 +92,55 @@ Public Class MessageAndPrintTests
     End Sub
 
     <Fact>
+    Public Sub MessageForATillIsPrintedOnItsFiscalPrinter()
+        ' The till prints its pending messages from the UI thread, on a fiscal printer that answers.
+        Dim dest As Integer = NewPoste("Caisse fiscale")
+        Syvoza.slBase.defs.MyPoste = New cPoste(dest)
+        TestDb.Sql(String.Format("INSERT INTO Message (idPosteDest, title, message, mustPrint) VALUES ({0}, 'Caisse', 'Fond de caisse lundi', 1)", dest))
+        Dim free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        free.Start()
+        Dim port As Integer = CType(free.LocalEndpoint, Net.IPEndPoint).Port
+        free.Stop()
+        Dim received As New List(Of String)
+        Dim printer As New Net.HttpListener
+        printer.Prefixes.Add(String.Format("http://127.0.0.1:{0}/", port))
+        printer.Start()
+        Dim answering As New Threading.Thread(Sub()
+                                                  Try
+                                                      While True
+                                                          Dim ctx = printer.GetContext()
+                                                          Using r As New StreamReader(ctx.Request.InputStream)
+                                                              SyncLock received
+                                                                  received.Add(r.ReadToEnd())
+                                                              End SyncLock
+                                                          End Using
+                                                          Dim answer = Text.Encoding.UTF8.GetBytes("<?xml version=""1.0"" encoding=""utf-8""?><s:Envelope xmlns:s=""http://schemas.xmlsoap.org/soap/envelope/""><s:Body><response success=""true"" code="""" status=""2""><addInfo><printerStatus>20080</printerStatus></addInfo></response></s:Body></s:Envelope>")
+                                                          ctx.Response.OutputStream.Write(answer, 0, answer.Length)
+                                                          ctx.Response.Close()
+                                                      End While
+                                                  Catch ex As Exception
+                                                  End Try
+                                              End Sub) With {.IsBackground = True}
+        answering.Start()
+        Dim saved As cTicketOptMgr = Syvoza.slCommun.defs.gTicketOptMgr
+        Syvoza.slCommun.defs.gTicketOptMgr = New cTicketOptMgr With {.UseFiscalPrinter = True, .FiscalPrinterIPAddress = "127.0.0.1", .FiscalPrinterPort = port}
+        Try
+            Using frm As New Form
+                AddHandler frm.Shown, Sub()
+                                          Syvoza.slCommun.Utils.PrintPendingMessages()
+                                          frm.Close()
+                                      End Sub
+                frm.ShowDialog()
+            End Using
+        Finally
+            Syvoza.slCommun.defs.gTicketOptMgr = saved
+            printer.Close()
+        End Try
+        Assert.Contains(received, Function(body) body.Contains("<printerNonFiscal>") AndAlso body.Contains("Fond de caisse lundi"))
+        Assert.Equal(0, CInt(TestDb.Sql(String.Format("SELECT COUNT(*) FROM Message WHERE idPosteDest = {0} AND mustPrint = 1", dest))))
+    End Sub
+
+    <Fact>
     Public Sub GridIsPrintedToAPdfFile()
         Dim fg As New C1FlexGrid
         fg.Cols.Count = 2

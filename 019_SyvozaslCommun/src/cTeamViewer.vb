@@ -54,8 +54,9 @@ Public Class cTeamViewer
 
   Public Shared Sub InstallTeamViewerHost()
     Dim FileName As String = Application.StartupPath & "\..\TeamViewer_Host_Setup_fr.exe"
-    Dim webClient As New Net.WebClient()
-    webClient.DownloadFile(cTools.TeamViewerDownloadURL & "TeamViewer_Host_Setup_fr.exe", FileName)
+    Using webClient As New Net.WebClient()
+      webClient.DownloadFile(cTools.TeamViewerDownloadURL & "TeamViewer_Host_Setup_fr.exe", FileName)
+    End Using
     Shell(FileName, AppWinStyle.NormalFocus)
   End Sub
 

@@ -234,8 +234,9 @@ Public Class cUpdateMgr
     Private Function DoDownload(src As String, dest As String, ByRef excp As Exception) As Boolean
         Try
             tr.TraceMsg("Download from web: " & src)
-            Dim wc As New WebClient
-            wc.DownloadFile(src, dest)
+            Using wc As New WebClient
+                wc.DownloadFile(src, dest)
+            End Using
             Return My.Computer.FileSystem.FileExists(dest)
         Catch ex As Exception
             excp = ex

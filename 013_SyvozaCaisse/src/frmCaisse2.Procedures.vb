@@ -178,7 +178,7 @@ Partial Public Class frmCaisse2
                 Exit Sub
             End If
             ' An empty drawer password means the drawer opens without a prompt.
-            If Not (slCommun.defs.gTicketOptMgr.OpenDrawerPass.Length = 0) Then
+            If Not String.IsNullOrEmpty(slCommun.defs.gTicketOptMgr.OpenDrawerPass) Then
                 Dim res As String = cTools.GetInput(My.Resources.TxtEntrezLeMotDePasseDOuvertureDuTiroirCaisse, 50, True)
                 ' With Or both sides are evaluated, and VB compares a Nothing string as "", so
                 ' a cancelled prompt also fails the match and ends here with only a beep.

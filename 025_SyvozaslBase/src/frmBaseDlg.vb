@@ -87,7 +87,7 @@ Public Class frmBaseDlg
 	''' </summary>
 	Overloads Function ShowDialog() As DialogResult
 		If RequiredAccess <> UserAccess.Aucun OrElse RequiredLevel <> AccessLevel.None Then
-			' A dialog on which CheckRights already ran is not checked a second time here.
+			' A dialog on which CheckRights already passed is not checked a second time here.
 			If Not rightsChecked AndAlso Not CheckRights() Then
 				' The window is never shown; callers get Abort.
 				Return System.Windows.Forms.DialogResult.Abort
@@ -174,7 +174,7 @@ Public Class frmBaseDlg
     ''' </summary>
     Protected Function CheckRights(Optional ByVal noMessage As Boolean = False) As Boolean
         oldLevel = gAccessRights.GetLevel()
-        rightsChecked = True
+        rightsChecked = False
 
         Dim retour As Boolean = True
 
@@ -212,6 +212,7 @@ Public Class frmBaseDlg
             End If
         End If
 
+        rightsChecked = retour
         Return retour
     End Function
 
@@ -294,9 +295,10 @@ Public Class frmBaseDlg
 
     Private Sub frmBaseDlg_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         ' Uses the same condition as ShowDialog, so a dialog that required nothing never changes
-        ' the level on dispose.
+        ' the level on dispose. Only a passed CheckRights is reverted here: a failed one reverts at
+        ' once, and without one oldLevel was never recorded.
         If RequiredAccess <> UserAccess.Aucun OrElse RequiredLevel <> AccessLevel.None Then
-            If RevertToOldLevel Then gAccessRights.ChangeLevel(oldLevel)
+            If RevertToOldLevel AndAlso rightsChecked Then gAccessRights.ChangeLevel(oldLevel)
         End If
     End Sub
 

@@ -191,6 +191,36 @@ Public Class StockTests
     End Sub
 
     <Fact>
+    Public Sub TheFullProductFilterLeavesOutTheModelDiversOfId0()
+        ' Admin's Initialisation adds the category and the visible model DIVERS, both of id 0.
+        TestDb.Sql("EXEC Import_InitCategTables; EXEC Import_InitModelTables")
+        Dim models As New List(Of Object)
+        Syvoza.slBase.defs.MyPoste.LoadSimpleProductFilter = False
+        Try
+            ' Stocks, Inventaire, Edition (cmd_StockInventEdit).
+            Using ui As New UiScript
+                ui.OnForm(Of frmInventStock)(
+                    Sub(f)
+                        Dim cb As ComboBox = UiScript.Ctl(Of ComboBox)(f, "cbMod")
+                        For Each item In cb.Items
+                            models.Add(cb.GetItemText(item))
+                        Next
+                        f.Close()
+                    End Sub)
+                Using frm As New frmInventStock
+                    frm.ShowDialog()
+                End Using
+                Assert.True(ui.Done)
+            End Using
+        Finally
+            Syvoza.slBase.defs.MyPoste.LoadSimpleProductFilter = True
+        End Try
+        ' The blank first row stands for no model; DIVERS, of the same id 0, would filter nothing.
+        Assert.Equal(" ", models(0))
+        Assert.DoesNotContain("DIVERS", models)
+    End Sub
+
+    <Fact>
     Public Sub MessageSentFromOneWorkstationShowsInTheOthersInbox()
         Dim till As Integer = CInt(TestDb.Sql("INSERT INTO Poste (description) VALUES ('Caisse 2'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
 

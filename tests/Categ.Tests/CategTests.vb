@@ -195,6 +195,36 @@ Public Class CategTests
         Assert.Equal("COL ROULE", TestDb.Sql("SELECT SousCategorie.nom FROM SousCategorie INNER JOIN Categorie ON Categorie.id = SousCategorie.idCat WHERE Categorie.nom = 'ROBES'"))
     End Sub
 
+    <Fact>
+    Public Sub RenamedSubcategoriesAreDeletedOrAddedAgainUnderAFormerName()
+        TestDb.Sql("IF NOT EXISTS (SELECT 1 FROM Grille WHERE id <> 0) INSERT INTO Grille (nom) VALUES ('GRILLE R')")
+        TestDb.Sql("IF NOT EXISTS (SELECT 1 FROM Gamme WHERE id <> 0) INSERT INTO Gamme (nom) VALUES ('GAMME R')")
+        Dim idCat As Integer = CInt(TestDb.Sql("INSERT INTO Categorie (nom, IdTva) VALUES ('CHEMISES', 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        TestDb.Sql(String.Format("INSERT INTO SousCategorie (nom, idCat) VALUES ('MANCHES LONGUES', {0}); INSERT INTO SousCategorie (nom, idCat) VALUES ('COL V', {0})", idCat))
+        TestDb.Sql(String.Format("INSERT INTO Cat_Gri (idCat, idGri) SELECT {0}, MIN(id) FROM Grille WHERE id <> 0; INSERT INTO Cat_Gam (idCat, idGam) SELECT {0}, MIN(id) FROM Gamme WHERE id <> 0", idCat))
+
+        Using ui As New UiScript()
+            ui.OnForm(Of frmCat)(Sub(f)
+                                     PickAndClick(f, "lstScat", "COL V", "btRenameSCat")
+                                     PickAndClick(f, "lstScat", "COL ROND", "btDeleteSCat")
+                                     PickAndClick(f, "lstScat", "MANCHES LONGUES", "btRenameSCat")
+                                     PickAndClick(f, "lstScat", "MANCHES COURTES", "btRenameSCat")
+                                     UiScript.Click(f, "btNewSCat")
+                                     UiScript.Click(f, "btOK")
+                                 End Sub)
+            For Each name In {"COL ROND", "MANCHES COURTES", "SANS MANCHES", "MANCHES COURTES"}
+                Answer(ui, name)
+            Next
+            Using frm As New frmCat
+                frm.ShowDialog(idCat, "CHEMISES", 1)
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal(2, CInt(TestDb.Sql("SELECT COUNT(*) FROM SousCategorie WHERE idCat = " & idCat)))
+        Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM SousCategorie WHERE idCat = " & idCat & " AND nom = 'SANS MANCHES'")))
+        Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM SousCategorie WHERE idCat = " & idCat & " AND nom = 'MANCHES COURTES'")))
+    End Sub
+
     ' ---- a supplier (ribbon: Fournisseurs)
 
     <Fact>

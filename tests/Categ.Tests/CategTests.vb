@@ -548,4 +548,19 @@ Public Class CategTests
         Assert.Equal(0D, again.GetPrice(idZone, 0D))
     End Sub
 
+    <Fact>
+    Public Sub ZoneWithoutClientIsDeletedFromAGridWhoseOtherZoneHasOne()
+        Dim mgr As New Transport.cTransportMgr()
+        mgr.AddTransporteur("TRANSPORTS MARTIN", "NORMAL")
+        Dim tarif As Transport.Tarif = mgr.GetTarifsTransporteur(mgr.GetTransporteurList().First(Function(k) k.Value = "TRANSPORTS MARTIN").Key).Single()
+        tarif.AddZone("Zone 2")
+        tarif.SaveTarif()
+        Dim id As Integer = TestDb.AddFournMag("BOUTIQUE NORD", CInt(DestType.Client))
+        TestDb.Sql(String.Format("INSERT INTO Client (idFournMag, idZone, typeMandat) VALUES ({0}, {1}, 0)", id, tarif.Zones(0).id))
+
+        Assert.Equal(Transport.TransportError.CannotDeleteZone, tarif.DeleteZone(0))
+        Assert.Equal(Transport.TransportError.NoError, tarif.DeleteZone(1))
+        Assert.Equal("Zone 1", tarif.Zones.Single().Nom)
+    End Sub
+
 End Class

@@ -392,6 +392,24 @@ Public Class CategTests
         Assert.Equal(Date.Today, mandat)
     End Sub
 
+    <Fact>
+    Public Sub FirstClientOfTheShopKeepsTheMandateTypePicked()
+        TestDb.Sql("DELETE FROM Client; DELETE FROM FournMag WHERE type = " & CInt(DestType.Client))
+        Using ui As New UiScript()
+            ui.OnForm(Of FrmClient)(Sub(f)
+                                        UiScript.Click(f, "btAddClient")
+                                        UiScript.Ctl(Of RadioButton)(f, "rbFRST").Checked = True
+                                        UiScript.Click(f, "btOK")
+                                    End Sub)
+            Answer(ui, "PREMIER CLIENT")
+            Using frm As New FrmClient
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+        Assert.Equal(CInt(TypeMandatPrelevement.FRST), CInt(TestDb.Sql("SELECT typeMandat FROM Client INNER JOIN FournMag ON FournMag.id = Client.idFournMag WHERE raison_sociale = 'PREMIER CLIENT'")))
+    End Sub
+
     ''' <summary>
     ''' Paramètres of a client: the payment terms and the resale type, kept in hidden labels bound to
     ''' the row, show the stored values when the file opens; a change is saved by OK and shown again.

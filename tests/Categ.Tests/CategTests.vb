@@ -265,6 +265,21 @@ Public Class CategTests
         Assert.Contains("TISSUS DU RHONE", listed)
     End Sub
 
+    <Fact>
+    Public Sub RenameKeyOfTheSupplierFileDoesNothingWhenTheFilterListsNoSupplier()
+        Using ui As New UiScript()
+            ui.OnForm(Of FrmFourn)(Sub(f)
+                                       TypeIn(f, "tbFournFilter", "ZZZ")
+                                       GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {New KeyEventArgs(Keys.F4)})
+                                       UiScript.Click(f, "btCancel")
+                                   End Sub)
+            Using frm As New FrmFourn
+                frm.ShowDialog()
+            End Using
+            Assert.True(ui.Done)
+        End Using
+    End Sub
+
     ' ---- a client (ribbon: Clients)
 
     ''' <summary>

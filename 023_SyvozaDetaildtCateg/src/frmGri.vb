@@ -49,6 +49,7 @@ Public Class frmGri
             Return False
         End If
 
+        Dim idInitial As Integer = _idGri
         Try
             gTxMgr.StartTransaction()
             ' -1 marks a new grid. Its id must exist before any Gri_Tail row can point to it.
@@ -66,6 +67,7 @@ Public Class frmGri
                     Dim err As String = ExecuteCommandInTransaction(String.Format("DELETE FROM Gri_Tail WHERE idTail = {0} AND idGri = {1}", -idTail, _idGri))
                     If err <> Nothing Then
                         SyvozaMessage.Show(My.Resources.ErrorUneErreurSEstProduiteDurantLEffacementDeLaTailleDans, err, My.Resources.TitleGestionDesGrilles, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
+                        _idGri = idInitial
                         gTxMgr.RollbackTransaction()
                         Return False
                     End If
@@ -82,6 +84,7 @@ Public Class frmGri
                     Dim err As String = ExecuteCommandInTransaction(String.Format("INSERT INTO Gri_Tail (idTail, idGri, rang) VALUES ({0}, {1}, {2})", idTail, _idGri, rang))
                     If err <> Nothing Then
                         SyvozaMessage.Show(My.Resources.ErrorUneErreurSEstProduiteDurantLAjoutDeLaTailleDansLaGrille, err, My.Resources.TitleGestionDesGrilles, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
+                        _idGri = idInitial
                         gTxMgr.RollbackTransaction()
                         Return False
                     End If
@@ -89,6 +92,7 @@ Public Class frmGri
                     Dim err As String = ExecuteCommandInTransaction(String.Format("UPDATE Gri_Tail SET rang = {0} WHERE (idTail = {1}) AND (idGri = {2})", rang, idTail, _idGri))
                     If err <> Nothing Then
                         SyvozaMessage.Show(My.Resources.ErrorUneErreurSEstProduiteDurantLaModificationDeLaTaille, err, My.Resources.TitleGestionDesGrilles, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
+                        _idGri = idInitial
                         gTxMgr.RollbackTransaction()
                         Return False
                     End If
@@ -101,6 +105,7 @@ Public Class frmGri
             Return True
         Catch ex As Exception
             SyvozaMessage.Show(My.Resources.ErrorUneErreurSEstProduiteDurantLeStockageDeLaGrille, ex.Message, My.Resources.TitleGestionDesGrilles, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
+            _idGri = idInitial
             gTxMgr.RollbackTransaction()
         End Try
         Return False

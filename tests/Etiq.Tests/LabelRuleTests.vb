@@ -88,6 +88,24 @@ Public Class LabelRuleTests
     End Sub
 
     <Fact>
+    Public Sub PageLayoutEditedAfterItIsSavedIsUpdatedNotDuplicated()
+        ' As the layouts screen does: a new layout, OK, then the same layout edited and OK again.
+        Dim pages As cEtiqPageManager = Syvoza.slEtiq.Defs.gEtiqPageMgr
+        Dim name As String = "A6 " & Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim page As cEtiqPage = pages.CreateEtiqPage(name)
+        page.etiqWidth = 105 : page.etiqHeight = 74 : page.etiqSpaceWidth = 105 : page.etiqSpaceHeight = 74
+        page.nbEtiqCol = 2 : page.nbEtiqRow = 4
+        pages.PreserveEtiqPage(page)
+        pages.Save()
+        page = pages.GetEtiqPage(CInt(TestDb.Sql("SELECT id FROM EtiqFormat WHERE nom = '" & name & "'")))
+        page.nbEtiqRow = 3
+        pages.PreserveEtiqPage(page)
+        pages.Save()
+        Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM EtiqFormat WHERE nom = '" & name & "'")))
+        Assert.Equal(3, CInt(TestDb.Sql("SELECT nbRow FROM EtiqFormat WHERE nom = '" & name & "'")))
+    End Sub
+
+    <Fact>
     Public Sub PrintListIsEmptiedForThisWorkstationOnlyWhenAsked()
         Dim idMag As Integer = TestDb.AddFournMag("Boutique Sud", 2)
         Dim idMod As Integer = CInt(TestDb.Sql("INSERT INTO Model (nom, PV) VALUES ('Veste', 80); SELECT CAST(SCOPE_IDENTITY() AS int)"))

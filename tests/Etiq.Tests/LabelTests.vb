@@ -138,6 +138,42 @@ Public Class LabelTests
         Assert.Equal(0, CInt(TestDb.Sql("SELECT COUNT(*) FROM EtiqPrint WHERE idMag = " & idMag)))
     End Sub
 
+    <Fact>
+    Public Sub LabelsGroupedByShopLeaveNoBlankSheetAfterAFullOne()
+        ' Two shops: the first fills exactly one sheet of the 14-per-sheet label, the second has
+        ' one label. Grouped by shop, the second shop starts the second sheet.
+        Dim idMagA As Integer = TestDb.AddFournMag("Boutique Halles", 2)
+        Dim idMagB As Integer = TestDb.AddFournMag("Boutique Port", 2)
+        Dim idMod As Integer = CInt(TestDb.Sql("INSERT INTO Model (nom, PV) VALUES ('Chemise lin', 39); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim idArt As Long = CLng(TestDb.Sql(String.Format("INSERT INTO Article (idMod) VALUES ({0}); SELECT CAST(SCOPE_IDENTITY() AS bigint)", idMod)))
+        Dim idPoste As Integer = CInt(TestDb.Sql("INSERT INTO Poste (description) VALUES ('Détail magasins'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        TestDb.Sql(String.Format("INSERT INTO magView (idPoste, idMag) VALUES ({0}, {1}); INSERT INTO magView (idPoste, idMag) VALUES ({0}, {2})", idPoste, idMagA, idMagB))
+        Syvoza.slBase.defs.MyPoste = New cPoste(idPoste)
+        Syvoza.slCommun.defs.gMagSelector = New cMagSel
+        Dim mgr As New cEtiqManager(typeEtiqEnum.Aucun)
+        Dim idEtiq As Integer = mgr.CopyEtiq("__T14__DEFAULT__", "_T14G " & idPoste)
+        Dim page As cEtiqPage = gEtiqPageMgr.GetEtiqPage(mgr.LoadEtiq(idEtiq).pageId)
+        Syvoza.slBase.defs.MyPoste.TypeFormatEtiqProduct = TypeFormatEtiq.Editeur
+        Syvoza.slBase.defs.MyPoste.DefaultProductEtiq = idEtiq
+        Syvoza.slBase.defs.MyPoste.PrintEtiqSort = PrintEtiqSort.idArt
+        Syvoza.slBase.defs.MyPoste.PrintEtiqGroupByMag = True
+        Syvoza.slEtiq.Utils.AddEtiqToPrint(idMagA, New Dictionary(Of Long, Integer) From {{idArt, page.nbEtiqRow * page.nbEtiqCol}})
+        Syvoza.slEtiq.Utils.AddEtiqToPrint(idMagB, New Dictionary(Of Long, Integer) From {{idArt, 1}})
+
+        Dim pages As Integer = 0
+        Using driver As New DialogDriver
+            driver.On("frmStartEtiq", Sub(f) FormControls.Find(Of Button)(f, "btOK").PerformClick())
+            driver.On("frmPrev", Sub(f)
+                                     pages = CType(CType(f, frmPrev).Document, C1PrintDocument).PageCount
+                                     f.Close()
+                                 End Sub)
+            driver.On("frmDelEtiqConfirm", Sub(f) f.DialogResult = DialogResult.Yes)
+            cEtiqPrint.StartPrint(EtiqPrintOpt.Product, True, False)
+            Assert.Equal({"frmStartEtiq", "frmPrev", "frmDelEtiqConfirm"}, driver.Seen)
+        End Using
+        Assert.Equal(2, pages)
+    End Sub
+
     ''' <summary>Prints through cEtiqPrint as the back office does, in preview saved to a PDF file.</summary>
     Private Shared Function PrintToPdf(opt As EtiqPrintOpt, ByRef seen As List(Of String)) As List(Of String)
         Dim pdf As String = Path.Combine(Path.GetTempPath(), "etiq-" & Guid.NewGuid.ToString("N") & ".pdf")

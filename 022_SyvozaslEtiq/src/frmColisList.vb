@@ -170,8 +170,7 @@ Partial Public Class frmColisList
                         End Using
                         Dim DictId As New Dictionary(Of Long, Integer)
                         Dim strCode As String
-                        Dim msg As New Syvoza.slTools.frmExtendedMessage
-                        Using db As New dcEtiqDataContext(slConnect.defs.gDBConfigMgr.cxString)
+                        Using msg As New Syvoza.slTools.frmExtendedMessage, db As New dcEtiqDataContext(slConnect.defs.gDBConfigMgr.cxString)
                             For Each kvp As KeyValuePair(Of String, Integer) In DictEAN
                                 strCode = kvp.Key
                                 ' Codes shorter than 12 characters are read as colis ids. CLng

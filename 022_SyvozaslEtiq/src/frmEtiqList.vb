@@ -219,8 +219,7 @@ Public Class frmEtiqList
                         End Using
                         Dim cl As New Dictionary(Of Long, Integer)
                         'must conv in Dic(of long, int)
-                        Dim msg As New frmExtendedMessage
-                        Using dc As New dcEtiqDataContext(slConnect.defs.gDBConfigMgr.cxString)
+                        Using msg As New frmExtendedMessage, dc As New dcEtiqDataContext(slConnect.defs.gDBConfigMgr.cxString)
 
                             For Each itm As KeyValuePair(Of String, Integer) In ItemList
                                 Dim codef As String = itm.Key

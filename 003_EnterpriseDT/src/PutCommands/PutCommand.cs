@@ -7,10 +7,10 @@ namespace PutCommands
 	{
 		public override CommandResult Execute(ScriptEngine engine, ExFTPConnection connection, string command, string args)
 		{
-			string[] array = FilenameSplitter(args);
+			string[] filenames = FilenameSplitter(args);
 			// The first token is the local file; when no second token is given it also serves as
 			// the remote name.
-			string path = array[0];
+			string path = filenames[0];
 			// A bare or relative name is resolved against the shell's local working directory, not
 			// the process directory.
 			if (!System.IO.Path.IsPathRooted(path))
@@ -18,10 +18,10 @@ namespace PutCommands
 				path = System.IO.Path.Combine(engine.LocalDir, path);
 			}
 			// Without a second token the remote name is the file name part of the local token.
-			string text = System.IO.Path.GetFileName(array[0]);
-			if (array.Length > 1)
+			string remoteFilename = System.IO.Path.GetFileName(filenames[0]);
+			if (filenames.Length > 1)
 			{
-				text = array[1];
+				remoteFilename = filenames[1];
 			}
 			bool append = false;
 			// Only the exact, case-sensitive "append" command appends; "put" and any other alias
@@ -30,8 +30,8 @@ namespace PutCommands
 			{
 				append = true;
 			}
-			connection.UploadFile(path, text, append);
-			return new CommandResult("Successfully uploaded " + path + " to " + text, "Successfully uploaded file");
+			connection.UploadFile(path, remoteFilename, append);
+			return new CommandResult("Successfully uploaded " + path + " to " + remoteFilename, "Successfully uploaded file");
 		}
 
 		public override string HelpMessage()

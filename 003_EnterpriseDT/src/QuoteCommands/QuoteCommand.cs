@@ -9,8 +9,8 @@ namespace QuoteCommands
 		{
 			// The argument text is sent to the server as given, and the server's reply text fills
 			// both result fields.
-			string text = connection.InvokeFTPCommand(args, null).ReplyText;
-			return new CommandResult(text, text);
+			string reply = connection.InvokeFTPCommand(args, null).ReplyText;
+			return new CommandResult(reply, reply);
 		}
 
 		public override string HelpMessage()

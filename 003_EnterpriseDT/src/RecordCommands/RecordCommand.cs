@@ -26,21 +26,21 @@ namespace RecordCommands
 		public override CommandResult Execute(ScriptEngine engine, ExFTPConnection connection, string command, string args)
 		{
 			string message = null;
-			string text = args?.Trim();
+			string fileName = args?.Trim();
 			// Both keywords are compared case-insensitively; a command that matches neither
 			// returns a null message.
 			if (command.ToUpper() == RecordKeyword.ToUpper())
 			{
 				try
 				{
-					engine.StartRecording(text);
-					message = "Started recording to " + text;
+					engine.StartRecording(fileName);
+					message = "Started recording to " + fileName;
 				}
 				catch (IOException ex)
 				{
 					// Only IOException is caught here; other failures from StartRecording
 					// propagate.
-					message = "Failed to start recording to " + text + ": " + ex.Message;
+					message = "Failed to start recording to " + fileName + ": " + ex.Message;
 				}
 			}
 			else if (command.ToUpper().Equals(StopKeyword.ToUpper()))

@@ -7,17 +7,17 @@ namespace RenameCommands
 	{
 		public override CommandResult Execute(ScriptEngine engine, ExFTPConnection connection, string command, string args)
 		{
-			string[] array = FilenameSplitter(args);
+			string[] filenames = FilenameSplitter(args);
 			// Exactly two names are required; one name or more than two return an error result
 			// without contacting the server.
-			if (array.Length != 2)
+			if (filenames.Length != 2)
 			{
-				string text = "Two filenames must be supplied";
-				return new CommandResult(true, text, text);
+				string error = "Two filenames must be supplied";
+				return new CommandResult(true, error, error);
 			}
 			// The first name is the existing file and the second is its new name.
-			connection.RenameFile(array[0], array[1]);
-			return new CommandResult("Successfully renamed " + array[0] + " to " + array[1], array[0] + " renamed to " + array[1]);
+			connection.RenameFile(filenames[0], filenames[1]);
+			return new CommandResult("Successfully renamed " + filenames[0] + " to " + filenames[1], filenames[0] + " renamed to " + filenames[1]);
 		}
 
 		public override string HelpMessage()

@@ -39,23 +39,13 @@ namespace SignalCounting
             // Writing the same value is skipped, so a no-op change never pulses waiters.
             if (value != this._readerCount)
             {
-                bool lockTaken = false;
-                object obj2 = null;
-                try
+                lock (this._lock)
                 {
-                    Monitor.Enter(obj2 = this._lock, ref lockTaken);
                     this._readerCount = value;
                     if (this._readerCount == 0L)
                     {
                         // PulseAll wakes every thread waiting in WaitUntilZero.
                         Monitor.PulseAll(this._lock);
-                    }
-                }
-                finally
-                {
-                    if (lockTaken)
-                    {
-                        Monitor.Exit(obj2);
                     }
                 }
             }

@@ -36,9 +36,7 @@ namespace Threading.Counting
 			{
 				return;
 			}
-			object x;
-			Monitor.Enter(x = syncLock);
-			try
+			lock (syncLock)
 			{
 				if (count < value)
 				{
@@ -55,10 +53,6 @@ namespace Threading.Counting
 					count = value;
 				}
 			}
-			finally
-			{
-				Monitor.Exit(x);
-			}
 		}
 
 		internal int WaiterCount()
@@ -68,14 +62,12 @@ namespace Threading.Counting
 
 		internal bool TryAcquire(int timeout)
 		{
-			object x;
-			Monitor.Enter(x = syncLock);
-			try
+			lock (syncLock)
 			{
-				bool flag = false;
+				bool acquired = false;
 				if (count > 0)
 				{
-					flag = true;
+					acquired = true;
 				}
 				else
 				{
@@ -90,11 +82,11 @@ namespace Threading.Counting
 							{
 								Monitor.Wait(syncLock);
 							}
-							flag = true;
+							acquired = true;
 						}
 						else if (Monitor.Wait(syncLock, timeout) && count > 0)
 						{
-							flag = true;
+							acquired = true;
 						}
 					}
 					finally
@@ -104,31 +96,21 @@ namespace Threading.Counting
 						waiters--;
 					}
 				}
-				if (flag)
+				if (acquired)
 				{
 					count--;
 				}
-				return flag;
-			}
-			finally
-			{
-				Monitor.Exit(x);
+				return acquired;
 			}
 		}
 
 		internal void Release()
 		{
-			object x;
-			Monitor.Enter(x = syncLock);
-			try
+			lock (syncLock)
 			{
 				count++;
 				// A single pulse wakes at most one waiter for each permit released.
 				Monitor.Pulse(syncLock);
-			}
-			finally
-			{
-				Monitor.Exit(x);
 			}
 		}
 	}

@@ -17,7 +17,7 @@ namespace SignalCounting
 
         internal SignalCounter(int initialReaderCount)
         {
-            this._readerCount = (long) initialReaderCount;
+            this._readerCount = initialReaderCount;
         }
 
         /// <summary>
@@ -86,7 +86,7 @@ namespace SignalCounting
         {
             lock (a._lock)
             {
-                a.SetCount(a.GetCount() + ((long) b));
+                a.SetCount(a.GetCount() + b);
             }
             return a;
         }
@@ -104,7 +104,7 @@ namespace SignalCounting
         {
             lock (a._lock)
             {
-                a.SetCount(a.GetCount() - ((long) b));
+                a.SetCount(a.GetCount() - b);
             }
             return a;
         }

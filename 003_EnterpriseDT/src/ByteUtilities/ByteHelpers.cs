@@ -6,7 +6,7 @@ namespace ByteUtilities
 		{
 			// The int shift of the top byte can go negative, but the uint cast keeps the bit
 			// pattern, so bytes 01 02 03 80 read as 0x80030201.
-			return (uint)((int)buffer[offset] | (int)buffer[offset + 1] << 8 | (int)buffer[offset + 2] << 16 | (int)buffer[offset + 3] << 24);
+			return (uint)(buffer[offset] | buffer[offset + 1] << 8 | buffer[offset + 2] << 16 | buffer[offset + 3] << 24);
 		}
 
 		internal static void WriteUInt32LittleEndian(uint value, byte[] buffer, int offset)
@@ -20,7 +20,7 @@ namespace ByteUtilities
 		internal static uint ReadUInt32BigEndian(byte[] buffer, int offset)
 		{
 			// The first byte is the most significant one, so bytes 00 00 01 02 read as 258.
-			return (uint)((uint)buffer[offset] << 24 | (uint)buffer[offset + 1] << 16 | (uint)buffer[offset + 2] << 8 | (uint)buffer[offset + 3]);
+			return (uint)buffer[offset] << 24 | (uint)buffer[offset + 1] << 16 | (uint)buffer[offset + 2] << 8 | (uint)buffer[offset + 3];
 		}
 
 		internal static void WriteUInt32BigEndian(uint value, byte[] buffer, int offset)

@@ -17,9 +17,9 @@ namespace DebugCommands
 		public override CommandResult Execute (ScriptEngine engine, ExFTPConnection connection, string command, string parameters) {
 			// The message describes the new state, so it is taken from the opposite of the current
 			// value.
-			string s = engine.Debug ? "Debugging off" : "Debugging on";
+			string message = engine.Debug ? "Debugging off" : "Debugging on";
 			engine.Debug = !engine.Debug;
-			return new CommandResult(s, s);
+			return new CommandResult(message, message);
 		}
 
 		public override string HelpMessage() {

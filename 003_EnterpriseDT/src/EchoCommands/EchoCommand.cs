@@ -27,8 +27,8 @@ namespace EchoCommands
 			ScriptVariable v = engine.GetVariable(varname);
 			// An unknown variable is reported as an error result, not an exception.
 			if (v == null) {
-				string tmp = "Unknown variable '" + varname + "'";
-				return new CommandResult(true, tmp, tmp);
+				string error = "Unknown variable '" + varname + "'";
+				return new CommandResult(true, error, error);
 			} else {
 				return new CommandResult(v.Value, v.Value);
 			}

@@ -6,7 +6,7 @@ using EnterpriseDT.Net.Ftp.Script;
 namespace CommentCommands
 {
 	internal class CommentCommand : ScriptCommand {
-		#region Public Converters
+		#region Public Constructors
 
 		public CommentCommand() {
 			// Comments can be recorded before any connection exists.

@@ -4,7 +4,7 @@ using EnterpriseDT.Net.Ftp.Script;
 namespace DebugCommands
 {
 	internal class DebugCommand : ScriptCommand {
-		#region Public Converters
+		#region Public Constructors
 
 		/// <summary>
 		/// Debugging can be toggled without a connection.

@@ -5,7 +5,7 @@ using System;
 namespace EchoCommands
 {
 	internal class EchoCommand : ScriptCommand {
-		#region Public Converters
+		#region Public Constructors
 
 		public EchoCommand() {
 			MustBeConnected = false;

@@ -24,9 +24,8 @@ namespace Randomization
                 // Upper bound is exclusive, so the pick comes from the not-yet-returned slots i to
                 // Length-1.
                 var randomIndex = Random.Value.NextInRange(i, array.Length);
-                var temp = array[randomIndex];
 
-                yield return temp;
+                yield return array[randomIndex];
                 // Moves the unreturned item at i into the used slot, keeping it reachable for
                 // later picks.
                 array[randomIndex] = array[i];

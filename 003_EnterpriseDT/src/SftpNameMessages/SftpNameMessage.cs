@@ -8,7 +8,7 @@ using YiahlAXFwU1RDgXoQBZ;
 using sqj1rnwn50jLkn2YJua;
 using SftpAttributeTypes;
 
-namespace TfhcTTGUlNTkOWBsbye
+namespace SftpNameMessages
 {
     /// <summary>
     /// An SSH_FXP_NAME message: a request id followed by a counted list of entries, each with a

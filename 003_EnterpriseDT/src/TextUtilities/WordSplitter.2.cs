@@ -1,7 +1,7 @@
 using System;
 using System.Collections;
 
-namespace LbNFEyHckfElkuKFsLe
+namespace TextUtilities
 {
 	internal class WordSplitter
 	{

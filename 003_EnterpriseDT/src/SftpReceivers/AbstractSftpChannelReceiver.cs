@@ -6,18 +6,18 @@ namespace SftpReceivers
 	/// Base class for receivers. All the methods in this class are invoked in the 
 	/// data-receiving thread
 	/// </summary>
-	internal abstract class jvVDZDXpdBhrlrQfrVA
+	internal abstract class AbstractSftpChannelReceiver
 	{
 		private static EnterpriseDT.Util.Debug.Logger	log;
 		
 		private  g.ByteQueue buffer;
 		private  int nextMessageLength;
 
-		internal abstract SftpMessageBase.ce DfhNqrrmrjM(byte[] data);
+		internal abstract SftpMessageBase.ce ParseMessage(byte[] data);
 
 		internal abstract void ProcessMessage(SftpMessageBase.ce message);
 
-		public			void mCcNSWNObWE(byte[] data, int offset, int length)
+		public			void OnData(byte[] data, int offset, int length)
 		{
 			buffer.eZUtiMlrnnX( data, offset, length );
 			byte[] lengthBytes = new byte[4];
@@ -41,18 +41,18 @@ namespace SftpReceivers
 				}
 				byte[] messageBytes = new byte[nextMessageLength];
 				buffer.GmhtihHJrg4( messageBytes );
-				SftpMessageBase.ce message = DfhNqrrmrjM( messageBytes );
+				SftpMessageBase.ce message = ParseMessage( messageBytes );
 				ProcessMessage( message );
 				nextMessageLength = -1;
 			}
 		}
-		protected			jvVDZDXpdBhrlrQfrVA()
+		protected			AbstractSftpChannelReceiver()
 		{
 			this.buffer = new g.ByteQueue();
 			this.nextMessageLength = -1;
 		}
 
-		static		jvVDZDXpdBhrlrQfrVA()
+		static		AbstractSftpChannelReceiver()
 		{
 			log = EnterpriseDT.Util.Debug.Logger.GetLogger( "AbstractSFTPChannelReceiver" );
 		}

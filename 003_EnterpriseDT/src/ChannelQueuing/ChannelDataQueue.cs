@@ -18,18 +18,12 @@ namespace ChannelQueuing
 
 		public void Enqueue(ChannelDataPacket item)
         {
-            ChannelDataQueue lockObj;
-            Monitor.Enter(lockObj = this);
-            try
+            lock (this)
             {
                 packets.Add(item);
                 // After an Add the count is never zero, so the notify call always runs.
                 if (packets.Count > 0)
                     NotifyDataAvailable();
-            }
-            finally
-            {
-                Monitor.Exit(lockObj);
             }
         }
 
@@ -55,10 +49,7 @@ namespace ChannelQueuing
 		public ChannelDataPacket Dequeue()
         {
             ChannelDataPacket item;
-            ChannelDataPacket rVal;
-            ChannelDataQueue lockObj;
-            Monitor.Enter(lockObj = this);
-            try
+            lock (this)
             {
                 // An empty queue gives null instead of throwing.
                 if (packets.Count == 0)
@@ -69,13 +60,8 @@ namespace ChannelQueuing
                 // while packets remain.
                 if (packets.Count == 0)
                     AutoResetSignal.Reset();
-                rVal = item;
+                return item;
             }
-            finally
-            {
-                Monitor.Exit(lockObj);
-            }
-            return rVal;
         }
     }
 }

@@ -51,22 +51,14 @@ namespace ScpChannelHandling
         {
             // Locks this object, as MarkEof does, so the eof flag is read and written under the
             // same lock.
-            bool rVal;
-            ScpChannelReceiver lockObj;
-            Monitor.Enter(lockObj = this);
-            try
+            lock (this)
             {
                 // Before the eof flag is read, a true result from the channel check raises an
                 // SFTPException.
                 if (channel.A72vJ6YS2())
                     throw new SFTPException("Connection closed unexpectedly");
-                rVal = eof;
+                return eof;
             }
-            finally
-            {
-                Monitor.Exit(lockObj);
-            }
-            return rVal;
         }
 
 		public void OnChannelClosed()
@@ -93,15 +85,9 @@ namespace ScpChannelHandling
 
 		public void MarkEof()
         {
-            ScpChannelReceiver lockObj;
-            Monitor.Enter(lockObj = this);
-            try
+            lock (this)
             {
                 eof = true;
-            }
-            finally
-            {
-                Monitor.Exit(lockObj);
             }
         }
 

@@ -8,31 +8,29 @@ namespace MpIntegerWriters
 	{
 		public override void Write(BigInteger value)
 		{
-			byte[] array;
-			array = value.getBytes();
-			int num;
+			byte[] bytes;
+			bytes = value.getBytes();
+			int offset;
 			// A leading zero byte is dropped from both the bit count and the data.
-			if (array[0] != 0)
+			if (bytes[0] != 0)
 			{
-				num = 0;
+				offset = 0;
 			}
 			else
 			{
-				num = 1;
+				offset = 1;
 			}
-			int num2;
-			num2 = num;
-			int num3;
+			int bitCount;
 			// The bit count is whole bytes times 8, written as two big-endian bytes. For example,
 			// 3 bytes give 00 18.
-			num3 = (array.Length - num2) * 8;
-			int num4;
-			num4 = num3 & 65280;
-			num4 >>= 8;
-			RuNXsBtxoWq.WriteByte((byte)num4);
-			num4 = num3 & 255;
-			RuNXsBtxoWq.WriteByte((byte)num4);
-			RuNXsBtxoWq.Write(array, num2, array.Length - num2);
+			bitCount = (bytes.Length - offset) * 8;
+			int lengthByte;
+			lengthByte = bitCount & 65280;
+			lengthByte >>= 8;
+			RuNXsBtxoWq.WriteByte((byte)lengthByte);
+			lengthByte = bitCount & 255;
+			RuNXsBtxoWq.WriteByte((byte)lengthByte);
+			RuNXsBtxoWq.Write(bytes, offset, bytes.Length - offset);
 		}
 	}
 }

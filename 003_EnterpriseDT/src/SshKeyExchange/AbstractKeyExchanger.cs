@@ -145,9 +145,9 @@ namespace SshKeyExchange
 			PacketWriter writer = new PacketWriter();
 			writer.tRTF8OYX59(PacketType.SSH_MSG_KEXINIT);
 			// This is the 16-byte random cookie that every KEXINIT carries after the message type.
-			byte[] array = new byte[16];
-			Config.teqH0DMvjeV().NextBytes(array);
-			writer.no(array);
+			byte[] cookie = new byte[16];
+			Config.teqH0DMvjeV().NextBytes(cookie);
+			writer.no(cookie);
 			writer.gk8F1tmDg3(BuildKexAlgorithmList());
 			writer.gk8F1tmDg3(BuildHostKeyAlgorithmList());
 			// Cipher, MAC and compression lists are each written twice, once for client-to-server
@@ -187,28 +187,28 @@ namespace SshKeyExchange
 			Log.Debug("Processing SSH_MSG_KEXINIT reply");
 			// The raw payload is kept for the exchange hash, so it must not be altered.
 			ServerKexInitPayload = packet.GetPayload();
-			SSH2DataReader sSH2DataReader = new SSH2DataReader(ServerKexInitPayload);
+			SSH2DataReader reader = new SSH2DataReader(ServerKexInitPayload);
 			// The first 17 bytes are the message type (20 = SSH_MSG_KEXINIT) followed by the
 			// 16-byte cookie.
-			byte[] array = sSH2DataReader.Read(17);
-			if (array[0] != 20)
+			byte[] header = reader.Read(17);
+			if (header[0] != 20)
 			{
 				throw new SSHException($"Response is not SSH_MSG_KEXINIT but {array[0]}");
 			}
-			Encoding aSCII = Encoding.ASCII;
-			string text = aSCII.GetString(sSH2DataReader.ReadString());
-			Log.Debug("Remote kex alg=" + text);
-			ExchangeContext.jXYGPNqrjw = text;
-			ExchangeContext.txSGbp2xxw = ParseKeyExchangeMethod(text);
+			Encoding ascii = Encoding.ASCII;
+			string remoteKexAlgorithms = ascii.GetString(reader.ReadString());
+			Log.Debug("Remote kex alg=" + remoteKexAlgorithms);
+			ExchangeContext.jXYGPNqrjw = remoteKexAlgorithms;
+			ExchangeContext.txSGbp2xxw = ParseKeyExchangeMethod(remoteKexAlgorithms);
 			Log.Debug("Decided kex alg= " + ExchangeContext.txSGbp2xxw);
-			string text2 = aSCII.GetString(sSH2DataReader.ReadString());
-			Log.Debug("Remote hostkey alg=" + text2);
-			ExchangeContext.K9OG2WZQ1w = text2;
-			ExchangeContext.pxOGxdKOhW = ParsePublicKeyAlgorithm(text2);
+			string remoteHostKeyAlgorithms = ascii.GetString(reader.ReadString());
+			Log.Debug("Remote hostkey alg=" + remoteHostKeyAlgorithms);
+			ExchangeContext.K9OG2WZQ1w = remoteHostKeyAlgorithms;
+			ExchangeContext.pxOGxdKOhW = ParsePublicKeyAlgorithm(remoteHostKeyAlgorithms);
 			Log.Debug("Decided hostkey alg= " + ExchangeContext.pxOGxdKOhW);
 			// The reader is positioned after the host-key list, so the subclass continues with the
 			// cipher list onward.
-			ReadKeyExchangeReply(aSCII, sSH2DataReader);
+			ReadKeyExchangeReply(ascii, reader);
 			Log.Debug("Processed SSH_MSG_KEXINIT reply");
 		}
 
@@ -217,9 +217,9 @@ namespace SshKeyExchange
 			Log.Debug("Processing SSH_MSG_NEWKEYS reply");
 			try
 			{
-				byte[] array = packet.GetPayload();
+				byte[] payload = packet.GetPayload();
 				// NEWKEYS must be exactly one byte, the message type 21, with nothing after it.
-				if (array.Length != 1 || array[0] != 21)
+				if (payload.Length != 1 || payload[0] != 21)
 				{
 					throw new SSHException("SSH_MSG_NEWKEYS failed");
 				}
@@ -242,7 +242,7 @@ namespace SshKeyExchange
 
 		protected byte[] DeriveKey(BigInteger sharedSecret, byte[] exchangeHash, char letter, int length)
 		{
-			byte[] array = new byte[length];
+			byte[] key = new byte[length];
 			PacketWriter writer = new PacketWriter();
 			// Key material is HASH(K || H || letter || session id). The letter selects which IV,
 			// key or MAC key is produced, so each letter gives unrelated bytes.
@@ -250,40 +250,40 @@ namespace SshKeyExchange
 			writer.no(exchangeHash);
 			writer.BnuFM3TWJu((byte)letter);
 			writer.no(SessionIdentifier);
-			byte[] array2 = null;
+			byte[] firstHash = null;
 			// Only the group-exchange SHA-256 method hashes with SHA-256. Every other method,
 			// including group-exchange SHA-1, uses SHA-1 (20 bytes).
-			array2 = ((ExchangeContext.txSGbp2xxw == KeyExchangeMethod.DiffieHellmanGroupExchangeSha256) ? new SHA256Managed().ComputeHash(writer.ZWbFbfRsQh()) : new SHA1CryptoServiceProvider().ComputeHash(writer.ZWbFbfRsQh()));
-			if (array2.Length >= length)
+			firstHash = ((ExchangeContext.txSGbp2xxw == KeyExchangeMethod.DiffieHellmanGroupExchangeSha256) ? new SHA256Managed().ComputeHash(writer.ZWbFbfRsQh()) : new SHA1CryptoServiceProvider().ComputeHash(writer.ZWbFbfRsQh()));
+			if (firstHash.Length >= length)
 			{
-				Array.Copy(array2, 0, array, 0, length);
-				return array;
+				Array.Copy(firstHash, 0, key, 0, length);
+				return key;
 			}
 			// The second round hashes the secret, the exchange hash and the first round's output,
 			// without the letter or session identifier.
 			writer = new PacketWriter();
 			writer.Write(sharedSecret);
 			writer.no(exchangeHash);
-			writer.no(array2);
-			byte[] array3 = ((ExchangeContext.txSGbp2xxw == KeyExchangeMethod.DiffieHellmanGroupExchangeSha256) ? new SHA256Managed().ComputeHash(writer.ZWbFbfRsQh()) : new SHA1CryptoServiceProvider().ComputeHash(writer.ZWbFbfRsQh()));
+			writer.no(firstHash);
+			byte[] secondHash = ((ExchangeContext.txSGbp2xxw == KeyExchangeMethod.DiffieHellmanGroupExchangeSha256) ? new SHA256Managed().ComputeHash(writer.ZWbFbfRsQh()) : new SHA1CryptoServiceProvider().ComputeHash(writer.ZWbFbfRsQh()));
 			// At most two hash rounds are chained. SHA-1 can therefore give up to 40 bytes and
 			// SHA-256 up to 64; a longer request throws. For example, a 32-byte key under SHA-1
 			// takes all 20 bytes of round one and 12 of round two.
-			if (array2.Length + array3.Length >= length)
+			if (firstHash.Length + secondHash.Length >= length)
 			{
-				Array.Copy(array2, 0, array, 0, array2.Length);
-				Array.Copy(array3, 0, array, array2.Length, length - array2.Length);
-				return array;
+				Array.Copy(firstHash, 0, key, 0, firstHash.Length);
+				Array.Copy(secondHash, 0, key, firstHash.Length, length - firstHash.Length);
+				return key;
 			}
 			throw new SSHException("necessary key length is too big");
 		}
 
 		protected void RequireAlgorithm(string algorithmType, string serverList, string algorithm)
 		{
-			string[] array = serverList.Split(',');
-			for (int i = 0; i < array.Length; i++)
+			string[] serverAlgorithms = serverList.Split(',');
+			for (int i = 0; i < serverAlgorithms.Length; i++)
 			{
-				if (array[i] == algorithm)
+				if (serverAlgorithms[i] == algorithm)
 				{
 					if (i > 0)
 					{

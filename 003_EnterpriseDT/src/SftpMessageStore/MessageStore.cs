@@ -124,19 +124,19 @@ namespace SftpMessageStore
 				if (disconnectReason != null)
 				{
 					log.Debug("Disconnected unexpectedly (" + disconnectReason.ToString() + ")");
-					SFTPException sFTPException;
-					sFTPException = new SFTPException(disconnectReason.ToString());
+					SFTPException exception;
+					exception = new SFTPException(disconnectReason.ToString());
 					disconnectReason = null;
-					throw sFTPException;
+					throw exception;
 				}
 				else
 				{
 					if (State != MessageStoreState.OPEN)
 					{
-						string text;
-						text = "Message store not open for retrieving messages";
-						log.Debug(text);
-						throw new SFTPClosedException(text);
+						string error;
+						error = "Message store not open for retrieving messages";
+						log.Debug(error);
+						throw new SFTPClosedException(error);
 					}
 				}
 			}
@@ -152,29 +152,29 @@ namespace SftpMessageStore
 					lock (this)
 					{
 						ThrowIfFaulted();
-						SFTPMessage sFTPMessage = (SFTPMessage)messages[requestId];
-						if (sFTPMessage != null)
+						SFTPMessage message = (SFTPMessage)messages[requestId];
+						if (message != null)
 						{
 							messages.Remove(requestId);
-							return sFTPMessage;
+							return message;
 						}
 					}
 					// The 10 ms poll rechecks the deadline. It also picks up messages whose signal
 					// the AutoResetEvent gave to another waiter.
 					messageEvent.WaitOne(10, false);
 				} while ((DateTime.Now - start).TotalMilliseconds <= timeout || !(timeout > 0));
-				string text;
-				text = "GetMessage timed out (request id=" + requestId + ")";
-				log.Error(text);
-				throw new SFTPException(text);
+				string error;
+				error = "GetMessage timed out (request id=" + requestId + ")";
+				log.Error(error);
+				throw new SFTPException(error);
 			}
 			catch (SFTPClosedException)
 			{
 				throw;
 			}
-			catch (Exception obj)
+			catch (Exception ex)
 			{
-				log.Error(obj);
+				log.Error(ex);
 				throw;
 			}
 		}

@@ -28,15 +28,15 @@ namespace SftpNameMessages
 
 		internal override byte[] Serialize()
 		{
-			byte[] array = SerializeEntries();
+			byte[] entryBytes = SerializeEntries();
 			SftpPacketWriting.PacketWriter writer = new SftpPacketWriting.PacketWriter();
 			// The 5 covers the type byte and a four-byte field. The entry block has no prefix
 			// because it starts with its own count. One entry "a", "b" with 12 attribute bytes
 			// makes a block of 4 + 5 + 5 + 12 = 26.
-			writer.WriteInt32(5 + array.Length);
+			writer.WriteInt32(5 + entryBytes.Length);
 			writer.Write(104);
 			writer.WriteInt32(RequestId());
-			writer.WriteBytes(array);
+			writer.WriteBytes(entryBytes);
 			return writer.ToByteArray();
 		}
 
@@ -60,36 +60,36 @@ namespace SftpNameMessages
 			InitializationGuard.IU9LmnfiOo1DT();			
 			encoding = m;
 			SetRequestId(r.ReadInt32());
-			int num = r.ReadInt32();
+			int count = r.ReadInt32();
 			// A negative count is rejected outright rather than clamped.
-			if (num < 0)
+			if (count < 0)
 			{
-				throw new System.IO.InvalidDataException("Invalid SSH_FXP_NAME entry count: " + num);
+				throw new System.IO.InvalidDataException("Invalid SSH_FXP_NAME entry count: " + count);
 			}
 			// Each entry holds two length-prefixed strings, so a count above the bytes left cannot
 			// be real. Clamping stops a bogus count from sizing a huge array: a count of 1000 with
 			// 40 bytes left allocates 40 slots.
-			if (num > r.Available)
+			if (count > r.Available)
 			{
-				num = (int)r.Available;
+				count = (int)r.Available;
 			}
 
-			entries = new SftpFileEntries.FileEntry[num];
-			log.Debug("SSH_FXP_NAME: requestID={0}, {1} files", RequestId(), num);				
-			for (int i = 0; i < num; i++)
+			entries = new SftpFileEntries.FileEntry[count];
+			log.Debug("SSH_FXP_NAME: requestID={0}, {1} files", RequestId(), count);				
+			for (int i = 0; i < count; i++)
 			{
 				// Reading stops once the input runs out, and any slots not reached stay null.
 				if (r.Available <= 0) break;
 
-				string text = m.GetString(r.ReadString());
-				log.Log(EnterpriseDT.Util.Debug.Level.ALL, "count={0},short={1}", i, text);
+				string shortName = m.GetString(r.ReadString());
+				log.Log(EnterpriseDT.Util.Debug.Level.ALL, "count={0},short={1}", i, shortName);
 
-				string text2 = m.GetString(r.ReadString());
-				log.Log(EnterpriseDT.Util.Debug.Level.ALL, "count={0},long={1}", i, text2);
+				string longName = m.GetString(r.ReadString());
+				log.Log(EnterpriseDT.Util.Debug.Level.ALL, "count={0},long={1}", i, longName);
 				
 				// fileContext is never set while the constructor runs, so entries parsed here are
 				// given null.
-				entries[i] = new SftpFileEntries.FileEntry(text, text2, new FileAttributes(r), fileContext);
+				entries[i] = new SftpFileEntries.FileEntry(shortName, longName, new FileAttributes(r), fileContext);
 			}			
 		}		
 

@@ -39,13 +39,13 @@ namespace SslFtpSockets
 			}
 			// Timeout is in milliseconds and Poll takes microseconds, so 5000 ms becomes
 			// 5,000,000. With -1 the product is -1000, which is still negative.
-			bool flag = this.innerSocket.Poll(timeout * 1000, SelectMode.SelectRead);
+			bool readable = this.innerSocket.Poll(timeout * 1000, SelectMode.SelectRead);
 			// Close from another thread may null the inner socket during the wait.
 			if (this.innerSocket == null)
 			{
 				throw new IOException("Failed to accept connection");
 			}
-			if (!flag)
+			if (!readable)
 			{
 				// On timeout the listener is closed, so this socket can't accept again.
 				this.innerSocket.Close();
@@ -146,16 +146,16 @@ namespace SslFtpSockets
 				timeout = -1;
 			}
 			IAsyncResult asyncResult = this.innerSocket.BeginConnect(remoteEP, null, null);
-			bool flag = asyncResult.AsyncWaitHandle.WaitOne(timeout, false);
+			bool connected = asyncResult.AsyncWaitHandle.WaitOne(timeout, false);
 			// Close during the wait nulls the inner socket; this is reported as a closed socket,
 			// not a timeout.
 			if (this.innerSocket == null)
 			{
-				string text = string.Format("Failed to connect to {0}: socket has been closed", remoteEP.ToString());
-				SslFtpSocket.Log.Error(text);
-				throw new IOException(text);
+				string closedError = string.Format("Failed to connect to {0}: socket has been closed", remoteEP.ToString());
+				SslFtpSocket.Log.Error(closedError);
+				throw new IOException(closedError);
 			}
-			if (flag)
+			if (connected)
 			{
 				this.innerSocket.EndConnect(asyncResult);
 				SslFtpSocket.Log.Debug("Successfully connected to {0}", new object[]
@@ -166,9 +166,9 @@ namespace SslFtpSockets
 			}
 			// On timeout the pending connect is dropped by closing the socket.
 			this.innerSocket.Close();
-			string text2 = string.Format("Failed to connect to {0} within timeout {1} ms", remoteEP.ToString(), timeout);
-			SslFtpSocket.Log.Error(text2);
-			throw new IOException(text2);
+			string timeoutError = string.Format("Failed to connect to {0} within timeout {1} ms", remoteEP.ToString(), timeout);
+			SslFtpSocket.Log.Error(timeoutError);
+			throw new IOException(timeoutError);
 		}
 
 		public override void Listen(int backlog)

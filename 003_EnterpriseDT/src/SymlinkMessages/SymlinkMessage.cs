@@ -58,17 +58,17 @@ namespace SymlinkMessages
 		{
 			KeyBlobBuilders.KeyBlobBuilder buffer;
 			buffer = new KeyBlobBuilders.KeyBlobBuilder();
-			byte[] array;
-			array = encoding.GetBytes(linkPath);
-			byte[] array2;
-			array2 = encoding.GetBytes(targetPath);
+			byte[] linkBytes;
+			linkBytes = encoding.GetBytes(linkPath);
+			byte[] targetBytes;
+			targetBytes = encoding.GetBytes(targetPath);
 			// The 9 covers the type byte, the request id and the link's prefix, and the 4 is the
 			// target's prefix. Link "a" and target "bc" give 16.
-			buffer.WriteInt32(9 + array.Length + 4 + array2.Length);
+			buffer.WriteInt32(9 + linkBytes.Length + 4 + targetBytes.Length);
 			buffer.WriteByte(GetMessageType());
 			buffer.WriteInt32(RequestId());
-			buffer.lNNXV77Kwi0(array);
-			buffer.lNNXV77Kwi0(array2);
+			buffer.lNNXV77Kwi0(linkBytes);
+			buffer.lNNXV77Kwi0(targetBytes);
 			return buffer.ToByteArray();
 		}
 

@@ -14,30 +14,30 @@ namespace Ftp.Script.Commands
 
 		public override CommandResult Execute(ScriptEngine engine, ExFTPConnection connection, string command, string args)
 		{
-			string[] array = FilenameSplitter(args);
+			string[] files = FilenameSplitter(args);
 			// Anything other than exactly two names returns an error result instead of throwing.
-			if (array.Length != 2)
+			if (files.Length != 2)
 			{
-				string text = "Two filenames or paths must be supplied";
-				return new CommandResult(true, text, text);
+				string error = "Two filenames or paths must be supplied";
+				return new CommandResult(true, error, error);
 			}
-			string text2 = array[0];
-			string text3 = array[1];
+			string fromFilename = files[0];
+			string toFilename = files[1];
 			// Relative paths resolve against the script engine's LocalDir, not the process's
 			// current directory.
-			if (!Path.IsPathRooted(text2))
+			if (!Path.IsPathRooted(fromFilename))
 			{
-				text2 = Path.Combine(engine.LocalDir, text2);
+				fromFilename = Path.Combine(engine.LocalDir, fromFilename);
 			}
-			if (!Path.IsPathRooted(text3))
+			if (!Path.IsPathRooted(toFilename))
 			{
-				text3 = Path.Combine(engine.LocalDir, text3);
+				toFilename = Path.Combine(engine.LocalDir, toFilename);
 			}
-			FileInfo fileInfo = new FileInfo(text2);
+			FileInfo fileInfo = new FileInfo(fromFilename);
 			// MoveTo throws if the source is missing or the target exists. The exception passes to
 			// the caller.
-			fileInfo.MoveTo(text3);
-			return new CommandResult("Successfully renamed local file " + text2 + " to local file " + text3, text2 + " renamed to " + text3);
+			fileInfo.MoveTo(toFilename);
+			return new CommandResult("Successfully renamed local file " + fromFilename + " to local file " + toFilename, fromFilename + " renamed to " + toFilename);
 		}
 
 		public override string HelpMessage()

@@ -161,7 +161,7 @@ namespace FtpTaskProcessing
                 Logger.SetTag(connection.LogTag);
                 FTPTask task = l.GetTask();
                 this.log.Log(Level.ALL, "Entered RunTask on connection {0}", new object[] { connection.GetConnectionName() });
-                bool flag = connection == this.mainConnection;
+                bool isMainConnection = connection == this.mainConnection;
                 ConnectionSettingsSnapshot pv = null;
                 try
                 {
@@ -171,7 +171,7 @@ namespace FtpTaskProcessing
                         connection.CurrentTask = task;
                         // Only pool connections are connected on demand. The main connection is
                         // used in whatever state it is in.
-                        if (!(flag || connection.IsConnected))
+                        if (!(isMainConnection || connection.IsConnected))
                         {
                             connection.Connect();
                         }
@@ -184,7 +184,7 @@ namespace FtpTaskProcessing
                                 // pool task borrowing it may apply its own settings, so the main
                                 // connection's settings are saved first and restored in the
                                 // finally block.
-                                if (flag)
+                                if (isMainConnection)
                                 {
                                     Monitor.Enter(this.mainConnection);
                                     if (task.UsePool)
@@ -210,7 +210,7 @@ namespace FtpTaskProcessing
                         }
                         finally
                         {
-                            if (flag)
+                            if (isMainConnection)
                             {
                                 if (pv != null)
                                 {
@@ -223,7 +223,7 @@ namespace FtpTaskProcessing
                         // The same connection keeps draining suitable queued tasks and is released
                         // only when none is left, so a free connection never sits idle while work
                         // is queued for it.
-                        task = this.GetNextTask(flag);
+                        task = this.GetNextTask(isMainConnection);
                     }
                     while (task != null);
                     // Reached only when every task finished without escaping the inner handlers.
@@ -237,7 +237,7 @@ namespace FtpTaskProcessing
                     {
                         // The main connection is never retired. Only a pool connection that failed
                         // is.
-                        if (!flag)
+                        if (!isMainConnection)
                         {
                             this.connectionPool.RetireConnection(connection);
                         }

@@ -47,14 +47,14 @@ namespace RealPathMessages
 		{
 			KeyBlobBuilders.KeyBlobBuilder buffer;
 			buffer = new KeyBlobBuilders.KeyBlobBuilder();
-			byte[] array;
-			array = encoding.GetBytes(originalPath);
+			byte[] pathBytes;
+			pathBytes = encoding.GetBytes(originalPath);
 			// This counts encoded bytes, not characters. The 9 is the type byte, the 4-byte
 			// request id and the 4-byte path prefix, so ASCII "abc" gives 12.
-			buffer.WriteInt32(9 + array.Length);
+			buffer.WriteInt32(9 + pathBytes.Length);
 			buffer.WriteByte(GetMessageType());
 			buffer.WriteInt32(RequestId());
-			buffer.lNNXV77Kwi0(array);
+			buffer.lNNXV77Kwi0(pathBytes);
 			return buffer.ToByteArray();
 		}
 

@@ -110,14 +110,14 @@ namespace SftpNameMessages
         {
 			// The list is built first so that its length is known before the length field is
 			// written.
-			byte[] array = this.GenerateFileList();
+			byte[] fileList = this.GenerateFileList();
 
             SftpPacketBuilder b = new SftpPacketBuilder();
             // 5 is the one-byte type plus the four-byte request id; the list bytes follow.
-            b.wximyk23Px(5 + array.Length);
+            b.wximyk23Px(5 + fileList.Length);
             b.xismha6pyd(FXP_NAME);
             b.wximyk23Px(dN1TIaegDK());
-            b.XVrmBQRyl1(array);
+            b.XVrmBQRyl1(fileList);
             return b.i9emj1Rf9H();
 		}
 

@@ -32,15 +32,15 @@ namespace SftpSetStatMessages
 		internal override byte[] Serialize()
 		{
 			SftpPacketWriting.PacketWriter writer = new SftpPacketWriting.PacketWriter();			
-			byte[] array = fileAttributes.ToByteArray();
+			byte[] attributeBytes = fileAttributes.ToByteArray();
 			// The 9 covers the type byte, a four-byte field and the handle's length prefix. The
 			// attribute bytes follow with no prefix. A 4-byte handle and 12 attribute bytes give 9
 			// + 4 + 12 = 25.
-			writer.WriteInt32(9 + fileHandle.Length + array.Length);
+			writer.WriteInt32(9 + fileHandle.Length + attributeBytes.Length);
 			writer.Write(MessageType());
 			writer.WriteInt32(RequestId());			
 			writer.WriteAsString(fileHandle);		
-			writer.WriteBytes(array);	
+			writer.WriteBytes(attributeBytes);	
 			return writer.ToByteArray();			
 		}
 

@@ -143,7 +143,7 @@ namespace SftpStreams
 		public override void Write(byte [] buf, int offset, int count)
 		{
 			int pos = 0;
-			int num;
+			int chunkSize;
             // The window size is read once per call, so each portion is capped by that snapshot
             // and not by later changes.
             int remoteWindowSize = (this.file.VFYMQVGgD().cfKi4Eu0P());
@@ -153,12 +153,12 @@ namespace SftpStreams
 				// limits 32768 and 65536 with count 100000 give writes of 32768, 32768, 32768 and
 				// 1696.
 				int portion = this.file.VFYMQVGgD().BoWqZZZqD() < remoteWindowSize ? this.file.VFYMQVGgD().BoWqZZZqD() : remoteWindowSize;
-				num = portion < count - pos ? portion : count - pos;
+				chunkSize = portion < count - pos ? portion : count - pos;
                 // Every portion is sent at the running position, so offsets stay contiguous across
                 // calls.
-                this.file.VFYMQVGgD().pg(this.file.ahd(), position, buf, offset + pos, num);
-				this.position += num;
-				pos += num;
+                this.file.VFYMQVGgD().pg(this.file.ahd(), position, buf, offset + pos, chunkSize);
+				this.position += chunkSize;
+				pos += chunkSize;
 			}
 		}
 

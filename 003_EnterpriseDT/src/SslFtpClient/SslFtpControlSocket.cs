@@ -95,13 +95,13 @@ namespace SslFtpClient
 			{
 				// The server's chain is wrapped so callers can inspect it; an empty chain gives an
 				// empty array.
-				CertificateModel.CertificateChainElement[] array = ex.CertificateChain.BSLA72eA4L();
-				SSLFTPCertificate[] array2 = new SSLFTPCertificate[array.Length];
-				for (int i = 0; i < array2.Length; i++)
+				CertificateModel.CertificateChainElement[] chain = ex.CertificateChain.BSLA72eA4L();
+				SSLFTPCertificate[] certificates = new SSLFTPCertificate[chain.Length];
+				for (int i = 0; i < certificates.Length; i++)
 				{
-					array2[i] = new SSLFTPCertificate(array[i]);
+					certificates[i] = new SSLFTPCertificate(chain[i]);
 				}
-				throw new SSLFTPException(ex.Message, array2, ex);
+				throw new SSLFTPException(ex.Message, certificates, ex);
 			}
 		}
 

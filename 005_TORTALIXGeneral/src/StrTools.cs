@@ -1231,11 +1231,11 @@ namespace TORTALIX.General
                     Result = Math.Truncate(Value.TotalHours) + ":" + Value.Minutes.ToString("d2") + ":" + Value.Seconds.ToString("d2");
                     break;
                 case TimeFormat.Units:
-                    double Units80;
+                    double Units;
                     // Units are minutes divided by UnitSize. For example, 90 minutes with UnitSize
                     // 6 gives 15 units, and with 2 decimal places this becomes "15.00".
-                    Units80 = Value.TotalMinutes / UnitSize;
-                    Result = Units80.ToString("N" + UnitDecimalPlaces.ToString());
+                    Units = Value.TotalMinutes / UnitSize;
+                    Result = Units.ToString("N" + UnitDecimalPlaces.ToString());
                     break;
                 default:
                     throw new Exception("Invalid time format");
@@ -1337,11 +1337,11 @@ namespace TORTALIX.General
         public static string Initials(string Text)
         {
             StringBuilder Result = new StringBuilder();
-            foreach (char i in Text)
+            foreach (char Char in Text)
             {
                 // Only uppercase characters are kept, so "Tax Rate ID" gives "TRID" and an
                 // all-lowercase text gives an empty string.
-                if (char.IsUpper(i)) Result.Append(i);
+                if (char.IsUpper(Char)) Result.Append(Char);
             }
             return Result.ToString();
         }
@@ -1408,13 +1408,13 @@ namespace TORTALIX.General
         // I.e a search for "as" would not match "gas" or "astute" (but does return a match in "was.")
         public static bool MatchWordOrPhrase(string Text, string Phrase)
         {
-            int Char = 0;
+            int Start = 0;
             int i = 0;
             int TextLen = Text.Length;
             int SearchLen = Phrase.Length;
             while (i > -1)
             {
-                i = Text.IndexOf(Phrase, Char);
+                i = Text.IndexOf(Phrase, Start);
                 if (i > -1)
                 {
                     // As we have a match (i > -1), then if either:
@@ -1425,9 +1425,9 @@ namespace TORTALIX.General
                             return true;
                 }
                 // Searching resumes one character after the last match so overlapping occurrences
-                // are also tried. When no match is found, i is -1, which sets Char to 0 and ends
+                // are also tried. When no match is found, i is -1, which sets Start to 0 and ends
                 // the loop.
-                Char = i + 1;
+                Start = i + 1;
             }
             return false;
         }
@@ -1715,21 +1715,21 @@ namespace TORTALIX.General
                     {
                         if (InputText.Substring(Pos, Prefix.Length) == Prefix)
                         {
-                            foreach (var i in Variables)
+                            foreach (var Variable in Variables)
                             {
                                 // Bounds check so that reading the key and suffix after the prefix
                                 // cannot run past the end of the input.
-                                if (Pos + Prefix.Length - 1 + i.Key.Length + Suffix.Length < InputText.Length)
+                                if (Pos + Prefix.Length - 1 + Variable.Key.Length + Suffix.Length < InputText.Length)
                                 {
-                                    if (InputText.Substring(Pos + Prefix.Length, i.Key.Length + Suffix.Length).ToLower() == (i.Key + Suffix).ToLower())
+                                    if (InputText.Substring(Pos + Prefix.Length, Variable.Key.Length + Suffix.Length).ToLower() == (Variable.Key + Suffix).ToLower())
                                     {
-                                        OutputText.Append(i.Value);
+                                        OutputText.Append(Variable.Value);
                                         Changed = true;
                                         // Advance to the last character of "${Key}" so the loop's
                                         // Pos++ lands on the character after the suffix. For
                                         // Prefix "${", key "AccNo" and suffix "}", Pos moves
                                         // forward by 2 + 5 + 1 - 1 = 7.
-                                        Pos = Pos + Prefix.Length + i.Key.Length + Suffix.Length - 1;
+                                        Pos = Pos + Prefix.Length + Variable.Key.Length + Suffix.Length - 1;
                                         break;
                                     }
                                 }

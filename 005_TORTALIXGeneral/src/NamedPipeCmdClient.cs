@@ -158,11 +158,11 @@ namespace TORTALIX.General {
 
           // This blocks until the server replies with its terminated list; the connect timeout
           // does not cover this read.
-          List<KeyValuePair<string, string>> temp = ArchiveFormatter.ReadVariableList(client);
+          List<KeyValuePair<string, string>> reply = ArchiveFormatter.ReadVariableList(client);
 
           bool? moSuccess = null;
 
-          foreach (KeyValuePair<string, string> kv in temp) {
+          foreach (KeyValuePair<string, string> kv in reply) {
 
             string lName = kv.Key.ToLower();
             string rValue = kv.Value;

@@ -118,14 +118,14 @@ namespace TORTALIX.General {
 
       // A client that disconnects mid message makes this throw inside the callback; the catch
       // below drops that client and waits again.
-      List<KeyValuePair<string, string>> temp = ArchiveFormatter.ReadVariableList(_Server);
+      List<KeyValuePair<string, string>> request = ArchiveFormatter.ReadVariableList(_Server);
 
       string loCommand = null;
       bool? loReturnRequired = null;
 
       //adjsut the buffer to make then nice and standard
       Dictionary<string, object> loParameters = new Dictionary<string, object>();
-      foreach (KeyValuePair<string, string> kv in temp) {
+      foreach (KeyValuePair<string, string> kv in request) {
 
         string lName = kv.Key.ToLower();
         string rValue = kv.Value;

@@ -22,14 +22,14 @@ namespace Helpers
                 // Only the first product attribute is used. Passing false skips inherited
                 // attributes.
                 var attribs = assembly.GetCustomAttributes(typeof(AssemblyProductAttribute), false);
-                AssemblyProductAttribute aF = null;
+                AssemblyProductAttribute attribute = null;
                 if (attribs.Length > 0)
                 {
-                    aF = attribs[0] as AssemblyProductAttribute;
+                    attribute = attribs[0] as AssemblyProductAttribute;
                 }
-                // With no product attribute, aF stays null and this line throws
+                // With no product attribute, attribute stays null and this line throws
                 // NullReferenceException rather than returning null or an empty string.
-                return aF.Product;
+                return attribute.Product;
             }
             public static string GetCopyright()
             {
@@ -38,12 +38,12 @@ namespace Helpers
             public static string GetCopyright(Assembly assembly)
             {
                 var attribs = assembly.GetCustomAttributes(typeof(AssemblyCopyrightAttribute), false);
-                AssemblyCopyrightAttribute aF = null;
+                AssemblyCopyrightAttribute attribute = null;
                 if (attribs.Length > 0)
                 {
-                    aF = attribs[0] as AssemblyCopyrightAttribute;
+                    attribute = attribs[0] as AssemblyCopyrightAttribute;
                 }
-                return aF.Copyright;
+                return attribute.Copyright;
             }
             public static string GetDescription()
             {
@@ -52,13 +52,13 @@ namespace Helpers
             public static string GetDescription(Assembly assembly)
             {
                 var attribs = assembly.GetCustomAttributes(typeof(AssemblyDescriptionAttribute), false);
-                AssemblyDescriptionAttribute aF = null;
+                AssemblyDescriptionAttribute attribute = null;
                 if (attribs.Length > 0)
                 {
-                    aF = attribs[0] as AssemblyDescriptionAttribute;
+                    attribute = attribs[0] as AssemblyDescriptionAttribute;
                 }
                 // Throws NullReferenceException when the assembly has no description attribute.
-                return aF.Description;
+                return attribute.Description;
             }
             public static string GetCompany()
             {
@@ -67,13 +67,13 @@ namespace Helpers
             public static string GetCompany(Assembly assembly)
             {
                 var attribs = assembly.GetCustomAttributes(typeof(AssemblyCompanyAttribute), false);
-                AssemblyCompanyAttribute aF = null;
+                AssemblyCompanyAttribute attribute = null;
                 if (attribs.Length > 0)
                 {
-                    aF = attribs[0] as AssemblyCompanyAttribute;
+                    attribute = attribs[0] as AssemblyCompanyAttribute;
                 }
                 // Throws NullReferenceException when the assembly has no company attribute.
-                return aF.Company;
+                return attribute.Company;
             }
             public static string GetFileName()
             {

@@ -91,8 +91,7 @@ namespace Helpers
             }
             public static FileInfo GetFileInfo(Assembly assembly)
             {
-                FileInfo finfo = new FileInfo(GetFileName(assembly));
-                return finfo;
+                return new FileInfo(GetFileName(assembly));
             }
             public static string GetVersion()
             {

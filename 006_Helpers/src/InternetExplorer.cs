@@ -15,9 +15,7 @@ namespace Helpers
             if (null == regKey) { return String.Empty; }
 
             // A missing "Version" value also yields an empty string.
-            string version = regKey.GetValue("Version", "").ToString();
-
-            return version;
+            return regKey.GetValue("Version", "").ToString();
         }
     }
 }

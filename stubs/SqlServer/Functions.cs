@@ -375,7 +375,7 @@ public static class Functions
                     {
                         var d = Conv.ToDecimal(v);
                         if (t.Name == "decimal" || t.Name == "money" || t.Name == "smallmoney") d = Math.Round(d, Math.Min(t.Scale, 28), MidpointRounding.AwayFromZero);
-                        return d == decimal.Truncate(d) && Math.Abs(d) < long.MaxValue ? (object)(double)d : (double)d;
+                        return (double)d;
                     }
                 case TypeKind.Float:
                     if (v is string fs && !double.TryParse(fs.Trim(), NumberStyles.Float, Inv, out _) && Conv.TryParseDate(fs, out var fd)) return (fd - new DateTime(1900, 1, 1)).TotalDays;

@@ -140,10 +140,10 @@ public static class ScriptRunner
                     case 0xAA: case 0xAB:
                         {
                             int len = r.U16(); int end = r.Pos + len;
-                            int num = r.I32(); int state = r.U8(); int cls = r.U8(); string msg = r.UsVarchar();
+                            int number = r.I32(); int state = r.U8(); int cls = r.U8(); string msg = r.UsVarchar();
                             r.Pos = end;
-                            if (token == 0xAA) { ok = false; Console.Error.WriteLine($"Msg {num}, Level {cls}, State {state}\n{msg}"); }
-                            else if (num != 5701 && num != 5703) Console.WriteLine(msg);
+                            if (token == 0xAA) { ok = false; Console.Error.WriteLine($"Msg {number}, Level {cls}, State {state}\n{msg}"); }
+                            else if (number != 5701 && number != 5703) Console.WriteLine(msg);
                             break;
                         }
                     case 0xE3: case 0xAD: { int len = r.U16(); r.Pos += len; break; }

@@ -200,9 +200,9 @@ namespace C1.Win.C1Input
                     return true;
                 }
                 bool percent = text.Contains("%") || format == FormatTypeEnum.Percent;
-                string num = text.Replace("%", "").Replace(culture.NumberFormat.PercentSymbol, "").Replace(culture.NumberFormat.CurrencySymbol, "").Replace("\u00a0", "").Replace("\u202f", "").Replace(" ", "").Trim();
-                if (culture.NumberFormat.NumberDecimalSeparator == ",") num = num.Replace('.', ',');
-                decimal d = decimal.Parse(num, NumberStyles.Any, culture);
+                string numberText = text.Replace("%", "").Replace(culture.NumberFormat.PercentSymbol, "").Replace(culture.NumberFormat.CurrencySymbol, "").Replace("\u00a0", "").Replace("\u202f", "").Replace(" ", "").Trim();
+                if (culture.NumberFormat.NumberDecimalSeparator == ",") numberText = numberText.Replace('.', ',');
+                decimal d = decimal.Parse(numberText, NumberStyles.Any, culture);
                 if (percent) d /= 100m;
                 value = Convert.ChangeType(d, type, culture);
                 return true;

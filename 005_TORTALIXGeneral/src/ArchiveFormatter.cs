@@ -37,20 +37,20 @@ namespace TORTALIX.General {
     public static byte[] ReadSection(Stream Archive, Stream PassThrough = null) {
       // Bytes are collected until a zero byte, so a section can never contain a zero byte itself.
       List<byte> ret = new List<byte>();
-      int key = -1;
+      int nextByte = -1;
 
-      while (key != 0) {
+      while (nextByte != 0) {
         // ReadByte returns -1 at end of stream, which is why the test is for less than zero rather
         // than zero.
-        key = Archive.ReadByte();
-        if (key < 0) { UnexpectedEnd(); }
+        nextByte = Archive.ReadByte();
+        if (nextByte < 0) { UnexpectedEnd(); }
 
         // The zero terminator ends the loop but is not added, so a section of just a zero byte
         // returns an empty array.
-        if (key > 0) { ret.Add((byte)key); }
+        if (nextByte > 0) { ret.Add((byte)nextByte); }
         // The terminator is copied to PassThrough as well, so the mirror holds a complete,
         // re-readable section, e.g. "a=1" then 0 is four bytes in both streams.
-        if (PassThrough != null) { PassThrough.WriteByte((byte)key); }
+        if (PassThrough != null) { PassThrough.WriteByte((byte)nextByte); }
       } //while
 
       return ret.ToArray();
@@ -77,8 +77,8 @@ namespace TORTALIX.General {
 
       // Any zero byte produced by the conversion would end the section early on reading, splitting
       // the text in two.
-      byte[] chars = StrTools.StringToBytes(Text);
-      Archive.Write(chars, 0, chars.Length);
+      byte[] bytes = StrTools.StringToBytes(Text);
+      Archive.Write(bytes, 0, bytes.Length);
 
       // The terminator is written after the text, so an empty or null text still produces a one
       // byte section.

@@ -203,8 +203,8 @@ Public Class cTicketPrinter
     ''' _charSet (16 by default). Setting CharSet sends both at once.
     ''' </summary>
     Public Sub InitPrinter()
-        Print(ChrW(27) & "@") 'Généric Printer – you can change this code
-        Print(ChrW(27) & "t" + Chr(_charSet))
+        Print(charEsc & "@") 'Généric Printer – you can change this code
+        Print(charEsc & "t" + Chr(_charSet))
     End Sub
 
     Public Property FiscalRecMessageCurrentMode As BaseEpsonFiscalTicket.RecMessageType = BaseEpsonFiscalTicket.RecMessageType.AdditionalDescription
@@ -238,7 +238,7 @@ Public Class cTicketPrinter
     ''' </summary>
     Public Sub LineFeed(Optional ByVal n As Integer = 1)
         If _epsonFiscalTicket Is Nothing Then
-            Print(ChrW(27) & "d" & Chr(n))
+            Print(charEsc & "d" & Chr(n))
         End If
     End Sub
 

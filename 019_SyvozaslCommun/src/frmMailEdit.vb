@@ -95,11 +95,11 @@ Public Class frmMailEdit
     End Sub
 
     Private Sub frmMailEdit_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             ' Enter moves to the next field before the category combo and saves when the combo has
             ' focus.
             If Me.ActiveControl.TabIndex >= tbDest.TabIndex And Me.ActiveControl.TabIndex < cbCategory.TabIndex Then
-                System.Windows.Forms.SendKeys.Send(Chr(9))
+                System.Windows.Forms.SendKeys.Send(ControlChars.Tab)
                 e.Handled = True
             ElseIf Me.ActiveControl Is cbCategory Then
                 Me.SaveChanges()

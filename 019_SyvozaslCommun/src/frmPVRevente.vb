@@ -98,7 +98,7 @@ Public Class frmPVRevente
         Return Me.ShowDialog(numPR, Nothing, hasSel)
     End Function
 
-    Private Overloads Function ShowDialog(ByVal numPR As Integer, ByVal formuleInit As String, ByVal hassel As Boolean) As System.Windows.Forms.DialogResult
+    Private Overloads Function ShowDialog(ByVal numPR As Integer, ByVal formuleInit As String, ByVal hasSel As Boolean) As System.Windows.Forms.DialogResult
 
         Me.Text = String.Format(My.Resources.FormatingPrixDeRevente0, numPR)
         ' Without an initial formula, cbPVR is never filled, so plus and minus must stay hidden.
@@ -109,7 +109,7 @@ Public Class frmPVRevente
         End If
         Me.UcArrondi1.InitControl()
         If formuleInit Is Nothing Then
-            If hassel Then
+            If hasSel Then
                 Me.chkOnlySelected.Checked = True
                 Me.lblApplyAll.Visible = False
             Else

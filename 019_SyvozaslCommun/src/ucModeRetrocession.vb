@@ -75,11 +75,11 @@ Public Class ucModeRetrocession
 
         tr.TraceVar("ModeUtilisation", ModeUtilisation, TraceLevel.Verbose)
 
-        Dim ltientooltips As New List(Of ListItem)
+        Dim typeRetroList As New List(Of ListItem)
 
         Select Case (ModeUtilisation)
             Case ModeUtilisationRetro.Configuration
-                With ltientooltips
+                With typeRetroList
                     .Add(New ListItem(My.Resources.TxtClassiquePADeLExpediteur, TypeRetro.PaDeLExpediteur))
                     ' Keeping the recipient's own cost is offered to clients only, never to
                     ' prospects.
@@ -99,10 +99,10 @@ Public Class ucModeRetrocession
                     ' CInt.
                     .DisplayMember = "Value"
                     .ValueMember = "ID"
-                    .DataSource = ltientooltips
+                    .DataSource = typeRetroList
                 End With
             Case ModeUtilisationRetro.SaisieBon
-                With ltientooltips
+                With typeRetroList
                     .Add(New ListItem(My.Resources.TxtClassiquePADeLExpediteur, TypeRetro.PaDeLExpediteur))
                     .Add(New ListItem(My.Resources.TxtAvecMargeSurLePADeLExpediteur, TypeRetro.MargeDuClient))
                     If (type = DestType.Client) Then
@@ -118,7 +118,7 @@ Public Class ucModeRetrocession
                 With cbTypeRetro
                     .DisplayMember = "Value"
                     .ValueMember = "ID"
-                    .DataSource = ltientooltips
+                    .DataSource = typeRetroList
                     ' Default pick is the recipient's configured resale price when resale prices
                     ' are usable, else the sender's cost.
                     If Utils.CanUsePR Then

@@ -34,40 +34,40 @@ Public Class ucArrondi
     Public Sub InitControl()
 
         ' Création de la liste des types d'arrondi
-        Dim l As New List(Of ListItem)
+        Dim typeList As New List(Of ListItem)
         ' Aucun arrondi
-        l.Add(New ListItem(My.Resources.TxtArrondiAucunArrondi, TypeArrondi.AucunArrondi))
+        typeList.Add(New ListItem(My.Resources.TxtArrondiAucunArrondi, TypeArrondi.AucunArrondi))
         ' Arrondir au 10 EMe d euro
-        l.Add(New ListItem(My.Resources.TxtArrondiAu10emDEuro, TypeArrondi.ArrondiAu10emDEuro))
+        typeList.Add(New ListItem(My.Resources.TxtArrondiAu10emDEuro, TypeArrondi.ArrondiAu10emDEuro))
         ' Arrondir au 12 euro
-        l.Add(New ListItem(My.Resources.TxtArrondiAu12Euro, TypeArrondi.ArrondiAu12Euro))
+        typeList.Add(New ListItem(My.Resources.TxtArrondiAu12Euro, TypeArrondi.ArrondiAu12Euro))
         ' Arrondir au euro
-        l.Add(New ListItem(My.Resources.TxtArrondiALEuro, TypeArrondi.ArrondiAuxEuros))
+        typeList.Add(New ListItem(My.Resources.TxtArrondiALEuro, TypeArrondi.ArrondiAuxEuros))
         ' Arrondir à l'unité
-        l.Add(New ListItem(My.Resources.TxtArrondiUniteDEuroFixe, TypeArrondi.ArrondiAunite))
+        typeList.Add(New ListItem(My.Resources.TxtArrondiUniteDEuroFixe, TypeArrondi.ArrondiAunite))
         ' Arrondir à 0 ou 5 euros
-        l.Add(New ListItem(My.Resources.TxtArrondiA0Ou5Euros, TypeArrondi.ArrondiA05Euros))
+        typeList.Add(New ListItem(My.Resources.TxtArrondiA0Ou5Euros, TypeArrondi.ArrondiA05Euros))
         ' Affectation de la liste
         With cbType
             ' Set before DataSource so the binding uses these members from the start.
             .DisplayMember = "Value"
             .ValueMember = "ID"
-            .DataSource = l
+            .DataSource = typeList
         End With
 
         ' Création de la liste des sens d'arrondi
-        Dim l2 As New List(Of ListItem)
+        Dim sensList As New List(Of ListItem)
         ' Le plus proche
-        l2.Add(New ListItem(My.Resources.TxtArrondiLePlusProche, SensArrondi.Proche))
+        sensList.Add(New ListItem(My.Resources.TxtArrondiLePlusProche, SensArrondi.Proche))
         ' Inférieur
-        l2.Add(New ListItem(My.Resources.TxtArrondiInferieur, SensArrondi.Inferieur))
+        sensList.Add(New ListItem(My.Resources.TxtArrondiInferieur, SensArrondi.Inferieur))
         ' Supérieur 
-        l2.Add(New ListItem(My.Resources.TxtArrondiSuperieur, SensArrondi.Superieur))
+        sensList.Add(New ListItem(My.Resources.TxtArrondiSuperieur, SensArrondi.Superieur))
         ' Affectation de la liste
         With cbSens
             .DisplayMember = "Value"
             .ValueMember = "ID"
-            .DataSource = l2
+            .DataSource = sensList
         End With
     End Sub
 

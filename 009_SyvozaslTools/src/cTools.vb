@@ -269,8 +269,8 @@ Public NotInheritable Class cTools
 
     'permet de vérifier qu'une rentrée est un entier
     Public Shared Function IsInteger(ByVal inputNumber As String) As Boolean
-        Dim num As Long = 1
-        Return Long.TryParse(inputNumber, num)
+        Dim parsed As Long = 1
+        Return Long.TryParse(inputNumber, parsed)
     End Function
 
     'permet de vérifier qu'une rentrée est un entier ou empty
@@ -278,8 +278,8 @@ Public NotInheritable Class cTools
         If String.IsNullOrEmpty(inputNumber) Then
             Return True
         End If
-        Dim num As Integer = 1
-        Return Integer.TryParse(inputNumber, num)
+        Dim parsed As Integer = 1
+        Return Integer.TryParse(inputNumber, parsed)
     End Function
 
     Public Shared Function IsGridCharNumeric(ByVal inputChar As Char) As Boolean
@@ -301,12 +301,12 @@ Public NotInheritable Class cTools
         If String.IsNullOrEmpty(ipAddress) Then Return False
 
         Dim ip As String() = ipAddress.Split(CType(".", Char()))
-        Dim num As Integer
+        Dim octet As Integer
 
         If ip.Length <> 4 Then Return False
 
         For Each s As String In ip
-            If (Not Integer.TryParse(s, num)) OrElse num < 0 OrElse num > 255 Then Return False
+            If (Not Integer.TryParse(s, octet)) OrElse octet < 0 OrElse octet > 255 Then Return False
         Next
 
         Return True
@@ -366,15 +366,15 @@ Public NotInheritable Class cTools
         End If
     End Function
     Public Shared Function Detail2DownloadURL(ByVal version As String) As String
-        Dim ub2online As String
-        ub2online = System.Environment.GetEnvironmentVariable("DETAIL2DOWNLOADURL")
-        If ub2online Is Nothing Then
+        Dim downloadUrl As String
+        downloadUrl = System.Environment.GetEnvironmentVariable("DETAIL2DOWNLOADURL")
+        If downloadUrl Is Nothing Then
             Return String.Format("{0}/detail2/download/v{1}/", SyvozaInfoURL(), SubstringBefore(version, "."))
         Else
-            If Not ub2online.EndsWith("/") Then
-                ub2online += "/"
+            If Not downloadUrl.EndsWith("/") Then
+                downloadUrl += "/"
             End If
-            Return String.Format("{0}v{1}/", ub2online, SubstringBefore(version, "."))
+            Return String.Format("{0}v{1}/", downloadUrl, SubstringBefore(version, "."))
         End If
     End Function
     Public Shared Function TeamViewerDownloadURL() As String

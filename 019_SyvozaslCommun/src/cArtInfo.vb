@@ -56,10 +56,10 @@ Public Class cArtInfo
     ''' This overload discards the resolved id and EAN code.
     ''' </summary>
     Public Shared Function GetArtInfo(ByVal codeB As String) As String
-        Dim tmp As Long
-        Dim tmp2 As String = ""
+        Dim idArt As Long
+        Dim codeEAN As String = ""
 
-        Return GetArtInfo(codeB, tmp, tmp2)
+        Return GetArtInfo(codeB, idArt, codeEAN)
     End Function
 
     ''' <summary>

@@ -482,7 +482,6 @@ Public NotInheritable Class cTools
     'retourne l'adresse IP ou nothing
     Public Shared Function GetIPAddress() As String
         Try
-            Dim ipAdd As String
             Dim Rawdata As String
             Dim ips As MatchCollection
 
@@ -491,8 +490,7 @@ Public NotInheritable Class cTools
             End Using
 
             ips = (New Regex("\d{1,3}\.\d{1,3}\.\d{1,3}\.\d{1,3}").Matches(Rawdata))
-            ipAdd = ips.Item(0).ToString
-            Return ipAdd
+            Return ips.Item(0).ToString
 
         Catch
             Return Nothing

@@ -90,7 +90,7 @@ Public Class cTransferMgr
         Using p As New cProcExec("AddFileTransfer")
             p.AddParam("idPosteDest", idPoste)
             p.AddParam("fileName", fileName)
-            p.AddParam("type", 0)
+            p.AddParam("type", CInt(transferType.image))
             p.Exec()
         End Using
     End Sub

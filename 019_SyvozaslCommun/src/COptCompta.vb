@@ -336,17 +336,17 @@ Public Class COptCompta
           ' Emissions negatives
           For Each p In emis.Where(Function(f) f.Value < 0)
             ' CStr also follows the current culture, so the comma replacement is needed here too.
-            Dim tmp = String.Format("{0,-3}{1}OD{2,-8}                                VENTES DETAIL FR / {3,-13}C {4,19}N{5,-8}                         EUR", _codeMag, _currentDateCaisse, numCompte, _libelleMag, CStr(-p.Value).Replace(",", "."), _codeLigne)
-            tmp = tmp.PadRight(199, " "c)
-            sb.AppendLine(tmp)
+            Dim ntRecord = String.Format("{0,-3}{1}OD{2,-8}                                VENTES DETAIL FR / {3,-13}C {4,19}N{5,-8}                         EUR", _codeMag, _currentDateCaisse, numCompte, _libelleMag, CStr(-p.Value).Replace(",", "."), _codeLigne)
+            ntRecord = ntRecord.PadRight(199, " "c)
+            sb.AppendLine(ntRecord)
             _codeLigne += 1
           Next
 
           ' Utilisations positives
           For Each u In util.Where(Function(f) f.Value > 0)
-            Dim tmp = String.Format("{0,-3}{1}OD{2,-8}                                VENTES DETAIL FR / {3,-13}D {4,19}N{5,-8}                         EUR", _codeMag, _currentDateCaisse, numCompte, _libelleMag, CStr(u.Value).Replace(",", "."), _codeLigne)
-            tmp = tmp.PadRight(199, " "c)
-            sb.AppendLine(tmp)
+            Dim ntRecord = String.Format("{0,-3}{1}OD{2,-8}                                VENTES DETAIL FR / {3,-13}D {4,19}N{5,-8}                         EUR", _codeMag, _currentDateCaisse, numCompte, _libelleMag, CStr(u.Value).Replace(",", "."), _codeLigne)
+            ntRecord = ntRecord.PadRight(199, " "c)
+            sb.AppendLine(ntRecord)
             _codeLigne += 1
           Next
         End If
@@ -355,17 +355,17 @@ Public Class COptCompta
         If Not String.IsNullOrEmpty(numCompte) Then
           ' Emissions positives
           For Each p In emis.Where(Function(f) f.Value > 0)
-            Dim tmp = String.Format("{0,-3}{1}OD{2,-8}                                VENTES DETAIL FR / {3,-13}D {4,19}N{5,-8}                         EUR", _codeMag, _currentDateCaisse, numCompte, _libelleMag, CStr(p.Value).Replace(",", "."), _codeLigne)
-            tmp = tmp.PadRight(199, " "c)
-            sb.AppendLine(tmp)
+            Dim ntRecord = String.Format("{0,-3}{1}OD{2,-8}                                VENTES DETAIL FR / {3,-13}D {4,19}N{5,-8}                         EUR", _codeMag, _currentDateCaisse, numCompte, _libelleMag, CStr(p.Value).Replace(",", "."), _codeLigne)
+            ntRecord = ntRecord.PadRight(199, " "c)
+            sb.AppendLine(ntRecord)
             _codeLigne += 1
           Next
 
           ' Utilisations negatives
           For Each u In util.Where(Function(f) f.Value < 0)
-            Dim tmp = String.Format("{0,-3}{1}OD{2,-8}                                VENTES DETAIL FR / {3,-13}C {4,19}N{5,-8}                         EUR", _codeMag, _currentDateCaisse, numCompte, _libelleMag, CStr(-u.Value).Replace(",", "."), _codeLigne)
-            tmp = tmp.PadRight(199, " "c)
-            sb.AppendLine(tmp)
+            Dim ntRecord = String.Format("{0,-3}{1}OD{2,-8}                                VENTES DETAIL FR / {3,-13}C {4,19}N{5,-8}                         EUR", _codeMag, _currentDateCaisse, numCompte, _libelleMag, CStr(-u.Value).Replace(",", "."), _codeLigne)
+            ntRecord = ntRecord.PadRight(199, " "c)
+            sb.AppendLine(ntRecord)
             _codeLigne += 1
           Next
 
@@ -375,9 +375,9 @@ Public Class COptCompta
         numCompte = GetNumCompte(_currentIdMag, "bm")
         If Not String.IsNullOrEmpty(numCompte) Then
           For Each u In bonMairie.Where(Function(f) f.Value > 0)
-            Dim tmp = String.Format("{0,-3}{1}OD{2,-8}                                VENTES DETAIL FR / {3,-13}D {4,19}N{5,-8}                         EUR", _codeMag, _currentDateCaisse, numCompte, _libelleMag, CStr(u.Value).Replace(",", "."), _codeLigne)
-            tmp = tmp.PadRight(199, " "c)
-            sb.AppendLine(tmp)
+            Dim ntRecord = String.Format("{0,-3}{1}OD{2,-8}                                VENTES DETAIL FR / {3,-13}D {4,19}N{5,-8}                         EUR", _codeMag, _currentDateCaisse, numCompte, _libelleMag, CStr(u.Value).Replace(",", "."), _codeLigne)
+            ntRecord = ntRecord.PadRight(199, " "c)
+            sb.AppendLine(ntRecord)
             _codeLigne += 1
           Next
         End If

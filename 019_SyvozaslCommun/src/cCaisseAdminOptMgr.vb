@@ -108,22 +108,22 @@ Public Class cCaisseAdminOptMgr
     End Sub
 
     Private Sub Load()
-        Dim id As Integer
+        Dim opt As Integer
         If slConnect.defs.gTxMgr.isConnected Then
             Using tmpdb = New dcCommunDataContext(slConnect.defs.gDBConfigMgr.cxString)
                 If _idMag <> 0 Then
                     ' First throws when the store has no Poste row.
-                    id = tmpdb.Postes.First(Function(p) _idMag = p.idMag).options
-                    _rights.Add(_idMag, id)
+                    opt = tmpdb.Postes.First(Function(p) _idMag = p.idMag).options
+                    _rights.Add(_idMag, opt)
                 Else
-                    For Each dw In defs.gMagSelector.ElemIdList
+                    For Each idMag In defs.gMagSelector.ElemIdList
                         ' A store without a Poste row gets 0, meaning no rights, so HasRight
                         ' and Save still find a key for it.
-                        Dim obj = tmpdb.Postes.FirstOrDefault(Function(p) dw = p.idMag)
-                        If obj Is Nothing Then
-                            _rights.Add(dw, 0)
+                        Dim posteRow = tmpdb.Postes.FirstOrDefault(Function(p) idMag = p.idMag)
+                        If posteRow Is Nothing Then
+                            _rights.Add(idMag, 0)
                         Else
-                            _rights.Add(dw, obj.options)
+                            _rights.Add(idMag, posteRow.options)
                         End If
                     Next
                 End If
@@ -139,8 +139,8 @@ Public Class cCaisseAdminOptMgr
         Using tmpdb = New dcCommunDataContext(slConnect.defs.gDBConfigMgr.cxString)
             ' Writes only the stores in the current selection. Each one must have an entry in
             ' _rights.
-            For Each dw In defs.gMagSelector.ElemIdList
-                tmpdb.SetCaisseOpt(dw, _rights(dw))
+            For Each idMag In defs.gMagSelector.ElemIdList
+                tmpdb.SetCaisseOpt(idMag, _rights(idMag))
             Next
         End Using
     End Sub

@@ -28,13 +28,13 @@ Public NotInheritable Class Utils
                 cp.AddParam("password", "", 8, ParameterDirection.Output)
                 cp.AddParam("rights", 0, ParameterDirection.Output)
                 cp.Exec()
-                Dim tmp As String = cp.StrParamValue("password")
-                If (IsNothing(tmp)) Then
+                Dim levelPassword As String = cp.StrParamValue("password")
+                If (IsNothing(levelPassword)) Then
                     ' A null administrator password falls back to "Admin". For the other levels a
                     ' null password becomes an empty string.
                     gAccessRights.PassTable.Add(AccessLevel.Administrateur, "Admin")
                 Else
-                    gAccessRights.PassTable.Add(AccessLevel.Administrateur, tmp)
+                    gAccessRights.PassTable.Add(AccessLevel.Administrateur, levelPassword)
                 End If
 
                 ' The loop steps through every numeric value between Magasin and Logistique. It
@@ -46,9 +46,9 @@ Public NotInheritable Class Utils
                     cp.ChangeParamValue("level", ai)
                     cp.Exec()
                     gAccessRights.RightsTable.Add(ai, cp.IntParamValue("rights"))
-                    tmp = cp.StrParamValue("password")
-                    If (IsNothing(tmp)) Then tmp = ""
-                    gAccessRights.PassTable.Add(ai, tmp)
+                    levelPassword = cp.StrParamValue("password")
+                    If (IsNothing(levelPassword)) Then levelPassword = ""
+                    gAccessRights.PassTable.Add(ai, levelPassword)
                 Next
                 ' recupère les droits particuliers aux caisses aux recap pour les autres droits
                 If Not MyPoste Is Nothing Then

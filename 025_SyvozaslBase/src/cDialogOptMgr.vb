@@ -38,8 +38,8 @@ Public Class cDialogOptMgr
     Public Sub SaveOptions()
         Dim lstOptions As New Hashtable
         For Each kv As DictionaryEntry In dlgs
-            Dim lstDialogOptions As cDialogOptions = kv.Value
-            lstOptions.Add(kv.Key, DialogOptionsToString(lstDialogOptions))
+            Dim dlgCfg As cDialogOptions = kv.Value
+            lstOptions.Add(kv.Key, DialogOptionsToString(dlgCfg))
         Next
         ConfigurationManager.Write("DialogOptions", lstOptions)
     End Sub
@@ -47,25 +47,25 @@ Public Class cDialogOptMgr
     '== OBJ / CHK / VALUE
     '==================================================================================
     Public Overloads Sub SetOption(dlg As Control, optionName As String, OptionValue As String)
-        Dim lst As cDialogOptions
+        Dim dlgCfg As cDialogOptions
         If Not dlgs.Contains(dlg.Name) Then
-            lst = New cDialogOptions
-            dlgs.Add(dlg.Name, lst)
+            dlgCfg = New cDialogOptions
+            dlgs.Add(dlg.Name, dlgCfg)
         End If
-        lst = dlgs.Item(dlg.Name)
-        If lst.OtherOptions.Contains(optionName) Then
-            lst.OtherOptions.Item(optionName) = OptionValue
+        dlgCfg = dlgs.Item(dlg.Name)
+        If dlgCfg.OtherOptions.Contains(optionName) Then
+            dlgCfg.OtherOptions.Item(optionName) = OptionValue
         Else
-            lst.OtherOptions.Add(optionName, OptionValue)
+            dlgCfg.OtherOptions.Add(optionName, OptionValue)
         End If
     End Sub
     Public Function GetOption(dlg As Control, optionName As String, defaultValue As String) As String
         ' A missing dialog gives "" rather than the default.
         If dlg Is Nothing Then Return ""
         If dlgs.Contains(dlg.Name) Then
-            Dim lst As cDialogOptions = dlgs.Item(dlg.Name)
-            If lst.OtherOptions Is Nothing Then Return defaultValue
-            If lst.OtherOptions.Contains(optionName) Then Return lst.OtherOptions.Item(optionName)
+            Dim dlgCfg As cDialogOptions = dlgs.Item(dlg.Name)
+            If dlgCfg.OtherOptions Is Nothing Then Return defaultValue
+            If dlgCfg.OtherOptions.Contains(optionName) Then Return dlgCfg.OtherOptions.Item(optionName)
         End If
         Return defaultValue
     End Function

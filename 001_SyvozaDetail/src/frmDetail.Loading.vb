@@ -220,10 +220,10 @@ Partial Public Class frmDetail
         CheckEtiq()
 
         ' Check s'il y a des fichiers recus ou non
-        Dim myBAL As Boolean
-        Dim myBAL2 As Boolean
+        Dim toPrint As Boolean
+        Dim fromWeb As Boolean
         ' CheckMessage fills the two flags by reference; only the returned message is used here.
-        SetStatusMessage(cTransferMgr.CheckMessage(myBAL, myBAL2), False)
+        SetStatusMessage(cTransferMgr.CheckMessage(toPrint, fromWeb), False)
         InitPanels()
         InitQAT()
 

@@ -187,8 +187,8 @@ Partial Public Class frmDetail
                 tTip.RemoveAll()
                 ' Columns 1 and 4 hold values, and the title is taken from the label in the column
                 ' to their left.
-                tTip.ToolTipTitle = CStr(CType(lstInfos, C1.Win.C1FlexGrid.C1FlexGrid)(row, col - 1))
-                tTip.SetToolTip(lstInfos, CStr(CType(lstInfos, C1.Win.C1FlexGrid.C1FlexGrid)(row, col)))
+                tTip.ToolTipTitle = CStr(lstInfos(row, col - 1))
+                tTip.SetToolTip(lstInfos, CStr(lstInfos(row, col)))
             Else
                 tTip.SetToolTip(lstInfos, "")
             End If
@@ -297,7 +297,7 @@ Partial Public Class frmDetail
                     tTip.RemoveAll()
                     tTip.ToolTipTitle = My.Resources.TitleTraceDOperation
                     ' Whatever cell is hovered, the tooltip shows the operation text of that row.
-                    tTip.SetToolTip(lstEvents, CStr(CType(lstEvents, C1.Win.C1FlexGrid.C1FlexGrid)(row, 2)))
+                    tTip.SetToolTip(lstEvents, CStr(lstEvents(row, 2)))
                 End If
 
             Catch ex As Exception

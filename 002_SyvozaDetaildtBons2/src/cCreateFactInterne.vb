@@ -187,7 +187,7 @@ Friend Class cCreateFactInterne
                 Else
                     txtFact = My.Resources.TxtAvoirInterne
                 End If
-                Dim nomMag As String = DirectCast(slCommun.defs.gMagSelector, cBaseElemSel).ElemName(idDest)
+                Dim nomMag As String = slCommun.defs.gMagSelector.ElemName(idDest)
                 ' Trace is set only for validated documents.
                 _Trace = String.Format("Création {0} N°{1} ({2})", txtFact, numfact, nomMag)
 
@@ -224,7 +224,7 @@ Friend Class cCreateFactInterne
     Public Sub Print(ByVal nbr As Integer)
         If idFact > 0 Then
             Using frm As New FrmDetailFa
-                DirectCast(frm, slBaseGrid.frmBaseGrid).NbrPrint = nbr
+                frm.NbrPrint = nbr
                 frm.ShowDialog(idFact, slBaseGrid.defs.AutoPrintMode.Direct)
             End Using
         End If

@@ -155,7 +155,7 @@ Public Class ucCTLStockCom
                                 Else
                                     ' This shows qtt minus qttRest, so qtt 10 with qttRest 3 shows
                                     ' 7.
-                                    Me.fgDetail.Item(i + 2, j + 2) = CType(Me.gridData(listIndex, i, j), gridElem).qtt - CType(Me.gridData(listIndex, i, j), gridElemStockCom).qttRest
+                                    Me.fgDetail.Item(i + 2, j + 2) = Me.gridData(listIndex, i, j).qtt - CType(Me.gridData(listIndex, i, j), gridElemStockCom).qttRest
                                 End If
                             Next
                         Next

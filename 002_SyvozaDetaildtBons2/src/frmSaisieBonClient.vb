@@ -18,7 +18,7 @@ Partial Public Class frmSaisieBonClient
     Protected Overrides Function ProcessSaveFactureClient() As Boolean
         ' The invoice is built from the first bon only; -1 means it was not created, and the
         ' method then returns False.
-        idFact = cCreateFactClient.ProcessFactAvClient(CInt(CType(rowsBon(0), C1DataRow)("id")))
+        idFact = cCreateFactClient.ProcessFactAvClient(CInt(rowsBon(0)("id")))
         Return idFact <> -1
     End Function
 

@@ -218,7 +218,7 @@ Sortie:
     Protected Overrides Sub PrintHeader()
         ' Client et adresse de livraison
         Dim clientTable As RenderTable = cp.PrepareAdressHeader()
-        sourceInfo.FillAdressTable(clientTable, CType(0, cFournMagInfo.FillAddressTablePosition))
+        sourceInfo.FillAdressTable(clientTable, cFournMagInfo.FillAddressTablePosition.First)
         destInfo.FillClientLivrAdressTable(clientTable, tbNum.Text, Me.lblDate.Value, gGlobalOptions.LogoPosition <> LogoPos.None)
         cp.AddElement(clientTable)
 

@@ -236,7 +236,7 @@ Public Class frmRepartStockComClient
         Using frm As New frmGraph
             ' An Int32 column is charted as quantities with ordered amounts as hidden data; any
             ' other column is charted as amounts with ordered quantities as hidden data.
-            If CType(fgResult.Cols(iCol), C1.Win.C1FlexGrid.Column).DataType Is GetType(System.Int32) Then
+            If fgResult.Cols(iCol).DataType Is GetType(System.Int32) Then
                 frm.SetData(xData, yData, "g", 0)
                 frm.SetAxesText("Clients/Magasins", "Quantités")
                 unit = "Montant com. (€)"

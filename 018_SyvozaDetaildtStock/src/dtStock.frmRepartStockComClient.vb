@@ -216,7 +216,6 @@ Public Class frmRepartStockComClient
         Dim xData As String() = New String(nData - 1) {}
         Dim yData As Double() = New Double(nData - 1) {}
         Dim extraData As String() = New String(nData - 1) {}
-        Dim extraData2 As String() = New String(nData - 1) {}
 
         ' The store name column is text and the share column is a fraction, so neither is charted;
         ' ordered quantity is used instead.

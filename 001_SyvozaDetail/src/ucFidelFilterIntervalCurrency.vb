@@ -13,7 +13,7 @@ Public Class ucFidelFilterIntervalCurrency
 
     Protected Overrides Function EnterValues() As Boolean
         Using frm = New frmEnterInterval
-            frm.SetFormat(CType(4, C1.Win.C1Input.FormatTypeEnum))
+            frm.SetFormat(C1.Win.C1Input.FormatTypeEnum.Currency)
             ' The dialog reopens with the last accepted range, which is 0 to 0 at first.
             frm.De = _min
             frm.A = _max

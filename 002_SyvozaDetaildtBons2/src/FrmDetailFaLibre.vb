@@ -47,7 +47,7 @@ Public Class FrmDetailFaLibre
 
         InitializeComponent()
 
-        szDialog.AutoSizeMode = CType(1, C1.Win.C1Sizer.AutoSizeEnum)
+        szDialog.AutoSizeMode = C1.Win.C1Sizer.AutoSizeEnum.Grid
         Me.fixedRows = 1
         ' On adapte en fonction
         Me.fgAllowEdit = False

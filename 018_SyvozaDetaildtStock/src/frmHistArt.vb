@@ -165,7 +165,7 @@ Public Class frmHistArt
             fgRow(colDef.nomMag) = dr("raison_sociale")
             ' These defaults mark the row as having no linked note. ZoomGrid ignores any row whose
             ' idSrcOp is not toEntreeSortieBLInterne.
-            fgRow(colDef.idSrcOp) = CType(-1, TypeOperation)
+            fgRow(colDef.idSrcOp) = TypeOperation.Undef
             fgRow(colDef.idOp) = 0
             Dim qtt As Decimal = CDec(dr("quantite"))
 

@@ -32,7 +32,7 @@ Public Class frmAddShortcut
   End Sub
 
   Private Sub frmAddShortcut_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles MyBase.KeyPress
-    If e.KeyChar = Chr(13) Then
+    If e.KeyChar = ChrW(Keys.Enter) Then
       ' Enter moves on only for fields whose TabIndex lies between tbKey and dtpAu.
       If ActiveControl.TabIndex >= tbKey.TabIndex AndAlso ActiveControl.TabIndex <= dtpAu.TabIndex Then
         SelectNextControl(ActiveControl, True, True, False, False)

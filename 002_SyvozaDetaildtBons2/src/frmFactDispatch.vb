@@ -273,7 +273,7 @@ Public Class frmFactDispatch
     End Sub
 
     Private Sub frmFactDispatch_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ChrW(Keys.Enter) Then
             ' Enter acts as Tab only for controls whose tab index lies between those of dtp1 and
             ' dtp5.
             If Me.ActiveControl.TabIndex >= dtp1.TabIndex AndAlso Me.ActiveControl.TabIndex <= dtp5.TabIndex Then

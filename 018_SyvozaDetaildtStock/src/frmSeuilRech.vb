@@ -360,15 +360,15 @@ Public Class frmSeuilRech
                         If i = Me.lastDataRow OrElse lastDest <> Me.fgResult.Item(i + 1, colDef.idMag) Then
                             tmpFile = My.Computer.FileSystem.GetTempFileName
                             If MyExportToPHL(start, i, tmpFile) Then
-                                Using frm1 As New frmSaisieCB
-                                    frm1.IdDest = lastDest
-                                    frm1.IdMag = idMag
-                                    frm1.CodeFileName = tmpFile
-                                    frm1.InitialTypeRetro = frm.ModeRetro
+                                Using frmSaisie As New frmSaisieCB
+                                    frmSaisie.IdDest = lastDest
+                                    frmSaisie.IdMag = idMag
+                                    frmSaisie.CodeFileName = tmpFile
+                                    frmSaisie.InitialTypeRetro = frm.ModeRetro
                                     If frm.ModeRetro = Syvoza.slBase.TypeRetro.Marge Then
-                                        frm1.MargeRetro = frm.Marge
+                                        frmSaisie.MargeRetro = frm.Marge
                                     End If
-                                    If frm1.ShowDialog(typeDeBon) = Windows.Forms.DialogResult.OK Then
+                                    If frmSaisie.ShowDialog(typeDeBon) = Windows.Forms.DialogResult.OK Then
                                         hasQte = True
                                     End If
                                 End Using
@@ -392,16 +392,16 @@ Public Class frmSeuilRech
             ' génère le bon de retro
             tmpFile = My.Computer.FileSystem.GetTempFileName
             If MyExportToPHL(Me.firstDataRow, Me.lastDataRow, tmpFile) Then
-                Using frm2 As New frmReassortRetro
-                    If frm2.ShowDialog = Windows.Forms.DialogResult.OK Then
-                        Using frm3 As New frmSaisieCB
-                            frm3.IdDest = idMagSel
-                            frm3.CodeFileName = tmpFile
-                            frm3.InitialTypeRetro = frm2.ModeRetro
-                            If frm2.ModeRetro = Syvoza.slBase.TypeRetro.Marge Then
-                                frm3.MargeRetro = frm2.Marge
+                Using frm As New frmReassortRetro
+                    If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+                        Using frmSaisie As New frmSaisieCB
+                            frmSaisie.IdDest = idMagSel
+                            frmSaisie.CodeFileName = tmpFile
+                            frmSaisie.InitialTypeRetro = frm.ModeRetro
+                            If frm.ModeRetro = Syvoza.slBase.TypeRetro.Marge Then
+                                frmSaisie.MargeRetro = frm.Marge
                             End If
-                            If frm3.ShowDialog(typeDeBon) = Windows.Forms.DialogResult.OK Then
+                            If frmSaisie.ShowDialog(typeDeBon) = Windows.Forms.DialogResult.OK Then
                                 hasQte = True
                             End If
                         End Using
@@ -474,11 +474,11 @@ Public Class frmSeuilRech
 			My.Computer.FileSystem.DeleteFile(fName)
 			Exit Sub
 		End If
-		Using frm3 As New frmSaisieCB
-			frm3.IdDest = Me.UcProdFilter1.idFourn
-			frm3.IdMag = gMagSelector.SelectedElemId
-			frm3.CodeFileName = fName
-			If frm3.ShowDialog(Syvoza.slBase.TypeBon.Appro) = Windows.Forms.DialogResult.OK Then
+		Using frmSaisie As New frmSaisieCB
+			frmSaisie.IdDest = Me.UcProdFilter1.idFourn
+			frmSaisie.IdMag = gMagSelector.SelectedElemId
+			frmSaisie.CodeFileName = fName
+			If frmSaisie.ShowDialog(Syvoza.slBase.TypeBon.Appro) = Windows.Forms.DialogResult.OK Then
                 Me.btRetrocession.Enabled = False
                 Me.btCommandeFournisseur.Enabled = False
 			End If

@@ -14,9 +14,9 @@ Public Class cCreateFactClient
         Using frm As New frmEnterDates
             If frm.ShowDialog() = DialogResult.OK Then
                 Dim nb As Integer = 0
-                Dim frm2 As New slTools.frmStatus
+                Dim status As New slTools.frmStatus
                 Try
-                    frm2.Show("Création des factures ...")
+                    status.Show("Création des factures ...")
                     Using dcAccess As New dcClientDataContext(slConnect.defs.gDBConfigMgr.cxString)
                         ' The end date gets one day added with a strict < so slips from any
                         ' time on the last chosen day are included.
@@ -38,8 +38,8 @@ Public Class cCreateFactClient
                 Catch ex As Exception
                     Throw ex
                 Finally
-                    frm2.Hide()
-                    frm2.Dispose()
+                    status.Hide()
+                    status.Dispose()
                     ' This runs in Finally, so the count of invoices already created is shown
                     ' even if a later client fails.
                     If nb Then

@@ -126,8 +126,8 @@ Public Class frmBonMairie
 		Dim msg As String
 		Dim newFactNum As String
 
-		Dim sta As New frmStatus
-		sta.Show("Création des factures")
+		Dim status As New frmStatus
+		status.Show("Création des factures")
 		' Every checked row gets a result line, billed or not.
 		For Each r As Row In CheckedRows()
 			If r(coldef.isFacturable) Then
@@ -144,7 +144,7 @@ Public Class frmBonMairie
 			End If
 
 		Next
-		sta.Hide()
+		status.Hide()
 		If showMsg.HasMessage Then
 			showMsg.ShowDialog("Creation des factures", "Résultat de la creation des factures")
 		End If
@@ -228,12 +228,12 @@ Public Class frmBonMairie
 				' 10: this bills 20, and the line below raises montantFacture to 30, so the next
 				' run starts from 30.
 				Dim montant As Decimal = CMoney(bon.montantInitial - bon.montantRestant - bon.montantFacture)
-				Dim l2 As New LigneLivrLibre
-				l2.LivraisonRetour = avoir
-				l2.libelle = "Utilisation bon mairie"
-				l2.prix = montant
-				l2.pa = montant
-				l2.quantite = 1
+				Dim ligneLibre As New LigneLivrLibre
+				ligneLibre.LivraisonRetour = avoir
+				ligneLibre.libelle = "Utilisation bon mairie"
+				ligneLibre.prix = montant
+				ligneLibre.pa = montant
+				ligneLibre.quantite = 1
 				f.montant += montant
 				f.qtt = 1
 				bon.montantFacture = CMoney(bon.montantInitial - bon.montantRestant)
@@ -251,7 +251,7 @@ Public Class frmBonMairie
 				f.numero = numFact
 				avoir.numero = "F_" & numFact
 				' Only the invoice is inserted explicitly. The return and its line reach the
-				' context through avoir.FactureAvoir and l2.LivraisonRetour. The changes to bon
+				' context through avoir.FactureAvoir and ligneLibre.LivraisonRetour. The changes to bon
 				' are saved by the same SubmitChanges.
 				dc.FactureAvoirs.InsertOnSubmit(f)
 				dc.SubmitChanges()

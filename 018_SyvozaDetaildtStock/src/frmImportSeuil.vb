@@ -44,7 +44,7 @@ Public Class frmImportSeuil
 
         frm.Show("Mise a jour des seuils ...")
         Using sr As New StreamReader(UcFileSelector1.FileName)
-            Using o2db As New dcStockDataContext(gDBConfigMgr.cxString)
+            Using dc As New dcStockDataContext(gDBConfigMgr.cxString)
                 Do While Not sr.EndOfStream
                     lineNr += 1
                     line = sr.ReadLine.Split(";")
@@ -58,7 +58,7 @@ Public Class frmImportSeuil
                         Exit Sub
                     End If
                     Try
-                        o2db.ExecuteCommand(SQLstr, line(1), line(0))
+                        dc.ExecuteCommand(SQLstr, line(1), line(0))
                     Catch ex As Exception
                         frm.Hide()
                         SyvozaMessage.Show(String.Format("Erreur ligne {0}: {1}", lineNr, ex), "Erreur d'import")

@@ -292,10 +292,10 @@ Partial Public Class frmDetail
         panValue = ValidateControl()
 
         If panValue <> PanelPosition.None Then
-            Dim grc As SupportedQueries = panelList(panValue).CurrentQuery
+            Dim currentQuery As SupportedQueries = panelList(panValue).CurrentQuery
             ' Cash-register panels reload through their own control; the other queries are run
             ' again from scratch through DisplayPanel.
-            If grc = SupportedQueries.CaisseTBGraph OrElse grc = SupportedQueries.CaisseTBGrid Then
+            If currentQuery = SupportedQueries.CaisseTBGraph OrElse currentQuery = SupportedQueries.CaisseTBGrid Then
                 panelList(panValue).RefreshPanelControl()
             Else
                 DisplayPanel(panValue, panelList(panValue).CurrentQuery)

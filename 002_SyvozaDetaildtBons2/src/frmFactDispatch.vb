@@ -102,31 +102,31 @@ Public Class frmFactDispatch
             ' Math.Round without digits rounds to a whole unit, with midpoints going to even. The
             ' first line takes the remainder so the lines add up to the total: 1000 over 3 gives
             ' 333 each, and the first line gets 1000 - 666 = 334.
-            Dim ech1 As Double = Math.Round(total / ech)
-            tbEch1.Value = total - (ech1 * (ech - 1))
+            Dim montantEch As Double = Math.Round(total / ech)
+            tbEch1.Value = total - (montantEch * (ech - 1))
             dtp1.Value = Now
 
             ' Must follow tbEch1. Setting dtp2 fires its handler, which reads tbEch1, puts the
             ' remainder in tbEch2 and enables it. The next line then replaces that remainder with
             ' the even share. The same happens for dtp3 to dtp5.
             dtp2.Value = Now.AddMonths(1)
-            tbEch2.Value = CStr(ech1)
+            tbEch2.Value = CStr(montantEch)
             If ech >= 3 Then
                 dtp3.Enabled = True
                 dtp3.Value = Now.AddMonths(2)
-                tbEch3.Value = CStr(ech1)
+                tbEch3.Value = CStr(montantEch)
             End If
 
             If ech >= 4 Then
                 dtp4.Enabled = True
                 dtp4.Value = Now.AddMonths(3)
-                tbEch4.Value = CStr(ech1)
+                tbEch4.Value = CStr(montantEch)
             End If
 
             If ech >= 5 Then
                 dtp5.Enabled = True
                 dtp5.Value = Now.AddMonths(4)
-                tbEch5.Value = CStr(ech1)
+                tbEch5.Value = CStr(montantEch)
             End If
         End If
     End Sub

@@ -460,10 +460,10 @@ Public Class frmHistArt
         Dim sortedVals(nVal - 1) As Integer
         Dim idx As Integer = 0
 
-        Dim date0 As Double
-        For Each date0 In list.Keys
-            sortedDates(idx) = date0
-            sortedVals(idx) = CInt(list(date0))
+        Dim oaDate As Double
+        For Each oaDate In list.Keys
+            sortedDates(idx) = oaDate
+            sortedVals(idx) = CInt(list(oaDate))
             idx += 1
         Next
 

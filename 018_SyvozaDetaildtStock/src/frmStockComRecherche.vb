@@ -99,14 +99,14 @@ Private myColList As New List(Of slCommun.cGridColDesc) From {
 
     Public Class cModCoulEqualityComparer
         Implements IEqualityComparer(Of cModCoul)
-        Public Overloads Function Equals(ByVal b1 As cModCoul, ByVal b2 As cModCoul) As Boolean Implements IEqualityComparer(Of cModCoul).Equals
+        Public Overloads Function Equals(ByVal x As cModCoul, ByVal y As cModCoul) As Boolean Implements IEqualityComparer(Of cModCoul).Equals
             ' Two objects match only when both ids match.
-            Return b1.idMod = b2.idMod And b1.idCoul = b2.idCoul
+            Return x.idMod = y.idMod And x.idCoul = y.idCoul
         End Function
-        Public Overloads Function GetHashCode(ByVal bx As cModCoul) As Integer Implements IEqualityComparer(Of cModCoul).GetHashCode
+        Public Overloads Function GetHashCode(ByVal obj As cModCoul) As Integer Implements IEqualityComparer(Of cModCoul).GetHashCode
             ' Equal pairs give equal hashes. Swapped pairs such as (1,2) and (2,1) share a
             ' hash, but Equals still tells them apart.
-            Return (bx.idMod Xor bx.idCoul).GetHashCode()
+            Return (obj.idMod Xor obj.idCoul).GetHashCode()
         End Function
     End Class
 

@@ -66,13 +66,13 @@ TRYAGAIN:
     End Sub
 
     Private Sub ChangeGrille()
-        Dim nbl As Integer = lstGrilles.SelectedIndex
+        Dim indexSelectionActuel As Integer = lstGrilles.SelectedIndex
         Using frm As New frmGri
             If frm.ShowDialog(lstGrilles.SelectedValue, lstGrilles.Text) = DialogResult.OK Then
                 RefreshData()
                 ' Reselects by position, not id, because the refresh reloads the list sorted by
                 ' name.
-                lstGrilles.SelectedIndex = nbl
+                lstGrilles.SelectedIndex = indexSelectionActuel
                 ChangeGrilleSelection()
             End If
         End Using

@@ -79,8 +79,8 @@ Public Class frmCrit
         ' Nothing means no name was entered, so nothing is saved.
         If (IsNothing([lib])) Then Exit Sub
         ' Names must be unique, so an existing criterion with this name stops the insert.
-        Dim nom As Critere = (From c As Critere In db.Criteres() Where c.nom = [lib]).FirstOrDefault
-        If (Not IsNothing(nom)) Then
+        Dim existant As Critere = (From c As Critere In db.Criteres() Where c.nom = [lib]).FirstOrDefault
+        If (Not IsNothing(existant)) Then
             SyvozaMessage.Show("Ce nom de critère existe déjà", "Erreur de saisie")
             Exit Sub
         End If

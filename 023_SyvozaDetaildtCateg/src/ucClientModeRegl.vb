@@ -46,9 +46,9 @@ Public Class ucClientModeRegl
                 Else
                     ' The combo is empty until InitData runs, so the name is read straight from
                     ' the database.
-                    Dim card = db.ModeReglClients.FirstOrDefault(Function(x) x.id = CInt(ar(0)))
-                    If Not IsNothing(card) Then
-                        If card.nom <> "Aucun" Then _modeReglStr = card.nom
+                    Dim mode = db.ModeReglClients.FirstOrDefault(Function(x) x.id = CInt(ar(0)))
+                    If Not IsNothing(mode) Then
+                        If mode.nom <> "Aucun" Then _modeReglStr = mode.nom
                     End If
                 End If
                 ' A bad number stops parsing there and keeps the remaining values unchanged.

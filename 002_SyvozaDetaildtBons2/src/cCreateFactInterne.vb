@@ -101,7 +101,7 @@ Friend Class cCreateFactInterne
             montant *= 1 + tp / 100
             If cf.HasTVA Then
                 For Each m As Double In slCommun.defs.gTVAMgr.GetAmounts()
-                    sTVA = CDbl(m) * (1 - cf.PRemise / 100)
+                    sTVA = m * (1 - cf.PRemise / 100)
                     sTVA *= 1 - cf.PEscompte / 100
                     sTVA *= 1 + tp / 100
                     tvaG += sTVA

@@ -135,7 +135,7 @@ Public Class frmRechFAInterne
                 ' The filter only returns types 3 and 4. Type 4 rows have their store names and
                 ' ids swapped so the Emetteur/Destinataire columns read the same way as for type
                 ' 3. Their amount goes to the credit column and is subtracted from the totals.
-                If CInt(cur("type")) = 3 Then
+                If CInt(cur("type")) = TypeFact.FactureInterne Then
                     r.Item(colDef.nomDest) = cur("nomDest")
                     r.Item(colDef.nomMag) = cur("nomMag")
                     r.Item(colDef.idMag) = cur("idMag")
@@ -267,7 +267,7 @@ Public Class frmRechFAInterne
     ''' </summary>
     Private Sub DSRechFactureInterne_BeforeFill(sender As System.Object, e As C1.Data.FillEventArgs) Handles DSRechFactureInterne.BeforeFill
         Dim filter As String = Syvoza.slCommun.defs.gMagSelector.BuildElemFilter("idMag")
-        Dim cond As String = "(" & "type=" & CInt(3)
+        Dim cond As String = "(" & "type=" & CInt(TypeFact.FactureInterne)
         If filter.Length Then
             cond &= " AND " & filter
         End If
@@ -280,7 +280,7 @@ Public Class frmRechFAInterne
         ' The same selector is reused here, but filtered on idDest, because type 4 rows store
         ' their stores the other way round.
         filter = Syvoza.slCommun.defs.gMagSelector.BuildElemFilter("idDest")
-        cond &= " OR " & "(type=" & CInt(4)
+        cond &= " OR " & "(type=" & CInt(TypeFact.AvoirInterne)
         If filter.Length Then
             cond &= " AND " & filter
         End If

@@ -49,7 +49,7 @@ Public Class ucCTLSeuil
 
     ''' <summary>
     ''' Call SetMode first, because CanUseLigneType is switched on here only when modeVisu is
-    ''' already edit, and nothing here switches it off. nbElemCTL(4) receives what FillCTLList
+    ''' already edit, and nothing here switches it off. nbElemCTL(ct_CTL_Mag) receives what FillCTLList
     ''' returns for the store list, which the refresh methods compare to 1.
     ''' </summary>
     Public Sub SetData(ByRef dv As C1.Data.C1DataView, ByVal idMod As Integer, ByVal useFilteredMag As Boolean)
@@ -74,7 +74,7 @@ Public Class ucCTLSeuil
 
 
         slMag = New slStVt.cInfoListDestBon
-        Me.nbElemCTL(4) = FillCTLList(dvMag, slMag, "id", "raison_sociale")
+        Me.nbElemCTL(CTLDataType.ct_CTL_Mag) = FillCTLList(dvMag, slMag, "id", "raison_sociale")
 
     End Sub
 
@@ -83,15 +83,15 @@ Public Class ucCTLSeuil
         DefineStyles()
         PrepareTailLong()
 
-        nbElemCTL(1) = FillAndSortCTLList(dvSeuil, slCoul, "idCoul", "couleur")
+        nbElemCTL(CTLDataType.ct_CTL_Coul) = FillAndSortCTLList(dvSeuil, slCoul, "idCoul", "couleur")
 
         CheckGridChange()
 
-        ' A store dimension is added only when nbElemCTL(4) is above 1. isCTL tells the caller
+        ' A store dimension is added only when nbElemCTL(ct_CTL_Mag) is above 1. isCTL tells the caller
         ' whether the colour and length layout was chosen.
-        If Me.nbElemCTL(3) <= 1 Then
+        If Me.nbElemCTL(CTLDataType.ct_CTL_Long) <= 1 Then
 
-            If Me.nbElemCTL(4) <= 1 Then
+            If Me.nbElemCTL(CTLDataType.ct_CTL_Mag) <= 1 Then
                 RefreshControlLayout(CTLDataType.ct_CTL_None, CTLDataType.ct_CTL_Coul, CTLDataType.ct_CTL_Tail, CTLDataType.ct_CTL_None)
             Else
                 RefreshControlLayout(CTLDataType.ct_CTL_None, CTLDataType.ct_CTL_Coul, CTLDataType.ct_CTL_Tail, CTLDataType.ct_CTL_Mag)
@@ -101,7 +101,7 @@ Public Class ucCTLSeuil
 
         Else
 
-            If Me.nbElemCTL(4) <= 1 Then
+            If Me.nbElemCTL(CTLDataType.ct_CTL_Mag) <= 1 Then
                 RefreshControlLayout(CTLDataType.ct_CTL_Coul, CTLDataType.ct_CTL_Long, CTLDataType.ct_CTL_Tail, CTLDataType.ct_CTL_None)
             Else
                 RefreshControlLayout(CTLDataType.ct_CTL_Coul, CTLDataType.ct_CTL_Long, CTLDataType.ct_CTL_Tail, CTLDataType.ct_CTL_Mag)
@@ -125,11 +125,11 @@ Public Class ucCTLSeuil
         PrepareTailLong()
 
         ' Zero here marks article mode, which PrepareGrids and PrintModeleHeader test.
-        Me.nbElemCTL(1) = 0
+        Me.nbElemCTL(CTLDataType.ct_CTL_Coul) = 0
 
-        If nbElemCTL(3) <= 1 Then
+        If nbElemCTL(CTLDataType.ct_CTL_Long) <= 1 Then
             RefreshControlLayout(CTLDataType.ct_CTL_None, CTLDataType.ct_CTL_Mag, CTLDataType.ct_CTL_Tail, CTLDataType.ct_CTL_None)
-        ElseIf nbElemCTL(4) <= 1 Then
+        ElseIf nbElemCTL(CTLDataType.ct_CTL_Mag) <= 1 Then
             RefreshControlLayout(CTLDataType.ct_CTL_None, CTLDataType.ct_CTL_Long, CTLDataType.ct_CTL_Tail, CTLDataType.ct_CTL_None)
         Else
             RefreshControlLayout(CTLDataType.ct_CTL_None, CTLDataType.ct_CTL_Long, CTLDataType.ct_CTL_Tail, CTLDataType.ct_CTL_Mag)
@@ -398,7 +398,7 @@ Public Class ucCTLSeuil
     ''' insert and the removal must stay paired, or the grid keeps an extra row or loses a real one.
     ''' </summary>
     Protected Overrides Function PrepareGrids() As Boolean
-        If Me.nbElemCTL(1) = 0 Then
+        If Me.nbElemCTL(CTLDataType.ct_CTL_Coul) = 0 Then
             SetupArticleRow(False)
             PrepareGrids = MyBase.PrepareGrids()
             SetupArticleRow(True)
@@ -441,7 +441,7 @@ Public Class ucCTLSeuil
 
         ' In article mode the colour and length come from the first data row, so dvSeuil must hold
         ' at least one row. An idLong of 0 keeps the length passed in.
-        If Me.nbElemCTL(1) = 0 Then
+        If Me.nbElemCTL(CTLDataType.ct_CTL_Coul) = 0 Then
             couleur = dvSeuil(0)("couleur")
             If CInt(dvSeuil(0)("idLong")) <> 0 Then
                 longueur = dvSeuil(0)("longueur")

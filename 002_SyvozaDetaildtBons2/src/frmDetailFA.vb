@@ -94,8 +94,7 @@ Public Class FrmDetailFa
         LastCol
 	End Enum
     ''' <summary>
-    ''' Column indexes of fgCumulModel. PrepareGrid also uses the literal indexes 7 to 14 for Qte to
-    ''' IdMod, and Cols.Count = 15 equals LastCol.
+    ''' Column indexes of fgCumulModel. PrepareGrid sets Cols.Count to LastCol.
     ''' </summary>
     Protected Enum ColDefModel
         IdLivr = 0
@@ -381,7 +380,7 @@ Public Class FrmDetailFa
             .AllowMerging = AllowMergingEnum.Custom
             .Rows.Count = 1
             .Rows(0).AllowMerging = True
-            .Cols.Count = 15
+            .Cols.Count = ColDefModel.LastCol
             .Cols(ColDefModel.IdMod).Visible = False
             .Cols(ColDefModel.IdLivr).Visible = False
             .Cols(ColDefModel.Couleur).Visible = chkShowColors.Checked
@@ -391,36 +390,36 @@ Public Class FrmDetailFa
             .Cols(ColDefModel.Scat).DataType = GetType(String)
             .Cols(ColDefModel.Model).DataType = GetType(String)
             .Cols(ColDefModel.Couleur).DataType = GetType(String)
-            Dim r As CellRange = .GetCellRange(0, 2, 0, 6)
+            Dim r As CellRange = .GetCellRange(0, ColDefModel.Fourn, 0, ColDefModel.Couleur)
             r.Data = "Désignation"
             .MergedRanges.Add(r)
-            .Cols(7).Caption = "Quantité"
-            .Cols(7).DataType = gGlobalOptions.QttType
-            .Cols(8).Caption = "Px Unit."
-            .Cols(8).Format = "c"
-            .Cols(8).DataType = GetType(Double)
-            .Cols(9).Caption = "Total HT"
-            .Cols(9).Format = "c"
-            .Cols(9).DataType = GetType(Double)
-            .Cols(10).Caption = "tx TVA"
-            .Cols(10).Format = "p"
-            .Cols(10).DataType = GetType(Double)
-            .Cols(11).Caption = "TVA"
-            .Cols(11).Format = "c"
-            .Cols(11).DataType = GetType(Double)
-            .Cols(12).Caption = "Total TTC"
-            .Cols(12).Format = "c"
-            .Cols(12).DataType = GetType(Double)
-            .Cols(13).Caption = "_POIDS"
-            .Cols(13).DataType = GetType(Double)
-            .Cols(13).Visible = False
-            .Cols(14).Caption = "_IDMOD"
+            .Cols(ColDefModel.Qte).Caption = "Quantité"
+            .Cols(ColDefModel.Qte).DataType = gGlobalOptions.QttType
+            .Cols(ColDefModel.PAM).Caption = "Px Unit."
+            .Cols(ColDefModel.PAM).Format = "c"
+            .Cols(ColDefModel.PAM).DataType = GetType(Double)
+            .Cols(ColDefModel.PAT).Caption = "Total HT"
+            .Cols(ColDefModel.PAT).Format = "c"
+            .Cols(ColDefModel.PAT).DataType = GetType(Double)
+            .Cols(ColDefModel.txTva).Caption = "tx TVA"
+            .Cols(ColDefModel.txTva).Format = "p"
+            .Cols(ColDefModel.txTva).DataType = GetType(Double)
+            .Cols(ColDefModel.montantTva).Caption = "TVA"
+            .Cols(ColDefModel.montantTva).Format = "c"
+            .Cols(ColDefModel.montantTva).DataType = GetType(Double)
+            .Cols(ColDefModel.TTC).Caption = "Total TTC"
+            .Cols(ColDefModel.TTC).Format = "c"
+            .Cols(ColDefModel.TTC).DataType = GetType(Double)
+            .Cols(ColDefModel.Poids).Caption = "_POIDS"
+            .Cols(ColDefModel.Poids).DataType = GetType(Double)
+            .Cols(ColDefModel.Poids).Visible = False
+            .Cols(ColDefModel.IdMod).Caption = "_IDMOD"
         End With
         With Me.fgDetail
             .AllowMerging = AllowMergingEnum.Custom
             .Rows.Count = 1
             .Rows(0).AllowMerging = True
-            .Cols.Count = 18
+            .Cols.Count = ColDefBonDetail.LastCol
             .Cols(ColDefBonDetail.IdLivr).Visible = False
             .Cols(ColDefBonDetail.IdArt).Caption = "Ref"
             .Cols(ColDefBonDetail.IdArt).DataType = GetType(Long)
@@ -434,7 +433,7 @@ Public Class FrmDetailFa
             .Cols(ColDefBonDetail.Taille).DataType = GetType(String)
             .Cols(ColDefBonDetail.Longueur).DataType = GetType(String)
             .Cols(ColDefBonDetail.Longueur).Visible = gGlobalOptions.UseLongueur
-            Dim r As CellRange = .GetCellRange(0, 3, 0, 9)
+            Dim r As CellRange = .GetCellRange(0, ColDefBonDetail.NomFourn, 0, ColDefBonDetail.Longueur)
             r.Data = "Désignation"
             .MergedRanges.Add(r)
             .Cols(ColDefBonDetail.Quantite).Caption = "Quantité"

@@ -913,19 +913,19 @@ Public Class FrmDetailFa
         If Not _modeSaisie And Not CBool(gridRow.Item(ColDef.IsAty)) Then
             Select Case modeDeBon
                 Case slBase.ModeBon.Acte
-                    Using ldtl As New slBons.frmDetailBL
-                        ldtl.SetReadOnlyMode()
-                        ldtl.ShowDialog(CInt(gridRow.Item(ColDef.IdBon)), AutoPrintMode.ReadForm)
+                    Using frm As New slBons.frmDetailBL
+                        frm.SetReadOnlyMode()
+                        frm.ShowDialog(CInt(gridRow.Item(ColDef.IdBon)), AutoPrintMode.ReadForm)
                     End Using
                 Case slBase.ModeBon.Interne
-                    Using ldtl As New slBons.frmDetailBLInterne
-                        ldtl.SetReadOnlyMode()
-                        ldtl.ShowDialog(CInt(gridRow.Item(ColDef.IdBon)), AutoPrintMode.ReadForm)
+                    Using frm As New slBons.frmDetailBLInterne
+                        frm.SetReadOnlyMode()
+                        frm.ShowDialog(CInt(gridRow.Item(ColDef.IdBon)), AutoPrintMode.ReadForm)
                     End Using
                 Case slBase.ModeBon.Client
-                    Using ldtl As New frmDetailBLClient
-                        ldtl.SetReadOnlyMode()
-                        ldtl.ShowDialog(CInt(gridRow.Item(ColDef.IdBon)), AutoPrintMode.ReadForm)
+                    Using frm As New frmDetailBLClient
+                        frm.SetReadOnlyMode()
+                        frm.ShowDialog(CInt(gridRow.Item(ColDef.IdBon)), AutoPrintMode.ReadForm)
                     End Using
             End Select
         End If
@@ -1031,12 +1031,12 @@ Public Class FrmDetailFa
     End Sub
 
     Private Sub ChangeMentionFacture()
-        Dim knewMention As String = slTools.cTools.GetMultilineInput("Mention facture", _
+        Dim newMention As String = slTools.cTools.GetMultilineInput("Mention facture", _
                                                                      If(_mention Is Nothing, _mentionDefaut, _mention), 500)
         ' In VB, Nothing compares equal to "", so both an empty and a cancelled input keep the
         ' current mention.
-        If knewMention <> Nothing Then
-            _mention = knewMention
+        If newMention <> Nothing Then
+            _mention = newMention
             dvBon(0)("mention") = _mention
         End If
     End Sub

@@ -139,22 +139,22 @@ Partial Public Class frmDetail
 		' TableLayoutPanel1 client coordinates. The panels must stay direct children of
 		' TableLayoutPanel1 for this comparison to hold.
 		Dim mousePos As Point = Me.TableLayoutPanel1.PointToClient(MousePosition)
-		Dim control As PanelPosition
+		Dim position As PanelPosition
 
 		If pnlTopLeft.Bounds.Contains(mousePos) Then
-			control = PanelPosition.TopLeft
+			position = PanelPosition.TopLeft
 		ElseIf Me.pnlTopRight.Bounds.Contains(mousePos) Then
-			control = PanelPosition.TopRight
+			position = PanelPosition.TopRight
 		Else
 			Return PanelPosition.None
 		End If
 
 		' Indexing throws KeyNotFoundException when no handler has been registered in panelList
 		' for this position.
-		If Me.panelList(control).IsBusy Then
+		If Me.panelList(position).IsBusy Then
 			Return PanelPosition.None
 		Else
-			Return control
+			Return position
 		End If
 	End Function
 

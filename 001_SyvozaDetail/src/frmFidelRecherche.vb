@@ -226,31 +226,31 @@ Public Class frmFidelRecherche
             StepProgressBar(idx / currentDV.Count)
             Dim dataRow As C1.Data.C1DataRow = currentDV(idx)
 
-            Dim ppRow As C1.Win.C1FlexGrid.Row = fgResult.Rows.Add
+            Dim gridRow As C1.Win.C1FlexGrid.Row = fgResult.Rows.Add
 
-            ppRow.Item(colDef.numero) = dataRow("id")
-            ppRow.Item(colDef.intit) = GetIntitule(CInt(dataRow("intitule")))
-            ppRow.Item(colDef.nom) = dataRow("nom")
-            ppRow.Item(colDef.prenom) = dataRow("prenom")
-            ppRow.Item(colDef.magasin) = dataRow("nomMag")
-            ppRow.Item(colDef.adresse) = dataRow("adr")
-            ppRow.Item(colDef.adresse2) = dataRow("adr2")
-            ppRow.Item(colDef.cp) = dataRow("cp")
-            ppRow.Item(colDef.ville) = dataRow("ville")
+            gridRow.Item(colDef.numero) = dataRow("id")
+            gridRow.Item(colDef.intit) = GetIntitule(CInt(dataRow("intitule")))
+            gridRow.Item(colDef.nom) = dataRow("nom")
+            gridRow.Item(colDef.prenom) = dataRow("prenom")
+            gridRow.Item(colDef.magasin) = dataRow("nomMag")
+            gridRow.Item(colDef.adresse) = dataRow("adr")
+            gridRow.Item(colDef.adresse2) = dataRow("adr2")
+            gridRow.Item(colDef.cp) = dataRow("cp")
+            gridRow.Item(colDef.ville) = dataRow("ville")
             'sortie numéro format téléphone et non format SMS
-            ppRow.Item(colDef.email) = dataRow("email")
-            ppRow.Item(colDef.mobile) = dataRow("mobile")
-            ppRow.Item(colDef.numInterne) = dataRow("numInterne")
+            gridRow.Item(colDef.email) = dataRow("email")
+            gridRow.Item(colDef.mobile) = dataRow("mobile")
+            gridRow.Item(colDef.numInterne) = dataRow("numInterne")
             ' The data holds opt-out flags; the grid shows their negation as opt-in.
-            ppRow.Item(colDef.isOptInSMS) = Not CBool(dataRow("isOptOut"))
-            ppRow.Item(colDef.isOptinMail) = Not CBool(dataRow("isMailOptOut"))
-            ppRow.Item(colDef.isWrongMobile) = dataRow("isWrongMobile")
-            ppRow.Item(colDef.obs) = dataRow("observations")
-            ppRow.Item(colDef.idMag) = dataRow("idMag")
+            gridRow.Item(colDef.isOptInSMS) = Not CBool(dataRow("isOptOut"))
+            gridRow.Item(colDef.isOptinMail) = Not CBool(dataRow("isMailOptOut"))
+            gridRow.Item(colDef.isWrongMobile) = dataRow("isWrongMobile")
+            gridRow.Item(colDef.obs) = dataRow("observations")
+            gridRow.Item(colDef.idMag) = dataRow("idMag")
             ' The dernierMag field is read only when the last-store option is checked, which is
             ' also when a LastMag view was chosen.
             If chkDisplayLastMag.Checked Then
-                ppRow.Item(colDef.dernierMag) = dataRow("dernierMag")
+                gridRow.Item(colDef.dernierMag) = dataRow("dernierMag")
             End If
 
             'Affichage du nb de passages sur la période
@@ -258,13 +258,13 @@ Public Class frmFidelRecherche
                 ' The per-period fields are read whenever the period box is checked; PassageOrCA
                 ' clears the box when neither CA nor passages has a filter, which is the same
                 ' condition FillGrid uses to choose a period view.
-                ppRow.Item(colDef.nbrPassages) = dataRow("nbrPassPer")
-                ppRow.Item(colDef.nbrArt) = dataRow("nbrArtPer")
-                ppRow.Item(colDef.montant) = dataRow("montantPer")
+                gridRow.Item(colDef.nbrPassages) = dataRow("nbrPassPer")
+                gridRow.Item(colDef.nbrArt) = dataRow("nbrArtPer")
+                gridRow.Item(colDef.montant) = dataRow("montantPer")
             Else
-                ppRow.Item(colDef.nbrPassages) = dataRow("nbrPassTot")
-                ppRow.Item(colDef.nbrArt) = dataRow("nbrArtTot")
-                ppRow.Item(colDef.montant) = dataRow("montantTot")
+                gridRow.Item(colDef.nbrPassages) = dataRow("nbrPassTot")
+                gridRow.Item(colDef.nbrArt) = dataRow("nbrArtTot")
+                gridRow.Item(colDef.montant) = dataRow("montantTot")
             End If
 
             'formattage du mois et du jour d'anniversaire
@@ -273,7 +273,7 @@ Public Class frmFidelRecherche
                 If dataRow("moisNaiss") Is DBNull.Value Then
                     ' Without a stored birth month the cell gets an empty string rather than a
                     ' date.
-                    ppRow.Item(colDef.dateAnniv) = ""
+                    gridRow.Item(colDef.dateAnniv) = ""
                 Else
                     Dim datestr As String
                     Dim nBirthDay As Int32
@@ -286,20 +286,20 @@ Public Class frmFidelRecherche
 
                     If Not (dataRow("anneeNaiss") Is DBNull.Value) Then
                         datestr = datestr + "/" & dataRow("anneeNaiss")
-                        ppRow.Item(colDef.dateAnniv) = CDate(datestr)
+                        gridRow.Item(colDef.dateAnniv) = CDate(datestr)
                     Else
-                        ppRow.Item(colDef.dateAnniv) = datestr
+                        gridRow.Item(colDef.dateAnniv) = datestr
                     End If
                 End If
                 '----------------
             End If
             If Not (dataRow("dernierAchat") Is DBNull.Value) Then
-                ppRow.Item(colDef.dateDernierAchat) = dataRow("dernierAchat")
+                gridRow.Item(colDef.dateDernierAchat) = dataRow("dernierAchat")
             End If
             'colonne creation
-            ppRow.Item(colDef.dateCrea) = dataRow("dateCreation")
+            gridRow.Item(colDef.dateCrea) = dataRow("dateCreation")
             'colonne modification
-            If ucFDateModif.HasFilter Then ppRow.Item(colDef.dateModif) = dataRow("dateModif")
+            If ucFDateModif.HasFilter Then gridRow.Item(colDef.dateModif) = dataRow("dateModif")
         Next idx
         Return currentDV.Count
     End Function
@@ -381,10 +381,10 @@ Public Class frmFidelRecherche
         If Not cTools.EnterCurrency("Montant du bonus à ajouter sur les cartes de fidélité sélectionnées ?", montant) Then Exit Sub
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         Using dc As New dcRechFidelDataContext(gDBConfigMgr.cxString)
-            For Each ppRow In CheckedRows()
+            For Each gridRow In CheckedRows()
                 ' One entry per checked row, using that row's card number and its idMag column;
                 ' the date is passed as text in the current culture's short date format.
-                dc.AddFidelDetail(CInt(ppRow(colDef.numero)), Now.ToShortDateString, -1, "BONUS FIDELITE", CInt(ppRow(colDef.idMag)), 1, CDec(montant), CDec(montant), False, 0, False)
+                dc.AddFidelDetail(CInt(gridRow(colDef.numero)), Now.ToShortDateString, -1, "BONUS FIDELITE", CInt(gridRow(colDef.idMag)), 1, CDec(montant), CDec(montant), False, 0, False)
             Next
         End Using
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default

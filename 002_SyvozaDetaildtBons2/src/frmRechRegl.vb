@@ -84,7 +84,7 @@ Public Class frmRechRegl
                 ' Invoices are reached through the link rows, so they are reset before those rows
                 ' are marked for deletion.
                 For Each rglFact As Regl_Fact In regl.Regl_Fact
-                    rglFact.FactureAvoir.etat = 0 'on repasse la facture à non réglée
+                    rglFact.FactureAvoir.etat = fact_etat.notRegl 'on repasse la facture à non réglée
                 Next
                 dc.Regl_Facts.DeleteAllOnSubmit(regl.Regl_Fact)
                 dc.Reglement.DeleteOnSubmit(regl)

@@ -132,7 +132,7 @@ Public Class frmReglDetail
                          Where fAv.id = id).First()
                 ' The invoice state is reset and committed immediately, whether or not the payment
                 ' is later validated.
-                f.etat = 0
+                f.etat = fact_etat.notRegl
                 dc.SubmitChanges()
             End Using
             fgFactures.Rows.Remove(row)
@@ -212,7 +212,7 @@ Public Class frmReglDetail
                 ' allocated to it across all payments, e.g. invoice 120.00 with allocations 50.00
                 ' + 70.00 gives 120.00.
                 If fr.f.montant = Math.Abs(fr.regle) Then
-                    fr.f.etat = 2
+                    fr.f.etat = fact_etat.Reglee
                 End If
             Next
             dc.SubmitChanges()

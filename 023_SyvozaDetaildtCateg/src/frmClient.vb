@@ -420,40 +420,40 @@ Public Class FrmClient
         Dim csv As New StringBuilder
         Dim ss As New cStringSeparator(";")
 
-        Dim ll As New List(Of String)
-        ll.Add("raison_sociale")
-        ll.Add("adresse")
-        ll.Add("code_postal")
-        ll.Add("ville")
-        ll.Add("pays")
-        ll.Add("telephone1")
-        ll.Add("telephone2")
-        ll.Add("telecopie")
-        ll.Add("responsable")
-        ll.Add("email")
-        ll.Add("siret")
-        ll.Add("numClient")
-        ll.Add("banque")
-        ll.Add("guichet")
-        ll.Add("compte")
-        ll.Add("rib")
-        ll.Add("observations")
-        ll.Add("marge")
-        ll.Add("remise")
-        ll.Add("livrAdresse")
-        ll.Add("livrAdresse2")
-        ll.Add("livrCodePostal")
-        ll.Add("livrVille")
-        ll.Add("livrPays")
+        Dim fields As New List(Of String)
+        fields.Add("raison_sociale")
+        fields.Add("adresse")
+        fields.Add("code_postal")
+        fields.Add("ville")
+        fields.Add("pays")
+        fields.Add("telephone1")
+        fields.Add("telephone2")
+        fields.Add("telecopie")
+        fields.Add("responsable")
+        fields.Add("email")
+        fields.Add("siret")
+        fields.Add("numClient")
+        fields.Add("banque")
+        fields.Add("guichet")
+        fields.Add("compte")
+        fields.Add("rib")
+        fields.Add("observations")
+        fields.Add("marge")
+        fields.Add("remise")
+        fields.Add("livrAdresse")
+        fields.Add("livrAdresse2")
+        fields.Add("livrCodePostal")
+        fields.Add("livrVille")
+        fields.Add("livrPays")
 
         ' Maps an agent id to its name. A duplicate id would throw on Add, and an idAgent that is
         ' missing from dvAgent would throw at lookup.
-        Dim dd As New Dictionary(Of Integer, String)
+        Dim agentNames As New Dictionary(Of Integer, String)
         For i As Integer = 0 To Me.dvAgent.Count - 1
-            dd.Add(Me.dvAgent.Item(i).Item("id"), Me.dvAgent.Item(i).Item("nom"))
+            agentNames.Add(Me.dvAgent.Item(i).Item("id"), Me.dvAgent.Item(i).Item("nom"))
         Next
 
-        For Each Field As String In ll
+        For Each Field As String In fields
             ss.AddElement(Field)
         Next
         ss.AddElement("Agent")
@@ -464,13 +464,13 @@ Public Class FrmClient
         Me.dvClient.RowFilter = ""
         For i As Integer = 0 To Me.dvClient.Count - 1
             Dim row As C1.Data.C1DataRow = Me.dvClient.Item(i)
-            For Each Field As String In ll
+            For Each Field As String In fields
                 ss.AddElement(row.Item(Field))
             Next
             If row.Item("idAgent") Is DBNull.Value Then
                 ss.AddElement("")
             Else
-                ss.AddElement(dd.Item(row.Item("idAgent")))
+                ss.AddElement(agentNames.Item(row.Item("idAgent")))
             End If
             csv.AppendLine(ss.Build)
             ss.Clean()
@@ -478,8 +478,8 @@ Public Class FrmClient
 
         ' The whole CSV is built before the file is chosen; if the save dialog is cancelled,
         ' nothing is written.
-        Dim tf As String = cTools.GetSaveFileName("Fichier cvs (*.csv)|*.csv", "Sélection du fichier d'exportation")
-        If tf IsNot Nothing Then File.WriteAllText(tf, csv.ToString)
+        Dim fileName As String = cTools.GetSaveFileName("Fichier cvs (*.csv)|*.csv", "Sélection du fichier d'exportation")
+        If fileName IsNot Nothing Then File.WriteAllText(fileName, csv.ToString)
     End Sub
 
 #End Region

@@ -606,9 +606,9 @@ Partial Public Class frmDetail
 #Region " Etiquettes "
 
     Private Sub EtiqSelectDefault(ByVal etiqType As typeEtiqEnum)
-        Using fidel As frmDefaultEtiq = New frmDefaultEtiq()
+        Using frm As frmDefaultEtiq = New frmDefaultEtiq()
             Dim res As DialogResult
-            res = fidel.ShowDialog(etiqType)
+            res = frm.ShowDialog(etiqType)
             ' Retry opens the label editor, OK rechecks the label commands, and any other result
             ' does nothing.
             Select Case res

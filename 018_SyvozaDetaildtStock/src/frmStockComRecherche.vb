@@ -652,8 +652,8 @@ Private myColList As New List(Of slCommun.cGridColDesc) From {
                             Me.ucStockCom.SetModeBon(TypeBon.CmdDépôtInterne, ModeVisualisation.Print)
                     End Select
 
-                    Dim b As Boolean
-                    Me.ucStockCom.RefreshCtrl(b)
+                    Dim isCTL As Boolean
+                    Me.ucStockCom.RefreshCtrl(isCTL)
 
                     Me.ucStockCom.PrintControl(Me.cp)
                 End If

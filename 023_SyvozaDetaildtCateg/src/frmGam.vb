@@ -182,29 +182,29 @@ Public Class frmGam
             Exit Sub
         End If
 
-        Dim i As Integer = CInt(lstCoul.SelectedValue)
+        Dim id As Integer = CInt(lstCoul.SelectedValue)
 
         ' On cherche si cette couleur n'a pas été supprimée de la gamme.
-        If coulChanges.Contains(0 - i) Then
-            coulChanges.Remove(0 - i)
+        If coulChanges.Contains(0 - id) Then
+            coulChanges.Remove(0 - id)
         Else
-            coulChanges.Add(i)
+            coulChanges.Add(id)
         End If
 
-        lstCoulGam.Items.Add(New ListItem(lstCoul.Text, i))
+        lstCoulGam.Items.Add(New ListItem(lstCoul.Text, id))
     End Sub
 
     Private Sub DelCoulGam()
         If lstCoulGam.SelectedIndex < 0 Then Exit Sub
 
         ' On ajoute ou retire la couleur de la liste
-        Dim i As Integer = CType(lstCoulGam.SelectedItem, ListItem).ID
+        Dim id As Integer = CType(lstCoulGam.SelectedItem, ListItem).ID
         ' A colour added this session only has to be dropped from the queue, since nothing was
         ' written yet.
-        If coulChanges.Contains(i) Then
-            coulChanges.Remove(i)
+        If coulChanges.Contains(id) Then
+            coulChanges.Remove(id)
         Else
-            coulChanges.Add(0 - i)
+            coulChanges.Add(0 - id)
         End If
 
         ' On retire la couleur de la ListBox

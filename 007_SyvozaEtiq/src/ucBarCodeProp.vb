@@ -26,8 +26,8 @@ Public Class ucBarCodeProp
 
         ' IDs 7 and 10 are also the cases in DisplaySymbologyDefaultValue; a symbology added here
         ' without a case there gets the sample data "0".
-        lstSymbology.Add(New Syvoza.slTools.ListItem(CType(etiqCtrl.WindowsControl, Barcode).symbologyNamefromID(CType(7, Barcode.Symbologies)), 7))
-        lstSymbology.Add(New Syvoza.slTools.ListItem(CType(etiqCtrl.WindowsControl, Barcode).symbologyNamefromID(CType(10, Barcode.Symbologies)), 10))
+        lstSymbology.Add(New Syvoza.slTools.ListItem(CType(etiqCtrl.WindowsControl, Barcode).symbologyNamefromID(Barcode.Symbologies.EAN13), 7))
+        lstSymbology.Add(New Syvoza.slTools.ListItem(CType(etiqCtrl.WindowsControl, Barcode).symbologyNamefromID(Barcode.Symbologies.Interleaved2of5), 10))
 
         lstBarHeight.Add(New cListItemStr("0,5 cm", "0.500"))
         lstBarHeight.Add(New cListItemStr("0,75 cm", "0.750"))
@@ -84,10 +84,10 @@ Public Class ucBarCodeProp
         With CType(m_etiqCtrl.WindowsControl, Barcode)
             ' Sample data is set per symbology along with whether a check character is added.
             Select Case .SymbologyID
-                Case CType(7, Barcode.Symbologies)
+                Case Barcode.Symbologies.EAN13
                     .DataToEncode = "555555500001"
                     .CheckCharacter = True
-                Case CType(10, Barcode.Symbologies)
+                Case Barcode.Symbologies.Interleaved2of5
                     .DataToEncode = "123456"
                     .CheckCharacter = False
                 Case Else

@@ -185,12 +185,12 @@ Public Class frmBaseEditor
         End If
         If etiqCtrl Is Nothing Then
             UcProperties = New ucEtiqProp(UcEtiq1.EtiqPage)
-            AppPropertiesPanel()
+            AddPropertiesPanel()
         Else
             ' If CreateProperty throws for an unsupported type, the previous panel has already
             ' been removed and disposed, and UcProperties stays Nothing.
             UcProperties = CreateProperty(etiqCtrl)
-            AppPropertiesPanel()
+            AddPropertiesPanel()
             UcProperties.ChangeControlData()
         End If
     End Sub
@@ -221,7 +221,7 @@ Public Class frmBaseEditor
     ''' Ajoute les objets au panel de propriétés
     ''' Initialises les propriétés
     ''' </remarks>
-    Private Sub AppPropertiesPanel()
+    Private Sub AddPropertiesPanel()
         ' The properties control is added before the title label, so the title sits behind it in
         ' z-order and WinForms lays it out first when docking; changing this order changes which
         ' control takes the space.

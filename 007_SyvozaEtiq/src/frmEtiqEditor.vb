@@ -540,7 +540,7 @@ Public Class frmEtiqEditor
     Private Sub cmd_EtiqNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_EtiqNew.Click
         CreateNewEtiq(typeEtiqEnum.typeProduit)
     End Sub
-    Private Sub cmd1_EtiqSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_EtiqSave.Click
+    Private Sub cmd_EtiqSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_EtiqSave.Click
         ' This command is enabled only while an editor is open, as set by UpdateMenu.
         frmEt.Save()
     End Sub
@@ -563,7 +563,7 @@ Public Class frmEtiqEditor
     Private Sub cmd_EtiqSelectCode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_EtiqSelectCode.Click
         SelectPriceCoding()
     End Sub
-    Private Sub cmd_EtiqSelectPAFunction_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_EtiqSelectPRFunction.Click
+    Private Sub cmd_EtiqSelectPRFunction_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_EtiqSelectPRFunction.Click
         SelectPReventeFormula()
     End Sub
     Private Sub cmd_FidelNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_FidelNew.Click

@@ -78,7 +78,7 @@ Partial Public Class frmOptions
             Dim lMagsExcl As New List(Of String)
             Dim lIds = FidelExcludedMagIds.Split(";"c)
             For Each MagId In lIds
-                lMagsExcl.Add(DirectCast(gMagSelector, cBaseElemSel).ElemName(CInt(MagId)))
+                lMagsExcl.Add(gMagSelector.ElemName(CInt(MagId)))
             Next
             lblMagExclusions.Text = String.Join(", ", lMagsExcl)
             tTip.SetToolTip(lblMagExclusions, lblMagExclusions.Text)
@@ -326,8 +326,8 @@ Partial Public Class frmOptions
             Next
             cbDepot.DisplayMember = "raison_sociale"
             cbDepot.ValueMember = "id"
-            cbDepot.DataSource = DirectCast(gMagSelector, cBaseElemSel).ElemList
-            If DirectCast(gMagSelector, cBaseElemSel).ElemList.Count <> 0 Then
+            cbDepot.DataSource = gMagSelector.ElemList
+            If gMagSelector.ElemList.Count <> 0 Then
                 ' An IdDepot of 0 means no depot was chosen, so the first store is selected. An
                 ' empty store list leaves the combo unselected.
                 If gGlobalOptions.IdDepot <> 0 Then

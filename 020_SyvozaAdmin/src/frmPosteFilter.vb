@@ -33,7 +33,7 @@ Public Class frmPosteFilter
             For i = 0 To .Count - 1
                 col = fgResult.Cols.Add()
                 ' Null or empty initials show as "??".
-                If Not CType(.Item(i)("initiales"), Object) Is DBNull.Value AndAlso CType(.Item(i)("initiales"), String) <> "" Then
+                If Not .Item(i)("initiales") Is DBNull.Value AndAlso CType(.Item(i)("initiales"), String) <> "" Then
                     col.Caption = CStr(.Item(i)("initiales"))
                 Else
                     col.Caption = "??"

@@ -492,7 +492,7 @@ Partial Public Class frmPostes
                         Dim title As String = Nothing
                         Dim selectedMagId As Integer = Nothing
 
-                        result = CType(gMagSelector, slCommun.cBaseElemSel).SelectOneElem(title, selectedMagId)
+                        result = gMagSelector.SelectOneElem(title, selectedMagId)
                         If Not result Then
                             Exit Sub
                         Else

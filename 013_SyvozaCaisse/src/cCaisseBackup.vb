@@ -115,7 +115,7 @@ Public Class cCaisseBackup
         Dim ok As Boolean = True
         Dim articlesDs As C1.Data.C1DataSet
         Dim articlesCDV, stocksCDV As C1.Data.C1DataView
-        Dim tmp As stockInfo
+        Dim stock As stockInfo
         Dim artWanted As artInfo
 
         If gTxMgr.isConnected Then
@@ -193,13 +193,13 @@ Public Class cCaisseBackup
             stocksListArray = New Hashtable
 
             For i = 0 To stocksCDV.Count - 1
-                tmp.qte = CInt(stocksCDV.Item(i)("qteStock"))
-                tmp.pv = CDbl(stocksCDV.Item(i)("pv"))
-                tmp.pvs = CDbl(stocksCDV.Item(i)("pvs"))
-                tmp.pa = CDbl(stocksCDV.Item(i)("pa"))
+                stock.qte = CInt(stocksCDV.Item(i)("qteStock"))
+                stock.pv = CDbl(stocksCDV.Item(i)("pv"))
+                stock.pvs = CDbl(stocksCDV.Item(i)("pvs"))
+                stock.pa = CDbl(stocksCDV.Item(i)("pa"))
                 ' Hashtable.Add throws on a repeated key, so the stocks view must hold at most one
                 ' row per idArt.
-                stocksListArray.Add(CLng(stocksCDV.Item(i)("idArt")), tmp)
+                stocksListArray.Add(CLng(stocksCDV.Item(i)("idArt")), stock)
             Next i
             tr.TraceTime("Fin préparation tables")
 
@@ -208,21 +208,21 @@ Public Class cCaisseBackup
             Dim formatter As New BinaryFormatter
             tr.TraceTime("Debut sauvegarde sur stream ")
             If ok Then
-                Dim stream1 As FileStream = New FileStream(artSaveFile, FileMode.OpenOrCreate, FileAccess.Write)
-                Dim stream2 As FileStream = New FileStream(artEANSaveFile, FileMode.OpenOrCreate, FileAccess.Write)
+                Dim artStream As FileStream = New FileStream(artSaveFile, FileMode.OpenOrCreate, FileAccess.Write)
+                Dim artEANStream As FileStream = New FileStream(artEANSaveFile, FileMode.OpenOrCreate, FileAccess.Write)
                 Try
-                    formatter.Serialize(stream1, artListArray)
-                    formatter.Serialize(stream2, artEANListArray)
+                    formatter.Serialize(artStream, artListArray)
+                    formatter.Serialize(artEANStream, artEANListArray)
                 Finally
-                    stream1.Close()
-                    stream2.Close()
+                    artStream.Close()
+                    artEANStream.Close()
                 End Try
             End If
-            Dim stream As FileStream = New FileStream(stocksSaveFile, FileMode.OpenOrCreate, FileAccess.Write)
+            Dim stocksStream As FileStream = New FileStream(stocksSaveFile, FileMode.OpenOrCreate, FileAccess.Write)
             Try
-                formatter.Serialize(stream, stocksListArray)
+                formatter.Serialize(stocksStream, stocksListArray)
             Finally
-                stream.Close()
+                stocksStream.Close()
             End Try
 
             tr.TraceTime("Fin sauvegarde stocks sur stream ")
@@ -268,11 +268,11 @@ Public Class cCaisseBackup
                 Exit Sub
             End If
             artEANListArray = New Hashtable
-            Dim stream1 As FileStream = New FileStream(artEANSaveFile, FileMode.Open, FileAccess.Read)
+            Dim artEANStream As FileStream = New FileStream(artEANSaveFile, FileMode.Open, FileAccess.Read)
             Try
-                artEANListArray = DirectCast(formatter.Deserialize(stream1), Hashtable)
+                artEANListArray = DirectCast(formatter.Deserialize(artEANStream), Hashtable)
             Finally
-                stream1.Close()
+                artEANStream.Close()
             End Try
         Else
             If Not My.Computer.FileSystem.FileExists(artSaveFile) Then
@@ -284,11 +284,11 @@ Public Class cCaisseBackup
                 Exit Sub
             End If
             artListArray = New Hashtable
-            Dim stream1 As FileStream = New FileStream(artSaveFile, FileMode.Open, FileAccess.Read)
+            Dim artStream As FileStream = New FileStream(artSaveFile, FileMode.Open, FileAccess.Read)
             Try
-                artListArray = DirectCast(formatter.Deserialize(stream1), Hashtable)
+                artListArray = DirectCast(formatter.Deserialize(artStream), Hashtable)
             Finally
-                stream1.Close()
+                artStream.Close()
             End Try
         End If
         If Not My.Computer.FileSystem.FileExists(stocksSaveFile) Then
@@ -299,11 +299,11 @@ Public Class cCaisseBackup
             Exit Sub
         End If
         stocksListArray = New Hashtable
-        Dim stream As FileStream = New FileStream(stocksSaveFile, FileMode.Open, FileAccess.Read)
+        Dim stocksStream As FileStream = New FileStream(stocksSaveFile, FileMode.Open, FileAccess.Read)
         Try
-            stocksListArray = DirectCast(formatter.Deserialize(stream), Hashtable)
+            stocksListArray = DirectCast(formatter.Deserialize(stocksStream), Hashtable)
         Finally
-            stream.Close()
+            stocksStream.Close()
         End Try
         tr.TraceFunctionExit()
     End Sub

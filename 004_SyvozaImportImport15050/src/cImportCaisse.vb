@@ -26,11 +26,11 @@ Public Class cImportCaisse
         Dim vente As New Import.CVente
         ' FileGet fills a ValueType by reference, so the record is read into this boxed copy and
         ' then unboxed into vente after each read.
-        Dim voidVente As ValueType = vente
+        Dim boxedVente As ValueType = vente
         Dim currentRow, det As Integer
         Dim [option] As String
         Dim isAcompte As Boolean
-        Dim montant As Integer
+        Dim numArticle As Integer
         Dim detail As String
         Dim sizeDet As Integer = Len(New CDetailVente)
         Dim regl As String
@@ -77,8 +77,8 @@ Public Class cImportCaisse
                             ' The loop has no end test. Reading past the last record throws, and
                             ' the empty IOException handler treats that as the normal end of the
                             ' file.
-                            FileGet(currentFileNum, voidVente, -1)
-                            vente = voidVente
+                            FileGet(currentFileNum, boxedVente, -1)
+                            vente = boxedVente
                             DoStepProgress(-1)
 
                             currentRow += 1
@@ -119,14 +119,14 @@ Public Class cImportCaisse
                                 fgResult.Rows.InsertNode(currentRow, 2)
                                 fgResult(currentRow, 2) = "Ligne " & i + 1
                                 detail = vente.detail.Substring(i * sizeDet, sizeDet)
-                                montant = CVI(detail.Substring(0, 4))
+                                numArticle = CVI(detail.Substring(0, 4))
                                 ' This mirrors Import: a deposit line with article 0 shows the
                                 ' ticket amount as its price.
-                                If montant = 0 AndAlso isAcompte Then
+                                If numArticle = 0 AndAlso isAcompte Then
                                     fgResult(currentRow, 8) = 0
                                     fgResult(currentRow, 9) = commonFunc.RealToDouble(vente.montant)
                                 Else
-                                    fgResult(currentRow, 8) = montant
+                                    fgResult(currentRow, 8) = numArticle
                                     fgResult(currentRow, 9) = commonFunc.RealToDouble(detail.Substring(4, 6))
                                     fgResult(currentRow, 10) = commonFunc.RealToDouble(detail.Substring(10, 6))
                                     fgResult(currentRow, 11) = CVS(detail.Substring(16, 2))
@@ -140,12 +140,12 @@ Public Class cImportCaisse
                                 fgResult.Rows.InsertNode(currentRow, 2)
                                 fgResult(currentRow, 2) = "Reglement " & i + 1
                                 regl = vente.reglement.Substring(i * sizeReg, sizeReg)
-                                Dim lReg, lMont As Byte
+                                Dim lReg, lLibelle As Byte
                                 lReg = Asc(regl.Substring(11, 1))
-                                lMont = Asc(regl.Substring(0, 1))
+                                lLibelle = Asc(regl.Substring(0, 1))
                                 Select Case lReg
                                     Case 1 'Espece
-                                        fgResult(currentRow, 14) = regl.Substring(1, lMont)
+                                        fgResult(currentRow, 14) = regl.Substring(1, lLibelle)
                                         If commonFunc.RealToDouble(regl.Substring(18, 6)) <> commonFunc.RealToDouble(regl.Substring(12, 6)) Then
                                             fgResult(currentRow, 15) = "Devise"
                                             fgResult(currentRow, 17) = commonFunc.RealToDouble(regl.Substring(18, 6))
@@ -158,14 +158,14 @@ Public Class cImportCaisse
                                         fgResult(currentRow, 14) = "Chèque"
                                         fgResult(currentRow, 15) = "Chèque"
                                         fgResult(currentRow, 17) = 0
-                                        fgResult(currentRow, 18) = regl.Substring(1, lMont)
+                                        fgResult(currentRow, 18) = regl.Substring(1, lLibelle)
                                     Case 3 'Carte
-                                        fgResult(currentRow, 14) = regl.Substring(1, lMont)
+                                        fgResult(currentRow, 14) = regl.Substring(1, lLibelle)
                                         fgResult(currentRow, 15) = "Carte"
                                         fgResult(currentRow, 17) = 0
                                         fgResult(currentRow, 18) = ""
                                     Case 4 'Acompte
-                                        fgResult(currentRow, 14) = regl.Substring(1, lMont)
+                                        fgResult(currentRow, 14) = regl.Substring(1, lLibelle)
                                         fgResult(currentRow, 15) = "Acompte/Avoir"
                                         fgResult(currentRow, 17) = 0
                                         fgResult(currentRow, 18) = ""
@@ -185,11 +185,11 @@ Public Class cImportCaisse
                             ' Sleep(0) yields the thread between records.
                             Thread.Sleep(0)
                         Loop
-                    Catch ex1 As IOException
-                    Catch ex2 As Exception
+                    Catch ex As IOException
+                    Catch ex As Exception
                         ' Any other error ends the whole preview. Import, by contrast, moves on to
                         ' the next file unless stopOnFatalError is set.
-                        DoRaiseException(ex2)
+                        DoRaiseException(ex)
                         Exit While
                     End Try
                     If importMgr.stopNow Then Exit While
@@ -213,7 +213,7 @@ Public Class cImportCaisse
 
     Public Overrides Sub Import()
         Dim vente As New Import.CVente
-        Dim voidVente As ValueType = vente
+        Dim boxedVente As ValueType = vente
         Dim idMag, idVendeur As Integer
         Dim nomVen As String
 
@@ -231,13 +231,13 @@ Public Class cImportCaisse
         Dim idTicket As Int32
 
         Dim [option] As Int32
-        Dim montant As Integer
+        Dim numArticle As Integer
         Dim detail As String
         Dim sizeDet As Integer = Len(New CDetailVente)
         Dim regl As String
         Dim sizeReg As Integer = Len(New CReglVente)
 
-        Dim lReg, lMont As Byte
+        Dim lReg, lLibelle As Byte
         Dim montantReg, TVA As Double
         Dim isAcompte As Boolean
         Dim remiseManuelle As Double
@@ -343,8 +343,8 @@ Public Class cImportCaisse
                     Dim numTicket As Integer = 0
                     Try
                         Do
-                            FileGet(currentFileNum, voidVente, -1)
-                            vente = voidVente
+                            FileGet(currentFileNum, boxedVente, -1)
+                            vente = boxedVente
                             DoStepProgress(-1)
                             numTicket += 1
                             nomVen = vente.vendeur.Substring(0, vente.sVendeur)
@@ -393,12 +393,12 @@ Public Class cImportCaisse
                             isRemiseManuelle = False
                             For i As Int32 = 0 To vente.tdet - 1 ' les détails
                                 detail = vente.detail.Substring(i * sizeDet, sizeDet)
-                                ' The first four bytes of a detail, held in montant, are the
+                                ' The first four bytes of a detail, held in numArticle, are the
                                 ' article number and are passed as idArticle.
-                                montant = CVI(detail.Substring(0, 4))
+                                numArticle = CVI(detail.Substring(0, 4))
                                 ' On a deposit ticket, a line with article 0 is stored at the
                                 ' whole ticket amount with no discount, VAT or cost.
-                                If montant = 0 AndAlso isAcompte Then
+                                If numArticle = 0 AndAlso isAcompte Then
                                     ' The parameter objects keep their values between Exec calls,
                                     ' so each branch must set every line field, including
                                     ' resetting idAncienArticle after a retry has set it.
@@ -444,7 +444,7 @@ Public Class cImportCaisse
                                         spAddTicketLigne.ChangeParamValue("TVA", TVA)
                                     End If
                                     spAddTicketLigne.ChangeParamValue("idAncienArticle", DBNull.Value)
-                                    spAddTicketLigne.ChangeParamValue("idArticle", montant)
+                                    spAddTicketLigne.ChangeParamValue("idArticle", numArticle)
                                     spAddTicketLigne.ChangeParamValue("pVente", commonFunc.RealToDouble(detail.Substring(4, 6)))
                                     spAddTicketLigne.ChangeParamValue("remise", remiseManuelle)
                                     spAddTicketLigne.ChangeParamValue("pAchat", commonFunc.RealToDouble(detail.Substring(24, 6)))
@@ -485,13 +485,13 @@ Public Class cImportCaisse
                                 ' The payment layout is: text length at byte 0, text from byte 1,
                                 ' payment type at byte 11, amount 12–17, currency amount 18–23.
                                 lReg = Asc(regl.Substring(11, 1))
-                                lMont = Asc(regl.Substring(0, 1))
+                                lLibelle = Asc(regl.Substring(0, 1))
                                 montantReg = commonFunc.RealToDouble(regl.Substring(12, 6))
                                 spAddTicketReglement.ChangeParamValue("montant", montantReg)
 
                                 Select Case lReg
                                     Case 1 'Espece
-                                        spAddTicketReglement.ChangeParamValue("libelle", regl.Substring(1, lMont))
+                                        spAddTicketReglement.ChangeParamValue("libelle", regl.Substring(1, lLibelle))
                                         ' A cash payment whose currency amount differs from its
                                         ' amount is stored as foreign currency with both values.
                                         If commonFunc.RealToDouble(regl.Substring(18, 6)) <> montantReg Then
@@ -507,14 +507,14 @@ Public Class cImportCaisse
                                         spAddTicketReglement.ChangeParamValue("idTypeReglement", TypeRegl.Cheque)
                                         ' A cheque with an empty text is stored with a null date.
                                         ' Otherwise the text is passed as the date.
-                                        If (lMont = 0) Then
+                                        If (lLibelle = 0) Then
                                             spAddTicketReglement.ChangeParamValue("date", DBNull.Value)
                                         Else
-                                            spAddTicketReglement.ChangeParamValue("date", regl.Substring(1, lMont))
+                                            spAddTicketReglement.ChangeParamValue("date", regl.Substring(1, lLibelle))
                                         End If
                                         spAddTicketReglement.ChangeParamValue("montantDevise", 0)
                                     Case 3 'Carte
-                                        spAddTicketReglement.ChangeParamValue("libelle", regl.Substring(1, lMont))
+                                        spAddTicketReglement.ChangeParamValue("libelle", regl.Substring(1, lLibelle))
                                         spAddTicketReglement.ChangeParamValue("idTypeReglement", TypeRegl.Carte)
                                         spAddTicketReglement.ChangeParamValue("date", DBNull.Value)
                                         spAddTicketReglement.ChangeParamValue("montantDevise", 0)
@@ -524,7 +524,7 @@ Public Class cImportCaisse
                                         spAddTicketReglement.ChangeParamValue("libelle", "")
                                         ' Type 4 is a deposit only when the text is "acompte" in
                                         ' any case. Every other text is a credit note.
-                                        If regl.Substring(1, lMont).ToLower = "acompte" Then
+                                        If regl.Substring(1, lLibelle).ToLower = "acompte" Then
                                             spAddTicketReglement.ChangeParamValue("idTypeReglement", TypeRegl.Acompte)
                                         Else
                                             spAddTicketReglement.ChangeParamValue("idTypeReglement", TypeRegl.Avoir)
@@ -544,16 +544,16 @@ Public Class cImportCaisse
                             Thread.Sleep(0)
                         Loop
 
-                    Catch ex1 As IOException
-                    Catch ex2 As Exception
-                        DoRaiseException(ex2)
+                    Catch ex As IOException
+                    Catch ex As Exception
+                        DoRaiseException(ex)
                         If importMgr.stopOnFatalError Then Exit While
                     End Try
 
                     If importMgr.stopNow Then Exit While
                 End While
-            Catch ex3 As Exception
-                DoRaiseException(ex3)
+            Catch ex As Exception
+                DoRaiseException(ex)
             End Try
             CaisseTerminateMultipleFile()
         End If
@@ -593,7 +593,7 @@ Public Class cImportCaisse
     End Sub
 
     Protected Function CaisseOpenNextFile() As Boolean
-        Dim offset As Long
+        Dim lFileLen As Long
 
         ' Closing the previous file adds its counters to the totals and resets them for the next
         ' file.
@@ -615,14 +615,14 @@ Public Class cImportCaisse
         End If
 
         currentFileName = CStr(fileTable(currentFileIndex))
-        offset = MyOpenFile(currentFileName, recordLength, currentFileNum)
-        If offset < 0 Then
+        lFileLen = MyOpenFile(currentFileName, recordLength, currentFileNum)
+        If lFileLen < 0 Then
             Return False
         End If
         ' The progress total is the number of records. It is one less when the first record is
         ' skipped.
-        If skipFirstRecord Then offset -= recordLength
-        DoInitFileProgress(offset / recordLength)
+        If skipFirstRecord Then lFileLen -= recordLength
+        DoInitFileProgress(lFileLen / recordLength)
         DoSelectFile(CStr(fileTable(currentFileIndex)))
         DoAddWarning(currentFileName, warningLevelEnum.debug)
         Return True

@@ -81,9 +81,9 @@ Public Module Import
       SyvozaMessage.Show(String.Format("Erreur d'ouverture de '{0}'", st), "Exception")
       Return -1
     Catch exp As Exception
-      Dim sole As New cTools.SyvozaException("Ouverture de fichier impossible", exp)
-      sole.AddParam("theFile", st)
-      Throw sole
+      Dim fileEx As New cTools.SyvozaException("Ouverture de fichier impossible", exp)
+      fileEx.AddParam("theFile", st)
+      Throw fileEx
     End Try
 
     Return lFileLen

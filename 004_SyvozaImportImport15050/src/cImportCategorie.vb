@@ -279,8 +279,8 @@ Public Class cImportCategorie
     ' Gammes
     Dim IGAMCOUL(1) As Object
 
-    Dim liste11 As New ArrayList
-    Dim liste6 As New ArrayList
+    Dim coulIds As New ArrayList
+    Dim tailIds As New ArrayList
 
     ' The old name is kept before overwriting because the existing range and grid are found by
     ' "ga_" and "gr_" plus that name.
@@ -410,7 +410,7 @@ Public Class cImportCategorie
       Else
         icoulid = CType(dvCoul.Item(pos)("id"), Integer)
       End If
-      liste11.Add(icoulid)
+      coulIds.Add(icoulid)
 
       ' Dans TGamCoul
       IGAMCOUL(1) = icoulid
@@ -436,7 +436,7 @@ Public Class cImportCategorie
     If dvGamCoul.Count > lnbcoul Then
       ' Walks backwards because each Delete shifts the later indexes of the filtered view.
       For j = dvGamCoul.Count - 1 To 0 Step -1
-        If Not liste11.Contains(dvGamCoul.Item(j)("idCoul")) Then
+        If Not coulIds.Contains(dvGamCoul.Item(j)("idCoul")) Then
           dvGamCoul.Item(j).Delete()
         End If
       Next
@@ -504,7 +504,7 @@ Public Class cImportCategorie
       Else
         itailid = CType(dvTail.Item(pos)("id"), Integer)
       End If
-      liste6.Add(itailid)
+      tailIds.Add(itailid)
 
 
       ' Dans TGriTaille
@@ -534,7 +534,7 @@ Public Class cImportCategorie
       dvGriTail.RowFilter = "idGri=" & lGriId
       If dvGriTail.Count > lnbtail Then
         For j = dvGriTail.Count - 1 To 0 Step -1
-          If Not liste6.Contains(dvGriTail.Item(j)("idTail")) Then
+          If Not tailIds.Contains(dvGriTail.Item(j)("idTail")) Then
             dvGriTail.Item(j).Delete()
           End If
         Next

@@ -60,7 +60,7 @@ Public Class frmListener
         _debugListener.Start()
     End Sub
 
-    Private Sub ArrêterToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mniStop.Click
+    Private Sub mniStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mniStop.Click
         If _debugListener.IsRunning Then
             _debugListener.Stop()
             mniStop.Text = "Démarrer"

@@ -35,7 +35,7 @@ Public Class frmTraceCfg
 
     Private Sub LoadLists()
         Dim pos, displayWidth0, displayWidth1 As Integer
-        Dim projectName, moduleName, tmpName As String
+        Dim projectName, moduleName, className As String
 
         Dim moduleList As Hashtable = Nothing
         ' The column widths are captured before any rows are added and restored afterwards, so the
@@ -48,13 +48,13 @@ Public Class frmTraceCfg
         Catch ex As Exception
         End Try
         If Not moduleList Is Nothing Then
-            For Each tmpName In moduleList.Keys
+            For Each className In moduleList.Keys
                 ' The name is split at its last dot, so "A.B.C" gives project "A.B" and module
                 ' "C". Names without a dot are skipped.
-                pos = tmpName.LastIndexOf(".")
+                pos = className.LastIndexOf(".")
                 If pos <> -1 Then
-                    projectName = tmpName.Substring(0, pos)
-                    moduleName = tmpName.Substring(pos + 1)
+                    projectName = className.Substring(0, pos)
+                    moduleName = className.Substring(pos + 1)
                     If projectList.Contains(projectName) Then
                         projectModuleList = CType(projectList(projectName), Collections.SortedList)
                     Else
@@ -258,7 +258,7 @@ Public Class frmTraceCfg
     ''' </summary>
     Public Sub GenerateModuleList()
         Dim section As String = Nothing
-        Dim tmpHash As New Hashtable
+        Dim moduleList As New Hashtable
 
         Cursor.Current = Cursors.WaitCursor
 
@@ -280,14 +280,14 @@ Public Class frmTraceCfg
             Do
                 Input(1, section)
 
-                tmpHash(section) = 0
+                moduleList(section) = 0
             Loop
         Catch ex As Exception
             FileClose(1)
         End Try
 
-        ConfigurationManager.Write("ModuleList", tmpHash)
-        tmpHash.Clear()
+        ConfigurationManager.Write("ModuleList", moduleList)
+        moduleList.Clear()
         FileCopy("ModuleList.xml", "..\Setup\ModuleList.xml")
 
         Cursor.Current = Cursors.Default

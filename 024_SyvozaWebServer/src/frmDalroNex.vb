@@ -172,7 +172,7 @@ Public Class frmDalroNex
 		End If
 	End Sub
 
-	Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+	Private Sub frmDalroNex_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		Me.notifyIcon.Visible = True
 		Me.Hide()
 	End Sub
@@ -322,7 +322,7 @@ Public Class frmDalroNex
 	End Sub
 
 
-	Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+	Private Sub frmDalroNex_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 		ResizeWindow()
 	End Sub
 
@@ -341,7 +341,7 @@ Public Class frmDalroNex
 	''' the tray. The server is stopped only on a real close, and it is Nothing in secondary
 	''' database mode.
 	''' </summary>
-	Private Sub frmMain_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+	Private Sub frmDalroNex_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 		If Not forceClose Then
 			Me.WindowState = FormWindowState.Minimized
 			e.Cancel = True
@@ -493,7 +493,6 @@ Public Class frmDalroNex
 	Private Sub Server_ClientConnected(ByVal sender As Object, ByVal e As ClientEventArgs) Handles server.ClientConnected
 		If OnUiThread(New EventHandler(Of ClientEventArgs)(AddressOf Server_ClientConnected), sender, e) Then Exit Sub
 		If Not updating Then
-			Dim pageArr(Me.lstTransfer.Columns.Count) As String
 			Dim item As TransferListItem = New TransferListItem
 			item.Text = e.HttpClient.RemoteAddress
 			item.Tag = e.HttpClient

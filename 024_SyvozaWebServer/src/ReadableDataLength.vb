@@ -3,7 +3,7 @@ Friend Class ReadableDataLength
 
     End Sub
     Public Shared Function Calculate(bytes As Long) As [String]
-        Dim decimalBytes As Decimal = CType(bytes, [Decimal])
+        Dim decimalBytes As Decimal = bytes
         ' Each unit switches at 96% of the next, so 1000 bytes shows as 0.98 KB; negatives stay in
         ' bytes.
         If decimalBytes < 1024 * 0.96 Then

@@ -179,10 +179,10 @@ Partial Public Class frmCaisse2
             End If
             ' An empty drawer password means the drawer opens without a prompt.
             If Not String.IsNullOrEmpty(slCommun.defs.gTicketOptMgr.OpenDrawerPass) Then
-                Dim res As String = cTools.GetInput(My.Resources.TxtEntrezLeMotDePasseDOuvertureDuTiroirCaisse, 50, True)
+                Dim typedPass As String = cTools.GetInput(My.Resources.TxtEntrezLeMotDePasseDOuvertureDuTiroirCaisse, 50, True)
                 ' With Or both sides are evaluated, and VB compares a Nothing string as "", so
                 ' a cancelled prompt also fails the match and ends here with only a beep.
-                If res Is Nothing Or res <> slCommun.defs.gTicketOptMgr.OpenDrawerPass Then
+                If typedPass Is Nothing Or typedPass <> slCommun.defs.gTicketOptMgr.OpenDrawerPass Then
                     Beep()
                     Exit Sub
                 End If
@@ -284,9 +284,9 @@ Partial Public Class frmCaisse2
         ' The code is asked for again until it matches the person or the prompt is cancelled,
         ' which returns Nothing. Nothing is recorded without a valid code.
         While True
-            Dim res As String = cTools.GetInput(My.Resources.TxtEntrezVotreCodePointeuse, 100, True)
-            If res Is Nothing Then Exit Sub
-            If slCaisse.Defs.gVendeurMgr.IsValidPassword(idVendeur, res) Then Exit While
+            Dim typedCode As String = cTools.GetInput(My.Resources.TxtEntrezVotreCodePointeuse, 100, True)
+            If typedCode Is Nothing Then Exit Sub
+            If slCaisse.Defs.gVendeurMgr.IsValidPassword(idVendeur, typedCode) Then Exit While
             SyvozaMessage.Show(My.Resources.ErrorCodeIncorrectOuNonDefiniPourCeVendeur, My.Resources.TitleAttention)
         End While
         ' The new status comes from the grid cell, not from the manager. If the cell is out of

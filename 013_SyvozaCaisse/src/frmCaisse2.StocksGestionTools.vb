@@ -320,8 +320,8 @@ Partial Public Class frmCaisse2
     ''' enabled, so the check repeats on the next tick.
     ''' </summary>
     Private Sub CheckConnectionThread()
-        Dim res As slTools.defs.ConnectionStatus = slConnect.defs.gTxMgr.CheckSQLConnection()
-        If res = slTools.defs.ConnectionStatus.Cnx Then
+        Dim status As slTools.defs.ConnectionStatus = slConnect.defs.gTxMgr.CheckSQLConnection()
+        If status = slTools.defs.ConnectionStatus.Cnx Then
             Me.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf ConnectionRestored))
         End If
     End Sub

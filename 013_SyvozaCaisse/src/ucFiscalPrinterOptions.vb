@@ -28,15 +28,15 @@ Public Class ucFiscalPrinterOptions
     End Property
 
     Private Async Sub btCheckFiscalPrinter_Click(sender As Object, e As EventArgs) Handles btCheckFiscalPrinter.Click
-        Dim r As CommandResponse
+        Dim response As CommandResponse
         Try
-            Dim F As New EpsonFiscalPrinter(PrinterUrl)
+            Dim printer As New EpsonFiscalPrinter(PrinterUrl)
             Using Status As New frmStatus
                 Status.Show(My.Resources.TestEnCours)
                 ' The status window stays open until the awaited call ends. Using closes it on
                 ' success and on error.
-                r = Await F.GetPrinterSerialNumberAsync()
-                SyvozaMessage.Show(My.Resources.ConnexionRéussie, My.Resources.NuméroDeSérieDeLImprimante & r.ResponseData, My.Resources.ImprimanteFiscale, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Information)
+                response = Await printer.GetPrinterSerialNumberAsync()
+                SyvozaMessage.Show(My.Resources.ConnexionRéussie, My.Resources.NuméroDeSérieDeLImprimante & response.ResponseData, My.Resources.ImprimanteFiscale, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Information)
             End Using
         Catch ex As Exception
             SyvozaMessage.Show(My.Resources.ErreurDeConnexionÀLImprimanteVeuillezVérifierVosParamètres, ex.Message, My.Resources.ImprimanteFiscale, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)

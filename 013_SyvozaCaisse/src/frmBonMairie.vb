@@ -17,13 +17,13 @@ Public Class frmBonMairie
 
   Private Sub RefreshMairies()
     Using dc As New dcCaisseDataContext(slConnect.defs.gDBConfigMgr.cxString)
-      Dim qy = From m In dc.FournMags _
+      Dim mairies = From m In dc.FournMags _
                Where m.type = 3 _
                Select New With {.id = m.id, .raison_sociale = m.raison_sociale}
       With cbMairie
         .DisplayMember = "raison_sociale"
         .ValueMember = "id"
-        .DataSource = qy
+        .DataSource = mairies
       End With
       cbMairie.RefreshCols()
     End Using
@@ -51,8 +51,8 @@ Public Class frmBonMairie
       Dim fournisseur = (From f In dc.FournMags _
                          Where f.id = cbMairie.SelectedValue).First
 
-      Dim descr As New AvAc
-      With descr
+      Dim avoir As New AvAc
+      With avoir
         .idMag = slBase.defs.MyPoste.IdMag
         .montant = CDec(tbMontant.Value)
         .client = tbNumBon.Text
@@ -72,9 +72,9 @@ Public Class frmBonMairie
               String.Format("Téléphone: {0}{1}", tbTelClient.Text, vbCrLf)
         .isBonMairie = True
       End With
-      dc.AvAcs.InsertOnSubmit(descr)
+      dc.AvAcs.InsertOnSubmit(avoir)
       ' This first submit has to come before the BonMairie is built, because the voucher record
-      ' links to descr.id.
+      ' links to avoir.id.
       dc.SubmitChanges()
 
       Dim bon As New BonMairie
@@ -87,9 +87,9 @@ Public Class frmBonMairie
       bon.nomClient = tbNomClient.Text
       bon.telClient = tbTelClient.Text
       bon.dateSaisie = Now.Date
-      ' descr.id is read here, so the AvAc must already be submitted above. With id 42 this stores
+      ' avoir.id is read here, so the AvAc must already be submitted above. With id 42 this stores
       ' "_42_".
-      bon.avoirs = String.Format("_{0}_", descr.id)
+      bon.avoirs = String.Format("_{0}_", avoir.id)
       dc.BonMairies.InsertOnSubmit(bon)
       dc.SubmitChanges()
 

@@ -324,10 +324,10 @@ Partial Public Class frmOptions
     ''' returns OK. It is saved with the other ticket options in ValidateForm.
     ''' </summary>
     Private Sub SetFormatOpt(ByVal i As Integer)
-        Using x As New frmTicketLineFormat
-            x.Init(gTicketOptMgr.FmtTicket(i))
-            If x.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                gTicketOptMgr.FmtTicket(i) = x.Result
+        Using dlg As New frmTicketLineFormat
+            dlg.Init(gTicketOptMgr.FmtTicket(i))
+            If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                gTicketOptMgr.FmtTicket(i) = dlg.Result
             End If
         End Using
     End Sub
@@ -380,10 +380,10 @@ Partial Public Class frmOptions
     ''' Invoice counterpart of SetFormatOpt. Valid indices are 1 to 10.
     ''' </summary>
     Private Sub SetFormatFactureOpt(ByVal i As Integer)
-        Using x As New frmTicketLineFormat
-            x.Init(gTicketOptMgr.FmtFacture(i))
-            If x.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                gTicketOptMgr.FmtFacture(i) = x.Result
+        Using dlg As New frmTicketLineFormat
+            dlg.Init(gTicketOptMgr.FmtFacture(i))
+            If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                gTicketOptMgr.FmtFacture(i) = dlg.Result
             End If
         End Using
     End Sub
@@ -594,19 +594,19 @@ Partial Public Class frmOptions
     End Sub
 
     Private Sub btChangeTicketLineContent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btChangeTicketLineContent.Click
-        Using x As New frmTicketLineContent
-            If x.ShowDialog(CStr(lblTicketLineContent.Tag)) = Windows.Forms.DialogResult.OK Then
-                lblTicketLineContent.Text = x.ReadableString
-                lblTicketLineContent.Tag = x.ConfigString
+        Using dlg As New frmTicketLineContent
+            If dlg.ShowDialog(CStr(lblTicketLineContent.Tag)) = Windows.Forms.DialogResult.OK Then
+                lblTicketLineContent.Text = dlg.ReadableString
+                lblTicketLineContent.Tag = dlg.ConfigString
             End If
         End Using
     End Sub
 
     Private Sub btChangeFactureLineContent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btChangeFactureLineContent.Click
-        Using x As New frmTicketLineContent
-            If x.ShowDialog(CStr(lblFactureLineContent.Tag)) = Windows.Forms.DialogResult.OK Then
-                lblFactureLineContent.Text = x.ReadableString
-                lblFactureLineContent.Tag = x.ConfigString
+        Using dlg As New frmTicketLineContent
+            If dlg.ShowDialog(CStr(lblFactureLineContent.Tag)) = Windows.Forms.DialogResult.OK Then
+                lblFactureLineContent.Text = dlg.ReadableString
+                lblFactureLineContent.Tag = dlg.ConfigString
             End If
         End Using
     End Sub

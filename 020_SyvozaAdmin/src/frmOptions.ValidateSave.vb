@@ -284,7 +284,7 @@ Partial Public Class frmOptions
   End Sub
 
   Private Sub AddDevise()
-    Dim m As String = ""
+    Dim errMsg As String = ""
     Dim s As String
     Using frm As New slTools.frmEnterName
       frm.MaxSize = 25
@@ -292,31 +292,31 @@ Partial Public Class frmOptions
 
       ' The name dialog is shown again, with an error text, until the name is new or the user
       ' cancels.
-      Do While frm.ShowDialog(My.Resources.TitleNomDeLaDevise, m) = Windows.Forms.DialogResult.OK
+      Do While frm.ShowDialog(My.Resources.TitleNomDeLaDevise, errMsg) = Windows.Forms.DialogResult.OK
         s = frm.Result
         If fgDevises.FindRow(s, 1, 0, False, True, False) < 0 Then
           ' Cancelling the rate still ends the method, so no currency is added and the name is not
           ' asked for again.
           Dim nFrm As New slTools.frmEnterNumber
           If nFrm.ShowDialog(My.Resources.TxtEntrezLeTauxDeConversionPour1Uro, 3, 0) = Windows.Forms.DialogResult.OK Then
-            Dim dv As C1.Data.C1DataRow
-            dv = dvDevise.AddNew
-            dv("nom") = s
-            dv("taux") = nFrm.Result
-            dv.EndEdit()
+            Dim row As C1.Data.C1DataRow
+            row = dvDevise.AddNew
+            row("nom") = s
+            row("taux") = nFrm.Result
+            row.EndEdit()
           End If
           nFrm.Dispose()
           nFrm = Nothing
           Exit Sub
         Else
-          m = My.Resources.ErrorCeNomExisteDeja
+          errMsg = My.Resources.ErrorCeNomExisteDeja
         End If
       Loop
     End Using
   End Sub
 
   Private Sub AddRemise()
-    Dim m As String = ""
+    Dim errMsg As String = ""
     ' Static, so the highest id is scanned once and then carried across calls. With an empty list
     ' it stays 0 and is scanned again next time.
     Static maxID As Integer = 0
@@ -330,26 +330,26 @@ Partial Public Class frmOptions
       frm.MaxSize = 30
       frm.SetDescription(My.Resources.TxtEntrezLeMessage)
       Dim s As String
-      Do While frm.ShowDialog(My.Resources.TitleMessageDeRemise, m) = Windows.Forms.DialogResult.OK
+      Do While frm.ShowDialog(My.Resources.TitleMessageDeRemise, errMsg) = Windows.Forms.DialogResult.OK
         s = frm.Result.Trim
         ' Reserved messages are matched in lower case after trimming. Duplicates are looked up in
         ' grid column 1.
         If reservedMessages.Contains(s.ToLower) Then
-          m = My.Resources.ErrorMessageReserve
+          errMsg = My.Resources.ErrorMessageReserve
         ElseIf fgRemise.FindRow(s, 1, 1, False, True, False) < 0 Then
-          Dim dv As C1.Data.C1DataRow
-          dv = dvTypeRemise.AddNew
-          dv("id") = maxID + 1
-          dv("nom") = s
-          dv("visible") = 1
+          Dim row As C1.Data.C1DataRow
+          row = dvTypeRemise.AddNew
+          row("id") = maxID + 1
+          row("nom") = s
+          row("visible") = 1
 
-          dv.EndEdit()
+          row.EndEdit()
           ' Incremented only after the row is committed, so the next message gets the following
           ' id.
           maxID = maxID + 1
           Exit Sub
         Else
-          m = My.Resources.ErrorCeMessageExisteDeja
+          errMsg = My.Resources.ErrorCeMessageExisteDeja
         End If
       Loop
     End Using

@@ -86,9 +86,9 @@ Public Class frmPosteFilter
         With fgResult
             ' The row takes the opposite of its first shop cell, so a mixed row becomes all ticked
             ' or all cleared.
-            Dim n As Boolean = CType(.Item(.Row, 2), Boolean)
+            Dim firstTicked As Boolean = CType(.Item(.Row, 2), Boolean)
             For j As Integer = 2 To .Cols.Count - 1
-                .Item(.Row, j) = Not n
+                .Item(.Row, j) = Not firstTicked
             Next
         End With
     End Sub

@@ -366,7 +366,7 @@ Partial Public Class frmPostes
     End Function
 
     Private Sub RenamePoste()
-        Dim res As String = Nothing
+        Dim newName As String = Nothing
         Dim oldName As String
         Dim frmsetup As New slTools.frmEnterName
         Dim idx As Integer
@@ -385,16 +385,16 @@ Partial Public Class frmPostes
         frmsetup.MaxSize = 29
 
         If frmsetup.ShowDialog(My.Resources.TitleNouveauNom) = DialogResult.OK Then
-            res = frmsetup.Result
+            newName = frmsetup.Result
         End If
         frmsetup.Dispose() : frmsetup = Nothing
 
         ' In Visual Basic a string compared with Nothing is treated as "", so this rejects both a
         ' cancelled dialog and empty input.
-        If res <> Nothing AndAlso res <> oldName AndAlso Not cAdminTools.IsSystemName(res) Then
+        If newName <> Nothing AndAlso newName <> oldName AndAlso Not cAdminTools.IsSystemName(newName) Then
             'verify we don't already have the same name
             For i = 1 To fgResult.Rows.Count - 1
-                If CStr(fgResult.Item(i, col)) = res Then
+                If CStr(fgResult.Item(i, col)) = newName Then
                     slTools.SyvozaMessage.Show(My.Resources.ErrorCeNomExisteDeja, My.Resources.TitleNouveauNom)
                     Exit Sub
                 End If
@@ -402,10 +402,10 @@ Partial Public Class frmPostes
 
             If CInt(fgResult.Item(fgResult.Row, coldef.type)) = TypePosteEnum.Caisse Then
                 idx = dvMag.Find(fgResult.Item(fgResult.Row, coldef.idMag))
-                dvMag(idx).Item("raison_sociale") = res
+                dvMag(idx).Item("raison_sociale") = newName
                 dvMag(idx).EndEdit()
                 If lstAddedMag.Contains(oldName) Then
-                    lstAddedMag.Add(res, lstAddedMag(oldName))
+                    lstAddedMag.Add(newName, lstAddedMag(oldName))
                     lstAddedMag.Remove(oldName)
                 End If
 
@@ -414,12 +414,12 @@ Partial Public Class frmPostes
                         curDescription = CStr(fgResult.Item(i, coldef.nom))
                         ' The poste keeps its number and takes the new store name. For example,
                         ' renaming "Lyon" to "Paris" turns "Lyon_2" into "Paris_2".
-                        newDescription = res & "_" & SubstringAfter(curDescription, "_")
+                        newDescription = newName & "_" & SubstringAfter(curDescription, "_")
                         idx = dvPoste.Find(curDescription)
                         dvPoste(idx).Item("description") = newDescription
                         dvPoste(idx).EndEdit()
                         fgResult.Item(i, coldef.nom) = newDescription
-                        fgResult.Item(i, coldef.nomMag) = res
+                        fgResult.Item(i, coldef.nomMag) = newName
                         'à  renommer après un update
                         If CInt(fgResult.Item(i, coldef.id)) > 0 Then
                             renameList.Add(curDescription, newDescription)
@@ -428,12 +428,12 @@ Partial Public Class frmPostes
                 Next
             Else
                 idx = dvPoste.Find(oldName)
-                dvPoste(idx).Item("description") = res
+                dvPoste(idx).Item("description") = newName
                 dvPoste(idx).EndEdit()
-                fgResult.Item(fgResult.Row, coldef.nom) = res
+                fgResult.Item(fgResult.Row, coldef.nom) = newName
                 'à  renommer après un update
                 If CInt(fgResult.Item(fgResult.Row, coldef.id)) > 0 Then
-                    renameList.Add(oldName, res)
+                    renameList.Add(oldName, newName)
                 End If
             End If
         End If

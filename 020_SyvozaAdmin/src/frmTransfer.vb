@@ -99,9 +99,9 @@ Partial Public Class frmTransfer
 
         lAzureInterface = AzureLoader.LoadAzureAssembly
         Dim listImages As New List(Of String)
-        Dim s As New frmStatus
+        Dim statusForm As New frmStatus
         Try
-            s.Show("Transfert en cours ...")
+            statusForm.Show("Transfert en cours ...")
 
             For Each item As String In Me.lstImages.CheckedItems
                 ' Upload paths are the image folder joined with each checked file name.
@@ -110,8 +110,8 @@ Partial Public Class frmTransfer
 
             lAzureInterface.UploadFiles(gCompanyCode, listImages)
         Finally
-            s.Hide()
-            s.Dispose()
+            statusForm.Hide()
+            statusForm.Dispose()
         End Try
 
     End Sub

@@ -107,14 +107,14 @@ Public Class frmExportComptable
     ''' <remarks></remarks>
     Private Sub FillGrid()
 
-        Dim num As String
+        Dim numCompte As String
 
         For l = 2 To fgExport.Rows.Count - 1
             For c = 2 To fgExport.Cols.Count - 1
                 ' When no number is known, the cell stays empty.
-                num = _opt.GetNumCompte(fgExport.Item(1, c), fgExport.Item(l, 1))
-                If num IsNot Nothing Then
-                    fgExport(l, c) = num
+                numCompte = _opt.GetNumCompte(fgExport.Item(1, c), fgExport.Item(l, 1))
+                If numCompte IsNot Nothing Then
+                    fgExport(l, c) = numCompte
                 End If
             Next
         Next
@@ -130,7 +130,6 @@ Public Class frmExportComptable
     ''' <remarks></remarks>
     Private Sub CopySelection()
         Dim sel = fgExport.Selection
-        Dim incr As Integer
 
         ' pas de copie sur la colonne des initiales
         ' ni pour les multiselection coté colonne
@@ -175,14 +174,14 @@ Public Class frmExportComptable
     ''' <remarks></remarks>
     Private Sub SaveData()
 
-        Dim str As String
+        Dim numCompte As String
 
         ' récupération des données dans la grille
         For l = 2 To fgExport.Rows.Count - 1
             For c = 2 To fgExport.Cols.Count - 1
                 ' An empty cell passes Nothing to SetNumCompte.
-                If fgExport(l, c) Is Nothing Then str = Nothing Else str = CStr(fgExport(l, c))
-                _opt.SetNumCompte(fgExport.Item(1, c), fgExport(l, 1), str)
+                If fgExport(l, c) Is Nothing Then numCompte = Nothing Else numCompte = CStr(fgExport(l, c))
+                _opt.SetNumCompte(fgExport.Item(1, c), fgExport(l, 1), numCompte)
             Next
         Next
 
@@ -225,11 +224,11 @@ Public Class frmExportComptable
         fgExport.AutoSizeCols()
     End Sub
 
-    Private Sub fgResult_MouseEnterCell(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgExport.MouseEnterCell
+    Private Sub fgExport_MouseEnterCell(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgExport.MouseEnterCell
         ShowTTip()
     End Sub
 
-    Private Sub fgResult_MouseLeaveCell(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgExport.MouseLeaveCell
+    Private Sub fgExport_MouseLeaveCell(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgExport.MouseLeaveCell
         tTip.SetToolTip(fgExport, "")
     End Sub
 
@@ -237,7 +236,7 @@ Public Class frmExportComptable
         SaveData()
     End Sub
 
-    Private Sub frmOptions_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmExportComptable_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F8 AndAlso btOK.Enabled AndAlso btOK.Visible Then
             ' Taking focus off the grid first lets a cell still being edited commit before
             ' SaveData reads it, as a click on OK would.

@@ -49,7 +49,7 @@ Public Class frmNumerotationBon
         SaveData()
     End Sub
 
-    Private Sub frmOptions_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmNumerotationBon_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F8 AndAlso btOK.Enabled AndAlso btOK.Visible Then
             ' Focus moves to the button first, as a click would, before saving.
             ActiveControl = Me.btOK

@@ -423,7 +423,7 @@ Partial Public Class frmOptions
     End If
   End Sub
 
-  Private Sub fgResult_MouseEnterCell(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgCaisseOpt.MouseEnterCell
+  Private Sub fgCaisseOpt_MouseEnterCell(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgCaisseOpt.MouseEnterCell
     Dim col As Integer = fgCaisseOpt.MouseCol
     ' On the header row, columns from 2 on show their own tip from ttips, indexed by column.
     ' Column 0 shows the whole-row hint.
@@ -436,7 +436,7 @@ Partial Public Class frmOptions
     End If
   End Sub
 
-  Private Sub fgResult_MouseLeaveCell(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgCaisseOpt.MouseLeaveCell
+  Private Sub fgCaisseOpt_MouseLeaveCell(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgCaisseOpt.MouseLeaveCell
     tTip.SetToolTip(fgCaisseOpt, "")
   End Sub
 

@@ -36,9 +36,9 @@ Public Class cMagView
         Using DB = New dcAdminDataContext(slConnect.defs.gDBConfigMgr.cxString)
             ' Deletes every row whose idMag is not the id of a FournMags row of type 2; if no such
             ' row exists, all rows go.
-            Dim l As IEnumerable(Of magView) = (From s In DB.magViews Where Not (From m In DB.FournMags Where m.type = 2).Select(Function(mag) mag.id).Contains(s.idMag) Select (s))
-            For Each lig In l
-                DB.magViews.DeleteOnSubmit(lig)
+            Dim orphanViews As IEnumerable(Of magView) = (From s In DB.magViews Where Not (From m In DB.FournMags Where m.type = 2).Select(Function(mag) mag.id).Contains(s.idMag) Select (s))
+            For Each orphanView In orphanViews
+                DB.magViews.DeleteOnSubmit(orphanView)
             Next
             DB.SubmitChanges()
         End Using

@@ -31,7 +31,7 @@ Public Class frmAccess
 
     Private Sub frmAccess_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim AccessStrings As New Hashtable
-        Dim rt As UserAccess
+        Dim access As UserAccess
         Dim lvl As AccessLevel
         Dim i As Integer
 
@@ -40,10 +40,10 @@ Public Class frmAccess
 
         ' Row 0 is the header row, so feature rows start at index 1; the hidden id column carries
         ' the UserAccess key for each row.
-        For Each rt In AccessStrings.Keys
+        For Each access In AccessStrings.Keys
             Dim row As C1.Win.C1FlexGrid.Row = Me.fgAccess.Rows.Add
-            row.Item(colDef.id) = rt
-            row.Item(colDef.accessStr) = AccessStrings.Item(rt)
+            row.Item(colDef.id) = access
+            row.Item(colDef.accessStr) = AccessStrings.Item(access)
         Next
 
         For lvl = AccessLevel.Level1 To AccessLevel.Level4

@@ -8,15 +8,15 @@ Partial Public Class frmOptions
     Inherits Syvoza.slBase.frmBaseDlg
 
     Private Sub fgCaisseOpt_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles fgCaisseOpt.DoubleClick
-        Dim bVal As Boolean
+        Dim firstTicked As Boolean
         Dim i As Integer
 
         'Double clic sur la colonne 0 -> Si la ligne est non cliquée alors on clique
         If fgCaisseOpt.Col = 0 AndAlso fgCaisseOpt.Row >= 1 Then
             'Si la ligne est non cliquée alors on clique
-            bVal = CBool(fgCaisseOpt(fgCaisseOpt.Row, 2))
+            firstTicked = CBool(fgCaisseOpt(fgCaisseOpt.Row, 2))
             For i = 2 To fgCaisseOpt.Cols.Count - 1
-                fgCaisseOpt(fgCaisseOpt.Row, i) = Not bVal
+                fgCaisseOpt(fgCaisseOpt.Row, i) = Not firstTicked
             Next
         End If
     End Sub

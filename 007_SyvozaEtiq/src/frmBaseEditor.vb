@@ -93,7 +93,7 @@ Public Class frmBaseEditor
     ''' l'étiquette et toute la barre d'outils
     ''' (correspond à la zone non déplacable de l'étiquette)
     ''' </remarks>
-    Private Sub frmEtiq_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmBaseEditor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         ' Docking is released so that ResizeControlToMin can give the label its minimum size.
         ' Docking goes back to Fill once the window is sized.

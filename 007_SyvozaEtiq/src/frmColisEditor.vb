@@ -110,7 +110,7 @@ Public Class frmColisEditor
         UcEtiq1.currentDBLabelType = DBLabels.colisage
     End Sub
 
-    Private Sub cmdColisPACode_Click(ByVal sender As System.Object, ByVal e As C1.Win.C1Command.ClickEventArgs) Handles cmdColisPRCode.Click
+    Private Sub cmdColisPRCode_Click(ByVal sender As System.Object, ByVal e As C1.Win.C1Command.ClickEventArgs) Handles cmdColisPRCode.Click
         UcEtiq1.currentEditMode = ctrlTypeEnum.DBLabel
         UcEtiq1.currentDBLabelType = DBLabels.codeProductRange
     End Sub

@@ -553,7 +553,7 @@ Public Class frmEtiqEditor
     Private Sub cmd_EtiqPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_EtiqPreview.Click
         frmEt.UcEtiq1.PrintPreview()
     End Sub
-    Private Sub cmdDeleteControl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_DeleteControl.Click
+    Private Sub cmd_DeleteControl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_DeleteControl.Click
         If frmEt Is Nothing = False Then
             frmEt.UcEtiq1.DeleteCurrentControl()
         End If

@@ -110,7 +110,7 @@ Public Class frmFidelEditor
         UcEtiq1.currentDBLabelType = dbLabelEnum.FidelPrenom
     End Sub
 
-    Private Sub cmdFidelPrenomNom_Click(sender As Object, e As ClickEventArgs) Handles cmdFidelNomComplet.Click
+    Private Sub cmdFidelNomComplet_Click(sender As Object, e As ClickEventArgs) Handles cmdFidelNomComplet.Click
         UcEtiq1.currentEditMode = slEtiq.ctrlTypeEnum.ExtDBLabel
         UcEtiq1.currentDBLabelType = dbLabelEnum.FidelPrenomNom
     End Sub

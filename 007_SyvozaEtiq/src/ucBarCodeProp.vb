@@ -129,7 +129,7 @@ Public Class ucBarCodeProp
         End If
     End Sub
 
-    Private Sub cbOrientationation_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbOrientation.SelectedIndexChanged
+    Private Sub cbOrientation_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbOrientation.SelectedIndexChanged
         If Not m_initializing Then
             ' Integer division back to quarter turns, e.g. 270 \ 90 = 3.
             CType(m_etiqCtrl.WindowsControl, Barcode).RotationAngle = CInt(cbOrientation.SelectedValue) \ 90

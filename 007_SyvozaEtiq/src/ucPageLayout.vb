@@ -191,7 +191,7 @@ Public Class ucPageLayout
         End Get
     End Property
 
-    Private Sub tbEtiqWidth_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbTopSpace.TextChanged
+    Private Sub tbTopSpace_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbTopSpace.TextChanged
         m_valueChanged = True
     End Sub
 
@@ -211,7 +211,7 @@ Public Class ucPageLayout
         m_valueChanged = True
     End Sub
 
-    Private Sub tbEtiqWidth_TextChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbEtiqWidth.TextChanged
+    Private Sub tbEtiqWidth_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbEtiqWidth.TextChanged
         m_valueChanged = True
     End Sub
 

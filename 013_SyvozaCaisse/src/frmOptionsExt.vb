@@ -122,7 +122,7 @@ Public Class frmOptionsExt
         ValidateForm()
     End Sub
 
-    Private Sub frmOptions_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmOptionsExt_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.F8 Then
             ValidateForm()
         End If

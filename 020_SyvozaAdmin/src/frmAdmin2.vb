@@ -50,7 +50,7 @@ Public Class frmAdmin2
     ''' Start-up sequence. Each failing check calls Application.Exit and returns, so every later
     ''' step can assume the earlier checks passed.
     ''' </summary>
-    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmAdmin2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         tr.TraceFunctionEntry(False)
 
         ' Hide status bar sub panes, display status bar
@@ -756,7 +756,7 @@ Public Class frmAdmin2
     End Sub
 
 
-    Private Sub mnuInit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDBInit.Click
+    Private Sub mnuDBInit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDBInit.Click
         InitDatabase()
     End Sub
 

@@ -89,7 +89,7 @@ Partial Public Class frmMag
 
     Private changingMention As Boolean
 
-    Private Sub lblMentionFacture_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblMention.ValueChanged
+    Private Sub lblMention_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblMention.ValueChanged
         If Not changingMention Then
             changingMention = True
             ' A null mention is shown as 0 in the control.

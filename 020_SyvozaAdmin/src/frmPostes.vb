@@ -878,7 +878,7 @@ Partial Public Class frmPostes
         SaveData()
     End Sub
 
-    Private Sub frmMag_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmPostes_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' F8 saves and closes the dialog. DialogResult is set only if SaveData returns without
         ' throwing.
         If e.KeyCode = Keys.F8 AndAlso btOK.Enabled AndAlso btOK.Visible Then

@@ -142,7 +142,7 @@ Public Class frmVersion
         ProcessNotification()
     End Sub
 
-    Private Sub frmMag_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmVersion_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' Same guard as the button, so F8 cannot send while it is disabled or hidden.
         If e.KeyCode = Keys.F8 AndAlso btOK.Enabled AndAlso btOK.Visible Then
             ProcessNotification()

@@ -92,12 +92,12 @@ Public Class frmMairie
 
     Private Sub frmMairie_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         ' Return pour changer le focus si on est dans le formulaire
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = vbCr Then
             ' Enter acts as Tab only between the address and phone boxes, so this depends on their
             ' tab order.
             If Me.ActiveControl.TabIndex >= tbAdresse.TabIndex AndAlso _
                Me.ActiveControl.TabIndex <= tbTelOne.TabIndex Then
-                System.Windows.Forms.SendKeys.Send(Chr(9))
+                System.Windows.Forms.SendKeys.Send(vbTab)
                 e.Handled = True
             End If
         End If

@@ -317,7 +317,7 @@ Partial Public Class frmOptions
             End If
 
             ' CR+LF fills placeholder {0} to break the message onto two lines.
-            Me.lblInit.Text = String.Format(My.Resources.TxtPremierLancementDeLApplication0VousDevezChoisirLePoste, Chr(13) & Chr(10))
+            Me.lblInit.Text = String.Format(My.Resources.TxtPremierLancementDeLApplication0VousDevezChoisirLePoste, vbCrLf)
 
             dtOptions.SelectedTab = dtpInit
 

@@ -214,11 +214,11 @@ Partial Public Class frmCaisse2
             Dim imageMap As New Hashtable
             imageMap.Add(False, My.Resources.Red_32)
             imageMap.Add(True, My.Resources.Green_32)
-            fgPointeuse.Cols(2).ImageMap = imageMap
-            fgPointeuse.Cols(2).ImageAndText = False
+            fgPointeuse.Cols(colDefPointeuse.status).ImageMap = imageMap
+            fgPointeuse.Cols(colDefPointeuse.status).ImageAndText = False
 
             fgPointeuse.BackColor = Drawing.Color.FromArgb(slBase.defs.MyPoste.MainWindowBackColor)
-            fgPointeuse.Cols(0).Visible = False 'id vendeur (caché)
+            fgPointeuse.Cols(colDefPointeuse.id).Visible = False 'id vendeur (caché)
             fgPointeuse.ScrollBars = ScrollBars.Both
             FillListePointeuse()
             fgPointeuse.Visible = True
@@ -244,27 +244,27 @@ Partial Public Class frmCaisse2
             If idVendeur Then
                 r = fgPointeuse.Rows.Add()
                 r.Height = 30
-                r(0) = idVendeur
-                r(1) = slCaisse.Defs.gVendeurMgr.VendeurName(idVendeur)
+                r(colDefPointeuse.id) = idVendeur
+                r(colDefPointeuse.nomComplet) = slCaisse.Defs.gVendeurMgr.VendeurName(idVendeur)
                 Dim stP As slCaisse.cVendeurMgr.typePointage = slCaisse.Defs.gVendeurMgr.VendeurStatusPointage(idVendeur, slBase.defs.MyPoste.IdMag)
                 ' Only Depart shows as absent. Every other status, including a person who has
                 ' never clocked, shows as present.
                 If stP = slCaisse.cVendeurMgr.typePointage.Depart Then
-                    r(2) = False
+                    r(colDefPointeuse.status) = False
                 Else
-                    r(2) = True
+                    r(colDefPointeuse.status) = True
                 End If
             End If
         Next
         ' Rows are sorted by name before the filler row is added, so the filler always stays
         ' last.
-        fgPointeuse.Sort(C1.Win.C1FlexGrid.SortFlags.Ascending, 1)
+        fgPointeuse.Sort(C1.Win.C1FlexGrid.SortFlags.Ascending, colDefPointeuse.nomComplet)
         ' The filler row is added only when there is no vertical scrollbar. Its id of -1 is
         ' how the double-click and resize handlers recognise it.
         If (fgPointeuse.ScrollBarsVisible And ScrollBars.Vertical) = 0 Then
             'add white line at end of column
             r = fgPointeuse.Rows.Add()
-            r(0) = -1
+            r(colDefPointeuse.id) = -1
             ' The filler row grows by the gap between its bottom and the grid height. For
             ' example, a grid 400 high with the filler 30 high ending at 250 gives a height of
             ' 30 + 150 = 180.
@@ -279,7 +279,7 @@ Partial Public Class frmCaisse2
     Private Sub ChangePointeuseStatus(ByVal row As Integer)
 
         Dim stPrev As Boolean
-        Dim idVendeur As Integer = CInt(fgPointeuse(row, 0))
+        Dim idVendeur As Integer = CInt(fgPointeuse(row, colDefPointeuse.id))
 
         ' The code is asked for again until it matches the person or the prompt is cancelled,
         ' which returns Nothing. Nothing is recorded without a valid code.
@@ -291,13 +291,13 @@ Partial Public Class frmCaisse2
         End While
         ' The new status comes from the grid cell, not from the manager. If the cell is out of
         ' date, the opposite movement is recorded.
-        stPrev = fgPointeuse(row, 2)
+        stPrev = fgPointeuse(row, colDefPointeuse.status)
         If stPrev Then
             slCaisse.Defs.gVendeurMgr.AddPointage(idVendeur, slCaisse.cVendeurMgr.typePointage.Depart)
-            fgPointeuse(row, 2) = False
+            fgPointeuse(row, colDefPointeuse.status) = False
         Else
             slCaisse.Defs.gVendeurMgr.AddPointage(idVendeur, slCaisse.cVendeurMgr.typePointage.Arrivee)
-            fgPointeuse(row, 2) = True
+            fgPointeuse(row, colDefPointeuse.status) = True
         End If
 
     End Sub
@@ -305,10 +305,10 @@ Partial Public Class frmCaisse2
     Private Sub fgPointeuse_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) _
         Handles fgPointeuse.DoubleClick
 
-        If fgPointeuse.MouseCol <> 2 Then Exit Sub
+        If fgPointeuse.MouseCol <> colDefPointeuse.status Then Exit Sub
         ' The bottom row is ignored when it is the -1 filler row, so clicking below the staff
         ' list records nothing.
-        If (fgPointeuse.MouseRow <> fgPointeuse.BottomRow OrElse CInt(fgPointeuse(fgPointeuse.BottomRow, 0)) <> -1) Then
+        If (fgPointeuse.MouseRow <> fgPointeuse.BottomRow OrElse CInt(fgPointeuse(fgPointeuse.BottomRow, colDefPointeuse.id)) <> -1) Then
             ChangePointeuseStatus(fgPointeuse.MouseRow)
         End If
 
@@ -321,7 +321,7 @@ Partial Public Class frmCaisse2
         ' filler. Otherwise rows keep their heights.
         If Not (Me.Visible AndAlso Me.fgPointeuse.Visible) Then Exit Sub
         Dim r As C1.Win.C1FlexGrid.Row = Me.fgPointeuse.Rows(Me.fgPointeuse.BottomRow)
-        If CInt(r(0)) <> -1 Then Exit Sub
+        If CInt(r(colDefPointeuse.id)) <> -1 Then Exit Sub
 
         r.Height = r.HeightDisplay + (Me.fgPointeuse.Height - r.Bottom)
 

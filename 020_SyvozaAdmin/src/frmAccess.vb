@@ -54,7 +54,7 @@ Public Class frmAccess
 
         ' Sorting by the description column moves whole rows, so each id stays paired with its
         ' checkboxes.
-        Me.fgAccess.Sort(C1.Win.C1FlexGrid.SortFlags.Ascending, 0)
+        Me.fgAccess.Sort(C1.Win.C1FlexGrid.SortFlags.Ascending, colDef.accessStr)
 
         Me.fgAccess.AutoSizeCols()
         Me.fgAccess.Select(1, 1)

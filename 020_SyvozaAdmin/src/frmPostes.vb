@@ -212,7 +212,7 @@ Partial Public Class frmPostes
         Dim i As Integer
         For i = 1 To fgResult.Rows.Count - 1
             ' Column 0 is coldef.id. The loop starts at 1 to skip the header row.
-            If CInt(fgResult.Item(i, 0)) = idPoste Then
+            If CInt(fgResult.Item(i, coldef.id)) = idPoste Then
                 fgResult.RemoveItem(i)
                 Exit For
             End If

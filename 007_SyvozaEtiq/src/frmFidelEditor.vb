@@ -67,8 +67,8 @@ Public Class frmFidelEditor
         Dim rect As Rectangle = Me.cmdLinkFidelMenu.Bounds
         ' The fake left click lands 2 pixels inside the link's top-right corner so it stays within
         ' its bounds. For bounds X 100 to 180 and Y 0 to 24, the point is (178, 2).
-        Dim mea As New MouseEventArgs(MouseButtons.Left, 1, rect.Right - 2, rect.Top + 2, 0)
-        Dim args() As Object = {mea}
+        Dim mouseArgs As New MouseEventArgs(MouseButtons.Left, 1, rect.Right - 2, rect.Top + 2, 0)
+        Dim args() As Object = {mouseArgs}
         ' Calls the toolbar's non-public OnMouseDown by reflection, so the fidel menu drops down
         ' as if the link had been clicked. If that member is renamed or removed, InvokeMember
         ' throws MissingMethodException.

@@ -28,17 +28,17 @@ Namespace My
         End Sub
 
         Private Sub MyApplication_Startup(sender As Object, e As StartupEventArgs) Handles Me.Startup
-            Dim c As String = ""
-            Dim f As System.Globalization.CultureInfo
+            Dim lang As String = ""
+            Dim frCulture As System.Globalization.CultureInfo
             If My.Application.CommandLineArgs.Contains("-l") Then
                 Dim i As Integer = My.Application.CommandLineArgs.IndexOf("-l")
                 If My.Application.CommandLineArgs.Count - 1 > i Then
-                    c = My.Application.CommandLineArgs(i + 1)
+                    lang = My.Application.CommandLineArgs(i + 1)
                 End If
             ElseIf Environment.GetEnvironmentVariable("SYVOZA_LANG", EnvironmentVariableTarget.User) IsNot Nothing Then
-                c = Environment.GetEnvironmentVariable("SYVOZA_LANG", EnvironmentVariableTarget.User)
+                lang = Environment.GetEnvironmentVariable("SYVOZA_LANG", EnvironmentVariableTarget.User)
             End If
-            Select Case c
+            Select Case lang
                 Case ""
                     Syvoza.slBase.defs.gInterfaceLanguage = Syvoza.slBase.InterfaceLanguage.Auto
                 Case "fr"
@@ -57,11 +57,11 @@ Namespace My
                     Syvoza.slBase.defs.gInterfaceLanguage = Syvoza.slBase.InterfaceLanguage.Italian
                     System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("it")
                 Case Else
-                    SyvozaMessage.Show("Ligne de commande incorrecte:", String.Format("Langage {0} non supporté", c), "Erreur de lancement")
+                    SyvozaMessage.Show("Ligne de commande incorrecte:", String.Format("Langage {0} non supporté", lang), "Erreur de lancement")
             End Select
             System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo(System.Threading.Thread.CurrentThread.CurrentCulture.Name)
-            f = New System.Globalization.CultureInfo("fr-FR")
-            System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat = f.DateTimeFormat
+            frCulture = New System.Globalization.CultureInfo("fr-FR")
+            System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat = frCulture.DateTimeFormat
         End Sub
 
         Private Sub MyApplication_Shutdown(sender As Object, e As EventArgs) Handles Me.Shutdown
@@ -83,14 +83,14 @@ Namespace My
                 SyvozaMessage.Show(My.Resources.LeFichierDeConfigurationDeSyvozaCaisseEstCorrompuEtNAPasPuÊtreRécupéré, My.Resources.CeciEstDuEnGénéralÀUnArrêtBrutalDeLaMachine, My.Resources.VousDevezRelancerSyvozaCaisseEtConfigurerLApplicationÀNouveau, My.Resources.TitleSyvozaCaisse)
                 Return
             End If
-            Dim f As New cTools.GlobalExceptionHandler()
-            Dim c As cTools.SyvozaException
+            Dim handler As New cTools.GlobalExceptionHandler()
+            Dim wrapped As cTools.SyvozaException
             If cTools.ExceptionContains(e.Exception, "A transport-level error has occurred") Then
-                c = New cTools.SyvozaException(My.Resources.ErrorTitleExceptionGeneraleCaisse & vbCrLf & My.Resources.CetteErreurEstProbablementDueÀUnProblèmeDeConnexionÀVotreServeur, e.Exception)
+                wrapped = New cTools.SyvozaException(My.Resources.ErrorTitleExceptionGeneraleCaisse & vbCrLf & My.Resources.CetteErreurEstProbablementDueÀUnProblèmeDeConnexionÀVotreServeur, e.Exception)
             Else
-                c = New cTools.SyvozaException(My.Resources.ErrorTitleExceptionGeneraleCaisse, e.Exception)
+                wrapped = New cTools.SyvozaException(My.Resources.ErrorTitleExceptionGeneraleCaisse, e.Exception)
             End If
-            f.OnThreadException(New System.Threading.ThreadExceptionEventArgs(c))
+            handler.OnThreadException(New System.Threading.ThreadExceptionEventArgs(wrapped))
         End Sub
 
         Private Sub MyApplication_NetworkAvailabilityChanged(sender As Object, e As Microsoft.VisualBasic.Devices.NetworkAvailableEventArgs) Handles Me.NetworkAvailabilityChanged

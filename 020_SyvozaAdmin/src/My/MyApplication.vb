@@ -104,11 +104,11 @@ Namespace My
             System.Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(System.Threading.Thread.CurrentThread.CurrentCulture.Name)
 
             'Force the format of date to french
-            Dim fObj As System.Globalization.CultureInfo
-            fObj = New System.Globalization.CultureInfo("fr-FR")
+            Dim frCulture As System.Globalization.CultureInfo
+            frCulture = New System.Globalization.CultureInfo("fr-FR")
             ' Only date formats are forced to French; number and currency formats keep the user's
             ' culture.
-            System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat = fObj.DateTimeFormat
+            System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat = frCulture.DateTimeFormat
 
             ' "-d" overrides "-r": restore mode is turned on only when "-r" is given without "-d".
             If Not e.CommandLine.Contains("-d") AndAlso e.CommandLine.Contains("-r") Then

@@ -186,12 +186,12 @@ Partial Public Class frmCaisse2
             Dim dbVersion As Integer = slCommun.Utils.DBVersion
             ' 533 is the database version this build expects, as traced below. A mismatch only
             ' warns the user, and loading continues.
-            If dbVersion <> 533 Then
+            If dbVersion <> slConnect.defs.COMPATIBLE_DATABASE_VERSION Then
                 tr.TraceVar("dbVersion", dbVersion, TraceLevel.Verbose)
-                tr.TraceVar("COMPATIBLE_DATABASE_VERSION", 533, TraceLevel.Verbose)
+                tr.TraceVar("COMPATIBLE_DATABASE_VERSION", slConnect.defs.COMPATIBLE_DATABASE_VERSION, TraceLevel.Verbose)
                 SyvozaMessage.Show(My.Resources.Resources.ErrorAttentionProblemeDeVersionDeLaBase, _
                               My.Resources.Resources.TxtLaVersionDeLaBaseDeDonneesRisqueDeNePasEtreCompatible, My.Resources.Resources.ErrorContactezLeCentralPourQuIlEffectueUneNotificationDe, "Syvoza Caisse")
-                MyBase.DisplayStatusText(My.Resources.Resources.ErrorAttentionProblemeDeVersionDeLaBase, String.Format(My.Resources.Resources.TxtFormatLaVersionDeLaBaseDeDonneesRisqueDeNePasEtreCompatibleAvecCetteApplication0VersionDeLaBase10VersionAttendue2, vbCrLf, dbVersion, 533))
+                MyBase.DisplayStatusText(My.Resources.Resources.ErrorAttentionProblemeDeVersionDeLaBase, String.Format(My.Resources.Resources.TxtFormatLaVersionDeLaBaseDeDonneesRisqueDeNePasEtreCompatibleAvecCetteApplication0VersionDeLaBase10VersionAttendue2, vbCrLf, dbVersion, slConnect.defs.COMPATIBLE_DATABASE_VERSION))
             End If
             gSMSCode = cSyvozaConnector.GetSMSCode()
         Else

@@ -297,10 +297,10 @@ Public Class frmAdmin2
             ' 533 is the database version this build expects. It must match the value written in
             ' CreateDatabaseObjects and the check in UpdateDB. Show() runs before the question so
             ' the prompt has the main window behind it.
-            If version <> 533 Then
+            If version <> slConnect.defs.COMPATIBLE_DATABASE_VERSION Then
                 DisplayStatusText(My.Resources.ErrorAttentionProblemeDeVersionDeLaBase, _
                     String.Format(My.Resources.TxtFormatLaVersionDeLaBaseDeDonneesRisqueDeNePasEtreCompatible, _
-                    vbCrLf, version, 533))
+                    vbCrLf, version, slConnect.defs.COMPATIBLE_DATABASE_VERSION))
 
                 HideSplashScreen()
                 Show()
@@ -580,7 +580,7 @@ Public Class frmAdmin2
                     cMiscOpt.SetOption(cMiscOpt.MiscOpt.DateToCompare, "01/01")
                     ' The new database is stamped with the expected version so the start-up check
                     ' does not offer an update.
-                    cMiscOpt.SetOption(cMiscOpt.MiscOpt.DBVersion, CStr(533))
+                    cMiscOpt.SetOption(cMiscOpt.MiscOpt.DBVersion, CStr(slConnect.defs.COMPATIBLE_DATABASE_VERSION))
                     ' Tout s'est bien passé
                 End If
             End If
@@ -627,10 +627,10 @@ Public Class frmAdmin2
                 ' Mise à jour d'un champ en base
                 Dim version As Integer = slCommun.Utils.DBVersion
                 ' Rechecked after the update so the status bar shows the result.
-                If version <> 533 Then
+                If version <> slConnect.defs.COMPATIBLE_DATABASE_VERSION Then
                     DisplayStatusText(My.Resources.ErrorAttentionProblemeDeVersionDeLaBase, _
                         String.Format(My.Resources.TxtFormatLaVersionDeLaBaseDeDonneesRisqueDeNePasEtreCompatible, _
-                        vbCrLf, version, 533))
+                        vbCrLf, version, slConnect.defs.COMPATIBLE_DATABASE_VERSION))
 
                 Else
                     DisplayStandardStatusText()

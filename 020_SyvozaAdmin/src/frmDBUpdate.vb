@@ -30,8 +30,8 @@ Public Class frmDBUpdate
     Overloads Function ShowDialog() As Windows.Forms.DialogResult
         Me.lblDBVersion.Text = slCommun.Utils.DBVersion
         ' This is the default target. The field is typed as Short.
-        Me.tbFinalVersion.Value = 533
-        Me.HelpIndex = 71
+        Me.tbFinalVersion.Value = slConnect.defs.COMPATIBLE_DATABASE_VERSION
+        Me.HelpIndex = HelpPage.Gestion_de_la_base_de_données
         Try
             ' If parsing fails, the exception is swallowed and both fields stay 0. The difference
             ' is then 0, so the update button is disabled.
@@ -147,11 +147,11 @@ Public Class frmDBUpdate
                            "Mise à jour")
 
         'Il est nécessaire de notifier tous les postes de travail de la nouvelle version de la DB
-        Using root As New cProcExec("SetPosteReqVersion")
-            root.AddParam("idPoste", 0)
+        Using proc As New cProcExec("SetPosteReqVersion")
+            proc.AddParam("idPoste", 0)
             ' Workstations are sent the application's short version, not endVersion.
-            root.AddParam("version", asmInfo.ShortVersion, 10, ParameterDirection.Input)
-            root.Exec()
+            proc.AddParam("version", asmInfo.ShortVersion, 10, ParameterDirection.Input)
+            proc.Exec()
         End Using
 
         Me.DialogResult = Windows.Forms.DialogResult.OK

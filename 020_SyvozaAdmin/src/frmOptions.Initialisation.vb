@@ -346,25 +346,25 @@ Partial Public Class frmOptions
             Using dbC As New dcAdminDataContext(gDBConfigMgr.cxString)
 
                 Dim vNumClient As Integer
-                Dim numBonsXtns = (From x In dbC.NumBons
-                    Where x.type = 10).FirstOrDefault
+                Dim numClientBon = (From x In dbC.NumBons
+                    Where x.type = CInt(TypeNumerotationBon.NumClient)).FirstOrDefault
 
                 ' Opening the dialog writes to the database: when no NumBons row of type 10
                 ' exists, one is inserted with numero 0 and submitted at once, so later reads of
                 ' the client counter find a row.
-                If numBonsXtns Is Nothing Then
+                If numClientBon Is Nothing Then
                     vNumClient = 0
-                    numBonsXtns = New NumBons() _
-                                                With {.type = 10,
+                    numClientBon = New NumBons() _
+                                                With {.type = CInt(TypeNumerotationBon.NumClient),
                                                       .idDest = 0,
                                                       .idSrc = 0,
                                                       .numero = 0
                                                 }
 
-                    dbC.NumBons.InsertOnSubmit(numBonsXtns)
+                    dbC.NumBons.InsertOnSubmit(numClientBon)
                     dbC.SubmitChanges()
                 Else
-                    vNumClient = numBonsXtns.numero
+                    vNumClient = numClientBon.numero
                 End If
                 tbNumClient.Value = vNumClient
             End Using

@@ -92,7 +92,7 @@ Partial Public Class frmOptions
 
       ' set l'opt numClient
       Using dc As New dcAdminDataContext(gDBConfigMgr.cxString)
-        dc.SetNumBon(10, 0, 0, CInt(tbNumClient.Value))
+        dc.SetNumBon(CInt(TypeNumerotationBon.NumClient), 0, 0, CInt(tbNumClient.Value))
       End Using
     End If
 

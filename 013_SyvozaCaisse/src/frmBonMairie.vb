@@ -18,7 +18,7 @@ Public Class frmBonMairie
   Private Sub RefreshMairies()
     Using dc As New dcCaisseDataContext(slConnect.defs.gDBConfigMgr.cxString)
       Dim mairies = From m In dc.FournMags _
-               Where m.type = 3 _
+               Where m.type = CInt(DestType.Client) _
                Select New With {.id = m.id, .raison_sociale = m.raison_sociale}
       With cbMairie
         .DisplayMember = "raison_sociale"

@@ -39,7 +39,7 @@ Public Class frmMairie
             ' --- Insérer le nouveau fournisseur / client dans la BDD
             Dim newFourn As New slCaisse.ECaisse.FournMag() With {
                 .raison_sociale = tbNom.Text,
-                .type = 3,
+                .type = CInt(slBase.DestType.Client),
                 .adresse = Me.tbAdresse.Text,
                 .adresse2 = Me.tbAdresse2.Text,
                 .code_postal = Me.tbCodePostal.Text,

@@ -36,7 +36,7 @@ Public Class cMagView
         Using DB = New dcAdminDataContext(slConnect.defs.gDBConfigMgr.cxString)
             ' Deletes every row whose idMag is not the id of a FournMags row of type 2; if no such
             ' row exists, all rows go.
-            Dim orphanViews As IEnumerable(Of magView) = (From s In DB.magViews Where Not (From m In DB.FournMags Where m.type = 2).Select(Function(mag) mag.id).Contains(s.idMag) Select (s))
+            Dim orphanViews As IEnumerable(Of magView) = (From s In DB.magViews Where Not (From m In DB.FournMags Where m.type = CInt(slBase.DestType.MagasinNormal)).Select(Function(mag) mag.id).Contains(s.idMag) Select (s))
             For Each orphanView In orphanViews
                 DB.magViews.DeleteOnSubmit(orphanView)
             Next

@@ -8,19 +8,19 @@ Public Class frmTicketLineFormat
     Public Sub Init(ByVal format As Integer)
         ' Left has no bit of its own: it is the absence of 8 and 16. If both bits are set, centre
         ' wins.
-        If (format And 8) <> 0 Then
+        If (format And slCommun.TicketLineMode.CENTER) <> 0 Then
             cmdCenter.Checked = True
-        ElseIf (format And 16) <> 0 Then
+        ElseIf (format And slCommun.TicketLineMode.RIGHT) <> 0 Then
             cmdRight.Checked = True
         Else
             cmdLeft.Checked = True
         End If
         ' Flags are only ever set here, never cleared, so calling Init twice keeps the earlier
         ' checks.
-        If (format And 2) <> 0 Then cmdBold.Checked = True
-        If (format And 1) <> 0 Then cmdUnderline.Checked = True
-        If (format And 32) <> 0 Then cmdDblWidth.Checked = True
-        If (format And 64) <> 0 Then cmdDblHeight.Checked = True
+        If (format And slCommun.TicketLineMode.EMPHASIZED) <> 0 Then cmdBold.Checked = True
+        If (format And slCommun.TicketLineMode.UNDERLINE) <> 0 Then cmdUnderline.Checked = True
+        If (format And slCommun.TicketLineMode.DBLWIDTH) <> 0 Then cmdDblWidth.Checked = True
+        If (format And slCommun.TicketLineMode.DBLHEIGHT) <> 0 Then cmdDblHeight.Checked = True
     End Sub
 
     ''' <summary>
@@ -52,22 +52,22 @@ Public Class frmTicketLineFormat
         Get
             Dim format As Integer = 0
             If cmdCenter.Checked Then
-                format = format Or 8
+                format = format Or slCommun.TicketLineMode.CENTER
             End If
             If cmdRight.Checked Then
-                format = format Or 16
+                format = format Or slCommun.TicketLineMode.RIGHT
             End If
             If cmdUnderline.Checked Then
-                format = format Or 1
+                format = format Or slCommun.TicketLineMode.UNDERLINE
             End If
             If cmdBold.Checked Then
-                format = format Or 2
+                format = format Or slCommun.TicketLineMode.EMPHASIZED
             End If
             If cmdDblHeight.Checked Then
-                format = format Or 64
+                format = format Or slCommun.TicketLineMode.DBLHEIGHT
             End If
             If cmdDblWidth.Checked Then
-                format = format Or 32
+                format = format Or slCommun.TicketLineMode.DBLWIDTH
             End If
             Return format
         End Get

@@ -120,9 +120,9 @@ Partial Public Class frmCaisse2
     End Sub
 
     Private Sub mnuRechFidel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRechFidel.Click
-        Using frm As New cFidelMgr
-            frm.RechFidel()
-            frm.Dispose()
+        Using fidelMgr As New cFidelMgr
+            fidelMgr.RechFidel()
+            fidelMgr.Dispose()
         End Using
     End Sub
 
@@ -258,14 +258,14 @@ Partial Public Class frmCaisse2
     ''' </summary>
     Protected Overrides Sub SaveDBDataThread()
         Try
-            Using sfb As New cCaisseBackup
-                sfb.SaveDBData(incrementalStockUpdate)
+            Using backup As New cCaisseBackup
+                backup.SaveDBData(incrementalStockUpdate)
             End Using
-            Using pm As New ucProdFilter
-                pm.SaveXML()
+            Using prodFilter As New ucProdFilter
+                prodFilter.SaveXML()
             End Using
-            Using m As New ucModelFilter2
-                m.SaveXML()
+            Using modelFilter As New ucModelFilter2
+                modelFilter.SaveXML()
             End Using
 
         Catch ex As Exception

@@ -3,11 +3,11 @@ Public Class frmAbout
     Inherits Form
 
     Public Sub New()
-        Dim ai As New AssemblyInfo
+        Dim asmInfo As New AssemblyInfo
         Dim lblTitle As New Label With {.Location = New Point(12, 12), .Size = New Size(360, 24), .TabIndex = 0,
             .Font = New Font(Font.FontFamily, 12, FontStyle.Bold), .Text = My.Application.Info.Title}
         Dim lblVersion As New Label With {.Location = New Point(12, 44), .Size = New Size(360, 20), .TabIndex = 1,
-            .Text = "Version " & ai.ShortVersion}
+            .Text = "Version " & asmInfo.ShortVersion}
         Dim lblCopyright As New Label With {.Location = New Point(12, 68), .Size = New Size(360, 20), .TabIndex = 2,
             .Text = My.Application.Info.Copyright}
         Dim lblDatabase As New Label With {.Location = New Point(12, 92), .Size = New Size(360, 20), .TabIndex = 3,

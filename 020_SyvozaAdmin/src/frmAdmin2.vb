@@ -329,8 +329,8 @@ Public Class frmAdmin2
     ''' after any connect, disconnect or database change.
     ''' </summary>
     Private Sub RefreshMenu()
-        Dim ai As New AssemblyInfo
-        Me.Text = String.Format(My.Resources.TxtFormatSyvozaAdministrationVersion0, ai.ShortVersion)
+        Dim asmInfo As New AssemblyInfo
+        Me.Text = String.Format(My.Resources.TxtFormatSyvozaAdministrationVersion0, asmInfo.ShortVersion)
         If Not gTxMgr.isConnected Then
             Me.Text &= My.Resources.TxtModeNonConnecte
 

@@ -23,9 +23,9 @@ Partial Public Class frmArticleRecherche
     Private _fournList As New List(Of Integer)
 
     ''' <summary>
-    ''' Columns are addressed by position everywhere in this form, e.g. 17 for the average
-    ''' purchase price and 37 for idMod, so inserting, removing or reordering an entry shifts
-    ''' every index used below.
+    ''' Columns are addressed by position everywhere in this form, through colDef (e.g. 17,
+    ''' colDef.pam, for the average purchase price and 37 for idMod), so inserting, removing or
+    ''' reordering an entry means changing colDef too.
     ''' </summary>
     Private myColList As New List(Of cGridColDesc) From {
         New cGridColDesc(My.Resources.ButtonSel, cGridColDesc.gridColType.checkbox, 4), ' 0
@@ -266,10 +266,10 @@ Partial Public Class frmArticleRecherche
         SetVisualisationVisibility()
         ' The average purchase price columns and the margins computed from it follow
         ' canViewPAM.
-        Me.fgResult.Cols(17).Visible = canViewPAM
-        Me.fgResult.Cols(19).Visible = canViewPAM
-        Me.fgResult.Cols(22).Visible = canViewPAM
-        Me.fgResult.Cols(25).Visible = canViewPAM
+        Me.fgResult.Cols(colDef.pam).Visible = canViewPAM
+        Me.fgResult.Cols(colDef.pat).Visible = canViewPAM
+        Me.fgResult.Cols(colDef.margePV).Visible = canViewPAM
+        Me.fgResult.Cols(colDef.margePVS).Visible = canViewPAM
         ' Resale prices can be changed only when purchase prices can be viewed and resale
         ' prices are in use.
         Me.btRevente.Visible = CanChangeRevente()
@@ -318,11 +318,11 @@ Partial Public Class frmArticleRecherche
 
         MyBase.PrepareGrid()
 
-        Me.fgResult.Cols(14).Visible = _cmdShowCritCol.Pressed
-        Me.fgResult.Cols(11).Visible = _cmdShowObsCol.Pressed
-        Me.fgResult.Cols(12).Visible = _cmdShowRefCol.Pressed
+        Me.fgResult.Cols(colDef.criteres).Visible = _cmdShowCritCol.Pressed
+        Me.fgResult.Cols(colDef.observation).Visible = _cmdShowObsCol.Pressed
+        Me.fgResult.Cols(colDef.reference).Visible = _cmdShowRefCol.Pressed
         ' The article designation is shown only when rows are not totalled by model or colour.
-        Me.fgResult.Cols(13).Visible = _cmdShowDesArtCol.Pressed And CurrentCumul = CumulEnum.none
+        Me.fgResult.Cols(colDef.designationArt).Visible = _cmdShowDesArtCol.Pressed And CurrentCumul = CumulEnum.none
 
         Dim titleRow As Row = Me.fgResult.Rows(0)
         titleRow.AllowMerging = True
@@ -331,29 +331,29 @@ Partial Public Class frmArticleRecherche
 
         ' Title spans must match the column groups: 17-19 purchase, 20-22 sale, 23-26 sale
         ' price including the discount, 27-36 resale.
-        Dim bigTitleRange As CellRange = Me.fgResult.GetCellRange(0, 17, 0, 19)
+        Dim bigTitleRange As CellRange = Me.fgResult.GetCellRange(0, colDef.pam, 0, colDef.pat)
         bigTitleRange.Data = My.Resources.TxtPrixDAchat
 
-        bigTitleRange = Me.fgResult.GetCellRange(0, 20, 0, 22)
+        bigTitleRange = Me.fgResult.GetCellRange(0, colDef.pvm, 0, colDef.margePV)
         bigTitleRange.Data = My.Resources.TxtPrixDeVente
 
-        bigTitleRange = Me.fgResult.GetCellRange(0, 23, 0, 26)
+        bigTitleRange = Me.fgResult.GetCellRange(0, colDef.pvsm, 0, colDef.remise)
         bigTitleRange.Data = My.Resources.TxtPrixDeVenteSolde
 
-        bigTitleRange = Me.fgResult.GetCellRange(0, 27, 0, 36)
+        bigTitleRange = Me.fgResult.GetCellRange(0, colDef.pr1, 0, colDef.mr5)
         bigTitleRange.Data = My.Resources.TxtPrixDeRevente
 
         ' cache les cols de PR
-        For c As Integer = 27 To 36
+        For c As Integer = colDef.pr1 To colDef.mr5
             Me.fgResult.Cols(c).Visible = False
         Next
 
         ' rename column title
-        bigTitleRange = Me.fgResult.GetCellRange(0, 3, 0, 14)
+        bigTitleRange = Me.fgResult.GetCellRange(0, colDef.fourn, 0, colDef.criteres)
         bigTitleRange.Data = My.Resources.TxtDesignation
 
         ' The last purchase price is shown only to users allowed to see purchase prices.
-        Me.fgResult.Cols(18).Visible = slCommun.Utils.CanViewPA()
+        Me.fgResult.Cols(colDef.pa).Visible = slCommun.Utils.CanViewPA()
 
         ' Sized last so widths reflect the final visibility and titles.
         Me.fgResult.AutoSizeCols()

@@ -254,12 +254,12 @@ Partial Public Class frmArticleRecherche
                 ' Level k+1 goes to column 27 + k*2 (pr1, pr2 … pr5), and its margin goes to
                 ' the column just after it.
                 For k = 0 To 4
-                    fgResult(i, 27 + k * 2) = prix(k + 1)
+                    fgResult(i, colDef.pr1 + k * 2) = prix(k + 1)
                     ' protecte against division by 0
                     If CDbl(fgResult(i, colDef.pa)) = 0 Then
-                        fgResult(i, 27 + k * 2 + 1) = 0
+                        fgResult(i, colDef.pr1 + k * 2 + 1) = 0
                     Else
-                        fgResult(i, 27 + k * 2 + 1) = CDbl(fgResult(i, 27 + k * 2)) / CDbl(fgResult(i, colDef.pa))
+                        fgResult(i, colDef.pr1 + k * 2 + 1) = CDbl(fgResult(i, colDef.pr1 + k * 2)) / CDbl(fgResult(i, colDef.pa))
                     End If
                 Next
             End If

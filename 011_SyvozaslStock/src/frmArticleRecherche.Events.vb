@@ -21,7 +21,7 @@ Partial Public Class frmArticleRecherche
             ' 20.
             Dim moitierHauteurLigne As Integer = CInt(fgResult.Rows(firstDataRow).HeightDisplay / 2)
             fgResult.BeginUpdate()
-            fgResult.Cols(5).Visible = False
+            fgResult.Cols(colDef.image).Visible = False
             For r As Integer = firstDataRow To lastDataRow
                 fgResult.Rows(r).HeightDisplay = moitierHauteurLigne
             Next
@@ -140,10 +140,10 @@ Partial Public Class frmArticleRecherche
 
                 Select Case CurrentCumul
                     Case CumulEnum.couleur
-                        stockStatus.SetText(String.Format(My.Resources.TxtFormatImpressionModele0Couleur1, CStr(fgResult(r, 7)), CStr(fgResult(r, 8))))
+                        stockStatus.SetText(String.Format(My.Resources.TxtFormatImpressionModele0Couleur1, CStr(fgResult(r, colDef.model)), CStr(fgResult(r, colDef.couleur))))
 
                     Case CumulEnum.model
-                        stockStatus.SetText(String.Format(My.Resources.TxtFormatImpressionModele0, CStr(fgResult(r, 7))))
+                        stockStatus.SetText(String.Format(My.Resources.TxtFormatImpressionModele0, CStr(fgResult(r, colDef.model))))
 
                 End Select
                 stockStatus.StepTo(r)
@@ -155,9 +155,9 @@ Partial Public Class frmArticleRecherche
                 ' Node rows are tree group rows and are not printed. Column 37 holds the model id,
                 ' and column 38 the colour id, which is read only when totalling by colour.
                 If Not fgResult.Rows(r).IsNode Then
-                    idModPrint = CInt(fgResult(r, 37))
+                    idModPrint = CInt(fgResult(r, colDef.idMod))
                     If CurrentCumul = CumulEnum.couleur Then
-                        idCoulPrint = CInt(fgResult(r, 38))
+                        idCoulPrint = CInt(fgResult(r, colDef.idCoul))
                     Else
                         idCoulPrint = -1
                     End If
@@ -313,9 +313,9 @@ Partial Public Class frmArticleRecherche
         If dataRows <= 0 Then Exit Sub
         If HasRowChecked() Then
             ' Column 0 is the check column: only the ticked rows are written.
-            slCommun.Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, 1, 15, Nothing, 0)
+            slCommun.Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, colDef.idArt, colDef.qtt, Nothing, 0)
         Else
-            slCommun.Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, 1, 15, , -1)
+            slCommun.Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, colDef.idArt, colDef.qtt, , -1)
         End If
 
     End Sub
@@ -362,20 +362,20 @@ Partial Public Class frmArticleRecherche
     End Sub
 
     Private Sub _cmdShowCritCol_PressedChanged(sender As Object, e As EventArgs) Handles _cmdShowCritCol.PressedChanged
-        fgResult.Cols(14).Visible = _cmdShowCritCol.Pressed
+        fgResult.Cols(colDef.criteres).Visible = _cmdShowCritCol.Pressed
     End Sub
 
     Private Sub _cmdShowObsCol_PressedChanged(sender As Object, e As EventArgs) Handles _cmdShowObsCol.PressedChanged
-        fgResult.Cols(11).Visible = _cmdShowObsCol.Pressed
+        fgResult.Cols(colDef.observation).Visible = _cmdShowObsCol.Pressed
     End Sub
 
     Private Sub _cmdShowRefCol_PressedChanged(sender As Object, e As EventArgs) Handles _cmdShowRefCol.PressedChanged
-        fgResult.Cols(12).Visible = _cmdShowRefCol.Pressed
+        fgResult.Cols(colDef.reference).Visible = _cmdShowRefCol.Pressed
     End Sub
 
     Private Sub _cmdShowDesArtCol_PressedChanged(sender As Object, e As EventArgs) Handles _cmdShowDesArtCol.PressedChanged
         ' Column 13 stays hidden while results are totalled, even when the button is pressed.
-        fgResult.Cols(13).Visible = _cmdShowDesArtCol.Pressed And (CurrentCumul = CumulEnum.none)
+        fgResult.Cols(colDef.designationArt).Visible = _cmdShowDesArtCol.Pressed And (CurrentCumul = CumulEnum.none)
     End Sub
 
     Protected Overrides Sub OnElemChanged()
@@ -550,12 +550,12 @@ Partial Public Class frmArticleRecherche
         ' Ajouter ce à quoi ça s'applique
         Select Case CurrentCumul
             Case CumulEnum.none
-                msg &= String.Format(My.Resources.TxtFormatPourLArticleN0, CStr(fgResult(r, 1)))
+                msg &= String.Format(My.Resources.TxtFormatPourLArticleN0, CStr(fgResult(r, colDef.idArt)))
             Case CumulEnum.couleur
                 msg &= String.Format(My.Resources.TxtFormatPourTOUSLesArticlesDeCouleur0DuModele1,
-                                     CStr(fgResult(r, 8)), CStr(fgResult(r, 7)))
+                                     CStr(fgResult(r, colDef.couleur)), CStr(fgResult(r, colDef.model)))
             Case CumulEnum.model
-                msg &= String.Format(My.Resources.TxtFormatPourTOUSLesArticlesDuModele0, CStr(fgResult(r, 7)))
+                msg &= String.Format(My.Resources.TxtFormatPourTOUSLesArticlesDuModele0, CStr(fgResult(r, colDef.model)))
         End Select
 
         ' The typed text is kept across the dialog and written back on Yes, so the value committed

@@ -14,7 +14,7 @@ Partial Public Class frmArticleRecherche
         Dim exportFilename As String
         ' Export needs column 1 visible and at least one data row; otherwise the user is told it
         ' only works on a non-cumulated search result.
-        If Me.fgResult.Cols(1).IsVisible = False OrElse Me.dataRows = 0 Then
+        If Me.fgResult.Cols(colDef.idArt).IsVisible = False OrElse Me.dataRows = 0 Then
             SyvozaMessage.Show(My.Resources.CetteFonctionNEstAccessibleQueDepuisLeRésultatDUneRechercheNonCumulée, My.Resources.ExportCatalogue)
             Exit Sub
         Else
@@ -226,7 +226,7 @@ Partial Public Class frmArticleRecherche
             .AddParam("cnt", 0, ParameterDirection.Output)
             For i = Me.firstDataRow To Me.lastDataRow
                 ' With no checked row, every data row is used.
-                If Not hasSelection OrElse (hasSelection And CBool(Me.fgResult(i, 0))) Then
+                If Not hasSelection OrElse (hasSelection And CBool(Me.fgResult(i, colDef.sel))) Then
                     ' Node rows are skipped even when checked.
                     If Me.fgResult.Rows(i).IsNode Then Continue For
                     Select Case Me.CurrentCumul
@@ -357,13 +357,13 @@ Partial Public Class frmArticleRecherche
                 Me.fgResult.BeginUpdate()
                 Using db As New dcStocksDataContext(slConnect.defs.gDBConfigMgr.cxString)
                     ' Column 5 is shown so it can hold the pictures.
-                    Me.fgResult.Cols(5).Visible = True
+                    Me.fgResult.Cols(colDef.image).Visible = True
                     For i As Integer = Me.firstDataRow To Me.lastDataRow
                         ' Progress is a percentage of the last row index, e.g. row 50 of 200 gives
                         ' 25.
                         statusFrm.Progress = CInt((i / Me.lastDataRow) * 100)
                         Me.fgResult.Rows(i).HeightDisplay = nh
-                        Dim m = CInt(Me.fgResult.Item(i, 37))
+                        Dim m = CInt(Me.fgResult.Item(i, colDef.idMod))
                         ' First throws when no model has this id, which stops the print
                         ' preparation.
                         Dim imgFile = (From mo In db.Models Where mo.id = m Select mo.imageFile).First()
@@ -375,7 +375,7 @@ Partial Public Class frmArticleRecherche
                                 Using image = New Bitmap(imgFile)
 
                                 'IMG_COL
-                                Me.fgResult.SetCellImage(i, 5, cTools.ResizeImage(image, nh, nh, True))
+                                Me.fgResult.SetCellImage(i, colDef.image, cTools.ResizeImage(image, nh, nh, True))
                                 End Using
                             Catch ex As Exception
 

@@ -61,11 +61,11 @@ Partial Public Class frmArticleRecherche
                         Dim item As Article
                         For row As Integer = firstDataRow To lastDataRow
                             ' Vérifier si la ligne est cochée
-                            If Not uiWithCheckBox OrElse uiWithCheckBox And CBool(fgResult(row, 0)) Then
+                            If Not uiWithCheckBox OrElse uiWithCheckBox And CBool(fgResult(row, colDef.sel)) Then
                                 ' Column 37 holds the model id. Only articles still visible are
                                 ' touched, so hidden ones keep their barcode.
                                 Dim unars = From a As Article In ctx.Articles
-                                            Where a.idMod = CInt(fgResult(row, 37)) _
+                                            Where a.idMod = CInt(fgResult(row, colDef.idMod)) _
                                             And a.visible = True
                                 For Each item In unars
                                     item.visible = False
@@ -84,10 +84,10 @@ Partial Public Class frmArticleRecherche
                     Using ctx As New dcStocksDataContext(gDBConfigMgr.cxString)
                         For row As Integer = firstDataRow To lastDataRow
                             ' Vérifier si la ligne est cochée
-                            If Not uiWithCheckBox OrElse uiWithCheckBox And CBool(fgResult(row, 0)) Then
+                            If Not uiWithCheckBox OrElse uiWithCheckBox And CBool(fgResult(row, colDef.sel)) Then
                                 ' The procedure runs per row right away, so no SubmitChanges is
                                 ' needed here.
-                                ctx.ChangeModelVisibility(CInt(fgResult(row, 37)), masq)
+                                ctx.ChangeModelVisibility(CInt(fgResult(row, colDef.idMod)), masq)
                                 NbchangeBefore += 1
                             End If
                         Next
@@ -111,12 +111,12 @@ Partial Public Class frmArticleRecherche
                         Dim item As Article
                         For row As Integer = firstDataRow To lastDataRow
                             ' Vérifier si la ligne est cochée
-                            If Not uiWithCheckBox OrElse uiWithCheckBox And CBool(fgResult(row, 0)) Then
+                            If Not uiWithCheckBox OrElse uiWithCheckBox And CBool(fgResult(row, colDef.sel)) Then
                                 ' Column 38 holds the colour id, which narrows the model to one
                                 ' colour.
                                 Dim unars = From a As Article In ctx.Articles
-                                            Where a.idMod = CInt(fgResult(row, 37)) _
-                                            And a.idCoul = CInt(fgResult(row, 38)) _
+                                            Where a.idMod = CInt(fgResult(row, colDef.idMod)) _
+                                            And a.idCoul = CInt(fgResult(row, colDef.idCoul)) _
                                             And a.visible = True
                                 For Each item In unars
                                     item.visible = False
@@ -131,8 +131,8 @@ Partial Public Class frmArticleRecherche
                     Using ctx As New dcStocksDataContext(gDBConfigMgr.cxString)
                         For row As Integer = firstDataRow To lastDataRow
                             ' Vérifier si la ligne est cochée
-                            If Not uiWithCheckBox OrElse uiWithCheckBox And CBool(fgResult(row, 0)) Then
-                                ctx.ChangeCouleurVisibility(CInt(fgResult(row, 37)), CInt(fgResult(row, 38)), masq)
+                            If Not uiWithCheckBox OrElse uiWithCheckBox And CBool(fgResult(row, colDef.sel)) Then
+                                ctx.ChangeCouleurVisibility(CInt(fgResult(row, colDef.idMod)), CInt(fgResult(row, colDef.idCoul)), masq)
                                 NbchangeBefore += 1
                             End If
                         Next
@@ -152,11 +152,11 @@ Partial Public Class frmArticleRecherche
                     Dim item As Article
                     For row As Integer = firstDataRow To lastDataRow
                         ' Vérifier si la ligne est cochée
-                        If Not uiWithCheckBox OrElse uiWithCheckBox And CBool(fgResult(row, 0)) Then
+                        If Not uiWithCheckBox OrElse uiWithCheckBox And CBool(fgResult(row, colDef.sel)) Then
                             ' Column 1 holds the article id. First throws if that article no
                             ' longer exists.
                             item = (From a As Article In ctx.Articles
-                                   Where a.id = CLng(fgResult(row, 1))).First
+                                   Where a.id = CLng(fgResult(row, colDef.idArt))).First
                             ' The barcode is rebuilt only when hiding with supplier EANs; showing
                             ' keeps the current one.
                             If masq = 0 And gGlobalOptions.UseEANFourn Then item.codeB_EAN = slCommun.Utils.BuildEAN(item.id)
@@ -197,7 +197,7 @@ Partial Public Class frmArticleRecherche
         ' Does nothing until a file name is set, or when the selection is on a header row.
         If PHLAutoFileName Is Nothing OrElse fgResult.RowSel < firstDataRow Then Exit Sub
 
-        Dim LeCode As Long = fgResult.Item(fgResult.RowSel, 1)
+        Dim LeCode As Long = fgResult.Item(fgResult.RowSel, colDef.idArt)
         Dim Qte As Integer
 
         ' Nothing is written if the quantity entry is not confirmed.

@@ -262,7 +262,7 @@ Partial Public Class frmArticleRecherche
 
                 ' Without the selection scope every row is processed; with it, only rows ticked in
                 ' column 0. Group node rows are always skipped.
-                If frmPrix.ApplyToSelection = False OrElse (frmPrix.ApplyToSelection And CBool(fgResult.Item(idx, 0))) Then
+                If frmPrix.ApplyToSelection = False OrElse (frmPrix.ApplyToSelection And CBool(fgResult.Item(idx, colDef.sel))) Then
 
                     If fgResult.Rows(idx).IsNode = False Then
 
@@ -456,7 +456,7 @@ Partial Public Class frmArticleRecherche
                 progress.StepTo(idx)
                 System.Threading.Thread.Sleep(0)
 
-                If frmPrix.ApplyToSelection = False OrElse (frmPrix.ApplyToSelection And CBool(fgResult.Item(idx, 0))) Then
+                If frmPrix.ApplyToSelection = False OrElse (frmPrix.ApplyToSelection And CBool(fgResult.Item(idx, colDef.sel))) Then
 
                     If fgResult.Rows(idx).IsNode = False Then
 

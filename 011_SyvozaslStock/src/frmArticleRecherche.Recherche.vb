@@ -19,26 +19,26 @@ Partial Public Class frmArticleRecherche
     Private Sub ChangeVisuOnFill()
         ' selon la vue choisie on traite la visibilité des colonnes
         If CurrentCumul = CumulEnum.none Then
-            Me.fgResult.Cols(10).Visible = gGlobalOptions.UseLongueur
-            Me.fgResult.Cols(9).Visible = True
-            Me.fgResult.Cols(1).Visible = True
-            Me.fgResult.Cols(2).Visible = slBase.defs.MyPoste.ShowEAN
-            Me.fgResult.Cols(13).Visible = _cmdShowDesArtCol.Pressed
-            Me.fgResult.Cols(18).Visible = CanViewPA() AndAlso (CurrentVisu = VisuPrixEnum.PAMoyen OrElse CurrentVisu = VisuPrixEnum.PA OrElse CurrentVisu = VisuPrixEnum.PR OrElse CurrentVisu = VisuPrixEnum.PAPV)
-            Me.fgResult.Cols(16).Visible = ((gMagSelector.SelectedElemCount = 1) And idGroup = 0) And gDBConfigMgr.IsToto
+            Me.fgResult.Cols(colDef.longueur).Visible = gGlobalOptions.UseLongueur
+            Me.fgResult.Cols(colDef.taille).Visible = True
+            Me.fgResult.Cols(colDef.idArt).Visible = True
+            Me.fgResult.Cols(colDef.ean).Visible = slBase.defs.MyPoste.ShowEAN
+            Me.fgResult.Cols(colDef.designationArt).Visible = _cmdShowDesArtCol.Pressed
+            Me.fgResult.Cols(colDef.pa).Visible = CanViewPA() AndAlso (CurrentVisu = VisuPrixEnum.PAMoyen OrElse CurrentVisu = VisuPrixEnum.PA OrElse CurrentVisu = VisuPrixEnum.PR OrElse CurrentVisu = VisuPrixEnum.PAPV)
+            Me.fgResult.Cols(colDef.emplacement).Visible = ((gMagSelector.SelectedElemCount = 1) And idGroup = 0) And gDBConfigMgr.IsToto
         Else
-            Me.fgResult.Cols(10).Visible = False
-            Me.fgResult.Cols(9).Visible = False
-            Me.fgResult.Cols(1).Visible = False
-            Me.fgResult.Cols(2).Visible = False
-            Me.fgResult.Cols(13).Visible = False
-            Me.fgResult.Cols(18).Visible = CanViewPA() AndAlso CurrentVisu = VisuPrixEnum.PR
-            Me.fgResult.Cols(16).Visible = False
+            Me.fgResult.Cols(colDef.longueur).Visible = False
+            Me.fgResult.Cols(colDef.taille).Visible = False
+            Me.fgResult.Cols(colDef.idArt).Visible = False
+            Me.fgResult.Cols(colDef.ean).Visible = False
+            Me.fgResult.Cols(colDef.designationArt).Visible = False
+            Me.fgResult.Cols(colDef.pa).Visible = CanViewPA() AndAlso CurrentVisu = VisuPrixEnum.PR
+            Me.fgResult.Cols(colDef.emplacement).Visible = False
         End If
         If CurrentCumul = CumulEnum.none Then
-            Me.fgResult.Cols(8).Visible = False
+            Me.fgResult.Cols(colDef.couleur).Visible = False
         Else
-            Me.fgResult.Cols(8).Visible = True
+            Me.fgResult.Cols(colDef.couleur).Visible = True
         End If
 
     End Sub
@@ -63,8 +63,8 @@ Partial Public Class frmArticleRecherche
         End If
         btModifPrix.Visible = canChangePV
         ' Sale and discounted-sale unit prices are only editable when price changes are allowed.
-        Me.fgResult.Cols(20).AllowEditing = canChangePV
-        Me.fgResult.Cols(23).AllowEditing = canChangePV
+        Me.fgResult.Cols(colDef.pvm).AllowEditing = canChangePV
+        Me.fgResult.Cols(colDef.pvsm).AllowEditing = canChangePV
     End Sub
 #End Region
 
@@ -213,7 +213,7 @@ Partial Public Class frmArticleRecherche
                         .Item(40) = dr.Item("idLong")
                 End Select
                 'si pour la vente en solde, on affiche déjà les modeles
-                If Me.fgResult.Cols(14).Visible Then
+                If Me.fgResult.Cols(colDef.criteres).Visible Then
                     If Not Me.hashModCrit.ContainsKey(idMod) Then
                         Me.hashModCrit(idMod) = GetModCrit(idMod)
                     End If
@@ -274,12 +274,12 @@ Partial Public Class frmArticleRecherche
             rowTotal(26) = 1 - CDbl(rowTotal(24)) / CDbl(rowTotal(21))
         End If
 
-        If Me.fgResult.Cols(18).Visible Then
+        If Me.fgResult.Cols(colDef.pa).Visible Then
             Dim totMt As Double = 0
             ' Column 18 is totalled per row as quantity times last purchase price, e.g. 3 units at
             ' 10 add 30. It is only computed while the column is visible.
             For idx As Integer = Me.firstDataRow To Me.lastDataRow
-                totMt += CInt(Me.fgResult(idx, 15)) * CDbl(Me.fgResult(idx, 18))
+                totMt += CInt(Me.fgResult(idx, colDef.qtt)) * CDbl(Me.fgResult(idx, colDef.pa))
             Next
             rowTotal(18) = totMt
         End If

@@ -653,8 +653,7 @@ Public Class frmInventComp
         End If
         cp.AddTableText(filterTable, filterTable.Rows.Count, 0, s, , True)
 
-        ' The totals table is only printed in flat mode. The literal indexes 13 to 16 and 17 to 20
-        ' are qttTheo to qttRatio and patTheo to patRatio, and must follow any change to colDef.
+        ' The totals table is only printed in flat mode.
         If Me.isTreeMode = False Then
             'Écrire sous forme de tableau, les totaux
             Dim totalFgRow As Row = fgResult.Rows(Me.totalRow)
@@ -664,16 +663,16 @@ Public Class frmInventComp
             cp.AddTableColText(renderTable, CGridPrinter.PrintStyleEnum.Normal, New String() {"Totaux", "Théorique", "Inventaire", "Différence", "Ratio"})
             If slCommun.Utils.CanViewPA Then
                 cp.AddTableColText(renderTable, CGridPrinter.PrintStyleEnum.Normal, New String() {"Prix Achat:",
-                                              fgResult.GetDataDisplay(totalRow, 17),
-                                              fgResult.GetDataDisplay(totalRow, 18),
-                                              fgResult.GetDataDisplay(totalRow, 19),
-                                               fgResult.GetDataDisplay(totalRow, 20)})
+                                              fgResult.GetDataDisplay(totalRow, colDef.patTheo),
+                                              fgResult.GetDataDisplay(totalRow, colDef.patInvent),
+                                              fgResult.GetDataDisplay(totalRow, colDef.patEcart),
+                                               fgResult.GetDataDisplay(totalRow, colDef.patRatio)})
             End If
             cp.AddTableColText(renderTable, CGridPrinter.PrintStyleEnum.Normal, New String() {"Quantité:",
-                                    totalFgRow(13).ToString,
-                                              totalFgRow(14).ToString,
-                                              totalFgRow(15).ToString,
-                                              fgResult.GetDataDisplay(totalRow, 16)})
+                                    totalFgRow(colDef.qttTheo).ToString,
+                                              totalFgRow(colDef.qttInvent).ToString,
+                                              totalFgRow(colDef.qttEcart).ToString,
+                                              fgResult.GetDataDisplay(totalRow, colDef.qttRatio)})
 
             cp.AddTableObject(filterTable, renderTable)
 

@@ -11,8 +11,7 @@ Partial Public Class frmModeleRech
     ''' </summary>
     Private Enum colDef
         ''' <summary>
-        ''' The values are used as grid column indices and must stay in the same order as myColList;
-        ''' FillGrid and the AddAverageCol calls also use some of them as literal numbers.
+        ''' The values are used as grid column indices and must stay in the same order as myColList.
         ''' </summary>
         fourn = 0
         cat
@@ -149,14 +148,12 @@ Partial Public Class frmModeleRech
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
         MyBase.ColList = Me.myColList
         'Colonnes PV, totPV, marge
-        MyBase.AddAverageCol(5, 7, 4)
-        ' The literal indices follow colDef: 4 qtt, 5 pam, 7 pat, 8 pvm, 9 pvt, 10 margePV, 11
-        ' pvsm, 12 pvst, 13 margePVS. Renumbering the enum means updating these calls.
-        MyBase.AddAverageCol(8, 9, 4)
-        MyBase.AddAverageCol(10, 9, 7)
+        MyBase.AddAverageCol(colDef.pam, colDef.pat, colDef.qtt)
+        MyBase.AddAverageCol(colDef.pvm, colDef.pvt, colDef.qtt)
+        MyBase.AddAverageCol(colDef.margePV, colDef.pvt, colDef.pat)
         'Colonnes PVS, totPVS, marge
-        MyBase.AddAverageCol(11, 12, 4)
-        MyBase.AddAverageCol(13, 12, 7)
+        MyBase.AddAverageCol(colDef.pvsm, colDef.pvst, colDef.qtt)
+        MyBase.AddAverageCol(colDef.margePVS, colDef.pvst, colDef.pat)
         'Desactive l'édition de la grille
         MyBase.fgAllowEdit = False
         'La moyenne est calculée sur le calcul du nombre de lignes (donc + le nombre de lignes
@@ -312,19 +309,17 @@ Partial Public Class frmModeleRech
             row = Me.dvRechStock(idx)
             Dim qt As Decimal = CType(row("qtt"), Decimal)
 
-            ' Columns 0 to 3 are written by literal index and must match colDef.fourn, cat, scat
-            ' and model.
             Dim gridRow As C1.Win.C1FlexGrid.Row = Me.fgResult.Rows.Add()
             With gridRow
                 ' Add row to datagrid
                 ' - Fournisseur
-                .Item(0) = row("fourn")
+                .Item(colDef.fourn) = row("fourn")
                 ' - Modele
-                .Item(3) = row("nomMod")
+                .Item(colDef.model) = row("nomMod")
                 ' - Categorie
-                .Item(1) = row("cat")
+                .Item(colDef.cat) = row("cat")
                 ' - Sous Categorie
-                .Item(2) = row("SCat")
+                .Item(colDef.scat) = row("SCat")
                 ' - Quantité
                 .Item(CInt(colDef.qtt)) = qt
                 ' - Prix d'achat total

@@ -6,8 +6,7 @@ Imports com.esendex.sdk.sent
 Public Class frmSMSBatchDetail
     Inherits slBaseGrid.frmBaseRech
     ''' <summary>
-    ''' Order must match myColList. Matched rows also write idFidel and isFidelFound through the
-    ''' literal indexes 0 and 1.
+    ''' Order must match myColList.
     ''' </summary>
     Public Enum colDef
         idFidel = 0
@@ -125,8 +124,8 @@ Public Class frmSMSBatchDetail
             ' Provider numbers are matched as they come, so a number only matches a card whose
             ' cleaned mobile, or its "33" variant, is the same digits.
             If DicfidelPhones.ContainsKey(sentMessage.Recipient.PhoneNumber) Then
-                msg(0) = DicfidelPhones.Item(sentMessage.Recipient.PhoneNumber)
-                msg(1) = True
+                msg(colDef.idFidel) = DicfidelPhones.Item(sentMessage.Recipient.PhoneNumber)
+                msg(colDef.isFidelFound) = True
             End If
         Next
         ' The count covers every provider message, including those that match no card.

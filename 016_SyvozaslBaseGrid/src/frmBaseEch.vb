@@ -195,14 +195,14 @@ Public Class frmBaseEch
 
     Protected Overrides Sub PrepareGridForPrint()
         ' Hides the tree column while printing; EndProcessPrintGrid must show it again.
-        fgResult.Cols(0).Visible = False
+        fgResult.Cols(coldef.lblEch).Visible = False
         MyBase.PrepareGridForPrint()
 
 
     End Sub
 
     Protected Overrides Sub EndProcessPrintGrid()
-        fgResult.Cols(0).Visible = True
+        fgResult.Cols(coldef.lblEch).Visible = True
         MyBase.EndProcessPrintGrid()
     End Sub
 

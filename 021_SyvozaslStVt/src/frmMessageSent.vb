@@ -64,18 +64,18 @@ Public Class frmMessageSent
         Me.imageMapTypeSender.Add(TypeDestEnum.Admin, My.Resources.admin_16)
         Me.imageMapTypeSender.Add(TypeDestEnum.Detail, My.Resources.Detail_16)
         Me.imageMapTypeSender.Add(TypeDestEnum.Caisse, My.Resources.Caisse_16)
-        Me.fgResult.Cols(1).ImageMap = imageMapTypeSender
-        Me.fgResult.Cols(1).ImageAndText = False
-        Me.fgResult.Cols(1).ImageAlign = ImageAlignEnum.CenterCenter
+        Me.fgResult.Cols(colDef.typeDest).ImageMap = imageMapTypeSender
+        Me.fgResult.Cols(colDef.typeDest).ImageAndText = False
+        Me.fgResult.Cols(colDef.typeDest).ImageAlign = ImageAlignEnum.CenterCenter
 
 
         ' The keys are the Boolean values of m.lu written into the read column, so only the icon
         ' shows.
         Me.imageMapStatus.Add(False, My.Resources.mailclose_16)
         Me.imageMapStatus.Add(True, My.Resources.mailopen_16)
-        Me.fgResult.Cols(2).ImageMap = imageMapStatus
-        Me.fgResult.Cols(2).ImageAndText = False
-        Me.fgResult.Cols(2).ImageAlign = ImageAlignEnum.CenterCenter
+        Me.fgResult.Cols(colDef.read).ImageMap = imageMapStatus
+        Me.fgResult.Cols(colDef.read).ImageAndText = False
+        Me.fgResult.Cols(colDef.read).ImageAlign = ImageAlignEnum.CenterCenter
 
     End Sub
 

@@ -81,8 +81,8 @@ Public Class frmCommande
         lblFournT.Text = If(TypeDest(typeDeBon) = DestType.Client, "Client", If(TypeDest(typeDeBon) = DestType.Mag, "Destinataire", "Fournisseur"))
         fgRecap.Cols.Count = 6
         fgRecap.Rows.Count = 1
-        fgRecap(0, 0) = "Code" : fgRecap(0, 1) = "Désignation" : fgRecap(0, 2) = "Quantité"
-        fgRecap(0, 3) = "Prix achat" : fgRecap(0, 4) = "Total" : fgRecap(0, 5) = "Prix vente"
+        fgRecap(0, colDefRecap.code) = "Code" : fgRecap(0, colDefRecap.designation) = "Désignation" : fgRecap(0, colDefRecap.quantite) = "Quantité"
+        fgRecap(0, colDefRecap.prixAchat) = "Prix achat" : fgRecap(0, colDefRecap.total) = "Total" : fgRecap(0, colDefRecap.prixVente) = "Prix vente"
         RefreshTotaux()
     End Sub
 

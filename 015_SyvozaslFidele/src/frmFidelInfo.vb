@@ -327,21 +327,19 @@ Public Class frmFidelInfo
 
                 tp.LineFeed(1)
                 tp.LineFeed(1)
-                ' The indices 2, 4 and 6 are the positions of desc, qte and prixVendu in colDef;
-                ' reordering the enum means changing them here.
                 With r
                     ' colonnes qte et prix
-                    Dim qte As Double = CDbl(.Item(4))
+                    Dim qte As Double = CDbl(.Item(colDef.qte))
 
                     ' The unit price is the sold total divided by the quantity, e.g. 30.00 for 3
                     ' gives 10.00; with a quantity of 0 the total is printed as is, not Infinity.
-                    Dim mt As Double = If(qte = 0, CDbl(.Item(6)), CDbl(.Item(6)) / qte)
+                    Dim mt As Double = If(qte = 0, CDbl(.Item(colDef.prixVendu)), CDbl(.Item(colDef.prixVendu)) / qte)
 
                     ' description
-                    tp.PrintLn(.Item(2))
-                    tp.PrintLn(String.Format("   {0} x {1:c}", .Item(4), mt))
+                    tp.PrintLn(.Item(colDef.desc))
+                    tp.PrintLn(String.Format("   {0} x {1:c}", .Item(colDef.qte), mt))
                     tp.LineFeed(1)
-                    tp.PrintLn(String.Format(My.Resources.TotalTTC0C, .Item(6)), TicketLineMode.PrintBoldNoLineFeed)
+                    tp.PrintLn(String.Format(My.Resources.TotalTTC0C, .Item(colDef.prixVendu)), TicketLineMode.PrintBoldNoLineFeed)
                 End With
 
                 tp.PrintFooter(True)

@@ -235,28 +235,25 @@ Public Class frmRepartStat
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub DisplayCompareCols()
-        Dim litmp As C1.Win.C1FlexGrid.C1FlexGrid = fgResult
-
         ' Columns 8, 12 and 14 follow compareMode. The amount-based comparison columns also need
         ' purchase-price rights and are otherwise always hidden.
-        litmp.Cols.Item(8).Visible = compareMode
-        litmp.Cols.Item(12).Visible = compareMode
-        litmp.Cols.Item(14).Visible = compareMode
+        fgResult.Cols.Item(8).Visible = compareMode
+        fgResult.Cols.Item(12).Visible = compareMode
+        fgResult.Cols.Item(14).Visible = compareMode
 
         If slCommun.Utils.CanViewPA Then
-            litmp.Cols.Item(9).Visible = compareMode
-            litmp.Cols.Item(13).Visible = compareMode
-            litmp.Cols.Item(10).Visible = compareMode
-            litmp.Cols.Item(15).Visible = compareMode
-            litmp.Cols.Item(11).Visible = compareMode
+            fgResult.Cols.Item(9).Visible = compareMode
+            fgResult.Cols.Item(13).Visible = compareMode
+            fgResult.Cols.Item(10).Visible = compareMode
+            fgResult.Cols.Item(15).Visible = compareMode
+            fgResult.Cols.Item(11).Visible = compareMode
         Else
-            litmp.Cols.Item(9).Visible = False
-            litmp.Cols.Item(13).Visible = False
-            litmp.Cols.Item(10).Visible = False
-            litmp.Cols.Item(15).Visible = False
-            litmp.Cols.Item(11).Visible = False
+            fgResult.Cols.Item(9).Visible = False
+            fgResult.Cols.Item(13).Visible = False
+            fgResult.Cols.Item(10).Visible = False
+            fgResult.Cols.Item(15).Visible = False
+            fgResult.Cols.Item(11).Visible = False
         End If
-        litmp = Nothing
     End Sub
 
     Protected Overrides Sub SelectedStateChange()

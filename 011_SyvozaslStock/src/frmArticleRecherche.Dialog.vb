@@ -153,15 +153,12 @@ Partial Public Class frmArticleRecherche
         tr.TraceTimer = True
         ' init column list for this grid
         MyBase.ColList = myColList
-        ' Each call names three columns of myColList by index, e.g. 17 (average purchase
-        ' price), 19 (its total) and 15 (quantity); they must follow any change to the list.
-        MyBase.AddAverageCol(17, 19, 15) ' add average col for total
-        MyBase.AddAverageCol(20, 21, 15) ' add average col for total
-        ' The margin columns pair two totals instead of a quantity: 22 uses 21 and 19, 25 uses
-        ' 24 and 19.
-        MyBase.AddAverageCol(22, 21, 19) ' add average col for total
-        MyBase.AddAverageCol(23, 24, 15) ' add average col for total
-        MyBase.AddAverageCol(25, 24, 19) ' add average col for total
+        MyBase.AddAverageCol(colDef.pam, colDef.pat, colDef.qtt) ' add average col for total
+        MyBase.AddAverageCol(colDef.pvm, colDef.pvt, colDef.qtt) ' add average col for total
+        ' The margin columns pair two totals instead of a quantity.
+        MyBase.AddAverageCol(colDef.margePV, colDef.pvt, colDef.pat) ' add average col for total
+        MyBase.AddAverageCol(colDef.pvsm, colDef.pvst, colDef.qtt) ' add average col for total
+        MyBase.AddAverageCol(colDef.margePVS, colDef.pvst, colDef.pat) ' add average col for total
 
         _cmdShowCritCol.SmallImage = My.Resources.Criteres_16
         _cmdShowCritCol.Text = My.Resources.ButtonAfficherLesCriteres
@@ -188,7 +185,7 @@ Partial Public Class frmArticleRecherche
         Me.fixedRows = 2
         Me.frozenCols = 2
         ' Points at idMod; it must stay equal to that column's index.
-        Me.modelCol = 37
+        Me.modelCol = colDef.idMod
         Me.supportPrintingDetail = True
     End Sub
     ''' <summary>
@@ -301,20 +298,20 @@ Partial Public Class frmArticleRecherche
         If slCommun.Utils.CanUsePR Then
             ' Resale price n sits at column 25 + 2n, so price 1 is column 27 and price 5 is
             ' column 35. A price the manager computes cannot be typed in.
-            Me.ColList(27).AllowEdit = Not slCommun.defs.gPrixReventeMgr.IsComputed(1)
-            Me.ColList(29).AllowEdit = Not slCommun.defs.gPrixReventeMgr.IsComputed(2)
-            Me.ColList(31).AllowEdit = Not slCommun.defs.gPrixReventeMgr.IsComputed(3)
-            Me.ColList(33).AllowEdit = Not slCommun.defs.gPrixReventeMgr.IsComputed(4)
-            Me.ColList(35).AllowEdit = Not slCommun.defs.gPrixReventeMgr.IsComputed(5)
+            Me.ColList(colDef.pr1).AllowEdit = Not slCommun.defs.gPrixReventeMgr.IsComputed(1)
+            Me.ColList(colDef.pr2).AllowEdit = Not slCommun.defs.gPrixReventeMgr.IsComputed(2)
+            Me.ColList(colDef.pr3).AllowEdit = Not slCommun.defs.gPrixReventeMgr.IsComputed(3)
+            Me.ColList(colDef.pr4).AllowEdit = Not slCommun.defs.gPrixReventeMgr.IsComputed(4)
+            Me.ColList(colDef.pr5).AllowEdit = Not slCommun.defs.gPrixReventeMgr.IsComputed(5)
         End If
         ' The average purchase price can be edited only at the central post. Sale and
         ' sale-price columns can also be edited at a till that holds the CaissePVEditable
         ' right.
-        Me.ColList(17).AllowEdit = slBase.defs.MyPoste.IsCentral
-        Me.ColList(20).AllowEdit = slBase.defs.MyPoste.IsCentral OrElse slCommun.defs.gAdminOptMgr.HasRight(PosteAccess.CaissePVEditable)
-        Me.ColList(23).AllowEdit = slBase.defs.MyPoste.IsCentral OrElse slCommun.defs.gAdminOptMgr.HasRight(PosteAccess.CaissePVEditable)
+        Me.ColList(colDef.pam).AllowEdit = slBase.defs.MyPoste.IsCentral
+        Me.ColList(colDef.pvm).AllowEdit = slBase.defs.MyPoste.IsCentral OrElse slCommun.defs.gAdminOptMgr.HasRight(PosteAccess.CaissePVEditable)
+        Me.ColList(colDef.pvsm).AllowEdit = slBase.defs.MyPoste.IsCentral OrElse slCommun.defs.gAdminOptMgr.HasRight(PosteAccess.CaissePVEditable)
 
-        Me.ColList(3).Visible = slCommun.Utils.CanShowFourn()
+        Me.ColList(colDef.fourn).Visible = slCommun.Utils.CanShowFourn()
 
         MyBase.PrepareGrid()
 

@@ -531,11 +531,11 @@ Partial Public Class frmArticleRecherche
         ' Vérifier si une modification de prix d'achat
         Dim msg As String
         Select Case c
-            Case 17
+            Case colDef.pam
                 msg = My.Resources.TxtConfirmezVousLeChangementDePrixDAchatMoyen
-            Case 20
+            Case colDef.pvm
                 msg = My.Resources.TxtConfirmezVousLeChangementDePrixDeVenteMoyen
-            Case 23
+            Case colDef.pvsm
                 msg = My.Resources.TxtConfirmezVousLeChangementDePrixDeVenteSolde
             Case Else
                 Return True
@@ -590,31 +590,31 @@ Partial Public Class frmArticleRecherche
         numPR = 0
         Dim procName As String
         Select Case col
-            Case 17
+            Case colDef.pam
                 procName = "UpdateStockPA"
-            Case 20
+            Case colDef.pvm
                 procName = "UpdateStockPV"
-            Case 23
+            Case colDef.pvsm
                 procName = "UpdateStockPVS"
             ' The five PVR columns map to numPR 1 to 5, as numPR = (col - 25) / 2; column 31 gives
             ' 3.
-            Case 27
+            Case colDef.pr1
                 procName = "UpdatePVR"
                 numPR = 1
-            Case 29
+            Case colDef.pr2
                 procName = "UpdatePVR"
                 numPR = 2
-            Case 31
+            Case colDef.pr3
                 procName = "UpdatePVR"
                 numPR = 3
-            Case 33
+            Case colDef.pr4
                 procName = "UpdatePVR"
                 numPR = 4
-            Case 35
+            Case colDef.pr5
                 procName = "UpdatePVR"
                 numPR = 5
             ' The columns between the PVR columns leave without any database call.
-            Case 28, 30, 32, 34
+            Case colDef.mr1, colDef.mr2, colDef.mr3, colDef.mr4
                 Exit Sub
             Case Else
                 Return
@@ -623,14 +623,14 @@ Partial Public Class frmArticleRecherche
         Using cmd As New cProcExec(procName)
             Select Case CurrentCumul
                 Case CumulEnum.none
-                    cmd.AddParam("idArt", CLng(gridRow(1)))
+                    cmd.AddParam("idArt", CLng(gridRow(colDef.idArt)))
 
                 Case CumulEnum.couleur
-                    cmd.AddParam("idCoul", CInt(gridRow(38)))
-                    cmd.AddParam("idMod", CInt(gridRow(37)))
+                    cmd.AddParam("idCoul", CInt(gridRow(colDef.idCoul)))
+                    cmd.AddParam("idMod", CInt(gridRow(colDef.idMod)))
 
                 Case CumulEnum.model
-                    cmd.AddParam("idMod", CInt(gridRow(37)))
+                    cmd.AddParam("idMod", CInt(gridRow(colDef.idMod)))
 
             End Select
             If numPR <> 0 Then

@@ -46,7 +46,7 @@ Partial Public Class frmArticleRecherche
                         If Me._cmdShowDesArtCol.Pressed Then
                             selSeparator.AddElement("Désignation")
                         End If
-                        If Me.ColList(3).Visible Then
+                        If Me.ColList(colDef.fourn).Visible Then
                             selSeparator.AddElement("Fournisseur")
                         End If
                         selSeparator.AddElement("Modèle")
@@ -95,7 +95,7 @@ Partial Public Class frmArticleRecherche
                                     Dim currentRow = Me.fgResult.Rows(I)
                                     ' Column 37 holds the model id used to look up observations
                                     ' and reference.
-                                    modId = CInt(currentRow(37))
+                                    modId = CInt(currentRow(colDef.idMod))
 
                                     ' Observations are cached per model, so each model is queried
                                     ' once however many articles share it.
@@ -123,41 +123,41 @@ Partial Public Class frmArticleRecherche
 
                                     End If
 
-                                    selSeparator.AddElement(currentRow.Item(1))
-                                    selSeparator.AddElement(currentRow.Item(2))
+                                    selSeparator.AddElement(currentRow.Item(colDef.idArt))
+                                    selSeparator.AddElement(currentRow.Item(colDef.ean))
                                     If Me._cmdShowDesArtCol.Pressed Then
-                                        selSeparator.AddElement(currentRow.Item(13))
+                                        selSeparator.AddElement(currentRow.Item(colDef.designationArt))
                                     End If
-                                    If Me.ColList(3).Visible Then
-                                        selSeparator.AddElement(currentRow.Item(3))
+                                    If Me.ColList(colDef.fourn).Visible Then
+                                        selSeparator.AddElement(currentRow.Item(colDef.fourn))
                                     End If
-                                    selSeparator.AddElement(currentRow.Item(7))
-                                    selSeparator.AddElement(currentRow.Item(4))
-                                    selSeparator.AddElement(currentRow.Item(6))
-                                    selSeparator.AddElement(currentRow.Item(8))
-                                    selSeparator.AddElement(currentRow.Item(9))
+                                    selSeparator.AddElement(currentRow.Item(colDef.model))
+                                    selSeparator.AddElement(currentRow.Item(colDef.cat))
+                                    selSeparator.AddElement(currentRow.Item(colDef.scat))
+                                    selSeparator.AddElement(currentRow.Item(colDef.couleur))
+                                    selSeparator.AddElement(currentRow.Item(colDef.taille))
                                     selSeparator.AddElement(modLib(modId))
                                     ' A missing criterion is written as an empty field so later
                                     ' columns keep their position.
-                                    If currentRow.Item(14) Is Nothing Then
+                                    If currentRow.Item(colDef.criteres) Is Nothing Then
                                         selSeparator.AddElement("")
                                     Else
-                                        selSeparator.AddElement(currentRow.Item(14))
+                                        selSeparator.AddElement(currentRow.Item(colDef.criteres))
                                     End If
 
-                                    selSeparator.AddElement(currentRow.Item(20))
-                                    selSeparator.AddElement(currentRow.Item(43))
+                                    selSeparator.AddElement(currentRow.Item(colDef.pvm))
+                                    selSeparator.AddElement(currentRow.Item(colDef.poids))
                                     If .ExportStock Then
                                         If Me.canViewPAM Then
-                                            selSeparator.AddElement(currentRow.Item(18))
-                                            selSeparator.AddElement(currentRow.Item(17))
-                                            selSeparator.AddElement(currentRow.Item(19))
+                                            selSeparator.AddElement(currentRow.Item(colDef.pa))
+                                            selSeparator.AddElement(currentRow.Item(colDef.pam))
+                                            selSeparator.AddElement(currentRow.Item(colDef.pat))
                                         End If
-                                        selSeparator.AddElement(currentRow.Item(15))
+                                        selSeparator.AddElement(currentRow.Item(colDef.qtt))
                                     End If
                                     If .ExportStockMag Then
                                         For Each s In (From s2 In stocksList _
-                                                      Where s2.idArt = CLng(currentRow(1))
+                                                      Where s2.idArt = CLng(currentRow(colDef.idArt))
                                                   )
 
                                             selSeparator.AddElement(s.quantite)
@@ -272,7 +272,7 @@ Partial Public Class frmArticleRecherche
                         ' An empty list means no filter on that criterion, and a row must pass
                         ' both. Column 41 is matched against categories and column 42 against
                         ' suppliers.
-                        .Visible = ((Me._catlist.Count = 0 OrElse Me._catlist.Contains(CInt(.Item(41)))) AndAlso (Me._fournList.Count = 0 OrElse Me._fournList.Contains(CInt(.Item(42)))))
+                        .Visible = ((Me._catlist.Count = 0 OrElse Me._catlist.Contains(CInt(.Item(colDef.idCat)))) AndAlso (Me._fournList.Count = 0 OrElse Me._fournList.Contains(CInt(.Item(colDef.idFourn)))))
 
                     End With
                 Next
@@ -295,11 +295,11 @@ Partial Public Class frmArticleRecherche
         Using frm As New frmStockConsult
             Select Case Me.CurrentCumul
                 Case CumulEnum.couleur
-                    frm.SetModelData(CInt(gridRow.Item(37)), -1, CInt(gridRow.Item(38)), 0, 0)
+                    frm.SetModelData(CInt(gridRow.Item(colDef.idMod)), -1, CInt(gridRow.Item(colDef.idCoul)), 0, 0)
                 Case CumulEnum.model
-                    frm.SetModelData(CInt(gridRow.Item(37)))
+                    frm.SetModelData(CInt(gridRow.Item(colDef.idMod)))
                 Case CumulEnum.none
-                    frm.SetModelData(CInt(gridRow.Item(37)), -1, CInt(gridRow.Item(38)), CInt(gridRow.Item(39)), CInt(gridRow.Item(40)))
+                    frm.SetModelData(CInt(gridRow.Item(colDef.idMod)), -1, CInt(gridRow.Item(colDef.idCoul)), CInt(gridRow.Item(colDef.idTail)), CInt(gridRow.Item(colDef.idLong)))
             End Select
 
             ' Only an OK result reruns the whole search; any other result leaves the grid

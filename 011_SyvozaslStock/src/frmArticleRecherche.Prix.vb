@@ -20,40 +20,40 @@ Partial Public Class frmArticleRecherche
 
             ' Purchase price changed: refresh its total in column 19, then the margins and grid
             ' totals.
-            Case 17
+            Case colDef.pam
 
-                gridRow.Item(19) = CDec(gridRow.Item(15)) * CDbl(gridRow.Item(17))
+                gridRow.Item(colDef.pat) = CDec(gridRow.Item(colDef.qtt)) * CDbl(gridRow.Item(colDef.pam))
                 ComputeMargeRemise(gridRow)
                 ComputeTotal()
 
             ' Sale price changed. The row is also ticked in column 0, so bulk actions limited to
             ' the selection include it.
-            Case 20
+            Case colDef.pvm
 
-                gridRow.Item(21) = CDec(gridRow.Item(15)) * CDbl(gridRow.Item(20))
-                gridRow.Item(0) = True
+                gridRow.Item(colDef.pvt) = CDec(gridRow.Item(colDef.qtt)) * CDbl(gridRow.Item(colDef.pvm))
+                gridRow.Item(colDef.sel) = True
                 ComputeMargeRemise(gridRow)
                 ComputeTotal()
 
-            Case 23
-                gridRow.Item(24) = CDec(gridRow.Item(15)) * CDbl(gridRow.Item(col))
-                gridRow.Item(0) = True
+            Case colDef.pvsm
+                gridRow.Item(colDef.pvst) = CDec(gridRow.Item(colDef.qtt)) * CDbl(gridRow.Item(col))
+                gridRow.Item(colDef.sel) = True
 
                 ComputeMargeRemise(gridRow)
                 ComputeTotal()
 
             ' Resale prices 1 to 5 sit in the odd columns 27 to 35, and each one's ratio to column
             ' 18 goes in the next column. A zero in column 18 gives 0 instead of a division error.
-            Case 27, 29, 31, 33, 35
+            Case colDef.pr1, colDef.pr2, colDef.pr3, colDef.pr4, colDef.pr5
 
-                If CDbl(gridRow.Item(18)) = 0 Then
+                If CDbl(gridRow.Item(colDef.pa)) = 0 Then
                     gridRow.Item(col + 1) = 0
                 Else
-                    gridRow.Item(col + 1) = CDbl(gridRow.Item(col)) / CDbl(gridRow.Item(18))
+                    gridRow.Item(col + 1) = CDbl(gridRow.Item(col)) / CDbl(gridRow.Item(colDef.pa))
                 End If
 
             ' The ratio columns drive nothing else, so edits there stop here.
-            Case 28, 30, 32, 34
+            Case colDef.mr1, colDef.mr2, colDef.mr3, colDef.mr4
 
         End Select
 
@@ -65,27 +65,27 @@ Partial Public Class frmArticleRecherche
     ''' </summary>
     Private Shared Sub ComputeMargeRemise(ByVal gridRow As C1.Win.C1FlexGrid.Row)
 
-        If CDbl(gridRow.Item(17)) = 0 Then
+        If CDbl(gridRow.Item(colDef.pam)) = 0 Then
 
-            gridRow.Item(22) = 0
-            gridRow.Item(25) = 0
+            gridRow.Item(colDef.margePV) = 0
+            gridRow.Item(colDef.margePVS) = 0
 
         Else
 
-            gridRow.Item(22) = CDbl(gridRow.Item(20)) / CDbl(gridRow.Item(17))  'Marge 
-            gridRow.Item(25) = CDbl(gridRow.Item(23)) / CDbl(gridRow.Item(17))  'Remise
+            gridRow.Item(colDef.margePV) = CDbl(gridRow.Item(colDef.pvm)) / CDbl(gridRow.Item(colDef.pam))  'Marge 
+            gridRow.Item(colDef.margePVS) = CDbl(gridRow.Item(colDef.pvsm)) / CDbl(gridRow.Item(colDef.pam))  'Remise
 
         End If
 
         ' Column 26 is the reduction of the sale-period price against the sale price, e.g. 1 - 40
         ' / 50 = 0.2. It is 0 when either price is 0.
-        If (CDbl(gridRow.Item(20)) = 0) Or (CDbl(gridRow.Item(23)) = 0) Then
+        If (CDbl(gridRow.Item(colDef.pvm)) = 0) Or (CDbl(gridRow.Item(colDef.pvsm)) = 0) Then
 
-            gridRow.Item(26) = 0
+            gridRow.Item(colDef.remise) = 0
 
         Else
 
-            gridRow.Item(26) = 1 - (CDbl(gridRow.Item(23)) / CDbl(gridRow.Item(20))) 'Prix Hors Marque
+            gridRow.Item(colDef.remise) = 1 - (CDbl(gridRow.Item(colDef.pvsm)) / CDbl(gridRow.Item(colDef.pvm))) 'Prix Hors Marque
 
         End If
 
@@ -170,11 +170,11 @@ Partial Public Class frmArticleRecherche
         ' ptrVal is the total column and ptrCur the unit price column: 21/20 for the sale price,
         ' 24/23 for the sale-period price.
         If frmPrix.PriceToChange = PriceToChange.PrixVente Then
-            ptrVal = 21
-            ptrCur = 20            ' Col du PV du mag courant
+            ptrVal = colDef.pvt
+            ptrCur = colDef.pvm            ' Col du PV du mag courant
         Else
-            ptrVal = 24
-            ptrCur = 23            ' Col du PV Solde du mag courant
+            ptrVal = colDef.pvst
+            ptrCur = colDef.pvsm            ' Col du PV Solde du mag courant
         End If
 
         ' Fixed price or reset: one update call per row writes the same value. Otherwise prices
@@ -268,7 +268,7 @@ Partial Public Class frmArticleRecherche
 
                         gridRow = fgResult.Rows(idx)
 
-                        progress.SetText(String.Format(My.Resources.TxtFormatCalculModele0, CStr(gridRow.Item(7))))
+                        progress.SetText(String.Format(My.Resources.TxtFormatCalculModele0, CStr(gridRow.Item(colDef.model))))
 
                         If frmPrix.FixedPrice OrElse frmPrix.RAZ Then
 
@@ -279,17 +279,17 @@ Partial Public Class frmArticleRecherche
                                 gridRow.Item(ptrCur) = frmPrix.Value
                                 ' Line total is the unit price times the quantity in column 15
                                 ' converted by CInt.
-                                gridRow.Item(ptrVal) = CDbl(gridRow.Item(ptrCur)) * CInt(gridRow.Item(15))
+                                gridRow.Item(ptrVal) = CDbl(gridRow.Item(ptrCur)) * CInt(gridRow.Item(colDef.qtt))
                             End If
 
                             Select Case CurrentCumul
                                 Case CumulEnum.none
-                                    cpCalc.ChangeParamValue("idArt", gridRow.Item(1))
+                                    cpCalc.ChangeParamValue("idArt", gridRow.Item(colDef.idArt))
                                 Case CumulEnum.couleur
-                                    cpCalc.ChangeParamValue("idCoul", gridRow.Item(38))
-                                    cpCalc.ChangeParamValue("idMod", gridRow.Item(37))
+                                    cpCalc.ChangeParamValue("idCoul", gridRow.Item(colDef.idCoul))
+                                    cpCalc.ChangeParamValue("idMod", gridRow.Item(colDef.idMod))
                                 Case CumulEnum.model
-                                    cpCalc.ChangeParamValue("idMod", gridRow.Item(37))
+                                    cpCalc.ChangeParamValue("idMod", gridRow.Item(colDef.idMod))
                             End Select
                             cpCalc.ChangeParamValue("value", gridRow.Item(ptrCur))
                             cpCalc.Exec()
@@ -302,12 +302,12 @@ Partial Public Class frmArticleRecherche
 
                             Select Case CurrentCumul
                                 Case CumulEnum.none
-                                    cpParam.ChangeParamValue("idArt", gridRow.Item(1))
+                                    cpParam.ChangeParamValue("idArt", gridRow.Item(colDef.idArt))
                                 Case CumulEnum.couleur
-                                    cpParam.ChangeParamValue("idCoul", gridRow.Item(38))
-                                    cpParam.ChangeParamValue("idMod", gridRow.Item(37))
+                                    cpParam.ChangeParamValue("idCoul", gridRow.Item(colDef.idCoul))
+                                    cpParam.ChangeParamValue("idMod", gridRow.Item(colDef.idMod))
                                 Case CumulEnum.model
-                                    cpParam.ChangeParamValue("idMod", gridRow.Item(37))
+                                    cpParam.ChangeParamValue("idMod", gridRow.Item(colDef.idMod))
                             End Select
 
                             ' Each reader row is one store: 0 article id, 1 store id, 2 base
@@ -342,14 +342,14 @@ Partial Public Class frmArticleRecherche
                             ' With no quantity, the unit price is the plain average over stores.
                             ' Otherwise it is the quantity-weighted average, e.g. 10 x 3 and 12 x
                             ' 1 give 42 / 4 = 10.5.
-                            If CDec(gridRow.Item(15)) = 0D Then
+                            If CDec(gridRow.Item(colDef.qtt)) = 0D Then
                                 If nbMag = 0 Then
                                     gridRow.Item(ptrCur) = 0
                                 Else
                                     gridRow.Item(ptrCur) = totalHT / nbMag
                                 End If
                             Else
-                                gridRow.Item(ptrCur) = total / CDec(gridRow.Item(15))
+                                gridRow.Item(ptrCur) = total / CDec(gridRow.Item(colDef.qtt))
 
                             End If
                         End If
@@ -435,12 +435,12 @@ Partial Public Class frmArticleRecherche
         ' - 1) x 2, e.g. 3 gives column 31.
         Select Case frmPrix.PAMRef
             Case 0
-                ptr = 18
+                ptr = colDef.pa
             Case 6
-                ptr = 17
+                ptr = colDef.pam
                 cpReset.AddParam("percent", frmPrix.PercentPAM)
             Case Else
-                ptr = 27 + ((frmPrix.PAMRef - 1) * 2)
+                ptr = colDef.pr1 + ((frmPrix.PAMRef - 1) * 2)
         End Select
 
         fgResult.BeginUpdate()
@@ -462,24 +462,24 @@ Partial Public Class frmArticleRecherche
 
                         gridRow = fgResult.Rows(idx)
 
-                        progress.SetText("Calcul modèle: " & CStr(gridRow.Item(7)))
-                        If ptr = 17 Then
-                            gridRow.Item(17) = CDbl(gridRow.Item(ptr)) * frmPrix.PercentPAM
+                        progress.SetText("Calcul modèle: " & CStr(gridRow.Item(colDef.model)))
+                        If ptr = colDef.pam Then
+                            gridRow.Item(colDef.pam) = CDbl(gridRow.Item(ptr)) * frmPrix.PercentPAM
                         Else
-                            gridRow.Item(17) = gridRow.Item(ptr)
+                            gridRow.Item(colDef.pam) = gridRow.Item(ptr)
                         End If
 
                         ' Column ptr is read after column 17 was set, so for PAMRef 6 the total
                         ' uses the scaled price.
-                        gridRow.Item(19) = CDbl(gridRow.Item(ptr)) * CDec(gridRow.Item(15))
+                        gridRow.Item(colDef.pat) = CDbl(gridRow.Item(ptr)) * CDec(gridRow.Item(colDef.qtt))
                         Select Case CurrentCumul
                             Case CumulEnum.none
-                                cpReset.ChangeParamValue("idArt", gridRow.Item(1))
+                                cpReset.ChangeParamValue("idArt", gridRow.Item(colDef.idArt))
                             Case CumulEnum.couleur
-                                cpReset.ChangeParamValue("idCoul", gridRow.Item(38))
-                                cpReset.ChangeParamValue("idMod", gridRow.Item(37))
+                                cpReset.ChangeParamValue("idCoul", gridRow.Item(colDef.idCoul))
+                                cpReset.ChangeParamValue("idMod", gridRow.Item(colDef.idMod))
                             Case CumulEnum.model
-                                cpReset.ChangeParamValue("idMod", gridRow.Item(37))
+                                cpReset.ChangeParamValue("idMod", gridRow.Item(colDef.idMod))
                         End Select
 
                         cpReset.Exec()

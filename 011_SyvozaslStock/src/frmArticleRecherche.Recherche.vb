@@ -153,28 +153,28 @@ Partial Public Class frmArticleRecherche
             qtt = dr.Item("qtt")
 
             With newRow
-                .Item(0) = False
-                .Item(3) = dr.Item("fourn")
-                .Item(7) = dr.Item("nomMod")
-                .Item(11) = dr.Item("obsMod")
-                .Item(12) = dr.Item("refMod")
-                .Item(4) = dr.Item("cat")
-                .Item(6) = dr.Item("SCat")
-                .Item(15) = qtt
-                .Item(19) = dr.Item("PA")
-                .Item(21) = dr.Item("PV")
-                .Item(24) = dr.Item("PVS")
-                .Item(18) = dr.Item("dernierPA")
-                .Item(41) = dr.Item("idCat")
-                .Item(42) = dr.Item("idFourn")
+                .Item(colDef.sel) = False
+                .Item(colDef.fourn) = dr.Item("fourn")
+                .Item(colDef.model) = dr.Item("nomMod")
+                .Item(colDef.observation) = dr.Item("obsMod")
+                .Item(colDef.reference) = dr.Item("refMod")
+                .Item(colDef.cat) = dr.Item("cat")
+                .Item(colDef.scat) = dr.Item("SCat")
+                .Item(colDef.qtt) = qtt
+                .Item(colDef.pat) = dr.Item("PA")
+                .Item(colDef.pvt) = dr.Item("PV")
+                .Item(colDef.pvst) = dr.Item("PVS")
+                .Item(colDef.pa) = dr.Item("dernierPA")
+                .Item(colDef.idCat) = dr.Item("idCat")
+                .Item(colDef.idFourn) = dr.Item("idFourn")
                 'Maj 14/04/2011 : Ajout du poids et de l'emplacement s'il est présent
                 If currentDV Is dvArt Then
                     Try
-                        .Item(43) = dr.Item("poids")
+                        .Item(colDef.poids) = dr.Item("poids")
                         'Maj 04/02/2023 : on nettoie si =||
                         emp = dr.Item("emplacement").ToString
                         ' A location that is exactly "||" is shown as blank.
-                        .Item(16) = If(emp = "||", "", emp)
+                        .Item(colDef.emplacement) = If(emp = "||", "", emp)
                     Catch
                         'Par sécurité Try si poids ou emplacement ne sont pas dans la requête ;-)
                     End Try
@@ -183,41 +183,41 @@ Partial Public Class frmArticleRecherche
                 ' for qtt 4 gives 30. A zero quantity falls back to the stored averages PAM, PVM
                 ' and PVSM, which also avoids dividing by zero.
                 If qtt <> 0 Then
-                    .Item(17) = CMoney(CDbl(dr.Item("PA")) / CDbl(qtt))
-                    .Item(20) = CMoney(CDbl(dr.Item("PV")) / CDbl(qtt))
-                    .Item(23) = CMoney(CDbl(dr.Item("PVS")) / CDbl(qtt))
+                    .Item(colDef.pam) = CMoney(CDbl(dr.Item("PA")) / CDbl(qtt))
+                    .Item(colDef.pvm) = CMoney(CDbl(dr.Item("PV")) / CDbl(qtt))
+                    .Item(colDef.pvsm) = CMoney(CDbl(dr.Item("PVS")) / CDbl(qtt))
                 Else
-                    .Item(17) = CMoney(dr.Item("PAM"))
-                    .Item(20) = CMoney(dr.Item("PVM"))
-                    .Item(23) = CMoney(dr.Item("PVSM"))
+                    .Item(colDef.pam) = CMoney(dr.Item("PAM"))
+                    .Item(colDef.pvm) = CMoney(dr.Item("PVM"))
+                    .Item(colDef.pvsm) = CMoney(dr.Item("PVSM"))
                 End If
                 Me.ComputeMargeRemise(newRow)
                 idMod = CInt(dr("idMod"))
                 Select Case Me.CurrentCumul
                     Case CumulEnum.couleur
-                        .Item(8) = dr.Item("couleur")
-                        .Item(37) = idMod
-                        .Item(38) = dr.Item("idCoul")
+                        .Item(colDef.couleur) = dr.Item("couleur")
+                        .Item(colDef.idMod) = idMod
+                        .Item(colDef.idCoul) = dr.Item("idCoul")
                     Case CumulEnum.model
-                        .Item(37) = idMod
+                        .Item(colDef.idMod) = idMod
                     Case CumulEnum.none
-                        .Item(8) = dr.Item("couleur")
-                        .Item(1) = dr.Item("id")
-                        .Item(2) = dr.Item("codeB_EAN")
-                        .Item(13) = dr.Item("designation")
-                        .Item(9) = dr.Item("taille")
-                        .Item(10) = dr.Item("longueur")
-                        .Item(37) = idMod
-                        .Item(38) = dr.Item("idCoul")
-                        .Item(39) = dr.Item("idTail")
-                        .Item(40) = dr.Item("idLong")
+                        .Item(colDef.couleur) = dr.Item("couleur")
+                        .Item(colDef.idArt) = dr.Item("id")
+                        .Item(colDef.ean) = dr.Item("codeB_EAN")
+                        .Item(colDef.designationArt) = dr.Item("designation")
+                        .Item(colDef.taille) = dr.Item("taille")
+                        .Item(colDef.longueur) = dr.Item("longueur")
+                        .Item(colDef.idMod) = idMod
+                        .Item(colDef.idCoul) = dr.Item("idCoul")
+                        .Item(colDef.idTail) = dr.Item("idTail")
+                        .Item(colDef.idLong) = dr.Item("idLong")
                 End Select
                 'si pour la vente en solde, on affiche déjà les modeles
                 If Me.fgResult.Cols(colDef.criteres).Visible Then
                     If Not Me.hashModCrit.ContainsKey(idMod) Then
                         Me.hashModCrit(idMod) = GetModCrit(idMod)
                     End If
-                    .Item(14) = Me.hashModCrit(idMod)
+                    .Item(colDef.criteres) = Me.hashModCrit(idMod)
                 End If
             End With
         Next
@@ -268,10 +268,10 @@ Partial Public Class frmArticleRecherche
 
         ' The total discount is 1 - PVS/PV, e.g. PV 200 and PVS 150 give 0.25. It is 0 when either
         ' total is 0, so there is no division by zero.
-        If CDbl(rowTotal(21)) = 0 Or CDbl(rowTotal(24)) = 0 Then
-            rowTotal(26) = 0
+        If CDbl(rowTotal(colDef.pvt)) = 0 Or CDbl(rowTotal(colDef.pvst)) = 0 Then
+            rowTotal(colDef.remise) = 0
         Else
-            rowTotal(26) = 1 - CDbl(rowTotal(24)) / CDbl(rowTotal(21))
+            rowTotal(colDef.remise) = 1 - CDbl(rowTotal(colDef.pvst)) / CDbl(rowTotal(colDef.pvt))
         End If
 
         If Me.fgResult.Cols(colDef.pa).Visible Then
@@ -281,7 +281,7 @@ Partial Public Class frmArticleRecherche
             For idx As Integer = Me.firstDataRow To Me.lastDataRow
                 totMt += CInt(Me.fgResult(idx, colDef.qtt)) * CDbl(Me.fgResult(idx, colDef.pa))
             Next
-            rowTotal(18) = totMt
+            rowTotal(colDef.pa) = totMt
         End If
 
 

@@ -9,8 +9,8 @@ Partial Public Class frmArticleRecherche
 
 #Region " Visualisation change "
     ''' <summary>
-    ''' Sets column visibility for the current price view. Columns are addressed by fixed index, so
-    ''' a change to the grid's column layout must be matched here.
+    ''' Sets column visibility for the current price view. Columns are addressed by their colDef
+    ''' position, so a change to the grid's column layout must be matched in colDef.
     ''' </summary>
     Private Sub ChangeVisualisation()
         Select Case CurrentVisu

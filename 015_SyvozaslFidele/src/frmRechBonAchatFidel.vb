@@ -224,7 +224,7 @@ Public Class frmRechBonAchatFidel
             ' Keeps vouchers expiring from today up to N days ahead, inclusive. For example, with
             ' 10 on the 1st, expiry dates from the 1st to the 11th match.
             ln1 = From item In ln1 _
-                  Where item.b.dateExpiration IsNot Nothing AndAlso (item.b.dateExpiration <= Now.Date.AddDays(CType(CType(tbExpiration.Value, Integer), Double))) AndAlso item.b.dateExpiration >= Now.Date
+                  Where item.b.dateExpiration IsNot Nothing AndAlso (item.b.dateExpiration <= Now.Date.AddDays(CType(tbExpiration.Value, Integer))) AndAlso item.b.dateExpiration >= Now.Date
         End If
 
         ' Attention, attention, sinon on a les équipes dedans....

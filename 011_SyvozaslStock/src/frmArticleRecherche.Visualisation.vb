@@ -18,112 +18,112 @@ Partial Public Class frmArticleRecherche
             ' columns depend only on canViewPAM.
             Case VisuPrixEnum.All
                 'Enable des prix
-                Me.fgResult.Cols.Item(colDef.pa).Visible = CurrentCumul = CumulEnum.none And slCommun.Utils.CanViewPA() 'Prix achat HT
-                Me.fgResult.Cols.Item(colDef.pat).Visible = Me.canViewPAM 'Prix achat net HT
-                Me.fgResult.Cols.Item(colDef.pam).Visible = Me.canViewPAM 'Prix achat TTC
-                Me.fgResult.Cols.Item(colDef.pvm).Visible = True 'PV HT
-                Me.fgResult.Cols.Item(colDef.pvt).Visible = True 'PV TTC
-                Me.fgResult.Cols.Item(colDef.pvsm).Visible = True 'PV HT avant erreur
-                Me.fgResult.Cols.Item(colDef.pvst).Visible = True 'PV TTC avant erreur
-                Me.fgResult.Cols.Item(colDef.remise).Visible = True 'Date changement
-                Me.fgResult.Cols.Item(colDef.margePV).Visible = Me.canViewPAM 'Date changement PR
-                Me.fgResult.Cols.Item(colDef.margePVS).Visible = Me.canViewPAM 'Action
+                Me.fgResult.Cols.Item(colDef.pa).Visible = CurrentCumul = CumulEnum.none And slCommun.Utils.CanViewPA()
+                Me.fgResult.Cols.Item(colDef.pat).Visible = Me.canViewPAM
+                Me.fgResult.Cols.Item(colDef.pam).Visible = Me.canViewPAM
+                Me.fgResult.Cols.Item(colDef.pvm).Visible = True
+                Me.fgResult.Cols.Item(colDef.pvt).Visible = True
+                Me.fgResult.Cols.Item(colDef.pvsm).Visible = True
+                Me.fgResult.Cols.Item(colDef.pvst).Visible = True
+                Me.fgResult.Cols.Item(colDef.remise).Visible = True
+                Me.fgResult.Cols.Item(colDef.margePV).Visible = Me.canViewPAM
+                Me.fgResult.Cols.Item(colDef.margePVS).Visible = Me.canViewPAM
 
             Case VisuPrixEnum.None
                 'Disable des prix
-                Me.fgResult.Cols.Item(colDef.pa).Visible = False 'Prix achat HT
-                Me.fgResult.Cols.Item(colDef.pat).Visible = False 'Prix achat net HT
-                Me.fgResult.Cols.Item(colDef.pam).Visible = False 'Prix achat TTC
-                Me.fgResult.Cols.Item(colDef.pvm).Visible = False 'PV HT
-                Me.fgResult.Cols.Item(colDef.pvt).Visible = False 'PV TTC
-                Me.fgResult.Cols.Item(colDef.pvsm).Visible = False 'PV HT avant erreur
-                Me.fgResult.Cols.Item(colDef.pvst).Visible = False 'PV TTC avant erreur
-                Me.fgResult.Cols.Item(colDef.remise).Visible = False 'Date changement
-                Me.fgResult.Cols.Item(colDef.margePV).Visible = False 'Date changement PR
-                Me.fgResult.Cols.Item(colDef.margePVS).Visible = False 'Action
+                Me.fgResult.Cols.Item(colDef.pa).Visible = False
+                Me.fgResult.Cols.Item(colDef.pat).Visible = False
+                Me.fgResult.Cols.Item(colDef.pam).Visible = False
+                Me.fgResult.Cols.Item(colDef.pvm).Visible = False
+                Me.fgResult.Cols.Item(colDef.pvt).Visible = False
+                Me.fgResult.Cols.Item(colDef.pvsm).Visible = False
+                Me.fgResult.Cols.Item(colDef.pvst).Visible = False
+                Me.fgResult.Cols.Item(colDef.remise).Visible = False
+                Me.fgResult.Cols.Item(colDef.margePV).Visible = False
+                Me.fgResult.Cols.Item(colDef.margePVS).Visible = False
 
             Case VisuPrixEnum.PA
                 'Enable des prix
-                Me.fgResult.Cols.Item(colDef.pa).Visible = CurrentCumul = CumulEnum.none And slCommun.Utils.CanViewPA() 'Prix achat HT
-                Me.fgResult.Cols.Item(colDef.pat).Visible = Me.canViewPAM 'Prix achat net HT
-                Me.fgResult.Cols.Item(colDef.pam).Visible = Me.canViewPAM 'Prix achat TTC
+                Me.fgResult.Cols.Item(colDef.pa).Visible = CurrentCumul = CumulEnum.none And slCommun.Utils.CanViewPA()
+                Me.fgResult.Cols.Item(colDef.pat).Visible = Me.canViewPAM
+                Me.fgResult.Cols.Item(colDef.pam).Visible = Me.canViewPAM
                 'Disable des prix
-                Me.fgResult.Cols.Item(colDef.pvm).Visible = False 'PV HT
-                Me.fgResult.Cols.Item(colDef.pvt).Visible = False 'PV TTC
-                Me.fgResult.Cols.Item(colDef.pvsm).Visible = False 'PV HT avant erreur
-                Me.fgResult.Cols.Item(colDef.pvst).Visible = False 'PV TTC avant erreur
-                Me.fgResult.Cols.Item(colDef.remise).Visible = False 'Date changement
-                Me.fgResult.Cols.Item(colDef.margePV).Visible = False 'Date changement PR
-                Me.fgResult.Cols.Item(colDef.margePVS).Visible = False 'Action
+                Me.fgResult.Cols.Item(colDef.pvm).Visible = False
+                Me.fgResult.Cols.Item(colDef.pvt).Visible = False
+                Me.fgResult.Cols.Item(colDef.pvsm).Visible = False
+                Me.fgResult.Cols.Item(colDef.pvst).Visible = False
+                Me.fgResult.Cols.Item(colDef.remise).Visible = False
+                Me.fgResult.Cols.Item(colDef.margePV).Visible = False
+                Me.fgResult.Cols.Item(colDef.margePVS).Visible = False
 
             Case VisuPrixEnum.PAPV
                 'Enable des prix
-                Me.fgResult.Cols.Item(colDef.pa).Visible = CurrentCumul = CumulEnum.none And slCommun.Utils.CanViewPA() 'Prix achat HT
-                Me.fgResult.Cols.Item(colDef.pat).Visible = Me.canViewPAM 'Prix achat net HT
-                Me.fgResult.Cols.Item(colDef.pam).Visible = Me.canViewPAM 'Prix achat TTC
-                Me.fgResult.Cols.Item(colDef.pvm).Visible = True 'PV HT
-                Me.fgResult.Cols.Item(colDef.pvt).Visible = True 'PV TTC
+                Me.fgResult.Cols.Item(colDef.pa).Visible = CurrentCumul = CumulEnum.none And slCommun.Utils.CanViewPA()
+                Me.fgResult.Cols.Item(colDef.pat).Visible = Me.canViewPAM
+                Me.fgResult.Cols.Item(colDef.pam).Visible = Me.canViewPAM
+                Me.fgResult.Cols.Item(colDef.pvm).Visible = True
+                Me.fgResult.Cols.Item(colDef.pvt).Visible = True
                 'Disable des prix
-                Me.fgResult.Cols.Item(colDef.pvsm).Visible = False 'PV HT avant erreur
-                Me.fgResult.Cols.Item(colDef.pvst).Visible = False 'PV TTC avant erreur
-                Me.fgResult.Cols.Item(colDef.remise).Visible = False 'Date changement
-                Me.fgResult.Cols.Item(colDef.margePV).Visible = Me.canViewPAM 'Date changement PR
-                Me.fgResult.Cols.Item(colDef.margePVS).Visible = False 'Action
+                Me.fgResult.Cols.Item(colDef.pvsm).Visible = False
+                Me.fgResult.Cols.Item(colDef.pvst).Visible = False
+                Me.fgResult.Cols.Item(colDef.remise).Visible = False
+                Me.fgResult.Cols.Item(colDef.margePV).Visible = Me.canViewPAM
+                Me.fgResult.Cols.Item(colDef.margePVS).Visible = False
 
             Case VisuPrixEnum.PV
                 'Disable des prix
-                Me.fgResult.Cols.Item(colDef.pa).Visible = False 'Prix achat HT
-                Me.fgResult.Cols.Item(colDef.pat).Visible = False 'Prix achat net HT
-                Me.fgResult.Cols.Item(colDef.pam).Visible = False 'Prix achat TTC
+                Me.fgResult.Cols.Item(colDef.pa).Visible = False
+                Me.fgResult.Cols.Item(colDef.pat).Visible = False
+                Me.fgResult.Cols.Item(colDef.pam).Visible = False
                 'Enable des prix
-                Me.fgResult.Cols.Item(colDef.pvm).Visible = True 'PV HT
-                Me.fgResult.Cols.Item(colDef.pvt).Visible = True 'PV TTC
+                Me.fgResult.Cols.Item(colDef.pvm).Visible = True
+                Me.fgResult.Cols.Item(colDef.pvt).Visible = True
                 'Disable des prix
-                Me.fgResult.Cols.Item(colDef.pvsm).Visible = False 'PV HT avant erreur
-                Me.fgResult.Cols.Item(colDef.pvst).Visible = False 'PV TTC avant erreur
-                Me.fgResult.Cols.Item(colDef.remise).Visible = False 'Date changement
-                Me.fgResult.Cols.Item(colDef.margePV).Visible = False 'Date changement PR
-                Me.fgResult.Cols.Item(colDef.margePVS).Visible = False 'Action
+                Me.fgResult.Cols.Item(colDef.pvsm).Visible = False
+                Me.fgResult.Cols.Item(colDef.pvst).Visible = False
+                Me.fgResult.Cols.Item(colDef.remise).Visible = False
+                Me.fgResult.Cols.Item(colDef.margePV).Visible = False
+                Me.fgResult.Cols.Item(colDef.margePVS).Visible = False
 
             Case VisuPrixEnum.PVPVS
                 'Disable des prix
-                Me.fgResult.Cols.Item(colDef.pa).Visible = False 'Prix achat HT
-                Me.fgResult.Cols.Item(colDef.pat).Visible = False 'Prix achat net HT
-                Me.fgResult.Cols.Item(colDef.pam).Visible = False 'Prix achat TTC
+                Me.fgResult.Cols.Item(colDef.pa).Visible = False
+                Me.fgResult.Cols.Item(colDef.pat).Visible = False
+                Me.fgResult.Cols.Item(colDef.pam).Visible = False
                 'Enable des prix
-                Me.fgResult.Cols.Item(colDef.pvm).Visible = True 'PV HT
-                Me.fgResult.Cols.Item(colDef.pvt).Visible = True 'PV TTC
-                Me.fgResult.Cols.Item(colDef.pvsm).Visible = True 'PV HT avant erreur
-                Me.fgResult.Cols.Item(colDef.pvst).Visible = True 'PV TTC avant erreur
-                Me.fgResult.Cols.Item(colDef.remise).Visible = True 'Date changement
-                Me.fgResult.Cols.Item(colDef.margePV).Visible = False 'Date changement PR
-                Me.fgResult.Cols.Item(colDef.margePVS).Visible = False 'Action
+                Me.fgResult.Cols.Item(colDef.pvm).Visible = True
+                Me.fgResult.Cols.Item(colDef.pvt).Visible = True
+                Me.fgResult.Cols.Item(colDef.pvsm).Visible = True
+                Me.fgResult.Cols.Item(colDef.pvst).Visible = True
+                Me.fgResult.Cols.Item(colDef.remise).Visible = True
+                Me.fgResult.Cols.Item(colDef.margePV).Visible = False
+                Me.fgResult.Cols.Item(colDef.margePVS).Visible = False
 
             ' PR view shows column 18 on PA rights alone, without the cumul test used in the other
             ' views. It is the only view that shows the PR code and defined-price columns 27 to
             ' 36.
             Case VisuPrixEnum.PR
-                Me.fgResult.Cols.Item(colDef.pa).Visible = slCommun.Utils.CanViewPA() 'Prix achat HT
-                Me.fgResult.Cols.Item(colDef.pat).Visible = False 'Prix achat net HT
-                Me.fgResult.Cols.Item(colDef.pam).Visible = False 'Prix achat TTC
-                Me.fgResult.Cols.Item(colDef.pvm).Visible = True 'PV HT
-                Me.fgResult.Cols.Item(colDef.pvt).Visible = False 'PV TTC
-                Me.fgResult.Cols.Item(colDef.pvsm).Visible = False 'PV HT avant erreur
-                Me.fgResult.Cols.Item(colDef.pvst).Visible = False 'PV TTC avant erreur
-                Me.fgResult.Cols.Item(colDef.remise).Visible = False 'Date changement
-                Me.fgResult.Cols.Item(colDef.margePV).Visible = False 'Date changement PR
-                Me.fgResult.Cols.Item(colDef.margePVS).Visible = False 'Action
+                Me.fgResult.Cols.Item(colDef.pa).Visible = slCommun.Utils.CanViewPA()
+                Me.fgResult.Cols.Item(colDef.pat).Visible = False
+                Me.fgResult.Cols.Item(colDef.pam).Visible = False
+                Me.fgResult.Cols.Item(colDef.pvm).Visible = True
+                Me.fgResult.Cols.Item(colDef.pvt).Visible = False
+                Me.fgResult.Cols.Item(colDef.pvsm).Visible = False
+                Me.fgResult.Cols.Item(colDef.pvst).Visible = False
+                Me.fgResult.Cols.Item(colDef.remise).Visible = False
+                Me.fgResult.Cols.Item(colDef.margePV).Visible = False
+                Me.fgResult.Cols.Item(colDef.margePVS).Visible = False
 
-                Me.fgResult.Cols.Item(colDef.pr1).Visible = True 'Code article PR
-                Me.fgResult.Cols.Item(colDef.pr2).Visible = True 'CodeA
-                Me.fgResult.Cols.Item(colDef.pr3).Visible = True 'CodeB
-                Me.fgResult.Cols.Item(colDef.pr4).Visible = True 'CodeC
-                Me.fgResult.Cols.Item(colDef.pr5).Visible = True 'CodeD
-                Me.fgResult.Cols.Item(colDef.mr1).Visible = slCommun.Utils.CanViewPA() 'Prix défini A
-                Me.fgResult.Cols.Item(colDef.mr2).Visible = slCommun.Utils.CanViewPA() 'Prix défini B
-                Me.fgResult.Cols.Item(colDef.mr3).Visible = slCommun.Utils.CanViewPA() 'Prix défini C
-                Me.fgResult.Cols.Item(colDef.mr4).Visible = slCommun.Utils.CanViewPA() 'Prix défini D
-                Me.fgResult.Cols.Item(colDef.mr5).Visible = slCommun.Utils.CanViewPA() 'Prix défini E
+                Me.fgResult.Cols.Item(colDef.pr1).Visible = True
+                Me.fgResult.Cols.Item(colDef.pr2).Visible = True
+                Me.fgResult.Cols.Item(colDef.pr3).Visible = True
+                Me.fgResult.Cols.Item(colDef.pr4).Visible = True
+                Me.fgResult.Cols.Item(colDef.pr5).Visible = True
+                Me.fgResult.Cols.Item(colDef.mr1).Visible = slCommun.Utils.CanViewPA()
+                Me.fgResult.Cols.Item(colDef.mr2).Visible = slCommun.Utils.CanViewPA()
+                Me.fgResult.Cols.Item(colDef.mr3).Visible = slCommun.Utils.CanViewPA()
+                Me.fgResult.Cols.Item(colDef.mr4).Visible = slCommun.Utils.CanViewPA()
+                Me.fgResult.Cols.Item(colDef.mr5).Visible = slCommun.Utils.CanViewPA()
 
                 ' PR columns are filled only on reaching PR view, and only once rows exist.
                 ' PRFilled keeps them from being filled again each time PR is chosen.

@@ -11,9 +11,8 @@ Public Class frmRepartStat
 
 #Region "Declarations"
     ''' <summary>
-    ''' Sixteen columns addressed by index throughout. 2–7 are the main period, 8–11 the comparison
-    ''' period, and 12–15 the derived ratios. Reordering breaks every Cols(n) and fgResult(x, n)
-    ''' below.
+    ''' Sixteen columns in colDef then statColDef order. 2–7 are the main period, 8–11 the
+    ''' comparison period, and 12–15 the derived ratios. Reordering means changing those enums.
     ''' </summary>
     Private myColList As New List(Of cGridColDesc) From { _
              New cGridColDesc(My.Resources.ButtonRang, cGridColDesc.gridColType.rowCount), _
@@ -111,7 +110,7 @@ Public Class frmRepartStat
         ' rankCol 0 matches the rowCount column. fixedRows 2 leaves row 0 for the merged period
         ' headers set in FillCompareGrid.
         ColList = myColList
-        rankCol = 0
+        rankCol = colDef.rang
         fixedRows = 2
         RequiredAccess = UserAccess.paramVentes
 
@@ -162,11 +161,11 @@ Public Class frmRepartStat
         ' reports, amount and amount share (4, 5) are hidden too.
         If Not slCommun.Utils.CanViewPA Then
             If typeStat = TypeStatEnum.typeStatAS400Achat Then
-                fgResult.Cols(4).Visible = False
-                fgResult.Cols(5).Visible = False
+                fgResult.Cols(colDef.montant).Visible = False
+                fgResult.Cols(colDef.pourcMnt).Visible = False
             End If
-            fgResult.Cols(6).Visible = False
-            fgResult.Cols(7).Visible = False
+            fgResult.Cols(statColDef.taux).Visible = False
+            fgResult.Cols(statColDef.gain).Visible = False
         End If
 
         'merger à parir de la colonne 2
@@ -187,7 +186,7 @@ Public Class frmRepartStat
 
     Private Sub SetCompareColsTitle()
         ' Header over columns 12–15 depends on the compare kind.
-        Dim cr As C1.Win.C1FlexGrid.CellRange = fgResult.GetCellRange(0, 12, 0, 15)
+        Dim cr As C1.Win.C1FlexGrid.CellRange = fgResult.GetCellRange(0, statColDef.qteDiff, 0, statColDef.pourMntDiff)
         If compareAVMode Then
             cr.Data = My.Resources.TitleRealisation
         Else
@@ -237,22 +236,22 @@ Public Class frmRepartStat
     Private Sub DisplayCompareCols()
         ' Columns 8, 12 and 14 follow compareMode. The amount-based comparison columns also need
         ' purchase-price rights and are otherwise always hidden.
-        fgResult.Cols.Item(8).Visible = compareMode
-        fgResult.Cols.Item(12).Visible = compareMode
-        fgResult.Cols.Item(14).Visible = compareMode
+        fgResult.Cols.Item(statColDef.qteComp).Visible = compareMode
+        fgResult.Cols.Item(statColDef.qteDiff).Visible = compareMode
+        fgResult.Cols.Item(statColDef.pourQttDiff).Visible = compareMode
 
         If slCommun.Utils.CanViewPA Then
-            fgResult.Cols.Item(9).Visible = compareMode
-            fgResult.Cols.Item(13).Visible = compareMode
-            fgResult.Cols.Item(10).Visible = compareMode
-            fgResult.Cols.Item(15).Visible = compareMode
-            fgResult.Cols.Item(11).Visible = compareMode
+            fgResult.Cols.Item(statColDef.mntComp).Visible = compareMode
+            fgResult.Cols.Item(statColDef.mntDiff).Visible = compareMode
+            fgResult.Cols.Item(statColDef.pourMntComp).Visible = compareMode
+            fgResult.Cols.Item(statColDef.pourMntDiff).Visible = compareMode
+            fgResult.Cols.Item(statColDef.tauxComp).Visible = compareMode
         Else
-            fgResult.Cols.Item(9).Visible = False
-            fgResult.Cols.Item(13).Visible = False
-            fgResult.Cols.Item(10).Visible = False
-            fgResult.Cols.Item(15).Visible = False
-            fgResult.Cols.Item(11).Visible = False
+            fgResult.Cols.Item(statColDef.mntComp).Visible = False
+            fgResult.Cols.Item(statColDef.mntDiff).Visible = False
+            fgResult.Cols.Item(statColDef.pourMntComp).Visible = False
+            fgResult.Cols.Item(statColDef.pourMntDiff).Visible = False
+            fgResult.Cols.Item(statColDef.tauxComp).Visible = False
         End If
     End Sub
 
@@ -316,7 +315,7 @@ Public Class frmRepartStat
         Dim SReport As cBaseStatReport = Nothing
 
         fgResult.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.SingleColumn
-        currentSortCol = 4
+        currentSortCol = colDef.montant
         hasTotalRow = True
 
         ' Each state offered by the three lists has a case here. A new list entry needs one too,
@@ -333,11 +332,11 @@ Public Class frmRepartStat
             Case typeEtat.prixAchat, typeEtat.prixVente
                 SReport = New cBaseStatReport("R_RepartStatPrixAV", -1, -1)
                 fgResult.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
-                currentSortCol = 1
+                currentSortCol = colDef.libelle
             Case typeEtat.remise
                 SReport = New cBaseStatReport("R_RepartStatRemise", -1, -1)
                 fgResult.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
-                currentSortCol = 1
+                currentSortCol = colDef.libelle
             Case typeEtat.sCat
                 SReport = New cStatSousCat(cbCategorie.SelectedValue)
             Case typeEtat.coul
@@ -345,7 +344,7 @@ Public Class frmRepartStat
             Case typeEtat.taille
                 SReport = New cStatTaille(cbCategorie.SelectedValue, cbScat.SelectedValue)
                 fgResult.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
-                currentSortCol = 1
+                currentSortCol = colDef.libelle
             Case typeEtat.critere
                 ' Criteria reports have no total row, so FillCompareGrid skips saving and clearing
                 ' totals for them.
@@ -364,21 +363,21 @@ Public Class frmRepartStat
             Case typeEtat.heure
                 SReport = New cStatHoraire(chkUseBornes.Checked)
                 fgResult.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
-                currentSortCol = 1
+                currentSortCol = colDef.libelle
             Case typeEtat.jour
                 SReport = New cBaseStatReport("R_RepartStatJour", -1, -1)
                 fgResult.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
-                currentSortCol = 1
+                currentSortCol = colDef.libelle
             Case typeEtat.mois
                 SReport = New cBaseStatReport("R_RepartStatMois", -1, -1)
                 fgResult.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
-                currentSortCol = 1
+                currentSortCol = colDef.libelle
             Case typeEtat.vendeur
                 SReport = New cBaseStatReport("R_RepartStatVendeur", -1, -1)
             Case typeEtat.panier
                 SReport = New cBaseStatReport("R_RepartPanier", -1, -1)
                 fgResult.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
-                currentSortCol = 1
+                currentSortCol = colDef.libelle
             Case typeEtat.client
                 SReport = New cStatReportClient()
 
@@ -426,8 +425,8 @@ Public Class frmRepartStat
         ' Without purchase-price rights the sort falls back to quantity, descending.
         ' currentSortCol = 2 also makes DisplayGraph chart quantities.
         If Not slCommun.Utils.CanViewPA Then
-            fgResult.Sort(C1.Win.C1FlexGrid.SortFlags.Descending, 2)
-            currentSortCol = 2
+            fgResult.Sort(C1.Win.C1FlexGrid.SortFlags.Descending, colDef.quantite)
+            currentSortCol = colDef.quantite
         End If
 
         Return nbRows
@@ -436,32 +435,32 @@ Public Class frmRepartStat
     Private Sub ComputeSearchTotal()
         ' Share columns: column 3 is quantity over the total quantity, and column 5 is amount over
         ' the total amount. Both are left untouched when the total is 0.
-        Dim IntTotPanier As Double = CDbl(fgResult(totalRow, 2))
+        Dim IntTotPanier As Double = CDbl(fgResult(totalRow, colDef.quantite))
         Dim IntTotPanierTTC As Double
 
         'Pourcentages du Nb de Paniers pour toutes les lignes
         If IntTotPanier <> 0 Then
             Dim x As Integer
             For x = firstDataRow To lastDataRow
-                fgResult(x, 3) = CDbl(fgResult(x, 2)) / IntTotPanier
+                fgResult(x, colDef.pourcQte) = CDbl(fgResult(x, colDef.quantite)) / IntTotPanier
             Next x
         End If
 
         'Pourcentages du montant pour toutes les lignes
-        IntTotPanierTTC = CDbl(fgResult(totalRow, 4))
+        IntTotPanierTTC = CDbl(fgResult(totalRow, colDef.montant))
         If IntTotPanierTTC <> 0 Then
             Dim x As Integer
             For x = firstDataRow To lastDataRow
-                fgResult(x, 5) = CDbl(fgResult(x, 4)) / IntTotPanierTTC
+                fgResult(x, colDef.pourcMnt) = CDbl(fgResult(x, colDef.montant)) / IntTotPanierTTC
             Next x
         End If
 
         ' Total rate is PV / PA rounded to 2 places. For example, 1500 / 600 gives 2.5, and it is
         ' 0 when PA is 0.
         If PA <> 0 Then
-            fgResult(totalRow, 6) = Math.Round(PV / PA, 2)
+            fgResult(totalRow, statColDef.taux) = Math.Round(PV / PA, 2)
         Else
-            fgResult(totalRow, 6) = 0
+            fgResult(totalRow, statColDef.taux) = 0
         End If
     End Sub
 
@@ -473,7 +472,7 @@ Public Class frmRepartStat
 
         SetCompareColsTitle()
 
-        Dim cr As C1.Win.C1FlexGrid.CellRange = fgResult.GetCellRange(0, 2, 0, 7)
+        Dim cr As C1.Win.C1FlexGrid.CellRange = fgResult.GetCellRange(0, colDef.quantite, 0, statColDef.gain)
 
         If typeStat = TypeStatEnum.typeStatAS400Achat Then
             cr.Data = My.Resources.ButtonStatistiquesAchats
@@ -482,7 +481,7 @@ Public Class frmRepartStat
         End If
         cr.Data = CStr(cr.Data) & vbNewLine & String.Format(My.Resources.TxtFormatDu0Au1, ucDRPeriode.StartDateStr, ucDRPeriode.EndDateStr)
 
-        cr = fgResult.GetCellRange(0, 8, 0, 11)
+        cr = fgResult.GetCellRange(0, statColDef.qteComp, 0, statColDef.tauxComp)
 
         If stat = TypeStatEnum.typeStatAS400Achat Then
             cr.Data = My.Resources.ButtonComparaisonAchats
@@ -494,13 +493,13 @@ Public Class frmRepartStat
         fgResult.Rows.Item(0).Visible = True 'on affiche la ligne de headers
         ' The compare fill does not clear the grid (clearGridOnFill is False). Zeroing columns
         ' 8–15 first makes rows absent from the second period show 0 rather than old values.
-        cr = fgResult.GetCellRange(firstDataRow, 8, lastDataRow, 15)
+        cr = fgResult.GetCellRange(firstDataRow, statColDef.qteComp, lastDataRow, statColDef.pourMntDiff)
         cr.Data = 0
         CompareReport = GetStatReport()
 
         'puis on recupere l'enregistrement SQL
         If hasTotalRow Then
-            PVHT = fgResult(totalRow, 6)
+            PVHT = fgResult(totalRow, statColDef.taux)
             ClearTotalRows()
         End If
 
@@ -516,13 +515,13 @@ Public Class frmRepartStat
     End Function
 
     Private Sub ComputeCompareTotal()
-        Dim IntTotPanier As Double = CDbl(fgResult(totalRow, 9))
+        Dim IntTotPanier As Double = CDbl(fgResult(totalRow, statColDef.mntComp))
         Dim coltt, colqt, colbtt, colbqt As Integer
 
         If IntTotPanier <> 0.0 Then
             Dim x As Integer
             For x = firstDataRow To lastDataRow
-                fgResult(x, 10) = CDbl(fgResult(x, 9)) / IntTotPanier
+                fgResult(x, statColDef.pourMntComp) = CDbl(fgResult(x, statColDef.mntComp)) / IntTotPanier
             Next x
         End If
 
@@ -531,63 +530,63 @@ Public Class frmRepartStat
             ' the comparison columns (8, 9) are sales, so the roles of the main and comparison
             ' columns swap.
             If typeStat = TypeStatEnum.typeStatAS400Achat Then
-                coltt = 9
-                colqt = 4
-                colbtt = 8
-                colbqt = 2
+                coltt = statColDef.mntComp
+                colqt = colDef.montant
+                colbtt = statColDef.qteComp
+                colbqt = colDef.quantite
             Else
-                coltt = 4
-                colqt = 9
-                colbtt = 2
-                colbqt = 8
+                coltt = colDef.montant
+                colqt = statColDef.mntComp
+                colbtt = colDef.quantite
+                colbqt = statColDef.qteComp
             End If
 
             Dim x As Integer
             For x = firstDataRow To lastDataRow
                 Dim marge As Double
 
-                If CDbl(fgResult(x, 11)) <> 0.0 Then
+                If CDbl(fgResult(x, statColDef.tauxComp)) <> 0.0 Then
                     ' In purchase/sale mode the comparison amount is scaled by the two rates to
                     ' give a margin figure, then column 15 is the amount divided by it. For
                     ' example, with column 9 = 600, column 11 = 2 and column 6 = 2.5, the margin
                     ' is 750, and with column 4 = 900 the result is 1.2. Zero or negative margins
                     ' give 0.
-                    marge = CDbl(fgResult(x, colqt)) / CDbl(fgResult(x, 11)) * CDbl(fgResult(x, 6))
+                    marge = CDbl(fgResult(x, colqt)) / CDbl(fgResult(x, statColDef.tauxComp)) * CDbl(fgResult(x, statColDef.taux))
                     If marge > 0 Then
-                        fgResult(x, 15) = Math.Round((CDbl(fgResult(x, coltt)) / marge), 4)
+                        fgResult(x, statColDef.pourMntDiff) = Math.Round((CDbl(fgResult(x, coltt)) / marge), 4)
                     Else
-                        fgResult(x, 15) = 0.0
+                        fgResult(x, statColDef.pourMntDiff) = 0.0
                     End If
                 Else
-                    fgResult(x, 15) = 0
+                    fgResult(x, statColDef.pourMntDiff) = 0
                 End If
 
                 If CDbl(fgResult(x, colbqt)) > 0 Then
-                    fgResult(x, 14) = Math.Round((CDbl(fgResult(x, colbtt)) / CDbl(fgResult(x, colbqt))), 4)
+                    fgResult(x, statColDef.pourQttDiff) = Math.Round((CDbl(fgResult(x, colbtt)) / CDbl(fgResult(x, colbqt))), 4)
                 Else
-                    fgResult(x, 14) = 0.0
+                    fgResult(x, statColDef.pourQttDiff) = 0.0
                 End If
             Next x
         Else
             ' In period compare, column 15 is column 13 over column 9 and column 14 is column 12
             ' over column 8, rounded to 4 places, with 0 when the divisor is 0. For example, 120 /
             ' 100 gives 1.2.
-            coltt = 13
-            colqt = 9
-            colbtt = 12
-            colbqt = 8
+            coltt = statColDef.mntDiff
+            colqt = statColDef.mntComp
+            colbtt = statColDef.qteDiff
+            colbqt = statColDef.qteComp
 
             Dim x As Integer
             For x = firstDataRow To lastDataRow
                 If CDbl(fgResult(x, colqt)) <> 0.0 Then
-                    fgResult(x, 15) = Math.Round(CDbl(fgResult(x, coltt)) / CDbl(fgResult(x, colqt)), 4)
+                    fgResult(x, statColDef.pourMntDiff) = Math.Round(CDbl(fgResult(x, coltt)) / CDbl(fgResult(x, colqt)), 4)
                 Else
-                    fgResult(x, 15) = 0.0
+                    fgResult(x, statColDef.pourMntDiff) = 0.0
                 End If
                 If CDbl(fgResult(x, colbqt)) <> 0.0 Then
-                    fgResult(x, 14) = Math.Round(CDbl(fgResult(x, colbtt)) / CDbl(fgResult(x, colbqt)), 4)
+                    fgResult(x, statColDef.pourQttDiff) = Math.Round(CDbl(fgResult(x, colbtt)) / CDbl(fgResult(x, colbqt)), 4)
                 Else
-                    fgResult(x, 14) = 0.0
+                    fgResult(x, statColDef.pourQttDiff) = 0.0
                 End If
             Next x
 
@@ -595,35 +594,35 @@ Public Class frmRepartStat
 
         ' Same rate as the search total, for the comparison period, in column 11.
         If PA <> 0 Then
-            fgResult(totalRow, 11) = Math.Round(PV / PA, 2)
+            fgResult(totalRow, statColDef.tauxComp) = Math.Round(PV / PA, 2)
         Else
-            fgResult(totalRow, 11) = 0
+            fgResult(totalRow, statColDef.tauxComp) = 0
         End If
 
         ' The total ratio in column 15 is a plain amount ratio and does not use the margin formula
         ' applied per row.
         If PA <> 0 Then
-            Dim tottt As Double = CDbl(fgResult(totalRow, colqt)) / CDbl(fgResult(totalRow, 11))
-            Dim marge As Double = CDbl(fgResult(totalRow, 6)) 'On conserve les prix HT
+            Dim tottt As Double = CDbl(fgResult(totalRow, colqt)) / CDbl(fgResult(totalRow, statColDef.tauxComp))
+            Dim marge As Double = CDbl(fgResult(totalRow, statColDef.taux)) 'On conserve les prix HT
 
             If CDbl(fgResult(totalRow, colqt)) > 0 Then
-                fgResult(totalRow, 15) = Math.Round((CDbl(fgResult(totalRow, coltt)) / CDbl(fgResult(totalRow, colqt))), 4)
+                fgResult(totalRow, statColDef.pourMntDiff) = Math.Round((CDbl(fgResult(totalRow, coltt)) / CDbl(fgResult(totalRow, colqt))), 4)
             Else
-                fgResult(totalRow, 15) = 0.0
+                fgResult(totalRow, statColDef.pourMntDiff) = 0.0
             End If
         Else
-            fgResult(totalRow, 15) = 0
+            fgResult(totalRow, statColDef.pourMntDiff) = 0
         End If
 
         If CDbl(fgResult(totalRow, colbqt)) > 0 Then
-            fgResult(totalRow, 14) = Math.Round((CDbl(fgResult(totalRow, colbtt)) / CDbl(fgResult(totalRow, colbqt))), 4)
+            fgResult(totalRow, statColDef.pourQttDiff) = Math.Round((CDbl(fgResult(totalRow, colbtt)) / CDbl(fgResult(totalRow, colbqt))), 4)
         Else
-            fgResult(totalRow, 14) = 0.0
+            fgResult(totalRow, statColDef.pourQttDiff) = 0.0
         End If
 
         ' Puts PVHT back into column 6 of the total row after the base total pass. In compare mode
         ' it holds the first-period value read before the total rows were cleared.
-        fgResult(totalRow, 6) = PVHT
+        fgResult(totalRow, statColDef.taux) = PVHT
     End Sub
 
     Private Sub UpdateVendeurVisibility()
@@ -720,10 +719,10 @@ Public Class frmRepartStat
     Protected Overrides Sub DisplayGraph()
         ' Charts quantities when the grid was sorted by quantity, otherwise amounts. GetOtherData
         ' picks the matching comparison column.
-        If currentSortCol = 2 Then
-            colGraph = 2
+        If currentSortCol = colDef.quantite Then
+            colGraph = colDef.quantite
         Else
-            colGraph = 4
+            colGraph = colDef.montant
         End If
 
         MyBase.DisplayGraph()
@@ -741,8 +740,8 @@ Public Class frmRepartStat
 
             ' y1p and y2p must hold at least max entries. Rows are read from firstDataRow onward.
             For i = 0 To max - 1
-                y1p(i) = String.Format("{0:#,##0.00}", fgResult(i + firstDataRow, 6))
-                y2p(i) = String.Format("{0:c}", fgResult(i + firstDataRow, 7))
+                y1p(i) = String.Format("{0:#,##0.00}", fgResult(i + firstDataRow, statColDef.taux))
+                y2p(i) = String.Format("{0:c}", fgResult(i + firstDataRow, statColDef.gain))
             Next
             Return True
         Else
@@ -755,11 +754,11 @@ Public Class frmRepartStat
 
         If compareMode AndAlso slCommun.Utils.CanViewPA Then
             For i = 0 To max - 1
-                xp2(i) = fgResult(i + firstDataRow, 1)
-                If currentSortCol = 2 Then
-                    yp2(i) = fgResult(i + firstDataRow, 8)
+                xp2(i) = fgResult(i + firstDataRow, colDef.libelle)
+                If currentSortCol = colDef.quantite Then
+                    yp2(i) = fgResult(i + firstDataRow, statColDef.qteComp)
                 Else
-                    yp2(i) = fgResult(i + firstDataRow, 9)
+                    yp2(i) = fgResult(i + firstDataRow, statColDef.mntComp)
                 End If
             Next
 

@@ -12,8 +12,8 @@ Public Class frmRepartStock
     ''' <summary>
     ''' Column order fixes the indices used throughout this class: 0 rank, 1 label, 2 quantity, 3
     ''' quantity share, 4 amount, 5 amount share, 6 to 8 ordered/to receive/received amounts, 9 to
-    ''' 11 the same quantities, 12 order share, 13 pv, 14 pa, 15 margin. Inserting or moving an
-    ''' entry shifts every hard-coded column number below.
+    ''' 11 the same quantities, 12 order share, 13 pv, 14 pa, 15 margin (colDef, then
+    ''' stockColDef). Inserting or moving an entry means changing those enums too.
     ''' </summary>
     Private myColList As New List(Of cGridColDesc) From {
             New cGridColDesc(Resources.ButtonRang, cGridColDesc.gridColType.gcTInteger),
@@ -109,7 +109,7 @@ Public Class frmRepartStock
 
         ' Ajout de toute initialisation après l'appel InitializeComponent().
         MyBase.ColList = myColList
-        rankCol = 0
+        rankCol = colDef.rang
         fixedRows = 2
 
         ' The breakdown list is chosen once here, so rights or post type changing later are not
@@ -129,7 +129,7 @@ Public Class frmRepartStock
         End If
         ' Margin, pv and pa column indices from myColList; this must follow the ColList assignment
         ' above.
-        AddAverageCol(15, 13, 14)
+        AddAverageCol(stockColDef.margePrev, stockColDef.pv, stockColDef.pa)
 
     End Sub
 
@@ -182,27 +182,27 @@ Public Class frmRepartStock
     ''' </summary>
     Private Sub DisplayStockCommCols(ByVal display As Boolean)
         With fgResult
-            .Cols(2).Visible = Not display 'quantité initiale
-            .Cols(3).Visible = Not display 'Pourcentage initial
+            .Cols(colDef.quantite).Visible = Not display 'quantité initiale
+            .Cols(colDef.pourcQte).Visible = Not display 'Pourcentage initial
             If slCommun.Utils.CanViewPA Then
-                .Cols(4).Visible = Not display 'Montant initial
-                .Cols(5).Visible = Not display 'Pourcentage initial
-                .Cols(6).Visible = display 'Montant commandé
-                .Cols(7).Visible = display 'Montant à recevoir
-                .Cols(8).Visible = display 'Montant reçu
-                .Cols(15).Visible = display 'Marge prévisionnelle
+                .Cols(colDef.montant).Visible = Not display 'Montant initial
+                .Cols(colDef.pourcMnt).Visible = Not display 'Pourcentage initial
+                .Cols(stockColDef.mntComm).Visible = display 'Montant commandé
+                .Cols(stockColDef.mntARec).Visible = display 'Montant à recevoir
+                .Cols(stockColDef.mntRecu).Visible = display 'Montant reçu
+                .Cols(stockColDef.margePrev).Visible = display 'Marge prévisionnelle
             Else
-                .Cols(4).Visible = False 'Montant initial
-                .Cols(5).Visible = False 'Pourcentage initial
-                .Cols(6).Visible = False 'Montant commandé
-                .Cols(7).Visible = False 'Montant à recevoir
-                .Cols(8).Visible = False 'Montant reçu
-                .Cols(15).Visible = False 'Marge prévisionnelle
+                .Cols(colDef.montant).Visible = False 'Montant initial
+                .Cols(colDef.pourcMnt).Visible = False 'Pourcentage initial
+                .Cols(stockColDef.mntComm).Visible = False 'Montant commandé
+                .Cols(stockColDef.mntARec).Visible = False 'Montant à recevoir
+                .Cols(stockColDef.mntRecu).Visible = False 'Montant reçu
+                .Cols(stockColDef.margePrev).Visible = False 'Marge prévisionnelle
             End If
-            .Cols(9).Visible = display
-            .Cols(10).Visible = display
-            .Cols(11).Visible = display
-            .Cols(12).Visible = display
+            .Cols(stockColDef.qteComm).Visible = display
+            .Cols(stockColDef.qteARec).Visible = display
+            .Cols(stockColDef.qteRecu).Visible = display
+            .Cols(stockColDef.pourcComm).Visible = display
         End With
     End Sub
 
@@ -241,7 +241,7 @@ Public Class frmRepartStock
         fgResult.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.SingleColumn
         ' The default sort is on the amount column. Price and size breakdowns keep row order on
         ' the label instead, with grid sorting turned off.
-        currentSortCol = 4
+        currentSortCol = colDef.montant
         If rbtStock.Checked Then
             hasTotalRow = True
             Select Case CType(cbEtat.SelectedValue, typeEtat)
@@ -254,11 +254,11 @@ Public Class frmRepartStock
                 Case typeEtat.prixAchat
                     stReport = New cBaseStockReport("R_RepartStockPrixAchat", -1, -1)
                     fgResult.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
-                    currentSortCol = 1
+                    currentSortCol = colDef.libelle
                 Case typeEtat.prixVente
                     stReport = New cBaseStockReport("R_RepartStockPrixVente", -1, -1)
                     fgResult.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
-                    currentSortCol = 1
+                    currentSortCol = colDef.libelle
                 Case typeEtat.sCat
                     stReport = New cStockSousCat(CInt(cbCategorie.SelectedValue))
                 Case typeEtat.coul
@@ -266,7 +266,7 @@ Public Class frmRepartStock
                 Case typeEtat.taille
                     stReport = New cStockTaille(CInt(cbCategorie.SelectedValue), CInt(cbScat.SelectedValue))
                     fgResult.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
-                    currentSortCol = 1
+                    currentSortCol = colDef.libelle
                 Case typeEtat.critere
                     stReport = New cBaseStockReport("R_RepartStockCritere", -1, -1)
                     ' The criterion breakdown has no total row.
@@ -303,17 +303,17 @@ Public Class frmRepartStock
 
         ' The label column is only sortable for the size and price breakdowns.
         If CInt(cbEtat.SelectedValue) = typeEtat.taille Or CInt(cbEtat.SelectedValue) = typeEtat.prixVente Or CInt(cbEtat.SelectedValue) = typeEtat.prixAchat Then
-            ColList(1).AllowSorting = True
-            fgResult.Cols(1).AllowSorting = True
+            ColList(colDef.libelle).AllowSorting = True
+            fgResult.Cols(colDef.libelle).AllowSorting = True
         Else
-            fgResult.Cols(1).AllowSorting = False
-            ColList(1).AllowSorting = False
+            fgResult.Cols(colDef.libelle).AllowSorting = False
+            ColList(colDef.libelle).AllowSorting = False
         End If
 
         ' Without purchase-price rights the amount column is hidden, so rows are ordered by
         ' descending quantity instead.
         If Not slCommun.Utils.CanViewPA Then
-            fgResult.Sort(C1.Win.C1FlexGrid.SortFlags.Descending, 2)
+            fgResult.Sort(C1.Win.C1FlexGrid.SortFlags.Descending, colDef.quantite)
         End If
     End Function
 
@@ -331,17 +331,17 @@ Public Class frmRepartStock
     ''' gives 0.25. A zero total leaves the share columns as filled.
     ''' </summary>
     Private Sub CalculTotaux()
-        Dim Total As Double = CDbl(fgResult(totalRow, 2))
+        Dim Total As Double = CDbl(fgResult(totalRow, colDef.quantite))
         If Total <> 0 Then
             For i As Integer = firstDataRow To lastDataRow
-                fgResult(i, 3) = CDbl(fgResult(i, 2)) / Total
+                fgResult(i, colDef.pourcQte) = CDbl(fgResult(i, colDef.quantite)) / Total
             Next
         End If
 
-        Total = CDbl(fgResult(totalRow, 4))
+        Total = CDbl(fgResult(totalRow, colDef.montant))
         If Total <> 0 Then
             For i As Integer = firstDataRow To lastDataRow
-                fgResult(i, 5) = CDbl(fgResult(i, 4)) / Total
+                fgResult(i, colDef.pourcMnt) = CDbl(fgResult(i, colDef.montant)) / Total
             Next
         End If
     End Sub
@@ -350,10 +350,10 @@ Public Class frmRepartStock
     ''' Column 12 gets each row's share of the column 4 total.
     ''' </summary>
     Private Sub CalculTotauxCommande()
-        Dim Total As Double = CDbl(fgResult(totalRow, 4))
+        Dim Total As Double = CDbl(fgResult(totalRow, colDef.montant))
         If Total <> 0 Then
             For i As Integer = firstDataRow To lastDataRow
-                fgResult(i, 12) = CDbl(fgResult(i, 4)) / Total
+                fgResult(i, stockColDef.pourcComm) = CDbl(fgResult(i, colDef.montant)) / Total
             Next
         End If
     End Sub

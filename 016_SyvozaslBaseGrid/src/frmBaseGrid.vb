@@ -396,8 +396,7 @@ Public Class frmBaseGrid
     ''' </summary>
     Protected Sub AddAverageCol(ByVal colAvg As Integer, ByVal colNum As Integer, ByVal colDen As Integer)
         If Not averageCols.Cast(Of AverageDef)().Any(Function(x) x.colAvg = colAvg) Then
-            Dim obj As AverageDef = New AverageDef(colAvg, colNum, colDen)
-            averageCols.Add(obj)
+            averageCols.Add(New AverageDef(colAvg, colNum, colDen))
         End If
     End Sub
 

@@ -477,21 +477,21 @@ Public Class ucCTL
     End Function
 
     Protected Function GetIndex(ByVal r As C1DataRow, ByVal data As CTLDataType) As Integer
-        Dim tmp As Integer
+        Dim pos As Integer
         Select Case data
             Case CTLDataType.Couleur
-                tmp = Me.slCoul.GetPosFromId(CInt(r("idCoul")))
-                If tmp < 0 Then
+                pos = Me.slCoul.GetPosFromId(CInt(r("idCoul")))
+                If pos < 0 Then
                     SyvozaMessage.Show(String.Format(My.Resources.ErrorLArticle0EstLieAUneCouleurIntrouvable, r("idArt")), My.Resources.TitleErreur)
                 End If
             Case CTLDataType.Longueur
-                tmp = Me.slLong.GetPosFromId(CInt(r("idLong")))
-                If tmp < 0 Then
+                pos = Me.slLong.GetPosFromId(CInt(r("idLong")))
+                If pos < 0 Then
                     SyvozaMessage.Show(String.Format(My.Resources.ErrorLArticle0EstLieAUneLongueurQuiNeFaitPlusPartieDeLaGrille, r("idArt")), My.Resources.TitleErreur)
                 End If
             Case CTLDataType.Taille
-                tmp = Me.slTail.GetPosFromId(CInt(r("idTail")))
-                If tmp < 0 Then
+                pos = Me.slTail.GetPosFromId(CInt(r("idTail")))
+                If pos < 0 Then
                     SyvozaMessage.Show(String.Format(My.Resources.ErrorLArticle0EstLieAUneTailleQuiNeFaitPlusPartieDeLaGrille, r("idArt")), My.Resources.TitleErreur)
                 End If
             Case CTLDataType.Magasin
@@ -499,24 +499,24 @@ Public Class ucCTL
             Case Else
                 Throw New SyvozaException("Valeur invalide sl " & CStr(data))
         End Select
-        GetIndex = tmp
+        GetIndex = pos
     End Function
 
     Protected Function GetIndex(ByVal name As String, ByVal data As CTLDataType) As Integer
-        Dim tmp As Integer
+        Dim pos As Integer
         Select Case data
             Case CTLDataType.Couleur
-                tmp = Me.slCoul.GetPosFromId(Me.slCoul.GetIdFromName(name))
+                pos = Me.slCoul.GetPosFromId(Me.slCoul.GetIdFromName(name))
             Case CTLDataType.Longueur
-                tmp = Me.slLong.GetPosFromId(Me.slLong.GetIdFromName(name))
+                pos = Me.slLong.GetPosFromId(Me.slLong.GetIdFromName(name))
             Case CTLDataType.Taille
-                tmp = Me.slTail.GetPosFromId(Me.slTail.GetIdFromName(name))
+                pos = Me.slTail.GetPosFromId(Me.slTail.GetIdFromName(name))
             Case CTLDataType.Magasin
-                tmp = Me.slMag.GetPosFromId(Me.slMag.GetIdFromName(name))
+                pos = Me.slMag.GetPosFromId(Me.slMag.GetIdFromName(name))
             Case Else
                 Throw New SyvozaException("Valeur invalide sl " & CStr(data))
         End Select
-        GetIndex = tmp
+        GetIndex = pos
     End Function
 
     Protected Function GetTableIndexesFromId(ByVal r As C1DataRow, _

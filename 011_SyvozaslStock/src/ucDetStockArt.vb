@@ -15,7 +15,7 @@ Public Class ucDetStockArt
 
 
     Public Overrides Function SetModelData(idMod As Integer) As String
-        Dim tmp = MyBase.SetModelData(idMod)
+        Dim modelName = MyBase.SetModelData(idMod)
         ' With no post defined, prices stay editable.
         If slBase.defs.MyPoste IsNot Nothing AndAlso slBase.defs.MyPoste.IsCaisse Then
             'En mode caisse, on n'autorise jamais la modif des prix de vente
@@ -33,7 +33,7 @@ Public Class ucDetStockArt
             lblTxMarque.Visible = False
             lblTxMarqueText.Visible = False
         End If
-        Return tmp
+        Return modelName
     End Function
 
     Public Sub ShowEmplacement(show As Boolean)
@@ -65,10 +65,10 @@ Public Class ucDetStockArt
             Try
                 ' A location is stored as "aisle|row|height". With fewer than three parts the
                 ' indexing throws and the remaining fields stay blank.
-                Dim tmp = elem.emplacement.Split("|"c)
-                Me.tbAllee.Text = tmp(0)
-                Me.tbRangee.Text = tmp(1)
-                Me.tbHauteur.Text = tmp(2)
+                Dim parts = elem.emplacement.Split("|"c)
+                Me.tbAllee.Text = parts(0)
+                Me.tbRangee.Text = parts(1)
+                Me.tbHauteur.Text = parts(2)
             Catch ex As Exception
                 'Vieil emplacement. On trouve pas chier.
             End Try

@@ -112,14 +112,14 @@ Public Class frmSMSModelEdit
     Private Sub txtSMSContent_TextChanged(sender As Object, e As System.EventArgs) Handles txtSMSContent.TextChanged
 
         Dim reg As String = "(?<=)(\[.*?\])(?=)"
-        Dim tmp As String = txtSMSContent.Text
+        Dim countedText As String = txtSMSContent.Text
 
         ' Text in square brackets is left out of the count.
-        tmp = Regex.Replace(tmp, reg, "")
+        countedText = Regex.Replace(countedText, reg, "")
         ' A line break is counted as one character, not two.
-        tmp = tmp.Replace(vbCrLf, vbCr)
+        countedText = countedText.Replace(vbCrLf, vbCr)
 
-        Dim nbrcars As Integer = tmp.Length
+        Dim nbrcars As Integer = countedText.Length
         lblNbrCars.Text = nbrcars.ToString
         ' Integer division gives one message per started block of 160, e.g. 170 characters give
         ' (170 - 1) \ 160 + 1 = 2.

@@ -429,14 +429,14 @@ Public Class frmRepartBase
     End Sub
 
     Private Sub btChangeCrit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btChangeCrit.Click
-        Dim tt As String = Nothing
-        Dim m As Boolean
+        Dim title As String = Nothing
+        Dim multiCrit As Boolean
         ' The allCrit field is passed ByRef, so the choice updates the field that
         ' GetTextReportHeader reads.
-        If SelectMultiCrit(m, allCrit, tt) Then
+        If SelectMultiCrit(multiCrit, allCrit, title) Then
             ' Refresh title
-            Me.lblCrit.Text = tt
-            Me.tTip.SetToolTip(Me.lblCrit, tt)
+            Me.lblCrit.Text = title
+            Me.tTip.SetToolTip(Me.lblCrit, title)
             EnableActionButtons(False)
         End If
     End Sub

@@ -198,6 +198,6 @@ Public Class frmStyles
 
     Private Sub btDisplay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btDisplay.Click
         ' Tabs become line breaks for the read-only text box.
-        tbStyle.Text = flex.Styles.BuildString(False).Replace(Chr(9), vbCrLf)
+        tbStyle.Text = flex.Styles.BuildString(False).Replace(vbTab, vbCrLf)
     End Sub
 End Class

@@ -274,7 +274,7 @@ Public Class ucProdFilter
     Catch ex As Exception
       ' A failure on this dataset is rethrown with the last SQL request to help trace it.
       If LastC1DS.Equals("DSModFilter") AndAlso LastC1SQLRequest.Length <> 0 Then
-        Throw New cTools.SyvozaException("Erreur de synchro: DSModFilter" & Chr(13) & Chr(10) & LastC1SQLRequest, ex)
+        Throw New cTools.SyvozaException("Erreur de synchro: DSModFilter" & vbCrLf & LastC1SQLRequest, ex)
       Else
         Throw
       End If

@@ -86,7 +86,7 @@ Public Class HttpClient
 
     ''' <summary>Answers one request; False when the connection must then be closed.</summary>
     Private Function HandleRequest(ByVal head As String) As Boolean
-        Dim lines() As String = head.Replace(vbCr, "").Split(New Char() {ChrW(10)}, StringSplitOptions.RemoveEmptyEntries)
+        Dim lines() As String = head.Replace(vbCr, "").Split(New Char() {ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
         Dim parts() As String = lines(0).Split(" "c)
         Dim headers As New NameValueCollection(StringComparer.OrdinalIgnoreCase)
         For i As Integer = 1 To lines.Length - 1

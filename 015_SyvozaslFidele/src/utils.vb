@@ -18,7 +18,7 @@ Public Class utils
             Return defs.modeFidelEnum.aucun
         End If
         Dim modeCod As String = cTools.SubstringBeforeFirst(formuleFidel, "|")
-        If modeCod Is Nothing OrElse CInt(modeCod) = 0 Then
+        If modeCod Is Nothing OrElse CInt(modeCod) = defs.modeFidelEnum.aucun Then
             Return defs.modeFidelEnum.aucun
         Else
             Return CInt(modeCod)

@@ -278,7 +278,7 @@ Public Class frmEtiqList
 
     Protected Overrides Function ValidateEdit(ByVal r As Integer, ByVal c As Integer, ByVal cbState As C1.Win.C1FlexGrid.CheckEnum) As Boolean
         ' Column 0 is the selection box; deleted rows refuse the tick.
-        If c = 0 AndAlso CInt(fgResult(r, colDef.status)) = statusEnum.Deleted Then
+        If c = colDef.sel AndAlso CInt(fgResult(r, colDef.status)) = statusEnum.Deleted Then
             Return False
         End If
         Return True

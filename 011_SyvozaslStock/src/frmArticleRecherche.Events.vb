@@ -208,7 +208,7 @@ Partial Public Class frmArticleRecherche
 
     Private Sub fgResult_AfterEdit(sender As Object, e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgResult.AfterEdit
         ' Edits in column 0 are not stored.
-        If e.Col <> 0 Then
+        If e.Col <> colDef.sel Then
             ProcessValueChange(fgResult.Rows(fgResult.Row), fgResult.Col)
         End If
     End Sub

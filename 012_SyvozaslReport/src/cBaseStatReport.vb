@@ -437,7 +437,7 @@ Public Class cStatHoraire
                         ' Column 0 arrives as a string and is converted implicitly to Integer, so
                         ' it must hold a whole number. Rows must be ordered by it ascending for
                         ' the band grouping below to hold.
-                        posVal = myReader.GetString(0)
+                        posVal = myReader.GetString(statRetCols.Label)
 
                         ' The outer loop ends when the data runs out, or when the band just
                         ' written has id 6. Rows left after that are not read.
@@ -460,27 +460,25 @@ Public Class cStatHoraire
                             myMntVHT = 0
 
                             Do
-                                ' The indexes follow statRetCols: 1 Montant, 2 Quantite, 3
-                                ' PrixAchat, 4 PrixVente, 5 PrixVenteHT. So myTaux sums selling
-                                ' totals and myGainTaux sums purchase totals.
-                                myQuantite += myReader.GetDecimal(2)
-                                myMontant += myReader.GetDecimal(1)
-                                myTaux += myReader.GetDecimal(4)
-                                myGainTaux += myReader.GetDecimal(3)
-                                myMntVHT += myReader.GetDecimal(5)
+                                ' myTaux sums selling totals and myGainTaux sums purchase totals.
+                                myQuantite += myReader.GetDecimal(statRetCols.Quantite)
+                                myMontant += myReader.GetDecimal(statRetCols.Montant)
+                                myTaux += myReader.GetDecimal(statRetCols.PrixVente)
+                                myGainTaux += myReader.GetDecimal(statRetCols.PrixAchat)
+                                myMntVHT += myReader.GetDecimal(statRetCols.PrixVenteHT)
 
                                 ' Unlike AddLine, no "-DIVERS-" row is kept out of the totals
                                 ' here.
-                                PA += myReader.GetDecimal(3)
-                                PV += myReader.GetDecimal(4)
-                                PVHT += myReader.GetDecimal(5)
+                                PA += myReader.GetDecimal(statRetCols.PrixAchat)
+                                PV += myReader.GetDecimal(statRetCols.PrixVente)
+                                PVHT += myReader.GetDecimal(statRetCols.PrixVenteHT)
                                 If Not myReader.Read Then
                                     ' -1 marks the end of data. This band's line is still added,
                                     ' then the outer loop ends.
                                     posVal = -1
                                     Exit Do
                                 End If
-                                posVal = myReader.GetString(0)
+                                posVal = myReader.GetString(statRetCols.Label)
                                 ' A value reaching valMax closes the band. The row just read stays
                                 ' current and opens the next band.
                                 If (posVal >= valMax) Then
@@ -1097,7 +1095,7 @@ Public Enum statColDef
     lastCol
 End Enum
 ''' <summary>
-''' Reader column order for the stat procedures. cStatHoraire reads the same positions by number.
+''' Reader column order for the stat procedures.
 ''' </summary>
 Public Enum statRetCols
     Label

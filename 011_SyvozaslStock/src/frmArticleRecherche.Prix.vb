@@ -590,7 +590,7 @@ Partial Public Class frmArticleRecherche
 
         ' Only resale prices whose formula has no dependency can be set here.
         For i As Integer = 1 To 5
-            If gPrixReventeMgr.FormuleRevente(i).Dependency = 0 Then
+            If gPrixReventeMgr.FormuleRevente(i).Dependency = TypePrixRevente.Unite Then
                 dol.Add(New ListItem(String.Format(My.Resources.TxtFormatPrixDeRevente0, i), i))
             End If
         Next

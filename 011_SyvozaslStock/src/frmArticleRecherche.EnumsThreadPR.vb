@@ -128,7 +128,7 @@ Partial Public Class frmArticleRecherche
         ' Column 27 is colDef.pr1, and each level takes a price column followed by its margin
         ' column. For example, numPR = 3 gives 31 (pr3), with mr3 at 32. Reordering colDef
         ' breaks this.
-        Dim colIdx As Integer = 27 + (numPR - 1) * 2
+        Dim colIdx As Integer = colDef.pr1 + (numPR - 1) * 2
         Dim p As New cProcExec("UpdatePVR")
         ' The parameters are declared once with placeholder values and then changed per row.
         ' The set must match the one updated inside the loop for the same CurrentCumul.

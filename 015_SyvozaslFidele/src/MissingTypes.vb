@@ -1,7 +1,7 @@
 ''' <summary>
 ''' A pair read from a LINQ query (frmSMSBatchList: an SMS batch with the name of its template).
 ''' </summary>
-Public Class z(Of T1, T2)
+Public Class BatchWithModelName(Of T1, T2)
     Public b As T1
     Public nomMod As T2
 

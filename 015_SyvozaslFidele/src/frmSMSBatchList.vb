@@ -64,7 +64,7 @@ Public Class frmSMSBatchList
             Dim qRes = From b In myDataContext.SMSBatch Where b.dateEnvoi >= ucSendDate.StartDate AndAlso b.dateEnvoi <= ucSendDate.EndDate.AddDays(1) Order By b.dateCreation
             ' ToList runs the query once, fetching each batch with its template name, before any
             ' provider call is made.
-            Dim myResult = (From b In qRes Select New z(Of SMSBatch, String)(b, b.SMSModele.nom)).ToList
+            Dim myResult = (From b In qRes Select New BatchWithModelName(Of SMSBatch, String)(b, b.SMSModele.nom)).ToList
             EndDatabaseSearch()
 
             For Each myRes In myResult

@@ -119,10 +119,8 @@ Partial Public Class frmArticleRecherche
     ''' unless the whole list is targeted or the row is checked.
     ''' </summary>
     Private Sub ProcessPVRThread(status As Object)
-        Dim o As IProgressCallback, i As Integer, r As Row, count As Integer, percent As Integer, lastPct As Integer
+        Dim o As IProgressCallback, i As Integer, r As Row
         Dim prxRevente As Double
-        Dim frst As Integer, lst As Integer
-        Dim gained As Integer, lost As Integer
         ' Gets the callbacks object
         o = status
         ' Column 27 is colDef.pr1, and each level takes a price column followed by its margin

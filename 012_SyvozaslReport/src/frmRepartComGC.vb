@@ -5,8 +5,9 @@ Imports Syvoza.slBase
 Public Class frmRepartComGC
 
     ''' <summary>
-    ''' The grid column numbers used in this class (2, 4, 6 to 15) follow the order of this list, so
-    ''' inserting or moving an entry shifts all of them.
+    ''' The grid columns follow the order of this list (colDef, then stockColDef, as the
+    ''' cBaseStockReport fill writes them), so inserting or moving an entry means changing those
+    ''' enums too.
     ''' </summary>
     Private myColList As New List(Of cGridColDesc) From {
         New cGridColDesc(My.Resources.ButtonRang, cGridColDesc.gridColType.gNumber),
@@ -41,10 +42,10 @@ Public Class frmRepartComGC
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
         szDialog.AutoSizeMode = C1.Win.C1Sizer.AutoSizeEnum.Grid
         ColList = myColList
-        rankCol = 0
+        rankCol = colDef.rang
         fixedRows = 2
         cbEtat.DataSource = listEtatStockCom
-        AddAverageCol(15, 13, 14)
+        AddAverageCol(stockColDef.margePrev, stockColDef.pv, stockColDef.pa)
     End Sub
 
     ''' <summary>
@@ -71,20 +72,20 @@ Public Class frmRepartComGC
         With fgResult
             ' Columns 6, 7, 8 and 15 are shown only to users allowed to see purchase prices.
             If CanViewPA() Then
-                .Cols(6).Visible = True
-                .Cols(7).Visible = True
-                .Cols(8).Visible = True
-                .Cols(15).Visible = True
+                .Cols(stockColDef.mntComm).Visible = True
+                .Cols(stockColDef.mntARec).Visible = True
+                .Cols(stockColDef.mntRecu).Visible = True
+                .Cols(stockColDef.margePrev).Visible = True
             Else
-                .Cols(6).Visible = False
-                .Cols(7).Visible = False
-                .Cols(8).Visible = False
-                .Cols(15).Visible = False
+                .Cols(stockColDef.mntComm).Visible = False
+                .Cols(stockColDef.mntARec).Visible = False
+                .Cols(stockColDef.mntRecu).Visible = False
+                .Cols(stockColDef.margePrev).Visible = False
             End If
-            .Cols(9).Visible = True
-            .Cols(10).Visible = True
-            .Cols(11).Visible = True
-            .Cols(12).Visible = True
+            .Cols(stockColDef.qteComm).Visible = True
+            .Cols(stockColDef.qteARec).Visible = True
+            .Cols(stockColDef.qteRecu).Visible = True
+            .Cols(stockColDef.pourcComm).Visible = True
         End With
         fgResult.Rows(0).Visible = False
     End Sub
@@ -108,7 +109,7 @@ Public Class frmRepartComGC
         Dim cRes As Integer = 0
         Dim rep As cBaseStockReport = Nothing
         Me.fgResult.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.SingleColumn
-        currentSortCol = 4
+        currentSortCol = colDef.montant
         Select Case CInt(cbEtat.SelectedValue)
             Case frmRepartBase.typeEtat.commandeFourn
                 rep = New cCommGCFourn(CInt(cbCategorie.SelectedValue), CInt(cbScat.SelectedValue), ucDRPeriode.StartDateStr, ucDRPeriode.EndDateStr, chkPeriodeLivr.Checked, rbtALivrer.Checked, Syvoza.slCommun.defs.gIdDepot)
@@ -120,14 +121,14 @@ Public Class frmRepartComGC
         rep.useAllCrit = allCrit
         cRes = rep.FillGrid(fgResult, False)
         rep = Nothing
-        fgResult.Cols(1).AllowSorting = False
+        fgResult.Cols(colDef.libelle).AllowSorting = False
         ' The column description is changed as well as the grid, so both say the same about
         ' sorting.
-        ColList(1).AllowSorting = False
+        ColList(colDef.libelle).AllowSorting = False
         ' Without that permission the rows are sorted again after the fill, descending on column
         ' 2.
         If Not CanViewPA() Then
-            Me.fgResult.Sort(C1.Win.C1FlexGrid.SortFlags.Descending, 2)
+            Me.fgResult.Sort(C1.Win.C1FlexGrid.SortFlags.Descending, colDef.quantite)
         End If
         Return cRes
     End Function
@@ -140,11 +141,11 @@ Public Class frmRepartComGC
     End Sub
 
     Private Sub CalculTotauxCommande()
-        Dim ttRef As Double = CDbl(fgResult(totalRow, 4))
+        Dim ttRef As Double = CDbl(fgResult(totalRow, colDef.montant))
         For count As Integer = firstDataRow To lastDataRow
             ' Column 12 is each row's share of the column 4 total, e.g. 250 / 1000 = 0.25. Both
             ' sides are Double, so a zero total gives Infinity or NaN instead of an exception.
-            fgResult(count, 12) = CDbl(fgResult(count, 4)) / ttRef
+            fgResult(count, stockColDef.pourcComm) = CDbl(fgResult(count, colDef.montant)) / ttRef
         Next
     End Sub
 

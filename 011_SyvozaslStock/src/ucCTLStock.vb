@@ -493,7 +493,7 @@ Public Class ucCTLStock
                             ' rest stay unchanged. For example, "A|3" sets allée A and rangée 3
                             ' and leaves hauteur as it was.
                             Try
-                                Dim elem() As String = oldrow.emplacement.Split(CChar("|"))
+                                Dim elem() As String = oldrow.emplacement.Split("|"c)
 
                                 dvSto.Item(curLine)("plcAllee") = elem(0)
                                 dvSto.Item(curLine)("plcRangee") = elem(1)

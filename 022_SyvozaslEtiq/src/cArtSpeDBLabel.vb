@@ -95,7 +95,7 @@ Partial Public Class cArtSpeDBLabel
 
         ' Options are '^'-separated, with fields 7 and 8 holding the id and maximum size;
         ' fewer than nine fields throws.
-        Dim values() As String = dataStr.Split(CType("^", Char))
+        Dim values() As String = dataStr.Split("^"c)
 
         'Set id and size
         dbId = CType(values(7), ArtSpeLabelTypeEnum)

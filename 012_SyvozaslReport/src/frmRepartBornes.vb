@@ -57,7 +57,7 @@ Public Class frmRepartBornes
         UpdateBorne(3, v3, v4)
         UpdateBorne(4, v4, v5)
         UpdateBorne(5, v5, v6)
-        UpdateBorne(6, v6, CInt(10000000))
+        UpdateBorne(6, v6, 10000000)
     End Sub
 
     ''' <summary>

@@ -310,7 +310,7 @@ Public Class ucEtiq
                 DV.TableViewName = "EtiqPrintList"
                 ' The sort dialog only appears while no sort has been chosen; the sort is read
                 ' afterwards so the choice applies to this print.
-                If MyPoste.PrintEtiqSort = 0 Then
+                If MyPoste.PrintEtiqSort = PrintEtiqSort.undefined Then
                     Using Dialog As New frmOptEtiqSort
                         Dialog.ShowDialog()
                     End Using

@@ -313,7 +313,7 @@ Partial Public Class frmArticleRecherche
         If dataRows <= 0 Then Exit Sub
         If HasRowChecked() Then
             ' Column 0 is the check column: only the ticked rows are written.
-            slCommun.Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, colDef.idArt, colDef.qtt, Nothing, 0)
+            slCommun.Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, colDef.idArt, colDef.qtt, Nothing, colDef.sel)
         Else
             slCommun.Utils.ExportToPHL(fgResult, firstDataRow, lastDataRow, colDef.idArt, colDef.qtt, , -1)
         End If

@@ -709,7 +709,7 @@ Public Class frmInvent
     End Sub
 
     Private Sub SaveFile()
-        slCommun.Utils.ExportToPHL(Me.fgSaisie, coldef.idArt - 1, Me.fgSaisie.Rows.Count - 2, coldef.idArt, 1, Nothing, -1, False, False)
+        slCommun.Utils.ExportToPHL(Me.fgSaisie, coldef.idArt - 1, Me.fgSaisie.Rows.Count - 2, coldef.idArt, coldef.qte, Nothing, -1, False, False)
     End Sub
 
     Private Sub SaveData()

@@ -236,8 +236,8 @@ Public Class cSMS
     Public Shared Function GetBonAchatSMSContent(ByVal idFidel As Integer, ByVal cFidel As ucBaseFidel) As Tuple(Of String, String)
         'récupère les infos sur le tiers
         Dim data = New SMSFidelData
-        Dim retTmp = GetFidelSMSData(idFidel, data)
-        If retTmp Is Nothing Then
+        Dim errorText = GetFidelSMSData(idFidel, data)
+        If errorText Is Nothing Then
             'recupère le contenu sms
             Using sqlDb As New dcFidelDataContext(gDBConfigMgr.cxString)
                 ' First throws if the configured voucher template id does not exist.
@@ -247,10 +247,10 @@ Public Class cSMS
         Else
             ' An empty string means a customer who must not be texted, so both items are Nothing
             ' and no error is shown.
-            If retTmp.Length = 0 Then
+            If errorText.Length = 0 Then
                 Return New Tuple(Of String, String)(Nothing, Nothing)
             Else
-                Return New Tuple(Of String, String)(Nothing, retTmp)
+                Return New Tuple(Of String, String)(Nothing, errorText)
             End If
         End If
 
@@ -294,19 +294,19 @@ Public Class cSMS
     End Sub
 
     Public Function AddMessageToBatch(ByVal data As SMSFidelData) As String
-        Dim valueTmp = cSMS.GetSMSContent(_model, data, _modelFidel)
+        Dim phoneAndText = cSMS.GetSMSContent(_model, data, _modelFidel)
         ' A Nothing phone number means Item2 holds an error text and the customer is left out of
         ' the batch.
-        If valueTmp.Item1 = Nothing Then
-            Return valueTmp.Item2 'error
+        If phoneAndText.Item1 = Nothing Then
+            Return phoneAndText.Item2 'error
         End If
-        lstMessages.Add(New Messaging.SmsMessage(valueTmp.Item1, valueTmp.Item2, gSMSCode))
+        lstMessages.Add(New Messaging.SmsMessage(phoneAndText.Item1, phoneAndText.Item2, gSMSCode))
         ' Kept in step with lstMessages: one entry per accepted message.
         lstBatchEnvoi.Add(New SMSBatchFidel With {.IdFidel = data.NumCarte})
 
         ' Segment estimate for one message: CRLF counts as one character, then (length - 1) \ 160 + 1,
         ' so 200 characters give 2 and 330 give 3.
-        _realMessageCount += ((valueTmp.Item2.Replace(vbCrLf, vbCr).Length - 1) \ _maxSMSChars) + 1
+        _realMessageCount += ((phoneAndText.Item2.Replace(vbCrLf, vbCr).Length - 1) \ _maxSMSChars) + 1
 
         Return Nothing
     End Function

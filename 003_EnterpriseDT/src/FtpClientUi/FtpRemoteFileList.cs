@@ -95,7 +95,7 @@ namespace FtpClientUi
                 if (connection != value)
                 {
                     // Handlers are attached only at run time with a non-null connection; in design
-                    // mode or when cleared, only the base value is set.
+                    // mode only the base value is set, and when cleared the old handlers are removed.
                     if (value != null && !this.DesignMode)
                     {
                         // Remove event handlers if a connection is currently bound
@@ -126,6 +126,15 @@ namespace FtpClientUi
                     }
                     else
                     {
+                        if (loggedInHandler != null)
+                        {
+                            connection.LoggedIn -= loggedInHandler;
+                            connection.ServerDirectoryChanged -= directoryChangedHandler;
+                            connection.Closed -= closedHandler;
+                            loggedInHandler = null;
+                            directoryChangedHandler = null;
+                            closedHandler = null;
+                        }
                         base.Connection = value;
                     }
                 }

@@ -25,6 +25,7 @@ namespace FtpClientUi
         private EnterpriseDT.Net.Ftp.FTPLogInEventHandler loggedInHandler;
         private FTPDirectoryEventHandler directoryChangedHandler;
         private FTPConnectionEventHandler closedHandler;
+        private FTPFileRenameEventHandler renamedHandler;
 
 		public FtpRemoteFileList()
         {
@@ -55,6 +56,10 @@ namespace FtpClientUi
                 if (closedHandler != null)
                 {
                     connection.Closed -= closedHandler;
+                }
+                if (renamedHandler != null)
+                {
+                    connection.RenamedFile -= renamedHandler;
                 }
             }
             base.Dispose(disposing);
@@ -111,6 +116,10 @@ namespace FtpClientUi
                         {
                             connection.Closed -= closedHandler;
                         }
+                        if (renamedHandler != null)
+                        {
+                            connection.RenamedFile -= renamedHandler;
+                        }
                         
                         // set the new connection
                         base.Connection = value;
@@ -119,10 +128,12 @@ namespace FtpClientUi
                         loggedInHandler = new FTPLogInEventHandler(OnLoggedIn);
                         directoryChangedHandler = new FTPDirectoryEventHandler(OnServerDirectoryChanged);
                         closedHandler = new FTPConnectionEventHandler(OnConnectionClosed);
+                        renamedHandler = new FTPFileRenameEventHandler(OnFileRenamed);
 
                         connection.LoggedIn += loggedInHandler;
                         connection.ServerDirectoryChanged += directoryChangedHandler;
                         connection.Closed += closedHandler;
+                        connection.RenamedFile += renamedHandler;
                     }
                     else
                     {
@@ -131,9 +142,11 @@ namespace FtpClientUi
                             connection.LoggedIn -= loggedInHandler;
                             connection.ServerDirectoryChanged -= directoryChangedHandler;
                             connection.Closed -= closedHandler;
+                            connection.RenamedFile -= renamedHandler;
                             loggedInHandler = null;
                             directoryChangedHandler = null;
                             closedHandler = null;
+                            renamedHandler = null;
                         }
                         base.Connection = value;
                     }

@@ -838,12 +838,21 @@ namespace FtpSynchronization
                     p.Task.Results.AddResult(p.FilePair, p.Action, false, e);
                     p.Task.Counter.RecordFailure(p.FilePair.RemoteFile.Path, e);
                     // Cancellation exceptions do not start a second cancellation round. Other
-                    // failures stop the remaining transfers only under StopOnError.
+                    // failures stop the remaining transfers only under StopOnError; otherwise the
+                    // failed transfer is counted off like a finished one.
                     if (!(e is FTPTaskCancelledException) &&
                         p.Task.Rules.StopOnError)
                     {
                         this.CancelTransfers();
                         this.OnTransfersComplete(p.Task);
+                    }
+                    else
+                    {
+                        lock (this.activeTransfers.SyncRoot)
+                        {
+                            activeTransfers.Remove(asyncResult);
+                        }
+                        p.Task.Counter.Decrement();
                     }
                     return;
                 }

@@ -756,10 +756,15 @@ namespace FtpSynchronization
 				}
 			}
 			
-			// call complete if no files in queue (due to threading issues)
+			// call complete if no files in queue (due to threading issues); otherwise release
+			// the count held while the transfers were queued
 			if (syncTask.Counter.TotalCount == 0)
 			{
 				OnTransfersComplete(syncTask);
+			}
+			else
+			{
+				syncTask.Counter.Decrement();
 			}
 			log.Debug("SynchronizeFiles() - exit");
 		}
@@ -1382,10 +1387,10 @@ namespace FtpSynchronization
 		private class TransferCounter
 		{
 		    /// <summary>
-		    /// activeCount falls as transfers finish. totalCount only rises and counts every
-		    /// transfer started.
+		    /// activeCount starts at one, held until every transfer is queued, and falls as
+		    /// transfers finish. totalCount only rises and counts every transfer started.
 		    /// </summary>
-		    private int activeCount;    // count of currently transferring files
+		    private int activeCount = 1;    // count of currently transferring files
 		    private int totalCount;     // count of total files in transfer
 		    private Logger counterLog = Logger.GetLogger("TransferCounter");
 		    private SyncTask syncTask;

@@ -506,6 +506,7 @@ Public Class FrmDetailFaLibre
                     proc.AddParam("ech", dvBon(0)("ech"))
                     proc.AddParam("date", CDate(dvBon(0)("dateFact")).ToShortDateString)
                     proc.AddParam("etat", dvBon(0)("etat"))
+                    proc.AddParam("mention", dvBon(0)("mention"))
                     proc.Exec()
                 End Using
             End If

@@ -208,7 +208,7 @@ namespace ReflectionUtilities
         public static Object ChangeTypeInvariant(Object value, Type type)
         {
             if (value != null)
-                return Convert.ChangeType(value, Nullable.GetUnderlyingType(type), CultureInfo.InvariantCulture);
+                return Convert.ChangeType(value, Nullable.GetUnderlyingType(type) ?? type, CultureInfo.InvariantCulture);
             return null;
         }
 

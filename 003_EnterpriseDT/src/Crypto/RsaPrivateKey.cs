@@ -96,8 +96,8 @@ namespace Crypto
 			return new RsaPrivateKey( new BigNumber( modulusBytes ),
 				new BigNumber( publicExponentBytes ),
 				new BigNumber( privateExponentBytes ),
-				new BigNumber( prime2Bytes ),
 				new BigNumber( prime1Bytes ),
+				new BigNumber( prime2Bytes ),
 				new BigNumber( exponent1Bytes ),
 				new BigNumber( exponent2Bytes ),
 				new BigNumber( coefficientBytes ) );

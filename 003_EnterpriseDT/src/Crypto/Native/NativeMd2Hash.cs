@@ -38,7 +38,7 @@ namespace Crypto.Native
 			{
 				NativeCryptoApi.DestroyHash(hashHandle);
 			}
-			NativeCryptoApi.CreateHash(providerHandle, 32770, 0, 0, out hashHandle);
+			NativeCryptoApi.CreateHash(providerHandle, 32769, 0, 0, out hashHandle);
 		}
 
 		protected override void HashCore(byte[] data, int offset, int count)

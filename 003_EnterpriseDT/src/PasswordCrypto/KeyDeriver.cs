@@ -6,17 +6,17 @@ namespace PasswordCrypto
 {
     internal class KeyDeriver
     {
-        private static int Iterations = 1000;
+        private static int Iterations = 600000;
         /// <summary>
-        /// 20 bytes equals one HMAC-SHA1 block, the class's default PRF.
+        /// 32 bytes equals one HMAC-SHA256 block, the PRF passed below.
         /// </summary>
-        private static int KeyLength = 20;
+        private static int KeyLength = 32;
 
         public static string DeriveKey(string password, string saltText)
         {
             // Rfc2898DeriveBytes throws if the salt encodes to fewer than 8 bytes.
             var salt = Encoding.UTF8.GetBytes(saltText);
-            var key = new Rfc2898DeriveBytes(password, salt, Iterations)
+            var key = new Rfc2898DeriveBytes(password, salt, Iterations, HashAlgorithmName.SHA256)
                 .GetBytes(KeyLength);
 
             return Convert.ToBase64String(key);

@@ -17,17 +17,17 @@ Public Class frmMultiCliMagList
                            Order By m.raison_sociale _
                            Select New Syvoza.slTools.ListItem(m.raison_sociale, m.id)).ToList
             Else
-                ' Only clients are limited to the current workstation through magViews; every
-                ' store is listed whatever the workstation.
-                Dim lCli = (From m In dc.FournMags _
+                ' Only stores are limited to the current workstation through magViews; every
+                ' client is listed whatever the workstation.
+                Dim lMag = (From m In dc.FournMags _
                             Join mv In dc.magViews _
                             On m.id Equals mv.idMag _
-                            Where (m.type = MFTypes.Client) _
+                            Where (m.type = MFTypes.Magasin) _
                             And (mv.idPoste = Syvoza.slBase.defs.MyPoste.PosteId) _
                             Select New Syvoza.slTools.ListItem(m.raison_sociale, m.id)).ToList
 
-                Dim lMag = (From m In dc.FournMags _
-                            Where (m.type = MFTypes.Magasin) _
+                Dim lCli = (From m In dc.FournMags _
+                            Where (m.type = MFTypes.Client) _
                             Select New Syvoza.slTools.ListItem(m.raison_sociale, m.id)).ToList
 
                 elemList = lCli.Concat(lMag).ToList

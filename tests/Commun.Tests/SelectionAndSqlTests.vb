@@ -62,6 +62,30 @@ Public Class SelectionAndSqlTests
     End Sub
 
     <Fact>
+    Public Sub RecipientListHasEveryClientAndOnlyTheStoresTheWorkstationSees()
+        Dim tag As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim client As Integer = TestDb.AddFournMag("Client " & tag, 3)
+        Dim seen As Integer = TestDb.AddFournMag("Vue " & tag, 2)
+        Dim unseen As Integer = TestDb.AddFournMag("Autre " & tag, 2)
+        Dim poste As Integer = CInt(TestDb.Sql("INSERT INTO Poste (description) VALUES ('Détail'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        TestDb.Sql(String.Format("INSERT INTO magView (idPoste, idMag) VALUES ({0}, {1})", poste, seen))
+        Syvoza.slBase.defs.MyPoste = New cPoste(poste)
+        Dim ids As New List(Of Integer)
+        Using frm As New frmMultiCliMagList
+            AddHandler frm.Shown, Sub()
+                                      For Each item As Syvoza.slTools.ListItem In FormControls.Find(Of CheckedListBox)(frm, "lstItems").Items
+                                          ids.Add(item.ID)
+                                      Next
+                                      frm.Close()
+                                  End Sub
+            frm.ShowDialog()
+        End Using
+        Assert.Contains(client, ids)
+        Assert.Contains(seen, ids)
+        Assert.DoesNotContain(unseen, ids)
+    End Sub
+
+    <Fact>
     Public Sub ProcedureOutputValueIsReturned()
         Dim idMod As Integer = CInt(TestDb.Sql("INSERT INTO Model (nom) VALUES ('Pull'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         For Each crit As String In {"Laine", "Coton"}

@@ -22,10 +22,11 @@ Public Class frmDefaultEtiq
         Me.typeEtiq = typeEtiq
 
         If typeEtiq = typeEtiqEnum.fidel OrElse typeEtiq = typeEtiqEnum.colis Then
-            ' Checking the button raises CheckedChanged, which loads the editor list.
-            rbFormatEditor.Checked = True
             rbFormatFile.Enabled = False
             UcPrinterPort1.Enabled = False
+            ' Checking the button raises CheckedChanged, which loads the editor list; the file
+            ' option is disabled first, so an empty editor list cannot fall back to it.
+            rbFormatEditor.Checked = True
 
         Else
             UcPrinterPort1.PortName = slBase.defs.MyPoste.ProductEtiqFileFormatPort

@@ -225,6 +225,26 @@ Public Class LabelTests
         Assert.Equal(0, CInt(TestDb.Sql("SELECT printOpt FROM CarteFidel WHERE id = " & idCarte)))
     End Sub
 
+    ''' <summary>
+    ''' The default loyalty label is chosen on the central workstation before any loyalty label
+    ''' exists: declining the editor leaves nothing to choose, as loyalty labels have no file option.
+    ''' </summary>
+    <Fact>
+    Public Sub DefaultLoyaltyLabelWithoutAnyLabelAndTheEditorDeclinedChoosesNothing()
+        TestDb.Sql("DELETE FROM Etiq WHERE utilisation = 1 AND nom NOT LIKE '%DEFAULT__'")
+        Syvoza.slBase.defs.MyPoste = New cPoste(CInt(TestDb.Sql("INSERT INTO Poste (description) VALUES ('Détail central'); SELECT CAST(SCOPE_IDENTITY() AS int)")))
+        Dim result As DialogResult
+        Using driver As New DialogDriver
+            driver.On("frmSyvozaMessage", Sub(f) f.DialogResult = DialogResult.No)
+            driver.On("frmDefaultEtiq", Sub(f) f.Close())
+            Using frm As New frmDefaultEtiq
+                result = frm.ShowDialog(typeEtiqEnum.fidel)
+            End Using
+            Assert.Equal({"frmSyvozaMessage"}, driver.Seen)
+        End Using
+        Assert.Equal(DialogResult.Abort, result)
+    End Sub
+
     Private Shared Sub CollectTexts(ro As RenderObject, texts As List(Of String))
         If TypeOf ro Is RenderText Then texts.Add(CType(ro, RenderText).Text)
         If TypeOf ro Is RenderTable Then

@@ -172,12 +172,12 @@ Public Class cDialogOptMgr
     End Sub
     Private Shared Function DialogOptionsToString(dlgOpt As cDialogOptions) As String
         ' Layout is WinState_Left_Top_Width_Height followed by key_value pairs, e.g.
-        ' "0_100_50_800_600_chkA_True". Keys and values must not contain "_" or reading splits
-        ' them into extra fields.
+        ' "0_100_50_800_600_chkA_True". In keys and values "%" is written as "%25" and "_" as
+        ' "%5F", so reading splits on the separators only.
         Dim res As String = dlgOpt.WinState & "_" & dlgOpt.Left & "_" & dlgOpt.Top & "_" & dlgOpt.Width & "_" & dlgOpt.Height
         If dlgOpt.OtherOptions IsNot Nothing Then
             For Each kv As DictionaryEntry In dlgOpt.OtherOptions
-                res &= "_" & kv.Key & "_" & kv.Value
+                res &= "_" & Replace(Replace(kv.Key, "%", "%25"), "_", "%5F") & "_" & Replace(Replace(kv.Value, "%", "%25"), "_", "%5F")
             Next
         End If
         Return res
@@ -195,7 +195,7 @@ Public Class cDialogOptMgr
         res.Height = lstElem(4)
         If lstElem.Length > 5 Then
             For i As Integer = 5 To lstElem.Length - 1 Step 2
-                res.OtherOptions.Add(lstElem(i), lstElem(i + 1))
+                res.OtherOptions.Add(Replace(Replace(lstElem(i), "%5F", "_"), "%25", "%"), Replace(Replace(lstElem(i + 1), "%5F", "_"), "%25", "%"))
             Next
         End If
         Return res

@@ -56,6 +56,27 @@ Public Class SearchFormTests
         Return frm
     End Function
 
+    ''' <summary>
+    ''' The options a screen keeps (a check box, a text) are saved, then read back as at the next
+    ''' start, with an underscore in a name and in a value.
+    ''' </summary>
+    <Fact>
+    Public Sub DialogOptionsWithAnUnderscoreAreReadBackAsSaved()
+        Using dlg As New Form With {.Name = "frmOptionsTest"}, chk As New CheckBox With {.Name = "chk_Stock", .Checked = True}
+            Dim saved As New cDialogOptMgr
+            saved.SetOption(dlg, chk)
+            saved.SetOption(dlg, "MailTitle", "Relance_client")
+            saved.SaveOptions()
+
+            Dim loaded As New cDialogOptMgr
+            loaded.LoadOptions()
+            chk.Checked = False
+            loaded.GetOption(dlg, chk, False)
+            Assert.True(chk.Checked)
+            Assert.Equal("Relance_client", loaded.GetOption(dlg, "MailTitle", ""))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub EmptySearchRunsOnAWorkerThreadAndShowsNoResult()
         Using frm As frmTestRech = RunSearch(0)

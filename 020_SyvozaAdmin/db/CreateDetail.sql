@@ -6202,17 +6202,17 @@ CREATE VIEW dbo.RechStockComGC
 AS
 SELECT * FROM dbo.StockComAll WHERE [type] = 3
 GO
-CREATE VIEW dbo.ZoomLigneStockCom AS SELECT * FROM dbo.StockComAll WHERE [type] <> 3
+CREATE VIEW dbo.ZoomLigneStockCom AS SELECT *, nomCoul AS couleur FROM dbo.StockComAll WHERE [type] <> 3
 GO
-CREATE VIEW dbo.ZoomLigneStockComLiv AS SELECT * FROM dbo.StockComAll WHERE [type] <> 3 AND dateLiv IS NOT NULL
+CREATE VIEW dbo.ZoomLigneStockComLiv AS SELECT *, nomCoul AS couleur FROM dbo.StockComAll WHERE [type] <> 3 AND dateLiv IS NOT NULL
 GO
-CREATE VIEW dbo.ZoomLigneStockComRegl AS SELECT * FROM dbo.StockComAll WHERE [type] <> 3 AND dateRegl IS NOT NULL
+CREATE VIEW dbo.ZoomLigneStockComRegl AS SELECT *, nomCoul AS couleur FROM dbo.StockComAll WHERE [type] <> 3 AND dateRegl IS NOT NULL
 GO
-CREATE VIEW dbo.ZoomLigneStockComGC AS SELECT * FROM dbo.StockComAll WHERE [type] = 3
+CREATE VIEW dbo.ZoomLigneStockComGC AS SELECT *, nomCoul AS couleur FROM dbo.StockComAll WHERE [type] = 3
 GO
-CREATE VIEW dbo.ZoomLigneStockComLivGC AS SELECT * FROM dbo.StockComAll WHERE [type] = 3 AND dateLiv IS NOT NULL
+CREATE VIEW dbo.ZoomLigneStockComLivGC AS SELECT *, nomCoul AS couleur FROM dbo.StockComAll WHERE [type] = 3 AND dateLiv IS NOT NULL
 GO
-CREATE VIEW dbo.ZoomLigneStockComReglGC AS SELECT * FROM dbo.StockComAll WHERE [type] = 3 AND dateRegl IS NOT NULL
+CREATE VIEW dbo.ZoomLigneStockComReglGC AS SELECT *, nomCoul AS couleur FROM dbo.StockComAll WHERE [type] = 3 AND dateRegl IS NOT NULL
 GO
 -- Distribution by store: client orders (RepartStockComGC, idExp = the shipping store) and
 -- supplier orders (RepartStockComMag): the stores' orders to the depot (idExp = the depot) and the

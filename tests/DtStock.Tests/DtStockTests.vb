@@ -333,6 +333,29 @@ Public Class DtStockTests
         Assert.Equal(30D, CDec(TestDb.Sql("SELECT prixVente FROM LigneCommande WHERE idCom = " & idCom)))
     End Sub
     ''' <summary>
+    ''' Detail print of the stock on supplier order (frmStockComRecherche.PrintDetails): the model's
+    ''' grid, built as the print builds it, shows the outstanding quantity of its order line under its
+    ''' colour and shop.
+    ''' </summary>
+    <Fact>
+    Public Sub StockOnSupplierOrderDetailPrintShowsTheOutstandingQuantityOfTheModel()
+        Dim fourn As Integer = TestDb.AddFournMag("FOURN DETAIL", 1)
+        Dim art As Long = AddModel("BLOUSON", fourn, 0D)(0)
+        Dim idMod As Integer = CInt(TestDb.Sql("SELECT idMod FROM Article WHERE id = " & art))
+        Dim idCom As Integer = CInt(TestDb.Sql(String.Format("INSERT INTO Commande (idMag, idFourn, numero, dateCom, tempo) VALUES ({0}, {1}, 'BC9', '2026-03-02', 0); SELECT CAST(SCOPE_IDENTITY() AS int)", TestDb.ShopA, fourn)))
+        TestDb.Sql(String.Format("INSERT INTO LigneCommande (idCom, idArt, quantite, qttLivree, prixAchat, prixVente) VALUES ({0}, {1}, 8, 3, 10, 25)", idCom, art))
+
+        Using uc As New ucCTLStockCom
+            uc.SetPrintMode(New Syvoza.slCommun.defs.CPrintOpt)
+            uc.ChangeDisplayMode(Syvoza.slStVt.CTLDisplayMode.CmdFrs, False)
+            uc.SetData(idMod, DateComFilterType.com)
+            uc.SetModeBon(Syvoza.slBase.TypeBon.CmdFrs, Syvoza.slBase.ModeVisualisation.Print)
+            uc.RefreshCtrl(False)
+            Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(uc, "fgDetail")
+            Assert.Equal(5D, CDec(fg(fg.FindRow("MAGASIN A", 0, 0, False, True, False), 2)))
+        End Using
+    End Sub
+    ''' <summary>
     ''' Stock on supplier order by model (cmd_StockComFournConsultDetail, the screen's first view): two
     ''' orders of the model, 10 at 20 / 40 with 4 delivered and 2 at 26 / 52, show one row with the
     ''' average unit prices of the lines and their totals.

@@ -680,6 +680,8 @@ Public Class cSQLServerMgr
             bk.Initialize = True
             bk.Action = BackupActionType.Log
             bk.LogTruncation = BackupTruncateLogType.Truncate
+            ' The log backup is only there to truncate the log: it is written to NUL, and discarded.
+            bk.Devices.AddDevice("NUL", DeviceType.File)
             bk.SqlBackup(srv)
 
             db = srv.Databases(dbName)

@@ -105,6 +105,18 @@ Public Class SqlServerMgrTests
     End Sub
 
     <Fact>
+    Public Sub ShrinkingADatabaseSucceeds()
+        Dim mgr As cSQLServerMgr = Connected()
+        Dim db As String = NewName("SmoShrink")
+        mgr.CreateDatabase(db)
+        Try
+            Assert.Equal(SQLRetCodeEnum.noError, mgr.ShrinkDB(db))
+        Finally
+            mgr.DropDatabase(db)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FailedConnectionDropsThePreviousServer()
         Dim mgr As cSQLServerMgr = Connected()
         Assert.True(mgr.IsInitialized)

@@ -838,6 +838,7 @@ Public Class frmInvent
 
             SyvozaMessage.Show(My.Resources.TxtLeStockAEteMisAJourAvecSucces, My.Resources.TitleMiseAJourDuStockApresInventaire, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
+            gTxMgr.RollbackTransaction()
             Throw New cTools.SyvozaException(My.Resources.ErrorErreurDeMiseAJourDuStock, ex)
         End Try
     End Sub

@@ -175,6 +175,46 @@ Public Class StockTests
     End Sub
 
     <Fact>
+    Public Sub AnInstantCountThatFailsOnTheServerLeavesTheStockAsItWas()
+        Dim ids = AddModel("BLOUSON", {6D, 0D})
+        ' An instant count mails its report, so it needs the workstation's mail settings.
+        Syvoza.slBase.defs.MyPoste.MailSender = "magasin@example.com"
+        Syvoza.slBase.defs.MyPoste.SMTPServer = "127.0.0.1"
+        ' The gap log out of reach: the server fails the stock update of the counted article.
+        TestDb.Sql("EXEC sp_rename 'InventLogDetail', 'InventLogDetailAside'")
+        Dim failure As Exception = Nothing
+        Try
+            ' Stocks, Inventaire immédiat (cmd_StockInventInstantane): 4 counted, stock update.
+            Using ui As New UiScript
+                PickShop(ui, TestDb.ShopA)
+                ui.OnForm(Of frmInvent)(
+                    Sub(f)
+                        Dim fg As C1FlexGrid = UiScript.Ctl(Of C1FlexGrid)(f, "fgSaisie")
+                        fg.StartEditing(1, 0)
+                        fg.Editor.Text = CStr(ids(0))
+                        fg.FinishEditing(False)
+                        fg.StartEditing(1, 1)
+                        fg.Editor.Text = "4"
+                        fg.FinishEditing(False)
+                        failure = Record.Exception(Sub() UiScript.Click(f, "btOK"))
+                        f.Close()
+                    End Sub) _
+                  .OnMessage(DialogResult.No) ' Mono asks to close without saving as the button sets DialogResult, before its Click
+                Using frm As New frmInvent
+                    frm.ShowDialog(True, True)
+                End Using
+                Assert.True(ui.Done)
+            End Using
+            Assert.IsType(Of Syvoza.slTools.cTools.SyvozaException)(failure)
+            Assert.False(Syvoza.slConnect.defs.gTxMgr.HasTransactionInProgress())
+            Assert.Equal(6D, Stock(ids(0), TestDb.ShopA))
+        Finally
+            Syvoza.slConnect.defs.gTxMgr.RollbackTransaction()
+            TestDb.Sql("EXEC sp_rename 'InventLogDetailAside', 'InventLogDetail'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CountingAShopWithoutPreparedInventoryIsRefused()
         Dim result As DialogResult
         Using ui As New UiScript

@@ -1119,16 +1119,14 @@ namespace FtpSynchronization
 			}
 			else 
 			{
-				transferFile = false;
+				transferFile = !rules.IncludeFilesInFilter;
 				foreach (Regex nameRegex in rules.GetFilterRegexes())
 				{						
-					// A file passes if any single expression gives the wanted result. When
-					// IncludeFilesInFilter is true, a name passes if it matches any expression.
-					// When it is false, a name passes if at least one expression does not match
-					// it.
-					if (rules.IncludeFilesInFilter == nameRegex.IsMatch(file.Name)) 
+					// When IncludeFilesInFilter is true, a name passes if it matches any expression.
+					// When it is false, a name passes only if no expression matches it.
+					if (nameRegex.IsMatch(file.Name)) 
 					{
-						transferFile = true;
+						transferFile = rules.IncludeFilesInFilter;
 					}
 				}
 			}

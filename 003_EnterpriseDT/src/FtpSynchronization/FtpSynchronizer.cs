@@ -1148,11 +1148,11 @@ namespace FtpSynchronization
 			} 
 			else // Watch out for path canonicity (./ and ../)
 			{				
-				localDirectory = Path.GetFullPath(localDirectory);
 				if  (!Path.IsPathRooted(localDirectory)) 
 				{
 					localDirectory = Path.Combine(connLocalDirectory, localDirectory);
 				}
+				localDirectory = Path.GetFullPath(localDirectory);
 			}
 			
 			return localDirectory;

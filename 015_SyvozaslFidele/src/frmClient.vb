@@ -10,6 +10,7 @@ Public Class frmClient
     Private currentFidel As CarteFidel
     Private boldFont As Font
     Private ReadOnly db As New dcFidelDataContext(slConnect.defs.gDBConfigMgr.cxString)
+    Private ReadOnly dbEnfants As New dcFidelDataContext(slConnect.defs.gDBConfigMgr.cxString)
     Private _initialMobile As String
     Private _isMailOptOut, _isSMSOptOut As Boolean
     Private _closeOnValidate As Boolean = True
@@ -246,9 +247,8 @@ Public Class frmClient
 
         dgvEnfants.AutoGenerateColumns = False
 
-        ' The grid is bound to a query on db, so row edits are tracked by the same context as the
-        ' card.
-        dgvEnfants.DataSource = From x In db.CarteFidelEnfant Where x.idFidel = currentFidel.id
+        ' The grid is bound to a query on dbEnfants, so row edits are tracked apart from the card.
+        dgvEnfants.DataSource = From x In dbEnfants.CarteFidelEnfant Where x.idFidel = currentFidel.id
         pnlEnfants.Visible = (dgvEnfants.RowCount > 0)
 
     End Sub
@@ -275,12 +275,11 @@ Public Class frmClient
     End Sub
 
     ''' <summary>
-    ''' SubmitChanges sends every change db tracks. In edit mode that includes pending field edits
-    ''' on currentFidel, not just the children.
+    ''' Saves the children alone: the card's pending field edits stay in db for OK or Cancel.
     ''' </summary>
     Private Sub dgvEnfants_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles dgvEnfants.CellValueChanged
         'save Childrens on input 
-        db.SubmitChanges()
+        dbEnfants.SubmitChanges()
     End Sub
 
     ''' <summary>
@@ -304,9 +303,9 @@ Public Class frmClient
                 .lienParente = 0,
                 .dateNaissance = Date.Now.ToShortDateString
             }
-        db.CarteFidelEnfant.InsertOnSubmit(enfant)
-        db.SubmitChanges()
-        dgvEnfants.DataSource = From x In db.CarteFidelEnfant Where x.idFidel = currentFidel.id
+        dbEnfants.CarteFidelEnfant.InsertOnSubmit(enfant)
+        dbEnfants.SubmitChanges()
+        dgvEnfants.DataSource = From x In dbEnfants.CarteFidelEnfant Where x.idFidel = currentFidel.id
         pnlEnfants.Visible = True
     End Sub
 
@@ -315,8 +314,8 @@ Public Class frmClient
     ''' </summary>
     Private Sub dgvEnfants_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles dgvEnfants.UserDeletingRow
         Dim toDelete As CarteFidelEnfant = CType(e.Row.DataBoundItem, CarteFidelEnfant)
-        db.CarteFidelEnfant.DeleteOnSubmit(toDelete)
-        db.SubmitChanges()
+        dbEnfants.CarteFidelEnfant.DeleteOnSubmit(toDelete)
+        dbEnfants.SubmitChanges()
     End Sub
 
     ''' <summary>

@@ -128,6 +128,28 @@ Public Class FideleTests
         Assert.Equal(1, CInt(TestDb.Sql("SELECT COUNT(*) FROM CarteFidel WHERE nom = 'PETIT'")))
     End Sub
 
+    <Fact>
+    Public Sub ChildEditedInACancelledCardIsSavedAndTheCardsFieldsAreNot()
+        Dim id As Integer = AddCard("MARTIN", "Sophie", "12 rue Verte")
+        TestDb.Sql("INSERT INTO CarteFidelEnfant (idFidel, prenom, dateNaissance) VALUES (" & id & ", 'Tom', '01/02/2015')")
+        Using ui As New UiScript()
+            ui.OnForm(Of frmClient)(Sub(f)
+                                        UiScript.Type(f, "tbNom", "MARTINEZ")
+                                        Dim g = UiScript.Ctl(Of DataGridView)(f, "dgvEnfants")
+                                        g.CurrentCell = g.Rows(0).Cells("prenom")
+                                        g.BeginEdit(True)
+                                        g.EditingControl.Text = "Théo"
+                                        g.EndEdit()
+                                        UiScript.Click(f, "btCancel")
+                                    End Sub)
+            Using frm As New frmClient
+                Assert.Equal(DialogResult.Cancel, frm.ShowDialog(id))
+            End Using
+        End Using
+        Assert.Equal("Théo", TestDb.Sql("SELECT prenom FROM CarteFidelEnfant WHERE idFidel = " & id))
+        Assert.Equal("MARTIN", TestDb.Sql("SELECT nom FROM CarteFidel WHERE id = " & id))
+    End Sub
+
     ' ---- loyalty formula applied when a card is shown (frmFidelInfo through cFidelMgr)
 
     <Fact>

@@ -425,7 +425,8 @@ Public Class frmFidelInfo
     End Sub
 
     Private Sub fgDetail_DoubleClick(sender As Object, e As System.EventArgs) Handles fgDetail.DoubleClick
-        ' The complement is read from the hidden column of the row under the mouse.
+        ' The complement is read from the hidden column of the data row under the mouse, if any.
+        If fgDetail.MouseRow < fgDetail.Rows.Fixed Then Exit Sub
         Dim s As String = CStr(fgDetail.Item(fgDetail.MouseRow, colDef.complement))
         If Not String.IsNullOrEmpty(s) Then
             ShowComplement(s)

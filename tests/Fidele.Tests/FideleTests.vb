@@ -90,6 +90,27 @@ Public Class FideleTests
     End Sub
 
     <Fact>
+    Public Sub DoubleClickOnTheHistoryGridOutsideItsRowsDoesNothing()
+        Dim id As Integer = AddCard("FAURE", "Anne", "3 quai Bas")
+        Using ui As New UiScript()
+            ui.OnForm(Of frmRechFidel)(Sub(f)
+                                           UiScript.Ctl(Of C1.Win.C1Input.C1TextBox)(f, "tbNum").Value = id
+                                           UiScript.Click(f, "btOK")
+                                       End Sub) _
+              .OnForm(Of frmFidelInfo)(Sub(f)
+                                           ' No purchase: below the header the grid has no row.
+                                           Dim fg = UiScript.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgDetail")
+                                           Cursor.Position = fg.PointToScreen(New Drawing.Point(10, fg.Height \ 2))
+                                           fg.GetType.GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fg, {EventArgs.Empty})
+                                           UiScript.Click(f, "btOK")
+                                       End Sub)
+            Using mgr As New cFidelMgr
+                Assert.True(mgr.RechFidel())
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UnknownCardNumberIsReportedAndTheSearchCanBeCancelled()
         Using ui As New UiScript()
             ui.OnForm(Of frmRechFidel)(Sub(f)

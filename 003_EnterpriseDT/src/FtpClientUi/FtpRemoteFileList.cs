@@ -299,12 +299,14 @@ namespace FtpClientUi
 
                 try
                 {
-                    // If starting the listing throws, the exception is swallowed and the control
-                    // stays disabled with the wait cursor.
+                    // If starting the listing throws, no callback will come, so the control is
+                    // enabled again here.
                     connection.BeginGetFileInfos(new AsyncCallback(OnFileInfosReceived), this);       
                 }
                 catch (Exception)
                 {
+                    this.Cursor = Cursors.Default;
+                    this.Enabled = true;
                 }
             }
         }

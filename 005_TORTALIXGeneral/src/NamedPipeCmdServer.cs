@@ -22,6 +22,8 @@ namespace TORTALIX.General {
     private bool _IsOpen;
     private NamedPipeServerStream _Server;
     private object _LockToken = new object();
+    // Set when a no-reply request asks to end the server while the pipe serves the next client.
+    private volatile bool _EndPending;
 
     private bool _UniqueToSession = true;
 
@@ -77,6 +79,7 @@ namespace TORTALIX.General {
       if (UniqueToSession) {
         uName += Process.GetCurrentProcess().SessionId;
       } //if
+      _EndPending = false;
 
       // Only one instance of the pipe is allowed, so clients are served one at a time and others
       // wait in Connect until the server waits again.
@@ -191,11 +194,11 @@ namespace TORTALIX.General {
 
       //now see if we sending anything down the stream
       if (!(bool)loReturnRequired) {
-        // In this path the pipe may already be serving the next client, so it is only disconnected
-        // if still connected before shutting down.
-        if (e.EndServer) {
-          if (_Server.IsConnected) { _Server.Disconnect(); }
-          End();
+        // In this path the pipe may already be serving the next client: that exchange is left to
+        // finish and ends the server after it.
+        if (e.EndServer || _EndPending) {
+          _EndPending = true;
+          if (!_Server.IsConnected) { End(); }
         } //if
         return;
       } //if
@@ -213,7 +216,7 @@ namespace TORTALIX.General {
       _Server.WaitForPipeDrain();
       _Server.Disconnect();
 
-      if (e.EndServer) {
+      if (e.EndServer || _EndPending) {
         End();
       } else {
         // Listening resumes only after the reply, so clients wanting replies are handled one at a
@@ -221,11 +224,12 @@ namespace TORTALIX.General {
         _Server.BeginWaitForConnection(WaitForConnectionAsyncCallback, null);
       } //if-else
       } catch (Exception) {
-        // A failed exchange drops that client and listening resumes, unless the server is closed
-        // or a wait is already pending.
+        // A failed exchange drops that client and listening resumes, unless the server is closed,
+        // a wait is already pending or an end-server request was left to this exchange.
         if (!IsOpen || loWaiting) { return; }
         try {
           if (_Server.IsConnected) { _Server.Disconnect(); }
+          if (_EndPending) { End(); return; }
           _Server.BeginWaitForConnection(WaitForConnectionAsyncCallback, null);
         } catch (Exception) { }
       } //try-catch

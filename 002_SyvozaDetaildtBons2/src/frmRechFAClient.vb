@@ -401,7 +401,7 @@ Public Class frmRechFAClient
         End If
 
         LogOperation(gIdDepot, _
-                     String.Format("Effacement {0} N°{1} du {2:dd/MM/yy} ({3})", CV.TypeBonText(r(colDef.type)), r(colDef.numero), r(colDef.dateFact), r(colDef.nomClient)), _
+                     String.Format("Effacement {0} N°{1} du {2:dd/MM/yy} ({3})", CV.TypeBonText(CType(CInt(r(colDef.type)), TypeFact)), r(colDef.numero), r(colDef.dateFact), r(colDef.nomClient)), _
                       montant, r(colDef.qte), TypeOperation.Supprimer, r(colDef.id), False, False)
 
     End Sub

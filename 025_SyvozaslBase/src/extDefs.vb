@@ -591,7 +591,8 @@ Public Enum TypeBon
     BL_Client = LivraisonClient
     BC = CommandeClient
     BCF = CommandeClient
-    FACT = FactureClient
+    ' The client invoice search's type (frmRechFAClient), which lists invoices and credit notes.
+    FACT = Avoir Or FactureClient
     FAc = FactureClient
     FactureVente = FactureClient
     AvoirVente = AvoirClient

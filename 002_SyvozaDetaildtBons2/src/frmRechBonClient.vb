@@ -175,36 +175,38 @@ Public Class frmRechBonClient
                 End If
 
                 Dim bon As Integer
-                Using cmd As New cProcExec(proc)
-                    ' One command is reused for all rows. idBon starts as 0 and is replaced with
-                    ' each selected row's id before Exec.
-                    cmd.AddParam("idBon", 0)
-                    If deleteStock Then
-                        cmd.AddParam("deleteStock", True)
-                    End If
-                    For i = firstDataRow To lastDataRow
-                        If CBool(fgResult(i, colSel)) Then
-                            bon = CInt(fgResult(i, colIdBon))
-                            cmd.ChangeParamValue("idBon", bon)
-                            Try
-                                ' For FACT and AVOIR, the client statistics are deleted before the
-                                ' procedure runs, inside the same Try.
+                For i = firstDataRow To lastDataRow
+                    If CBool(fgResult(i, colSel)) Then
+                        bon = CInt(fgResult(i, colIdBon))
+                        Try
+                            ' Each row is deleted in a transaction of its own, which the command
+                            ' takes when it is made. For FACT and AVOIR, the client statistics are
+                            ' deleted before the procedure (they are read from the invoice it
+                            ' removes), and a failing procedure rolls them back with it.
+                            gTxMgr.StartTransaction()
+                            Using cmd As New cProcExec(proc)
+                                cmd.AddParam("idBon", bon)
+                                If deleteStock Then
+                                    cmd.AddParam("deleteStock", True)
+                                End If
                                 If typeBon = TypeBon.FACT OrElse typeBon = TypeBon.AVOIR Then
                                     cStatClient.DeleteStatFact(bon)
                                 End If
                                 cmd.Exec()
-                                WriteDeleteLog(i)
-                                ' Success clears the check and failure sets it again, so
-                                ' afterwards only the rows that failed stay selected.
-                                fgResult(i, colSel) = False
-                            Catch ex As Exception
-                                tr.TraceMsg(String.Format("Erreur d'effacement bon {0}: {1}", bon, ex.Message), TraceLevel.Verbose)
-                                fgResult(i, colSel) = True
-                                nErr += 1
-                            End Try
-                        End If
-                    Next
-                End Using
+                            End Using
+                            gTxMgr.CommitTransaction()
+                            WriteDeleteLog(i)
+                            ' Success clears the check and failure sets it again, so
+                            ' afterwards only the rows that failed stay selected.
+                            fgResult(i, colSel) = False
+                        Catch ex As Exception
+                            gTxMgr.RollbackTransaction()
+                            tr.TraceMsg(String.Format("Erreur d'effacement bon {0}: {1}", bon, ex.Message), TraceLevel.Verbose)
+                            fgResult(i, colSel) = True
+                            nErr += 1
+                        End Try
+                    End If
+                Next
                 ' nErr is an Integer used as a condition, so any non-zero count shows the error
                 ' list.
                 If nErr Then

@@ -4987,29 +4987,29 @@ GO
 -- Deletes a note; @deleteStock undoes its stock moves (the opposite way of its type, in both
 -- stores for a transfer) and the quantities it delivered on its order.
 CREATE PROCEDURE dbo.DeleteBL
-    @idBL Int, @deleteStock Bit
+    @idBon Int, @deleteStock Bit = 0
 AS
 BEGIN
     SET NOCOUNT ON
     DECLARE @type TinyInt, @tempo Bit, @sortie Bit, @dest Bit
-    SELECT @type = [type], @tempo = tempo FROM dbo.LivraisonRetour WHERE id = @idBL
+    SELECT @type = [type], @tempo = tempo FROM dbo.LivraisonRetour WHERE id = @idBon
     IF @deleteStock = 1 AND @tempo = 0
     BEGIN
         SET @sortie = CASE WHEN @type IN (2, 3, 4, 7, 12) THEN 0 ELSE 1 END
         SET @dest = CASE WHEN @type = 3 THEN 1 ELSE 0 END
-        EXEC dbo.AddStockFromBL @idBL, @sortie, 0, 0, @dest
+        EXEC dbo.AddStockFromBL @idBon, @sortie, 0, 0, @dest
     END
-    DELETE FROM dbo.LigneLivr WHERE idLivr = @idBL
-    DELETE FROM dbo.LivraisonRetour WHERE id = @idBL
+    DELETE FROM dbo.LigneLivr WHERE idLivr = @idBon
+    DELETE FROM dbo.LivraisonRetour WHERE id = @idBon
 END
 GO
 CREATE PROCEDURE dbo.DeleteBC
-    @idBC Int
+    @idBon Int
 AS
 BEGIN
     SET NOCOUNT ON
-    DELETE FROM dbo.LigneCommande WHERE idCom = @idBC
-    DELETE FROM dbo.Commande WHERE id = @idBC
+    DELETE FROM dbo.LigneCommande WHERE idCom = @idBon
+    DELETE FROM dbo.Commande WHERE id = @idBon
 END
 GO
 CREATE PROCEDURE dbo.MergeBL

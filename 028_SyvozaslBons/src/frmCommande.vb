@@ -181,7 +181,7 @@ Public Class frmCommande
     ''' <summary>The invoice was cancelled at its closing dialog: the note is deleted with the stock it moved; False, the entry keeps its lines.</summary>
     Private Function DeleteBon() As Boolean
         Using cpe As New cProcExec("DeleteBL")
-            cpe.AddParam("idBL", IdBon)
+            cpe.AddParam("idBon", IdBon)
             cpe.AddParam("deleteStock", True)
             cpe.Exec()
         End Using

@@ -109,7 +109,7 @@ Public Class frmRechBC
         End Using
         If Not ok Then
             Using cpe As New cProcExec("DeleteBL")
-                cpe.AddParam("idBL", idBL)
+                cpe.AddParam("idBon", idBL)
                 cpe.AddParam("deleteStock", False)
                 cpe.Exec()
             End Using
@@ -124,7 +124,7 @@ Public Class frmRechBC
 
     Protected Overrides Function ProcessDeleteBon(ByVal row As Integer) As Boolean
         Using cpe As New cProcExec("DeleteBC")
-            cpe.AddParam("idBC", CInt(fgResult(row, colDefBC.id)))
+            cpe.AddParam("idBon", CInt(fgResult(row, colDefBC.id)))
             cpe.Exec()
         End Using
         Return True

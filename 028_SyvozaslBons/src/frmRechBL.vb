@@ -101,7 +101,7 @@ Public Class frmRechBL
             Return False
         End If
         Using cpe As New cProcExec("DeleteBL")
-            cpe.AddParam("idBL", CInt(fgResult(row, colDefBL.id)))
+            cpe.AddParam("idBon", CInt(fgResult(row, colDefBL.id)))
             cpe.AddParam("deleteStock", True)
             cpe.Exec()
         End Using

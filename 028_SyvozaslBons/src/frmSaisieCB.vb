@@ -142,7 +142,7 @@ Public Class frmSaisieCB
                 Me.Close()
             Else
                 Using cpe As New cProcExec("DeleteBL")
-                    cpe.AddParam("idBL", IdBon)
+                    cpe.AddParam("idBon", IdBon)
                     cpe.AddParam("deleteStock", False)
                     cpe.Exec()
                 End Using
